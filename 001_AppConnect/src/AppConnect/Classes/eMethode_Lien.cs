@@ -1,0 +1,7 @@
+namespace AppConnect.Classes {
+    public enum eMethode_Lien {
+        Lineaire,
+        Enumeration,
+        Formule
+    }
+}

@@ -1,0 +1,10 @@
+namespace AppConnect.Sources
+{
+	public class claSource_Validation
+	{
+		public claSource_Validation() 
+		{
+
+		}
+	}
+}

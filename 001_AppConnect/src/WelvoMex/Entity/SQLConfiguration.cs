@@ -1,0 +1,49 @@
+using System.Collections.Generic;
+using System.Data.Common;
+using System.Data.Entity;
+using System.Data.Entity.Migrations;
+
+namespace WelvoMex.Entity
+{
+    public class SQLConfiguration : DbConfiguration
+    {
+        public SQLConfiguration()
+        {
+            SetProviderFactory("System.Data.SqlClient", System.Data.SqlClient.SqlClientFactory.Instance);
+            SetProviderServices("System.Data.SqlClient", System.Data.Entity.SqlServer.SqlProviderServices.Instance);
+
+            // Set factory for Code-First Migrations entries with a specific class   
+            SetDefaultHistoryContext((connection, defaultSchema) => new DPCHistoryContext(connection, defaultSchema));
+        }
+
+        public void Seed(DPCSessions context)
+        {
+            List<Type_Action> lstTa = new List<Type_Action>()
+            {
+                new Type_Action() { ID_Type_Action = (long)eTypeAction.Ajout,        COD_Type_Action = "CREATION",       LIB_Type_Action = "Création" },
+                new Type_Action() { ID_Type_Action = (long)eTypeAction.Modification,  COD_Type_Action = "MODIFICATION", LIB_Type_Action = "Modification"},
+                new Type_Action() { ID_Type_Action = (long)eTypeAction.Suppression,  COD_Type_Action = "SUPPRESSION",  LIB_Type_Action = "Suppression" }
+            };
+
+            foreach (var item in lstTa)
+            {
+                context.Type_Action.AddOrUpdate(item);
+            }
+
+
+            List<Type_Element> lstTe = new List<Type_Element>()
+            {
+                new Type_Element() { ID_Type_Element = (long)eTypeElement.Entête, COD_Type_Element = "ENTETE", LIB_Type_Element = "Entête" },
+                new Type_Element() { ID_Type_Element = (long)eTypeElement.Lien, COD_Type_Element = "LIEN", LIB_Type_Element = "Lien" },
+                new Type_Element() { ID_Type_Element = (long)eTypeElement.Tache, COD_Type_Element = "TACHE", LIB_Type_Element = "Tâche" },
+                new Type_Element() { ID_Type_Element = (long)eTypeElement.Entité, COD_Type_Element = "ENTITE", LIB_Type_Element = "Entité" },
+                new Type_Element() { ID_Type_Element = (long)eTypeElement.DREF, COD_Type_Element = "DREF", LIB_Type_Element = "DREF" },
+            };
+
+            foreach (var item in lstTe)
+            {
+                context.Type_Element.AddOrUpdate(item);
+            }           
+        }
+    }
+}

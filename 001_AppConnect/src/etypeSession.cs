@@ -1,0 +1,5 @@
+public enum etypeSession
+{
+	Interactive,
+	Batch
+}

@@ -1,0 +1,6 @@
+namespace WelvoMex.Classes
+{
+    class Class1
+    {
+    }
+}

@@ -1,0 +1,767 @@
+using System;
+using System.Collections.Generic;
+using System.Linq;
+using System.Windows.Forms;
+using CalreVo.Kernel;
+
+namespace ObvaLio.AppLayer;
+
+public partial class ClaAppPlanning : claAppRoot
+{
+    /// <summary>
+    /// Rechecks the upstream-task alerts between a task and the next and previous tasks of its
+    /// routing. Returns true only when a new alert was added to this task by the first check;
+    /// neighbour updates are saved but do not change the result.
+    /// </summary>
+    public bool RecalculAlerte_Tache(long p_idTache)
+    {
+        bool result = false;
+        claAppGestionTache claAppGestionTache = new claAppGestionTache(_oBag, this);
+        DateTime p_DateRef = default(DateTime);
+        if (ObvaLio.claAppGestionTache.Factory(this, p_idTache, out claAppGestionTache, p_Charger: true))
+        {
+            bool blnModif = false;
+            claModifTache claModifTache;
+            // An error is raised when the preceding task starts after this one. A notification is
+            // raised when it only ends after this one starts. At most one of the two is added.
+            if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && claAppGestionTache.getDateDebutTachePrecedente(p_DateRef) > claAppGestionTache.Date_Debut_Tache)
+            {
+                bool blEnv = false;
+                if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true, ref blEnv))
+                {
+                    claAppHistorique claAppHistorique = new claAppHistorique();
+                    claAppHistorique.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, _oAlertes.Dernier_Ajouter.Enregistrement);
+                    if (!Historique.Ajouter_Element(claAppHistorique))
+                    {
+                        claAppHistorique.Dispose();
+                        claAppHistorique = null;
+                    }
+                    result = true;
+                }
+            }
+            else if (SysRegistre.Active_Alerte_Notification_Tache_Amont && claAppGestionTache.getDateFinTachePrecedente(p_DateRef) > claAppGestionTache.Date_Debut_Tache)
+            {
+                bool blEnv2 = false;
+                if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true, ref blEnv2))
+                {
+                    claAppHistorique claAppHistorique2 = new claAppHistorique();
+                    claAppHistorique2.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, _oAlertes.Dernier_Ajouter.Enregistrement);
+                    if (!Historique.Ajouter_Element(claAppHistorique2))
+                    {
+                        claAppHistorique2.Dispose();
+                        claAppHistorique2 = null;
+                    }
+                    result = true;
+                }
+            }
+            // Passed to GetTacheSuivanteGamme and GetTachePrecedenteGamme, and also used as the
+            // duration added to a task end before comparing it with the next start. It is never
+            // changed in this method.
+            int num = 0;
+            bool blEnvoye = false;
+            claAppGestionTache tacheSuivanteGamme = claAppGestionTache.GetTacheSuivanteGamme(num);
+            if (tacheSuivanteGamme != null && tacheSuivanteGamme.EstCharger)
+            {
+                // The next routing task starting before this one is an error, and the notification
+                // on it is dropped. Starting before this one ends is only a notification, and the
+                // error on it is dropped.
+                if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && tacheSuivanteGamme.Date_Debut_Tache < claAppGestionTache.Date_Debut_Tache)
+                {
+                    bool blEnv3 = false;
+                    if (Ajoute_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true, ref blEnv3))
+                    {
+                        claAppHistorique claAppHistorique3 = new claAppHistorique();
+                        claAppHistorique3.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, tacheSuivanteGamme.Alertes.Dernier_Ajouter.Enregistrement);
+                        if (!Historique.Ajouter_Element(claAppHistorique3))
+                        {
+                            claAppHistorique3.Dispose();
+                            claAppHistorique3 = null;
+                        }
+                        blnModif = true;
+                    }
+                    // The opposite alert kind is always removed, so a task never keeps both an
+                    // error and a notification for the same upstream check.
+                    Supprime_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true);
+                }
+                else if (SysRegistre.Active_Alerte_Notification_Tache_Amont && tacheSuivanteGamme.Date_Debut_Tache < _oChronoDP.Calendrier_AddDuration(claAppGestionTache.Date_Fin_Tache, num, tacheSuivanteGamme.GetCodeCalendrier()))
+                {
+                    if (Ajoute_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true, ref blEnvoye))
+                    {
+                        claAppHistorique claAppHistorique4 = new claAppHistorique();
+                        claAppHistorique4.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, tacheSuivanteGamme.Alertes.Dernier_Ajouter.Enregistrement);
+                        if (!Historique.Ajouter_Element(claAppHistorique4))
+                        {
+                            claAppHistorique4.Dispose();
+                            claAppHistorique4 = null;
+                        }
+                        blnModif = true;
+                    }
+                    else if (blEnvoye)
+                    {
+                        blnModif = true;
+                    }
+                    Supprime_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true);
+                }
+                else
+                {
+                    Supprime_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true);
+                    Supprime_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true);
+                    // When neither condition holds, both alerts are removed and the task is always
+                    // marked changed.
+                    blnModif = true;
+                }
+                // The next task is recorded as changed when an alert was added, one was already
+                // sent, or both were removed.
+                if (blnModif)
+                {
+                    claModifTache = new claModifTache(tacheSuivanteGamme.Identifiant);
+                    claModifTache.ModifAlerte = true;
+                    ColModifTache.Add(claModifTache);
+                }
+                tacheSuivanteGamme.Calcul_Alertes(p_NotifierModification: true);
+                tacheSuivanteGamme.Decharger();
+            }
+            else
+            {
+                // With no loaded next task, both upstream alerts are removed from this task.
+                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true);
+                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true);
+            }
+            blEnvoye = false;
+            claAppGestionTache tachePrecedenteGamme = claAppGestionTache.GetTachePrecedenteGamme(num);
+            if (tachePrecedenteGamme != null && tachePrecedenteGamme.EstCharger)
+            {
+                if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && tachePrecedenteGamme.Date_Debut_Tache > claAppGestionTache.Date_Debut_Tache)
+                {
+                    bool blEnv4 = false;
+                    if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true, ref blEnv4))
+                    {
+                        claAppHistorique claAppHistorique5 = new claAppHistorique();
+                        claAppHistorique5.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, claAppGestionTache.Alertes.Dernier_Ajouter.Enregistrement);
+                        if (!Historique.Ajouter_Element(claAppHistorique5))
+                        {
+                            claAppHistorique5.Dispose();
+                            claAppHistorique5 = null;
+                        }
+                        blnModif = true;
+                    }
+                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true);
+                }
+                else if (SysRegistre.Active_Alerte_Notification_Tache_Amont && _oChronoDP.Calendrier_AddDuration(tachePrecedenteGamme.Date_Fin_Tache, num, tachePrecedenteGamme.GetCodeCalendrier()) > claAppGestionTache.Date_Debut_Tache)
+                {
+                    if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true, ref blEnvoye))
+                    {
+                        claAppHistorique claAppHistorique6 = new claAppHistorique();
+                        claAppHistorique6.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, claAppGestionTache.Alertes.Dernier_Ajouter.Enregistrement);
+                        if (!Historique.Ajouter_Element(claAppHistorique6))
+                        {
+                            claAppHistorique6.Dispose();
+                            claAppHistorique6 = null;
+                        }
+                        blnModif = true;
+                    }
+                    else if (blEnvoye)
+                    {
+                        blnModif = true;
+                    }
+                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true);
+                }
+                else
+                {
+                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true);
+                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true);
+                }
+                if (blnModif)
+                {
+                    claModifTache = new claModifTache(tachePrecedenteGamme.Identifiant);
+                    claModifTache.ModifAlerte = true;
+                    ColModifTache.Add(claModifTache);
+                }
+                tachePrecedenteGamme.Decharger();
+            }
+            else
+            {
+                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true);
+                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true);
+            }
+            // Alerts are recomputed when this task got a new alert or any neighbour was changed.
+            // The task is released in every case.
+            if (result | blnModif)
+            {
+                claAppGestionTache.Calcul_Alertes(p_NotifierModification: true);
+            }
+            claAppGestionTache.Decharger();
+        }
+        return result;
+    }
+
+    /// <summary>
+    /// Recalculates the planned setup time of task p_NTache from its predecessor in the table.
+    /// Nothing is done when the setup duration is imposed, when the method does not use precedence,
+    /// or when NumPred is -1. Returns true only if the setup time changed and the table entry was
+    /// updated.
+    /// </summary>
+    private bool f_Calcul_Temps_Reglage_Methode_Calcul(ref TYPE_SURTACHE[] p_tabTaches, int p_NTache)
+    {
+        bool result = false;
+        if (!p_tabTaches[p_NTache].RowTache.FLAG_DUREE_REGLAGE_PREVUE_IMPOSEE)
+        {
+            claAppGestionMethodeCalcul gammeClassicMethodeReglageCalcul = GetMethodeCalculReglage(ref p_tabTaches[p_NTache]);
+            if (gammeClassicMethodeReglageCalcul != null && gammeClassicMethodeReglageCalcul.Utilise_Precedence && p_tabTaches[p_NTache].NumPred != -1)
+            {
+                claAppGestionTache claAppGestionTache = new claAppGestionTache(_oBag, this);
+                claAppGestionTache claAppGestionTache2 = new claAppGestionTache(_oBag, this);
+                // Both the task and its predecessor must be in the loaded collection; otherwise
+                // false is returned before either object is loaded.
+                if (!Collection_Taches.ContainsKey(p_tabTaches[p_NTache].RowTache.ID_TACHE) || !Collection_Taches.ContainsKey(p_tabTaches[p_tabTaches[p_NTache].NumPred].RowTache.ID_TACHE))
+                {
+                    return false;
+                }
+                if (ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_NTache].RowTache.ID_TACHE, out claAppGestionTache, p_Charger: false) && ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_tabTaches[p_NTache].NumPred].RowTache.ID_TACHE, out claAppGestionTache2, p_Charger: false))
+                {
+                    int duree_Reglage_Prevue = claAppGestionTache.Duree_Reglage_Prevue;
+                    claAppGestionTache.Calcul_Temps_Reglage_Prevu(p_Marge: false, -1, claAppGestionTache2.Identifiant);
+                    // Also saves when the database value is unchanged but the table still holds a
+                    // different setup time, so the table and the record agree again.
+                    if (duree_Reglage_Prevue != claAppGestionTache.Duree_Reglage_Prevue || p_tabTaches[p_NTache].DureeReglage != claAppGestionTache.Duree_Reglage_Prevue)
+                    {
+                        int p_iRet = -1;
+                        if (claAppGestionTache.Valider(ref p_iRet))
+                        {
+                            claAppGestionTache.EnregistrerFull(p_Alertes: true, p_AvecTransaction: true);
+                        }
+                        // The table is updated even when validation fails, so the table can hold a
+                        // value that was not saved.
+                        p_tabTaches[p_NTache].DureeReglage = claAppGestionTache.Duree_Reglage_Prevue;
+                        p_tabTaches[p_NTache].Duree = claAppGestionTache.Duree_Total_Planifie;
+                        result = true;
+                    }
+                }
+                claAppGestionTache.Decharger();
+                claAppGestionTache2.Decharger();
+            }
+        }
+        return result;
+    }
+
+    /// <summary>
+    /// Tells whether task p_NumTache overlaps the next locked task in the resource's DeadLine list.
+    /// When the current deadline is this task itself, the one after it is tested instead. Returns
+    /// false when no deadline follows NumDeadLine.
+    /// </summary>
+    private bool f_Controle_Tache_Verrouillee_Suivante(ref TYPE_SURRESSOURCE p_Ressource, ref TYPE_SURTACHE[] p_tabTaches, int p_NumTache)
+    {
+        bool result = false;
+        int num = p_Ressource.NumDeadLine;
+        int num2 = 0;
+        if (num < p_Ressource.NbDeadLines - 1)
+        {
+            if (p_Ressource.DeadLine[num] == p_NumTache)
+            {
+                num++;
+            }
+        }
+        else
+        {
+            return false;
+        }
+        num2 = p_Ressource.DeadLine[num];
+        // The overlap test covers three cases: the task starts before the locked one and ends
+        // after its start, it starts inside it, or it lies entirely within it. Tasks that only
+        // touch end to start do not count.
+        if (p_tabTaches[num2].Verrouillee && (p_tabTaches[p_NumTache].DateDebut <= p_tabTaches[num2].DateDebut && p_tabTaches[p_NumTache].DateFin > p_tabTaches[num2].DateDebut || (p_tabTaches[p_NumTache].DateDebut >= p_tabTaches[num2].DateDebut && p_tabTaches[p_NumTache].DateDebut < p_tabTaches[num2].DateFin || (p_tabTaches[p_NumTache].DateDebut >= p_tabTaches[num2].DateDebut && p_tabTaches[p_NumTache].DateFin <= p_tabTaches[num2].DateFin))))
+        {
+            result = true;
+        }
+        return result;
+    }
+
+    private DateTime f_IndusTaches_NonChevauchement_Remplit_Tableau_Taches(ref TYPE_SURRESSOURCE p_Ressource, ref dsTache1.TACHERow[] p_tabRowTaches, ref TYPE_SURTACHE[] p_tabTaches, bool p_Histo, DateTime p_TacheRefDateDebut)
+    {
+        // Index into p_tabTaches of the last task added, or -1 while none has been added yet; each
+        // task added records it as NumPred.
+        int num = -1;
+        // Set until the first row inside the window is met, so the row just before the window is
+        // added at most once when transitions are active.
+        bool flag = true;
+        // Set until the first row inside the window is met, so the preceding task is looked up
+        // only once per call.
+        bool flag2 = true;
+        dsTache1.TACHERow tACHERow = null;
+        long num2 = 0L;
+        claAppGestionTache claAppGestionTache = null;
+        dsTache1.TACHERow[] array = p_tabRowTaches;
+        foreach (dsTache1.TACHERow tACHERow2 in array)
+        {
+            // Takes a row that starts or ends at or after the reference date, or that follows a
+            // row ending after it. Rows before the window are skipped but still become the
+            // previous row at the end of the loop.
+            if (tACHERow2.DATE_DEBUT_TACHE >= p_TacheRefDateDebut || tACHERow2.DATE_FIN_TACHE >= p_TacheRefDateDebut || (tACHERow != null && tACHERow.DATE_FIN_TACHE > p_TacheRefDateDebut))
+            {
+                if (flag2)
+                {
+                    if (ObvaLio.claAppGestionTache.Factory(this, tACHERow2.ID_TACHE, out claAppGestionTache, p_Charger: false))
+                    {
+                        claAppGestionTache tachePrecedente = claAppGestionTache.GetTachePrecedente();
+                        if (tachePrecedente != null && tachePrecedente.EstCharger)
+                        {
+                            dsTache1.TACHERow enregistrement = tachePrecedente.Enregistrement;
+                            // The preceding task goes into the next free slot, which is slot 0 on
+                            // an empty resource, so that setting num to 0 makes it the predecessor
+                            // of the first row in the window.
+                            f_InitTache(ref p_Ressource, ref p_tabTaches[p_Ressource.NbTaches], enregistrement);
+                            p_Ressource.Ordo[p_Ressource.NbTaches] = p_Ressource.NbTaches;
+                            p_Ressource.NbTaches++;
+                            num = 0;
+                            if (tACHERow != null)
+                            {
+                                // The reference date only moves earlier, never later, so the
+                                // returned date covers every task put into the table.
+                                p_TacheRefDateDebut = DateTimeTools.GetMinDate(p_TacheRefDateDebut, tACHERow.DATE_DEBUT_TACHE);
+                            }
+                            // Remembered so the previous row is not added a second time below when
+                            // it is that same preceding task.
+                            num2 = tachePrecedente.Identifiant;
+                        }
+                    }
+                    flag2 = false;
+                }
+                if (flag && p_Ressource.TransActif)
+                {
+                    // With transitions active, the row just before the window is also added so
+                    // that its end can take part in the recalculation. It is skipped when it is
+                    // the first row or the task already added above.
+                    if (tACHERow != null && tACHERow != tACHERow2 && num2 != tACHERow.ID_TACHE)
+                    {
+                        f_InitTache(ref p_Ressource, ref p_tabTaches[p_Ressource.NbTaches], tACHERow);
+                        p_Ressource.Ordo[p_Ressource.NbTaches] = p_Ressource.NbTaches;
+                        p_Ressource.NbTaches++;
+                        num = 0;
+                        p_TacheRefDateDebut = DateTimeTools.GetMinDate(p_TacheRefDateDebut, tACHERow.DATE_DEBUT_TACHE);
+                    }
+                    flag = false;
+                }
+                f_InitTache(ref p_Ressource, ref p_tabTaches[p_Ressource.NbTaches], tACHERow2);
+                // The predecessor is the slot filled just before this one, so each task in the
+                // table points to the previous task on the resource.
+                p_tabTaches[p_Ressource.NbTaches].NumPred = num;
+                if (num >= 0)
+                {
+                    p_tabTaches[num].TacheSuivante = p_Ressource.NbTaches;
+                }
+                p_TacheRefDateDebut = DateTimeTools.GetMinDate(p_TacheRefDateDebut, tACHERow2.DATE_DEBUT_TACHE);
+                p_Ressource.Ordo[p_Ressource.NbTaches] = p_Ressource.NbTaches;
+                num = p_Ressource.NbTaches;
+                p_Ressource.NbTaches++;
+            }
+            tACHERow = tACHERow2;
+        }
+        // Returns the earliest start among the tasks added, or the original reference date if it
+        // is earlier.
+        return p_TacheRefDateDebut;
+    }
+
+    private void f_InitTache(ref TYPE_SURRESSOURCE p_Ressource, ref TYPE_SURTACHE p_tabTaches, dsTache1.TACHERow p_rowTache)
+    {
+        p_tabTaches.RowTache = p_rowTache;
+        p_tabTaches.Duree = p_rowTache.DUREE_TACHE_PLANIFIEE;
+        p_tabTaches.DateDebutInit = p_rowTache.DATE_DEBUT_TACHE;
+        f_SupprimerSecondes(p_tabTaches.DateDebutInit);
+        p_tabTaches.DateDebut = p_tabTaches.DateDebutInit;
+        p_tabTaches.DateFinInit = p_rowTache.DATE_FIN_TACHE;
+        p_tabTaches.DateFin = p_rowTache.DATE_FIN_TACHE;
+        p_tabTaches.DureeInit = p_rowTache.DUREE_TACHE_PLANIFIEE;
+        p_tabTaches.DureeMontage = 0;
+        p_tabTaches.DureeMontageInit = 0;
+        p_tabTaches.DureePassage = p_rowTache.DUREE_PASSAGE_PREVUE;
+        p_tabTaches.DureeReglage = p_rowTache.DUREE_REGLAGE_PREVUE;
+        p_tabTaches.IdXgantt = p_rowTache.ID_TACHE;
+        p_tabTaches.Verrouillee = p_rowTache.FLAG_TACHE_VERROUILLEE;
+        p_tabTaches.Terminer = p_rowTache.FLAG_TACHE_TERMINEE;
+        p_tabTaches.Commencer = p_rowTache.FLAG_TACHE_COMMENCEE;
+        p_tabTaches.TacheSuivante = -1;
+        p_tabTaches.blnAlerte = false;
+        p_tabTaches.blnDeverrouiller = false;
+        p_tabTaches.blnDeplanifier = false;
+    }
+
+    /// <summary>
+    /// With p_verifLock, unlocks every locked task whose stored end no longer matches its start
+    /// plus its duration on the resource calendar, meaning it crosses an idle period. It then
+    /// unlocks locked tasks that overlap the previous locked task, and shows a single summary
+    /// message. Any exception returns false and the message is not shown.
+    /// </summary>
+    private bool f_IndusTaches_NonChevauchement_Controle_Taches_Verrouillees(ref TYPE_SURRESSOURCE p_Ressource, ref TYPE_SURTACHE[] p_tabTaches, bool p_verifLock)
+    {
+        int num;
+        string text = string.Empty;
+        bool flag = false;
+        int num4 = 0;
+        try
+        {
+            if (p_verifLock)
+            {
+                // Keys and values are both table indexes, added in ascending order. The pair tests
+                // below rely on that order to compare neighbouring locked tasks.
+                Dictionary<int, int> dictionary = new Dictionary<int, int>();
+                num = 0;
+                while (num <= p_Ressource.NbTaches - 1)
+                {
+                    if (p_tabTaches[num].Verrouillee)
+                    {
+                        // Example: a 4-hour task locked from 14:00 to 18:00 whose calendar now has
+                        // 16:00–17:00 idle would end at 19:00, so it no longer matches and is
+                        // unlocked.
+                        if (Chrono.Calendrier_CalculerDateFin(p_tabTaches[num].DateDebutInit, p_tabTaches[num].Duree, p_Ressource.Calendar) != p_tabTaches[num].DateFinInit)
+                        {
+                            p_tabTaches[num].Verrouillee = false;
+                            text = text + _oLocal.GetText(Asy.Id_Res, "_#0581", "La tâche n° %1 a été déverrouillée car elle chevauchait une période d'inactivité", p_tabTaches[num].RowTache.ID_TACHE.ToString()) + Environment.NewLine;
+                            flag = true;
+                            num4++;
+                        }
+                        else
+                        {
+                            dictionary.Add(num, num);
+                        }
+                    }
+                    num++;
+                }
+                for (int i = 0; i < dictionary.Count - 1; i++)
+                {
+                    num = dictionary[dictionary.Keys.ToList()[i]];
+                    int num2 = dictionary[dictionary.Keys.ToList()[i + 1]];
+                    // Tasks that only touch, or that have exactly the same start and end, are not
+                    // treated as overlapping here.
+                    if ((p_tabTaches[num].DateDebutInit > p_tabTaches[num2].DateDebutInit && p_tabTaches[num].DateDebutInit < p_tabTaches[num2].DateFinInit) || (p_tabTaches[num].DateFinInit > p_tabTaches[num2].DateDebutInit && p_tabTaches[num].DateFinInit < p_tabTaches[num2].DateFinInit) || (p_tabTaches[num].DateDebutInit > p_tabTaches[num2].DateDebutInit && p_tabTaches[num].DateFinInit < p_tabTaches[num2].DateFinInit) || (p_tabTaches[num].DateDebutInit < p_tabTaches[num2].DateDebutInit && p_tabTaches[num].DateFinInit > p_tabTaches[num2].DateFinInit))
+                    {
+                        // The later task of the pair is the one unlocked. Stepping i back compares
+                        // the same earlier task with the next remaining locked task.
+                        p_tabTaches[num2].Verrouillee = false;
+                        dictionary.Remove(num2);
+                        text = text + _oLocal.GetText(Asy.Id_Res, "_#0582", "La tâche n° %1 a été déverrouillée car elle chevauchait une autre tâche verrouillée", p_tabTaches[num2].RowTache.ID_TACHE.ToString()) + Environment.NewLine;
+                        flag = true;
+                        num4++;
+                        i--;
+                    }
+                }
+            }
+            if (flag)
+            {
+                // The singular or plural text is picked from the count. The count is also passed
+                // to the singular text, which does not use it.
+                text = ((num4 == 1) ? _oLocal.GetText(Asy.Id_Res, "_#0583", "Sur la ressource « %1 - %2 », suite à une modification du calendrier, une tâche a été déverrouillée car elle chevauchait une zone d'inactivité.%/%/Utilisez la fonction de mise en évidence pour visualiser et contrôler cette tâche. ", p_Ressource.strCode, p_Ressource.strLibelle, num4.ToString()) : _oLocal.GetText(Asy.Id_Res, "_#0584", "Sur la ressource « %1 - %2 », suite à une modification du calendrier, un ensemble de %3 tâches ont été déverrouillées car elles chevauchaient une zone d'inactivité.%/%/Utilisez la fonction de mise en évidence pour visualiser et contrôler ces tâches. ", p_Ressource.strCode, p_Ressource.strLibelle, num4.ToString()));
+                MessageBox.Show(text, "DirectPlanning : " + _oLocal.GetText(Asy.Id_Res, "_#0030", "Contrôle de cohérence"), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+            }
+        }
+        catch (Exception)
+        {
+            return false;
+        }
+        return true;
+    }
+
+    /// <summary>
+    /// Selection-sorts Ordo by initial start date and rebuilds the lists of locked, finished and
+    /// started tasks. Only NbDeadLines is reset here; NbEnded and NbStarted keep counting from
+    /// their current values.
+    /// </summary>
+    private bool f_IndusTaches_NonChevauchement_Remplit_Tableaux_Speciaux(ref TYPE_SURRESSOURCE p_Ressource, ref TYPE_SURTACHE[] p_tabTaches)
+    {
+        p_Ressource.NbDeadLines = 0;
+        for (int i = 0; i <= p_Ressource.NbTaches - 1; i++)
+        {
+            int num = i;
+            int num2 = p_Ressource.Ordo[num];
+            for (int j = i + 1; j <= p_Ressource.NbTaches - 1; j++)
+            {
+                int num3 = p_Ressource.Ordo[j];
+                if (p_tabTaches[num3].DateDebutInit < p_tabTaches[num2].DateDebutInit)
+                {
+                    num = j;
+                    num2 = num3;
+                }
+            }
+            if (num != i)
+            {
+                int num3 = p_Ressource.Ordo[num];
+                p_Ressource.Ordo[num] = p_Ressource.Ordo[i];
+                p_Ressource.Ordo[i] = num3;
+            }
+            // The status lists take the position i, not the sorted index Ordo[i]. Each task goes
+            // in at most one list, with locked tested first.
+            if (p_tabTaches[i].Verrouillee)
+            {
+                p_Ressource.DeadLine[p_Ressource.NbDeadLines] = i;
+                p_Ressource.NbDeadLines++;
+            }
+            else if (p_tabTaches[i].Terminer)
+            {
+                p_Ressource.Ended[p_Ressource.NbEnded] = i;
+                p_Ressource.NbEnded++;
+            }
+            else if (p_tabTaches[i].Commencer)
+            {
+                p_Ressource.Started[p_Ressource.NbStarted] = i;
+                p_Ressource.NbStarted++;
+            }
+        }
+        return true;
+    }
+
+    /// <summary>
+    /// Writes one table entry back to its task record and records history before the change. When
+    /// the task moved, was unlocked or was unscheduled, it also recalculates setup and passage
+    /// times for the old and new following tasks. Returns true only when a date or state change was
+    /// written.
+    /// </summary>
+    private bool f_IndusTaches_NonChevauchement_Mise_A_Jour_Enregistrement(ref TYPE_SURRESSOURCE p_ressource, ref TYPE_SURTACHE[] p_tabTaches, int p_numTache, bool p_verifLock, bool p_Alertes)
+    {
+        claModifTache claModifTache;
+        bool result = false;
+        claAppGestionTache claAppGestionTache = null;
+        claAppGestionTache claAppGestionTache2 = null;
+        claAppGestionTache claAppGestionTache3 = null;
+        // Entries without a row, or whose task is not in the loaded collection, are left alone and
+        // give false.
+        if (p_tabTaches[p_numTache].RowTache == null)
+        {
+            return result;
+        }
+        if (Collection_Taches.ContainsKey(p_tabTaches[p_numTache].RowTache.ID_TACHE))
+        {
+            if (!ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_numTache].RowTache.ID_TACHE, out claAppGestionTache, p_Charger: true))
+            {
+                return result;
+            }
+        }
+        else
+        {
+            return result;
+        }
+        claAppHistorique claAppHistorique = new claAppHistorique();
+        claAppHistorique.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, claAppGestionTache.Enregistrement);
+        if (!Historique.Ajouter_Element(claAppHistorique))
+        {
+            claAppHistorique.Dispose();
+            claAppHistorique = null;
+        }
+        // Only a move, an unlock or an unschedule leads to a write. Entries that did not change
+        // keep their history element but are not saved.
+        if (p_tabTaches[p_numTache].DateDebut != p_tabTaches[p_numTache].DateDebutInit || p_tabTaches[p_numTache].DateFin != p_tabTaches[p_numTache].DateFinInit || p_tabTaches[p_numTache].blnDeverrouiller || p_tabTaches[p_numTache].blnDeplanifier)
+        {
+            claModifTache = new claModifTache(claAppGestionTache.Identifiant);
+            claModifTache.ModifDates = true;
+            // The following task is taken before the task is unscheduled or moved, so it is still
+            // the old successor on the resource.
+            claAppGestionTache2 = claAppGestionTache.GetTacheSuivante();
+            if (p_tabTaches[p_numTache].blnDeplanifier)
+            {
+                _blnTacheDeplanifier = true;
+                claAppGestionTache.Non_Planifier();
+                // An unscheduled task gets its initial dates back in the table, so later steps
+                // treat it as not having moved.
+                p_tabTaches[p_numTache].DateDebut = p_tabTaches[p_numTache].DateDebutInit;
+                p_tabTaches[p_numTache].DateFin = p_tabTaches[p_numTache].DateFinInit;
+                p_tabTaches[p_numTache].blnAlerte = true;
+                if (!_lstTachesDeplanifiees.Contains(claAppGestionTache.Identifiant))
+                {
+                    _lstTachesDeplanifiees.Add(claAppGestionTache.Identifiant);
+                    _lstTachesDeplanifieesFull.Add(claAppGestionTache.Identifiant);
+                }
+                claAppGestionTache.Sup_A_Controler = 1f;
+                claModifTache.ModifEtat = true;
+                claModifTache.ModifAlerte = true;
+            }
+            f_InitTacheModifiee(p_tabTaches[p_numTache].IdXgantt, claAppGestionTache.Enregistrement);
+            if (!p_ressource.TransActif)
+            {
+                claAppGestionTache.Date_Debut_Tache = p_tabTaches[p_numTache].DateDebut;
+            }
+            else
+            {
+                claAppGestionTache.Date_Debut_Tache = p_tabTaches[p_numTache].DateDebut;
+                // With transitions active, the start is moved earlier by the transition time on
+                // the task's calendar. Example: a table start of 10:00 with a 30-minute transition
+                // gives 09:30.
+                claAppGestionTache.Date_Debut_Tache = Chrono.Calendrier_AddDuration(p_tabTaches[p_numTache].DateDebut, -p_tabTaches[p_numTache].DureeMontage, claAppGestionTache.GetCodeCalendrier());
+            }
+            if (p_tabTaches[p_numTache].blnDeverrouiller)
+            {
+                claAppGestionTache.Verrouiller = false;
+                p_tabTaches[p_numTache].blChangementVerrou = true;
+                p_tabTaches[p_numTache].blnAlerte = true;
+                if (!_lstTachesDeverrouillees.Contains(claAppGestionTache.Identifiant))
+                {
+                    _lstTachesDeverrouillees.Add(claAppGestionTache.Identifiant);
+                }
+                claAppGestionTache.Sup_A_Controler = 1f;
+                claModifTache.ModifEtat = true;
+                claModifTache.ModifAlerte = true;
+            }
+            ColModifTache.Add(claModifTache);
+            if (_IndusDateMaxNodeImpacte < p_tabTaches[p_numTache].DateDebut)
+            {
+                _IndusDateMaxNodeImpacte = p_tabTaches[p_numTache].DateDebut;
+            }
+            // In the second pass the unlock request is cleared after it is applied, so the task is
+            // not unlocked again.
+            if (_blnPasseDeux)
+            {
+                p_tabTaches[p_numTache].blnDeverrouiller = false;
+            }
+            // Flags a shift when the next table entry now starts before this task ends.
+            if (p_numTache < p_ressource.NbTaches - 1 && p_tabTaches[p_numTache + 1].DateDebut < p_tabTaches[p_numTache].DateFin)
+            {
+                _Decalage = true;
+            }
+            result = true;
+            if (p_Alertes)
+            {
+                claAppGestionTache.Calcul_Alertes(p_NotifierModification: false);
+                claAppGestionTache.Calcul_Alertes_Position(SysRegistre.Mode_Aide_Planification);
+            }
+            int p_iRet = -1;
+            if (claAppGestionTache.Valider(ref p_iRet))
+            {
+                claAppGestionTache.EnregistrerFull(p_Alertes: true, p_AvecTransaction: true);
+            }
+            claAppHistorique claAppHistorique2 = new claAppHistorique();
+            claAppHistorique claAppHistorique3 = new claAppHistorique();
+            // For a task still scheduled, the new successor is the next task in the table. For an
+            // unscheduled task, it is the successor on the resource after the task was removed.
+            if (!p_tabTaches[p_numTache].blnDeplanifier)
+            {
+                if (p_tabTaches[p_numTache].TacheSuivante > -1)
+                {
+                    long iD_TACHE = p_tabTaches[p_tabTaches[p_numTache].TacheSuivante].IdXgantt;
+                    if (!ObvaLio.claAppGestionTache.Factory(this, iD_TACHE, out claAppGestionTache3, p_Charger: true))
+                    {
+                    }
+                }
+                else
+                {
+                    claAppGestionTache3 = null;
+                }
+            }
+            else
+            {
+                claAppGestionTache3 = claAppGestionTache.GetTacheSuivante();
+            }
+            // The old and new successors are compared as references, so two objects loaded for the
+            // same task still count as different.
+            if (claAppGestionTache3 != claAppGestionTache2)
+            {
+                if (claAppGestionTache2 != null && claAppGestionTache2.EstCharger)
+                {
+                    claAppHistorique2.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, claAppGestionTache2.Enregistrement);
+                    // The old successor lost this task as its predecessor, so its setup and
+                    // passage times are recalculated without a given predecessor.
+                    claAppGestionTache2.Calcul_Temps_Reglage_Prevu(p_Marge: false, -1, 0L);
+                    claAppGestionTache2.Calcul_Temps_Passage_Prevue(p_Marge: false);
+                    if (claAppGestionTache2.EstModifie)
+                    {
+                        if (claAppGestionTache2.Verrouiller)
+                        {
+                            p_tabTaches[p_numTache].blnAlerte = true;
+                        }
+                        int p_iRet2 = -1;
+                        if (claAppGestionTache2.Valider(ref p_iRet2))
+                        {
+                            claAppGestionTache2.EnregistrerFull(p_Alertes: true, p_AvecTransaction: true);
+                            if (!Historique.Ajouter_Element(claAppHistorique2))
+                            {
+                                claAppHistorique2.Dispose();
+                                claAppHistorique2 = null;
+                            }
+                            claModifTache = new claModifTache(claAppGestionTache2.Identifiant);
+                            claModifTache.ModifierTout();
+                            ColModifTache.Add(claModifTache);
+                        }
+                    }
+                    if (p_tabTaches[p_numTache].blnDeplanifier && p_numTache < p_tabTaches.Length)
+                    {
+                        // When the task is unscheduled, the next table entry takes over its
+                        // predecessor and picks up the old successor's recalculated end and
+                        // duration. The next entry must exist; the test against p_tabTaches.Length
+                        // does not ensure it.
+                        p_tabTaches[p_numTache + 1].NumPred = p_tabTaches[p_numTache].NumPred;
+                        if (p_numTache > 0)
+                        {
+                            p_tabTaches[p_numTache].NumPred = 0;
+                        }
+                        p_tabTaches[p_numTache + 1].DateFin = claAppGestionTache2.Date_Fin_Tache;
+                        p_tabTaches[p_numTache + 1].Duree = claAppGestionTache2.Duree_Tache;
+                        p_tabTaches[p_numTache + 1].blnAlerte = true;
+                    }
+                }
+                if (claAppGestionTache3 != null && claAppGestionTache3.EstCharger)
+                {
+                    claAppHistorique3.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, claAppGestionTache3.Enregistrement);
+                    // The new successor is recalculated only when this task is started or finished
+                    // and the successor is not.
+                    if ((p_tabTaches[p_numTache].Commencer && !claAppGestionTache3.Commencer) || (p_tabTaches[p_numTache].Terminer && !claAppGestionTache3.Terminer))
+                    {
+                        claAppGestionTache3.Calcul_Temps_Reglage_Prevu(p_Marge: false, -1, p_tabTaches[p_numTache].IdXgantt);
+                        claAppGestionTache3.Calcul_Temps_Passage_Prevue(p_Marge: false);
+                        if (claAppGestionTache3.EstModifie)
+                        {
+                            int p_iRet3 = -1;
+                            if (claAppGestionTache3.Valider(ref p_iRet3))
+                            {
+                                claAppGestionTache3.EnregistrerFull(p_Alertes: true, p_AvecTransaction: true);
+                                if (!Historique.Ajouter_Element(claAppHistorique3))
+                                {
+                                    claAppHistorique3.Dispose();
+                                    claAppHistorique3 = null;
+                                }
+                                claModifTache = new claModifTache(claAppGestionTache3.Identifiant);
+                                claModifTache.ModifierTout();
+                                ColModifTache.Add(claModifTache);
+                            }
+                        }
+                    }
+                }
+            }
+            else
+            {
+                // This branch is reached only when old and new successors are the same object,
+                // which includes both being null. The task itself is then recalculated and saved
+                // again.
+                claAppGestionTache.Calcul_Temps_Reglage_Prevu(p_Marge: false, -1, 0L);
+                claAppGestionTache.Calcul_Temps_Passage_Prevue(p_Marge: false);
+                if (p_Alertes)
+                {
+                    claAppGestionTache.Calcul_Alertes(p_NotifierModification: false);
+                }
+                int p_iRet4 = -1;
+                if (claAppGestionTache.Valider(ref p_iRet4))
+                {
+                    claAppGestionTache.EnregistrerFull(p_Alertes: true, p_AvecTransaction: true);
+                }
+                if (claAppGestionTache3 != null && claAppGestionTache3.EstCharger && claAppGestionTache3 != claAppGestionTache2)
+                {
+                    claAppHistorique3.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, claAppGestionTache3.Enregistrement);
+                    claAppGestionTache3.Calcul_Temps_Reglage_Prevu(p_Marge: false, -1, p_tabTaches[p_numTache].IdXgantt);
+                    claAppGestionTache3.Calcul_Temps_Passage_Prevue(p_Marge: false);
+                    if (claAppGestionTache3.EstModifie)
+                    {
+                        int p_iRet5 = -1;
+                        if (claAppGestionTache3.Valider(ref p_iRet5))
+                        {
+                            claAppGestionTache3.EnregistrerFull(p_Alertes: true, p_AvecTransaction: true);
+                            if (!Historique.Ajouter_Element(claAppHistorique3))
+                            {
+                                claAppHistorique3.Dispose();
+                                claAppHistorique3 = null;
+                            }
+                            claModifTache = new claModifTache(claAppGestionTache3.Identifiant);
+                            claModifTache.ModifierTout();
+                            ColModifTache.Add(claModifTache);
+                        }
+                    }
+                }
+            }
+        }
+        return result;
+    }
+}

@@ -1,0 +1,15 @@
+using System.Data.SqlClient;
+using Microsoft.VisualBasic.CompilerServices;
+using VSCtl10;
+using VSKernel10;
+
+namespace ObvaLio
+{
+	public partial class claAppExportDataListeParamTache
+	{
+		/// <summary>
+		/// The message is passed by ref, so a handler can replace it.
+		/// </summary>
+		public delegate void MessageErreurEventHandler(ref string p_Message, string p_strTitre);
+	}
+}

@@ -1,0 +1,64 @@
+namespace obvalio.vsordo3
+{
+  public class cla_job
+  {
+    internal int numero = -1;
+    internal int[] idsOperations = null;
+    internal cla_operation[] operations = null;
+    internal int retard = 0;
+    public cla_job()
+    {
+      this.numero = -1;
+      this.idsOperations = null;
+      this.operations = null;
+      this.retard = 0;
+    }
+    /// <summary>
+    /// The id array is shared with the original, and operations is empty. The caller must fill
+    /// operations, as cla_fjssp.clone does.
+    /// </summary>
+    public cla_job clone()
+    {
+      return new cla_job
+      {
+        numero = this.numero,
+        idsOperations = this.idsOperations,
+        operations = new cla_operation[this.operations.Length],
+        retard = this.retard
+      };
+    }
+    /// <summary>
+    /// Grows both arrays by one for each call, a full copy each time, and keeps ids matched to
+    /// operations by index. Returns the new operation's index within the job.
+    /// </summary>
+    internal int ajouterOperation(cla_operation p_ope)
+    {
+      bool flag = this.operations == null;
+      if (flag)
+      {
+        this.operations = new cla_operation[1];
+        this.idsOperations = new int[1];
+        this.operations[0] = p_ope;
+        this.idsOperations[0] = p_ope.dw;
+        p_ope.eh = this;
+      }
+      else
+      {
+        int i;
+        cla_operation[] array = new cla_operation[this.operations.Length + 1];
+        int[] array2 = new int[this.operations.Length + 1];
+        for (i = 0; i < this.operations.Length; i++)
+        {
+          array[i] = this.operations[i];
+          array2[i] = this.idsOperations[i];
+        }
+        this.operations = array;
+        this.operations[this.operations.Length - 1] = p_ope;
+        this.idsOperations = array2;
+        this.idsOperations[this.idsOperations.Length - 1] = p_ope.dw;
+        p_ope.eh = this;
+      }
+      return this.operations.Length - 1;
+    }
+  }
+}

@@ -1,0 +1,1868 @@
+namespace obvalio.vsordo3
+{
+   /// <summary>
+   /// Classe permettant la résolution de l'ordonnancement FJSSP avec recherche tabou simple<br/>
+   /// Tabou simple : pas de mémoire à long terme, ni représentation de solutions
+   /// </summary>
+   public class cla_ts 
+   {
+      #region Attributs
+
+      /// <summary>
+      /// Problème d'ordonnancement formulé avec objectifs combinés
+      /// </summary>
+      internal cla_fjssp gf; // courant
+
+      /// <summary>
+      /// Meilleure solution trouvée jusqu'à présent
+      /// </summary>
+      internal cla_fjssp gg; //best
+
+      /// <summary>
+      /// Valeur de la meilleure de la fonction objectif combinée jusqu'à présent
+      /// </summary>
+      private double valMeilleure;
+
+      /// <summary> Paramètres des poids de la fonction objectif combinée </summary>
+      internal double[] gi;
+      
+      /// <summary>
+      /// Liste Taboue des atributs des mouvements s'étant déroulés lors des itérations précédentes
+      /// </summary>
+      private ListeTabou listeTaboue;
+
+      /// <summary> Compteur du nombre d'itérations successives sans amélioration (minimisation des objectif combiné)  </summary>
+      private int nbIterSansAmelioration;
+
+      /// <summary> Nombre maximal d'itérations sans amélioration et nombre maximal d'itérations </summary>
+      public int nbIterSansAmeliorationMax, nbIterMax;
+      private cla_interface interf;
+
+      /// <summary> Booléen indiquant si la phase de diversification a été lancée </summary>
+      private bool diversification;
+
+      /// <summary> Poids aléatoires des objectifs lors de la diversification </summary>
+      private double[] poidsDiv;
+
+      /// <summary> Tableau des "n" meilleures solutions de la TS </summary>
+      private cla_fjssp[] meilleuresSolutions;
+
+      /// <summary> Tableau des valeurs des "n" meilleures solutions de la TS </summary>
+      private double[] valeursMeilleuresSolutions;
+
+      /// <summary> Générateur de nombre aléatoire </summary>
+      private System.Random aleatoire;
+
+      #endregion
+      #region Constructeurs / Destructeurs
+      
+      /// <summary>
+      /// Initialisation des paramètres de l'interface
+      /// </summary>
+      /// <param name="p_interf">Paramètres de l'interface graphique</param>
+      /// <param name="p_fjssp">Problème FJSSP transmis à la recherche tabou</param>
+      public cla_ts (cla_interface p_interf, cla_fjssp p_fjssp)
+      {
+         // gf is worked on in place: solutionInitiale and every trial move change its operations
+         // and machines, so the caller's cla_fjssp is changed too.
+         gf = p_fjssp;
+         interf = p_interf;
+         valMeilleure = System.Double.PositiveInfinity;
+
+         nbIterSansAmeliorationMax = interf.ts_nbIterSansAmelMax;
+         nbIterMax = interf.ts_nbIterMax;
+
+         diversification = false;
+         
+         // A fixed seed makes the random diversification weights, and so the whole search, repeat
+         // identically from run to run on the same data.
+         aleatoire = new System.Random(510216);
+
+         // Ten slots are allocated, but the search only fills slot 0 (best solution) and slot 1
+         // (best solution that did not beat slot 0).
+         meilleuresSolutions = new cla_fjssp[10];
+         valeursMeilleuresSolutions = new double[10];
+      }
+
+
+      #endregion
+      #region Méthodes publiques
+
+      #region Solution initiale
+
+      /// <summary>
+      /// Construction d'une solution initiale par une heuristique de liste
+      /// </summary>
+      /// <returns>Résultat du calcul des objectifs (0 si la solution est valide)</returns>
+      private int solutionInitiale ()
+      {
+         // Builds a first schedule with a list heuristic. Operations are given a machine, and
+         // "prioritaire" operations (ef) are reserved on their machine in order of latest start.
+         // The loop then repeatedly picks the machine where a ready operation ends earliest and
+         // schedules one operation on it. Each machine's planning is reset first, so an earlier
+         // planning must not be relied on. Throws cla_ordoException -7 or -1 when a machine has no
+         // operation it can take. Otherwise returns the result of calculerResultat(true).
+         int i, j, meilleureNorme, opChoisie, choixMachine;
+         int[] declenchables;
+         int nbDeclenchables;
+         int[] posDeclenchable;
+         int mac, macSucc, nbMachines, nbPlanifiees, opRetenue, opPrecedente, indPrio;
+         int[] dateDispo;
+         int[][] dernierEtat;
+         int meilleurDebut, nbOpsTriees;
+         int[] opsTriees = new int[ gf.cb.Length ];
+         posDeclenchable = new int[ gf.cb.Length ];
+         int tmp;
+         int[][] dateLimitePrio, dateFinPrio, indicePrio;
+         int[] nbPrio, curseurPrio;
+         int curseur;
+         bool decaler;
+         int dureeReglage, dateFin, dateDebut, dateDebutReglage;
+         int[] nbPredRestants = new int[ gf.cb.Length ];
+         cla_operation operation, opVoisine, opPrio;
+         cla_machine machine;
+
+         nbMachines = gf.cc.Length;
+         declenchables = new int[ gf.cb.Length ];
+         nbDeclenchables = 0;
+         dateDispo = new int[ nbMachines ];
+         dernierEtat = new int[ nbMachines ][];
+         dateLimitePrio = new int[ nbMachines ][];
+         dateFinPrio = new int[ nbMachines ][];
+         indicePrio = new int[ nbMachines ][];
+         nbPrio = new int[ nbMachines ];
+         curseurPrio = new int[ nbMachines ];
+
+         // Réinitialisation des machines
+         for (i = 0; i < nbMachines; i++)
+         {
+            // The working copies dateDispo and dernierEtat start from each machine's own values.
+            // They are advanced here without touching the machine until an operation is really
+            // added.
+            dateDispo[ i ] = gf.cc[ i ].db;
+            dernierEtat[ i ] = gf.cc[ i ].da;
+
+            gf.cc[ i ].di = 0; // reset du travail
+            dateLimitePrio[ i ] = new int[ gf.cb.Length ];
+            dateFinPrio[ i ] = new int[ gf.cb.Length ];
+            indicePrio[ i ] = new int[ gf.cb.Length ];
+            nbPrio[ i ] = 0;
+            curseurPrio[ i ] = 0;
+            gf.cc[ i ].dj = 0; // reset planning
+
+            // Copies exactly 20 entries, so da and dh on every machine must hold at least 20
+            // elements.
+            for (j = 0; j < 20; j++)
+            {
+               gf.cc[ i ].dh[ j ] = gf.cc[ i ].da[ j ]; // reset planning pour classe machine : à ne pas supprimer
+            }
+         }
+
+         // Construction de la liste d'opérations
+         nbOpsTriees = 0;
+         for (i = 0; i < gf.cb.Length; i++)
+         {
+            // Operations with an empty ej list are left out of opsTriees and never get a machine
+            // here.
+            if (gf.cb[ i ].ej.Length != 0)
+            {
+               opsTriees[ nbOpsTriees ] = i;
+               nbOpsTriees++;
+            }
+
+            // -1 in posDeclenchable means "not yet in declenchables". It keeps an operation from
+            // being appended twice to that list.
+            posDeclenchable[ i ] = -1;
+         }
+
+         // Tri des opérations : nombre de machines possibles, puis ordre décroissant de "ea"
+         for (i = 0; i < nbOpsTriees; i++)
+         {
+            operation = gf.cb[ opsTriees[ i ] ];
+            for (j = i + 1; j < nbOpsTriees; j++)
+            {
+               opVoisine = gf.cb[ opsTriees[ j ] ];
+               if ((operation.ej.Length > opVoisine.ej.Length) ||
+                   (operation.ej.Length == opVoisine.ej.Length &&
+                    operation.ea < opVoisine.ea))
+               {
+                  tmp = opsTriees[ i ];
+                  opsTriees[ i ] = opsTriees[ j ];
+                  opsTriees[ j ] = tmp;
+
+                  // After a swap, both references are reread so the next comparisons use the
+                  // operation now held in slot i, not the one that moved away.
+                  operation = gf.cb[ opsTriees[ i ] ];
+                  opVoisine = gf.cb[ opsTriees[ j ] ];
+               }
+            }
+         }
+
+         // Affectation des opérations à leur machine
+         for (i = 0; i < nbOpsTriees; i++)
+         {
+            operation = gf.cb[ opsTriees[ i ] ];
+            // The machine index comes from el, and ez/fa/eu are all derived from it. Every later
+            // read of ei[ez], fa or eu depends on this assignment.
+            choixMachine = operation.el;
+            operation.ez = choixMachine; // code machine = indice
+
+            operation.fa = operation.ej[ operation.ez ];
+            operation.eu = operation.dz[ operation.ez ]; // Durée de l'opération sur la machine choisie
+
+            machine = operation.fa;
+            machine.di += operation.dz[ choixMachine ];
+
+            // fb == -1 marks the operation as not yet placed in a planning. The main loop uses
+            // this as its "still to schedule" test.
+            operation.fb = -1; // indice opération de la planif
+
+            if (operation.ef)
+            {
+               mac = operation.ei[ choixMachine ];
+               dateFinPrio[ mac ][ nbPrio[ mac ] ] = operation.ee;
+               // dateLimitePrio is the latest start that still ends at ee on this machine.
+               // Priority operations are later placed in increasing order of this date.
+               dateLimitePrio[ mac ][ nbPrio[ mac ] ] = machine.dp( operation.ee, operation.eu );
+               indicePrio[ mac ][ nbPrio[ mac ] ] = opsTriees[ i ];
+               nbPrio[ mac ]++;
+            }
+
+            // Start dates begin at Int32.MaxValue and the neighbour links at -1/null, so stale
+            // links from an earlier schedule cannot survive.
+            operation.fc = System.Int32.MaxValue;
+            operation.ex = -1;
+            operation.ey = null;
+            operation.ev = -1;
+            operation.ew = null;
+         }
+
+         // Classement des opérations prioritaires de chaque machine
+         for (mac = 0; mac < nbMachines; mac++)
+         {
+            for (i = 0; i < nbPrio[ mac ]; i++)
+            {
+               for (j = i + 1; j < nbPrio[ mac ]; j++)
+               {
+                  if (dateLimitePrio[ mac ][ i ] > dateLimitePrio[ mac ][ j ])
+                  {
+                     // The three per-machine arrays are swapped together so that the limit, the
+                     // end date and the operation index stay aligned at the same slot.
+                     tmp = dateLimitePrio[ mac ][ i ];
+                     dateLimitePrio[ mac ][ i ] = dateLimitePrio[ mac ][ j ];
+                     dateLimitePrio[ mac ][ j ] = tmp;
+
+                     tmp = dateFinPrio[ mac ][ i ];
+                     dateFinPrio[ mac ][ i ] = dateFinPrio[ mac ][ j ];
+                     dateFinPrio[ mac ][ j ] = tmp;
+
+                     tmp = indicePrio[ mac ][ i ];
+                     indicePrio[ mac ][ i ] = indicePrio[ mac ][ j ];
+                     indicePrio[ mac ][ j ] = tmp;
+                  }
+               }
+            }
+         }
+
+         // Sélection des opérations déclenchables
+         for (i = 0; i < gf.cb.Length; i++)
+         {
+            operation = gf.cb[ i ];
+            nbPredRestants[ i ] = operation.getNbPredecesseur(); // nombre de prédécesseurs restant à planifier
+            // Operations with no predecessor, and priority operations whatever their predecessors,
+            // are ready from the start.
+            if ((operation.getNbPredecesseur() == 0) || (operation.ef))
+            {
+               mac = operation.ei[ operation.ez ]; // numéro de la machine
+
+               // Mettre l'opération dans la liste
+               declenchables[ nbDeclenchables ] = operation.dx;
+               posDeclenchable[ operation.dx ] = nbDeclenchables;
+               nbDeclenchables++;
+
+               machine = operation.fa;
+               operation.fm = machine.dl( machine.da, operation.et ); // date préparation
+               operation.fl = machine.dn( dateDispo[ mac ] );
+               dateDebut = machine.dm( operation.fl, operation.fm );
+
+               // The earliest start is never before eb, even when the machine is free earlier.
+               operation.fc = divers.max( operation.eb, dateDebut );
+               operation.fl = 0;
+
+               operation.ex = -1;
+               operation.ey = null;
+               operation.ev = -1;
+               operation.ew = null;
+            }
+         }
+
+         // Boucle d'ajout des opérations dans le planning
+         nbPlanifiees = 0;
+         do
+         {
+            bool prioTrouvee = false;
+            int finMin = System.Int32.MaxValue;
+            int macChoisie;
+            bool opTrouvee = false;
+            macChoisie = 0;
+
+            // Recherche de la machine sur laquelle une opération déclenchable se termine au plus tôt
+            for (i = 0; i < nbDeclenchables; i++)
+            {
+               operation = gf.cb[ declenchables[ i ] ];
+               machine = operation.fa; // classe machine
+               // fc only ever moves forward here. A machine becoming available later pushes the
+               // candidate start, but an earlier availability never pulls it back.
+               operation.fc = divers.max( operation.fc, dateDispo[ operation.ei[ operation.ez ] ] );
+
+               dateDebut = machine.dn( operation.fc );
+               dateFin = machine.dm( dateDebut, operation.eu );
+
+               // Only operations whose predecessors are all scheduled and which are still unplaced
+               // can decide the machine. If none qualifies, macChoisie stays 0 and finMin stays
+               // Int32.MaxValue.
+               if (nbPredRestants[ declenchables[ i ] ] == 0 && operation.fb == -1 && dateFin < finMin)
+               {
+                  finMin = dateFin;
+                  macChoisie = operation.ei[ operation.ez ];
+               }
+            }
+
+            // Choix de l'opération à planifier sur cette machine
+            meilleureNorme = System.Int32.MaxValue;
+            meilleurDebut = System.Int32.MaxValue;
+            opChoisie = -1;
+            mac = macChoisie;
+            machine = gf.cc[ macChoisie ];
+            for (i = 0; i < gf.cb.Length; i++)
+            {
+               operation = gf.cb[ i ];
+
+               // opérations non ordonnancées de la machine choisie
+               if (operation.fb == -1 && operation.ei[ operation.ez ] == macChoisie)
+               {
+                  opTrouvee = true;
+                  dateDebut = machine.dn( operation.fc );
+
+                  // For an operation marked fi that still waits on predecessors, the start is
+                  // taken back from fh by its duration. For a priority operation, it is forced to
+                  // eb.
+                  if (nbPredRestants[ i ] != 0 && operation.fi)
+                  {
+                     dateDebut = machine.dp( operation.fh, operation.eu );
+                  }
+
+                  // Opération prioritaire
+                  if (operation.ef)
+                  {
+                     dateDebut = operation.eb;
+                  }
+
+                  // Candidates must be ready, or marked fi, and must be able to start no later
+                  // than the earliest end found above. This keeps the choice on what the chosen
+                  // machine can really run next.
+                  if (nbPredRestants[ i ] == 0 || operation.fi)
+                  {
+                     if (dateDebut <= finMin)
+                     {
+                        dateFin = machine.dm( dateDebut, operation.eu );
+
+                        if (posDeclenchable[ i ] == -1)
+                        {
+                           declenchables[ nbDeclenchables ] = operation.dx;
+                           posDeclenchable[ i ] = nbDeclenchables;
+                           nbDeclenchables++;
+                        }
+
+                        if (operation.fi)
+                        {
+                           // Operations marked fi win over all others, and among them the smallest
+                           // fh wins. Once one is found, unmarked operations are no longer
+                           // considered.
+                           if (!prioTrouvee || meilleureNorme > operation.fh) // choix de l'opération
+                           {
+                              meilleureNorme = operation.fh;
+                              meilleurDebut = dateDebut;
+                              opChoisie = i;
+                              prioTrouvee = true;
+                           }
+                        }
+
+                        if (!prioTrouvee && !operation.fi)
+                        {
+                           // Marge : date au plus tard - date de fin
+                           if ((meilleureNorme > operation.ff - dateFin && meilleurDebut == dateDebut) || meilleurDebut > dateDebut) // choix de l'opération
+                           {
+                              meilleureNorme = operation.ff - dateFin;
+                              meilleurDebut = dateDebut;
+                              opChoisie = i;
+                           }
+                        }
+                     } // fin l'opération est déclenchable à ce moment
+                  }
+               }
+            }
+
+            // Aucune opération disponible sur la machine
+            if (opChoisie == -1)
+            {
+               cla_ordoException exception;
+
+               // -7: the machine had unscheduled operations but none could start in time. -1: the
+               // machine had no unscheduled operation at all.
+               if (opTrouvee)
+               {
+                  exception = new cla_ordoException(-7);
+                  exception.code_machine = machine.cv;
+               }
+               else
+               {
+                  exception = new cla_ordoException(-1);
+                  exception.code_machine = machine.cv;
+               }
+               throw exception;
+            }
+
+            opRetenue = opChoisie; // l'operation à choisir
+
+            // Ajout de l'opération dans le planning de la machine
+            operation = gf.cb[ opRetenue ];
+            mac = macChoisie;
+            machine = gf.cc[ mac ];
+
+            // Durée de réglage
+            if (machine.dj > 0) //cas où la machine a déjà du travail planifié
+            {
+               opVoisine = machine.dg[ machine.dj - 1 ];
+               dureeReglage = machine.dl( opVoisine.et, operation.et ); // date_prep
+            }
+            else
+            {
+               dureeReglage = machine.dl( machine.da, operation.et );
+            }
+
+            // Trouver l'endroit où l'opération ne chevauche pas les autres
+            dateDebut = machine.dn( operation.fc );
+            dateDebutReglage = machine.dp( dateDebut, dureeReglage );
+            // A negative setup start means the setup would begin before time zero. Setup then
+            // starts at the first usable date from 0, and the operation is pushed back by the
+            // setup time.
+            if (dateDebutReglage < 0)
+            {
+               dateDebutReglage = machine.dn( 0 );
+               dateDebut = machine.dm( dateDebutReglage, dureeReglage );
+            }
+            dateFin = machine.dm( dateDebut, operation.eu );
+
+            // Planification préalable des opérations prioritaires qui seraient retardées
+            decaler = true;
+            // Before adding the chosen operation, the priority operations of this machine are
+            // checked in order. If the chosen operation plus the setup would make the next one end
+            // after its due end, that priority operation is placed first. This repeats until one
+            // fits or the list is exhausted.
+            while (decaler && curseurPrio[ mac ] < nbPrio[ mac ])
+            {
+               decaler = false;
+
+               curseur = curseurPrio[ mac ];
+               indPrio = indicePrio[ mac ][ curseur ];
+               opPrio = gf.cb[ indPrio ];
+               dureeReglage = machine.dl( operation.et, opPrio.et ); // date_prep
+               int finPrio = machine.dm( dateFin, opPrio.eu + dureeReglage );
+
+               // The chosen operation is itself the next priority one. The cursor just moves past
+               // it, and it is added by the normal path below.
+               if (opRetenue == indPrio)
+               {
+                  curseurPrio[ mac ] += 1;
+               }
+               else if (finPrio > dateFinPrio[ mac ][ curseur ])
+               {
+                  decaler = true;
+
+                  // Retrait de l'opération prioritaire de la liste des déclenchables
+                  for (j = 0; j < nbDeclenchables && declenchables[ j ] != indPrio; j++)
+                  {
+                  }
+
+                  // The priority operation is removed from declenchables by shifting the tail down
+                  // one slot. Its posDeclenchable entry is left as it was.
+                  if (j < nbDeclenchables)
+                  {
+                     nbDeclenchables--;
+                     for (i = j; i < nbDeclenchables; i++)
+                     {
+                        declenchables[ i ] = declenchables[ i + 1 ];
+                     }
+                  }
+
+                  opPrio.fb = machine.dr( opPrio );
+                  // After a forced priority placement, the machine becomes free at that
+                  // operation's fixed end ee.
+                  dateDispo[ mac ] = opPrio.ee;
+
+                  // The element before the last one on the machine becomes the predecessor in the
+                  // two-way ex/ey, ev/ew links.
+                  if (machine.dj > 1)
+                  {
+                     opVoisine = machine.dg[ machine.dj - 2 ];
+                     opPrecedente = opVoisine.dx;
+                     opVoisine.ev = indPrio;
+                     opVoisine.ew = opPrio;
+                     opPrio.ex = opPrecedente;
+                     opPrio.ey = opVoisine;
+                  }
+
+                  // Mise à jour date début
+                  for (i = 0; i < nbDeclenchables; i++)
+                  {
+                     opVoisine = gf.cb[ declenchables[ i ] ];
+                     if (opVoisine.fb == -1 && opVoisine.ei[ opVoisine.ez ] == mac)
+                     {
+                        dureeReglage = machine.dl( opPrio.et, opVoisine.et );
+                        opVoisine.fl = machine.dn( dateDispo[ mac ] );
+                        opVoisine.fc = divers.max( opVoisine.fc, machine.dm( opVoisine.fl, dureeReglage ) );
+                     }
+                  }
+
+                  // Successeurs de l'opération prioritaire
+                  for (i = 0; i < opPrio.getNbSuccesseur(); i++)
+                  {
+                     opVoisine = opPrio.en[ i ];
+                     if (opVoisine.fb == -1)
+                     {
+                        macSucc = opVoisine.ei[ opVoisine.ez ];
+                        opVoisine.fc = divers.max( opPrio.ee, dateDispo[ macSucc ] );
+
+                        // em[i] is the index of the i-th successor. Its pending-predecessor count
+                        // drops, and it joins declenchables the first time the count reaches 0.
+                        nbPredRestants[ opPrio.em[ i ] ]--;
+                        if ((nbPredRestants[ opPrio.em[ i ] ] == 0) && (posDeclenchable[ opPrio.em[ i ] ] == -1))
+                        {
+                           declenchables[ nbDeclenchables ] = opPrio.em[ i ];
+                           posDeclenchable[ opPrio.em[ i ] ] = nbDeclenchables;
+                           nbDeclenchables++;
+                        }
+                     }
+                  }
+
+                  // Mise à jour des dates de l'opération retenue
+                  if (machine.dj > 0) //cas où la machine a déjà du travail planifié
+                  {
+                     opVoisine = machine.dg[ machine.dj - 1 ];
+                     dureeReglage = machine.dl( opVoisine.et, operation.et ); // date_prep
+                  }
+                  else
+                  {
+                     dureeReglage = 0;
+                  }
+
+                  // The chosen operation's dates are recomputed, because the priority operation
+                  // placed ahead of it changes both setup and availability.
+                  dateDebut = machine.dn( operation.fc );
+                  dateDebutReglage = machine.dp( dateDebut, dureeReglage );
+                  dateFin = machine.dm( dateDebut, operation.eu );
+
+                  // The forced priority placement counts toward nbPlanifiees, so the do-while
+                  // stops once every operation is placed by either path.
+                  nbPlanifiees++;
+                  curseurPrio[ mac ] += 1;
+               }
+            }
+
+            // ADDITION D'UNE OPERATION DANS LE PLANNING
+            try
+            {
+               operation.fb = machine.dr( operation );
+            }
+            catch (System.Exception ex)
+            {
+               throw ex;
+            }
+
+            // The availability and last state of the machine advance only after the operation is
+            // really added.
+            dateDispo[ mac ] = dateFin;
+            dernierEtat[ mac ] = operation.et;
+            if (machine.dj > 1)
+            {
+               opVoisine = machine.dg[ machine.dj - 2 ];
+               opPrecedente = opVoisine.dx;
+
+               opVoisine.ev = opRetenue;
+               opVoisine.ew = operation;
+               operation.ex = opPrecedente;
+               operation.ey = opVoisine;
+            }
+
+            // Mise à jour dates debut
+            for (i = 0; i < nbDeclenchables; i++)
+            {
+               opVoisine = gf.cb[ declenchables[ i ] ];
+               if (opVoisine.fb == -1 && opVoisine.ei[ opVoisine.ez ] == mac)
+               {
+                  dureeReglage = machine.dl( operation.et, opVoisine.et );
+                  opVoisine.fl = machine.dn( dateDispo[ mac ] );
+                  opVoisine.fc = divers.max( opVoisine.fc, machine.dm( opVoisine.fl, dureeReglage ) );
+               }
+            }
+
+            // Successeurs de l'opération planifiée
+            for (i = 0; i < operation.getNbSuccesseur(); i++)
+            {
+               opVoisine = operation.en[ i ];
+               if (opVoisine.fb == -1)
+               {
+                  macSucc = opVoisine.ei[ opVoisine.ez ];
+                  dureeReglage = machine.dl( dernierEtat[ macSucc ], opVoisine.et );
+                  dateDebut = divers.max( dateFin, machine.dm( dateDispo[ macSucc ], dureeReglage ) );
+
+                  // A non-negative eo[i] is a minimum gap after the end. For example, end 30 and
+                  // gap 5 give a successor start of at least 35. A negative value is subtracted
+                  // from the end with dp, then adjusted by dq.
+                  int ecart = operation.eo[ i ];
+                  if (ecart >= 0)
+                  {
+                     int dateMin = dateFin + ecart;
+                     if (dateDebut < dateMin)
+                     {
+                        dateDebut = dateMin;
+                     }
+                  }
+                  else
+                  {
+                     int dateMin = machine.dp( dateFin, -ecart );
+                     dateMin = machine.dq( dateMin );
+                     if (dateDebut < dateMin)
+                     {
+                        dateDebut = dateMin;
+                     }
+                  }
+                  // A successor still never starts before its own eb.
+                  opVoisine.fc = divers.max( opVoisine.eb, dateDebut );
+
+                  nbPredRestants[ operation.em[ i ] ]--;
+                  if ((nbPredRestants[ operation.em[ i ] ] == 0) && (posDeclenchable[ operation.em[ i ] ] == -1))
+                  {
+                     declenchables[ nbDeclenchables ] = operation.em[ i ];
+                     posDeclenchable[ operation.em[ i ] ] = nbDeclenchables;
+                     nbDeclenchables++;
+                  }
+               }
+            }
+
+            nbPlanifiees++;
+         } while (nbPlanifiees < gf.cb.Length);
+
+         // Calcul des valeurs des objectifs
+         return gf.calculerResultat( true );
+      }
+
+      #endregion
+
+      #region Evaluation
+
+      /// <summary>
+      /// Weighted sum of the objectives cf. When every objective range cg - ch exceeds 0.001, each
+      /// term is divided by its range. For example, weight 0.5, value 110, range 120 - 100 give 0.5
+      /// * 110 / 20 = 2.75. If any range is 0.001 or less, raw weights are used for all terms, so a
+      /// near-zero range never becomes a divisor. During diversification poidsDiv replaces gi. The
+      /// fj sum is added with weight gi[0].
+      /// </summary>
+      private double evaluer (cla_fjssp p_solution)
+      {
+         int ind;
+         double val_float;
+         bool vbool;
+         double val = 0;
+         int vint = System.Int32.MinValue;
+         val_float = 0;
+         vbool = true;
+         for (ind = 0; ind < gi.Length & vbool; ind++)
+         {
+            if ((cla_fjssp.cg[ ind ] - cla_fjssp.ch[ ind ]) < 0.001)
+            {
+               vbool = false;
+            }
+         }
+
+         for (ind = 0; ind < p_solution.cc.Length; ind++)
+         {
+            for (int i = 0; i < p_solution.cc[ ind ].dg.Length; i++)
+            {
+               if (p_solution.cc[ ind ].dg[ i ] != null)
+               {
+                  // vint is not reset between machines: each machine adds the largest fj met so
+                  // far, across this machine and the ones before it.
+                  if (vint < p_solution.cc[ ind ].dg[ i ].fj)
+                  {
+                     vint = p_solution.cc[ ind ].dg[ i ].fj;
+                  }
+               }
+            }
+            val += vint;
+         }
+
+         for (ind = 0; ind < gi.Length; ind++)
+         {
+            if (!vbool)
+            {
+               val_float += gi[ ind ] * p_solution.cf[ ind ];
+            }
+            else if (!diversification)
+            {
+               val_float += gi[ ind ] * p_solution.cf[ ind ] / (cla_fjssp.cg[ ind ] - cla_fjssp.ch[ ind ]);
+            }
+            else
+            {
+               val_float += poidsDiv[ ind ] * p_solution.cf[ ind ] / (cla_fjssp.cg[ ind ] - cla_fjssp.ch[ ind ]);
+            }
+         }
+         val_float += val * gi[ 0 ];
+
+         return val_float;
+      }
+      #endregion
+
+      #region Vérification d'un mouvement
+
+      /// <summary>
+      /// Rejects inserting p_op between p_avant and p_apres when p_avant is one of its successors,
+      /// when p_apres is one of its predecessors, or when the fn dates put p_avant at or after a
+      /// successor's end or p_apres ending at or before a predecessor's start. An insertion at
+      /// either end of a machine (-1) is always accepted.
+      /// </summary>
+      private bool verifierMouvement (int p_op, int p_avant, int p_apres)
+      {
+         if (p_avant == -1 || p_apres == -1)
+         {
+            return true;
+         }
+         int k;
+         int nbSucc, nbPred;
+         cla_operation operation = gf.cb[ p_op ];
+         cla_operation opAvant = gf.cb[ p_avant ];
+         cla_operation opApres = gf.cb[ p_apres ];
+
+         nbSucc = operation.getNbSuccesseur();
+         for (k = 0; k < nbSucc; k++)
+         {
+            if (p_avant == operation.em[ k ])
+            {
+               return false;
+            }
+            cla_operation opVoisine = operation.en[ k ];
+            if (opAvant.fn >= opVoisine.fn + opVoisine.eu)
+            {
+               return false;
+            }
+         }
+
+         nbPred = operation.getNbPredecesseur();
+         for (k = 0; k < nbPred; k++)
+         {
+            if (p_apres == operation.ep[ k ])
+            {
+               return false;
+            }
+            cla_operation opVoisine = operation.eq[ k ];
+            if (opApres.fn + opApres.eu <= opVoisine.fn)
+            {
+               return false;
+            }
+         }
+
+         return true;
+      } // verifier
+
+
+      #endregion
+
+      #region Voisinage par insertion
+
+      /// <summary>
+      /// Tries every candidate operation between every adjacent pair on each of its allowed
+      /// machines. Each trial is undone at once, and only the best valid non-tabu move is applied.
+      /// Returns false when no move qualifies.
+      /// </summary>
+      private bool rechercherVoisinInsertion (bool p_tousCandidats)
+      {
+         int ind, indMachine, pos, precedente, suivante, indOp, avant, apres;
+         double meilleureVal, val;
+         int bestX = -1;
+         int bestU = -1;
+         int bestV = -1;
+         int nbPositions;
+         cla_operation operation;
+         cla_machine machine;
+         System.Collections.ArrayList candidats = new System.Collections.ArrayList();
+
+         meilleureVal = System.Double.PositiveInfinity;
+         evaluer( gf );
+
+         for (ind = 0; ind < gf.cb.Length; ind++)
+         {
+            // Until a best solution exists (gg null), or when asked to, all operations are
+            // candidates. Otherwise only those gf.estCritique reports.
+            if (p_tousCandidats || gg == null || gf.estCritique( ind ))
+            {
+               candidats.Add( ind );
+            }
+            // fn is copied from fc once, before any trial move. Every check then compares against
+            // the same starting dates, even though trials recompute the schedule.
+            gf.cb[ ind ].fn = gf.cb[ ind ].fc;
+         }
+
+         for (ind = 0; ind < candidats.Count; ind++)
+         {
+            indOp = (int)candidats[ ind ];
+            operation = gf.cb[ indOp ];
+
+            precedente = operation.ex;
+            suivante = operation.ev;
+            for (indMachine = 0; indMachine < operation.ej.Length; indMachine++)
+            {
+               machine = operation.ej[ indMachine ];
+
+               nbPositions = machine.getNbOperations() - 1;
+               for (pos = 0; pos < nbPositions; pos++)
+               {
+                  avant = machine.dg[ pos ].dx;
+                  apres = machine.dg[ pos + 1 ].dx;
+                  if (indOp != avant && indOp != apres)
+                        if(!listeTaboue.estTabou( indOp, avant, apres ) && verifierMouvement( indOp, avant, apres ))
+                        {
+                           gf.cn( indOp, avant, apres ); // Ordo provisoire
+                           if (gf.calculerResultat( false ) == 0)
+                           {
+                              val = evaluer( gf );
+
+                              // A move counts as better only when it lowers the value by more than
+                              // 1E-05, so ties and rounding noise never replace the current
+                              // choice.
+                              if (val - meilleureVal < -1E-05)
+                              {
+                                 meilleureVal = val;
+                                 bestX = indOp;
+                                 bestU = avant;
+                                 bestV = apres;
+                              }
+                           }
+                           // The operation is put back between its original neighbours, so the
+                           // next trial starts from the unchanged current solution.
+                           gf.cn( indOp, precedente, suivante ); // On remet dans la solution courante
+                        }
+               }
+            }
+         }
+
+         if (bestX != -1)
+         {
+            gf.cn( bestX, bestU, bestV );
+            gf.calculerResultat( true );
+
+            // The applied move becomes tabu, which forbids repeating it and, through estTabou,
+            // reversing it.
+            listeTaboue.ajouter( bestX, bestU, bestV );
+
+            diversification = false;
+            val = evaluer( gf );
+            if (val - valMeilleure < -1E-05)
+            {
+               valMeilleure = val;
+               gg = gf.clone();
+               nbIterSansAmelioration = 0;
+
+               meilleuresSolutions[ 0 ] = gg;
+               valeursMeilleuresSolutions[ 0 ] = valMeilleure;
+            }
+            else if (meilleuresSolutions[ 1 ] == null || val - valeursMeilleuresSolutions[ 1 ] < -1E-05)
+            {
+               meilleuresSolutions[ 1 ] = gf.clone();
+               valeursMeilleuresSolutions[ 1 ] = val;
+            }
+
+            return true;
+         }
+         return false;
+      }
+
+      #endregion
+
+      #region Recherche de position
+
+      /// <summary>
+      /// Binary search for an insertion index by date on a machine whose operations are ordered by
+      /// fn. Returns 0 when the machine is empty or starts at or after p_date, and nbOps when the
+      /// last operation ends by p_date. Throws -9 when the bounds cross. For example, with [0-10],
+      /// [10-20], [30-40] and date 25, the first probe at index 1 ends at 20 and the next starts at
+      /// 30, so 1 is returned.
+      /// </summary>
+      private int rechercherPosition (int p_date, cla_machine p_machine)
+      {
+         int position = 0;
+         int nbOps = p_machine.getNbOperations();
+
+         if (nbOps == 0 || p_machine.dg[ 0 ].fn >= p_date)
+         {
+            return 0;
+         }
+
+         int milieu, indBas, indHaut;
+         bool chercher;
+         cla_operation combo_op;
+         int dateFinOp;
+
+         combo_op = p_machine.dg[ nbOps - 1 ];
+         dateFinOp = p_machine.dm( combo_op.fn, combo_op.eu );
+         if (dateFinOp <= p_date)
+         {
+            return nbOps;
+         }
+
+         indBas = 1;
+         indHaut = nbOps - 1;
+         milieu = nbOps / 2;
+
+         chercher = true;
+         while (chercher)
+         {
+            combo_op = p_machine.dg[ milieu ];
+            int vdbOpSuiv;
+            if (milieu < nbOps - 1)
+            {
+               vdbOpSuiv = p_machine.dg[ milieu + 1 ].fn;
+            }
+            else
+            {
+               vdbOpSuiv = System.Int32.MaxValue;
+            }
+
+            dateFinOp = p_machine.dm( combo_op.fn, combo_op.eu );
+
+            if (dateFinOp <= p_date && vdbOpSuiv >= p_date)
+            {
+               position = milieu;
+               chercher = false;
+            }
+            else if (combo_op.fn < p_date && dateFinOp >= p_date)
+            {
+               position = milieu;
+               chercher = false;
+            }
+            else
+            {
+               if (p_date > dateFinOp)
+               {
+                  indBas = milieu;
+                  // When half the gap rounds to 0, the step is forced to 1 so the search keeps
+                  // moving.
+                  if ((indHaut - indBas) / 2 == 0)
+                  {
+                     milieu = milieu + 1;
+                  }
+                  else
+                  {
+                     milieu = milieu + (indHaut - indBas) / 2;
+                  }
+               }
+               else
+               {
+                  indHaut = milieu;
+                  if ((indHaut - indBas) / 2 == 0)
+                  {
+                     milieu = milieu - 1;
+                  }
+                  else
+                  {
+                     milieu = milieu - (indHaut - indBas) / 2;
+                  }
+               }
+               if (indBas > indHaut)
+               {
+                  throw new cla_ordoException( -9 );
+               } // fin if
+            } // fin else 
+         }
+
+         return position;
+      }
+      #endregion
+
+      #region Recherche de position avec réglages
+
+      /// <summary>
+      /// Same search on p_dateDebut, followed by a forward walk. While a setup is needed from the
+      /// operation at the position and the insertion still ends before p_dateFin, the walk moves
+      /// on. It stops at the first operation needing no setup. If none is found, the position from
+      /// the binary search is kept.
+      /// </summary>
+      private int rechercherPositionReglage (int p_dateDebut, int p_dateFin, cla_machine p_machine, cla_operation p_operation)
+      {
+         int position = 0;
+         int nbOps, milieu;
+         bool chercher;
+         int indBas, indHaut;
+         int dateFinInsertion = 0;
+         nbOps = p_machine.getNbOperations();
+         chercher = true;
+
+         if (nbOps == 0)
+         {
+            return 0;
+         }
+
+         cla_operation combo_op;
+         int dateFinOp;
+
+         if (p_machine.dg[ 0 ].fn >= p_dateDebut)
+         {
+            // When the first operation starts at or after the date, chercher is cleared so the
+            // binary search is skipped and the walk starts from index 0.
+            position = 0;
+            chercher = false;
+         }
+         else
+         {
+            combo_op = p_machine.dg[ nbOps - 1 ];
+            dateFinOp = p_machine.dm( combo_op.fn, combo_op.eu );
+            if (dateFinOp <= p_dateDebut)
+            {
+               return nbOps;
+            }
+         }
+
+         indBas = 1;
+         indHaut = nbOps - 1;
+         milieu = nbOps / 2;
+         int vdbOpSuiv;
+
+         while (chercher)
+         {
+            combo_op = p_machine.dg[ milieu ];
+            if (milieu < nbOps - 1)
+            {
+               vdbOpSuiv = p_machine.dg[ milieu + 1 ].fn;
+            }
+            else
+            {
+               vdbOpSuiv = System.Int32.MaxValue;
+            }
+
+            dateFinOp = p_machine.dm( combo_op.fn, combo_op.eu );
+            if (dateFinOp <= p_dateDebut && vdbOpSuiv >= p_dateDebut)
+            {
+               position = milieu;
+               chercher = false;
+            }
+            else if (combo_op.fn < p_dateDebut && dateFinOp >= p_dateDebut)
+            {
+               position = milieu;
+               chercher = false;
+            }
+            else
+            {
+               if (p_dateDebut > dateFinOp)
+               {
+                  indBas = milieu;
+                  if ((indHaut - indBas) / 2 == 0)
+                  {
+                     milieu = milieu + 1;
+                  }
+                  else
+                  {
+                     milieu = milieu + (indHaut - indBas) / 2;
+                  }
+               }
+               else
+               {
+                  indHaut = milieu;
+                  if ((indHaut - indBas) / 2 == 0)
+                  {
+                     milieu = milieu - 1;
+                  }
+                  else
+                  {
+                     milieu = milieu - (indHaut - indBas) / 2;
+                  }
+               }
+               if (indBas > indHaut)
+               {
+                  throw new cla_ordoException( -9 );
+               } // fin if
+            } //fin else
+
+         }
+
+         milieu = position;
+         chercher = true;
+         int dateCourante = 0;
+
+         while (chercher)
+         {
+            combo_op = p_machine.dg[ milieu ];
+            dateFinOp = p_machine.dm( combo_op.fn, combo_op.eu );
+            dateCourante = p_machine.dl( combo_op.et, p_operation.et );
+            dateFinInsertion = p_machine.dm( dateFinOp, p_operation.eu );
+            if (dateCourante == 0 && dateFinInsertion < p_dateFin)
+            {
+               position = milieu;
+               chercher = false;
+            }
+            else if (dateCourante > 0 && dateFinInsertion < p_dateFin)
+            {
+               milieu++;
+               if (milieu >= nbOps)
+               {
+                  chercher = false;
+               }
+            }
+            else
+            {
+               chercher = false;
+            }
+         }
+         return position;
+      }
+      #endregion
+
+      #region Recherche du meilleur voisin
+
+      /// <summary>
+      /// Move neighbourhood over every machine. Each eligible operation is tried one slot earlier,
+      /// one slot later, and at the date-matched position on each other allowed machine. Returns
+      /// false when no move is applied, or when the best value drops below 1E-05. Returning false
+      /// ends gz's loop unless the wider retry applies.
+      /// </summary>
+      private bool rechercherMeilleurVoisin (bool p_grandVoisinage)
+      {
+         int pos, indMachine, indAlt, precedente, indOp, apres, avant;
+         double meilleureVal, val;
+         int suivante = -1;
+         int bestX = -1;
+         int bestU = -1;
+         int bestV = -1;
+         meilleureVal = System.Double.PositiveInfinity;
+         evaluer( gf );
+
+         // On redéfinit fn pour chaque operation
+         for (pos = 0; pos < gf.cb.Length; pos++)
+         {
+            gf.cb[ pos ].fn = gf.cb[ pos ].fc;
+         }
+
+         for (indMachine = 0; indMachine < gf.cc.Length; indMachine++)
+         {
+
+            int nbOpsMachine;
+            int position;
+            int nbOpsAutre;
+            cla_operation operation;
+
+            cla_machine machineCourante = gf.cc[ indMachine ];
+            nbOpsMachine = machineCourante.getNbOperations();
+
+            for (pos = 0; pos < nbOpsMachine; pos++)
+            {
+               // Opération candidate au déplacement
+               indOp = machineCourante.dg[ pos ].dx;
+               operation = gf.cb[ indOp ];
+               precedente = operation.ex;
+               suivante = operation.ev;
+
+               if (p_grandVoisinage || gf.estCritique( indOp ))
+               {
+                  // Insertion avant l'opération précédente
+                  if (pos > 1)
+                  {
+                     avant = machineCourante.dg[ pos - 2 ].dx;
+                     apres = machineCourante.dg[ pos - 1 ].dx;
+
+                     if (!operation.ef)
+                     {
+                        int savReInsertIt;
+                        cla_operation opRI, opTmp;
+
+                        savReInsertIt = pos;
+                        bool decaler = true;
+                        // For a non-priority operation moved earlier, the target steps back over
+                        // each pair of priority operations where placing it after the first would
+                        // push the second past its eb. It stops at index 1 at the latest.
+                        do
+                        {
+                           savReInsertIt--;
+                           decaler = false;
+
+                           opRI = gf.cb[ avant ];
+                           opTmp = gf.cb[ apres ];
+                           if (savReInsertIt > 1 && opRI.ef && opTmp.ef)
+                           {
+                              if (machineCourante.dm( opRI.ee, operation.eu ) > opTmp.eb)
+                              {
+                                 decaler = true;
+
+                                 avant = machineCourante.dg[ savReInsertIt - 2 ].dx;
+                                 apres = machineCourante.dg[ savReInsertIt - 1 ].dx;
+                              }
+                           }
+                        } while (decaler);
+                     }
+
+                     if (!listeTaboue.estTabou( indOp, avant, apres ) && verifierMouvement( indOp, avant, apres ))
+                     {
+                        gf.cn( indOp, avant, apres );
+                        if (gf.calculerResultat( false ) == 0)
+                        {
+                           val = evaluer( gf );
+
+                           if (val - meilleureVal < -1E-05)
+                           {
+                              meilleureVal = val;
+                              bestX = indOp;
+                              bestU = avant;
+                              bestV = apres;
+                           }
+                        }
+                        gf.cn( indOp, precedente, suivante );
+                     }
+                  }
+
+                  // Insertion après l'opération suivante
+                  if (pos <= 1 && pos < nbOpsMachine - 2)
+                  {
+                     avant = machineCourante.dg[ pos + 1 ].dx;
+                     apres = machineCourante.dg[ pos + 2 ].dx;
+
+                     if (!operation.ef)
+                     {
+                        int savReInsertIt;
+                        cla_operation opRI, opTmp;
+
+                        savReInsertIt = pos;
+                        bool decaler = true;
+                        do
+                        {
+                           savReInsertIt++;
+                           decaler = false;
+
+                           opRI = gf.cb[ avant ];
+                           opTmp = gf.cb[ apres ];
+                           if (savReInsertIt < nbOpsMachine - 2 && opRI.ef && opTmp.ef)
+                           {
+                              if (machineCourante.dm( opRI.ee, operation.eu ) > opTmp.eb)
+                              {
+                                 decaler = true;
+
+                                 avant = machineCourante.dg[ savReInsertIt + 2 ].dx;
+                                 apres = machineCourante.dg[ savReInsertIt + 1 ].dx;
+                              }
+                           }
+                        } while (decaler);
+                     }
+
+                     if (!listeTaboue.estTabou( indOp, avant, apres ) && verifierMouvement( indOp, avant, apres ))
+                     {
+                        gf.cn( indOp, avant, apres );
+                        if (gf.calculerResultat( false ) == 0)
+                        {
+                           val = evaluer( gf );
+
+                           if (val - meilleureVal < -1E-05)
+                           {
+                              meilleureVal = val;
+                              bestX = indOp;
+                              bestU = avant;
+                              bestV = apres;
+                           }
+                        }
+                        gf.cn( indOp, precedente, suivante );
+                     }
+
+                  }
+
+                  // Recherche insertion de l'opération dans les autres machines
+                  for (indAlt = 0; indAlt < operation.ej.Length; indAlt++)
+                  {
+                     cla_machine autreMachine;
+                     autreMachine = operation.ej[ indAlt ];
+                     nbOpsAutre = autreMachine.getNbOperations();
+
+                     // A move to another machine is only tried when both machines hold more than
+                     // one operation.
+                     if (autreMachine != machineCourante && nbOpsAutre > 1 && nbOpsMachine > 1)
+                     {
+                        position = rechercherPosition( operation.fn, autreMachine );
+
+                        // positionner opération avant y
+                        if (position == 0)
+                        {
+                           // -1 means "no neighbour on that side": insertion at the head or the
+                           // tail of the other machine.
+                           avant = -1;
+                        }
+                        else
+                        {
+                           avant = autreMachine.dg[ position - 1 ].dx;
+                        }
+
+                        // Positionner opération après y
+                        if (position == nbOpsAutre)
+                        {
+                           apres = -1;
+                        }
+                        else
+                        {
+                           apres = autreMachine.dg[ position ].dx;
+                        }
+
+                        if (!listeTaboue.estTabou( indOp, avant, apres ) && verifierMouvement( indOp, avant, apres ))
+                        {
+                           gf.cn( indOp, avant, apres );
+
+                           if (gf.calculerResultat( false ) == 0)
+                           {
+                              val = evaluer( gf );
+
+                              if (val - meilleureVal < -1E-05)
+                              {
+                                 meilleureVal = val;
+                                 bestX = indOp;
+                                 bestU = avant;
+                                 bestV = apres;
+                              }
+                           }
+                           gf.cn( indOp, precedente, suivante );
+                        }
+                     }
+                  }
+               } // fin criticité
+            } // fin d'un parcours des opérations d'une machine
+         }
+
+
+         if (bestX != -1)
+         {
+            gf.cn( bestX, bestU, bestV );
+            // A negative result for the chosen move throws -9, even though its trial run had
+            // returned 0.
+            if (gf.calculerResultat( true ) < 0)
+            {
+               throw new cla_ordoException( -9 );
+            }
+
+            listeTaboue.ajouter( bestX, bestU, bestV );
+
+            diversification = false;
+            val = evaluer( gf );
+            // The best value is re-evaluated from gg because the weighting in evaluer may have
+            // changed since valMeilleure was stored.
+            valMeilleure = evaluer( gg );
+            if (val - valMeilleure < -1E-05)
+            {
+               valMeilleure = val;
+               gg = gf.clone();
+               nbIterSansAmelioration = 0;
+
+               meilleuresSolutions[ 0 ] = gg;
+               valeursMeilleuresSolutions[ 0 ] = valMeilleure;
+            }
+            else if (meilleuresSolutions[ 1 ] == null || val - valeursMeilleuresSolutions[ 1 ] < -1E-05)
+            {
+               meilleuresSolutions[ 1 ] = gf.clone();
+               valeursMeilleuresSolutions[ 1 ] = val;
+            }
+
+            if (valMeilleure < 1E-05)
+            {
+               return false;
+            }
+
+            return true;
+         }
+         return false;
+      }
+      #endregion
+
+      #region Initialisation
+
+      /// <summary>
+      /// Prepares one run. It copies weight set p_indicePoids, resets the bounds, builds or reloads
+      /// the schedule, stores it as best, and sizes the tabu list. Throws cla_ordoException with
+      /// the nonzero initialisation code.
+      /// </summary>
+      internal int gy (int p_indicePoids, bool p_nouvelleSolution)
+      {
+
+         // A clone, so changes to gi never alter the interface's weight arrays.
+         gi = (double[])interf.ts_alphas[ p_indicePoids ].Clone();
+         poidsDiv = new double[ gi.Length ];
+
+         // Bounds are reset before any evaluation so that the cg/ch ranges used by evaluer come
+         // from this run only.
+         cla_fjssp.resetBornes();
+
+         int initialisation = 0;
+         if (p_nouvelleSolution && !interf.ts_modeReprise)
+         {
+            initialisation = solutionInitiale();
+         }
+         else
+         {
+            initialisation = gf.calculerResultat( true );
+
+            // In resume mode, a current solution that fails to evaluate is replaced by a freshly
+            // built one instead of aborting.
+            if (initialisation < 0 && interf.ts_modeReprise)
+            {
+               initialisation = solutionInitiale();
+            }
+         }
+
+         if (initialisation == 0)
+         {
+            valMeilleure = evaluer( gf );
+            gg = gf.clone();
+         }
+         else
+         {
+            throw new cla_ordoException( initialisation );
+         }
+
+         // A positive ts_tailleListe fixes the tabu list size. Otherwise the size is computed from
+         // the data.
+         if (interf.ts_tailleListe > 0)
+         {
+            listeTaboue = new ListeTabou( interf.ts_tailleListe );
+         }
+         else
+         {
+            double vb;
+            int i;
+            double vd = 0;
+            for (i = 0; i < gf.cb.Length; i++)
+            {
+               // Integer division: an operation with fewer alternatives than there are machines
+               // adds 0. For example, 10 operations with 4 alternatives on 4 machines give vd = 10
+               // and vb = ln(10 + e - 1) ≈ 2.46. With dc summing to 40 over 4 machines, the size
+               // is 50 + 2.46 × 10 ≈ 74.6, truncated to 74.
+               vd += gf.cb[ i ].ej.Length / gf.cc.Length;
+            }
+            vb = System.Math.Log( vd + System.Math.E - 1 );
+
+            vd = 0;
+            for (i = 0; i < gf.cc.Length; i++)
+            {
+               vd += gf.cc[ i ].dc;
+            }
+
+            vb = 50 + vb * vd / gf.cc.Length;
+            listeTaboue = new ListeTabou( ( int)vb );
+         }
+
+         return initialisation;
+      }
+      #endregion
+
+      #region Recherche tabou
+
+      /// <summary>
+      /// Main tabu loop. It runs until no move is applied, the iteration limits are reached, or the
+      /// interface asks to stop or to go to the next phase. Always returns 0.
+      /// </summary>
+      internal int gz ()
+      {
+         bool continuer;
+         int nbIter;
+
+         interf.ts_commencee = true;
+
+         valMeilleure = evaluer( gf );
+         gg = gf.clone();
+
+         continuer = true;
+         nbIter = 0;
+         nbIterSansAmelioration = 0;
+         while (continuer && !interf.arretDemande && !interf.phaseSuivante)
+         {
+
+            int k;
+            bool vgdVoisin;
+            vgdVoisin = interf.ts_grandVoisinage;
+            continuer = rechercherMeilleurVoisin( vgdVoisin );
+
+            // Parfois pour un soi-disant grand voisinage on tombe légèrement en dessous, mais la qualité de
+            // la solution diminue. Pour remédier à cela :
+            if (!vgdVoisin)
+               if ((!continuer && interf.ts_gdVoisinageCondition > 0 && nbIter < nbIterSansAmeliorationMax / interf.ts_gdVoisinageCondition)
+                   || interf.ts_gdVoisinageCondition <= -1 && !continuer)
+               {
+                  nbIter++;
+                  nbIterSansAmelioration++;
+                  continuer = rechercherMeilleurVoisin( true );
+               }
+
+            nbIter++;
+            nbIterSansAmelioration++;
+
+            interf.ts_nbIterCourant = nbIter;
+            interf.ts_nbIterSansAmelCourant = nbIterSansAmelioration;
+
+            // The current values are written only after the interface has reset the flag, so it
+            // never reads a half-updated set.
+            if (!interf.miseAjourGraphique)
+            {
+               interf.ts_CmaxSolutionCourante = gf.cf[ 0 ];
+               interf.ts_LmaxSolutionCourante = gf.cf[ 1 ];
+               interf.ts_ETiSolutionCourante = gf.cf[ 2 ];
+               interf.ts_EUiSolutionCourante = gf.cf[ 3 ];
+
+               // Les valeurs courantes sont mises à disposition de l'interface graphique
+               interf.miseAjourGraphique = true;
+            }
+
+
+            diversification = false;
+
+            // With 100 as the no-improvement limit, the search restarts from the best solution at
+            // 80 iterations without improvement. It uses random weights from 90 on, restarts from
+            // the best again at exactly 90, and stops at 100.
+            if (meilleuresSolutions[ 0 ] != null && nbIterSansAmeliorationMax - nbIterSansAmelioration == (nbIterSansAmeliorationMax / 5))
+            {
+               gf = meilleuresSolutions[ 0 ].clone();
+            }
+
+            if ((nbIterSansAmeliorationMax - nbIterSansAmelioration) <= (nbIterSansAmeliorationMax / 10))
+            {
+               // Diversification : random the weight vector to re-march
+               diversification = true;
+               for (k = 0; k < poidsDiv.Length; k++)
+               {
+                  poidsDiv[ k ] = aleatoire.NextDouble();
+               }
+
+               if (meilleuresSolutions[ 0 ] != null && nbIterSansAmeliorationMax - nbIterSansAmelioration == (nbIterSansAmeliorationMax / 10))
+               {
+                  gf = meilleuresSolutions[ 0 ].clone();
+               }
+            }
+
+            // Equality tests: both counters rise by one or two per pass, so a limit stepped over
+            // by the double increment of the retry is not caught here.
+            if (nbIter == nbIterMax || nbIterSansAmelioration == nbIterSansAmeliorationMax)
+            {
+               continuer = false;
+            }
+         } // fin while
+
+         return 0;
+      }
+      #endregion
+
+      #endregion
+
+      #region Classe interne ListeTabou
+      
+      /// <summary>
+      /// Classe interne gérant la liste des mouvements tabous.
+      /// </summary>
+      private class ListeTabou
+      {
+         private int[] opDeplacees;
+         private int[] opAvant;
+         private int[] opApres;
+
+         private int nbElements;
+         private int tailleMax;
+
+         /// <summary>
+         /// Constructeur par défaut primaire
+         /// </summary>
+         /// <param name="p_taille">Taille maximale de la Liste Taboue</param>
+         internal ListeTabou (int p_taille)
+         {
+            opDeplacees = new int[ p_taille ];
+            opAvant = new int[ p_taille ];
+            opApres = new int[ p_taille ];
+            nbElements = 0;
+            tailleMax = p_taille;
+         }
+
+         /// <summary>
+         /// Indique si un mouvement est tabou ou non
+         /// </summary>
+         /// <param name="p_op">Opération à déplacer</param>
+         /// <param name="p_avant">Opération du devant de l'insertion</param>
+         /// <param name="p_apres">Opération de derrière l'insertion</param>
+         internal bool estTabou (int p_op, int p_avant, int p_apres)
+         {
+            int i = 0;
+            // A move is tabu when the same operation was recorded after the same predecessor. It
+            // is also tabu when it reverses a recorded move: p_apres was the moved operation and
+            // p_op was its predecessor.
+            for (; i < nbElements && ( opDeplacees[ i ] != p_op || opAvant[ i ] != p_avant ) && ( opDeplacees[ i ] != p_apres || opAvant[ i ] != p_op ); i++) ;
+            if (i == nbElements) { return false; }
+            return true;
+         }
+
+         /// <summary>
+         /// Ajoute un opération à déplacer aux mouvements interdits (tabous)
+         /// </summary>
+         /// <param name="p_op">Opération à déplacer</param>
+         /// <param name="p_avant">Opération du devant de l'insertion</param>
+         /// <param name="p_apres">Opération de derrière l'insertion</param>
+         internal bool ajouter (int p_op, int p_avant, int p_apres)
+         {
+            // A move already in the list is not added a second time, and ajouter returns false.
+            if (estTabou( p_op, p_avant, p_apres ))
+            {
+               return false;
+            }
+
+            // Si la Liste Taboue n'est pas pleine, on ajouter l'opération à la fin
+            if (nbElements < tailleMax)
+            {
+               opDeplacees[ nbElements ] = p_op;
+               opAvant[ nbElements ] = p_avant;
+               opApres[ nbElements ] = p_apres;
+               nbElements++;
+            }
+            // Sinon on décale toutes les opérations d'un cran plus bas dans le tableau, et on 
+            // ajouter l'opération en première position
+            else
+            {
+               // When full, entries shift up one slot and the new move goes to slot 0. Whatever
+               // sat in the last slot is dropped.
+               for (int i = tailleMax - 1; i > 0; i--)
+               {
+                  opDeplacees[ i ] = opDeplacees[ i - 1 ];
+                  opAvant[ i ] = opAvant[ i - 1 ];
+                  opApres[ i ] = opApres[ i - 1 ];
+               }
+               opDeplacees[ 0 ] = p_op;
+               opAvant[ 0 ] = p_avant;
+               opApres[ 0 ] = p_apres;
+            }
+            return true;
+         }
+      }
+      #endregion
+      #region Classe interne DecoupagesTabou
+      
+      /// <summary>
+      /// Classe interne gérant la liste des découpages tabous.
+      /// </summary>
+      private class DecoupagesTabou
+      {
+         
+         private Decoupage[] decoupages;
+         private string[] empreintes;
+
+         private int nbDecoupages;
+         private int tailleMax;
+
+         /// <summary>
+         /// Constructeur par défaut primaire
+         /// </summary>
+         /// <param name="p_taille">Taille maximale de la liste</param>
+         /// <param name="p_nbMachines">Paramètre non utilisé</param>
+         /// <param name="p_nbOperations">Paramètre non utilisé</param>
+         internal DecoupagesTabou (int p_taille, int p_nbMachines, int p_nbOperations)
+         {
+            decoupages = new Decoupage[ p_taille ];
+            empreintes = new string[ p_taille ];
+
+            nbDecoupages = 0;
+            tailleMax = p_taille;
+         }
+
+         #region Méthodes internes
+
+         /// <summary>
+         /// Returns the MD5 hash of the string as text, one fragment per byte. Bytes below 16 take
+         /// a different branch from the others.
+         /// </summary>
+         public string calculerMd5 (string stringToEncrypt)
+         {
+            // Encoding.Default depends on the system code page, so the same string can hash
+            // differently on machines with different settings.
+            byte[] byt = System.Text.Encoding.Default.GetBytes( stringToEncrypt );
+
+            try
+            {
+               // MD5
+               System.Security.Cryptography.MD5CryptoServiceProvider md5;
+
+               md5 = new System.Security.Cryptography.MD5CryptoServiceProvider();
+               byte[] hashBytes = md5.ComputeHash( byt );
+               string concatenate = "";
+
+               foreach (byte octet in hashBytes)
+               {
+                  if (octet < 16)
+                  {
+                     concatenate += ( h.jc( 6403 ) + octet.ToString( h.jc( 6435 ) ) );
+                  }
+                  else
+                  {
+                     concatenate += octet.ToString( h.jc( 6435 ) );
+                  }
+               }
+
+               return concatenate;
+            }
+            catch
+            {
+               throw;
+            }
+         }
+
+         /// <summary>
+         /// The key is built from each machine's cv followed by the dx of its operations in order.
+         /// Two solutions with the same sequences on every machine give the same key.
+         /// </summary>
+         private string calculerEmpreinte (cla_fjssp p_solution)
+         {
+            string chaine = "";
+            for (int i = 0; i < p_solution.cc.Length; i++)
+            {
+               int j;
+               cla_machine machine = p_solution.cc[ i ];
+               chaine += machine.cv;
+
+               for (j = 0; j < machine.dj; j++)
+               {
+                  chaine += ( h.jc( 6494 ) + machine.dg[ j ].dx.ToString() );
+               }
+
+            }
+            // Calcul le md5 à partir d'une chaîne de caractère
+            return calculerMd5( chaine );
+         }
+
+         #endregion
+
+         #region Méthodes publiques
+
+         /// <summary>
+         /// Compares the solution with each stored sequence, machine by machine. The count check
+         /// comes first, so a shorter stored sequence is never read past its stored length.
+         /// </summary>
+         internal bool contient (cla_fjssp p_solution)
+         {
+            calculerEmpreinte( p_solution );
+
+            for (int i = 0; i < nbDecoupages; i++)
+            {
+               int indMachine;
+               int k;
+               bool vbool = true;
+
+               for (indMachine = 0; vbool && indMachine < p_solution.cc.Length; indMachine++)
+               {
+                  cla_machine machine = p_solution.cc[ indMachine ];
+                  if (machine.dj != decoupages[ i ].nbOperations[ indMachine ])
+                  {
+                     vbool = false;
+                  }
+                  for (k = 0; vbool && k < machine.dj; k++)
+                  {
+                     if (machine.dg[ k ].dx != decoupages[ i ].sequences[ indMachine ][ k ])
+                     {
+                        vbool = false;
+                     }
+                  }
+               }
+               if (vbool)
+               {
+                  return true;
+               }
+            }
+            return false;
+         }
+
+         internal bool ajouter (cla_fjssp p_solution)
+         {
+            // Return false si les découpages y sont déjà
+            if (contient( p_solution ))
+            {
+               return false;
+            }
+
+            int k;
+            int indMachine, j;
+            cla_machine machine;
+
+            // Si la taille de la Liste Taboue n'est pas remplis
+            if (nbDecoupages < tailleMax)
+            {
+               // Each stored sequence is copied value by value, so later changes to the solution
+               // do not change what is stored.
+               decoupages[ nbDecoupages ] = new Decoupage( p_solution.cc.Length, p_solution.cb.Length );
+               indMachine = 0;
+               for (; indMachine < p_solution.cc.Length; indMachine++)
+               {
+                  machine = p_solution.cc[ indMachine ];
+                  decoupages[ nbDecoupages ].nbOperations[ indMachine ] = machine.dj;
+                  j = 0;
+                  for (; j < machine.dj; j++)
+                  {
+                     decoupages[ nbDecoupages ].sequences[ indMachine ][ j ] = machine.dg[ j ].dx;
+                  }
+               }
+               nbDecoupages++;
+            }
+            // Sinon on décale les découpages d'un cran et on ajoute le nouveau en première position
+            else
+            {
+               // When full, entries shift up one slot and the new one goes to slot 0. The last one
+               // is dropped.
+               for (k = tailleMax - 1; k > 0; k--)
+               {
+                  decoupages[ k ] = decoupages[ k - 1 ];
+                  empreintes[ k ] = empreintes[ k - 1 ];
+               }
+               decoupages[ 0 ] = new Decoupage( p_solution.cc.Length, p_solution.cb.Length );
+               indMachine = 0;
+               for (; indMachine < p_solution.cc.Length; indMachine++)
+               {
+                  machine = p_solution.cc[ indMachine ];
+                  decoupages[ 0 ].nbOperations[ indMachine ] = machine.dj;
+                  j = 0;
+                  for (; j < machine.dj; j++)
+                  {
+                     decoupages[ 0 ].sequences[ indMachine ][ j ] = machine.dg[ j ].dx;
+                  }
+               }
+            }
+
+            return true;
+         }
+         #endregion
+
+         #region Classe interne Decoupage : Découpage détaillé
+         
+         internal class Decoupage
+         {
+            public int[][] sequences;
+            public int[] nbOperations;
+
+            public Decoupage (int p_nbMachines, int p_nbOperations)
+            {
+               sequences = new int[ p_nbMachines ][];
+               nbOperations = new int[ p_nbMachines ];
+
+               int k = 0;
+               while (k < p_nbMachines)
+               {
+                  // Each machine's row is sized for every operation, since one machine may hold
+                  // all of them.
+                  sequences[ k ] = new int[ p_nbOperations ];
+                  k++;
+               }
+            }
+         } // Fin classe Decoupage
+         #endregion
+      }
+      #endregion
+   }
+}

@@ -1,0 +1,1241 @@
+Option Explicit On
+
+Imports CalreVo.Clipboard
+Imports System.Windows.Forms.VisualStyles.VisualStyleElement
+Imports CalreVo.FormsUtilities
+Imports System.ComponentModel
+Imports ClosedXML.Excel
+Imports System.Math
+
+Partial Public Class VSDataGridView
+  Inherits DataGridView
+
+#Region " Events "
+#Region " SortColumn "
+  Public Event SortColumn As SortColumnEventHandler
+#End Region
+#Region " CollerTerminer "
+  Public Event CollerTerminer As CollerTerminerEventHandler
+#End Region
+#End Region
+#Region " Declaration de variables "
+  Private bfo As Integer
+#Region " Variable for print "
+  Private bfp As Integer
+  Private bfq As Char
+  Private bfr As System.Drawing.Printing.PrintPageEventArgs
+  Private bfs As Integer = 0
+  Private bft As Integer = 0
+  Private bfu As Integer = 0
+  Private bfv As Integer = 0
+  Private bfw As Integer = 0
+  Private bfx As Boolean = False
+  Private bfy As System.Drawing.Rectangle
+
+#End Region
+#Region " Break "
+  Private bga As Double()
+  Private bgb As Boolean = False
+  Private bgc As Boolean = False
+  Private bgd As String = ""
+  Private bge As String = ""
+  Private bgf As String = ""
+  Private bgg As Object
+  Private bgh As Object
+  Private bgi As Boolean = False
+  Private bgj As Boolean = False
+
+#End Region
+  Private bfz As Double()
+  Private bgk As String = ""
+  Private bgl As String = ""
+  Private bgm As String = ""
+  Private bgn As String = ""
+  Private bgo As Boolean = True
+  Private bgp As Integer = -1
+  Private bgq As Integer = -1
+  Private bgr As String = ""
+  Private bgs As String = ""
+  Private bgt As String = ""
+  Private bgu As Boolean
+  Private bgv As Font
+  Private bgw As Collections.Generic.List(Of VSDataGridViewSumItem)
+  Private bgx As VSDataGridViewFilterBar
+  Private bgy As Integer
+  Private bgz As Drawing.Point
+  Private bha As VSDatagridViewHeaderGroupCollection
+  Private bhb As Rectangle = Rectangle.Empty
+  Private bhc As Size = SystemInformation.DragSize
+  Private bhd As vsDataGridViewRow = Nothing
+  Private bhe As Integer = -1
+  Private bhf As Integer = -1
+  Private bhg As Boolean
+  Private bhh As VSDatagridViewHeaderGroupCollection
+  Private bhi As Collections.Generic.List(Of vsDataGridViewUndoRedoItemAction)
+  Private bhj As VsDataGridViewCopyCollection
+  Private bhk As AnimateGridMessage
+  Private WithEvents bhl As vsDataGridViewUndoRedoCollection
+  Private bhm As Collections.Generic.List(Of VSDataGridView)
+  Private bhn As Boolean
+  Private bho As Boolean
+  Private bhp As Boolean
+  Private bhq As Boolean
+  Private bhr As Boolean
+  Private bhs As Boolean
+  Private bht As String
+  Private bhu As String
+  Private bhv As CalreVo.Controls.VSDataGridViewFilterBar
+  Private bhw As Object
+  Private bhx As String
+  Private bhy As vsGridUtilisation
+  Private WithEvents bhz As New ContextMenuStrip
+  Private bia As MenuItem
+  Private bib As Integer
+  Private bic As SortedList(Of Int32, int32)
+  Private bid As SortedList(Of Int32, int32)
+  Private bie As SortedList(Of Int32, sDataGridViewCellCoordinate)
+  Private bif As vsDataGridViewSelectionArea
+  Private WithEvents bil As VSDataGridViewColumnCollection
+  Private WithEvents big As VSDataGridViewColumn
+  Private bih As Boolean
+  Private bii As Integer
+  Private bik As Boolean = False
+  Private bim As Integer
+  Private bin As Integer
+  Private bio As Integer
+  Private bip As Boolean
+  Private biq, bir As Boolean
+  Dim bis As Boolean
+  Private bit As MouseButtons
+  Private bix As Boolean
+  Private biy As Boolean
+  Private biz As Boolean
+  Private bja As Boolean
+  Private bjb As Short
+  Private bjc As sDataGridViewCellCoordinate
+  Private bjd As Boolean
+  Private bje As Boolean
+  Private bjf As Color
+  Private bjg As Short
+  Private bjh As Color
+  Private bji As Color
+  Private bjj As Boolean
+  Private bjk As Boolean
+  Private bkl As Boolean
+  Private bkm As Integer = -1
+  Private bko As Rectangle
+  Private bkq As Integer = -1
+  Private bks As Point
+#End Region
+
+#Region " Méthodes perso "
+  ''' <summary>
+  ''' InitializeProperties runs before the settings below, so any later line that touches the same
+  ''' property overrides it.
+  ''' </summary>
+  Public Sub New()
+    Try
+      bld()
+      InitializeProperties()
+      AddHandler EditingControlShowing, AddressOf Me_EditingControlShowing
+      AddHandler CellValueChanged, AddressOf Me_CellValueChanged
+      ' Replaces the AutoSize mode set by InitializeProperties, so the fixed header height of 30
+      ' below is the one that applies.
+      ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.EnableResizing
+      ColumnHeadersHeight = 30
+      bhh = New VSDatagridViewHeaderGroupCollection(Me)
+      bhl = New vsDataGridViewUndoRedoCollection(Me)
+      bhj = New VsDataGridViewCopyCollection(Me)
+      bhs = False
+      AddHandler HorizontalScrollBar.Scroll, AddressOf vsDataGrid_Scroll
+      bhm = New Collections.Generic.List(Of VSDataGridView)
+      bht = String.Empty
+      bhu = String.Empty
+      bhx = String.Empty
+      bic = New SortedList(Of Int32, Int32)
+      bid = New SortedList(Of Int32, Int32)
+      bie = New SortedList(Of Int32, sDataGridViewCellCoordinate)
+      bil = New VSDataGridViewColumnCollection(Me)
+      bil.Columns = MyBase.Columns
+      bim = 0
+      bin = 0
+      bio = 0
+      biq = False
+      bhp = False
+      bhq = True
+      bix = False
+      biy = False
+      biz = False
+      bgu = True
+      bis = False
+      biu = New Collections.Generic.List(Of String)
+      biv = False
+      biw = Nothing
+      bhg = False
+      bja = False
+      bjb = 50
+      ' This overrides the True written in InitializeProperties. The shadowing
+      ' AllowUserToOrderColumns property only stores its own flag and never reaches the base
+      ' value.
+      MyBase.AllowUserToOrderColumns = False
+      bje = True
+      bjg = 2
+      bjf = Color.Blue
+      boh()
+      bjh = Color.FromArgb(255, 0, 255, 0)
+      bji = Color.FromArgb(255, 255, 0, 0)
+      bjj = True
+      ' Setting False leaves bjj as set just above. Setting True here would clear it.
+      AllowDrop = False
+      bij = False
+      Me.DoubleBuffered = True
+      bjk = True
+      AddHandler bhz.Opening, AddressOf bmr
+    Catch ex As Exception
+    End Try
+  End Sub
+
+  ''' <summary>
+  ''' Shadows the base Dispose. Any edit is ended before the source is dropped, and the base
+  ''' disposal runs last.
+  ''' </summary>
+  Public Sub Dispose()
+    bis = True
+    If Not CurrentCell Is Nothing Then
+      If CurrentCell.IsInEditMode Then
+        EndEdit()
+      End If
+    End If
+    ' Goes through the Datasource setter, so SetFilter and bmq run with no source.
+    Datasource = Nothing
+    bhz.Dispose()
+
+    bhh.Clear()
+    bhh = Nothing
+    bhj = Nothing
+    ' Every row, and the row template, must be a VSDataGridViewRow. DirectCast throws on any other
+    ' row type.
+    DirectCast(Me.RowTemplate, VSDataGridViewRow).Dispose()
+    Me.RowTemplate = Nothing
+    Dim objGrid As VSDataGridView
+    For Each objGrid In bhm
+      RemoveHandler objGrid.AssociationSelectionChanged, AddressOf vsgrid_AssociationSelectionChanged
+      RemoveHandler objGrid.AssociationCopyChanged, AddressOf vsgrid_AssociationCopyChanged
+    Next
+    bhm.Clear()
+    Dim objTemp As Object
+
+    For Each objTemp In Me.Rows
+      DirectCast(objTemp, VSDataGridViewRow).Dispose()
+    Next
+    Me.Columns.Dispose()
+    RemoveHandler EditingControlShowing, AddressOf Me_EditingControlShowing
+    RemoveHandler Me.CellValueChanged, AddressOf Me_CellValueChanged
+    RemoveHandler HorizontalScrollBar.Scroll, AddressOf vsDataGrid_Scroll
+
+    bhw = Nothing
+    bgx = Nothing
+
+    MyBase.Dispose()
+
+  End Sub
+  Public Sub InitializeProperties()
+    'oct. 2013 - Reproduire les propriétés
+    Me.ReadOnly = True
+    CellBorderStyle = DataGridViewCellBorderStyle.None
+    AutoGenerateColumns = False
+    MyBase.SelectionMode = DataGridViewSelectionMode.FullRowSelect
+    MultiSelect = True
+    AutoSizeColumnsMode = DataGridViewAutoSizeColumnsMode.None
+    AutoSizeRowsMode = DataGridViewAutoSizeRowsMode.AllCells
+    ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.AutoSize
+    AllowUserToResizeRows = False
+    AllowUserToResizeColumns = True
+    MyBase.AllowUserToOrderColumns = True
+    AllowUserToAddRows = False
+    AllowUserToDeleteRows = False
+    EditMode = DataGridViewEditMode.EditProgrammatically
+    DoubleBuffered = True
+    bhn = False
+    bho = False
+    bgv = Me.Font
+    bli(-1)
+
+    RowTemplate = New VSDataGridViewRow()
+    TopLeftHeaderCell = New VSDataGridViewTopLeftHeaderCell()
+    bhr = False
+  End Sub
+
+
+#End Region
+#Region "Propriétés"
+  <Browsable(False)>
+  Public Property ExportZeroValueVisible As Boolean
+    Get
+      Return bjk
+    End Get
+    Set(ByVal Value As Boolean)
+      bjk = Value
+    End Set
+  End Property
+  ''' <summary>
+  ''' Turning this on turns drop off. The AllowDrop setter does the reverse, so the two are never
+  ''' both on through these setters.
+  ''' </summary>
+  <DefaultValue(True), Description("Active la multi sélection par la souris, mais désactive le drag/drop"), Category("Functionality")> Public Property AllowMultiSelectionByMouseMove() As Boolean
+    Get
+      Return bjj
+
+    End Get
+    Set(ByVal Value As Boolean)
+      bjj = Value
+      If Value Then
+        Me.AllowDrop = False
+      End If
+    End Set
+  End Property
+  <DefaultValue(False), Description("La bar de filtre n'est pas prise en compte par défaut dans le filtre permanent"), Category("Functionality")> Public Property FilterBarIndependante() As Boolean
+    Get
+      Return bkh
+    End Get
+    Set(ByVal Value As Boolean)
+      bkh = Value
+    End Set
+  End Property
+
+#Region " Proprietes de pinning column "
+  <DefaultValue(False), Description("Affiche une ligne de séparation à la droite des colonnes figées"), Category("Apparence")> Public Property ShowFrozenSeparationLine() As Boolean
+    Get
+      Return bje
+    End Get
+    Set(ByVal Value As Boolean)
+      bje = Value
+      ' Each appearance setter repaints the grid so the separator line updates at once.
+      Me.Invalidate()
+    End Set
+  End Property
+
+  <DefaultValue(False), Description("Couleur du trait de séparation à la droite des colonnes figées"), Category("Apparence")> Public Property FrozenSeparationLineColor() As Color
+    Get
+      Return bjf
+    End Get
+    Set(ByVal Value As Color)
+      bjf = Value
+      Me.Invalidate()
+    End Set
+  End Property
+
+  <DefaultValue(False), Description("Largeur du trait de séparation à la droite des colonnes figées"), Category("Apparence")> Public Property FrozenSeparationLineWidth() As Short
+    Get
+      Return bjg
+    End Get
+    Set(ByVal Value As Short)
+      bjg = Value
+      Me.Invalidate()
+    End Set
+  End Property
+
+  <Description("Largeur du trait de séparation à la droite des colonnes figées"), Category("Apparence")> Public Property DropBeforeLineColor() As Color
+    Get
+      Return bjh
+    End Get
+    Set(ByVal Value As Color)
+      bjh = Value
+    End Set
+  End Property
+  <Description("Largeur du trait de séparation à la droite des colonnes figées"), Category("Apparence")> Public Property DropAfterLineColor() As Color
+    Get
+      Return bji
+    End Get
+    Set(ByVal Value As Color)
+      bji = Value
+    End Set
+  End Property
+#End Region
+
+#Region " Drag and drop "
+  <Description("Active / désactive la gestion du drag des cellules."), Category("Drag and drop"), DefaultValue(False)> Public Property AllowUserToDragCells() As Boolean
+    Get
+      Return bix
+    End Get
+    Set(ByVal Value As Boolean)
+      bix = Value
+    End Set
+  End Property
+
+  <Description("Active / désactive la gestion du drag des entetes de ligne."), Category("Drag and drop"), DefaultValue(False)> Public Property AllowUserToDragRowHeaders() As Boolean
+    Get
+      Return biy
+    End Get
+    Set(ByVal Value As Boolean)
+      biy = Value
+    End Set
+  End Property
+
+  ''' <summary>
+  ''' Shadows the base property. Turning drop on clears mouse-move multi-selection.
+  ''' </summary>
+  <Description("Active / désactive la gestion du drop."), Category("Drag and drop"), DefaultValue(False)> Overloads Property AllowDrop() As Boolean
+    Get
+      Return MyBase.AllowDrop
+    End Get
+    Set(ByVal Value As Boolean)
+      MyBase.AllowDrop = Value
+      If Value Then
+        bjj = False
+      End If
+    End Set
+  End Property
+  <Description("Active / désactive la gestion du drag des entetes de ligne."), Category("Drag and drop"), DefaultValue(False)> Public Property AllowDropBetweenRows() As Boolean
+    Get
+      Return biz
+    End Get
+    Set(ByVal Value As Boolean)
+      biz = Value
+    End Set
+  End Property
+
+  <Description("Active / desactive la gestion des changement d'ordre des colonnes par le drag and drop."), Category("Drag and drop"), DefaultValue(False)> Public Shadows Property AllowUserToOrderColumns() As Boolean
+    Get
+      Return bjd
+    End Get
+    Set(ByVal Value As Boolean)
+      bjd = Value
+    End Set
+  End Property
+
+#End Region
+#Region " Proprietes PRINT "
+  <Description("Imprime les entêtes de lignes"), Category("Impression"), DefaultValue("True")> _
+      Public Property PrintRowHeaders() As Boolean
+    Get
+      Return bgu
+    End Get
+    Set(ByVal Value As Boolean)
+      bgu = Value
+    End Set
+  End Property
+
+  <Description("Titre du rapport."), Category("Impression"), DefaultValue("")> _
+      Public Property Title() As String
+    Get
+      Return bgr
+    End Get
+    Set(ByVal Value As String)
+      bgr = Value
+    End Set
+  End Property
+  <Description("Date du rapport."), Category("Impression"), DefaultValue("")> _
+        Public Property Date_Rapport() As String
+    Get
+      Return bgt
+    End Get
+    Set(ByVal Value As String)
+      bgt = Value
+    End Set
+  End Property
+  <Description("Titre du rapport."), Category("Impression"), DefaultValue("")> _
+      Public Property SubTitle() As String
+    Get
+      Return bgs
+    End Get
+    Set(ByVal Value As String)
+      bgs = Value
+    End Set
+  End Property
+
+  Public Property Export_Sum_Values() As Boolean
+    Get
+      Return biv
+    End Get
+    Set(ByVal Value As Boolean)
+      biv = Value
+    End Set
+  End Property
+
+
+  Public Property DataGridViewSumBar As VSDataGridViewSumBar
+    Get
+      Return biw
+    End Get
+    Set(ByVal Value As VSDataGridViewSumBar)
+      biw = Value
+    End Set
+  End Property
+
+  <Description("Fonte du titre."), Category("Impression"), DefaultValue("")> _
+           Public Property TitleFont() As Font
+    Get
+      Return bgv
+    End Get
+    Set(ByVal Value As Font)
+      bgv = Value
+    End Set
+  End Property
+  <Description("Imprime les totaux."), Category("Impression"), DefaultValue("")> _
+        Public Property ReportSumPrinted() As Boolean
+    Get
+      Return bgb
+    End Get
+    Set(ByVal Value As Boolean)
+      bgb = Value
+    End Set
+  End Property
+
+  <Description("Imprime les sous-totaux par rupture."), Category("Impression"), DefaultValue("")> _
+      Public Property BreakSumPrinted() As Boolean
+    Get
+      Return bgc
+    End Get
+    Set(ByVal Value As Boolean)
+      bgc = Value
+    End Set
+  End Property
+
+  <Description("MappingName de la colonne de rupture."), Category("Impression"), DefaultValue("")> _
+      Public Property BreakMappingName() As String
+    Get
+      Return bgf
+    End Get
+    Set(ByVal Value As String)
+      bgf = Value
+    End Set
+  End Property
+
+  <Description("Libellé des sous-totaux de rupture."), Category("Impression"), DefaultValue("")> _
+      Public Property BreakSumText() As String
+    Get
+      Return bge
+    End Get
+    Set(ByVal Value As String)
+      bge = Value
+    End Set
+  End Property
+
+  <Description("Libellé du total général."), Category("Impression"), DefaultValue("")> _
+      Public Property ReportSumText() As String
+    Get
+      Return bgd
+    End Get
+    Set(ByVal Value As String)
+      bgd = Value
+    End Set
+  End Property
+
+#End Region
+  Public ReadOnly Property CurrentClickPosition As Point
+    Get
+      Return bgz
+    End Get
+  End Property
+  Public ReadOnly Property LastRightClickCoordinates As sDataGridViewCellCoordinate
+    Get
+      Return bjc
+    End Get
+  End Property
+  Public ReadOnly Property Groupes As VSDatagridViewHeaderGroupCollection
+    Get
+      Return bhh
+    End Get
+  End Property
+  Friend ReadOnly Property HoveredRow As Integer
+    Get
+      Return bhe
+    End Get
+  End Property
+  Friend ReadOnly Property ResizingColumn As Boolean
+    Get
+      Return bhg
+    End Get
+  End Property
+
+#Region "drop between"
+  Public Property ActiveDropBefore As Boolean
+    Get
+      Return bja
+    End Get
+    Set(value As Boolean)
+      bja = value
+    End Set
+  End Property
+  Public Property SeuilBasculeBeforeAfter As Short
+    Get
+      Return bjb
+    End Get
+    Set(value As Short)
+      ' Only values from 2 to 98 are kept. Anything else is ignored silently, and the previous
+      ' value, 50 by default, stays in place.
+      If value > 1 Then
+        If value < 99 Then
+          bjb = value
+        End If
+      End If
+    End Set
+  End Property
+#End Region
+
+  Public Property AllowUserToChangeEditionMode As Boolean
+    Get
+      Return bhn
+    End Get
+    Set(ByVal Value As Boolean)
+      bhn = Value
+    End Set
+  End Property
+  Public Property ActivateEnhancedCopyMode As Boolean
+    Get
+      Return bho
+    End Get
+    Set(ByVal Value As Boolean)
+      bho = Value
+    End Set
+  End Property
+
+  Public Property ActivateColumnSelectionOnClick As Boolean
+    Get
+      Return bhr
+    End Get
+    Set(ByVal Value As Boolean)
+      bhr = Value
+    End Set
+  End Property
+  Public ReadOnly Property PasteInProgress As Boolean
+    Get
+      Return bhs
+    End Get
+  End Property
+
+
+  Public Property PermanentFilter() As String
+    Get
+      Return bht
+    End Get
+    Set(ByVal Value As String)
+      bht = Value
+      ' With a dependent filter bar, the bar's filter is reapplied together with the new permanent
+      ' filter. Otherwise the filter is reapplied as empty.
+      If Not FilterBarIndependante Then
+        If Not bhv Is Nothing Then
+          Me.SetFilter(bhv.Filter)
+        Else
+          Me.SetFilter("")
+        End If
+      Else
+        SetFilter("")
+      End If
+
+    End Set
+  End Property
+  Public ReadOnly Property ActualFilter() As String
+    Get
+      Return bhu
+    End Get
+  End Property
+
+  Public Property FilterBar() As VSDataGridViewFilterBar
+    Get
+      Return bhv
+    End Get
+    Set(ByVal Value As VSDataGridViewFilterBar)
+      bhv = Value
+    End Set
+  End Property
+  ''' <summary>
+  ''' Assigning a source reapplies the filter and then calls bmq. Assigning Nothing runs the same
+  ''' steps.
+  ''' </summary>
+  Public Property Datasource As Object
+    Get
+      Return bhw
+    End Get
+    Set(ByVal Value As Object)
+      bhw = Value
+      If Not bhv Is Nothing Then
+        SetFilter(bhv.Filter)
+      Else
+        Me.SetFilter("")
+      End If
+      bmq()
+    End Set
+  End Property
+  Public Shadows Property SelectionMode As DataGridViewSelectionMode
+    Get
+      Return MyBase.SelectionMode
+    End Get
+    Set(ByVal value As DataGridViewSelectionMode)
+      MyBase.SelectionMode = value
+    End Set
+  End Property
+  Public Shadows Property FirstDisplayedScrollingRowIndex As Object
+    Get
+      Return MyBase.FirstDisplayedScrollingRowIndex
+    End Get
+    Set(ByVal value As Object)
+      Try
+        ' Takes Object and compares late-bound. Out-of-range values and values that cannot be
+        ' converted are ignored without error.
+        If value >= 0 Then
+          If value < Rows.Count Then
+            MyBase.FirstDisplayedScrollingRowIndex = CInt(value)
+          End If
+        End If
+      Catch ex As Exception
+      End Try
+    End Set
+  End Property
+
+
+  Private Sub mappingnameexist()
+    If Not bhw Is Nothing Then
+      Dim objcolumn As VSDataGridViewColumn
+      For Each objcolumn In Me.Columns
+        Verifier_MappingName(objcolumn)
+
+      Next
+    End If
+  End Sub
+  Private Sub Verifier_MappingName(ByRef col As VSDataGridViewColumn)
+
+
+    Dim TypeL As Type = Nothing
+
+    Try
+
+      If Not bhw Is Nothing Then
+
+
+        If Not col.DataPropertyName.Trim.Length = 0 Then
+          Dim typed As Type = bhw.GetType()
+
+
+          ' The type check is exact, so a subclass of DataSet, DataTable or DataView takes the
+          ' Else branch and leaves the column unchanged. A DataSet also needs a non-blank
+          ' DataMember naming the table.
+          If typed Is GetType(DataSet) Then
+            If bhx.Trim.Length > 0 Then
+              TypeL = DirectCast(bhw, DataSet).Tables(bhx).Columns(col.DataPropertyName).DataType
+
+            Else
+              Return
+            End If
+
+
+          ElseIf typed Is GetType(DataTable) Then
+            TypeL = DirectCast(bhw, DataTable).Columns(col.DataPropertyName).DataType
+
+          ElseIf typed Is GetType(DataView) Then
+            TypeL = DirectCast(bhw, DataView).Table.Columns(col.DataPropertyName).DataType
+          Else
+
+            TypeL = Nothing
+
+          End If
+
+
+          ' A column name missing from the table gives Nothing, and the resulting exception is
+          ' caught, so the column keeps its current type.
+          If Not TypeL Is Nothing Then
+            If Not col.DataColumnType Is TypeL Then
+              col.DataColumnType = TypeL
+              col.ValueType = TypeL
+            End If
+          End If
+
+        End If
+      End If
+
+    Catch ex As Exception
+    End Try
+  End Sub
+  Public Property DataMember As String
+    Get
+      Return bhx
+    End Get
+    Set(ByVal Value As String)
+      bhx = Value
+      If Not bhw Is Nothing Then
+        ' The filter is reapplied only when a source exists and the member name is not blank.
+        If bhx.Trim.Length > 0 Then
+          If Not bhv Is Nothing Then
+            SetFilter(bhv.Filter)
+          Else
+            Me.SetFilter("")
+          End If
+        End If
+      End If
+    End Set
+  End Property
+
+  Public ReadOnly Property GetCopieEnCours As VsDataGridViewCopyCollection
+    Get
+      Return bhj
+    End Get
+  End Property
+
+  Public Shadows ReadOnly Property Rows As DataGridViewRowCollection
+    Get
+      Return MyBase.Rows
+    End Get
+  End Property
+  Public Shadows Property Cursor As Cursor
+    Get
+      Return MyBase.Cursor
+    End Get
+    Set(ByVal obj As Cursor)
+      MyBase.Cursor = obj
+    End Set
+  End Property
+  Public Shadows ReadOnly Property Rows(ByVal p_intRow As Integer) As VSDataGridViewRow
+    Get
+      ' Returns Nothing for an out-of-range index instead of throwing.
+      If p_intRow > -1 AndAlso p_intRow < MyBase.Rows.Count Then
+        Return DirectCast(MyBase.Rows(p_intRow), VSDataGridViewRow)
+      Else
+        Return Nothing
+      End If
+    End Get
+  End Property
+
+  Public Shadows Property RowTemplate() As VSDataGridViewRow
+    Get
+      Return DirectCast(MyBase.RowTemplate, VSDataGridViewRow)
+    End Get
+    Set(ByVal Value As VSDataGridViewRow)
+      MyBase.RowTemplate = Value
+    End Set
+  End Property
+
+  Public ReadOnly Property CurrentSelectionType() As eDataGridViewTypeSelection
+    Get
+      Return bif.Type
+    End Get
+  End Property
+
+  ''' <summary>
+  ''' Returns the internal list itself, so changes made by a caller alter the grid's own selection
+  ''' record.
+  ''' </summary>
+  Public ReadOnly Property CurrentSelectionRows() As SortedList(Of Int32, int32)
+    Get
+      Return bic
+    End Get
+  End Property
+
+
+  Public ReadOnly Property CurrentSelectionColumns() As SortedList(Of Int32, int32)
+    Get
+      Return bid
+    End Get
+  End Property
+
+  Public ReadOnly Property CurrentSelectionCells() As SortedList(Of Int32, sDataGridViewCellCoordinate)
+    Get
+      Return bie
+    End Get
+  End Property
+  Public ReadOnly Property IsSelectionAvailable() As Boolean
+    Get
+      Return bif.Type <> eDataGridViewTypeSelection.Aucune
+    End Get
+  End Property
+
+  Public Shadows ReadOnly Property Columns() As VSDataGridViewColumnCollection
+    Get
+      Return bil
+    End Get
+  End Property
+
+
+  Public Property AutomaticSelectionOnRightClick() As Boolean
+    Get
+      Return bip
+    End Get
+    Set(ByVal Value As Boolean)
+      bip = Value
+    End Set
+  End Property
+  Public Property DisplayCopyOriginCell() As Boolean
+    Get
+      Return biq
+
+    End Get
+    Set(ByVal Value As Boolean)
+      biq = Value
+    End Set
+  End Property
+
+
+  Public Property AllowGridManageCopyPasteCut() As Boolean
+    Get
+      Return bhp
+    End Get
+    Set(ByVal Value As Boolean)
+      bhp = Value
+    End Set
+  End Property
+
+  Public Property AllowGridManageHeaderRightClick() As Boolean
+    Get
+      Return bhq
+    End Get
+    Set(ByVal Value As Boolean)
+      bhq = Value
+    End Set
+  End Property
+
+  <Browsable(False)> Public ReadOnly Property AllColumnsWidth() As Integer
+    Get
+      Dim intLarg As Integer = 0
+
+
+      ' Row-header columns count only when row headers are printed, and hidden grid columns are
+      ' left out.
+      If bgu Then
+
+        Dim col As VSDataGridViewColumn
+        For Each col In Me.RowTemplate.HeaderCell.Columns.Values
+          intLarg += col.Width
+        Next
+      End If
+      Dim i As Integer
+      For i = 0 To Columns.Count - 1
+        'Ajout de la référence à la propriété visible de la colonne
+        If DirectCast(Columns(i), System.Windows.Forms.DataGridViewColumn).Visible Then
+          intLarg += Columns(i).Width
+        End If
+      Next
+      Return intLarg
+    End Get
+  End Property
+
+  <Browsable(False)> Public ReadOnly Property AllRowsHeight() As Integer
+    Get
+      ' Three rows more than fit on a page. For example, a template height of 22 with 40 rows per
+      ' page gives 22 * 43 = 946.
+      Return Me.RowTemplate.Height * (RowCountByPage() + 3)
+    End Get
+  End Property
+
+#Region " Propriétés spéciales (resizing) "
+  ReadOnly Property Resizing() As Boolean
+    Get
+      Return bkl
+    End Get
+  End Property
+#End Region
+#End Region
+
+#Region "FindString"
+  ''' <summary>
+  ''' Sets the column used for type-to-find. Changing the column forgets the last match, and the
+  ''' typed character is reset either way.
+  ''' </summary>
+  Private Sub bli(ByVal Value As Int32)
+    If Value <> bfo Then
+      bfp = -1
+      bfo = Value
+    End If
+    bfq = " "c
+  End Sub
+  ''' <summary>
+  ''' Finds the next row whose value in column bfo starts with the typed character. Letters are
+  ''' lowered, so the match ignores case. A column of -1 turns the search off.
+  ''' </summary>
+  Private Sub blj(ByVal Value As Char)
+    If bfo <> -1 Then
+      If Char.IsLetter(Value) Then
+        Value = Char.ToLower(Value)
+      End If
+      ' A different character restarts the search from the top. Typing the same character again
+      ' moves on to the next match.
+      If Value <> bfq Then
+        bfp = -1
+        bfq = Value
+      End If
+      Dim intMatch As Int32 = -1
+      ' First scans forward from just after the last match.
+      If bfp < RowCount - 1 Then
+        For i As Int32 = bfp + 1 To RowCount - 1
+
+          If Not IsDBNull(Item(bfo, i).Value) Then
+            If Item(bfo, i).Value.ToString.ToLower.StartsWith(bfq) Then
+              intMatch = i
+              Exit For
+            End If
+          End If
+        Next
+      End If
+      ' Then wraps around to the rows before the last match. If the only match is the row already
+      ' found, nothing changes.
+      If intMatch = -1 AndAlso bfp > 0 Then
+        For i As Int32 = 0 To bfp - 1
+          If Not IsDBNull(Item(bfo, i).Value) Then
+            If Item(bfo, i).Value.ToString.ToLower.StartsWith(bfq) Then
+              intMatch = i
+              Exit For
+            End If
+          End If
+        Next
+      End If
+      ' Selects the match without clearing other selected rows. DBNull cells never match.
+      If intMatch > -1 Then
+        bfp = intMatch
+        Rows(intMatch).Selected = True
+      End If
+    End If
+  End Sub
+#End Region
+
+#Region "Multi selection "
+  ''' <summary>
+  ''' Deselects an inclusive row range given in either order. Indices outside the grid are skipped,
+  ''' so callers may pass -1 or Rows.Count.
+  ''' </summary>
+  Private Sub blk(ByVal pi_intDeb As Integer, ByVal pi_intFin As Integer)
+    If pi_intDeb < pi_intFin Then
+      For i As Int32 = pi_intDeb To pi_intFin
+        If i >= 0 AndAlso i < Rows.Count Then
+          MyBase.Rows(i).Selected = False
+        End If
+      Next
+    ElseIf pi_intDeb = pi_intFin Then
+      If pi_intDeb >= 0 AndAlso pi_intDeb < Rows.Count Then
+        MyBase.Rows(pi_intDeb).Selected = False
+      End If
+    Else
+      For i As Int32 = pi_intFin To pi_intDeb
+        If i >= 0 AndAlso i < Rows.Count Then
+          MyBase.Rows(i).Selected = False
+        End If
+      Next
+    End If
+  End Sub
+  ''' <summary>
+  ''' Selects an inclusive row range given in either order, with the same bounds skipping as the
+  ''' deselect routine.
+  ''' </summary>
+  Private Sub bll(ByVal pi_intDeb As Integer, ByVal pi_intFin As Integer)
+    If pi_intDeb < pi_intFin Then
+      For i As Int32 = pi_intDeb To pi_intFin
+        If i >= 0 AndAlso i < Rows.Count Then
+          MyBase.Rows(i).Selected = True
+        End If
+      Next
+    ElseIf pi_intDeb = pi_intFin Then
+      If pi_intDeb >= 0 AndAlso pi_intDeb < Rows.Count Then
+        MyBase.Rows(pi_intDeb).Selected = True
+      End If
+    Else
+      For i As Int32 = pi_intFin To pi_intDeb
+        If i >= 0 AndAlso i < Rows.Count Then
+          MyBase.Rows(i).Selected = True
+        End If
+      Next
+    End If
+  End Sub
+
+  ''' <summary>
+  ''' Moves the far end of a range selection from pi_intIndiceDernier to pi_intIndiceNouveau,
+  ''' keeping the anchor pi_intIndiceDebutZoneSelectionnee. Only rows whose state changes are
+  ''' touched. A new index outside the grid is ignored.
+  ''' </summary>
+  Private Sub blm(ByVal pi_intIndiceNouveau As Int32, ByVal pi_intIndiceDebutZoneSelectionnee As Int32, ByVal pi_intIndiceDernier As Int32)
+    If pi_intIndiceNouveau >= 0 AndAlso pi_intIndiceNouveau < Rows.Count Then
+      If pi_intIndiceDebutZoneSelectionnee < pi_intIndiceDernier Then
+        'Debut < Dernier 
+        If pi_intIndiceNouveau < pi_intIndiceDebutZoneSelectionnee Then
+          'Nouveau < Debut < Dernier
+          bll(pi_intIndiceNouveau, pi_intIndiceDebutZoneSelectionnee - 1)
+          ' For example, anchor 5, last 8, new 3: rows 3 to 4 are selected and rows 6 to 8 are
+          ' deselected.
+          blk(pi_intIndiceDebutZoneSelectionnee + 1, pi_intIndiceDernier)
+        ElseIf pi_intIndiceNouveau = pi_intIndiceDebutZoneSelectionnee Then
+          'Nouveau = Debut < Dernier
+          blk(pi_intIndiceDebutZoneSelectionnee + 1, pi_intIndiceDernier)
+        ElseIf pi_intIndiceNouveau < pi_intIndiceDernier Then
+          'Debut < Nouveau < Dernier
+          blk(pi_intIndiceNouveau + 1, pi_intIndiceDernier)
+        ElseIf pi_intIndiceNouveau <> pi_intIndiceDernier Then
+          'Debut < Dernier < Nouveau 
+          bll(pi_intIndiceDernier + 1, pi_intIndiceNouveau)
+          'Dernier = Nouveau --> pas d'opération
+        End If
+      ElseIf pi_intIndiceDebutZoneSelectionnee = pi_intIndiceDernier Then
+        'Debut = Dernier 
+        If pi_intIndiceNouveau < pi_intIndiceDebutZoneSelectionnee Then
+          'Nouveau < Debut = Dernier
+          bll(pi_intIndiceNouveau, pi_intIndiceDebutZoneSelectionnee - 1)
+        ElseIf pi_intIndiceNouveau <> pi_intIndiceDebutZoneSelectionnee Then
+          'Debut = Dernier < Nouveau 
+          bll(pi_intIndiceDernier + 1, pi_intIndiceNouveau)
+          'Dernier = Nouveau --> pas d'opération
+        End If
+      Else
+        ' Dernier < Debut 
+        If pi_intIndiceNouveau > pi_intIndiceDebutZoneSelectionnee Then
+          ' Dernier < Debut < Nouveau
+          bll(pi_intIndiceDebutZoneSelectionnee + 1, pi_intIndiceNouveau)
+          ' For example, last 2, anchor 6, new 9: rows 7 to 9 are selected and rows 2 to 5 are
+          ' deselected.
+          blk(pi_intIndiceDernier, pi_intIndiceDebutZoneSelectionnee - 1)
+        ElseIf pi_intIndiceNouveau = pi_intIndiceDebutZoneSelectionnee Then
+          ' Dernier < Debut = Nouveau
+          blk(pi_intIndiceDebutZoneSelectionnee - 1, pi_intIndiceDernier)
+        ElseIf pi_intIndiceNouveau < pi_intIndiceDernier Then
+          'Nouveau < Dernier < Debut 
+          bll(pi_intIndiceNouveau, pi_intIndiceDernier - 1)
+        ElseIf pi_intIndiceNouveau <> pi_intIndiceDernier Then
+          'Dernier < Nouveau < Debut 
+          blk(pi_intIndiceDernier, pi_intIndiceNouveau - 1)
+        End If
+
+      End If
+    End If
+  End Sub
+
+  ''' <summary>
+  ''' Equality used for break detection. Two DBNull values count as equal, and DBNull never equals a
+  ''' real value. Other values use Visual Basic's late-bound "=".
+  ''' </summary>
+  Private Function bln(ByVal pi_objVal1 As Object, ByVal pi_objVal2 As Object) As Boolean
+    If pi_objVal1 Is System.DBNull.Value And pi_objVal2 Is System.DBNull.Value Then
+      Return True
+    ElseIf pi_objVal1 Is System.DBNull.Value Or pi_objVal2 Is System.DBNull.Value Then
+      Return False
+    Else
+      Return pi_objVal1 = pi_objVal2
+    End If
+  End Function
+#End Region
+
+#Region "Print"
+  ''' <summary>
+  ''' Prints one page and is called again for each further page. bfv holds the first row of the
+  ''' coming page and is 0 only at the start of a report, so state carried in fields links one call
+  ''' to the next.
+  ''' </summary>
+  Private Sub blo(ByVal Value As System.Drawing.Printing.PrintPageEventArgs, ByVal m_mouse As Point, ByVal ri As Int32, ByVal first As Boolean, ByVal Zoom_seuil As Single)
+
+    bfr = Value
+
+
+    bfs = m_mouse.X
+    bfu = m_mouse.Y
+    ' bfx stays True while a page is being laid out and is cleared at the end of this method.
+    bfx = True
+    bgj = False
+
+    ' The layout area is the margin box divided by the zoom factor. For example, margins of 800 x
+    ' 1000 with Zoom_seuil 1.25 give a 640 x 800 area.
+    bfy = New Rectangle(
+                       bfr.MarginBounds.X,
+                       bfr.MarginBounds.Y,
+                       CInt(bfr.MarginBounds.Width / Zoom_seuil),
+                       CInt(bfr.MarginBounds.Height / Zoom_seuil))
+
+
+    GetDisplayIndexTable()
+
+
+    ' Break handling is on only when a break mapping name has been set.
+    bgi = bgf.Length > 0
+    If bgi AndAlso Columns(bgf) IsNot GetType(DataGridViewTextBoxColumn) AndAlso Columns(bgf) IsNot GetType(VSDataGridViewColumn) Then
+      bgi = False
+    End If
+
+
+    ' Accumulators get one slot per column and are zeroed only on the first page, so totals build
+    ' up across every page of the report.
+    If bfv = 0 Then
+      ReDim bfz(Me.Columns.Count - 1)
+      ReDim bga(Me.Columns.Count - 1)
+      Dim i As Int32
+      For i = 0 To bfz.GetUpperBound(0)
+        bfz(i) = 0
+        bga(i) = 0
+      Next i
+      ' Seeds the current break value from row 0. With no rows, or with breaks off, an empty
+      ' string is used instead.
+      If bgi AndAlso RowCount > 0 Then
+        bgg = Rows(0)(CInt(bgf)).Value
+      Else
+        bgg = ""
+      End If
+      bgh = ""
+    End If
+
+
+    blp(first)
+
+    Dim i2 As Int32
+    Dim y As Object
+
+    ' Each page resumes at bfv, the row after the last one printed on the previous page.
+    For i2 = bfv To RowCount - 1
+      blr(Rows(i2), i2)
+      If CellBorderStyle <> DataGridViewCellBorderStyle.None Then
+        blq()
+      End If
+
+
+      ' On a pass where first is False, the loop stops once row ri - 1 is drawn, so ri works as an
+      ' exclusive upper bound.
+      If Not first AndAlso i2 = ri - 1 Then
+        Exit For
+      End If
+      ' The last row never forces a new page or a break, so the report ends on the page that holds
+      ' it.
+      If i2 < RowCount - 1 Then
+        If bgi Then
+          y = Rows(i2)(CInt(bgf)).Value
+          ' A change in the break value after this row ends the page. The old value moves to bgh
+          ' and the next page starts at the following row.
+          If Not bln(bgg, y) Then
+            bgj = True
+            bgh = bgg
+            bgg = y
+            Value.HasMorePages = True
+            bfv = i2 + 1
+            Exit For
+          End If
+        End If
+        ' bfu is the running vertical position. Once it passes the bottom of the scaled area, the
+        ' rest goes to a new page.
+        If bfu > bfy.Bottom Then
+          Value.HasMorePages = True
+          bfv = i2 + 1
+          Exit For
+        End If
+      End If
+
+    Next
+
+
+    ' Subtotals are printed when the page ended on a break, not when it ended on page height.
+    If bgj AndAlso bgc Then
+      bls()
+
+    End If
+
+
+    ' On the last page, the final group's subtotal and the grand total are printed. Then the
+    ' counters reset so the next print starts again at row 0.
+    If Not Value.HasMorePages Then
+
+      If bgc Then
+        bls()
+      End If
+      If bgb Then
+        blt()
+      End If
+      bfv = 0
+      bfw = 0
+
+    End If
+    bfx = False
+
+  End Sub
+#End Region
+
+
+End Class

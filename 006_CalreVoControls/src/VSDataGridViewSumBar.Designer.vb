@@ -1,0 +1,26 @@
+Partial Class VSDataGridViewSumBar
+	Inherits System.Windows.Forms.UserControl
+	'UserControl esegue l'override del metodo Dispose per pulire l'elenco dei componenti.
+	Protected Overloads Overrides Sub Dispose(ByVal disposing As Boolean)
+		If disposing Then
+			If Not (components Is Nothing) Then
+				components.Dispose()
+			End If
+		End If
+		MyBase.Dispose(disposing)
+	End Sub
+	'Richiesto da Progettazione Windows Form
+	Private components As System.ComponentModel.IContainer
+	'NOTA: la procedura che segue è richiesta da Progettazione Windows Form
+	'Può essere modificata in Progettazione Windows Form.
+	'Non modificarla nell'editor del codice.
+	<System.Diagnostics.DebuggerStepThrough()>
+	Private Sub InitializeComponent()
+		'
+		'VSDataGridViewSumBar
+		'
+		Me.Name = "VSDataGridViewSumBar"
+		Me.Size = New System.Drawing.Size(312, 32)
+
+	End Sub
+End Class

@@ -1,0 +1,21 @@
+Public Class VsDataGridViewComboBoxColumn
+    Inherits VSDataGridViewColumn
+
+    Public Overrides Property CellTemplate() As DataGridViewCell
+        Get
+            Return MyBase.CellTemplate
+        End Get
+        Set(ByVal value As DataGridViewCell)
+            ' Nothing is passed through unchecked. Any other template is accepted only if its type
+            ' is VsDataGridViewComboBoxCell or one of its base types.
+            If value IsNot Nothing Then
+                ' Ensure that the cell used for the template is a VsDataGridViewComboBoxCell.
+                If Not value.[GetType]().IsAssignableFrom(GetType(VsDataGridViewComboBoxCell)) Then
+                    Throw New InvalidCastException(ag.cge(24032))
+                End If
+            End If
+            MyBase.CellTemplate = value
+        End Set
+    End Property
+
+End Class
