@@ -98,16 +98,16 @@ namespace obvalio.vsordo3 {
             cla_operation operation, tmpOper, operFixee;
             cla_machine machine, machineSucc;
             
-            // Each operation gets a random index into its own machinesPossibles, not a global
+            // Each operation gets a random index into its own machines, not a global
             // machine number.
-            int[] choixMachine = new int[fjssp.ck_operations.Length]; // machine tirée au hasard pour chaque opération
-            int[] prioriteAleatoire = new int[fjssp.ck_operations.Length];
-            int[] posListeC = new int[fjssp.ck_operations.Length]; // position de l'opération dans la liste C
-            int[] prioriteOper = new int[fjssp.ck_operations.Length]; // nombre de prédécesseurs non placés
+            int[] choixMachine = new int[fjssp.operations.Length]; // machine tirée au hasard pour chaque opération
+            int[] prioriteAleatoire = new int[fjssp.operations.Length];
+            int[] posListeC = new int[fjssp.operations.Length]; // position de l'opération dans la liste C
+            int[] prioriteOper = new int[fjssp.operations.Length]; // nombre de prédécesseurs non placés
             
-            nbMach = fjssp.ck_machines.Length;
+            nbMach = fjssp.machines.Length;
             
-            int[] listeC = new int[fjssp.ck_operations.Length];
+            int[] listeC = new int[fjssp.operations.Length];
             int nbListeC = 0;
             
             int[] dateDispoMachine = new int[nbMach];
@@ -120,76 +120,76 @@ namespace obvalio.vsordo3 {
             
             // initialisations
             for (i = 0; i < nbMach; i++) {
-                dateDispoMachine[i] = fjssp.ck_machines[i].dateDispoInit;
-                etatMachine[i] = fjssp.ck_machines[i].etatInit;
-                fjssp.ck_machines[i].charge = 0;
-                debutFixees[i] = new int[fjssp.ck_operations.Length];
-                finFixees[i] = new int[fjssp.ck_operations.Length];
-                operFixees[i] = new int[fjssp.ck_operations.Length];
+                dateDispoMachine[i] = fjssp.machines[i].etat;
+                etatMachine[i] = fjssp.machines[i].opLiees;
+                fjssp.machines[i].type = 0;
+                debutFixees[i] = new int[fjssp.operations.Length];
+                finFixees[i] = new int[fjssp.operations.Length];
+                operFixees[i] = new int[fjssp.operations.Length];
                 nbFixees[i] = 0;
                 prochaineFixee[i] = 0;
-                fjssp.ck_machines[i].nbOper = 0;
-                // Copies only the first 20 entries of the initial state, so etatInit and
-                // etatCourant must hold at least 20 values.
+                fjssp.machines[i].nbOperations = 0;
+                // Copies only the first 20 entries of the initial state, so opLiees and
+                // valeursMsd must hold at least 20 values.
                 for (j = 0; j < 20; j++) {
-                    fjssp.ck_machines[i].etatCourant[j] = fjssp.ck_machines[i].etatInit[j];
+                    fjssp.machines[i].valeursMsd[j] = fjssp.machines[i].opLiees[j];
                 }
             }
             
             n1 = 0;
-            for (i = 0; i < fjssp.ck_operations.Length; i++) {
+            for (i = 0; i < fjssp.operations.Length; i++) {
                 prioriteAleatoire[i] = monRandom.Next();
-                choixMachine[i] = monRandom.Next(fjssp.ck_operations[i].machinesPossibles.Length);
+                choixMachine[i] = monRandom.Next(fjssp.operations[i].machines.Length);
                 posListeC[i] = -1;
                 n1++;
             }
             
             // affectation des opérations aux machines capables de les traiter
             for (i = 0; i < n1; i++) {
-                operation = fjssp.ck_operations[i];
+                operation = fjssp.operations[i];
                 // Next(0, 1) always returns 0, so the random draw is applied only when it does not
                 // lengthen the operation. Otherwise the previous assignment is kept.
-                if (operation.duree >= operation.tempsOpe[choixMachine[i]]
+                if (operation.codeOperation >= operation.durees[choixMachine[i]]
                     || monRandom.Next(0, 1) == 1) {
                     numMachine = choixMachine[i];
                     
-                    operation.indexMachine = choixMachine[i];
-                    operation.machine = operation.machinesPossibles[operation.indexMachine];
-                    operation.duree = operation.tempsOpe[operation.indexMachine];
+                    operation.indiceMachineAffectee = choixMachine[i];
+                    operation.machineAffectee = operation.machines[operation.indiceMachineAffectee];
+                    operation.codeOperation = operation.durees[operation.indiceMachineAffectee];
                 } else {
-                    numMachine = operation.indexMachine;
+                    numMachine = operation.indiceMachineAffectee;
                 }
                 
-                machine = operation.machine;
+                machine = operation.machineAffectee;
                 
-                // Load is accumulated from the duration before calculerTousLesDureeOperation runs,
+                // Load is accumulated from the duration before calculerDatesAuPlusTard runs,
                 // so it uses the per-machine time chosen just above.
-                machine.charge += operation.duree;
-                operation.position = -1;
+                machine.type += operation.codeOperation;
+                operation.marque = -1;
                 
                 // Fixed operations are queued on their machine with a start derived backwards from
                 // their fixed end, using the machine calendar.
-                if (operation.estFixee) {
-                    k = operation.numMachines[numMachine];
+                if (operation.bloquee) {
+                    k = operation.indicesMachines[numMachine];
                     
-                    finFixees[k][nbFixees[k]] = operation.dateFinFixee;
+                    finFixees[k][nbFixees[k]] = operation.dateFixee;
                     // For example, a fixed end at 100 with duration 30 gives a start of 70 only if
                     // the machine is open throughout. Closed periods push the start earlier.
-                    debutFixees[k][nbFixees[k]] = machine.retirerDuree(operation.dateFinFixee, operation.duree);
+                    debutFixees[k][nbFixees[k]] = machine.debutAuPlusTard(operation.dateFixee, operation.codeOperation);
                     operFixees[k][nbFixees[k]] = i;
                     
                     nbFixees[k]++;
                 }
                 
-                operation.dateDebut = divers.max(operation.dateDebutMin, dateDispoMachine[operation.numMachines[numMachine]]);
+                operation.lissageMin = System.Math.Max(operation.priorite, dateDispoMachine[operation.indicesMachines[numMachine]]);
                 
-                operation.numPredMachine = -1;
-                operation.predMachine = null;
-                operation.numSuccMachine = -1;
-                operation.succMachine = null;
+                operation.indiceTransfertAmont = -1;
+                operation.opTransfertAval = null;
+                operation.codeCommande = -1;
+                operation.opTransfertAmont = null;
             }
             
-            fjssp.calculerTousLesDureeOperation();
+            fjssp.calculerDatesAuPlusTard();
             
             // tri des opérations fixées de chaque machine par date de début
             for (k = 0; k < nbMach; k++) {
@@ -212,34 +212,34 @@ namespace obvalio.vsordo3 {
                 }
             }
             
-            for (i = 0; i < fjssp.ck_operations.Length; i++) {
-                operation = fjssp.ck_operations[i];
+            for (i = 0; i < fjssp.operations.Length; i++) {
+                operation = fjssp.operations[i];
                 prioriteOper[i] = operation.getNbPredecesseur();
                 
                 // Ready operations and fixed operations seed the candidate list. Their earliest
                 // start includes the setup from the machine's initial state.
-                if (operation.getNbPredecesseur() == 0 || operation.estFixee) {
-                    k = operation.numMachines[operation.indexMachine];
+                if (operation.getNbPredecesseur() == 0 || operation.bloquee) {
+                    k = operation.indicesMachines[operation.indiceMachineAffectee];
                     
-                    listeC[nbListeC] = operation.numOper;
-                    posListeC[operation.numOper] = nbListeC;
+                    listeC[nbListeC] = operation.numeroJob;
+                    posListeC[operation.numeroJob] = nbListeC;
                     
                     nbListeC++;
                     
-                    machine = operation.machine;
-                    operation.tempsReglage = machine.calculerReglage(machine.etatInit, operation.caracteristiques);
-                    operation.dateDispoMachine = machine.prochaineDateOuverte(dateDispoMachine[k]);
-                    date1 = machine.ajouterDuree(operation.dateDispoMachine, operation.tempsReglage);
+                    machine = operation.machineAffectee;
+                    operation.retard = machine.coutReglage(machine.opLiees, operation.valeursComposants);
+                    operation.avance = machine.finAuPlusTard(dateDispoMachine[k]);
+                    date1 = machine.finAuPlusTot(operation.avance, operation.retard);
                     
-                    operation.dateDebut = divers.max(operation.dateDebutMin, date1);
+                    operation.lissageMin = System.Math.Max(operation.priorite, date1);
                     
-                    // dateDispoMachine is reset to 0 after being used only as a temporary for the
+                    // avance is reset to 0 after being used only as a temporary for the
                     // start computation.
-                    operation.dateDispoMachine = 0;
-                    operation.numPredMachine = -1;
-                    operation.predMachine = null;
-                    operation.numSuccMachine = -1;
-                    operation.succMachine = null;
+                    operation.avance = 0;
+                    operation.indiceTransfertAmont = -1;
+                    operation.opTransfertAval = null;
+                    operation.codeCommande = -1;
+                    operation.opTransfertAmont = null;
                 }
             }
             
@@ -256,16 +256,16 @@ namespace obvalio.vsordo3 {
                 // First, find the machine whose ready, unplaced candidate finishes earliest. Only
                 // that machine is scheduled in this pass.
                 for (i = 0; i < nbListeC; i++) {
-                    operation = fjssp.ck_operations[listeC[i]];
-                    machine = operation.machine;
-                    operation.dateDebut = divers.max(operation.dateDebut, dateDispoMachine[operation.numMachines[operation.indexMachine]]);
+                    operation = fjssp.operations[listeC[i]];
+                    machine = operation.machineAffectee;
+                    operation.lissageMin = System.Math.Max(operation.lissageMin, dateDispoMachine[operation.indicesMachines[operation.indiceMachineAffectee]]);
                     
-                    date1 = machine.prochaineDateOuverte(operation.dateDebut);
-                    dateFin = machine.ajouterDuree(date1, operation.duree);
+                    date1 = machine.finAuPlusTard(operation.lissageMin);
+                    dateFin = machine.finAuPlusTot(date1, operation.codeOperation);
                     
-                    if (prioriteOper[listeC[i]] == 0 && operation.position == -1 && dateFin < finMin) {
+                    if (prioriteOper[listeC[i]] == 0 && operation.marque == -1 && dateFin < finMin) {
                         finMin = dateFin;
-                        numMachMin = operation.numMachines[operation.indexMachine];
+                        numMachMin = operation.indicesMachines[operation.indiceMachineAffectee];
                     }
                 }
                 // on ne prend que les opérations de la machine
@@ -274,45 +274,45 @@ namespace obvalio.vsordo3 {
                 minDate = int.MaxValue;
                 cand = -1;
                 k = numMachMin;
-                machine = fjssp.ck_machines[numMachMin];
+                machine = fjssp.machines[numMachMin];
                 
-                for (i = 0; i < fjssp.ck_operations.Length; i++) {
-                    operation = fjssp.ck_operations[i];
-                    if (operation.position == -1 && operation.numMachines[operation.indexMachine] == numMachMin) {
-                        date1 = machine.prochaineDateOuverte(operation.dateDebut);
+                for (i = 0; i < fjssp.operations.Length; i++) {
+                    operation = fjssp.operations[i];
+                    if (operation.marque == -1 && operation.indicesMachines[operation.indiceMachineAffectee] == numMachMin) {
+                        date1 = machine.finAuPlusTard(operation.lissageMin);
                         // A forced operation competes even when its predecessors are not placed
                         // yet, starting at its forced date.
-                        if (prioriteOper[i] != 0 && operation.estForcee) {
-                            date1 = operation.dateForcee; // forcer prise en compte des dates
+                        if (prioriteOper[i] != 0 && operation.finFixe) {
+                            date1 = operation.lissageMax; // forcer prise en compte des dates
                             // de début des opé non prêtes
                         }
                         
-                        if (operation.estFixee) {
-                            date1 = operation.dateDebutMin;
+                        if (operation.bloquee) {
+                            date1 = operation.priorite;
                         }
                         
                         // Only operations starting no later than the earliest finish are
                         // considered. This keeps the choice close to a non-delay schedule.
-                        if (prioriteOper[i] == 0 || operation.estForcee) {
+                        if (prioriteOper[i] == 0 || operation.finFixe) {
                             if (date1 <= finMin) {
-                                dateFin = machine.ajouterDuree(date1, operation.duree);
+                                dateFin = machine.finAuPlusTot(date1, operation.codeOperation);
                                 if (posListeC[i] == -1) {
-                                    listeC[nbListeC] = operation.numOper;
+                                    listeC[nbListeC] = operation.numeroJob;
                                     posListeC[i] = nbListeC;
                                     nbListeC++;
                                 }
-                                if (operation.estForcee) {
+                                if (operation.finFixe) {
                                     // Forced operations win over all others, and among them the
-                                    // lowest prioriteForcee wins. Non-forced operations are
+                                    // lowest dateLivraison wins. Non-forced operations are
                                     // compared only while no forced one has been seen.
-                                    if (!datePredForce || minPriorite > operation.prioriteForcee) {
-                                        minPriorite = operation.prioriteForcee;
+                                    if (!datePredForce || minPriorite > operation.dateLivraison) {
+                                        minPriorite = operation.dateLivraison;
                                         minDate = date1;
                                         cand = i;
                                         datePredForce = true;
                                     }
                                 }
-                                if (datePredForce == false && operation.estForcee == false) {
+                                if (datePredForce == false && operation.finFixe == false) {
                                     // Among non-forced candidates, the earliest start wins, and
                                     // ties are broken by the random priority drawn at the start.
                                     if ((minPriorite > prioriteAleatoire[i] && minDate == date1) || minDate > date1) {
@@ -333,29 +333,29 @@ namespace obvalio.vsordo3 {
                 }
                 
                 numOperationCand = cand;
-                operation = fjssp.ck_operations[numOperationCand];
+                operation = fjssp.operations[numOperationCand];
                 
                 k = numMachMin;
-                machine = fjssp.ck_machines[k];
+                machine = fjssp.machines[k];
                 // Setup time depends on the previous operation on the machine, or on the initial
                 // state when the machine is empty.
-                if (machine.nbOper > 0) {
-                    tmpOper = machine.operations[machine.nbOper - 1];
-                    transiMin = machine.calculerReglage(tmpOper.caracteristiques, operation.caracteristiques);
+                if (machine.nbOperations > 0) {
+                    tmpOper = machine.operations[machine.nbOperations - 1];
+                    transiMin = machine.coutReglage(tmpOper.valeursComposants, operation.valeursComposants);
                 } else {
-                    transiMin = machine.calculerReglage(machine.etatInit, operation.caracteristiques);
+                    transiMin = machine.coutReglage(machine.opLiees, operation.valeursComposants);
                 }
                 
-                date1 = machine.prochaineDateOuverte(operation.dateDebut);
-                dateReglage = machine.retirerDuree(date1, transiMin);
+                date1 = machine.finAuPlusTard(operation.lissageMin);
+                dateReglage = machine.debutAuPlusTard(date1, transiMin);
                 
                 // If the setup would have to begin before time 0, it starts at the first open date
                 // instead, and the operation start is pushed back by the setup.
                 if (dateReglage < 0) {
-                    dateReglage = machine.prochaineDateOuverte(0);
-                    date1 = machine.ajouterDuree(dateReglage, transiMin);
+                    dateReglage = machine.finAuPlusTard(0);
+                    date1 = machine.finAuPlusTot(dateReglage, transiMin);
                 }
-                dateFin = machine.ajouterDuree(date1, operation.duree);
+                dateFin = machine.finAuPlusTot(date1, operation.codeOperation);
                 
                 // placement des opérations fixées qui doivent passer avant
                 continuer = true;
@@ -367,9 +367,9 @@ namespace obvalio.vsordo3 {
                     numFixee = prochaineFixee[k];
                     numOperFixee = operFixees[k][numFixee];
                     
-                    operFixee = fjssp.ck_operations[numOperFixee];
-                    transiMin = machine.calculerReglage(operation.caracteristiques, operFixee.caracteristiques);
-                    int finAvecFixee = machine.ajouterDuree(dateFin, operFixee.duree + transiMin);
+                    operFixee = fjssp.operations[numOperFixee];
+                    transiMin = machine.coutReglage(operation.valeursComposants, operFixee.valeursComposants);
+                    int finAvecFixee = machine.finAuPlusTot(dateFin, operFixee.codeOperation + transiMin);
                     
                     // The candidate is itself the next fixed operation, so it simply moves the
                     // pointer and gets placed normally below.
@@ -379,73 +379,73 @@ namespace obvalio.vsordo3 {
                         
                         continuer = true;
                         
-                        operFixee.position = machine.ajouterOperation(operFixee);
+                        operFixee.marque = machine.ajouterOperation(operFixee);
                         
                         // The machine becomes free at the fixed end date. Waiting candidates on
                         // this machine and the successors of the fixed operation are then shifted
                         // the same way as after a normal placement.
-                        dateDispoMachine[k] = operFixee.dateFinFixee;
-                        etatMachine[k] = operation.caracteristiques;
+                        dateDispoMachine[k] = operFixee.dateFixee;
+                        etatMachine[k] = operation.valeursComposants;
                         
-                        if (machine.nbOper > 1) {
-                            tmpOper = machine.operations[machine.nbOper - 2];
-                            numPrec = tmpOper.numOper;
+                        if (machine.nbOperations > 1) {
+                            tmpOper = machine.operations[machine.nbOperations - 2];
+                            numPrec = tmpOper.numeroJob;
                             
-                            tmpOper.numSuccMachine = numOperFixee;
-                            tmpOper.succMachine = operFixee;
+                            tmpOper.codeCommande = numOperFixee;
+                            tmpOper.opTransfertAmont = operFixee;
                             
-                            operFixee.numPredMachine = numPrec;
-                            operFixee.predMachine = tmpOper;
+                            operFixee.indiceTransfertAmont = numPrec;
+                            operFixee.opTransfertAval = tmpOper;
                         }
                         
                         for (i = 0; i < nbListeC; i++) {
-                            tmpOper = fjssp.ck_operations[listeC[i]];
-                            if (tmpOper.position == -1
-                                && tmpOper.numMachines[tmpOper.indexMachine] == k) {
-                                transiMin = machine.calculerReglage(operFixee.caracteristiques, tmpOper.caracteristiques);
-                                tmpOper.dateDispoMachine = machine.prochaineDateOuverte(dateDispoMachine[k]);
-                                tmpOper.dateDebut = divers.max(tmpOper.dateDebut,
-                                                        machine.ajouterDuree(tmpOper.dateDispoMachine, transiMin));
+                            tmpOper = fjssp.operations[listeC[i]];
+                            if (tmpOper.marque == -1
+                                && tmpOper.indicesMachines[tmpOper.indiceMachineAffectee] == k) {
+                                transiMin = machine.coutReglage(operFixee.valeursComposants, tmpOper.valeursComposants);
+                                tmpOper.avance = machine.finAuPlusTard(dateDispoMachine[k]);
+                                tmpOper.lissageMin = System.Math.Max(tmpOper.lissageMin,
+                                                        machine.finAuPlusTot(tmpOper.avance, transiMin));
                             }
                         }
                         
                         for (i = 0; i < operFixee.getNbSuccesseur(); i++) {
                             tmpOper = operFixee.successeurs[i];
-                            if (tmpOper.position == -1) {
-                                numMachSucc = tmpOper.numMachines[tmpOper.indexMachine];
-                                machineSucc = fjssp.ck_machines[numMachSucc];
+                            if (tmpOper.marque == -1) {
+                                numMachSucc = tmpOper.indicesMachines[tmpOper.indiceMachineAffectee];
+                                machineSucc = fjssp.machines[numMachSucc];
                                 
-                                date1 = tmpOper.dateDebut;
-                                delai = operFixee.delaisSuccesseurs[i];
+                                date1 = tmpOper.lissageMin;
+                                delai = operFixee.typesSuccesseurs[i];
                                 
                                 // A non-negative delay is a minimum gap after the end. A negative
                                 // delay lets the successor start before the end by that much of
                                 // machine time, then aligned to the successor's calendar.
                                 if (delai >= 0) {
-                                    dateDelai = operFixee.dateFinFixee + delai;
+                                    dateDelai = operFixee.dateFixee + delai;
                                     if (date1 < dateDelai) {
                                         date1 = dateDelai;
                                     }
                                 } else {
                                     // For example, an end at 50 with a delay of -10 gives 40 on an
                                     // always-open machine.
-                                    dateRecalee = machine.retirerDuree(operFixee.dateFinFixee, -delai);
-                                    dateRecalee = machineSucc.ajusterDate(dateRecalee);
+                                    dateRecalee = machine.debutAuPlusTard(operFixee.dateFixee, -delai);
+                                    dateRecalee = machineSucc.debutDansTrous(dateRecalee);
                                     if (date1 < dateRecalee) {
                                         date1 = dateRecalee;
                                     }
                                 }
                                 
-                                tmpOper.dateDebut = divers.max(tmpOper.dateDebutMin, date1);
+                                tmpOper.lissageMin = System.Math.Max(tmpOper.priorite, date1);
                                 
                                 // Decrements the unplaced-predecessor count. At 0, the successor
                                 // joins the candidate list once, with posListeC guarding against
                                 // duplicates.
-                                prioriteOper[operFixee.numSuccesseurs[i]]--;
-                                if (prioriteOper[operFixee.numSuccesseurs[i]] == 0
-                                    && posListeC[operFixee.numSuccesseurs[i]] == -1) {
-                                    listeC[nbListeC] = operFixee.numSuccesseurs[i];
-                                    posListeC[operFixee.numSuccesseurs[i]] = nbListeC;
+                                prioriteOper[operFixee.sdSuccesseurs[i]]--;
+                                if (prioriteOper[operFixee.sdSuccesseurs[i]] == 0
+                                    && posListeC[operFixee.sdSuccesseurs[i]] == -1) {
+                                    listeC[nbListeC] = operFixee.sdSuccesseurs[i];
+                                    posListeC[operFixee.sdSuccesseurs[i]] = nbListeC;
                                     nbListeC++;
                                 }
                             }
@@ -453,16 +453,16 @@ namespace obvalio.vsordo3 {
                         
                         // The candidate's setup and dates are recomputed, because it now follows
                         // the fixed operation just inserted.
-                        if (machine.nbOper > 0) {
-                            tmpOper = machine.operations[machine.nbOper - 1];
-                            transiMin = machine.calculerReglage(tmpOper.caracteristiques, operation.caracteristiques);
+                        if (machine.nbOperations > 0) {
+                            tmpOper = machine.operations[machine.nbOperations - 1];
+                            transiMin = machine.coutReglage(tmpOper.valeursComposants, operation.valeursComposants);
                         } else {
-                            transiMin = machine.calculerReglage(machine.etatInit, operation.caracteristiques);
+                            transiMin = machine.coutReglage(machine.opLiees, operation.valeursComposants);
                         }
                         
-                        date1 = machine.prochaineDateOuverte(operation.dateDebut);
-                        dateReglage = machine.retirerDuree(date1, transiMin);
-                        dateFin = machine.ajouterDuree(date1, operation.duree);
+                        date1 = machine.finAuPlusTard(operation.lissageMin);
+                        dateReglage = machine.debutAuPlusTard(date1, transiMin);
+                        dateFin = machine.finAuPlusTot(date1, operation.codeOperation);
                         
                         // A fixed operation placed here counts toward the total, just like the
                         // candidate.
@@ -471,45 +471,45 @@ namespace obvalio.vsordo3 {
                     }
                 }
                 
-                operation.position = machine.ajouterOperation(operation);
+                operation.marque = machine.ajouterOperation(operation);
                 dateDispoMachine[k] = dateFin;
-                etatMachine[k] = operation.caracteristiques;
-                operation.dateDebut = date1;
-                operation.dateFin = dateFin;
+                etatMachine[k] = operation.valeursComposants;
+                operation.lissageMin = date1;
+                operation.fin = dateFin;
                 
-                if (machine.nbOper > 1) {
-                    tmpOper = machine.operations[machine.nbOper - 2];
-                    numPrec = tmpOper.numOper;
+                if (machine.nbOperations > 1) {
+                    tmpOper = machine.operations[machine.nbOperations - 2];
+                    numPrec = tmpOper.numeroJob;
                     
-                    tmpOper.numSuccMachine = numOperationCand;
-                    tmpOper.succMachine = operation;
+                    tmpOper.codeCommande = numOperationCand;
+                    tmpOper.opTransfertAmont = operation;
                     
-                    operation.numPredMachine = numPrec;
-                    operation.predMachine = tmpOper;
+                    operation.indiceTransfertAmont = numPrec;
+                    operation.opTransfertAval = tmpOper;
                 }
                 
                 // Pushes waiting operations on this machine past the new end plus their setup from
                 // the operation just placed.
                 for (i = 0; i < nbListeC; i++) {
-                    tmpOper = fjssp.ck_operations[listeC[i]];
-                    if (tmpOper.position == -1
-                        && tmpOper.numMachines[tmpOper.indexMachine] == k) {
-                        transiMin = machine.calculerReglage(operation.caracteristiques, tmpOper.caracteristiques);
-                        tmpOper.dateDispoMachine = machine.prochaineDateOuverte(dateDispoMachine[k]);
+                    tmpOper = fjssp.operations[listeC[i]];
+                    if (tmpOper.marque == -1
+                        && tmpOper.indicesMachines[tmpOper.indiceMachineAffectee] == k) {
+                        transiMin = machine.coutReglage(operation.valeursComposants, tmpOper.valeursComposants);
+                        tmpOper.avance = machine.finAuPlusTard(dateDispoMachine[k]);
                         
-                        tmpOper.dateDebut = divers.max(tmpOper.dateDebut,
-                                                machine.ajouterDuree(tmpOper.dateDispoMachine, transiMin));
+                        tmpOper.lissageMin = System.Math.Max(tmpOper.lissageMin,
+                                                machine.finAuPlusTot(tmpOper.avance, transiMin));
                     }
                 }
                 
                 for (i = 0; i < operation.getNbSuccesseur(); i++) {
                     tmpOper = operation.successeurs[i];
-                    if (tmpOper.position == -1) {
-                        numMachSucc = tmpOper.numMachines[tmpOper.indexMachine];
-                        machineSucc = fjssp.ck_machines[numMachSucc];
+                    if (tmpOper.marque == -1) {
+                        numMachSucc = tmpOper.indicesMachines[tmpOper.indiceMachineAffectee];
+                        machineSucc = fjssp.machines[numMachSucc];
                         
-                        date1 = tmpOper.dateDebut;
-                        delai = operation.delaisSuccesseurs[i];
+                        date1 = tmpOper.lissageMin;
+                        delai = operation.typesSuccesseurs[i];
                         
                         if (delai >= 0) {
                             dateDelai = dateFin + delai;
@@ -517,27 +517,27 @@ namespace obvalio.vsordo3 {
                                 date1 = dateDelai;
                             }
                         } else {
-                            dateRecalee = machine.retirerDuree(dateFin, -delai);
-                            dateRecalee = machineSucc.ajusterDate(dateRecalee);
+                            dateRecalee = machine.debutAuPlusTard(dateFin, -delai);
+                            dateRecalee = machineSucc.debutDansTrous(dateRecalee);
                             if (date1 < dateRecalee) {
                                 date1 = dateRecalee;
                             }
                         }
                         
-                        tmpOper.dateDebut = divers.max(tmpOper.dateDebutMin, date1);
+                        tmpOper.lissageMin = System.Math.Max(tmpOper.priorite, date1);
                         
-                        prioriteOper[operation.numSuccesseurs[i]]--;
-                        if (prioriteOper[operation.numSuccesseurs[i]] == 0
-                            && posListeC[operation.numSuccesseurs[i]] == -1) {
-                            listeC[nbListeC] = operation.numSuccesseurs[i];
-                            posListeC[operation.numSuccesseurs[i]] = nbListeC;
+                        prioriteOper[operation.sdSuccesseurs[i]]--;
+                        if (prioriteOper[operation.sdSuccesseurs[i]] == 0
+                            && posListeC[operation.sdSuccesseurs[i]] == -1) {
+                            listeC[nbListeC] = operation.sdSuccesseurs[i];
+                            posListeC[operation.sdSuccesseurs[i]] = nbListeC;
                             nbListeC++;
                         }
                     }
                 }
                 
                 nbPlacees++;
-            } while (nbPlacees < fjssp.ck_operations.Length);
+            } while (nbPlacees < fjssp.operations.Length);
             
             // chromosome final généré
             return generateRes(fjssp);
@@ -555,42 +555,42 @@ namespace obvalio.vsordo3 {
                 cla_operation operation, predecesseur;
                 cla_machine machine;
                 
-                machine = fjssp.ck_machines[i];
-                machine.nbOper = 0;
+                machine = fjssp.machines[i];
+                machine.nbOperations = 0;
                 predecesseur = null;
                 
                 
                 int numPred = -1;
                 for (k = 0; k < chrom.chrom[i].Length; k++) {
                     int numOper = chrom.chrom[i][k];
-                    operation = fjssp.ck_operations[numOper];
+                    operation = fjssp.operations[numOper];
                     
                     machine.ajouterOperation(operation);
                     
-                    operation.numPredMachine = numPred;
-                    operation.predMachine = predecesseur;
+                    operation.indiceTransfertAmont = numPred;
+                    operation.opTransfertAval = predecesseur;
                     
                     int i2l = 0;
-                    while (i2l < operation.machinesPossibles.Length && (operation.machinesPossibles[i2l] != machine)) {
+                    while (i2l < operation.machines.Length && (operation.machines[i2l] != machine)) {
                         i2l++;
                     }
                     
                     // An operation listed on a machine that cannot process it makes the chromosome
                     // invalid.
-                    if (i2l == operation.machinesPossibles.Length) {
+                    if (i2l == operation.machines.Length) {
                         throw new cla_ordoException(-1);
                     }
                     
-                    operation.machine = operation.machinesPossibles[i2l];
-                    operation.indexMachine = i2l;
-                    operation.duree = operation.tempsOpe[i2l];
+                    operation.machineAffectee = operation.machines[i2l];
+                    operation.indiceMachineAffectee = i2l;
+                    operation.codeOperation = operation.durees[i2l];
                     
                     if (k < chrom.chrom[i].Length - 1) {
-                        operation.succMachine = fjssp.ck_operations[chrom.chrom[i][k + 1]];
-                        operation.numSuccMachine = chrom.chrom[i][k + 1];
+                        operation.opTransfertAmont = fjssp.operations[chrom.chrom[i][k + 1]];
+                        operation.codeCommande = chrom.chrom[i][k + 1];
                     } else {
-                        operation.succMachine = null;
-                        operation.numSuccMachine = -1;
+                        operation.opTransfertAmont = null;
+                        operation.codeCommande = -1;
                     }
                     
                     numPred = numOper;
@@ -608,13 +608,13 @@ namespace obvalio.vsordo3 {
         private chromosome generateRes(cla_fjssp p_fjssp) {
             int i, k;
             cla_machine machine;
-            chromosome chrom = new chromosome(p_fjssp.ck_machines.Length);
+            chromosome chrom = new chromosome(p_fjssp.machines.Length);
             
-            for (i = 0; i < p_fjssp.ck_machines.Length; i++) {
-                machine = p_fjssp.ck_machines[i];
-                chrom.chrom[i] = new int[machine.nbOper];
-                for (k = 0; k < machine.nbOper; k++) {
-                    chrom.chrom[i][k] = machine.operations[k].numOper;
+            for (i = 0; i < p_fjssp.machines.Length; i++) {
+                machine = p_fjssp.machines[i];
+                chrom.chrom[i] = new int[machine.nbOperations];
+                for (k = 0; k < machine.nbOperations; k++) {
+                    chrom.chrom[i][k] = machine.operations[k].numeroJob;
                 }
             }
             
@@ -639,7 +639,7 @@ namespace obvalio.vsordo3 {
                 return mcs;
             } else {
                 for (int i1 = 0; i1 < nbCritere; i1++) {
-                    p_chrom.fitness[i1] = fjssp.b_res[i1];
+                    p_chrom.fitness[i1] = fjssp.valeursCriteres[i1];
                 }
                 
             }
@@ -837,7 +837,7 @@ namespace obvalio.vsordo3 {
                 chrom2 = bonParent2;
             }
             
-            n = fjssp.ck_machines.Length;
+            n = fjssp.machines.Length;
             
             bool[][] bits = new bool[n][];
             for (int i1 = 0; i1 < n; i1++) {
@@ -856,7 +856,7 @@ namespace obvalio.vsordo3 {
                 }
             }
             
-            B = new bool[fjssp.ck_operations.Length];
+            B = new bool[fjssp.operations.Length];
             
             int[] cpt2 = new int[n];
             // Each retry after a cycle (-8) keeps one more gene from parent 1, until no cycle
@@ -1148,33 +1148,33 @@ namespace obvalio.vsordo3 {
             int nbEchecs = 0;
             continuer = true;
             do {
-                i = monRandom.Next(fjssp.ck_operations.Length);
-                cla_operation operation = fjssp.ck_operations[i];
+                i = monRandom.Next(fjssp.operations.Length);
+                cla_operation operation = fjssp.operations[i];
                 
-                exOperationPred = operation.numPredMachine;
+                exOperationPred = operation.indiceTransfertAmont;
                 
-                operationSuccesseur = operation.numSuccMachine;
+                operationSuccesseur = operation.codeCommande;
                 
                 // Operations alone on their machine are never picked to move.
                 if (exOperationPred != -1 || operationSuccesseur != -1) {
-                    y = monRandom.Next(operation.machinesPossibles.Length);
+                    y = monRandom.Next(operation.machines.Length);
                     
-                    cla_machine machine = operation.machinesPossibles[y];
+                    cla_machine machine = operation.machines[y];
                     
                     machine.getNbOperations();
-                    if (machine.nbOper - 1 > 0) {
-                        x = monRandom.Next(machine.nbOper - 1);
+                    if (machine.nbOperations - 1 > 0) {
+                        x = monRandom.Next(machine.nbOperations - 1);
                         
-                        i1 = machine.operations[x].numOper;
-                        i2 = machine.operations[x + 1].numOper;
+                        i1 = machine.operations[x].numeroJob;
+                        i2 = machine.operations[x + 1].numeroJob;
                         
                         if (i != i1 && i != i2) {
-                            fjssp.deplacerOperation(i, i1, i2);
+                            fjssp.insererEntre(i, i1, i2);
                             
                             if (fjssp.calculerResultat(true) == 0) {
                                 continuer = false;
                             } else {
-                                fjssp.deplacerOperation(i, exOperationPred, operationSuccesseur);
+                                fjssp.insererEntre(i, exOperationPred, operationSuccesseur);
                                 nbEchecs++;
                             }
                         }
@@ -1224,7 +1224,7 @@ namespace obvalio.vsordo3 {
             
             if (p_solutionsInitiales != null) {
                 for (previndex = 0; previndex < p_solutionsInitiales.Length && previndex < N; previndex++) {
-                    chromosome ca = new chromosome(fjssp.ck_machines.Length);
+                    chromosome ca = new chromosome(fjssp.machines.Length);
                     for (i = 0; i < p_solutionsInitiales[previndex].Length; i++) {
                         int longueur;
                         if (p_solutionsInitiales[previndex][i] == null) {
@@ -1250,7 +1250,7 @@ namespace obvalio.vsordo3 {
             // The problem is reset before each random generation, because generate reuses
             // assignments left in the operations.
             for (i = previndex; i < N; i++) {
-                fjssp.ck_reinitialiseFJSSP();
+                fjssp.calculerFenetres();
                 Population[i] = generate();
                 
                 int mcs = evalSolution(Population[i]); // on calcule fitness

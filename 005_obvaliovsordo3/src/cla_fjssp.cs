@@ -82,67 +82,67 @@ namespace obvalio.vsordo3
                               copie.machines[i] = this.machines[i].clone();
                        }
                        // Each operation is cloned against the copy. The loop then finds its index
-                       // in its old machine's dg and stores the clone at the same index in the
+                       // in its old machine's operations and stores the clone at the same index in the
                        // cloned machine, so machine order is kept.
                        for (int i = 0; i < this.operations.Length; i++)
                        {
               cla_operation cla_operation = this.operations[i];
               copie.operations[i] = cla_operation.clone(copie);
-              cla_machine cla_machine = copie.operations[i].fa;
-              cla_machine cla_machine2 = cla_operation.fa;
+              cla_machine cla_machine = copie.operations[i].machineAffectee;
+              cla_machine cla_machine2 = cla_operation.machineAffectee;
               int j;
-              for (j = 0; j < cla_machine2.dg.Length; j++)
+              for (j = 0; j < cla_machine2.operations.Length; j++)
               {
-                if (cla_machine2.dg[j] == cla_operation)
+                if (cla_machine2.operations[j] == cla_operation)
                 {
                   break;
                 }
               }
-                               // An operation missing from its own machine's dg means the schedule
+                               // An operation missing from its own machine's operations means the schedule
                                // is inconsistent, so clone throws -2 instead of leaving an empty
                                // slot.
-                               bool flag = j == cla_machine2.dg.Length;
+                               bool flag = j == cla_machine2.operations.Length;
                                if (flag)
                                {
                                       throw new cla_ordoException(-2);
                                }
-                               cla_machine.dg[j] = copie.operations[i];
+                               cla_machine.operations[j] = copie.operations[i];
                        }
                        // Runs only after every operation has been copied, because the index fields
-                       // (ex, ev, ep, em) are turned back into references to copy objects, never
+                       // (indiceTransfertAmont, codeCommande, sdPredecesseurs, sdSuccesseurs) are turned back into references to copy objects, never
                        // to originals.
                        for (int i = 0; i < this.operations.Length; i++)
                        {
                               cla_operation ope = copie.operations[i];
-                              bool flag = ope.ex != -1;
+                              bool flag = ope.indiceTransfertAmont != -1;
                               if (flag)
                               {
-                                      ope.ey = copie.operations[ope.ex];
+                                      ope.opTransfertAval = copie.operations[ope.indiceTransfertAmont];
                               }
                               else
                               {
-                                      ope.ey = null;
+                                      ope.opTransfertAval = null;
                               }
-                              bool flag2 = ope.ev != -1;
+                              bool flag2 = ope.codeCommande != -1;
                               if (flag2)
                               {
-                                      ope.ew = copie.operations[ope.ev];
+                                      ope.opTransfertAmont = copie.operations[ope.codeCommande];
                               }
                               else
                               {
-                                      ope.ew = null;
+                                      ope.opTransfertAmont = null;
                               }
                               for (int j = 0; j < ope.getNbPredecesseur(); j++)
                               {
-                                      ope.eq[j] = copie.operations[ope.ep[j]];
+                                      ope.predecesseurs[j] = copie.operations[ope.sdPredecesseurs[j]];
                               }
                               for (int j = 0; j < ope.getNbSuccesseur(); j++)
                               {
-                                      ope.en[j] = copie.operations[ope.em[j]];
+                                      ope.successeurs[j] = copie.operations[ope.sdSuccesseurs[j]];
                               }
                        }
                        // cla_job.clone shares idsOperations and leaves operations empty; this loop
-                       // fills it by matching dw ids, then points each copied operation back at
+                       // fills it by matching numero ids, then points each copied operation back at
                        // its copied job.
                        for (int i = 0; i < this.jobs.Length; i++)
                        {
@@ -157,13 +157,13 @@ namespace obvalio.vsordo3
                                  // and the next line throws IndexOutOfRangeException.
                                  for (k = 0; k < copie.operations.Length; k++)
                                  {
-                                   if (copie.operations[k].dw == jobCopie.idsOperations[j])
+                                   if (copie.operations[k].numero == jobCopie.idsOperations[j])
                                    {
                                      break;
                                    }
                                  }
                                       jobCopie.operations[j] = copie.operations[k];
-                                      jobCopie.operations[j].eh = jobCopie;
+                                      jobCopie.operations[j].job = jobCopie;
                                }
                        }
                        return copie;
@@ -207,8 +207,8 @@ namespace obvalio.vsordo3
                }
                /// <summary>
                /// Forward pass over the precedence graph only (Kahn's topological order), which
-               /// computes the earliest starts fc. A backward pass in reverse order then pushes
-               /// deadlines and due dates to predecessors and computes the tail fk.
+               /// computes the earliest starts lissageMin. A backward pass in reverse order then pushes
+               /// deadlines and due dates to predecessors and computes the tail debut.
                /// </summary>
                internal int calculerFenetres()
                {
@@ -231,34 +231,34 @@ namespace obvalio.vsordo3
                                       array[num3] = i;
                                       num3++;
                                }
-                               cla_operation.fc = cla_operation.eb;
-                               cla_operation.fd = int.MaxValue;
-                               cla_operation.fk = 0;
-                               cla_operation.fj = 0;
-                               cla_operation.fe = cla_operation.fc;
-                               cla_operation.fg = cla_operation.ed;
-                               cla_operation.ff = cla_operation.ec;
-                               cla_operation.fi = cla_operation.ef;
-                               cla_operation.fh = cla_operation.ee;
+                               cla_operation.lissageMin = cla_operation.priorite;
+                               cla_operation.lissageMax = int.MaxValue;
+                               cla_operation.debut = 0;
+                               cla_operation.fin = 0;
+                               cla_operation.debutPlusTot = cla_operation.lissageMin;
+                               cla_operation.debutFixe = cla_operation.fixee;
+                               cla_operation.finPlusTot = cla_operation.duree;
+                               cla_operation.finFixe = cla_operation.bloquee;
+                               cla_operation.dateLivraison = cla_operation.dateFixee;
                                // The duration is taken for the operation's current machine choice,
-                               // index ez.
-                               cla_operation.eu = cla_operation.dz[cla_operation.ez];
+                               // index indiceMachineAffectee.
+                               cla_operation.codeOperation = cla_operation.durees[cla_operation.indiceMachineAffectee];
                        }
                        int num4 = 0;
                        while (num2 < num3)
                        {
               cla_operation cla_operation2 = this.operations[array[num2]];
-                               cla_operation2.fe = cla_operation2.fc;
-                               cla_operation2.fj = cla_operation2.fe + cla_operation2.eu;
+                               cla_operation2.debutPlusTot = cla_operation2.lissageMin;
+                               cla_operation2.fin = cla_operation2.debutPlusTot + cla_operation2.codeOperation;
                                for (int i = 0; i < cla_operation2.getNbSuccesseur(); i++)
                                {
-                                 int num5 = cla_operation2.em[i];
-                cla_operation cla_operation3 = cla_operation2.en[i];
-                int num6 = cla_operation2.eo[i];
+                                 int num5 = cla_operation2.sdSuccesseurs[i];
+                cla_operation cla_operation3 = cla_operation2.successeurs[i];
+                int num6 = cla_operation2.typesSuccesseurs[i];
                                       // A successor cannot start before this operation's end plus
-                                      // the edge lag eo. For example, end 12 with lag 3 raises the
-                                      // successor's fc to at least 15.
-                                      cla_operation3.fc = divers.max(cla_operation3.fc, cla_operation2.fj + num6);
+                                      // the edge lag typesSuccesseurs. For example, end 12 with lag 3 raises the
+                                      // successor's lissageMin to at least 15.
+                                      cla_operation3.lissageMin = System.Math.Max(cla_operation3.lissageMin, cla_operation2.fin + num6);
                                       nbPreds[num5]--;
                                       bool flag2 = nbPreds[num5] == 0;
                                       if (flag2)
@@ -282,67 +282,67 @@ namespace obvalio.vsordo3
                        while ((num3 -= 1) >= 0)
                        {
               cla_operation cla_operation4 = this.operations[array[num3]];
-              cla_machine cla_machine = cla_operation4.fa;
-                               if (cla_operation4.fi)
+              cla_machine cla_machine = cla_operation4.machineAffectee;
+                               if (cla_operation4.finFixe)
                                {
-                  // If the earliest finish on this machine already goes past the deadline fh, no
+                  // If the earliest finish on this machine already goes past the deadline dateLivraison, no
                   // schedule can meet it, so the exception carries the operation code.
-                  double num7 = cla_machine.dm(cla_operation4.fc, cla_operation4.eu);
-                                      bool flag4 = num7 > cla_operation4.fh;
+                  double num7 = cla_machine.finAuPlusTot(cla_operation4.lissageMin, cla_operation4.codeOperation);
+                                      bool flag4 = num7 > cla_operation4.dateLivraison;
                                       if (flag4)
                                       {
                                              throw new cla_ordoException(-7)
                                              {
-                                                    code_ope = cla_operation4.dy
+                                                    code_ope = cla_operation4.numeroGamme
                                              };
                                       }
-                                      // num is set here only when fi is true, and it is read below
+                                      // num is set here only when finFixe is true, and it is read below
                                       // only under the same condition, so the starting value -1 is
                                       // never used.
-                                      num = cla_machine.dp(cla_operation4.fh, cla_operation4.eu);
+                                      num = cla_machine.debutAuPlusTard(cla_operation4.dateLivraison, cla_operation4.codeOperation);
                                }
                                for (int i = 0; i < cla_operation4.getNbPredecesseur(); i++)
                                {
-                  cla_operation cla_operation5 = cla_operation4.eq[i];
-                  cla_machine cla_machine2 = cla_operation5.fa;
-                  int num8 = cla_operation4.er[i];
-                                      if (cla_operation4.fi)
+                  cla_operation cla_operation5 = cla_operation4.predecesseurs[i];
+                  cla_machine cla_machine2 = cla_operation5.machineAffectee;
+                  int num8 = cla_operation4.typesPredecesseurs[i];
+                                      if (cla_operation4.finFixe)
                                       {
-                        int num9 = cla_machine2.dm(num, -num8);
+                        int num9 = cla_machine2.finAuPlusTot(num, -num8);
                                              // The tightest deadline wins. A predecessor without a
                                              // deadline takes this one, and one with a deadline
                                              // keeps the smaller of the two.
-                                             bool flag5 = !cla_operation5.fi || (cla_operation5.fi && num9 < cla_operation5.fh);
+                                             bool flag5 = !cla_operation5.finFixe || (cla_operation5.finFixe && num9 < cla_operation5.dateLivraison);
                                              if (flag5)
                                              {
-                                                    cla_operation5.fh = num9;
-                                                    cla_operation5.fi = true;
+                                                    cla_operation5.dateLivraison = num9;
+                                                    cla_operation5.finFixe = true;
                                              }
                                       }
-                                      if (cla_operation4.fg)
+                                      if (cla_operation4.debutFixe)
                                       {
                         // Due date passed back to the predecessor: this operation's due date minus
                         // its duration and the edge lag. For example, 50 - (8 + 2) = 40.
-                        int num10 = cla_operation4.ff - (cla_operation4.eu + num8);
-                                             bool flag6 = !cla_operation5.fg || (cla_operation5.fg && num10 < cla_operation5.ff);
+                        int num10 = cla_operation4.finPlusTot - (cla_operation4.codeOperation + num8);
+                                             bool flag6 = !cla_operation5.debutFixe || (cla_operation5.debutFixe && num10 < cla_operation5.finPlusTot);
                                              if (flag6)
                                              {
-                                                    cla_operation5.ff = num10;
-                                                    cla_operation5.fg = true;
+                                                    cla_operation5.finPlusTot = num10;
+                                                    cla_operation5.debutFixe = true;
                                              }
                                       }
                                       // Tail length: the longest duration-plus-lag path from the
                                       // predecessor to the end of the graph, without its own
                                       // duration.
-                                      cla_operation5.fk = divers.max(cla_operation5.fk, cla_operation4.fk + cla_operation4.eu + num8);
+                                      cla_operation5.debut = System.Math.Max(cla_operation5.debut, cla_operation4.debut + cla_operation4.codeOperation + num8);
                                }
                        }
                        return 0;
                }
                /// <summary>
-               /// Walks backward from the sink operations that have a deadline (ef), setting the
-               /// latest finish fd through dp. Predecessors are queued only after all their
-               /// successors are counted, so operations that reach no deadline keep the fd set
+               /// Walks backward from the sink operations that have a deadline (bloquee), setting the
+               /// latest finish lissageMax through debutAuPlusTard. Predecessors are queued only after all their
+               /// successors are counted, so operations that reach no deadline keep the lissageMax set
                /// earlier.
                /// </summary>
                internal int calculerDatesAuPlusTard()
@@ -356,7 +356,7 @@ namespace obvalio.vsordo3
                        {
               cla_operation cla_operation = this.operations[i];
                                nbSuccs[i] = cla_operation.getNbSuccesseur();
-                               bool flag = nbSuccs[i] == 0 && cla_operation.ef;
+                               bool flag = nbSuccs[i] == 0 && cla_operation.bloquee;
                                if (flag)
                                {
                                       array[num2] = i;
@@ -366,14 +366,14 @@ namespace obvalio.vsordo3
                        while (num < num2)
                        {
               cla_operation cla_operation2 = this.operations[array[num]];
-                // The machine is looked up through ei at the current choice index, not through fa;
+                // The machine is looked up through indicesMachines at the current choice index, not through machineAffectee;
                 // for a consistent operation the two agree.
-                int num4 = cla_operation2.ei[cla_operation2.ez];
+                int num4 = cla_operation2.indicesMachines[cla_operation2.indiceMachineAffectee];
               cla_machine cla_machine = this.machines[num4];
-                               cla_operation2.fd = cla_machine.dp(cla_operation2.fh, cla_operation2.eu);
+                               cla_operation2.lissageMax = cla_machine.debutAuPlusTard(cla_operation2.dateLivraison, cla_operation2.codeOperation);
                                for (int i = 0; i < cla_operation2.getNbPredecesseur(); i++)
                                {
-                  int num5 = cla_operation2.ep[i];
+                  int num5 = cla_operation2.sdPredecesseurs[i];
                                       nbSuccs[num5]--;
                                       bool flag2 = nbSuccs[num5] == 0;
                                       if (flag2)
@@ -405,12 +405,12 @@ namespace obvalio.vsordo3
                        for (int i = 0; i < this.machines.Length; i++)
                        {
               cla_machine cla_machine = this.machines[i];
-              cla_machine.df = cla_machine.db;
-                               // Machine state arrays are copied with a fixed length of 20, so dh,
-                               // da and et must have at least 20 entries.
+              cla_machine.numOpLiee = cla_machine.etat;
+                               // Machine state arrays are copied with a fixed length of 20, so valeursMsd,
+                               // opLiees and valeursComposants must have at least 20 entries.
                                for (int j = 0; j < 20; j++)
                                {
-                                      cla_machine.dh[j] = cla_machine.da[j];
+                                      cla_machine.valeursMsd[j] = cla_machine.opLiees[j];
                                }
                        }
                        int nbOperations = this.operations.Length;
@@ -425,7 +425,7 @@ namespace obvalio.vsordo3
                                // The previous operation on the same machine counts as one more
                                // predecessor, so an operation is released only after its machine
                                // predecessor is done.
-                               bool flag = cla_operation.ex != -1;
+                               bool flag = cla_operation.indiceTransfertAmont != -1;
                                if (flag)
                                {
                                       nbPreds[i]++;
@@ -436,91 +436,91 @@ namespace obvalio.vsordo3
                                       array[num2] = i;
                                       num2++;
                                }
-              cla_machine machine = cla_operation.fa;
-                               bool flag3 = cla_operation.ey != null;
+              cla_machine machine = cla_operation.machineAffectee;
+                               bool flag3 = cla_operation.opTransfertAval != null;
                                if (flag3)
                                {
-                  // The initial earliest start also takes the machine's state term (dl) into
+                  // The initial earliest start also takes the machine's state term (coutReglage) into
                   // account, but only for operations that have a machine predecessor.
-                  cla_operation.fm = machine.dl(machine.dh, cla_operation.et);
+                  cla_operation.retard = machine.coutReglage(machine.valeursMsd, cla_operation.valeursComposants);
                                }
                                else
                                {
-                                      cla_operation.fm = 0;
+                                      cla_operation.retard = 0;
                                }
-                               cla_operation.fl = machine.dn(machine.df);
-                  int num3 = machine.dm(cla_operation.fl, cla_operation.fm);
-                               cla_operation.fc = divers.max(cla_operation.eb, num3);
-                               cla_operation.fl = 0;
-                               cla_operation.fk = 0;
-                               cla_operation.fj = 0;
-                               cla_operation.fe = cla_operation.fc;
-                               cla_operation.fg = cla_operation.ed;
-                               cla_operation.ff = cla_operation.ec;
-                               cla_operation.eh.retard = 0;
+                               cla_operation.avance = machine.finAuPlusTard(machine.numOpLiee);
+                  int num3 = machine.finAuPlusTot(cla_operation.avance, cla_operation.retard);
+                               cla_operation.lissageMin = System.Math.Max(cla_operation.priorite, num3);
+                               cla_operation.avance = 0;
+                               cla_operation.debut = 0;
+                               cla_operation.fin = 0;
+                               cla_operation.debutPlusTot = cla_operation.lissageMin;
+                               cla_operation.debutFixe = cla_operation.fixee;
+                               cla_operation.finPlusTot = cla_operation.duree;
+                               cla_operation.job.retard = 0;
                        }
                        int num4 = 0;
                        while (num < num2)
                        {
               cla_operation cla_operation2 = this.operations[array[num]];
-              cla_machine cla_machine2 = cla_operation2.fa;
-                               // fc is changed through dn before it is used, so the start always
+              cla_machine cla_machine2 = cla_operation2.machineAffectee;
+                               // lissageMin is changed through finAuPlusTard before it is used, so the start always
                                // goes through the machine's calendar mapping.
-                               cla_operation2.fc = cla_machine2.dn(cla_operation2.fc);
-                               bool flag4 = cla_operation2.ey != null;
+                               cla_operation2.lissageMin = cla_machine2.finAuPlusTard(cla_operation2.lissageMin);
+                               bool flag4 = cla_operation2.opTransfertAval != null;
                                if (flag4)
                                {
-                    cla_operation2.fm = cla_machine2.dl(cla_machine2.dh, cla_operation2.et);
+                    cla_operation2.retard = cla_machine2.coutReglage(cla_machine2.valeursMsd, cla_operation2.valeursComposants);
                                }
                                else
                                {
-                                      cla_operation2.fm = 0;
+                                      cla_operation2.retard = 0;
                                }
-                               cla_operation2.fl = cla_machine2.dp(cla_operation2.fc, cla_operation2.fm);
-                               cla_operation2.fe = cla_operation2.fc;
-                               cla_operation2.fj = cla_machine2.dm(cla_operation2.fe, cla_operation2.eu);
+                               cla_operation2.avance = cla_machine2.debutAuPlusTard(cla_operation2.lissageMin, cla_operation2.retard);
+                               cla_operation2.debutPlusTot = cla_operation2.lissageMin;
+                               cla_operation2.fin = cla_machine2.finAuPlusTot(cla_operation2.debutPlusTot, cla_operation2.codeOperation);
                                // Stops at the first operation that ends after its deadline. The
                                // criteria and bounds from the previous run then stay unchanged.
-                               bool flag5 = cla_operation2.ef && cla_operation2.fj > cla_operation2.ee;
+                               bool flag5 = cla_operation2.bloquee && cla_operation2.fin > cla_operation2.dateFixee;
                                if (flag5)
                                {
                                       return -7;
                                }
-                               // After this operation the machine state becomes its et. Operations
+                               // After this operation the machine state becomes its valeursComposants. Operations
                                // on one machine are released in sequence, so the next one sees the
                                // correct state.
                                for (int i = 0; i < 20; i++)
                                {
-                                      cla_machine2.dh[i] = cla_operation2.et[i];
+                                      cla_machine2.valeursMsd[i] = cla_operation2.valeursComposants[i];
                                }
                                int nbSuccesseur = cla_operation2.getNbSuccesseur();
                                for (int i = 0; i < nbSuccesseur; i++)
                                {
-                  int num5 = cla_operation2.em[i];
-                  cla_operation cla_operation3 = cla_operation2.en[i];
-                  int num6 = cla_operation2.eo[i];
+                  int num5 = cla_operation2.sdSuccesseurs[i];
+                  cla_operation cla_operation3 = cla_operation2.successeurs[i];
+                  int num6 = cla_operation2.typesSuccesseurs[i];
                                       // A non-negative lag counts from this operation's end. A
-                                      // negative lag goes through the machine's dp with the lag
-                                      // made positive, then through the successor machine's dq,
+                                      // negative lag goes through the machine's debutAuPlusTard with the lag
+                                      // made positive, then through the successor machine's debutDansTrous,
                                       // before being compared.
                                       bool flag6 = num6 >= 0;
                                       if (flag6)
                                       {
-                    int num7 = cla_operation2.fj + num6;
-                                             bool flag7 = cla_operation3.fc < num7;
+                    int num7 = cla_operation2.fin + num6;
+                                             bool flag7 = cla_operation3.lissageMin < num7;
                                              if (flag7)
                                              {
-                                                    cla_operation3.fc = num7;
+                                                    cla_operation3.lissageMin = num7;
                                              }
                                       }
                                       else
                                       {
-                      int num7 = cla_machine2.dp(cla_operation2.fj, -num6);
-                                             num7 = cla_operation3.fa.dq(num7);
-                                             bool flag8 = cla_operation3.fc < num7;
+                      int num7 = cla_machine2.debutAuPlusTard(cla_operation2.fin, -num6);
+                                             num7 = cla_operation3.machineAffectee.debutDansTrous(num7);
+                                             bool flag8 = cla_operation3.lissageMin < num7;
                                              if (flag8)
                                              {
-                                                    cla_operation3.fc = num7;
+                                                    cla_operation3.lissageMin = num7;
                                              }
                                       }
                                       nbPreds[num5]--;
@@ -532,20 +532,20 @@ namespace obvalio.vsordo3
                                       }
                                }
                                // The machine successor's start is pushed past this end, adjusted
-                               // by dn and by the dl term between the two states. It also loses
+                               // by finAuPlusTard and by the coutReglage term between the two states. It also loses
                                // the extra pending count added above.
-                               bool flag10 = cla_operation2.ev != -1;
+                               bool flag10 = cla_operation2.codeCommande != -1;
                                if (flag10)
                                {
-                                      int numSucc = cla_operation2.ev;
-                  cla_operation cla_operation4 = cla_operation2.ew;
-                                      cla_operation4.fm = cla_machine2.dl(cla_operation2.et, cla_operation4.et);
-                                      cla_operation4.fl = cla_machine2.dn(cla_operation2.fj);
-                    int num8 = cla_machine2.dm(cla_operation4.fl, cla_operation4.fm);
-                                      bool flag11 = cla_operation4.fc < num8;
+                                      int numSucc = cla_operation2.codeCommande;
+                  cla_operation cla_operation4 = cla_operation2.opTransfertAmont;
+                                      cla_operation4.retard = cla_machine2.coutReglage(cla_operation2.valeursComposants, cla_operation4.valeursComposants);
+                                      cla_operation4.avance = cla_machine2.finAuPlusTard(cla_operation2.fin);
+                    int num8 = cla_machine2.finAuPlusTot(cla_operation4.avance, cla_operation4.retard);
+                                      bool flag11 = cla_operation4.lissageMin < num8;
                                       if (flag11)
                                       {
-                                             cla_operation4.fc = num8;
+                                             cla_operation4.lissageMin = num8;
                                       }
                                       nbPreds[numSucc]--;
                                       bool flag12 = nbPreds[numSucc] == 0;
@@ -558,24 +558,24 @@ namespace obvalio.vsordo3
                                // Makespan is the largest end time. Lateness is end minus due date
                                // and counts only for operations with a due date; a job's retard is
                                // the largest lateness among its operations.
-                               bool flag13 = this.cmax < cla_operation2.fj;
+                               bool flag13 = this.cmax < cla_operation2.fin;
                                if (flag13)
                                {
-                                      this.cmax = cla_operation2.fj;
+                                      this.cmax = cla_operation2.fin;
                                }
-                               bool fg = cla_operation2.fg;
+                               bool fg = cla_operation2.debutFixe;
                                if (fg)
                                {
-                    int num7 = cla_operation2.fj - cla_operation2.ff;
+                    int num7 = cla_operation2.fin - cla_operation2.finPlusTot;
                                       bool flag14 = this.lmax < num7;
                                       if (flag14)
                                       {
                                              this.lmax = num7;
                                       }
-                                      bool flag15 = cla_operation2.eh.retard < num7;
+                                      bool flag15 = cla_operation2.job.retard < num7;
                                       if (flag15)
                                       {
-                                             cla_operation2.eh.retard = num7;
+                                             cla_operation2.job.retard = num7;
                                       }
                                }
                                num4++;
@@ -592,32 +592,32 @@ namespace obvalio.vsordo3
                        if (flag17)
                        {
                               // Goes through the processing order in reverse, so every successor's
-                              // fk is final before it is used. A tail is the successor's tail,
-                              // plus its time from fc to fj, plus the arc lag.
+                              // debut is final before it is used. A tail is the successor's tail,
+                              // plus its time from lissageMin to fin, plus the arc lag.
                               while ((num2 -= 1) >= 0)
                               {
                 cla_operation cla_operation5 = this.operations[array[num2]];
                                       int getNbPredecesseur = cla_operation5.getNbPredecesseur();
                                       for (int i = 0; i < getNbPredecesseur; i++)
                                       {
-                        cla_operation cla_operation6 = cla_operation5.eq[i];
-                    int num9 = cla_operation5.fk + (cla_operation5.fj - cla_operation5.fc) + cla_operation5.er[i];
-                                             bool flag18 = cla_operation6.fk < num9;
+                        cla_operation cla_operation6 = cla_operation5.predecesseurs[i];
+                    int num9 = cla_operation5.debut + (cla_operation5.fin - cla_operation5.lissageMin) + cla_operation5.typesPredecesseurs[i];
+                                             bool flag18 = cla_operation6.debut < num9;
                                              if (flag18)
                                              {
-                                                    cla_operation6.fk = num9;
+                                                    cla_operation6.debut = num9;
                                              }
                                       }
-                                      bool flag19 = cla_operation5.ey != null;
+                                      bool flag19 = cla_operation5.opTransfertAval != null;
                                       if (flag19)
                                       {
-                    cla_operation cla_operation7 = cla_operation5.ey;
-                    // On the machine arc the tail counts from fl, not from fc.
-                    int num9 = cla_operation5.fk + (cla_operation5.fj - cla_operation5.fl);
-                                             bool flag20 = cla_operation7.fk < num9;
+                    cla_operation cla_operation7 = cla_operation5.opTransfertAval;
+                    // On the machine arc the tail counts from avance, not from lissageMin.
+                    int num9 = cla_operation5.debut + (cla_operation5.fin - cla_operation5.avance);
+                                             bool flag20 = cla_operation7.debut < num9;
                                              if (flag20)
                                              {
-                                                    cla_operation7.fk = num9;
+                                                    cla_operation7.debut = num9;
                                              }
                                       }
                                }
@@ -641,8 +641,8 @@ namespace obvalio.vsordo3
                        // up to that length; an instance with fewer criteria would overflow.
                        for (int i = 0; i < cla_fjssp.bornesSup.Length; i++)
                        {
-                              cla_fjssp.bornesSup[i] = divers.max(cla_fjssp.bornesSup[i], this.valeursCriteres[i]);
-                              cla_fjssp.bornesInf[i] = divers.min(cla_fjssp.bornesInf[i], this.valeursCriteres[i]);
+                              cla_fjssp.bornesSup[i] = System.Math.Max(cla_fjssp.bornesSup[i], this.valeursCriteres[i]);
+                              cla_fjssp.bornesInf[i] = System.Math.Min(cla_fjssp.bornesInf[i], this.valeursCriteres[i]);
                        }
                        return 0;
                }
@@ -658,33 +658,33 @@ namespace obvalio.vsordo3
                        for (int i = 0; i < this.machines.Length; i++)
                        {
               cla_machine cla_machine = this.machines[i];
-              cla_machine.df = cla_machine.db;
+              cla_machine.numOpLiee = cla_machine.etat;
                                for (int j = 0; j < 20; j++)
                                {
-                                      cla_machine.dh[j] = cla_machine.da[j];
+                                      cla_machine.valeursMsd[j] = cla_machine.opLiees[j];
                                }
                        }
                        int num4 = this.operations.Length;
                        for (int i = 0; i < num4; i++)
                        {
               cla_operation cla_operation = this.operations[i];
-              cla_machine cla_machine2 = cla_operation.fa;
-              // Unlike calculerResultat, this always applies the dl term to the machine's starting
+              cla_machine cla_machine2 = cla_operation.machineAffectee;
+              // Unlike calculerResultat, this always applies the coutReglage term to the machine's starting
               // state, whether or not there is a machine predecessor.
-              cla_operation.fm = cla_machine2.dl(cla_machine2.dh, cla_operation.et);
-              cla_operation.fl = cla_machine2.dn(cla_machine2.df);
-              int num5 = cla_machine2.dm(cla_operation.fl, cla_operation.fm);
-              cla_operation.fc = divers.max(cla_operation.eb, num5);
-              cla_operation.fl = 0;
-              cla_operation.fk = 0;
-              cla_operation.fj = 0;
-              cla_operation.fe = cla_operation.fc;
-              cla_operation.fg = cla_operation.ed;
-              cla_operation.ff = cla_operation.ec;
-              cla_operation.fi = cla_operation.ef;
-              cla_operation.fh = cla_operation.ee;
-              cla_operation.fj = cla_machine2.dm(cla_operation.fe, cla_operation.eu);
-              cla_operation.eh.retard = 0;
+              cla_operation.retard = cla_machine2.coutReglage(cla_machine2.valeursMsd, cla_operation.valeursComposants);
+              cla_operation.avance = cla_machine2.finAuPlusTard(cla_machine2.numOpLiee);
+              int num5 = cla_machine2.finAuPlusTot(cla_operation.avance, cla_operation.retard);
+              cla_operation.lissageMin = System.Math.Max(cla_operation.priorite, num5);
+              cla_operation.avance = 0;
+              cla_operation.debut = 0;
+              cla_operation.fin = 0;
+              cla_operation.debutPlusTot = cla_operation.lissageMin;
+              cla_operation.debutFixe = cla_operation.fixee;
+              cla_operation.finPlusTot = cla_operation.duree;
+              cla_operation.finFixe = cla_operation.bloquee;
+              cla_operation.dateLivraison = cla_operation.dateFixee;
+              cla_operation.fin = cla_machine2.finAuPlusTot(cla_operation.debutPlusTot, cla_operation.codeOperation);
+              cla_operation.job.retard = 0;
                        }
                        int num6 = 1;
                        bool flag = false;
@@ -697,17 +697,17 @@ namespace obvalio.vsordo3
                               for (int i = 0; i < num4; i++)
                               {
                 cla_operation cla_operation2 = this.operations[i];
-                cla_machine cla_machine3 = cla_operation2.fa;
-                int num7 = cla_operation2.fc;
+                cla_machine cla_machine3 = cla_operation2.machineAffectee;
+                int num7 = cla_operation2.lissageMin;
                                       int num8 = cla_operation2.getNbPredecesseur();
                                       for (int j = 0; j < num8; j++)
                                       {
-                        cla_operation cla_operation3 = cla_operation2.eq[j];
-                    int num9 = cla_operation2.er[j];
+                        cla_operation cla_operation3 = cla_operation2.predecesseurs[j];
+                    int num9 = cla_operation2.typesPredecesseurs[j];
                                              bool flag2 = num9 >= 0;
                                              if (flag2)
                                              {
-                                                    int num10 = cla_operation3.fj + num9;
+                                                    int num10 = cla_operation3.fin + num9;
                                                     bool flag3 = num7 < num10;
                                                     if (flag3)
                                                     {
@@ -716,8 +716,8 @@ namespace obvalio.vsordo3
                                              }
                                              else
                                              {
-                          int num10 = cla_machine3.dp(cla_operation3.fj, -num9);
-                                                    num10 = cla_machine3.dq(num10);
+                          int num10 = cla_machine3.debutAuPlusTard(cla_operation3.fin, -num9);
+                                                    num10 = cla_machine3.debutDansTrous(num10);
                                                     bool flag4 = num7 < num10;
                                                     if (flag4)
                                                     {
@@ -725,33 +725,33 @@ namespace obvalio.vsordo3
                                                     }
                                              }
                                       }
-                                      cla_operation2.fm = 0;
-                                      bool flag5 = cla_operation2.ey != null;
+                                      cla_operation2.retard = 0;
+                                      bool flag5 = cla_operation2.opTransfertAval != null;
                                       if (flag5)
                                       {
-                                             cla_operation ey = cla_operation2.ey;
-                        cla_operation2.fm = cla_machine3.dl(ey.et, cla_operation2.et);
+                                             cla_operation ey = cla_operation2.opTransfertAval;
+                        cla_operation2.retard = cla_machine3.coutReglage(ey.valeursComposants, cla_operation2.valeursComposants);
                         // The machine predecessor's end, adjusted by the state term between the
                         // two operations, limits this start.
-                        int num10 = cla_machine3.dm(ey.fj, cla_operation2.fm);
+                        int num10 = cla_machine3.finAuPlusTot(ey.fin, cla_operation2.retard);
                                              bool flag6 = num7 < num10;
                                              if (flag6)
                                              {
                                                     num7 = num10;
                                              }
                                       }
-                                      bool flag7 = cla_operation2.fc < num7;
+                                      bool flag7 = cla_operation2.lissageMin < num7;
                                       if (flag7)
                                       {
                       // A start is only ever raised, never lowered, so the iteration converges.
                       // Each raise marks the sweep as changed.
-                      cla_operation2.fc = cla_machine3.dn(num7);
-                                             cla_operation2.fm = cla_machine3.dl(cla_machine3.dh, cla_operation2.et);
-                      cla_operation2.fl = cla_machine3.dp(cla_operation2.fc, cla_operation2.fm);
-                                             cla_operation2.fe = cla_operation2.fc;
-                                             cla_operation2.fj = cla_machine3.dm(cla_operation2.fe, cla_operation2.eu);
-                                             // When fi is false, fh is never tested.
-                                             bool flag8 = cla_operation2.fi && cla_operation2.fj > cla_operation2.fh;
+                      cla_operation2.lissageMin = cla_machine3.finAuPlusTard(num7);
+                                             cla_operation2.retard = cla_machine3.coutReglage(cla_machine3.valeursMsd, cla_operation2.valeursComposants);
+                      cla_operation2.avance = cla_machine3.debutAuPlusTard(cla_operation2.lissageMin, cla_operation2.retard);
+                                             cla_operation2.debutPlusTot = cla_operation2.lissageMin;
+                                             cla_operation2.fin = cla_machine3.finAuPlusTot(cla_operation2.debutPlusTot, cla_operation2.codeOperation);
+                                             // When finFixe is false, dateLivraison is never tested.
+                                             bool flag8 = cla_operation2.finFixe && cla_operation2.fin > cla_operation2.dateLivraison;
                                              if (flag8)
                                              {
                                                     return -7;
@@ -761,24 +761,24 @@ namespace obvalio.vsordo3
                                       // Makespan and lateness are gathered during every sweep.
                                       // Values only grow, so the last sweep's values are the final
                                       // ones.
-                                      bool flag9 = num2 < cla_operation2.fj;
+                                      bool flag9 = num2 < cla_operation2.fin;
                                       if (flag9)
                                       {
-                                             num2 = cla_operation2.fj;
+                                             num2 = cla_operation2.fin;
                                       }
-                                      bool fg = cla_operation2.fg;
+                                      bool fg = cla_operation2.debutFixe;
                                       if (fg)
                                       {
-                        int num10 = cla_operation2.fj - cla_operation2.ff;
+                        int num10 = cla_operation2.fin - cla_operation2.finPlusTot;
                                              bool flag10 = num3 < num10;
                                              if (flag10)
                                              {
                                                     num3 = num10;
                                              }
-                                             bool flag11 = cla_operation2.eh.retard < num10;
+                                             bool flag11 = cla_operation2.job.retard < num10;
                                              if (flag11)
                                              {
-                                                    cla_operation2.eh.retard = num10;
+                                                    cla_operation2.job.retard = num10;
                                              }
                                       }
                                }
@@ -805,8 +805,8 @@ namespace obvalio.vsordo3
                        }
                        for (int i = 0; i < cla_fjssp.bornesSup.Length; i++)
                        {
-                              cla_fjssp.bornesSup[i] = divers.max(cla_fjssp.bornesSup[i], this.valeursCriteres[i]);
-                              cla_fjssp.bornesInf[i] = divers.min(cla_fjssp.bornesInf[i], this.valeursCriteres[i]);
+                              cla_fjssp.bornesSup[i] = System.Math.Max(cla_fjssp.bornesSup[i], this.valeursCriteres[i]);
+                              cla_fjssp.bornesInf[i] = System.Math.Min(cla_fjssp.bornesInf[i], this.valeursCriteres[i]);
                        }
                        return 0;
                }
@@ -818,7 +818,7 @@ namespace obvalio.vsordo3
                {
         cla_operation cla_operation = this.operations[p_numOpe];
         bool result;
-                       if (cla_operation.fj + cla_operation.fk == this.cmax)
+                       if (cla_operation.fin + cla_operation.debut == this.cmax)
                        {
                               result = true;
                        }
@@ -836,13 +836,13 @@ namespace obvalio.vsordo3
                {
         cla_operation cla_operation = this.operations[p_numOpe];
         bool result;
-                       if (!cla_operation.fg)
+                       if (!cla_operation.debutFixe)
                        {
                               result = false;
                        }
                        else
                        {
-            double num2 = cla_operation.fj - cla_operation.ff;
+            double num2 = cla_operation.fin - cla_operation.finPlusTot;
             double num = (double)this.lmax;
                               bool flag2 = num2 >= 0.0 && num2 > num * 0.8;
                               if (flag2)
@@ -857,14 +857,14 @@ namespace obvalio.vsordo3
                        return result;
                }
                /// <summary>
-               /// An exact match with Lmax. Operations without a due date keep ff from ec, so check
-               /// that fg is set before relying on this test.
+               /// An exact match with Lmax. Operations without a due date keep finPlusTot from duree, so check
+               /// that debutFixe is set before relying on this test.
                /// </summary>
                public bool estCritiqueLmax(int p_numOpe)
                {
         cla_operation cla_operation = this.operations[p_numOpe];
         bool result;
-                       if (cla_operation.fj - cla_operation.ff == this.lmax)
+                       if (cla_operation.fin - cla_operation.finPlusTot == this.lmax)
                        {
                               result = true;
                        }
@@ -906,13 +906,13 @@ namespace obvalio.vsordo3
                               // The first successors are not marked as visited, so one of them may
                               // be pushed onto the stack a second time; the stack is sized to the
                               // operation count.
-                              array[num] = cla_operation.em[i];
+                              array[num] = cla_operation.sdSuccesseurs[i];
                               num++;
                        }
-                       bool flag = cla_operation.ev != -1;
+                       bool flag = cla_operation.codeCommande != -1;
                        if (flag)
                        {
-                              array[num] = cla_operation.ev;
+                              array[num] = cla_operation.codeCommande;
                               num++;
                        }
                        while (num > 0)
@@ -929,26 +929,26 @@ namespace obvalio.vsordo3
                 cla_operation cla_operation2 = this.operations[p_ope];
                               for (int i = 0; i < cla_operation2.getNbSuccesseur(); i++)
                               {
-                                      bool flag3 = !array2[cla_operation2.em[i]];
+                                      bool flag3 = !array2[cla_operation2.sdSuccesseurs[i]];
                                       if (flag3)
                                       {
-                                             array[num] = cla_operation2.em[i];
+                                             array[num] = cla_operation2.sdSuccesseurs[i];
                                              num++;
-                                             array2[cla_operation2.em[i]] = true;
+                                             array2[cla_operation2.sdSuccesseurs[i]] = true;
                                       }
                               }
-                              bool flag4 = cla_operation2.ev != -1 && !array2[cla_operation2.ev];
+                              bool flag4 = cla_operation2.codeCommande != -1 && !array2[cla_operation2.codeCommande];
                               if (flag4)
                               {
-                                      array[num] = cla_operation2.ev;
+                                      array[num] = cla_operation2.codeCommande;
                                       num++;
-                                      array2[cla_operation2.ev] = true;
+                                      array2[cla_operation2.codeCommande] = true;
                               }
                        }
                        return false;
                }
                /// <summary>
-               /// Appends the criteria, then each machine's operation codes in dg order, to a CSV
+               /// Appends the criteria, then each machine's operation codes in operations order, to a CSV
                /// file in the working directory.
                /// </summary>
                internal void ecrireEvaluation()
@@ -964,11 +964,11 @@ namespace obvalio.vsordo3
                        for (int i = 0; i < this.machines.Length; i++)
                        {
               cla_machine cla_machine = this.machines[i];
-                               streamWriter.WriteLine("{0};{1}", i, cla_machine.cv);
+                               streamWriter.WriteLine("{0};{1}", i, cla_machine.code);
                                for (int j = 0; j < cla_machine.getNbOperations(); j++)
                                {
-                cla_operation cla_operation = cla_machine.dg[j];
-                                      streamWriter.Write("{0};", cla_operation.dy);
+                cla_operation cla_operation = cla_machine.operations[j];
+                                      streamWriter.Write("{0};", cla_operation.numeroGamme);
                                }
                                streamWriter.WriteLine("");
                        }
@@ -989,11 +989,11 @@ namespace obvalio.vsordo3
                                streamWriter.Write("{0};{1};{2};{3}", new object[]
                                {
                                       i,
-                                      cla_operation.dy,
-                                      cla_operation.ex,
-                                      cla_operation.ev
+                                      cla_operation.numeroGamme,
+                                      cla_operation.indiceTransfertAmont,
+                                      cla_operation.codeCommande
                                });
-                               streamWriter.Write(";{0};{1}", cla_operation.fc, cla_operation.fj);
+                               streamWriter.Write(";{0};{1}", cla_operation.lissageMin, cla_operation.fin);
                                streamWriter.WriteLine("");
                        }
                        streamWriter.WriteLine("");
@@ -1027,146 +1027,146 @@ namespace obvalio.vsordo3
                        }
                        // The old neighbours are linked to each other first, so the machine chain
                        // closes around the gap before the operation is removed from its machine.
-                       bool flag = cla_operation.ey != null;
+                       bool flag = cla_operation.opTransfertAval != null;
                        if (flag)
                        {
-              cla_operation cla_operation4 = cla_operation.ey;
-                              cla_operation4.ew = cla_operation.ew;
-                              cla_operation4.ev = cla_operation.ev;
+              cla_operation cla_operation4 = cla_operation.opTransfertAval;
+                              cla_operation4.opTransfertAmont = cla_operation.opTransfertAmont;
+                              cla_operation4.codeCommande = cla_operation.codeCommande;
                        }
-                       bool flag2 = cla_operation.ew != null;
+                       bool flag2 = cla_operation.opTransfertAmont != null;
                        if (flag2)
                        {
-              cla_operation cla_operation5 = cla_operation.ew;
-                              cla_operation5.ey = cla_operation.ey;
-                              cla_operation5.ex = cla_operation.ex;
+              cla_operation cla_operation5 = cla_operation.opTransfertAmont;
+                              cla_operation5.opTransfertAval = cla_operation.opTransfertAval;
+                              cla_operation5.indiceTransfertAmont = cla_operation.indiceTransfertAmont;
                        }
-              cla_machine cla_machine = cla_operation.fa;
-                       cla_machine.dv(cla_operation);
-                       cla_operation.ev = p_OpeSucc;
-                       cla_operation.ew = cla_operation3;
-                       cla_operation.ex = p_OpeProc;
-                       cla_operation.ey = cla_operation2;
+              cla_machine cla_machine = cla_operation.machineAffectee;
+                       cla_machine.retirerOperation(cla_operation);
+                       cla_operation.codeCommande = p_OpeSucc;
+                       cla_operation.opTransfertAmont = cla_operation3;
+                       cla_operation.indiceTransfertAmont = p_OpeProc;
+                       cla_operation.opTransfertAval = cla_operation2;
                        bool flag3 = p_OpeProc != -1;
                        if (flag3)
                        {
-                              cla_operation2.ev = p_ope;
-                              cla_operation2.ew = cla_operation;
+                              cla_operation2.codeCommande = p_ope;
+                              cla_operation2.opTransfertAmont = cla_operation;
                        }
                        bool flag4 = p_OpeSucc != -1;
                        if (flag4)
                        {
-                              cla_operation3.ex = p_ope;
-                              cla_operation3.ey = cla_operation;
+                              cla_operation3.indiceTransfertAmont = p_ope;
+                              cla_operation3.opTransfertAval = cla_operation;
                        }
                        int num;
                        if (p_OpeProc == -1)
                        {
-                              num = cla_operation3.ei[cla_operation3.ez];
+                              num = cla_operation3.indicesMachines[cla_operation3.indiceMachineAffectee];
                        }
                        else
                        {
-                              num = cla_operation2.ei[cla_operation2.ez];
+                              num = cla_operation2.indicesMachines[cla_operation2.indiceMachineAffectee];
                        }
                        cla_machine = this.machines[num];
                        int i;
                        // The target machine must be one of the operation's eligible machines.
                        // Otherwise it throws -1 after the links have already been changed.
-                       for (i = 0; i < cla_operation.ej.Length; i++)
+                       for (i = 0; i < cla_operation.machines.Length; i++)
                        {
-                              if (num == cla_operation.ei[i])
+                              if (num == cla_operation.indicesMachines[i])
                               {
                                       break;
                               }
                        }
-                       bool flag5 = i == cla_operation.ej.Length;
+                       bool flag5 = i == cla_operation.machines.Length;
                        if (flag5)
                        {
                               throw new cla_ordoException(-1);
                        }
-                       cla_operation.ez = i;
-                       cla_operation.fa = cla_operation.ej[cla_operation.ez];
-                       cla_operation.eu = cla_operation.dz[i];
+                       cla_operation.indiceMachineAffectee = i;
+                       cla_operation.machineAffectee = cla_operation.machines[cla_operation.indiceMachineAffectee];
+                       cla_operation.codeOperation = cla_operation.durees[i];
                        bool flag6 = p_OpeProc != -1;
                        if (flag6)
                        {
-                              cla_machine.dt(cla_operation, cla_operation2);
+                              cla_machine.insererAvant(cla_operation, cla_operation2);
                        }
                        else
                        {
                               // With no predecessor the operation goes in at position 0.
-                              cla_machine.ds(cla_operation, 0);
+                              cla_machine.insererOperation(cla_operation, 0);
                        }
                        return true;
                }
                /// <summary>
                /// Moves p_ope to position p_nouvPos on machine p_nouvMach. A position at or beyond
-               /// dj puts it at the end.
+               /// nbOperations puts it at the end.
                /// </summary>
                internal bool deplacer(int p_ope, int p_nouvMach, int p_nouvPos)
                {
         cla_operation cla_operation = this.operations[p_ope];
-                       bool flag = cla_operation.ey != null;
+                       bool flag = cla_operation.opTransfertAval != null;
                        if (flag)
                        {
-              cla_operation cla_operation2 = cla_operation.ey;
-                               cla_operation2.ew = cla_operation.ew;
-                               cla_operation2.ev = cla_operation.ev;
+              cla_operation cla_operation2 = cla_operation.opTransfertAval;
+                               cla_operation2.opTransfertAmont = cla_operation.opTransfertAmont;
+                               cla_operation2.codeCommande = cla_operation.codeCommande;
                        }
-                       bool flag2 = cla_operation.ew != null;
+                       bool flag2 = cla_operation.opTransfertAmont != null;
                        if (flag2)
                        {
-              cla_operation cla_operation3 = cla_operation.ew;
-                               cla_operation3.ey = cla_operation.ey;
-                               cla_operation3.ex = cla_operation.ex;
+              cla_operation cla_operation3 = cla_operation.opTransfertAmont;
+                               cla_operation3.opTransfertAval = cla_operation.opTransfertAval;
+                               cla_operation3.indiceTransfertAmont = cla_operation.indiceTransfertAmont;
                        }
-              cla_machine cla_machine = cla_operation.fa;
-                       cla_machine.dv(cla_operation);
+              cla_machine cla_machine = cla_operation.machineAffectee;
+                       cla_machine.retirerOperation(cla_operation);
                        cla_machine = this.machines[p_nouvMach];
                        // The new neighbours are read after the removal, so when moving within the
                        // same machine the positions count without this operation.
-                       bool flag3 = p_nouvPos >= cla_machine.dj;
+                       bool flag3 = p_nouvPos >= cla_machine.nbOperations;
                        if (flag3)
                        {
-                              p_nouvPos = cla_machine.dj;
-                              cla_operation.ew = null;
-                              cla_operation.ev = -1;
+                              p_nouvPos = cla_machine.nbOperations;
+                              cla_operation.opTransfertAmont = null;
+                              cla_operation.codeCommande = -1;
                        }
                        else
                        {
-              cla_operation cla_operation4 = cla_machine.dg[p_nouvPos];
-                              cla_operation.ew = cla_operation4;
-                              cla_operation.ev = cla_operation4.dx;
+              cla_operation cla_operation4 = cla_machine.operations[p_nouvPos];
+                              cla_operation.opTransfertAmont = cla_operation4;
+                              cla_operation.codeCommande = cla_operation4.numeroJob;
                        }
                        bool flag4 = p_nouvPos == 0;
                        if (flag4)
                        {
-                              cla_operation.ey = null;
-                              cla_operation.ex = -1;
+                              cla_operation.opTransfertAval = null;
+                              cla_operation.indiceTransfertAmont = -1;
                        }
                        else
                        {
-              cla_operation cla_operation5 = cla_machine.dg[p_nouvPos - 1];
-                              cla_operation.ey = cla_operation5;
-                              cla_operation.ex = cla_operation5.dx;
+              cla_operation cla_operation5 = cla_machine.operations[p_nouvPos - 1];
+                              cla_operation.opTransfertAval = cla_operation5;
+                              cla_operation.indiceTransfertAmont = cla_operation5.numeroJob;
                        }
                        int i;
-                       for (i = 0; i < cla_operation.ej.Length; i++)
+                       for (i = 0; i < cla_operation.machines.Length; i++)
                        {
-                              if (p_nouvMach == cla_operation.ei[i])
+                              if (p_nouvMach == cla_operation.indicesMachines[i])
                               {
                                       break;
                               }
                        }
-                       bool flag5 = i == cla_operation.ej.Length;
+                       bool flag5 = i == cla_operation.machines.Length;
                        if (flag5)
                        {
                               throw new cla_ordoException(-1);
                        }
-                       cla_operation.ez = i;
-                       cla_operation.fa = cla_operation.ej[cla_operation.ez];
-                       cla_operation.eu = cla_operation.dz[i];
-                       cla_machine.ds(cla_operation, p_nouvPos);
+                       cla_operation.indiceMachineAffectee = i;
+                       cla_operation.machineAffectee = cla_operation.machines[cla_operation.indiceMachineAffectee];
+                       cla_operation.codeOperation = cla_operation.durees[i];
+                       cla_machine.insererOperation(cla_operation, p_nouvPos);
                        return true;
                }
        }

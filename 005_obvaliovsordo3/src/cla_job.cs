@@ -39,8 +39,8 @@ namespace obvalio.vsordo3
         this.operations = new cla_operation[1];
         this.idsOperations = new int[1];
         this.operations[0] = p_ope;
-        this.idsOperations[0] = p_ope.dw;
-        p_ope.eh = this;
+        this.idsOperations[0] = p_ope.numero;
+        p_ope.job = this;
       }
       else
       {
@@ -55,8 +55,8 @@ namespace obvalio.vsordo3
         this.operations = array;
         this.operations[this.operations.Length - 1] = p_ope;
         this.idsOperations = array2;
-        this.idsOperations[this.idsOperations.Length - 1] = p_ope.dw;
-        p_ope.eh = this;
+        this.idsOperations[this.idsOperations.Length - 1] = p_ope.numero;
+        p_ope.job = this;
       }
       return this.operations.Length - 1;
     }

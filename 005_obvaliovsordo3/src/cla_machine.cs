@@ -169,7 +169,7 @@ namespace obvalio.vsordo3
 					if ((i >= 0)&&(i < this.fenetres.Length))
 					{
 						tmp_cfenetre = this.fenetres[i];
-						if (tmp_cfenetre.bx <= p_tard)
+						if (tmp_cfenetre.plancher <= p_tard)
 						{
 							indinf = i + 1;
 						}
@@ -191,18 +191,18 @@ namespace obvalio.vsordo3
 				if (nbfenetre < this.fenetres.Length)
 				{
 					tmp_cfenetre = this.fenetres[nbfenetre];
-					if ((tmp_cfenetre.bw <= p_tard)&&(tmp_cfenetre.bx > p_tard))
+					if ((tmp_cfenetre.nbMachi <= p_tard)&&(tmp_cfenetre.plancher > p_tard))
 					{
-						p_tard = tmp_cfenetre.bx;
+						p_tard = tmp_cfenetre.plancher;
 						nbfenetre++;
 					}
 				}
 
 				ctmp = p_tard + p_duree;
-				while ((nbfenetre < this.fenetres.Length)&&(ctmp > this.fenetres[nbfenetre].bw))
+				while ((nbfenetre < this.fenetres.Length)&&(ctmp > this.fenetres[nbfenetre].nbMachi))
 				{
 					tmp_cfenetre = this.fenetres[nbfenetre];
-					ctmp = ctmp + tmp_cfenetre.bx - tmp_cfenetre.bw;
+					ctmp = ctmp + tmp_cfenetre.plancher - tmp_cfenetre.nbMachi;
 					nbfenetre++;
 				}
 
@@ -241,7 +241,7 @@ namespace obvalio.vsordo3
 						{
 							cla_fenetre tmp_fenetre = this.fenetres[i];
 						
-							if (tmp_fenetre.bx <= p_tard)
+							if (tmp_fenetre.plancher <= p_tard)
 							{
 								indinf = i + 1;
 							}
@@ -260,9 +260,9 @@ namespace obvalio.vsordo3
 					if (nbfenetre < this.fenetres.Length)
 					{
 						cla_fenetre tmp_fenetre = this.fenetres[nbfenetre];
-						if ((tmp_fenetre.bw <= p_tard)&&(tmp_fenetre.bx > p_tard))
+						if ((tmp_fenetre.nbMachi <= p_tard)&&(tmp_fenetre.plancher > p_tard))
 						{
-							ctmp = tmp_fenetre.bx;
+							ctmp = tmp_fenetre.plancher;
 						}
 					}
 				}
@@ -310,7 +310,7 @@ namespace obvalio.vsordo3
 						{
 							cla_fenetre tmp_fenetre = this.fenetres[i];
 						
-							if (tmp_fenetre.bw >= passe)
+							if (tmp_fenetre.nbMachi >= passe)
 							{
 								indsup = i - 1;
 							}
@@ -330,18 +330,18 @@ namespace obvalio.vsordo3
 					if (nbfenetre >= 0)
 					{
 						cla_fenetre tmp_fenetre = this.fenetres[nbfenetre];
-						if ((tmp_fenetre.bw < passe)&&(tmp_fenetre.bx >=passe))
+						if ((tmp_fenetre.nbMachi < passe)&&(tmp_fenetre.plancher >=passe))
 						{						
-							passe = tmp_fenetre.bx;
+							passe = tmp_fenetre.plancher;
 							nbfenetre--;
 						}
 					}
 
 					ctmp = passe - p_duree;
-					while ((nbfenetre >= 0)&&(ctmp < this.fenetres[nbfenetre].bx))
+					while ((nbfenetre >= 0)&&(ctmp < this.fenetres[nbfenetre].plancher))
 					{						
 						cla_fenetre tmp_fenetre = this.fenetres[nbfenetre];
-						ctmp = ctmp - (tmp_fenetre.bx - tmp_fenetre.bw);
+						ctmp = ctmp - (tmp_fenetre.plancher - tmp_fenetre.nbMachi);
 						nbfenetre--;
 					}
 				}			
@@ -380,7 +380,7 @@ namespace obvalio.vsordo3
 						{
 							cla_fenetre tmp_fenetre = this.fenetres[milieu];
 						
-							if (tmp_fenetre.bw >= p_tard)
+							if (tmp_fenetre.nbMachi >= p_tard)
 							{
 								indmax = milieu - 1;
 							}
@@ -400,9 +400,9 @@ namespace obvalio.vsordo3
 					if (indref >= 0)
 					{
 						cla_fenetre tmp_fenetre = this.fenetres[indref];
-						if ((tmp_fenetre.bw < p_tard)&&(tmp_fenetre.bx >= p_tard))
+						if ((tmp_fenetre.nbMachi < p_tard)&&(tmp_fenetre.plancher >= p_tard))
 						{						
-							ctmp = tmp_fenetre.bw;
+							ctmp = tmp_fenetre.nbMachi;
 						}
 					}
 				}			

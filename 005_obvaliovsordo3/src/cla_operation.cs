@@ -131,7 +131,7 @@ namespace obvalio.vsordo3
 			co.machines = new cla_machine[this.machines.Length];
 			for (tmp = 0; tmp < this.machines.Length; tmp++)
 			{
-				co.machines[tmp] = p_fjssp.cc[co.indicesMachines[tmp]];
+				co.machines[tmp] = p_fjssp.machines[co.indicesMachines[tmp]];
 				if (tmp == co.indiceMachineAffectee)
 				{
 					co.machineAffectee = co.machines[tmp];

@@ -58,19 +58,19 @@ namespace obvalio.vsordo3
 
 			for (int i=0; i<p_fjssp.Length; i++)
 			{
-				cMaxGlobal = divers.max(cMaxGlobal, p_fjssp[i].getCmax());
-				lMaxGlobal = divers.max(lMaxGlobal, p_fjssp[i].getLmax());
+				cMaxGlobal = System.Math.Max(cMaxGlobal, p_fjssp[i].getCmax());
+				lMaxGlobal = System.Math.Max(lMaxGlobal, p_fjssp[i].getLmax());
 				livraisonEnRetardGlobal = livraisonEnRetardGlobal + p_fjssp[i].getETi();
 				livraisonAvanceGlobal = livraisonAvanceGlobal + p_fjssp[i].getEUi();
-				for (int j = 0; j < p_fjssp[i].cc.Length; j++)
+				for (int j = 0; j < p_fjssp[i].machines.Length; j++)
 				{					
 					cMaxJobLocal = 0;
-					for (int k = 0; k < p_fjssp[i].cc[j].operations.Length; k++)
+					for (int k = 0; k < p_fjssp[i].machines[j].operations.Length; k++)
 					{
-						if (p_fjssp[i].cc[j].operations[k] != null &&
-							cMaxJobLocal < p_fjssp[i].cc[j].operations[k].fin)
+						if (p_fjssp[i].machines[j].operations[k] != null &&
+							cMaxJobLocal < p_fjssp[i].machines[j].operations[k].fin)
 						{
-							cMaxJobLocal = p_fjssp[i].cc[j].operations[k].fin;
+							cMaxJobLocal = p_fjssp[i].machines[j].operations[k].fin;
 						}
 					}
 					cMaxJobGlobal = cMaxJobGlobal + cMaxJobLocal;
@@ -142,20 +142,20 @@ namespace obvalio.vsordo3
 
 			for (int i=0; i<p_fjssp.Length; i++)
 			{
-				cMaxGlobal = divers.max(cMaxGlobal, p_fjssp[i].getCmax());
-				lMaxGlobal = divers.max(lMaxGlobal, p_fjssp[i].getLmax());
+				cMaxGlobal = System.Math.Max(cMaxGlobal, p_fjssp[i].getCmax());
+				lMaxGlobal = System.Math.Max(lMaxGlobal, p_fjssp[i].getLmax());
 				livraisonEnRetardGlobal = livraisonEnRetardGlobal + p_fjssp[i].getETi();
 				livraisonAvanceGlobal = livraisonAvanceGlobal + p_fjssp[i].getEUi();
 				
-				for (int j = 0; j < p_fjssp[i].cc.Length; j++)
+				for (int j = 0; j < p_fjssp[i].machines.Length; j++)
 				{									
 					cMaxJobLocal = 0;
-					for (int k = 0; k < p_fjssp[i].cc[j].operations.Length; k++)
+					for (int k = 0; k < p_fjssp[i].machines[j].operations.Length; k++)
 					{
-						if (p_fjssp[i].cc[j].operations[k] != null &&
-							cMaxJobLocal < p_fjssp[i].cc[j].operations[k].fin)
+						if (p_fjssp[i].machines[j].operations[k] != null &&
+							cMaxJobLocal < p_fjssp[i].machines[j].operations[k].fin)
 						{
-							cMaxJobLocal = p_fjssp[i].cc[j].operations[k].fin;
+							cMaxJobLocal = p_fjssp[i].machines[j].operations[k].fin;
 						}
 					}
 					cMaxJobGlobal = cMaxJobGlobal + cMaxJobLocal;
@@ -239,7 +239,7 @@ namespace obvalio.vsordo3
 			int p_numSolution, 
 			int p_sousPb)
 		{
-			return ((cla_fjssp)(liste[p_sousPb][p_numSolution])).cb;
+			return ((cla_fjssp)(liste[p_sousPb][p_numSolution])).operations;
 		}
 
 		public cla_fjssp getFjssp(
@@ -264,11 +264,11 @@ namespace obvalio.vsordo3
 			{
 				currentFjssp = ((cla_fjssp)(liste[j][p_numSolution]));
 				k=0;
-				while (k < currentFjssp.cc.Length && currentFjssp.cc[k].code != p_nomMachine)
+				while (k < currentFjssp.machines.Length && currentFjssp.machines[k].code != p_nomMachine)
 					k++;
-				if (k < currentFjssp.cc.Length)
+				if (k < currentFjssp.machines.Length)
 				{
-					machine = currentFjssp.cc[k];
+					machine = currentFjssp.machines[k];
 					fin = false;
 				}
 				j++;

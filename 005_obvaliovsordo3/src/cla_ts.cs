@@ -97,7 +97,7 @@ namespace obvalio.vsordo3
       private int solutionInitiale ()
       {
          // Builds a first schedule with a list heuristic. Operations are given a machine, and
-         // "prioritaire" operations (ef) are reserved on their machine in order of latest start.
+         // "prioritaire" operations (bloquee) are reserved on their machine in order of latest start.
          // The loop then repeatedly picks the machine where a ready operation ends earliest and
          // schedules one operation on it. Each machine's planning is reset first, so an earlier
          // planning must not be relied on. Throws cla_ordoException -7 or -1 when a machine has no
@@ -110,20 +110,20 @@ namespace obvalio.vsordo3
          int[] dateDispo;
          int[][] dernierEtat;
          int meilleurDebut, nbOpsTriees;
-         int[] opsTriees = new int[ gf.cb.Length ];
-         posDeclenchable = new int[ gf.cb.Length ];
+         int[] opsTriees = new int[ gf.operations.Length ];
+         posDeclenchable = new int[ gf.operations.Length ];
          int tmp;
          int[][] dateLimitePrio, dateFinPrio, indicePrio;
          int[] nbPrio, curseurPrio;
          int curseur;
          bool decaler;
          int dureeReglage, dateFin, dateDebut, dateDebutReglage;
-         int[] nbPredRestants = new int[ gf.cb.Length ];
+         int[] nbPredRestants = new int[ gf.operations.Length ];
          cla_operation operation, opVoisine, opPrio;
          cla_machine machine;
 
-         nbMachines = gf.cc.Length;
-         declenchables = new int[ gf.cb.Length ];
+         nbMachines = gf.machines.Length;
+         declenchables = new int[ gf.operations.Length ];
          nbDeclenchables = 0;
          dateDispo = new int[ nbMachines ];
          dernierEtat = new int[ nbMachines ][];
@@ -139,32 +139,32 @@ namespace obvalio.vsordo3
             // The working copies dateDispo and dernierEtat start from each machine's own values.
             // They are advanced here without touching the machine until an operation is really
             // added.
-            dateDispo[ i ] = gf.cc[ i ].db;
-            dernierEtat[ i ] = gf.cc[ i ].da;
+            dateDispo[ i ] = gf.machines[ i ].etat;
+            dernierEtat[ i ] = gf.machines[ i ].opLiees;
 
-            gf.cc[ i ].di = 0; // reset du travail
-            dateLimitePrio[ i ] = new int[ gf.cb.Length ];
-            dateFinPrio[ i ] = new int[ gf.cb.Length ];
-            indicePrio[ i ] = new int[ gf.cb.Length ];
+            gf.machines[ i ].type = 0; // reset du travail
+            dateLimitePrio[ i ] = new int[ gf.operations.Length ];
+            dateFinPrio[ i ] = new int[ gf.operations.Length ];
+            indicePrio[ i ] = new int[ gf.operations.Length ];
             nbPrio[ i ] = 0;
             curseurPrio[ i ] = 0;
-            gf.cc[ i ].dj = 0; // reset planning
+            gf.machines[ i ].nbOperations = 0; // reset planning
 
-            // Copies exactly 20 entries, so da and dh on every machine must hold at least 20
+            // Copies exactly 20 entries, so opLiees and valeursMsd on every machine must hold at least 20
             // elements.
             for (j = 0; j < 20; j++)
             {
-               gf.cc[ i ].dh[ j ] = gf.cc[ i ].da[ j ]; // reset planning pour classe machine : à ne pas supprimer
+               gf.machines[ i ].valeursMsd[ j ] = gf.machines[ i ].opLiees[ j ]; // reset planning pour classe machine : à ne pas supprimer
             }
          }
 
          // Construction de la liste d'opérations
          nbOpsTriees = 0;
-         for (i = 0; i < gf.cb.Length; i++)
+         for (i = 0; i < gf.operations.Length; i++)
          {
-            // Operations with an empty ej list are left out of opsTriees and never get a machine
+            // Operations with an empty machines list are left out of opsTriees and never get a machine
             // here.
-            if (gf.cb[ i ].ej.Length != 0)
+            if (gf.operations[ i ].machines.Length != 0)
             {
                opsTriees[ nbOpsTriees ] = i;
                nbOpsTriees++;
@@ -175,16 +175,16 @@ namespace obvalio.vsordo3
             posDeclenchable[ i ] = -1;
          }
 
-         // Tri des opérations : nombre de machines possibles, puis ordre décroissant de "ea"
+         // Tri des opérations : nombre de machines possibles, puis ordre décroissant de "poids"
          for (i = 0; i < nbOpsTriees; i++)
          {
-            operation = gf.cb[ opsTriees[ i ] ];
+            operation = gf.operations[ opsTriees[ i ] ];
             for (j = i + 1; j < nbOpsTriees; j++)
             {
-               opVoisine = gf.cb[ opsTriees[ j ] ];
-               if ((operation.ej.Length > opVoisine.ej.Length) ||
-                   (operation.ej.Length == opVoisine.ej.Length &&
-                    operation.ea < opVoisine.ea))
+               opVoisine = gf.operations[ opsTriees[ j ] ];
+               if ((operation.machines.Length > opVoisine.machines.Length) ||
+                   (operation.machines.Length == opVoisine.machines.Length &&
+                    operation.poids < opVoisine.poids))
                {
                   tmp = opsTriees[ i ];
                   opsTriees[ i ] = opsTriees[ j ];
@@ -192,8 +192,8 @@ namespace obvalio.vsordo3
 
                   // After a swap, both references are reread so the next comparisons use the
                   // operation now held in slot i, not the one that moved away.
-                  operation = gf.cb[ opsTriees[ i ] ];
-                  opVoisine = gf.cb[ opsTriees[ j ] ];
+                  operation = gf.operations[ opsTriees[ i ] ];
+                  opVoisine = gf.operations[ opsTriees[ j ] ];
                }
             }
          }
@@ -201,40 +201,40 @@ namespace obvalio.vsordo3
          // Affectation des opérations à leur machine
          for (i = 0; i < nbOpsTriees; i++)
          {
-            operation = gf.cb[ opsTriees[ i ] ];
-            // The machine index comes from el, and ez/fa/eu are all derived from it. Every later
-            // read of ei[ez], fa or eu depends on this assignment.
-            choixMachine = operation.el;
-            operation.ez = choixMachine; // code machine = indice
+            operation = gf.operations[ opsTriees[ i ] ];
+            // The machine index comes from groupe, and indiceMachineAffectee/machineAffectee/codeOperation are all derived from it. Every later
+            // read of indicesMachines[indiceMachineAffectee], machineAffectee or codeOperation depends on this assignment.
+            choixMachine = operation.groupe;
+            operation.indiceMachineAffectee = choixMachine; // code machine = indice
 
-            operation.fa = operation.ej[ operation.ez ];
-            operation.eu = operation.dz[ operation.ez ]; // Durée de l'opération sur la machine choisie
+            operation.machineAffectee = operation.machines[ operation.indiceMachineAffectee ];
+            operation.codeOperation = operation.durees[ operation.indiceMachineAffectee ]; // Durée de l'opération sur la machine choisie
 
-            machine = operation.fa;
-            machine.di += operation.dz[ choixMachine ];
+            machine = operation.machineAffectee;
+            machine.type += operation.durees[ choixMachine ];
 
-            // fb == -1 marks the operation as not yet placed in a planning. The main loop uses
+            // marque == -1 marks the operation as not yet placed in a planning. The main loop uses
             // this as its "still to schedule" test.
-            operation.fb = -1; // indice opération de la planif
+            operation.marque = -1; // indice opération de la planif
 
-            if (operation.ef)
+            if (operation.bloquee)
             {
-               mac = operation.ei[ choixMachine ];
-               dateFinPrio[ mac ][ nbPrio[ mac ] ] = operation.ee;
-               // dateLimitePrio is the latest start that still ends at ee on this machine.
+               mac = operation.indicesMachines[ choixMachine ];
+               dateFinPrio[ mac ][ nbPrio[ mac ] ] = operation.dateFixee;
+               // dateLimitePrio is the latest start that still ends at dateFixee on this machine.
                // Priority operations are later placed in increasing order of this date.
-               dateLimitePrio[ mac ][ nbPrio[ mac ] ] = machine.dp( operation.ee, operation.eu );
+               dateLimitePrio[ mac ][ nbPrio[ mac ] ] = machine.debutAuPlusTard( operation.dateFixee, operation.codeOperation );
                indicePrio[ mac ][ nbPrio[ mac ] ] = opsTriees[ i ];
                nbPrio[ mac ]++;
             }
 
             // Start dates begin at Int32.MaxValue and the neighbour links at -1/null, so stale
             // links from an earlier schedule cannot survive.
-            operation.fc = System.Int32.MaxValue;
-            operation.ex = -1;
-            operation.ey = null;
-            operation.ev = -1;
-            operation.ew = null;
+            operation.lissageMin = System.Int32.MaxValue;
+            operation.indiceTransfertAmont = -1;
+            operation.opTransfertAval = null;
+            operation.codeCommande = -1;
+            operation.opTransfertAmont = null;
          }
 
          // Classement des opérations prioritaires de chaque machine
@@ -265,34 +265,34 @@ namespace obvalio.vsordo3
          }
 
          // Sélection des opérations déclenchables
-         for (i = 0; i < gf.cb.Length; i++)
+         for (i = 0; i < gf.operations.Length; i++)
          {
-            operation = gf.cb[ i ];
+            operation = gf.operations[ i ];
             nbPredRestants[ i ] = operation.getNbPredecesseur(); // nombre de prédécesseurs restant à planifier
             // Operations with no predecessor, and priority operations whatever their predecessors,
             // are ready from the start.
-            if ((operation.getNbPredecesseur() == 0) || (operation.ef))
+            if ((operation.getNbPredecesseur() == 0) || (operation.bloquee))
             {
-               mac = operation.ei[ operation.ez ]; // numéro de la machine
+               mac = operation.indicesMachines[ operation.indiceMachineAffectee ]; // numéro de la machine
 
                // Mettre l'opération dans la liste
-               declenchables[ nbDeclenchables ] = operation.dx;
-               posDeclenchable[ operation.dx ] = nbDeclenchables;
+               declenchables[ nbDeclenchables ] = operation.numeroJob;
+               posDeclenchable[ operation.numeroJob ] = nbDeclenchables;
                nbDeclenchables++;
 
-               machine = operation.fa;
-               operation.fm = machine.dl( machine.da, operation.et ); // date préparation
-               operation.fl = machine.dn( dateDispo[ mac ] );
-               dateDebut = machine.dm( operation.fl, operation.fm );
+               machine = operation.machineAffectee;
+               operation.retard = machine.coutReglage( machine.opLiees, operation.valeursComposants ); // date préparation
+               operation.avance = machine.finAuPlusTard( dateDispo[ mac ] );
+               dateDebut = machine.finAuPlusTot( operation.avance, operation.retard );
 
-               // The earliest start is never before eb, even when the machine is free earlier.
-               operation.fc = divers.max( operation.eb, dateDebut );
-               operation.fl = 0;
+               // The earliest start is never before priorite, even when the machine is free earlier.
+               operation.lissageMin = System.Math.Max( operation.priorite, dateDebut );
+               operation.avance = 0;
 
-               operation.ex = -1;
-               operation.ey = null;
-               operation.ev = -1;
-               operation.ew = null;
+               operation.indiceTransfertAmont = -1;
+               operation.opTransfertAval = null;
+               operation.codeCommande = -1;
+               operation.opTransfertAmont = null;
             }
          }
 
@@ -309,22 +309,22 @@ namespace obvalio.vsordo3
             // Recherche de la machine sur laquelle une opération déclenchable se termine au plus tôt
             for (i = 0; i < nbDeclenchables; i++)
             {
-               operation = gf.cb[ declenchables[ i ] ];
-               machine = operation.fa; // classe machine
-               // fc only ever moves forward here. A machine becoming available later pushes the
+               operation = gf.operations[ declenchables[ i ] ];
+               machine = operation.machineAffectee; // classe machine
+               // lissageMin only ever moves forward here. A machine becoming available later pushes the
                // candidate start, but an earlier availability never pulls it back.
-               operation.fc = divers.max( operation.fc, dateDispo[ operation.ei[ operation.ez ] ] );
+               operation.lissageMin = System.Math.Max( operation.lissageMin, dateDispo[ operation.indicesMachines[ operation.indiceMachineAffectee ] ] );
 
-               dateDebut = machine.dn( operation.fc );
-               dateFin = machine.dm( dateDebut, operation.eu );
+               dateDebut = machine.finAuPlusTard( operation.lissageMin );
+               dateFin = machine.finAuPlusTot( dateDebut, operation.codeOperation );
 
                // Only operations whose predecessors are all scheduled and which are still unplaced
                // can decide the machine. If none qualifies, macChoisie stays 0 and finMin stays
                // Int32.MaxValue.
-               if (nbPredRestants[ declenchables[ i ] ] == 0 && operation.fb == -1 && dateFin < finMin)
+               if (nbPredRestants[ declenchables[ i ] ] == 0 && operation.marque == -1 && dateFin < finMin)
                {
                   finMin = dateFin;
-                  macChoisie = operation.ei[ operation.ez ];
+                  macChoisie = operation.indicesMachines[ operation.indiceMachineAffectee ];
                }
             }
 
@@ -333,67 +333,67 @@ namespace obvalio.vsordo3
             meilleurDebut = System.Int32.MaxValue;
             opChoisie = -1;
             mac = macChoisie;
-            machine = gf.cc[ macChoisie ];
-            for (i = 0; i < gf.cb.Length; i++)
+            machine = gf.machines[ macChoisie ];
+            for (i = 0; i < gf.operations.Length; i++)
             {
-               operation = gf.cb[ i ];
+               operation = gf.operations[ i ];
 
                // opérations non ordonnancées de la machine choisie
-               if (operation.fb == -1 && operation.ei[ operation.ez ] == macChoisie)
+               if (operation.marque == -1 && operation.indicesMachines[ operation.indiceMachineAffectee ] == macChoisie)
                {
                   opTrouvee = true;
-                  dateDebut = machine.dn( operation.fc );
+                  dateDebut = machine.finAuPlusTard( operation.lissageMin );
 
-                  // For an operation marked fi that still waits on predecessors, the start is
-                  // taken back from fh by its duration. For a priority operation, it is forced to
-                  // eb.
-                  if (nbPredRestants[ i ] != 0 && operation.fi)
+                  // For an operation marked finFixe that still waits on predecessors, the start is
+                  // taken back from dateLivraison by its duration. For a priority operation, it is forced to
+                  // priorite.
+                  if (nbPredRestants[ i ] != 0 && operation.finFixe)
                   {
-                     dateDebut = machine.dp( operation.fh, operation.eu );
+                     dateDebut = machine.debutAuPlusTard( operation.dateLivraison, operation.codeOperation );
                   }
 
                   // Opération prioritaire
-                  if (operation.ef)
+                  if (operation.bloquee)
                   {
-                     dateDebut = operation.eb;
+                     dateDebut = operation.priorite;
                   }
 
-                  // Candidates must be ready, or marked fi, and must be able to start no later
+                  // Candidates must be ready, or marked finFixe, and must be able to start no later
                   // than the earliest end found above. This keeps the choice on what the chosen
                   // machine can really run next.
-                  if (nbPredRestants[ i ] == 0 || operation.fi)
+                  if (nbPredRestants[ i ] == 0 || operation.finFixe)
                   {
                      if (dateDebut <= finMin)
                      {
-                        dateFin = machine.dm( dateDebut, operation.eu );
+                        dateFin = machine.finAuPlusTot( dateDebut, operation.codeOperation );
 
                         if (posDeclenchable[ i ] == -1)
                         {
-                           declenchables[ nbDeclenchables ] = operation.dx;
+                           declenchables[ nbDeclenchables ] = operation.numeroJob;
                            posDeclenchable[ i ] = nbDeclenchables;
                            nbDeclenchables++;
                         }
 
-                        if (operation.fi)
+                        if (operation.finFixe)
                         {
-                           // Operations marked fi win over all others, and among them the smallest
-                           // fh wins. Once one is found, unmarked operations are no longer
+                           // Operations marked finFixe win over all others, and among them the smallest
+                           // dateLivraison wins. Once one is found, unmarked operations are no longer
                            // considered.
-                           if (!prioTrouvee || meilleureNorme > operation.fh) // choix de l'opération
+                           if (!prioTrouvee || meilleureNorme > operation.dateLivraison) // choix de l'opération
                            {
-                              meilleureNorme = operation.fh;
+                              meilleureNorme = operation.dateLivraison;
                               meilleurDebut = dateDebut;
                               opChoisie = i;
                               prioTrouvee = true;
                            }
                         }
 
-                        if (!prioTrouvee && !operation.fi)
+                        if (!prioTrouvee && !operation.finFixe)
                         {
                            // Marge : date au plus tard - date de fin
-                           if ((meilleureNorme > operation.ff - dateFin && meilleurDebut == dateDebut) || meilleurDebut > dateDebut) // choix de l'opération
+                           if ((meilleureNorme > operation.finPlusTot - dateFin && meilleurDebut == dateDebut) || meilleurDebut > dateDebut) // choix de l'opération
                            {
-                              meilleureNorme = operation.ff - dateFin;
+                              meilleureNorme = operation.finPlusTot - dateFin;
                               meilleurDebut = dateDebut;
                               opChoisie = i;
                            }
@@ -413,12 +413,12 @@ namespace obvalio.vsordo3
                if (opTrouvee)
                {
                   exception = new cla_ordoException(-7);
-                  exception.code_machine = machine.cv;
+                  exception.code_machine = machine.code;
                }
                else
                {
                   exception = new cla_ordoException(-1);
-                  exception.code_machine = machine.cv;
+                  exception.code_machine = machine.code;
                }
                throw exception;
             }
@@ -426,33 +426,33 @@ namespace obvalio.vsordo3
             opRetenue = opChoisie; // l'operation à choisir
 
             // Ajout de l'opération dans le planning de la machine
-            operation = gf.cb[ opRetenue ];
+            operation = gf.operations[ opRetenue ];
             mac = macChoisie;
-            machine = gf.cc[ mac ];
+            machine = gf.machines[ mac ];
 
             // Durée de réglage
-            if (machine.dj > 0) //cas où la machine a déjà du travail planifié
+            if (machine.nbOperations > 0) //cas où la machine a déjà du travail planifié
             {
-               opVoisine = machine.dg[ machine.dj - 1 ];
-               dureeReglage = machine.dl( opVoisine.et, operation.et ); // date_prep
+               opVoisine = machine.operations[ machine.nbOperations - 1 ];
+               dureeReglage = machine.coutReglage( opVoisine.valeursComposants, operation.valeursComposants ); // date_prep
             }
             else
             {
-               dureeReglage = machine.dl( machine.da, operation.et );
+               dureeReglage = machine.coutReglage( machine.opLiees, operation.valeursComposants );
             }
 
             // Trouver l'endroit où l'opération ne chevauche pas les autres
-            dateDebut = machine.dn( operation.fc );
-            dateDebutReglage = machine.dp( dateDebut, dureeReglage );
+            dateDebut = machine.finAuPlusTard( operation.lissageMin );
+            dateDebutReglage = machine.debutAuPlusTard( dateDebut, dureeReglage );
             // A negative setup start means the setup would begin before time zero. Setup then
             // starts at the first usable date from 0, and the operation is pushed back by the
             // setup time.
             if (dateDebutReglage < 0)
             {
-               dateDebutReglage = machine.dn( 0 );
-               dateDebut = machine.dm( dateDebutReglage, dureeReglage );
+               dateDebutReglage = machine.finAuPlusTard( 0 );
+               dateDebut = machine.finAuPlusTot( dateDebutReglage, dureeReglage );
             }
-            dateFin = machine.dm( dateDebut, operation.eu );
+            dateFin = machine.finAuPlusTot( dateDebut, operation.codeOperation );
 
             // Planification préalable des opérations prioritaires qui seraient retardées
             decaler = true;
@@ -466,9 +466,9 @@ namespace obvalio.vsordo3
 
                curseur = curseurPrio[ mac ];
                indPrio = indicePrio[ mac ][ curseur ];
-               opPrio = gf.cb[ indPrio ];
-               dureeReglage = machine.dl( operation.et, opPrio.et ); // date_prep
-               int finPrio = machine.dm( dateFin, opPrio.eu + dureeReglage );
+               opPrio = gf.operations[ indPrio ];
+               dureeReglage = machine.coutReglage( operation.valeursComposants, opPrio.valeursComposants ); // date_prep
+               int finPrio = machine.finAuPlusTot( dateFin, opPrio.codeOperation + dureeReglage );
 
                // The chosen operation is itself the next priority one. The cursor just moves past
                // it, and it is added by the normal path below.
@@ -496,61 +496,61 @@ namespace obvalio.vsordo3
                      }
                   }
 
-                  opPrio.fb = machine.dr( opPrio );
+                  opPrio.marque = machine.ajouterOperation( opPrio );
                   // After a forced priority placement, the machine becomes free at that
-                  // operation's fixed end ee.
-                  dateDispo[ mac ] = opPrio.ee;
+                  // operation's fixed end dateFixee.
+                  dateDispo[ mac ] = opPrio.dateFixee;
 
                   // The element before the last one on the machine becomes the predecessor in the
-                  // two-way ex/ey, ev/ew links.
-                  if (machine.dj > 1)
+                  // two-way indiceTransfertAmont/opTransfertAval, codeCommande/opTransfertAmont links.
+                  if (machine.nbOperations > 1)
                   {
-                     opVoisine = machine.dg[ machine.dj - 2 ];
-                     opPrecedente = opVoisine.dx;
-                     opVoisine.ev = indPrio;
-                     opVoisine.ew = opPrio;
-                     opPrio.ex = opPrecedente;
-                     opPrio.ey = opVoisine;
+                     opVoisine = machine.operations[ machine.nbOperations - 2 ];
+                     opPrecedente = opVoisine.numeroJob;
+                     opVoisine.codeCommande = indPrio;
+                     opVoisine.opTransfertAmont = opPrio;
+                     opPrio.indiceTransfertAmont = opPrecedente;
+                     opPrio.opTransfertAval = opVoisine;
                   }
 
                   // Mise à jour date début
                   for (i = 0; i < nbDeclenchables; i++)
                   {
-                     opVoisine = gf.cb[ declenchables[ i ] ];
-                     if (opVoisine.fb == -1 && opVoisine.ei[ opVoisine.ez ] == mac)
+                     opVoisine = gf.operations[ declenchables[ i ] ];
+                     if (opVoisine.marque == -1 && opVoisine.indicesMachines[ opVoisine.indiceMachineAffectee ] == mac)
                      {
-                        dureeReglage = machine.dl( opPrio.et, opVoisine.et );
-                        opVoisine.fl = machine.dn( dateDispo[ mac ] );
-                        opVoisine.fc = divers.max( opVoisine.fc, machine.dm( opVoisine.fl, dureeReglage ) );
+                        dureeReglage = machine.coutReglage( opPrio.valeursComposants, opVoisine.valeursComposants );
+                        opVoisine.avance = machine.finAuPlusTard( dateDispo[ mac ] );
+                        opVoisine.lissageMin = System.Math.Max( opVoisine.lissageMin, machine.finAuPlusTot( opVoisine.avance, dureeReglage ) );
                      }
                   }
 
                   // Successeurs de l'opération prioritaire
                   for (i = 0; i < opPrio.getNbSuccesseur(); i++)
                   {
-                     opVoisine = opPrio.en[ i ];
-                     if (opVoisine.fb == -1)
+                     opVoisine = opPrio.successeurs[ i ];
+                     if (opVoisine.marque == -1)
                      {
-                        macSucc = opVoisine.ei[ opVoisine.ez ];
-                        opVoisine.fc = divers.max( opPrio.ee, dateDispo[ macSucc ] );
+                        macSucc = opVoisine.indicesMachines[ opVoisine.indiceMachineAffectee ];
+                        opVoisine.lissageMin = System.Math.Max( opPrio.dateFixee, dateDispo[ macSucc ] );
 
-                        // em[i] is the index of the i-th successor. Its pending-predecessor count
+                        // sdSuccesseurs[i] is the index of the i-th successor. Its pending-predecessor count
                         // drops, and it joins declenchables the first time the count reaches 0.
-                        nbPredRestants[ opPrio.em[ i ] ]--;
-                        if ((nbPredRestants[ opPrio.em[ i ] ] == 0) && (posDeclenchable[ opPrio.em[ i ] ] == -1))
+                        nbPredRestants[ opPrio.sdSuccesseurs[ i ] ]--;
+                        if ((nbPredRestants[ opPrio.sdSuccesseurs[ i ] ] == 0) && (posDeclenchable[ opPrio.sdSuccesseurs[ i ] ] == -1))
                         {
-                           declenchables[ nbDeclenchables ] = opPrio.em[ i ];
-                           posDeclenchable[ opPrio.em[ i ] ] = nbDeclenchables;
+                           declenchables[ nbDeclenchables ] = opPrio.sdSuccesseurs[ i ];
+                           posDeclenchable[ opPrio.sdSuccesseurs[ i ] ] = nbDeclenchables;
                            nbDeclenchables++;
                         }
                      }
                   }
 
                   // Mise à jour des dates de l'opération retenue
-                  if (machine.dj > 0) //cas où la machine a déjà du travail planifié
+                  if (machine.nbOperations > 0) //cas où la machine a déjà du travail planifié
                   {
-                     opVoisine = machine.dg[ machine.dj - 1 ];
-                     dureeReglage = machine.dl( opVoisine.et, operation.et ); // date_prep
+                     opVoisine = machine.operations[ machine.nbOperations - 1 ];
+                     dureeReglage = machine.coutReglage( opVoisine.valeursComposants, operation.valeursComposants ); // date_prep
                   }
                   else
                   {
@@ -559,9 +559,9 @@ namespace obvalio.vsordo3
 
                   // The chosen operation's dates are recomputed, because the priority operation
                   // placed ahead of it changes both setup and availability.
-                  dateDebut = machine.dn( operation.fc );
-                  dateDebutReglage = machine.dp( dateDebut, dureeReglage );
-                  dateFin = machine.dm( dateDebut, operation.eu );
+                  dateDebut = machine.finAuPlusTard( operation.lissageMin );
+                  dateDebutReglage = machine.debutAuPlusTard( dateDebut, dureeReglage );
+                  dateFin = machine.finAuPlusTot( dateDebut, operation.codeOperation );
 
                   // The forced priority placement counts toward nbPlanifiees, so the do-while
                   // stops once every operation is placed by either path.
@@ -573,7 +573,7 @@ namespace obvalio.vsordo3
             // ADDITION D'UNE OPERATION DANS LE PLANNING
             try
             {
-               operation.fb = machine.dr( operation );
+               operation.marque = machine.ajouterOperation( operation );
             }
             catch (System.Exception ex)
             {
@@ -583,44 +583,44 @@ namespace obvalio.vsordo3
             // The availability and last state of the machine advance only after the operation is
             // really added.
             dateDispo[ mac ] = dateFin;
-            dernierEtat[ mac ] = operation.et;
-            if (machine.dj > 1)
+            dernierEtat[ mac ] = operation.valeursComposants;
+            if (machine.nbOperations > 1)
             {
-               opVoisine = machine.dg[ machine.dj - 2 ];
-               opPrecedente = opVoisine.dx;
+               opVoisine = machine.operations[ machine.nbOperations - 2 ];
+               opPrecedente = opVoisine.numeroJob;
 
-               opVoisine.ev = opRetenue;
-               opVoisine.ew = operation;
-               operation.ex = opPrecedente;
-               operation.ey = opVoisine;
+               opVoisine.codeCommande = opRetenue;
+               opVoisine.opTransfertAmont = operation;
+               operation.indiceTransfertAmont = opPrecedente;
+               operation.opTransfertAval = opVoisine;
             }
 
             // Mise à jour dates debut
             for (i = 0; i < nbDeclenchables; i++)
             {
-               opVoisine = gf.cb[ declenchables[ i ] ];
-               if (opVoisine.fb == -1 && opVoisine.ei[ opVoisine.ez ] == mac)
+               opVoisine = gf.operations[ declenchables[ i ] ];
+               if (opVoisine.marque == -1 && opVoisine.indicesMachines[ opVoisine.indiceMachineAffectee ] == mac)
                {
-                  dureeReglage = machine.dl( operation.et, opVoisine.et );
-                  opVoisine.fl = machine.dn( dateDispo[ mac ] );
-                  opVoisine.fc = divers.max( opVoisine.fc, machine.dm( opVoisine.fl, dureeReglage ) );
+                  dureeReglage = machine.coutReglage( operation.valeursComposants, opVoisine.valeursComposants );
+                  opVoisine.avance = machine.finAuPlusTard( dateDispo[ mac ] );
+                  opVoisine.lissageMin = System.Math.Max( opVoisine.lissageMin, machine.finAuPlusTot( opVoisine.avance, dureeReglage ) );
                }
             }
 
             // Successeurs de l'opération planifiée
             for (i = 0; i < operation.getNbSuccesseur(); i++)
             {
-               opVoisine = operation.en[ i ];
-               if (opVoisine.fb == -1)
+               opVoisine = operation.successeurs[ i ];
+               if (opVoisine.marque == -1)
                {
-                  macSucc = opVoisine.ei[ opVoisine.ez ];
-                  dureeReglage = machine.dl( dernierEtat[ macSucc ], opVoisine.et );
-                  dateDebut = divers.max( dateFin, machine.dm( dateDispo[ macSucc ], dureeReglage ) );
+                  macSucc = opVoisine.indicesMachines[ opVoisine.indiceMachineAffectee ];
+                  dureeReglage = machine.coutReglage( dernierEtat[ macSucc ], opVoisine.valeursComposants );
+                  dateDebut = System.Math.Max( dateFin, machine.finAuPlusTot( dateDispo[ macSucc ], dureeReglage ) );
 
-                  // A non-negative eo[i] is a minimum gap after the end. For example, end 30 and
+                  // A non-negative typesSuccesseurs[i] is a minimum gap after the end. For example, end 30 and
                   // gap 5 give a successor start of at least 35. A negative value is subtracted
-                  // from the end with dp, then adjusted by dq.
-                  int ecart = operation.eo[ i ];
+                  // from the end with debutAuPlusTard, then adjusted by debutDansTrous.
+                  int ecart = operation.typesSuccesseurs[ i ];
                   if (ecart >= 0)
                   {
                      int dateMin = dateFin + ecart;
@@ -631,28 +631,28 @@ namespace obvalio.vsordo3
                   }
                   else
                   {
-                     int dateMin = machine.dp( dateFin, -ecart );
-                     dateMin = machine.dq( dateMin );
+                     int dateMin = machine.debutAuPlusTard( dateFin, -ecart );
+                     dateMin = machine.debutDansTrous( dateMin );
                      if (dateDebut < dateMin)
                      {
                         dateDebut = dateMin;
                      }
                   }
-                  // A successor still never starts before its own eb.
-                  opVoisine.fc = divers.max( opVoisine.eb, dateDebut );
+                  // A successor still never starts before its own priorite.
+                  opVoisine.lissageMin = System.Math.Max( opVoisine.priorite, dateDebut );
 
-                  nbPredRestants[ operation.em[ i ] ]--;
-                  if ((nbPredRestants[ operation.em[ i ] ] == 0) && (posDeclenchable[ operation.em[ i ] ] == -1))
+                  nbPredRestants[ operation.sdSuccesseurs[ i ] ]--;
+                  if ((nbPredRestants[ operation.sdSuccesseurs[ i ] ] == 0) && (posDeclenchable[ operation.sdSuccesseurs[ i ] ] == -1))
                   {
-                     declenchables[ nbDeclenchables ] = operation.em[ i ];
-                     posDeclenchable[ operation.em[ i ] ] = nbDeclenchables;
+                     declenchables[ nbDeclenchables ] = operation.sdSuccesseurs[ i ];
+                     posDeclenchable[ operation.sdSuccesseurs[ i ] ] = nbDeclenchables;
                      nbDeclenchables++;
                   }
                }
             }
 
             nbPlanifiees++;
-         } while (nbPlanifiees < gf.cb.Length);
+         } while (nbPlanifiees < gf.operations.Length);
 
          // Calcul des valeurs des objectifs
          return gf.calculerResultat( true );
@@ -663,11 +663,11 @@ namespace obvalio.vsordo3
       #region Evaluation
 
       /// <summary>
-      /// Weighted sum of the objectives cf. When every objective range cg - ch exceeds 0.001, each
+      /// Weighted sum of the objectives valeursCriteres. When every objective range bornesSup - bornesInf exceeds 0.001, each
       /// term is divided by its range. For example, weight 0.5, value 110, range 120 - 100 give 0.5
       /// * 110 / 20 = 2.75. If any range is 0.001 or less, raw weights are used for all terms, so a
       /// near-zero range never becomes a divisor. During diversification poidsDiv replaces gi. The
-      /// fj sum is added with weight gi[0].
+      /// fin sum is added with weight gi[0].
       /// </summary>
       private double evaluer (cla_fjssp p_solution)
       {
@@ -680,23 +680,23 @@ namespace obvalio.vsordo3
          vbool = true;
          for (ind = 0; ind < gi.Length & vbool; ind++)
          {
-            if ((cla_fjssp.cg[ ind ] - cla_fjssp.ch[ ind ]) < 0.001)
+            if ((cla_fjssp.bornesSup[ ind ] - cla_fjssp.bornesInf[ ind ]) < 0.001)
             {
                vbool = false;
             }
          }
 
-         for (ind = 0; ind < p_solution.cc.Length; ind++)
+         for (ind = 0; ind < p_solution.machines.Length; ind++)
          {
-            for (int i = 0; i < p_solution.cc[ ind ].dg.Length; i++)
+            for (int i = 0; i < p_solution.machines[ ind ].operations.Length; i++)
             {
-               if (p_solution.cc[ ind ].dg[ i ] != null)
+               if (p_solution.machines[ ind ].operations[ i ] != null)
                {
-                  // vint is not reset between machines: each machine adds the largest fj met so
+                  // vint is not reset between machines: each machine adds the largest fin met so
                   // far, across this machine and the ones before it.
-                  if (vint < p_solution.cc[ ind ].dg[ i ].fj)
+                  if (vint < p_solution.machines[ ind ].operations[ i ].fin)
                   {
-                     vint = p_solution.cc[ ind ].dg[ i ].fj;
+                     vint = p_solution.machines[ ind ].operations[ i ].fin;
                   }
                }
             }
@@ -707,15 +707,15 @@ namespace obvalio.vsordo3
          {
             if (!vbool)
             {
-               val_float += gi[ ind ] * p_solution.cf[ ind ];
+               val_float += gi[ ind ] * p_solution.valeursCriteres[ ind ];
             }
             else if (!diversification)
             {
-               val_float += gi[ ind ] * p_solution.cf[ ind ] / (cla_fjssp.cg[ ind ] - cla_fjssp.ch[ ind ]);
+               val_float += gi[ ind ] * p_solution.valeursCriteres[ ind ] / (cla_fjssp.bornesSup[ ind ] - cla_fjssp.bornesInf[ ind ]);
             }
             else
             {
-               val_float += poidsDiv[ ind ] * p_solution.cf[ ind ] / (cla_fjssp.cg[ ind ] - cla_fjssp.ch[ ind ]);
+               val_float += poidsDiv[ ind ] * p_solution.valeursCriteres[ ind ] / (cla_fjssp.bornesSup[ ind ] - cla_fjssp.bornesInf[ ind ]);
             }
          }
          val_float += val * gi[ 0 ];
@@ -728,7 +728,7 @@ namespace obvalio.vsordo3
 
       /// <summary>
       /// Rejects inserting p_op between p_avant and p_apres when p_avant is one of its successors,
-      /// when p_apres is one of its predecessors, or when the fn dates put p_avant at or after a
+      /// when p_apres is one of its predecessors, or when the marqueTemp dates put p_avant at or after a
       /// successor's end or p_apres ending at or before a predecessor's start. An insertion at
       /// either end of a machine (-1) is always accepted.
       /// </summary>
@@ -740,19 +740,19 @@ namespace obvalio.vsordo3
          }
          int k;
          int nbSucc, nbPred;
-         cla_operation operation = gf.cb[ p_op ];
-         cla_operation opAvant = gf.cb[ p_avant ];
-         cla_operation opApres = gf.cb[ p_apres ];
+         cla_operation operation = gf.operations[ p_op ];
+         cla_operation opAvant = gf.operations[ p_avant ];
+         cla_operation opApres = gf.operations[ p_apres ];
 
          nbSucc = operation.getNbSuccesseur();
          for (k = 0; k < nbSucc; k++)
          {
-            if (p_avant == operation.em[ k ])
+            if (p_avant == operation.sdSuccesseurs[ k ])
             {
                return false;
             }
-            cla_operation opVoisine = operation.en[ k ];
-            if (opAvant.fn >= opVoisine.fn + opVoisine.eu)
+            cla_operation opVoisine = operation.successeurs[ k ];
+            if (opAvant.marqueTemp >= opVoisine.marqueTemp + opVoisine.codeOperation)
             {
                return false;
             }
@@ -761,12 +761,12 @@ namespace obvalio.vsordo3
          nbPred = operation.getNbPredecesseur();
          for (k = 0; k < nbPred; k++)
          {
-            if (p_apres == operation.ep[ k ])
+            if (p_apres == operation.sdPredecesseurs[ k ])
             {
                return false;
             }
-            cla_operation opVoisine = operation.eq[ k ];
-            if (opApres.fn + opApres.eu <= opVoisine.fn)
+            cla_operation opVoisine = operation.predecesseurs[ k ];
+            if (opApres.marqueTemp + opApres.codeOperation <= opVoisine.marqueTemp)
             {
                return false;
             }
@@ -800,7 +800,7 @@ namespace obvalio.vsordo3
          meilleureVal = System.Double.PositiveInfinity;
          evaluer( gf );
 
-         for (ind = 0; ind < gf.cb.Length; ind++)
+         for (ind = 0; ind < gf.operations.Length; ind++)
          {
             // Until a best solution exists (gg null), or when asked to, all operations are
             // candidates. Otherwise only those gf.estCritique reports.
@@ -808,31 +808,31 @@ namespace obvalio.vsordo3
             {
                candidats.Add( ind );
             }
-            // fn is copied from fc once, before any trial move. Every check then compares against
+            // marqueTemp is copied from lissageMin once, before any trial move. Every check then compares against
             // the same starting dates, even though trials recompute the schedule.
-            gf.cb[ ind ].fn = gf.cb[ ind ].fc;
+            gf.operations[ ind ].marqueTemp = gf.operations[ ind ].lissageMin;
          }
 
          for (ind = 0; ind < candidats.Count; ind++)
          {
             indOp = (int)candidats[ ind ];
-            operation = gf.cb[ indOp ];
+            operation = gf.operations[ indOp ];
 
-            precedente = operation.ex;
-            suivante = operation.ev;
-            for (indMachine = 0; indMachine < operation.ej.Length; indMachine++)
+            precedente = operation.indiceTransfertAmont;
+            suivante = operation.codeCommande;
+            for (indMachine = 0; indMachine < operation.machines.Length; indMachine++)
             {
-               machine = operation.ej[ indMachine ];
+               machine = operation.machines[ indMachine ];
 
                nbPositions = machine.getNbOperations() - 1;
                for (pos = 0; pos < nbPositions; pos++)
                {
-                  avant = machine.dg[ pos ].dx;
-                  apres = machine.dg[ pos + 1 ].dx;
+                  avant = machine.operations[ pos ].numeroJob;
+                  apres = machine.operations[ pos + 1 ].numeroJob;
                   if (indOp != avant && indOp != apres)
                         if(!listeTaboue.estTabou( indOp, avant, apres ) && verifierMouvement( indOp, avant, apres ))
                         {
-                           gf.cn( indOp, avant, apres ); // Ordo provisoire
+                           gf.insererEntre( indOp, avant, apres ); // Ordo provisoire
                            if (gf.calculerResultat( false ) == 0)
                            {
                               val = evaluer( gf );
@@ -850,7 +850,7 @@ namespace obvalio.vsordo3
                            }
                            // The operation is put back between its original neighbours, so the
                            // next trial starts from the unchanged current solution.
-                           gf.cn( indOp, precedente, suivante ); // On remet dans la solution courante
+                           gf.insererEntre( indOp, precedente, suivante ); // On remet dans la solution courante
                         }
                }
             }
@@ -858,7 +858,7 @@ namespace obvalio.vsordo3
 
          if (bestX != -1)
          {
-            gf.cn( bestX, bestU, bestV );
+            gf.insererEntre( bestX, bestU, bestV );
             gf.calculerResultat( true );
 
             // The applied move becomes tabu, which forbids repeating it and, through estTabou,
@@ -893,7 +893,7 @@ namespace obvalio.vsordo3
 
       /// <summary>
       /// Binary search for an insertion index by date on a machine whose operations are ordered by
-      /// fn. Returns 0 when the machine is empty or starts at or after p_date, and nbOps when the
+      /// marqueTemp. Returns 0 when the machine is empty or starts at or after p_date, and nbOps when the
       /// last operation ends by p_date. Throws -9 when the bounds cross. For example, with [0-10],
       /// [10-20], [30-40] and date 25, the first probe at index 1 ends at 20 and the next starts at
       /// 30, so 1 is returned.
@@ -903,7 +903,7 @@ namespace obvalio.vsordo3
          int position = 0;
          int nbOps = p_machine.getNbOperations();
 
-         if (nbOps == 0 || p_machine.dg[ 0 ].fn >= p_date)
+         if (nbOps == 0 || p_machine.operations[ 0 ].marqueTemp >= p_date)
          {
             return 0;
          }
@@ -913,8 +913,8 @@ namespace obvalio.vsordo3
          cla_operation combo_op;
          int dateFinOp;
 
-         combo_op = p_machine.dg[ nbOps - 1 ];
-         dateFinOp = p_machine.dm( combo_op.fn, combo_op.eu );
+         combo_op = p_machine.operations[ nbOps - 1 ];
+         dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.codeOperation );
          if (dateFinOp <= p_date)
          {
             return nbOps;
@@ -927,25 +927,25 @@ namespace obvalio.vsordo3
          chercher = true;
          while (chercher)
          {
-            combo_op = p_machine.dg[ milieu ];
+            combo_op = p_machine.operations[ milieu ];
             int vdbOpSuiv;
             if (milieu < nbOps - 1)
             {
-               vdbOpSuiv = p_machine.dg[ milieu + 1 ].fn;
+               vdbOpSuiv = p_machine.operations[ milieu + 1 ].marqueTemp;
             }
             else
             {
                vdbOpSuiv = System.Int32.MaxValue;
             }
 
-            dateFinOp = p_machine.dm( combo_op.fn, combo_op.eu );
+            dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.codeOperation );
 
             if (dateFinOp <= p_date && vdbOpSuiv >= p_date)
             {
                position = milieu;
                chercher = false;
             }
-            else if (combo_op.fn < p_date && dateFinOp >= p_date)
+            else if (combo_op.marqueTemp < p_date && dateFinOp >= p_date)
             {
                position = milieu;
                chercher = false;
@@ -1015,7 +1015,7 @@ namespace obvalio.vsordo3
          cla_operation combo_op;
          int dateFinOp;
 
-         if (p_machine.dg[ 0 ].fn >= p_dateDebut)
+         if (p_machine.operations[ 0 ].marqueTemp >= p_dateDebut)
          {
             // When the first operation starts at or after the date, chercher is cleared so the
             // binary search is skipped and the walk starts from index 0.
@@ -1024,8 +1024,8 @@ namespace obvalio.vsordo3
          }
          else
          {
-            combo_op = p_machine.dg[ nbOps - 1 ];
-            dateFinOp = p_machine.dm( combo_op.fn, combo_op.eu );
+            combo_op = p_machine.operations[ nbOps - 1 ];
+            dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.codeOperation );
             if (dateFinOp <= p_dateDebut)
             {
                return nbOps;
@@ -1039,23 +1039,23 @@ namespace obvalio.vsordo3
 
          while (chercher)
          {
-            combo_op = p_machine.dg[ milieu ];
+            combo_op = p_machine.operations[ milieu ];
             if (milieu < nbOps - 1)
             {
-               vdbOpSuiv = p_machine.dg[ milieu + 1 ].fn;
+               vdbOpSuiv = p_machine.operations[ milieu + 1 ].marqueTemp;
             }
             else
             {
                vdbOpSuiv = System.Int32.MaxValue;
             }
 
-            dateFinOp = p_machine.dm( combo_op.fn, combo_op.eu );
+            dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.codeOperation );
             if (dateFinOp <= p_dateDebut && vdbOpSuiv >= p_dateDebut)
             {
                position = milieu;
                chercher = false;
             }
-            else if (combo_op.fn < p_dateDebut && dateFinOp >= p_dateDebut)
+            else if (combo_op.marqueTemp < p_dateDebut && dateFinOp >= p_dateDebut)
             {
                position = milieu;
                chercher = false;
@@ -1100,10 +1100,10 @@ namespace obvalio.vsordo3
 
          while (chercher)
          {
-            combo_op = p_machine.dg[ milieu ];
-            dateFinOp = p_machine.dm( combo_op.fn, combo_op.eu );
-            dateCourante = p_machine.dl( combo_op.et, p_operation.et );
-            dateFinInsertion = p_machine.dm( dateFinOp, p_operation.eu );
+            combo_op = p_machine.operations[ milieu ];
+            dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.codeOperation );
+            dateCourante = p_machine.coutReglage( combo_op.valeursComposants, p_operation.valeursComposants );
+            dateFinInsertion = p_machine.finAuPlusTot( dateFinOp, p_operation.codeOperation );
             if (dateCourante == 0 && dateFinInsertion < p_dateFin)
             {
                position = milieu;
@@ -1145,13 +1145,13 @@ namespace obvalio.vsordo3
          meilleureVal = System.Double.PositiveInfinity;
          evaluer( gf );
 
-         // On redéfinit fn pour chaque operation
-         for (pos = 0; pos < gf.cb.Length; pos++)
+         // On redéfinit marqueTemp pour chaque operation
+         for (pos = 0; pos < gf.operations.Length; pos++)
          {
-            gf.cb[ pos ].fn = gf.cb[ pos ].fc;
+            gf.operations[ pos ].marqueTemp = gf.operations[ pos ].lissageMin;
          }
 
-         for (indMachine = 0; indMachine < gf.cc.Length; indMachine++)
+         for (indMachine = 0; indMachine < gf.machines.Length; indMachine++)
          {
 
             int nbOpsMachine;
@@ -1159,26 +1159,26 @@ namespace obvalio.vsordo3
             int nbOpsAutre;
             cla_operation operation;
 
-            cla_machine machineCourante = gf.cc[ indMachine ];
+            cla_machine machineCourante = gf.machines[ indMachine ];
             nbOpsMachine = machineCourante.getNbOperations();
 
             for (pos = 0; pos < nbOpsMachine; pos++)
             {
                // Opération candidate au déplacement
-               indOp = machineCourante.dg[ pos ].dx;
-               operation = gf.cb[ indOp ];
-               precedente = operation.ex;
-               suivante = operation.ev;
+               indOp = machineCourante.operations[ pos ].numeroJob;
+               operation = gf.operations[ indOp ];
+               precedente = operation.indiceTransfertAmont;
+               suivante = operation.codeCommande;
 
                if (p_grandVoisinage || gf.estCritique( indOp ))
                {
                   // Insertion avant l'opération précédente
                   if (pos > 1)
                   {
-                     avant = machineCourante.dg[ pos - 2 ].dx;
-                     apres = machineCourante.dg[ pos - 1 ].dx;
+                     avant = machineCourante.operations[ pos - 2 ].numeroJob;
+                     apres = machineCourante.operations[ pos - 1 ].numeroJob;
 
-                     if (!operation.ef)
+                     if (!operation.bloquee)
                      {
                         int savReInsertIt;
                         cla_operation opRI, opTmp;
@@ -1187,22 +1187,22 @@ namespace obvalio.vsordo3
                         bool decaler = true;
                         // For a non-priority operation moved earlier, the target steps back over
                         // each pair of priority operations where placing it after the first would
-                        // push the second past its eb. It stops at index 1 at the latest.
+                        // push the second past its priorite. It stops at index 1 at the latest.
                         do
                         {
                            savReInsertIt--;
                            decaler = false;
 
-                           opRI = gf.cb[ avant ];
-                           opTmp = gf.cb[ apres ];
-                           if (savReInsertIt > 1 && opRI.ef && opTmp.ef)
+                           opRI = gf.operations[ avant ];
+                           opTmp = gf.operations[ apres ];
+                           if (savReInsertIt > 1 && opRI.bloquee && opTmp.bloquee)
                            {
-                              if (machineCourante.dm( opRI.ee, operation.eu ) > opTmp.eb)
+                              if (machineCourante.finAuPlusTot( opRI.dateFixee, operation.codeOperation ) > opTmp.priorite)
                               {
                                  decaler = true;
 
-                                 avant = machineCourante.dg[ savReInsertIt - 2 ].dx;
-                                 apres = machineCourante.dg[ savReInsertIt - 1 ].dx;
+                                 avant = machineCourante.operations[ savReInsertIt - 2 ].numeroJob;
+                                 apres = machineCourante.operations[ savReInsertIt - 1 ].numeroJob;
                               }
                            }
                         } while (decaler);
@@ -1210,7 +1210,7 @@ namespace obvalio.vsordo3
 
                      if (!listeTaboue.estTabou( indOp, avant, apres ) && verifierMouvement( indOp, avant, apres ))
                      {
-                        gf.cn( indOp, avant, apres );
+                        gf.insererEntre( indOp, avant, apres );
                         if (gf.calculerResultat( false ) == 0)
                         {
                            val = evaluer( gf );
@@ -1223,17 +1223,17 @@ namespace obvalio.vsordo3
                               bestV = apres;
                            }
                         }
-                        gf.cn( indOp, precedente, suivante );
+                        gf.insererEntre( indOp, precedente, suivante );
                      }
                   }
 
                   // Insertion après l'opération suivante
                   if (pos <= 1 && pos < nbOpsMachine - 2)
                   {
-                     avant = machineCourante.dg[ pos + 1 ].dx;
-                     apres = machineCourante.dg[ pos + 2 ].dx;
+                     avant = machineCourante.operations[ pos + 1 ].numeroJob;
+                     apres = machineCourante.operations[ pos + 2 ].numeroJob;
 
-                     if (!operation.ef)
+                     if (!operation.bloquee)
                      {
                         int savReInsertIt;
                         cla_operation opRI, opTmp;
@@ -1245,16 +1245,16 @@ namespace obvalio.vsordo3
                            savReInsertIt++;
                            decaler = false;
 
-                           opRI = gf.cb[ avant ];
-                           opTmp = gf.cb[ apres ];
-                           if (savReInsertIt < nbOpsMachine - 2 && opRI.ef && opTmp.ef)
+                           opRI = gf.operations[ avant ];
+                           opTmp = gf.operations[ apres ];
+                           if (savReInsertIt < nbOpsMachine - 2 && opRI.bloquee && opTmp.bloquee)
                            {
-                              if (machineCourante.dm( opRI.ee, operation.eu ) > opTmp.eb)
+                              if (machineCourante.finAuPlusTot( opRI.dateFixee, operation.codeOperation ) > opTmp.priorite)
                               {
                                  decaler = true;
 
-                                 avant = machineCourante.dg[ savReInsertIt + 2 ].dx;
-                                 apres = machineCourante.dg[ savReInsertIt + 1 ].dx;
+                                 avant = machineCourante.operations[ savReInsertIt + 2 ].numeroJob;
+                                 apres = machineCourante.operations[ savReInsertIt + 1 ].numeroJob;
                               }
                            }
                         } while (decaler);
@@ -1262,7 +1262,7 @@ namespace obvalio.vsordo3
 
                      if (!listeTaboue.estTabou( indOp, avant, apres ) && verifierMouvement( indOp, avant, apres ))
                      {
-                        gf.cn( indOp, avant, apres );
+                        gf.insererEntre( indOp, avant, apres );
                         if (gf.calculerResultat( false ) == 0)
                         {
                            val = evaluer( gf );
@@ -1275,23 +1275,23 @@ namespace obvalio.vsordo3
                               bestV = apres;
                            }
                         }
-                        gf.cn( indOp, precedente, suivante );
+                        gf.insererEntre( indOp, precedente, suivante );
                      }
 
                   }
 
                   // Recherche insertion de l'opération dans les autres machines
-                  for (indAlt = 0; indAlt < operation.ej.Length; indAlt++)
+                  for (indAlt = 0; indAlt < operation.machines.Length; indAlt++)
                   {
                      cla_machine autreMachine;
-                     autreMachine = operation.ej[ indAlt ];
+                     autreMachine = operation.machines[ indAlt ];
                      nbOpsAutre = autreMachine.getNbOperations();
 
                      // A move to another machine is only tried when both machines hold more than
                      // one operation.
                      if (autreMachine != machineCourante && nbOpsAutre > 1 && nbOpsMachine > 1)
                      {
-                        position = rechercherPosition( operation.fn, autreMachine );
+                        position = rechercherPosition( operation.marqueTemp, autreMachine );
 
                         // positionner opération avant y
                         if (position == 0)
@@ -1302,7 +1302,7 @@ namespace obvalio.vsordo3
                         }
                         else
                         {
-                           avant = autreMachine.dg[ position - 1 ].dx;
+                           avant = autreMachine.operations[ position - 1 ].numeroJob;
                         }
 
                         // Positionner opération après y
@@ -1312,12 +1312,12 @@ namespace obvalio.vsordo3
                         }
                         else
                         {
-                           apres = autreMachine.dg[ position ].dx;
+                           apres = autreMachine.operations[ position ].numeroJob;
                         }
 
                         if (!listeTaboue.estTabou( indOp, avant, apres ) && verifierMouvement( indOp, avant, apres ))
                         {
-                           gf.cn( indOp, avant, apres );
+                           gf.insererEntre( indOp, avant, apres );
 
                            if (gf.calculerResultat( false ) == 0)
                            {
@@ -1331,7 +1331,7 @@ namespace obvalio.vsordo3
                                  bestV = apres;
                               }
                            }
-                           gf.cn( indOp, precedente, suivante );
+                           gf.insererEntre( indOp, precedente, suivante );
                         }
                      }
                   }
@@ -1342,7 +1342,7 @@ namespace obvalio.vsordo3
 
          if (bestX != -1)
          {
-            gf.cn( bestX, bestU, bestV );
+            gf.insererEntre( bestX, bestU, bestV );
             // A negative result for the chosen move throws -9, even though its trial run had
             // returned 0.
             if (gf.calculerResultat( true ) < 0)
@@ -1397,7 +1397,7 @@ namespace obvalio.vsordo3
          gi = (double[])interf.ts_alphas[ p_indicePoids ].Clone();
          poidsDiv = new double[ gi.Length ];
 
-         // Bounds are reset before any evaluation so that the cg/ch ranges used by evaluer come
+         // Bounds are reset before any evaluation so that the bornesSup/bornesInf ranges used by evaluer come
          // from this run only.
          cla_fjssp.resetBornes();
 
@@ -1439,23 +1439,23 @@ namespace obvalio.vsordo3
             double vb;
             int i;
             double vd = 0;
-            for (i = 0; i < gf.cb.Length; i++)
+            for (i = 0; i < gf.operations.Length; i++)
             {
                // Integer division: an operation with fewer alternatives than there are machines
                // adds 0. For example, 10 operations with 4 alternatives on 4 machines give vd = 10
-               // and vb = ln(10 + e - 1) ≈ 2.46. With dc summing to 40 over 4 machines, the size
+               // and vb = ln(10 + e - 1) ≈ 2.46. With capacite summing to 40 over 4 machines, the size
                // is 50 + 2.46 × 10 ≈ 74.6, truncated to 74.
-               vd += gf.cb[ i ].ej.Length / gf.cc.Length;
+               vd += gf.operations[ i ].machines.Length / gf.machines.Length;
             }
             vb = System.Math.Log( vd + System.Math.E - 1 );
 
             vd = 0;
-            for (i = 0; i < gf.cc.Length; i++)
+            for (i = 0; i < gf.machines.Length; i++)
             {
-               vd += gf.cc[ i ].dc;
+               vd += gf.machines[ i ].capacite;
             }
 
-            vb = 50 + vb * vd / gf.cc.Length;
+            vb = 50 + vb * vd / gf.machines.Length;
             listeTaboue = new ListeTabou( ( int)vb );
          }
 
@@ -1511,10 +1511,10 @@ namespace obvalio.vsordo3
             // never reads a half-updated set.
             if (!interf.miseAjourGraphique)
             {
-               interf.ts_CmaxSolutionCourante = gf.cf[ 0 ];
-               interf.ts_LmaxSolutionCourante = gf.cf[ 1 ];
-               interf.ts_ETiSolutionCourante = gf.cf[ 2 ];
-               interf.ts_EUiSolutionCourante = gf.cf[ 3 ];
+               interf.ts_CmaxSolutionCourante = gf.valeursCriteres[ 0 ];
+               interf.ts_LmaxSolutionCourante = gf.valeursCriteres[ 1 ];
+               interf.ts_ETiSolutionCourante = gf.valeursCriteres[ 2 ];
+               interf.ts_EUiSolutionCourante = gf.valeursCriteres[ 3 ];
 
                // Les valeurs courantes sont mises à disposition de l'interface graphique
                interf.miseAjourGraphique = true;
@@ -1717,21 +1717,21 @@ namespace obvalio.vsordo3
          }
 
          /// <summary>
-         /// The key is built from each machine's cv followed by the dx of its operations in order.
+         /// The key is built from each machine's code followed by the numeroJob of its operations in order.
          /// Two solutions with the same sequences on every machine give the same key.
          /// </summary>
          private string calculerEmpreinte (cla_fjssp p_solution)
          {
             string chaine = "";
-            for (int i = 0; i < p_solution.cc.Length; i++)
+            for (int i = 0; i < p_solution.machines.Length; i++)
             {
                int j;
-               cla_machine machine = p_solution.cc[ i ];
-               chaine += machine.cv;
+               cla_machine machine = p_solution.machines[ i ];
+               chaine += machine.code;
 
-               for (j = 0; j < machine.dj; j++)
+               for (j = 0; j < machine.nbOperations; j++)
                {
-                  chaine += ( h.jc( 6494 ) + machine.dg[ j ].dx.ToString() );
+                  chaine += ( h.jc( 6494 ) + machine.operations[ j ].numeroJob.ToString() );
                }
 
             }
@@ -1757,16 +1757,16 @@ namespace obvalio.vsordo3
                int k;
                bool vbool = true;
 
-               for (indMachine = 0; vbool && indMachine < p_solution.cc.Length; indMachine++)
+               for (indMachine = 0; vbool && indMachine < p_solution.machines.Length; indMachine++)
                {
-                  cla_machine machine = p_solution.cc[ indMachine ];
-                  if (machine.dj != decoupages[ i ].nbOperations[ indMachine ])
+                  cla_machine machine = p_solution.machines[ indMachine ];
+                  if (machine.nbOperations != decoupages[ i ].nbOperations[ indMachine ])
                   {
                      vbool = false;
                   }
-                  for (k = 0; vbool && k < machine.dj; k++)
+                  for (k = 0; vbool && k < machine.nbOperations; k++)
                   {
-                     if (machine.dg[ k ].dx != decoupages[ i ].sequences[ indMachine ][ k ])
+                     if (machine.operations[ k ].numeroJob != decoupages[ i ].sequences[ indMachine ][ k ])
                      {
                         vbool = false;
                      }
@@ -1797,16 +1797,16 @@ namespace obvalio.vsordo3
             {
                // Each stored sequence is copied value by value, so later changes to the solution
                // do not change what is stored.
-               decoupages[ nbDecoupages ] = new Decoupage( p_solution.cc.Length, p_solution.cb.Length );
+               decoupages[ nbDecoupages ] = new Decoupage( p_solution.machines.Length, p_solution.operations.Length );
                indMachine = 0;
-               for (; indMachine < p_solution.cc.Length; indMachine++)
+               for (; indMachine < p_solution.machines.Length; indMachine++)
                {
-                  machine = p_solution.cc[ indMachine ];
-                  decoupages[ nbDecoupages ].nbOperations[ indMachine ] = machine.dj;
+                  machine = p_solution.machines[ indMachine ];
+                  decoupages[ nbDecoupages ].nbOperations[ indMachine ] = machine.nbOperations;
                   j = 0;
-                  for (; j < machine.dj; j++)
+                  for (; j < machine.nbOperations; j++)
                   {
-                     decoupages[ nbDecoupages ].sequences[ indMachine ][ j ] = machine.dg[ j ].dx;
+                     decoupages[ nbDecoupages ].sequences[ indMachine ][ j ] = machine.operations[ j ].numeroJob;
                   }
                }
                nbDecoupages++;
@@ -1821,16 +1821,16 @@ namespace obvalio.vsordo3
                   decoupages[ k ] = decoupages[ k - 1 ];
                   empreintes[ k ] = empreintes[ k - 1 ];
                }
-               decoupages[ 0 ] = new Decoupage( p_solution.cc.Length, p_solution.cb.Length );
+               decoupages[ 0 ] = new Decoupage( p_solution.machines.Length, p_solution.operations.Length );
                indMachine = 0;
-               for (; indMachine < p_solution.cc.Length; indMachine++)
+               for (; indMachine < p_solution.machines.Length; indMachine++)
                {
-                  machine = p_solution.cc[ indMachine ];
-                  decoupages[ 0 ].nbOperations[ indMachine ] = machine.dj;
+                  machine = p_solution.machines[ indMachine ];
+                  decoupages[ 0 ].nbOperations[ indMachine ] = machine.nbOperations;
                   j = 0;
-                  for (; j < machine.dj; j++)
+                  for (; j < machine.nbOperations; j++)
                   {
-                     decoupages[ 0 ].sequences[ indMachine ][ j ] = machine.dg[ j ].dx;
+                     decoupages[ 0 ].sequences[ indMachine ][ j ] = machine.operations[ j ].numeroJob;
                   }
                }
             }

@@ -21,14 +21,14 @@ namespace obvalio.vsordo3
         public cla_interface interf;
         private cla_pareto clpareto;
         private int int_numSolCourante;
-        private TabuSearch clts;
-        private GeneticAlgorithm clag;
+        private cla_ts clts;
+        private cla_ag clag;
         private int int_nbSousPb;
         private int int_nbSousPbSauvegarde;
-        private FlexibleJobShopProblem[] arrFjssp;
-        private FlexibleJobShopProblem clfjssp;
-        private FlexibleJobShopProblem[] listeFjsspSolutionInitiale;
-        private FlexibleJobShopProblem[] listeFjssp;
+        private cla_fjssp[] arrFjssp;
+        private cla_fjssp clfjssp;
+        private cla_fjssp[] listeFjsspSolutionInitiale;
+        private cla_fjssp[] listeFjssp;
         private bool[][] bool_confMachines;
         private double dbl_nbCombi;
         private bool bln_haseLaunched;
@@ -78,7 +78,7 @@ namespace obvalio.vsordo3
         public int ajouterMachine(string p_nom)
         {
             cla_machine clm = new cla_machine();
-            clm.nom = p_nom;
+            clm.code = p_nom;
 
             if (this.machines == null)
             {
@@ -91,7 +91,7 @@ namespace obvalio.vsordo3
                 for (int i = 0; i < this.machines.Length; i++)
                 {
                     // Duplicate names throw -5; the first machine needs no check.
-                    if (this.machines[i].nom == p_nom)
+                    if (this.machines[i].code == p_nom)
 						throw new cla_ordoException(-5);
                     tmp[i] = this.machines[i];
                 }
@@ -99,7 +99,7 @@ namespace obvalio.vsordo3
                 this.machines[this.machines.Length - 1] = clm;
             }
             // num always equals the machine's index in machines.
-            clm.num = this.machines.Length - 1;
+            clm.indice = this.machines.Length - 1;
             return this.machines.Length - 1;
         }
         public int ajouterJob()
@@ -122,53 +122,53 @@ namespace obvalio.vsordo3
                 this.jobs = tmp;
                 this.jobs[this.jobs.Length - 1] = clj;
             }
-            clj.num = this.jobs.Length - 1;
+            clj.numero = this.jobs.Length - 1;
             return this.jobs.Length - 1;
         }
 		public int ajouterOperation(long p_idOperation, int[] p_durees, string[] p_nomsMachines, string p_nomMachineDefaut, int p_dateDebut, bool p_testDateFin, int p_dateFin, bool p_testDeadline, int p_deadline, string[] p_nomsElement)
         {
             int int_i, int_j;
             cla_operation cllo = new cla_operation();
-            cllo.idOperation = p_idOperation;
-            cllo.Arr_durees = p_durees;
-            cllo.dureeCourante = -1;
-            cllo.dureeMoy = 0;
+            cllo.numeroGamme = (int)p_idOperation;
+            cllo.durees = p_durees;
+            cllo.codeOperation = -1;
+            cllo.poids = 0;
 
-            // Arr_dureePartielle holds, for each eligible machine, its index in machines.
+            // indicesMachines holds, for each eligible machine, its index in machines.
             // p_nomsMachines must list at least as many names as p_durees, in the same order.
-            cllo.Arr_dureePartielle = new int[p_durees.Length];
-            cllo.listeMachinesEligibles = new cla_machine[p_durees.Length];
-            cllo.Arr_nomsMachines_eligibles = (string[])p_nomsMachines.Clone();
+            cllo.indicesMachines = new int[p_durees.Length];
+            cllo.machines = new cla_machine[p_durees.Length];
+            cllo.codesMachines = (string[])p_nomsMachines.Clone();
             for (int_i = 0; int_i < p_durees.Length; int_i++)
             {
-                for (int_j = 0; int_j < this.machines.Length && this.machines[int_j].nom != p_nomsMachines[int_i]; int_j++) ;
+                for (int_j = 0; int_j < this.machines.Length && this.machines[int_j].code != p_nomsMachines[int_i]; int_j++) ;
                 if (int_j == this.machines.Length)
 					throw new cla_ordoException(-1);
-                cllo.Arr_dureePartielle[int_i] = int_j;
-                cllo.listeMachinesEligibles[int_i] = this.machines[int_j];
-                // nbOperations counts every operation that may run on the machine, not only those
+                cllo.indicesMachines[int_i] = int_j;
+                cllo.machines[int_i] = this.machines[int_j];
+                // capacite counts every operation that may run on the machine, not only those
                 // assigned to it.
-                this.machines[int_j].nbOperations++;
-                cllo.dureeMoy += p_durees[int_i];
-                cllo.dureeCourante = divers.max(cllo.dureeCourante, p_durees[int_i]);
+                this.machines[int_j].capacite++;
+                cllo.poids += p_durees[int_i];
+                cllo.codeOperation = System.Math.Max(cllo.codeOperation, p_durees[int_i]);
             }
             // The default machine must be one of the eligible names, otherwise -1 is thrown. It is
             // also the initial assignment.
-            for (int_j = 0; int_j < cllo.Arr_nomsMachines_eligibles.Length && cllo.Arr_nomsMachines_eligibles[int_j] != p_nomMachineDefaut; int_j++) ;
-            if (int_j == cllo.Arr_nomsMachines_eligibles.Length)
+            for (int_j = 0; int_j < cllo.codesMachines.Length && cllo.codesMachines[int_j] != p_nomMachineDefaut; int_j++) ;
+            if (int_j == cllo.codesMachines.Length)
 				throw new cla_ordoException(-1);
-            cllo.indice_machineDefaut = int_j;
-            cllo.indice_machineAffectee = int_j;
-            cllo.machineAffectee = cllo.listeMachinesEligibles[int_j];
-            cllo.dureeCourante = p_durees[int_j];
-            // Integer average, truncated: durations 10 and 15 give 12.
-            cllo.dureeMoy /= p_durees.Length;
-            cllo.dateDebutVerif = p_dateDebut;
-            cllo.testDateFin = p_testDateFin;
-            cllo.dateFinDemandee = p_dateFin;
-            cllo.testDeadline = p_testDeadline;
-            cllo.deadline = p_deadline;
-            cllo.Arr_nomsElements = p_nomsElement;
+            cllo.groupe = int_j;
+            cllo.indiceMachineAffectee = int_j;
+            cllo.machineAffectee = cllo.machines[int_j];
+            cllo.codeOperation = p_durees[int_j];
+            // Average duration: durations 10 and 15 give 12.5.
+            cllo.poids /= p_durees.Length;
+            cllo.priorite = p_dateDebut;
+            cllo.fixee = p_testDateFin;
+            cllo.duree = p_dateFin;
+            cllo.bloquee = p_testDeadline;
+            cllo.dateFixee = p_deadline;
+            cllo.composants = p_nomsElement;
             // p_nomsElement needs an entry for every defined level. An empty string means no
             // element at that level and stores -1; an unknown name throws -6.
             for (int_i = 0; int_i < 20; int_i++)
@@ -178,11 +178,11 @@ namespace obvalio.vsordo3
                     for (int_j = 0; int_j < this.elementLevels[int_i].Length && this.elementLevels[int_i][int_j] != p_nomsElement[int_i]; int_j++) ;
                     if (int_j == this.elementLevels[int_i].Length)
 						throw new cla_ordoException(-6);
-                    cllo.Arr_indicesElements[int_i] = int_j;
+                    cllo.valeursComposants[int_i] = int_j;
                 }
                 else
                 {
-                    cllo.Arr_indicesElements[int_i] = -1;
+                    cllo.valeursComposants[int_i] = -1;
                 }
             }
 
@@ -201,10 +201,10 @@ namespace obvalio.vsordo3
                 this.operations = tmp;
                 this.operations[this.operations.Length - 1] = cllo;
             }
-            // This index, not idOperation, is what ajouterLien expects.
-            cllo.idInterneOperation = this.operations.Length - 1;
+            // This index, not numeroGamme, is what ajouterLien expects.
+            cllo.numero = this.operations.Length - 1;
 
-            this.listeOperations.Add(p_idOperation);
+            this.listeOperations.Add((int)p_idOperation);
             // Links all eligible machines of this operation so they end up in one sub-problem.
             this.config(cllo);
 
@@ -216,39 +216,39 @@ namespace obvalio.vsordo3
         {
             int int_i;
             // Uses the first operation with that id, or throws -2 if none has it.
-            for (int_i = 0; int_i < this.operations.Length && this.operations[int_i].idOperation != p_idOperation; int_i++) ;
+            for (int_i = 0; int_i < this.operations.Length && this.operations[int_i].numeroGamme != p_idOperation; int_i++) ;
             if (int_i == this.operations.Length)
 				throw new cla_ordoException(-2);
             cla_operation cllo_op = this.operations[int_i];
 
             // Eligibility is not checked here; transfererConfiguration throws -1 later if the
             // machine is not eligible for the operation.
-            for (int_i = 0; int_i < this.machines.Length && this.machines[int_i].nom != p_nomMachine; int_i++) ;
+            for (int_i = 0; int_i < this.machines.Length && this.machines[int_i].code != p_nomMachine; int_i++) ;
             if (int_i == this.machines.Length)
 				throw new cla_ordoException(-1);
             cla_machine cllo_m = this.machines[int_i];
 
-            cllo_op.sti = p_ti;
+            cllo_op.debutPlusTot = p_ti;
 
-            if (cllo_m.Arr_listeOperations == null)
+            if (cllo_m.sequenceInitiale == null)
             {
-                cllo_m.Arr_listeOperations = new cla_operation[1];
-                cllo_m.Arr_listeOperations[0] = cllo_op;
+                cllo_m.sequenceInitiale = new cla_operation[1];
+                cllo_m.sequenceInitiale[0] = cllo_op;
             }
             else
             {
-                cla_operation[] tmp = new cla_operation[cllo_m.Arr_listeOperations.Length + 1];
-                // The list stays sorted by sti, and a new operation goes before existing ones with
-                // an equal sti. For example, inserting 5 into 0, 5, 9 gives 0, new, 5, 9.
-                for (int_i = 0; int_i < cllo_m.Arr_listeOperations.Length && cllo_m.Arr_listeOperations[int_i].sti < p_ti; int_i++)
-                    tmp[int_i] = cllo_m.Arr_listeOperations[int_i];
+                cla_operation[] tmp = new cla_operation[cllo_m.sequenceInitiale.Length + 1];
+                // The list stays sorted by debutPlusTot, and a new operation goes before existing ones with
+                // an equal debutPlusTot. For example, inserting 5 into 0, 5, 9 gives 0, new, 5, 9.
+                for (int_i = 0; int_i < cllo_m.sequenceInitiale.Length && cllo_m.sequenceInitiale[int_i].debutPlusTot < p_ti; int_i++)
+                    tmp[int_i] = cllo_m.sequenceInitiale[int_i];
 
                 tmp[int_i] = cllo_op;
                 int_i++;
                 for (; int_i < tmp.Length; int_i++)
-                    tmp[int_i] = cllo_m.Arr_listeOperations[int_i - 1];
+                    tmp[int_i] = cllo_m.sequenceInitiale[int_i - 1];
 
-                cllo_m.Arr_listeOperations = tmp;
+                cllo_m.sequenceInitiale = tmp;
             }
             return 0;
         }
@@ -263,8 +263,8 @@ namespace obvalio.vsordo3
 
             // p_duree is the gap from the end of the first operation to the start of the second
             // and may be negative. It is stored on both sides.
-            cllo_depart.ajouterOperationSuccesseur(p_indiceOperationArrive, cllo_arrive, p_duree);
-            cllo_arrive.ajouterOperationPredecesseur(p_indiceOperationDepart, cllo_depart, p_duree);
+            cllo_depart.ajouterSuccesseur(p_indiceOperationArrive, cllo_arrive, p_duree);
+            cllo_arrive.ajouterPredecesseur(p_indiceOperationDepart, cllo_depart, p_duree);
 
             // The machines of both operations become connected, which keeps linked operations in
             // one sub-problem.
@@ -275,14 +275,14 @@ namespace obvalio.vsordo3
         public int ajouterFenetre(string p_nomMachine, int p_debut, int p_fin)
         {
             int int_i;
-            for (int_i = 0; int_i < this.machines.Length && this.machines[int_i].nom != p_nomMachine; int_i++) ;
+            for (int_i = 0; int_i < this.machines.Length && this.machines[int_i].code != p_nomMachine; int_i++) ;
             if (int_i == this.machines.Length)
 				throw new cla_ordoException(-1);
 
             cla_fenetre tmp = new cla_fenetre();
-            tmp.debut = p_debut;
-            tmp.fin = p_fin;
-            tmp.delta = p_fin - p_debut;
+            tmp.nbMachi = p_debut;
+            tmp.plancher = p_fin;
+            tmp.date_en_cours = p_fin - p_debut;
 
             this.machines[int_i].ajouterFenetre(tmp);
 
@@ -321,32 +321,32 @@ namespace obvalio.vsordo3
                 }
             }
 
-            for (tmp = 0; tmp < this.machines.Length && this.machines[tmp].nom != p_nomMachine; tmp++) ;
+            for (tmp = 0; tmp < this.machines.Length && this.machines[tmp].code != p_nomMachine; tmp++) ;
             if (tmp == this.machines.Length)
 				throw new cla_ordoException(-1);
             cla_machine clm = this.machines[tmp];
 
             // Per machine, a name may appear once per level, otherwise -4 is thrown. The returned
             // value is its index there, which the setup matrices use.
-            if (clm.arr_ensElements[p_niveau] == null)
+            if (clm.msd[p_niveau] == null)
             {
-                clm.arr_ensElements[p_niveau] = new string[1];
-                clm.arr_ensElements[p_niveau][0] = p_nomElement;
+                clm.msd[p_niveau] = new string[1];
+                clm.msd[p_niveau][0] = p_nomElement;
             }
             else
             {
-                tmpStr = new string[clm.arr_ensElements[p_niveau].Length + 1];
-                for (tmp = 0; tmp < clm.arr_ensElements[p_niveau].Length; tmp++)
+                tmpStr = new string[clm.msd[p_niveau].Length + 1];
+                for (tmp = 0; tmp < clm.msd[p_niveau].Length; tmp++)
                 {
-                    if (clm.arr_ensElements[p_niveau][tmp] == p_nomElement)
+                    if (clm.msd[p_niveau][tmp] == p_nomElement)
 						throw new cla_ordoException(-4);
-                    tmpStr[tmp] = clm.arr_ensElements[p_niveau][tmp];
+                    tmpStr[tmp] = clm.msd[p_niveau][tmp];
                 }
-                clm.arr_ensElements[p_niveau] = tmpStr;
-                clm.arr_ensElements[p_niveau][clm.arr_ensElements[p_niveau].Length - 1] = p_nomElement;
+                clm.msd[p_niveau] = tmpStr;
+                clm.msd[p_niveau][clm.msd[p_niveau].Length - 1] = p_nomElement;
             }
 
-            return clm.arr_ensElements[p_niveau].Length - 1;
+            return clm.msd[p_niveau].Length - 1;
         }
         public int ajouterSetup(string p_nomMachine, int p_niveau, string p_nomElement1, string p_nomElement2, int p_duree)
         {
@@ -354,7 +354,7 @@ namespace obvalio.vsordo3
 				throw new cla_ordoException(-3);
 
             int tmp;
-            for (tmp = 0; tmp < this.machines.Length && this.machines[tmp].nom != p_nomMachine; tmp++) ;
+            for (tmp = 0; tmp < this.machines.Length && this.machines[tmp].code != p_nomMachine; tmp++) ;
             if (tmp == this.machines.Length)
 				throw new cla_ordoException(-1);
 
@@ -362,30 +362,30 @@ namespace obvalio.vsordo3
 
             // The matrix is sized once from the machine's element count at this level, so all
             // ajouterElement calls for that machine and level must come first.
-            if (clm.arr_setups[p_niveau] == null)
+            if (clm.coutsReglage[p_niveau] == null)
             {
                 int long_ = 0;
-                long_ = clm.arr_ensElements[p_niveau].Length;
+                long_ = clm.msd[p_niveau].Length;
 
-                clm.arr_setups[p_niveau] = new int[long_][];
+                clm.coutsReglage[p_niveau] = new int[long_][];
                 for (tmp = 0; tmp < long_; tmp++)
                 {
-                    clm.arr_setups[p_niveau][tmp] = new int[long_];
+                    clm.coutsReglage[p_niveau][tmp] = new int[long_];
                 }
             }
 
             int long_1 = -1, long_2 = -1;
-            for (tmp = 0; tmp < clm.arr_ensElements[p_niveau].Length && (long_1 == -1 || long_2 == -1); tmp++)
+            for (tmp = 0; tmp < clm.msd[p_niveau].Length && (long_1 == -1 || long_2 == -1); tmp++)
             {
-                if (clm.arr_ensElements[p_niveau][tmp] == p_nomElement1) long_1 = tmp;
-                if (clm.arr_ensElements[p_niveau][tmp] == p_nomElement2) long_2 = tmp;
+                if (clm.msd[p_niveau][tmp] == p_nomElement1) long_1 = tmp;
+                if (clm.msd[p_niveau][tmp] == p_nomElement2) long_2 = tmp;
             }
             if (long_1 == -1 || long_2 == -1)
 				throw new cla_ordoException(-6);
 
             // Indexed [from][to], so a setup applies in one direction only. Both names must be on
             // the machine at this level, otherwise -6 is thrown.
-            clm.arr_setups[p_niveau][long_1][long_2] = p_duree;
+            clm.coutsReglage[p_niveau][long_1][long_2] = p_duree;
 
             return 0;
         }
@@ -395,12 +395,12 @@ namespace obvalio.vsordo3
 				throw new cla_ordoException(-3);
 
             int tmp;
-            for (tmp = 0; tmp < this.machines.Length && this.machines[tmp].nom != p_nomMachine; tmp++) ;
+            for (tmp = 0; tmp < this.machines.Length && this.machines[tmp].code != p_nomMachine; tmp++) ;
             if (tmp == this.machines.Length)
 				throw new cla_ordoException(-1);
 
             cla_machine clm = this.machines[tmp];
-            clm.arr_setupFixe[p_niveau] = p_duree;
+            clm.coutsChangement[p_niveau] = p_duree;
 
             return 0;
         }
@@ -421,22 +421,22 @@ namespace obvalio.vsordo3
                 // puis on explore les operations du job recursivement pour les ajouter au job
                 // on regarde si il y a des successeurs au job
                 int numSuccs = 0;
-                if (cllo_arrive.listeOperationSuccesseurs != null)
+                if (cllo_arrive.successeurs != null)
                 {
-                    for (numSuccs = 0; numSuccs < cllo_arrive.listeOperationSuccesseurs.Length; numSuccs++)
+                    for (numSuccs = 0; numSuccs < cllo_arrive.successeurs.Length; numSuccs++)
                     {
                         // on passe dans les successeurs
-                        config(cllo_arrive.listeOperationSuccesseurs[numSuccs], clj);
+                        config(cllo_arrive.successeurs[numSuccs], clj);
                     }
                 }
                 // on regarde si il y a des predecesseurs au job
                 int numPrecs = 0;
-                if (cllo_arrive.Arr_objPrecedentes != null)
+                if (cllo_arrive.predecesseurs != null)
                 {
-                    for (numPrecs = 0; numPrecs < cllo_arrive.Arr_objPrecedentes.Length; numPrecs++)
+                    for (numPrecs = 0; numPrecs < cllo_arrive.predecesseurs.Length; numPrecs++)
                     {
                         // on passe dans les predecesseurs
-                        config(cllo_arrive.Arr_objPrecedentes[numPrecs], clj);
+                        config(cllo_arrive.predecesseurs[numPrecs], clj);
                     }
                 }
             } // sinon on explore pas
@@ -460,12 +460,12 @@ namespace obvalio.vsordo3
                 }
             }
 
-            for (int int_m1 = 0; int_m1 < cllo_depart.Arr_dureePartielle.Length; int_m1++)
+            for (int int_m1 = 0; int_m1 < cllo_depart.indicesMachines.Length; int_m1++)
             {
-                int int_i = cllo_depart.Arr_dureePartielle[int_m1];
-                for (int int_m2 = 0; int_m2 < cllo_arrive.Arr_dureePartielle.Length; int_m2++)
+                int int_i = cllo_depart.indicesMachines[int_m1];
+                for (int int_m2 = 0; int_m2 < cllo_arrive.indicesMachines.Length; int_m2++)
                 {
-                    int int_j = cllo_arrive.Arr_dureePartielle[int_m2];
+                    int int_j = cllo_arrive.indicesMachines[int_m2];
                     this.bool_confMachines[int_i][int_j] = true;
                     this.bool_confMachines[int_j][int_i] = true;
                 }
@@ -486,12 +486,12 @@ namespace obvalio.vsordo3
                 }
             }
 
-            for (int int_m1 = 0; int_m1 < cllo_arrive.Arr_dureePartielle.Length; int_m1++)
+            for (int int_m1 = 0; int_m1 < cllo_arrive.indicesMachines.Length; int_m1++)
             {
-                int int_i = cllo_arrive.Arr_dureePartielle[int_m1];
-                for (int int_m2 = 0; int_m2 < cllo_arrive.Arr_dureePartielle.Length; int_m2++)
+                int int_i = cllo_arrive.indicesMachines[int_m1];
+                for (int int_m2 = 0; int_m2 < cllo_arrive.indicesMachines.Length; int_m2++)
                 {
-                    int int_j = cllo_arrive.Arr_dureePartielle[int_m2];
+                    int int_j = cllo_arrive.indicesMachines[int_m2];
                     this.bool_confMachines[int_i][int_j] = true;
                     this.bool_confMachines[int_j][int_i] = true;
                 }
@@ -525,7 +525,7 @@ namespace obvalio.vsordo3
         {
             this.int_nbSousPb = 0;
 
-            this.clfjssp = new FlexibleJobShopProblem(4, this.interf);
+            this.clfjssp = new cla_fjssp(4, this.interf);
             cla_operation cllo;
             cla_machine clm;
             int int_m, int_i, int_j, int_o;
@@ -543,49 +543,49 @@ namespace obvalio.vsordo3
                 int_m_tmp++;
 
             }
-            this.clfjssp.Arr_listeMachines = new cla_machine[int_m_tmp];
+            this.clfjssp.machines = new cla_machine[int_m_tmp];
             for (int_j = 0; int_j < int_m_tmp; int_j++)
-                this.clfjssp.Arr_listeMachines[int_j] = arrCLM_tmpMachine[int_j];
+                this.clfjssp.machines[int_j] = arrCLM_tmpMachine[int_j];
 
             // Dupliquage des operations et ajout
-            this.clfjssp.Arr_listeOperations = new cla_operation[this.operations.Length];
+            this.clfjssp.operations = new cla_operation[this.operations.Length];
             for (int_j = 0; int_j < this.operations.Length; int_j++)
             {
-                this.clfjssp.Arr_listeOperations[int_j] = this.operations[int_j].clone(this.clfjssp);
-                cllo = this.clfjssp.Arr_listeOperations[int_j];
-                cllo.idInterneOperation = int_j;
+                this.clfjssp.operations[int_j] = this.operations[int_j].clone(this.clfjssp);
+                cllo = this.clfjssp.operations[int_j];
+                cllo.numeroJob = int_j;
                 // These arrays are cloned so this whole-shop copy keeps global indices when the
                 // original operations are rewritten below with sub-problem indices.
-                cllo.Arr_dureePartielle = (int[])cllo.Arr_dureePartielle.Clone();
-                if (cllo.Arr_opPreds != null) cllo.Arr_opPreds = (int[])cllo.Arr_opPreds.Clone();
-                if (cllo.listeOpSuccesseur != null) cllo.listeOpSuccesseur = (int[])cllo.listeOpSuccesseur.Clone();
+                cllo.indicesMachines = (int[])cllo.indicesMachines.Clone();
+                if (cllo.sdPredecesseurs != null) cllo.sdPredecesseurs = (int[])cllo.sdPredecesseurs.Clone();
+                if (cllo.sdSuccesseurs != null) cllo.sdSuccesseurs = (int[])cllo.sdSuccesseurs.Clone();
             }
             // Transformation des identifiants des operations successeures et preds
             for (int_j = 0; int_j < this.operations.Length; int_j++)
             {
-                cllo = this.clfjssp.Arr_listeOperations[int_j];
+                cllo = this.clfjssp.operations[int_j];
                 for (int_o = 0; int_o < cllo.getNbPredecesseur(); int_o++)
                 {
                     // Links are rebuilt from the stored indices so this copy points at copied
                     // operations.
-                    cllo.Arr_objPrecedentes[int_o] = this.clfjssp.Arr_listeOperations[cllo.Arr_opPreds[int_o]];
+                    cllo.predecesseurs[int_o] = this.clfjssp.operations[cllo.sdPredecesseurs[int_o]];
                 }
                 for (int_o = 0; int_o < cllo.getNbSuccesseur(); int_o++)
                 {
-                    cllo.listeOperationSuccesseurs[int_o] = this.clfjssp.Arr_listeOperations[cllo.listeOpSuccesseur[int_o]];
+                    cllo.successeurs[int_o] = this.clfjssp.operations[cllo.sdSuccesseurs[int_o]];
                 }
             }
             // Ajout des jobs
-            this.clfjssp.Arr_listeJobs = new cla_job[this.jobs.Length];
+            this.clfjssp.jobs = new cla_job[this.jobs.Length];
             for (int_j = 0; int_j < this.jobs.Length; int_j++)
             {
-                this.clfjssp.Arr_listeJobs[int_j] = this.jobs[int_j].clone();
-                cla_job locClj = this.clfjssp.Arr_listeJobs[int_j];
+                this.clfjssp.jobs[int_j] = this.jobs[int_j].clone();
+                cla_job locClj = this.clfjssp.jobs[int_j];
 
-                for (int_o = 0; int_o < locClj.int_listeIDoperations.Length; int_o++)
+                for (int_o = 0; int_o < locClj.idsOperations.Length; int_o++)
                 {
-                    locClj.Arr_operations[int_o] = this.clfjssp.Arr_listeOperations[locClj.int_listeIDoperations[int_o]];
-                    locClj.Arr_operations[int_o].job = locClj;
+                    locClj.operations[int_o] = this.clfjssp.operations[locClj.idsOperations[int_o]];
+                    locClj.operations[int_o].job = locClj;
                 }
             }
 
@@ -599,18 +599,18 @@ namespace obvalio.vsordo3
                 // After the closure, row int_j marks every machine in its component, so labeling
                 // from the first unlabeled machine covers the whole component in one pass. A value
                 // of -1 means the machine is not labeled yet.
-                if (clm.num_sousPbFjssp == -1)
+                if (clm.position == -1)
                 {
-                    clm.num_sousPbFjssp = this.int_nbSousPb;
+                    clm.position = this.int_nbSousPb;
                     // Toutes les machines ayant des operations en commmun auront le meme numero de sous workshop
                     for (int_o = int_j + 1; int_o < this.machines.Length; int_o++)
                         if (this.bool_confMachines[int_j][int_o])
-                            this.machines[int_o].num_sousPbFjssp = this.int_nbSousPb;
+                            this.machines[int_o].position = this.int_nbSousPb;
                     this.int_nbSousPb++;
                 }
             }
-            this.listeFjssp = new FlexibleJobShopProblem[this.int_nbSousPb];
-            this.listeFjsspSolutionInitiale = new FlexibleJobShopProblem[this.int_nbSousPb];
+            this.listeFjssp = new cla_fjssp[this.int_nbSousPb];
+            this.listeFjsspSolutionInitiale = new cla_fjssp[this.int_nbSousPb];
             bool_sousPbSolutionTrouvee = new bool[this.int_nbSousPb];
             arr_opEnsSousPb = new ArrayList[this.int_nbSousPb];
             ens_machSousPb = new ArrayList[this.int_nbSousPb];
@@ -629,7 +629,7 @@ namespace obvalio.vsordo3
                 cllo = this.operations[int_j];
                 // The first eligible machine is enough, because config(cllo) linked all eligible
                 // machines of an operation and they share one component.
-                int_c = cllo.listeMachinesEligibles[0].num_sousPbFjssp;
+                int_c = cllo.machines[0].position;
                 bool_sousPbSolutionTrouvee[int_c] = true;
                 arr_opEnsSousPb[int_c].Add(cllo);
                 if (!ens_jobSousPb[int_c].Contains(cllo.job))
@@ -638,65 +638,65 @@ namespace obvalio.vsordo3
             for (int_j = 0; int_j < this.machines.Length; int_j++)
             {
                 clm = this.machines[int_j];
-                int_c = clm.num_sousPbFjssp;
+                int_c = clm.position;
                 ens_machSousPb[int_c].Add(clm);
             }
-            // Constitution des objets FlexibleJobShopProblem
+            // Constitution des objets cla_fjssp
             for (int_j = 0; int_j < this.int_nbSousPb; int_j++)
             {
-                this.listeFjssp[int_j] = new FlexibleJobShopProblem(4, this.interf);
-                this.listeFjssp[int_j].Arr_listeMachines = new cla_machine[ens_machSousPb[int_j].Count];
+                this.listeFjssp[int_j] = new cla_fjssp(4, this.interf);
+                this.listeFjssp[int_j].machines = new cla_machine[ens_machSousPb[int_j].Count];
                 for (int_o = 0; int_o < ens_machSousPb[int_j].Count; int_o++)
                 {
-                    this.listeFjssp[int_j].Arr_listeMachines[int_o] = (cla_machine)ens_machSousPb[int_j][int_o];
+                    this.listeFjssp[int_j].machines[int_o] = (cla_machine)ens_machSousPb[int_j][int_o];
                 }
-                this.listeFjssp[int_j].Arr_listeOperations = new cla_operation[arr_opEnsSousPb[int_j].Count];
+                this.listeFjssp[int_j].operations = new cla_operation[arr_opEnsSousPb[int_j].Count];
                 for (int_o = 0; int_o < arr_opEnsSousPb[int_j].Count; int_o++)
                 {
-                    this.listeFjssp[int_j].Arr_listeOperations[int_o] = (cla_operation)arr_opEnsSousPb[int_j][int_o];
-                    cllo = this.listeFjssp[int_j].Arr_listeOperations[int_o];
+                    this.listeFjssp[int_j].operations[int_o] = (cla_operation)arr_opEnsSousPb[int_j][int_o];
+                    cllo = this.listeFjssp[int_j].operations[int_o];
                     // The original operations and machines are now shared with the sub-problem.
-                    // Their idInterneOperation and Arr_dureePartielle index the sub-problem's
+                    // Their numeroJob and indicesMachines index the sub-problem's
                     // lists from here on, not operations and machines.
-                    cllo.idInterneOperation = int_o;
-                    for (int_i = 0; int_i < cllo.Arr_durees.Length; int_i++)
+                    cllo.numeroJob = int_o;
+                    for (int_i = 0; int_i < cllo.durees.Length; int_i++)
                     {
-                        for (int_m = 0; int_m < this.listeFjssp[int_j].Arr_listeMachines.Length; int_m++)
+                        for (int_m = 0; int_m < this.listeFjssp[int_j].machines.Length; int_m++)
                         {
-                            if (this.listeFjssp[int_j].Arr_listeMachines[int_m].nom == cllo.Arr_nomsMachines_eligibles[int_i])
+                            if (this.listeFjssp[int_j].machines[int_m].code == cllo.codesMachines[int_i])
                                 break;
                         }
-                        if (int_m == this.listeFjssp[int_j].Arr_listeMachines.Length)
+                        if (int_m == this.listeFjssp[int_j].machines.Length)
 							throw new cla_ordoException(-1);
-                        cllo.Arr_dureePartielle[int_i] = int_m;
-                        cllo.listeMachinesEligibles[int_i] = this.listeFjssp[int_j].Arr_listeMachines[int_m];
+                        cllo.indicesMachines[int_i] = int_m;
+                        cllo.machines[int_i] = this.listeFjssp[int_j].machines[int_m];
                     }
                 }
                 // Predecessors and successors always fall in the same sub-problem, since
                 // ajouterLien connected their machines, so their local indices exist.
                 for (int_o = 0; int_o < arr_opEnsSousPb[int_j].Count; int_o++)
                 {
-                    cllo = this.listeFjssp[int_j].Arr_listeOperations[int_o];
+                    cllo = this.listeFjssp[int_j].operations[int_o];
                     for (int_i = 0; int_i < cllo.getNbPredecesseur(); int_i++)
                     {
-                        cllo.Arr_opPreds[int_i] = cllo.Arr_objPrecedentes[int_i].idInterneOperation;
+                        cllo.sdPredecesseurs[int_i] = cllo.predecesseurs[int_i].numeroJob;
                     }
                     for (int_i = 0; int_i < cllo.getNbSuccesseur(); int_i++)
                     {
-                        cllo.listeOpSuccesseur[int_i] = cllo.listeOperationSuccesseurs[int_i].idInterneOperation;
+                        cllo.sdSuccesseurs[int_i] = cllo.successeurs[int_i].numeroJob;
                     }
                 }
-                this.listeFjssp[int_j].Arr_listeJobs = new cla_job[ens_jobSousPb[int_j].Count];
+                this.listeFjssp[int_j].jobs = new cla_job[ens_jobSousPb[int_j].Count];
                 for (int_o = 0; int_o < ens_jobSousPb[int_j].Count; int_o++)
                 {
-                    this.listeFjssp[int_j].Arr_listeJobs[int_o] = (cla_job)ens_jobSousPb[int_j][int_o];
+                    this.listeFjssp[int_j].jobs[int_o] = (cla_job)ens_jobSousPb[int_j][int_o];
                 }
             }
             for (int_j = 0; int_j < this.int_nbSousPb; int_j++)
             {
                 // Components with machines but no operation are dropped. The list shifts left and
                 // int_j steps back so the shifted entry is checked too.
-                if (this.listeFjssp[int_j].Arr_listeOperations.Length == 0)
+                if (this.listeFjssp[int_j].operations.Length == 0)
                 {
                     for (int_o = int_j; int_o < this.int_nbSousPb - 1; int_o++)
                     {
@@ -724,18 +724,18 @@ namespace obvalio.vsordo3
             for (int int_j = 0; int_j < this.machines.Length; int_j++)
             {
                 cla_machine clm = this.machines[int_j];
-                int_maxOperations = Math.Max(int_maxOperations, clm.nbOperations);
-                for (int int_l = 0; int_l < clm.arr_ensElements.Length && clm.arr_ensElements[int_l] != null; int_l++)
+                int_maxOperations = Math.Max(int_maxOperations, clm.capacite);
+                for (int int_l = 0; int_l < clm.msd.Length && clm.msd[int_l] != null; int_l++)
                 {
                     // Missing matrices are filled with zeros, so a pair with no ajouterSetup costs
                     // no setup time.
-                    if (clm.arr_setups[int_l] == null)
+                    if (clm.coutsReglage[int_l] == null)
                     {
-                        int l = clm.arr_ensElements[int_l].Length;
-                        clm.arr_setups[int_l] = new int[l][];
+                        int l = clm.msd[int_l].Length;
+                        clm.coutsReglage[int_l] = new int[l][];
                         for (int int_k = 0; int_k < l; int_k++)
                         {
-                            clm.arr_setups[int_l][int_k] = new int[l];
+                            clm.coutsReglage[int_l][int_k] = new int[l];
                         }
                     }
                 }
@@ -747,7 +747,7 @@ namespace obvalio.vsordo3
                 cla_operation cllo_op = this.operations[int_j];
                 // Each operation with no job and no predecessor starts a job, and config then
                 // pulls in everything linked to it in either direction.
-                if (cllo_op.job == null && cllo_op.Arr_objPrecedentes == null)
+                if (cllo_op.job == null && cllo_op.predecesseurs == null)
                 {
                     int tmp = this.ajouterJob();
                     cla_job clj = this.jobs[tmp];
@@ -766,11 +766,11 @@ namespace obvalio.vsordo3
             {
                 cla_machine clm = this.machines[int_j];
                 // Sized to the number of eligible operations, the most this machine can ever hold.
-                clm.Arr_cllosChronoTemp = new cla_operation[clm.nbOperations];
+                clm.operations = new cla_operation[clm.capacite];
             }
 
             // On applique les sequences machines aux sous workshops et on en memorise une copie
-            this.arrFjssp = new FlexibleJobShopProblem[this.int_nbSousPb];
+            this.arrFjssp = new cla_fjssp[this.int_nbSousPb];
             for (int int_j = 0; int_j < this.int_nbSousPb; int_j++)
             {
                 // Sequences from ajouterSequence are applied first. The copy in arrFjssp keeps
@@ -792,7 +792,7 @@ namespace obvalio.vsordo3
         }
         public void initialiserNouveauLancement()
         {
-            // Must run before lancerTS or lancerAG: it creates clpareto and restores the count
+            // Must run before gy or lancerAG: it creates clpareto and restores the count
             // that lancerAG sets to 1.
             this.int_nbSousPb = this.int_nbSousPbSauvegarde;
             this.clpareto = new cla_pareto(this.int_nbSousPb);
@@ -804,46 +804,46 @@ namespace obvalio.vsordo3
         /// <summary>
         /// Affecte les operations du sous workshop aux machines selon les sequences chargees
         /// </summary>
-        private void transfererConfiguration(FlexibleJobShopProblem p_fjssp)
+        private void transfererConfiguration(cla_fjssp p_fjssp)
         {
-            for (int int_j = 0; int_j < p_fjssp.Arr_listeMachines.Length; int_j++)
+            for (int int_j = 0; int_j < p_fjssp.machines.Length; int_j++)
             {
                 int int_i, int_l;
-                cla_machine clm = p_fjssp.Arr_listeMachines[int_j];
-                clm.nbOpTraitees = 0;
+                cla_machine clm = p_fjssp.machines[int_j];
+                clm.nbOperations = 0;
 
                 cla_operation cllo, ord2op = null;
                 int int_ord2op = -1;
-                if (clm.Arr_listeOperations != null)
-                    for (int_i = 0; int_i < clm.Arr_listeOperations.Length; int_i++)
+                if (clm.sequenceInitiale != null)
+                    for (int_i = 0; int_i < clm.sequenceInitiale.Length; int_i++)
                     {
-                        // idInterneOperation is the sub-problem index at this point, so the lookup
+                        // numeroJob is the sub-problem index at this point, so the lookup
                         // stays within p_fjssp.
-                        int int_kOp = clm.Arr_listeOperations[int_i].idInterneOperation;
-                        cllo = p_fjssp.Arr_listeOperations[int_kOp];
-                        cllo.tmp_dateMin = clm.donneTempsMin(cllo);
+                        int int_kOp = clm.sequenceInitiale[int_i].numeroJob;
+                        cllo = p_fjssp.operations[int_kOp];
+                        cllo.marque = clm.ajouterOperation(cllo);
                         // Each operation is chained to the previous and next ones on the machine,
                         // and ComputeSchedule treats these as extra precedence. The first
                         // operation gets -1 and null for the previous one, the last for the next.
-                        cllo.idOperationRecouvrante = int_ord2op;
-                        cllo.operationRecouvrante = ord2op;
-                        for (int_l = 0; int_l < cllo.listeMachinesEligibles.Length && cllo.listeMachinesEligibles[int_l] != clm; int_l++) ;
-                        if (int_l == cllo.listeMachinesEligibles.Length)
+                        cllo.indiceTransfertAmont = int_ord2op;
+                        cllo.opTransfertAval = ord2op;
+                        for (int_l = 0; int_l < cllo.machines.Length && cllo.machines[int_l] != clm; int_l++) ;
+                        if (int_l == cllo.machines.Length)
 							throw new cla_ordoException(-1);
                         // The sequence overrides the default machine and takes that machine's
                         // duration.
-                        cllo.machineAffectee = cllo.listeMachinesEligibles[int_l];
-                        cllo.indice_machineAffectee = int_l;
-                        cllo.dureeCourante = cllo.Arr_durees[int_l];
-                        if (int_i < clm.Arr_listeOperations.Length - 1)
+                        cllo.machineAffectee = cllo.machines[int_l];
+                        cllo.indiceMachineAffectee = int_l;
+                        cllo.codeOperation = cllo.durees[int_l];
+                        if (int_i < clm.sequenceInitiale.Length - 1)
                         {
-                            cllo.operationSuivante = clm.Arr_listeOperations[int_i + 1];
-                            cllo.dt_operationRecouvrante = clm.Arr_listeOperations[int_i + 1].idInterneOperation;
+                            cllo.opTransfertAmont = clm.sequenceInitiale[int_i + 1];
+                            cllo.codeCommande = clm.sequenceInitiale[int_i + 1].numeroJob;
                         }
                         else
                         {
-                            cllo.operationSuivante = null;
-                            cllo.dt_operationRecouvrante = -1;
+                            cllo.opTransfertAmont = null;
+                            cllo.codeCommande = -1;
                         }
                         ord2op = cllo;
                         int_ord2op = int_kOp;
@@ -860,11 +860,11 @@ namespace obvalio.vsordo3
         public void setCInit(string p_nomMachine, int p_CInit)
         {
             int int_i;
-            for (int_i = 0; int_i < this.machines.Length && this.machines[int_i].nom != p_nomMachine; int_i++) ;
+            for (int_i = 0; int_i < this.machines.Length && this.machines[int_i].code != p_nomMachine; int_i++) ;
             if (int_i == this.machines.Length)
                 throw new cla_ordoException(-1);
 
-            this.machines[int_i].C1 = p_CInit;
+            this.machines[int_i].etat = p_CInit;
         }
 
         /// <summary>
@@ -874,7 +874,7 @@ namespace obvalio.vsordo3
         public void setFInit(string p_nomMachine, string[] p_nomsElement)
         {
             int int_i;
-            for (int_i = 0; int_i < this.machines.Length && this.machines[int_i].nom != p_nomMachine; int_i++) ;
+            for (int_i = 0; int_i < this.machines.Length && this.machines[int_i].code != p_nomMachine; int_i++) ;
             if (int_i == this.machines.Length)
                 throw new cla_ordoException(-1);
             int int_j;
@@ -886,12 +886,12 @@ namespace obvalio.vsordo3
                     for (int_j = 0; int_j < this.elementLevels[int_i].Length && this.elementLevels[int_i][int_j] != p_nomsElement[int_i]; int_j++) ;
                     if (int_j == this.elementLevels[int_i].Length)
 						throw new cla_ordoException(-6);
-                    clm.arr_indicesElementsFinaux[int_i] = int_j;
+                    clm.opLiees[int_i] = int_j;
 
                 }
                 else
                 {
-                    clm.arr_indicesElementsFinaux[int_i] = -1;
+                    clm.opLiees[int_i] = -1;
                 }
             }
         }
@@ -899,7 +899,7 @@ namespace obvalio.vsordo3
         public int existeMachine(string p_nomMachine)
         {
             int int_i;
-            for (int_i = 0; int_i < this.machines.Length && this.machines[int_i].nom != p_nomMachine; int_i++) ;
+            for (int_i = 0; int_i < this.machines.Length && this.machines[int_i].code != p_nomMachine; int_i++) ;
             if (int_i == this.machines.Length)
                 return -1;
             return int_i;
@@ -982,7 +982,7 @@ namespace obvalio.vsordo3
             if (this.int_idOperationRechercheXGantt != p_idOperation)
             {
                 int int_i = 0;
-                while (int_i < this.operations.Length && this.operations[int_i].idOperation != p_idOperation)
+                while (int_i < this.operations.Length && this.operations[int_i].numeroGamme != p_idOperation)
                 	int_i++;
             
                 if (int_i == this.operations.Length)
@@ -998,42 +998,42 @@ namespace obvalio.vsordo3
         public int getDebutSSD(int p_indiceXGantt)
         {
             int int_i = this.rechercheIndiceFromIDOperation(p_indiceXGantt);
-            return this.operations[int_i].dateDebutSSD;
+            return this.operations[int_i].avance;
         }
         public int getDebutOperation(int p_indiceXGantt)
         {
             int int_i = this.rechercheIndiceFromIDOperation(p_indiceXGantt);
-            return this.operations[int_i].dateDebut;
+            return this.operations[int_i].lissageMin;
         }
         public int getFinOperation(int p_indiceXGantt)
         {
             int int_i = this.rechercheIndiceFromIDOperation(p_indiceXGantt);
-            return this.operations[int_i].dateFin;
+            return this.operations[int_i].fin;
         }
         public int getDureeOccupation(int p_indiceXGantt)
         {
             int int_i = this.rechercheIndiceFromIDOperation(p_indiceXGantt);
             cla_operation cllo = this.operations[int_i];
             // Occupation adds the setup time to the duration.
-            return cllo.dureeCourante + cllo.dureeSetup;
+            return cllo.codeOperation + cllo.retard;
         }
         public int getDuree(int p_indiceXGantt)
         {
             int int_i = this.rechercheIndiceFromIDOperation(p_indiceXGantt);
-            return this.operations[int_i].dureeCourante;
+            return this.operations[int_i].codeOperation;
         }
         public string getNomMachineAssignee(int p_indiceXGantt)
         {
             int int_i = this.rechercheIndiceFromIDOperation(p_indiceXGantt);
-            return this.operations[int_i].machineAffectee.nom;
+            return this.operations[int_i].machineAffectee.code;
         }
         public string getNomMachineDefaut(int p_indiceXGantt)
         {
             int int_i = this.rechercheIndiceFromIDOperation(p_indiceXGantt);
             cla_operation cllo = this.operations[int_i];
 
-            int ind = cllo.indice_machineDefaut;
-            return cllo.Arr_nomsMachines_eligibles[ind];
+            int ind = cllo.groupe;
+            return cllo.codesMachines[ind];
         }
 
         public bool isSolutionInitiale(int p_numSolution)
@@ -1057,10 +1057,10 @@ namespace obvalio.vsordo3
             for (int_i = 0; int_i < this.machines.Length; int_i++)
             {
                 clm = this.machines[int_i];
-                clm.C = clm.C1;
+                clm.numOpLiee = clm.etat;
                 for (int int_k2 = 0; int_k2 < 20; int_k2++)
                 {
-                    clm.arr_indicesElements[int_k2] = clm.arr_indicesElementsFinaux[int_k2];
+                    clm.valeursMsd[int_k2] = clm.opLiees[int_k2];
                 }
             }
 
@@ -1080,21 +1080,21 @@ namespace obvalio.vsordo3
                 Arr_nbOpPrecTraitees[int_i] = cllo_op1.getNbPredecesseur();
                 // The previous operation on the same machine counts as one more predecessor, so an
                 // operation waits for both its precedence links and its machine sequence.
-                if (cllo_op1.idOperationRecouvrante != -1)
+                if (cllo_op1.indiceTransfertAmont != -1)
                     Arr_nbOpPrecTraitees[int_i]++;
                 if (Arr_nbOpPrecTraitees[int_i] == 0)
                 {
                     Arr_opTraitees[int_maillonMax] = int_i;
                     int_maillonMax++;
                 }
-                cllo_op1.dateDebut = 0;
-                cllo_op1.tardiness = 0;
-                cllo_op1.dateFin = 0;
-                cllo_op1.sti = cllo_op1.dateDebut;
-                cllo_op1.controlerBBE = cllo_op1.testDateFin;
-                cllo_op1.dateBBEVerif = cllo_op1.dateFinDemandee;
-                cllo_op1.controlerMVT = cllo_op1.testDeadline;
-                cllo_op1.dateMVTVerif = cllo_op1.deadline;
+                cllo_op1.lissageMin = 0;
+                cllo_op1.debut = 0;
+                cllo_op1.fin = 0;
+                cllo_op1.debutPlusTot = cllo_op1.lissageMin;
+                cllo_op1.debutFixe = cllo_op1.fixee;
+                cllo_op1.finPlusTot = cllo_op1.duree;
+                cllo_op1.finFixe = cllo_op1.bloquee;
+                cllo_op1.dateLivraison = cllo_op1.dateFixee;
             }
 
             int int_nbOpTotalTraitees = 0;
@@ -1104,26 +1104,26 @@ namespace obvalio.vsordo3
                 clm = cllo_op1.machineAffectee;
 
                 // determination debut et fin
-                cllo_op1.dateDebut = clm.donneDebut(cllo_op1.dateDebut);
-                cllo_op1.sti = cllo_op1.dateDebut;
-                cllo_op1.dateFin = clm.donneFin(cllo_op1.sti, cllo_op1.dureeCourante);
+                cllo_op1.lissageMin = clm.finAuPlusTard(cllo_op1.lissageMin);
+                cllo_op1.debutPlusTot = cllo_op1.lissageMin;
+                cllo_op1.fin = clm.finAuPlusTot(cllo_op1.debutPlusTot, cllo_op1.codeOperation);
 
                 for (int_i = 0; int_i < cllo_op1.getNbSuccesseur(); int_i++)
                 {
-                    int int_indiceOpLiee = cllo_op1.listeOpSuccesseur[int_i];
-                    cllo_op2 = cllo_op1.listeOperationSuccesseurs[int_i];
-                    int int_ecart = cllo_op1.succEcart[int_i];
+                    int int_indiceOpLiee = cllo_op1.sdSuccesseurs[int_i];
+                    cllo_op2 = cllo_op1.successeurs[int_i];
+                    int int_ecart = cllo_op1.typesSuccesseurs[int_i];
                     // A gap of zero or more means the successor starts at least that long after
                     // this end; for example, end 40 and gap 5 give a start of 45 or later. A
                     // negative gap lets it start before the end, and that bound goes through this
                     // machine's calendar instead of a plain subtraction.
                     if (int_ecart >= 0)
-                        cllo_op2.dateDebut = divers.max(cllo_op2.dateDebut, cllo_op1.dateFin + int_ecart);
+                        cllo_op2.lissageMin = System.Math.Max(cllo_op2.lissageMin, cllo_op1.fin + int_ecart);
                     else
                     {
-                        int int_tmpDDM = clm.donneDebutMax(cllo_op1.dateFin, -int_ecart);
-                        int_tmpDDM = clm.donneFinMin(int_tmpDDM);
-                        cllo_op2.dateDebut = divers.max(cllo_op2.dateDebut, int_tmpDDM);
+                        int int_tmpDDM = clm.debutAuPlusTard(cllo_op1.fin, -int_ecart);
+                        int_tmpDDM = clm.debutDansTrous(int_tmpDDM);
+                        cllo_op2.lissageMin = System.Math.Max(cllo_op2.lissageMin, int_tmpDDM);
                     }
                     Arr_nbOpPrecTraitees[int_indiceOpLiee]--;
                     if (Arr_nbOpPrecTraitees[int_indiceOpLiee] == 0)
@@ -1132,15 +1132,15 @@ namespace obvalio.vsordo3
                         int_maillonMax++;
                     }
                 }
-                if (cllo_op1.dt_operationRecouvrante != -1)
+                if (cllo_op1.codeCommande != -1)
                 {
-                    int int_indiceOpLiee = cllo_op1.dt_operationRecouvrante;
-                    cllo_op2 = cllo_op1.operationSuivante;
+                    int int_indiceOpLiee = cllo_op1.codeCommande;
+                    cllo_op2 = cllo_op1.opTransfertAmont;
                     // The next operation on the same machine cannot start before this start plus
-                    // the duration; for example, start 10 and duration 5 give 15. Its sti is
-                    // updated along with dateDebut.
-                    cllo_op2.dateDebut = divers.max(cllo_op2.dateDebut, cllo_op1.dateDebut + cllo_op1.dureeCourante);
-                    cllo_op2.sti = cllo_op2.dateDebut;
+                    // the duration; for example, start 10 and duration 5 give 15. Its debutPlusTot is
+                    // updated along with lissageMin.
+                    cllo_op2.lissageMin = System.Math.Max(cllo_op2.lissageMin, cllo_op1.lissageMin + cllo_op1.codeOperation);
+                    cllo_op2.debutPlusTot = cllo_op2.lissageMin;
 
                     Arr_nbOpPrecTraitees[int_indiceOpLiee]--;
                     if (Arr_nbOpPrecTraitees[int_indiceOpLiee] == 0)
@@ -1168,25 +1168,25 @@ namespace obvalio.vsordo3
                 cllo_op1 = this.operations[Arr_opTraitees[int_maillonMax]];
                 clm = cllo_op1.machineAffectee;
 
-                if (cllo_op1.controlerMVT)
+                if (cllo_op1.finFixe)
                 {
-                    cllo_op1.dateMVTVerif = clm.donneFinMin(cllo_op1.dateMVTVerif);
+                    cllo_op1.dateLivraison = clm.debutDansTrous(cllo_op1.dateLivraison);
                     // The deadline is first adjusted by the machine calendar. An end past it
                     // aborts the evaluation with -7.
-                    if (clm.donneFin(cllo_op1.dateDebut, cllo_op1.dureeCourante) > cllo_op1.dateMVTVerif)
+                    if (clm.finAuPlusTot(cllo_op1.lissageMin, cllo_op1.codeOperation) > cllo_op1.dateLivraison)
 						throw new cla_ordoException(-7);
                     // This is the latest start that still meets the deadline, and predecessors
                     // derive their own deadlines from it.
-                    int_tmpMaxMVT = clm.donneDebutMax(cllo_op1.dateMVTVerif, cllo_op1.dureeCourante);
+                    int_tmpMaxMVT = clm.debutAuPlusTard(cllo_op1.dateLivraison, cllo_op1.codeOperation);
                 }
 
                 for (int_i = 0; int_i < cllo_op1.getNbPredecesseur(); int_i++)
                 {
-                    cllo_op2 = cllo_op1.Arr_objPrecedentes[int_i];
-                    int int_ecart = cllo_op1.predEcart[int_i];
+                    cllo_op2 = cllo_op1.predecesseurs[int_i];
+                    int int_ecart = cllo_op1.typesPredecesseurs[int_i];
                     clm2 = cllo_op2.machineAffectee;
 
-                    if (cllo_op1.controlerMVT)
+                    if (cllo_op1.finFixe)
                     {
                         int int_tmpMaxMVT2;
                         // A predecessor must end by this latest start minus the gap; for example,
@@ -1196,31 +1196,31 @@ namespace obvalio.vsordo3
                             int_tmpMaxMVT2 = int_tmpMaxMVT - int_ecart;
                         else
                         {
-                            int int_tmpMaxMVT2_tmp = clm2.donneDebut(int_tmpMaxMVT);
-                            int_tmpMaxMVT2 = clm2.donneFin(int_tmpMaxMVT2_tmp, -int_ecart);
+                            int int_tmpMaxMVT2_tmp = clm2.finAuPlusTard(int_tmpMaxMVT);
+                            int_tmpMaxMVT2 = clm2.finAuPlusTot(int_tmpMaxMVT2_tmp, -int_ecart);
                         }
-                        if (!cllo_op2.controlerMVT || (cllo_op2.controlerMVT && int_tmpMaxMVT2 < cllo_op2.dateMVTVerif))
+                        if (!cllo_op2.finFixe || (cllo_op2.finFixe && int_tmpMaxMVT2 < cllo_op2.dateLivraison))
                         {
-                            cllo_op2.dateMVTVerif = int_tmpMaxMVT2;
-                            cllo_op2.controlerMVT = true;
+                            cllo_op2.dateLivraison = int_tmpMaxMVT2;
+                            cllo_op2.finFixe = true;
                         }
                     }
-                    if (cllo_op1.controlerBBE)
+                    if (cllo_op1.debutFixe)
                     {
                         // The wanted end moves back by this duration plus the gap; for example,
                         // wanted end 100, duration 20 and gap 5 give 75 for the predecessor. The
                         // smaller value wins.
-                        int int_tmpMinBBE = cllo_op1.dateBBEVerif - (cllo_op1.dureeCourante + int_ecart);
-                        if (!cllo_op2.controlerBBE || (cllo_op2.controlerBBE && int_tmpMinBBE < cllo_op2.dateBBEVerif))
+                        int int_tmpMinBBE = cllo_op1.finPlusTot - (cllo_op1.codeOperation + int_ecart);
+                        if (!cllo_op2.debutFixe || (cllo_op2.debutFixe && int_tmpMinBBE < cllo_op2.finPlusTot))
                         {
-                            cllo_op2.dateBBEVerif = int_tmpMinBBE;
-                            cllo_op2.controlerBBE = true;
+                            cllo_op2.finPlusTot = int_tmpMinBBE;
+                            cllo_op2.debutFixe = true;
                         }
                     }
-                    // tardiness ends up as the longest chain of durations and gaps after the
+                    // debut ends up as the longest chain of durations and gaps after the
                     // operation. For example, a successor with chain 8, duration 10 and gap 2
                     // gives 20.
-                    cllo_op2.tardiness = divers.max(cllo_op2.tardiness, cllo_op1.tardiness + cllo_op1.dureeCourante + int_ecart);
+                    cllo_op2.debut = System.Math.Max(cllo_op2.debut, cllo_op1.debut + cllo_op1.codeOperation + int_ecart);
                 }
             }
             return 0;
@@ -1253,14 +1253,14 @@ namespace obvalio.vsordo3
                 }
                 // Starts begin at the release date and only grow through precedence. Machine
                 // calendars, setups and machine sequences are left out.
-                cllo_op1.dateDebut = cllo_op1.dateDebutVerif;
-                cllo_op1.tardiness = 0;
-                cllo_op1.dateFin = 0;
-                cllo_op1.sti = cllo_op1.dateDebut;
-                cllo_op1.controlerBBE = cllo_op1.testDateFin;
-                cllo_op1.dateBBEVerif = cllo_op1.dateFinDemandee;
-                cllo_op1.controlerMVT = cllo_op1.testDeadline;
-                cllo_op1.dateMVTVerif = cllo_op1.deadline;
+                cllo_op1.lissageMin = cllo_op1.priorite;
+                cllo_op1.debut = 0;
+                cllo_op1.fin = 0;
+                cllo_op1.debutPlusTot = cllo_op1.lissageMin;
+                cllo_op1.debutFixe = cllo_op1.fixee;
+                cllo_op1.finPlusTot = cllo_op1.duree;
+                cllo_op1.finFixe = cllo_op1.bloquee;
+                cllo_op1.dateLivraison = cllo_op1.dateFixee;
             }
 
             int int_nbOpTotalTraitees = 0;
@@ -1268,15 +1268,15 @@ namespace obvalio.vsordo3
             {
                 cllo_op1 = this.operations[Arr_opTraitees[int_maillonCourant]];
 
-                cllo_op1.sti = cllo_op1.dateDebut;
+                cllo_op1.debutPlusTot = cllo_op1.lissageMin;
                 // Plain arithmetic end, with no calendar.
-                cllo_op1.dateFin = cllo_op1.sti + cllo_op1.dureeCourante;
+                cllo_op1.fin = cllo_op1.debutPlusTot + cllo_op1.codeOperation;
                 for (int_i = 0; int_i < cllo_op1.getNbSuccesseur(); int_i++)
                 {
-                    int int_indiceOpLiee = cllo_op1.listeOpSuccesseur[int_i];
-                    cllo_op2 = cllo_op1.listeOperationSuccesseurs[int_i];
-                    int int_ecart = cllo_op1.succEcart[int_i];
-                    cllo_op2.dateDebut = divers.max(cllo_op2.dateDebut, cllo_op1.dateFin + int_ecart);
+                    int int_indiceOpLiee = cllo_op1.sdSuccesseurs[int_i];
+                    cllo_op2 = cllo_op1.successeurs[int_i];
+                    int int_ecart = cllo_op1.typesSuccesseurs[int_i];
+                    cllo_op2.lissageMin = System.Math.Max(cllo_op2.lissageMin, cllo_op1.fin + int_ecart);
 
                     Arr_nbOpPrecTraitees[int_indiceOpLiee]--;
                     if (Arr_nbOpPrecTraitees[int_indiceOpLiee] == 0)
@@ -1298,40 +1298,40 @@ namespace obvalio.vsordo3
             while (--int_maillonMax >= 0)
             {
                 cllo_op1 = this.operations[Arr_opTraitees[int_maillonMax]];
-                if (cllo_op1.controlerMVT)
+                if (cllo_op1.finFixe)
                 {
-                    if (cllo_op1.dateDebut + cllo_op1.dureeCourante > cllo_op1.dateMVTVerif)
+                    if (cllo_op1.lissageMin + cllo_op1.codeOperation > cllo_op1.dateLivraison)
 						throw new cla_ordoException(-7);
 
                     // The latest start is the deadline minus the duration, for example 60 - 15 =
                     // 45.
-                    int_tmpMaxMVT = cllo_op1.dateMVTVerif - cllo_op1.dureeCourante;
+                    int_tmpMaxMVT = cllo_op1.dateLivraison - cllo_op1.codeOperation;
                 }
 
                 for (int_i = 0; int_i < cllo_op1.getNbPredecesseur(); int_i++)
                 {
-                    cllo_op2 = cllo_op1.Arr_objPrecedentes[int_i];
-                    int int_ecart = cllo_op1.predEcart[int_i];
+                    cllo_op2 = cllo_op1.predecesseurs[int_i];
+                    int int_ecart = cllo_op1.typesPredecesseurs[int_i];
 
-                    if (cllo_op1.controlerMVT)
+                    if (cllo_op1.finFixe)
                     {
                         int int_tmpMaxMVT2 = int_tmpMaxMVT - int_ecart;
-                        if (!cllo_op2.controlerMVT || (cllo_op2.controlerMVT && (int_tmpMaxMVT2 < cllo_op2.dateMVTVerif)))
+                        if (!cllo_op2.finFixe || (cllo_op2.finFixe && (int_tmpMaxMVT2 < cllo_op2.dateLivraison)))
                         {
-                            cllo_op2.dateMVTVerif = int_tmpMaxMVT2;
-                            cllo_op2.controlerMVT = true;
+                            cllo_op2.dateLivraison = int_tmpMaxMVT2;
+                            cllo_op2.finFixe = true;
                         }
                     }
-                    if (cllo_op1.controlerBBE)
+                    if (cllo_op1.debutFixe)
                     {
-                        int int_tmpMinBBE = cllo_op1.dateBBEVerif - (cllo_op1.dureeCourante + int_ecart);
-                        if (!cllo_op2.controlerBBE || (cllo_op2.controlerBBE && (int_tmpMinBBE < cllo_op2.dateBBEVerif)))
+                        int int_tmpMinBBE = cllo_op1.finPlusTot - (cllo_op1.codeOperation + int_ecart);
+                        if (!cllo_op2.debutFixe || (cllo_op2.debutFixe && (int_tmpMinBBE < cllo_op2.finPlusTot)))
                         {
-                            cllo_op2.dateBBEVerif = int_tmpMinBBE;
-                            cllo_op2.controlerBBE = true;
+                            cllo_op2.finPlusTot = int_tmpMinBBE;
+                            cllo_op2.debutFixe = true;
                         }
                     }
-                    cllo_op2.tardiness = divers.max(cllo_op2.tardiness, cllo_op1.tardiness + cllo_op1.dureeCourante + int_ecart);
+                    cllo_op2.debut = System.Math.Max(cllo_op2.debut, cllo_op1.debut + cllo_op1.codeOperation + int_ecart);
                 }
             }
             return 0;
@@ -1341,7 +1341,7 @@ namespace obvalio.vsordo3
         #region lancement de la recherche tabou ou AG
         public bool lancerTS(int p_indiceAlpha, bool p_premierAppel)
         {
-            FlexibleJobShopProblem clFjssp;
+            cla_fjssp clFjssp;
             int int_j, int_k;
             ArrayList al_sousPb = new ArrayList();
             this.interf.numSousPb = 0;
@@ -1357,18 +1357,18 @@ namespace obvalio.vsordo3
                     clFjssp = this.listeFjsspSolutionInitiale[int_j].clone();
                 // Sub-problems are solved independently, and any failure returns false before the
                 // Pareto set is updated.
-                if (clFjssp.Arr_listeOperations != null && clFjssp.Arr_listeOperations.Length != 0)
+                if (clFjssp.operations != null && clFjssp.operations.Length != 0)
                 {
-                    this.clts = new TabuSearch(this.interf, clFjssp);
-                    clFjssp.preparer();
-                    if (this.clts.lancerTS(p_indiceAlpha, p_premierAppel) >= 0)
+                    this.clts = new cla_ts(this.interf, clFjssp);
+                    clFjssp.calculerFenetres();
+                    if (this.clts.gy(p_indiceAlpha, p_premierAppel) >= 0)
                     {
-                        this.clts.retournerMeilleurOrdonnancement();
-                        if (this.clts.meilleursOperations != null)
+                        this.clts.gz();
+                        if (this.clts.gg != null)
                         {
-                            al_sousPb.Add(this.clts.meilleursOperations);
+                            al_sousPb.Add(this.clts.gg);
                             if (p_premierAppel)
-                                this.listeFjsspSolutionInitiale[int_j] = this.clts.meilleursOperations.clone();
+                                this.listeFjsspSolutionInitiale[int_j] = this.clts.gg.clone();
                         }
                         else
                             return false;
@@ -1378,10 +1378,10 @@ namespace obvalio.vsordo3
                     this.clts = null;
                 }
             }
-            FlexibleJobShopProblem[] sousPb = new FlexibleJobShopProblem[al_sousPb.Count];
+            cla_fjssp[] sousPb = new cla_fjssp[al_sousPb.Count];
             for (int_k = 0; int_k < al_sousPb.Count; int_k++)
             {
-                sousPb[int_k] = (FlexibleJobShopProblem)al_sousPb[int_k];
+                sousPb[int_k] = (cla_fjssp)al_sousPb[int_k];
             }
             // One entry per non-empty sub-problem; the Pareto set combines them into whole
             // solutions.
@@ -1406,16 +1406,16 @@ namespace obvalio.vsordo3
                 sol = new int[this.clpareto.getNbSolutions()][][];
                 for (int_j = 0; int_j < this.clpareto.getNbSolutions(); int_j++)
                 {
-                    sol[int_j] = new int[this.clfjssp.Arr_listeMachines.Length][];
-                    for (int_k = 0; int_k < this.clfjssp.Arr_listeMachines.Length; int_k++)
+                    sol[int_j] = new int[this.clfjssp.machines.Length][];
+                    for (int_k = 0; int_k < this.clfjssp.machines.Length; int_k++)
                     {
-                        sol[int_j][int_k] = this.clpareto.toSequence(int_j, this.clfjssp.Arr_listeMachines[int_k].nom);
+                        sol[int_j][int_k] = this.clpareto.toSequence(int_j, this.clfjssp.machines[int_k].code);
                     }
                 }
             }
-            this.clag = new GeneticAlgorithm(this.interf, this.clfjssp);
+            this.clag = new cla_ag(this.interf, this.clfjssp);
 
-            this.clfjssp.preparer();
+            this.clfjssp.calculerFenetres();
             if (this.clag.initAG(sol) >= 0)
             {
                 this.clag.lancerAG();
@@ -1423,7 +1423,7 @@ namespace obvalio.vsordo3
             else
                 return false;
 
-            this.clpareto = this.clag.clp;
+            this.clpareto = this.clag.paretos;
             // The algorithm works on the whole shop, so its solutions have a single part.
             this.int_nbSousPb = 1;
 
@@ -1463,7 +1463,7 @@ namespace obvalio.vsordo3
 
         /// <summary>
         /// Returns false on the first operation that fails its deadline test or starts before its
-        /// release date dateDebutVerif.
+        /// release date priorite.
         /// </summary>
         private bool checkAssertionParetoSol(int solNum)
         {
@@ -1472,14 +1472,14 @@ namespace obvalio.vsordo3
                 cla_operation[] opsSouPb = this.clpareto.getListeOperations(solNum, sousPb);
                 foreach(cla_operation clop in opsSouPb)
                 {
-                    if (clop.testDeadline)
+                    if (clop.bloquee)
                     {
-                        if (clop.dateFin != clop.deadline)
+                        if (clop.fin != clop.dateFixee)
                         {
                             return false;
                         }
                     }
-                    if (clop.dateDebut < clop.dateDebutVerif)
+                    if (clop.lissageMin < clop.priorite)
                             return false;
                 }
             }
@@ -1492,14 +1492,14 @@ namespace obvalio.vsordo3
                 return;
             int int_i, int_j, int_k, int_l, int_o;
             int test;
-            FlexibleJobShopProblem[] ord2op;
+            cla_fjssp[] ord2op;
             // The loaded sequences are added as a forced solution. When lancerAG has not run, or
             // there is one sub-problem, Pareto parts match the sub-problems. Each copy is then
             // evaluated in turn, and the solution is added only if none returns a negative result.
             if ((this.arrFjssp.Length == 1) || !this.bln_haseLaunched)
             {
                 test = 1;
-                ord2op = new FlexibleJobShopProblem[this.int_nbSousPb];
+                ord2op = new cla_fjssp[this.int_nbSousPb];
                 for (int_j = 0; int_j < this.int_nbSousPb && test >= 0; int_j++)
                 {
                     ord2op[int_j] = this.arrFjssp[int_j].clone();
@@ -1511,39 +1511,39 @@ namespace obvalio.vsordo3
             else
             {
                 cla_machine clm, clm2;
-                FlexibleJobShopProblem clFjsspGlobal = this.clfjssp;
+                cla_fjssp clFjsspGlobal = this.clfjssp;
                 // Otherwise the Pareto set holds whole-shop solutions. Each sub-problem result is
                 // copied onto the whole-shop problem by machine name and operation id, the
                 // per-machine chains are rebuilt, and the result is evaluated there.
                 for (int_j = 0; int_j < this.arrFjssp.Length; int_j++)
                 {
                     this.arrFjssp[int_j].calculerResultat(false);
-                    for (int_k = 0; int_k < this.arrFjssp[int_j].Arr_listeMachines.Length; int_k++)
+                    for (int_k = 0; int_k < this.arrFjssp[int_j].machines.Length; int_k++)
                     {
-                        clm = this.arrFjssp[int_j].Arr_listeMachines[int_k];
+                        clm = this.arrFjssp[int_j].machines[int_k];
                         // The lookup always succeeds, because clfjssp holds a copy of every
                         // machine.
-                        for (int_l = 0; int_l < clFjsspGlobal.Arr_listeMachines.Length && clFjsspGlobal.Arr_listeMachines[int_l].nom != clm.nom; int_l++) ;
-                        clm2 = clFjsspGlobal.Arr_listeMachines[int_l];
-                        clm2.nbOpTraitees = 0;
+                        for (int_l = 0; int_l < clFjsspGlobal.machines.Length && clFjsspGlobal.machines[int_l].code != clm.code; int_l++) ;
+                        clm2 = clFjsspGlobal.machines[int_l];
+                        clm2.nbOperations = 0;
                         cla_operation ordo2op_ = null;
                         int ordo2op_num = -1;
-                        for (int_l = 0; int_l < clm.nbOpTraitees; int_l++)
+                        for (int_l = 0; int_l < clm.nbOperations; int_l++)
                         {
-                            for (int_o = 0; int_o < clFjsspGlobal.Arr_listeOperations.Length && clFjsspGlobal.Arr_listeOperations[int_o].idOperation != clm.Arr_cllosChronoTemp[int_l].idOperation; int_o++) ;
-                            cla_operation cllo = clFjsspGlobal.Arr_listeOperations[int_o];
+                            for (int_o = 0; int_o < clFjsspGlobal.operations.Length && clFjsspGlobal.operations[int_o].numeroGamme != clm.operations[int_l].numeroGamme; int_o++) ;
+                            cla_operation cllo = clFjsspGlobal.operations[int_o];
                             cllo.machineAffectee = clm2;
-                            cllo.indice_machineAffectee = cllo.indice_machineDefaut;
-                            cllo.operationRecouvrante = ordo2op_;
-                            cllo.idOperationRecouvrante = ordo2op_num;
-                            cllo.operationSuivante = null;
-                            cllo.dt_operationRecouvrante = -1;
+                            cllo.indiceMachineAffectee = cllo.groupe;
+                            cllo.opTransfertAval = ordo2op_;
+                            cllo.indiceTransfertAmont = ordo2op_num;
+                            cllo.opTransfertAmont = null;
+                            cllo.codeCommande = -1;
                             if (ordo2op_ != null)
                             {
-                                ordo2op_.operationSuivante = cllo;
-                                ordo2op_.dt_operationRecouvrante = int_o;
+                                ordo2op_.opTransfertAmont = cllo;
+                                ordo2op_.codeCommande = int_o;
                             }
-                            clm2.donneTempsMin(this.clfjssp.Arr_listeOperations[int_o]);
+                            clm2.ajouterOperation(this.clfjssp.operations[int_o]);
                             ordo2op_ = cllo;
                             ordo2op_num = int_o;
                         }
@@ -1553,7 +1553,7 @@ namespace obvalio.vsordo3
                 test = clFjsspGlobal.calculerResultat(false);
                 if (test >= 0)
                 {
-                    ord2op = new FlexibleJobShopProblem[1];
+                    ord2op = new cla_fjssp[1];
                     ord2op[0] = clFjsspGlobal;
                     this.clpareto.forceAjouterSolution(ord2op);
                 }
