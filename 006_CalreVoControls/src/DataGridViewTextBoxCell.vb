@@ -191,6 +191,10 @@ End Class
 Public Class VsDataGridViewTextBoxColumn
     Inherits VSDataGridViewColumn
 
+    Public Sub New()
+        MyBase.New(New VsDataGridViewTextBoxCell())
+    End Sub
+
     Public Overrides Property CellTemplate() As DataGridViewCell
         Get
             Return MyBase.CellTemplate

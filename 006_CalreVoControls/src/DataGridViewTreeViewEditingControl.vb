@@ -206,6 +206,10 @@ End Class
 Public Class VsDataGridViewTreeViewColumn
     Inherits VSDataGridViewColumn
 
+    Public Sub New()
+        MyBase.New(New VsDataGridViewTreeViewCell())
+    End Sub
+
     Public Overrides Property CellTemplate() As DataGridViewCell
         Get
             Return MyBase.CellTemplate

@@ -5,7 +5,6 @@ Imports System.Windows.Forms
 Imports System.Drawing
 Imports System.Drawing.Design
 Imports ClosedXML.Excel
-Imports VSCtl10cs
 
 ''' <summary>
 ''' UserControl that draws a caption and optional left/right image buttons itself and hosts one

@@ -135,6 +135,17 @@ Inherits DataGrid
     If Not (m_Graphics Is Nothing) Then m_Graphics.Dispose()
   End Sub
 
+  ''' <summary>
+  ''' Number of rows of the grid's source (0 without a source); the columns read it to know the
+  ''' last row.
+  ''' </summary>
+  Friend ReadOnly Property m_RowCount() As Integer
+    Get
+      If Me.DataSource Is Nothing Then Return 0
+      Return CType(Me.BindingContext(Me.DataSource, Me.DataMember), CurrencyManager).Count
+    End Get
+  End Property
+
   Public ReadOnly Property FirstVisibleRow() As Integer
     Get
       Dim myfirstrow As Integer = 0

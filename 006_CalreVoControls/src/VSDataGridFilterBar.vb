@@ -235,7 +235,7 @@ Public Class VSDataGridFilterBar
 
         If TypeOf obj Is VSFilterTextBox Then
             Box = DirectCast(obj, VSFilterTextBox)
-            If Box.ColumnType = eFilterTextBoxColumnType.Strings Then
+            If Box.ColumnType = eFilterTextBoxColumnType.String Then
                 Box.Validate()
                 Checked = True
             End If

@@ -88,7 +88,7 @@ Public Class VSDataGridJoinTextBoxColumn
     End Function
 
 
-    Friend Overrides Sub ClearCaches()
+    Friend Sub ClearCaches()
         m_ParentCaches.Clear()
     End Sub
 

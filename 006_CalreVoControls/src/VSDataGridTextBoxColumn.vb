@@ -67,7 +67,7 @@ Public Class VSDataGridTextBoxColumn
     End Property
 
     Private cmu_ColumnIndex As Integer
-    Friend Property cmu() As Integer
+    Friend Property ColumnOrder() As Integer
         Get
             Return cmu_ColumnIndex
         End Get
@@ -140,7 +140,7 @@ Public Class VSDataGridTextBoxColumn
 
     ''' <summary>
     ''' FormatString is built once and reused while cmu_FormatBuiltIn is True. Only
-    ''' ThousandsVisible, LeftUnit and RightUnit clear the flag, so changing ColumnType,
+    ''' ThousandsVisible, LeftUnit, RightUnit and RefreshColumnStyle clear the flag, so changing ColumnType,
     ''' DecimalDigits or Format afterwards keeps the pattern already built.
     ''' </summary>
     Private FormatString As String = ""
@@ -647,6 +647,14 @@ Public Class VSDataGridTextBoxColumn
             'Il a déjà été testé collone par collone depuis VSDataGrid
             MyBase.Edit(Source, Rownum, Bounds, False, InstantText, CellIsVisible)
         End If
+    End Sub
+
+    ''' <summary>
+    ''' Makes the column build its format again from its current settings and repaints it.
+    ''' </summary>
+    Friend Sub RefreshColumnStyle()
+        cmu_FormatBuiltIn = False
+        Invalidate()
     End Sub
 
     Friend Overridable Sub BaseDraw()

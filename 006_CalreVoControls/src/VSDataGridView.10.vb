@@ -1,10 +1,7 @@
 Option Explicit On
 
 Imports System.ComponentModel
-Imports CalreVo.Data.Sql
 Imports ClosedXML.Excel
-Imports VSCtl10CS.Common
-Imports CalreVo.Extensions
 
 Partial Public Class VSDataGridView
     Inherits System.Windows.Forms.DataGridView
@@ -16,10 +13,6 @@ Partial Public Class VSDataGridView
     Private _EnModifString As Boolean
 
 #Region "Filters"
-    Private _Filter As String
-    Private _FilterEx As String
-    Private _Datasourceoriginal As System.Object
-    Private _Datamembre As String
     Private _CurrentSelection As sDataGridViewLastSelection
     Private _SuspendEvents As Boolean
 
@@ -33,7 +26,7 @@ Partial Public Class VSDataGridView
 #End Region
 
 #Region "Evènements DataGridView"
-    Private Event DataModified As DataModifiedEventHandler
+    Public Event DataModified As DataModifiedEventHandler
 
 
 #End Region
@@ -93,7 +86,7 @@ Partial Public Class VSDataGridView
         ' Only printable characters reach the column autocompletion, and only after the base grid
         ' has handled the key.
         If Char.IsLetterOrDigit(kpe.KeyChar) OrElse Char.IsPunctuation(kpe.KeyChar) OrElse Char.IsSymbol(kpe.KeyChar) Then
-            AutoCompleterColonne(kpe.KeyChar)
+            blj(kpe.KeyChar)
         End If
 
     End Sub
@@ -224,7 +217,7 @@ Partial Public Class VSDataGridView
                     'Pas de message système
                     e.SuppressKeyPress = True
                     Me.ClearSelection()
-                    Me.TabEvent(Me.CurrentCell.RowIndex, Me.CurrentCell.ColumnIndex)
+                    Me.SelectNextCell(Me.CurrentCell.RowIndex, Me.CurrentCell.ColumnIndex)
 
             End Select
         End If
@@ -659,45 +652,45 @@ Partial Public Class VSDataGridView
     ''' La chaine de caractère à ajouter comme filtre(par vue ou table ou bdd)
     ''' </param>
     Public Sub SetFilter(ByVal p_Filtre As String)
-        ' _Filter must not be Nothing. Example: "Actif = 1" and "Code = 'A'" give "Actif = 1", a
+        ' bht must not be Nothing. Example: "Actif = 1" and "Code = 'A'" give "Actif = 1", a
         ' line break, then " And Code = 'A'".
-        If _Filter.Trim.Length > 0 Then
+        If bht.Trim.Length > 0 Then
             If p_Filtre.Trim.Length > 0 Then
-                _FilterEx = _Filter + vbCrLf + " And " + p_Filtre
+                bhu = bht + vbCrLf + " And " + p_Filtre
             Else
-                _FilterEx = _Filter
+                bhu = bht
             End If
         Else
-            _FilterEx = p_Filtre
+            bhu = p_Filtre
         End If
         ''Suppression de l association de la datasource si on re-Filtre dans le cas d une utilisation contenue pour un gridView d'un VSDtailLinesWindow(Mode insertion).
-        If Not _Datasourceoriginal Is Nothing Then
+        If Not bhw Is Nothing Then
             ' The original source is bound again before the filter is set. Only the exact type or
             ' its direct subclass is matched.
-            If _Datasourceoriginal.GetType Is GetType(System.Data.DataView) OrElse _Datasourceoriginal.GetType.BaseType Is GetType(System.Data.DataView) Then
-                Me.DataSource = _Datasourceoriginal
-                CType(Me.DataSource, DataView).RowFilter = _FilterEx
+            If bhw.GetType Is GetType(System.Data.DataView) OrElse bhw.GetType.BaseType Is GetType(System.Data.DataView) Then
+                MyBase.DataSource = bhw
+                CType(MyBase.DataSource, DataView).RowFilter = bhu
                 ''Si uniquement la table est en vue.
-            ElseIf _Datasourceoriginal.GetType Is GetType(System.Data.DataTable) OrElse _Datasourceoriginal.GetType.BaseType Is GetType(System.Data.DataTable) Then
+            ElseIf bhw.GetType Is GetType(System.Data.DataTable) OrElse bhw.GetType.BaseType Is GetType(System.Data.DataTable) Then
                 ' A table is filtered through its DefaultView, so the filter is shared with every
                 ' other user of that view.
-                Me.DataSource = CType(_Datasourceoriginal, DataTable).DefaultView
-                CType(Me.DataSource, DataView).RowFilter = _FilterEx
+                MyBase.DataSource = CType(bhw, DataTable).DefaultView
+                CType(MyBase.DataSource, DataView).RowFilter = bhu
                 ''si une dataset multitable est en vue. 
-            ElseIf _Datasourceoriginal.GetType Is GetType(System.Data.DataSet) OrElse _Datasourceoriginal.GetType.BaseType Is GetType(System.Data.DataSet) Then
+            ElseIf bhw.GetType Is GetType(System.Data.DataSet) OrElse bhw.GetType.BaseType Is GetType(System.Data.DataSet) Then
                 ' A data set is filtered only when a member name is set; otherwise the grid is
                 ' left bound as before.
-                If _Datamembre.Trim.Length > 0 Then
-                    Me.DataSource = CType(_Datasourceoriginal, DataSet).Tables(_Datamembre).DefaultView
-                    CType(Me.DataSource, DataView).RowFilter = _FilterEx
+                If bhx.Trim.Length > 0 Then
+                    MyBase.DataSource = CType(bhw, DataSet).Tables(bhx).DefaultView
+                    CType(MyBase.DataSource, DataView).RowFilter = bhu
                 End If
             Else
                 ' Other source types are bound again unfiltered.
-                Me.DataSource = _Datasourceoriginal
+                MyBase.DataSource = bhw
             End If
             RaiseEvent Calculate(Me, EventArgs.Empty)
         Else
-            Me.DataSource = _Datasourceoriginal
+            MyBase.DataSource = bhw
         End If
 
     End Sub

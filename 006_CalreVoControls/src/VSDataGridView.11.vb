@@ -1,6 +1,5 @@
 Imports System.ComponentModel
 Imports System.Windows.Forms
-Imports CalreVo.Common
 
 Partial Public Class VSDataGridView
     Inherits System.Windows.Forms.DataGridView
@@ -447,7 +446,7 @@ Partial Public Class VSDataGridView
 
         End If
 
-        DeselectionTout(mTypeSelectionEncours, True)
+        DesactiverSelection(mTypeSelectionEncours, True)
 
         mSelectionEnObjetCelluleTemp.Type = eDataGridViewTypeSelection.Ligne
         mSelectionEnObjetCelluleTemp.Reference.Column = -1
@@ -482,7 +481,7 @@ Partial Public Class VSDataGridView
         End If
 
         If mTypeSelectionEncours <> eDataGridViewTypeSelection.Ligne Then
-            DeselectionTout(eDataGridViewTypeSelection.Tout, True)
+            DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
         ElseIf mdicLine.ContainsValue(p_RowIndex) Then
             If l_blnNotificationEvent Then
                 Me.mblnLockSelection = False
@@ -520,7 +519,7 @@ Partial Public Class VSDataGridView
 
         Dim l_iDeb As Integer = 0
         If mTypeSelectionEncours <> eDataGridViewTypeSelection.Ligne Then
-            DeselectionTout(eDataGridViewTypeSelection.Tout, True)
+            DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
         End If
         If mSelectionEnObjetCelluleTemp.Type = eDataGridViewTypeSelection.Ligne Then
             l_iDeb = mSelectionEnObjetCelluleTemp.Reference.Row
@@ -534,7 +533,7 @@ Partial Public Class VSDataGridView
 
         ' Without p_blnAjout, the rows selected before are dropped and only the range remains.
         If p_blnAjout = False Then
-            DeselectionTout(eDataGridViewTypeSelection.Ligne, False)
+            DesactiverSelection(eDataGridViewTypeSelection.Ligne, False)
         End If
         Dim l_iIncrement As Integer
 
@@ -648,7 +647,7 @@ Partial Public Class VSDataGridView
             End If
             Exit Sub
         End If
-        DeselectionTout(mTypeSelectionEncours, True)
+        DesactiverSelection(mTypeSelectionEncours, True)
         mSelectionEnObjetCelluleTemp.Type = eDataGridViewTypeSelection.Colonne
         mSelectionEnObjetCelluleTemp.Reference.Column = p_ColumnIndex
         mSelectionEnObjetCelluleTemp.Reference.Row = -1
@@ -678,7 +677,7 @@ Partial Public Class VSDataGridView
         ' A selection of any other type is cleared first; a column already selected is left as is,
         ' with no event.
         If mTypeSelectionEncours <> eDataGridViewTypeSelection.Colonne Then
-            DeselectionTout(eDataGridViewTypeSelection.Tout, True)
+            DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
         ElseIf mdicColumn.ContainsValue(p_ColumnIndex) Then
             If l_blnNotificationEvent Then
                 Me.mblnLockSelection = False
@@ -715,7 +714,7 @@ Partial Public Class VSDataGridView
         End If
         Dim l_iDeb As Integer = 0
         If mTypeSelectionEncours <> eDataGridViewTypeSelection.Colonne Then
-            DeselectionTout(eDataGridViewTypeSelection.Tout, True)
+            DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
         End If
         If mSelectionEnObjetCelluleTemp.Type = eDataGridViewTypeSelection.Colonne Then
             l_iDeb = mSelectionEnObjetCelluleTemp.Reference.Column
@@ -727,7 +726,7 @@ Partial Public Class VSDataGridView
             mSelectionEnObjetCelluleTemp.Reference.Row = -1
         End If
 
-        DeselectionTout(eDataGridViewTypeSelection.Colonne, False)
+        DesactiverSelection(eDataGridViewTypeSelection.Colonne, False)
 
         Dim l_iIncrement As Integer
         If l_iDeb < p_ColumnIndex Then
@@ -804,7 +803,7 @@ Partial Public Class VSDataGridView
             Me.Columns(p_ColumnIndex).Selected = p_blnSelection
 
             For l_lngRowIndex As Integer = 0 To Me.Rows.Count - 1
-                GetLigne(l_lngRowIndex)(p_ColumnIndex).Selected = p_blnSelection
+                LigneCelluleExiste(l_lngRowIndex)(p_ColumnIndex).Selected = p_blnSelection
             Next
         End If
 
@@ -861,7 +860,7 @@ Partial Public Class VSDataGridView
             Next
         End If
 
-        DeselectionTout(mTypeSelectionEncours, True)
+        DesactiverSelection(mTypeSelectionEncours, True)
 
         mSelectionEnObjetCelluleTemp.Type = eDataGridViewTypeSelection.Cellule
         mSelectionEnObjetCelluleTemp.Reference.Column = p_ColumnIndex
@@ -902,7 +901,7 @@ Partial Public Class VSDataGridView
         ' A row or column selection is cleared before switching to cells; a cell already selected
         ' stops here.
         If mTypeSelectionEncours <> eDataGridViewTypeSelection.Cellule Then
-            DeselectionTout(eDataGridViewTypeSelection.Tout, True)
+            DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
         Else
             For Each l_objCellule As sDataGridViewCellCoordinate In mdicCell.Values
                 If l_objCellule.Column = p_ColumnIndex AndAlso l_objCellule.Row = p_RowIndex Then

@@ -5,7 +5,6 @@ Imports System.Drawing.Printing
 Imports System.Runtime.CompilerServices
 Imports System.ComponentModel
 Imports System.ComponentModel.Design.Serialization
-Imports CalreVo.Controls.DataGridViewExtension
 Imports ClosedXML
 
 Partial Public Class VSDataGridView
@@ -341,7 +340,7 @@ Partial Public Class VSDataGridView
             l_EventActive = True
         End If
 
-        LigneCelluleExiste(pRowIndex).Item(pColumnIndex).Selected = pblnValue
+        LigneCelluleExiste(pRowIndex).Cells(pColumnIndex).Selected = pblnValue
 
         If l_EventActive Then
             m_Selecting = False
@@ -356,7 +355,7 @@ Partial Public Class VSDataGridView
             l_EventActive = True
         End If
         For Each p_CellIndex As sDataGridViewCellCoordinate In m_ListeCelluleSelectionne.Values
-            LigneCelluleExiste(p_CellIndex.Row).Item(p_CellIndex.Column).Selected = True
+            LigneCelluleExiste(p_CellIndex.Row).Cells(p_CellIndex.Column).Selected = True
         Next
         If l_EventActive Then
             m_Selecting = False
@@ -449,7 +448,7 @@ Partial Public Class VSDataGridView
         Dim listeLigneSelect As New SortedList(Of Integer, Integer)(m_ListeLigneSelectionne)
 
         For Each pRowIndex As Integer In m_ListeLigneSelectionne.Values
-            SelectionneLigne(pRowIndex, False)
+            GereSelectionLigne(pRowIndex, False)
         Next
         m_ListeLigneSelectionne.Clear()
         Dim l_Row As VSDataGridViewRow
@@ -466,7 +465,7 @@ Partial Public Class VSDataGridView
         Dim listeColonneSelected As New SortedList(Of Integer, Integer)(m_ListeColonneSelectionne)
 
         For Each pColIndex As Integer In m_ListeColonneSelectionne.Values
-            SelectionneColonne(pColIndex, False)
+            GereSelectionColonne(pColIndex, False)
         Next
         m_ListeColonneSelectionne.Clear()
 
@@ -489,7 +488,7 @@ Partial Public Class VSDataGridView
         For Each pRowIndex As Integer In m_ListeLigneSelectionne.Values
             ' Rows removed since they were selected are skipped.
             If (Me.Rows.Count > pRowIndex) Then
-                SelectionneLigne(pRowIndex, False)
+                GereSelectionLigne(pRowIndex, False)
             End If
         Next
         m_ListeLigneSelectionne.Clear()
@@ -501,7 +500,7 @@ Partial Public Class VSDataGridView
         m_SuppressingSelectionChanged = True
 
         For Each pColIndex As Integer In m_ListeColonneSelectionne.Values
-            SelectionneColonne(pColIndex, False)
+            GereSelectionColonne(pColIndex, False)
         Next
         m_ListeColonneSelectionne.Clear()
         m_SuppressingSelectionChanged = False

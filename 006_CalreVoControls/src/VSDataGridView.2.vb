@@ -435,10 +435,10 @@ Partial Public Class VSDataGridView
             ' non-clipboard branch and still returns True.
             Select Case pMode
                 Case 0 ' Pressepapier
-                    blv(cxF)
+                    f_Excel_Export(cxF)
                     bPaste = True
                 Case 1 ' fichier
-                    blx(cxF)
+                    f_Excel_Export(cxF)
                     bFichier = True
             End Select
 

@@ -29,7 +29,7 @@ Partial Public Class VSDataGridView
         ' NumberFormatLocal reads formats in the local convention, so the separators come from the
         ' current culture. With "," this gives "#,###,##0".
         Dim GroupSeparatorString As String = "#" & GroupSeparator & "###" & GroupSeparator & "##0"
-        ' cols_DisplayIndex maps a display position to an index in Columns. Every column loop
+        ' bgw maps a display position to an index in Columns. Every column loop
         ' below walks through it, so sheet columns follow the on-screen order.
         GetDisplayIndexTable()
         Dim VisibleColumnsCount As Integer = GetVisibleColumnsCount()
@@ -70,14 +70,14 @@ Partial Public Class VSDataGridView
 
         ' Each filter line goes one row above the current heading row, then the heading row moves
         ' down, so the lines stack.
-        For Each linefilter As String In _ExcelLstFilter
+        For Each linefilter As String In biu
             cel = Ws_Target.Cells(row - 1, 2)
             cel.Value = linefilter
             cel.Title.ShadeToForeground = False
             row += 1
 
         Next
-        If _ExcelLstFilter.Count > 0 Then
+        If biu.Count > 0 Then
             row += 1
         End If
 
@@ -104,7 +104,7 @@ Partial Public Class VSDataGridView
 
         'Export de l'entéte 1
         For i_col As Integer = 0 To Me.Columns.Count - 1
-            Dim NewCol = Me.Columns(cols_DisplayIndex(i_col))
+            Dim NewCol = Me.Columns(bgw(i_col))
             If NewCol.ExportVisible AndAlso Me.RowTemplate.HeaderCell.Columns.ContainsValue(NewCol) = False Then
                 LastColumn += 1
 
@@ -162,7 +162,7 @@ Partial Public Class VSDataGridView
                 Dim value = Me.Item(i_row)(rowHeaderCol.Index).Value
                 Ws_Target.Cells(row + i_row + 1, LastColumn).HorizontalAlignment = "-4108"
                 Ws_Target.Cells(row + i_row + 1, LastColumn).Value = value
-                Ws_Target.Cells(row + i_row + 1, LastColumn).Value = f___Cells_GetText(value, rowHeaderCol)
+                Ws_Target.Cells(row + i_row + 1, LastColumn).Value = TransformData(value, rowHeaderCol)
             Next
 
 
@@ -171,14 +171,14 @@ Partial Public Class VSDataGridView
 
             'exporte des case suivant le header en ligne
             For i_col As Integer = 0 To Me.Columns.Count - 1
-                Dim NewCol = Me.Columns(cols_DisplayIndex(i_col))
+                Dim NewCol = Me.Columns(bgw(i_col))
                 If NewCol.ExportVisible AndAlso Me.RowTemplate.HeaderCell.Columns.ContainsValue(NewCol) = False Then
                     LastColumn += 1
-                    Dim value = Me.Item(i_row)(cols_DisplayIndex(i_col)).Value
-                    Dim valData = f___Cells_GetText(value, NewCol)
-                    ' A numeric zero leaves the cell empty unless _ExcelExportZeroValues is set.
-                    If f_IsNumeric(valData) Then
-                        If _ExcelExportZeroValues = True OrElse _ExcelExportZeroValues = False AndAlso valData <> 0 Then
+                    Dim value = Me.Item(i_row)(bgw(i_col)).Value
+                    Dim valData = TransformData(value, NewCol)
+                    ' A numeric zero leaves the cell empty unless ExportZeroValueVisible is set.
+                    If bIsNumeric(valData) Then
+                        If ExportZeroValueVisible = True OrElse ExportZeroValueVisible = False AndAlso valData <> 0 Then
                             Ws_Target.Cells(row + i_row + 1, LastColumn).Value = valData
                         End If
 
@@ -190,14 +190,14 @@ Partial Public Class VSDataGridView
             Next
             ' For 50 rows this reports 0, 2 … 98 and never 100. With no rows the loop is skipped,
             ' so RowCount is never zero here.
-            f__ExportProgressNotify((i_row / RowCount) * 100, "")
+            bml((i_row / RowCount) * 100, "")
         Next
 
 
         ' After the row loop i_row equals RowCount, so row + i_row + 1 is RowCountTotal + 1, the
         ' row just under the data. The range styled below relies on this.
-        If Me._ExcelExportSum Then
-            If Me.Emulated_BoundColumn IsNot Nothing Then
+        If Me.Export_Sum_Values Then
+            If Me.DataGridViewSumBar IsNot Nothing Then
                 LastColumn = 0
 
                 LastColumn = 0
@@ -205,7 +205,7 @@ Partial Public Class VSDataGridView
                 'exporte des case suivant le header en ligne
                 For i_col As Integer = 0 To Me.Columns.Count - 1
                     Dim value As Object = Nothing
-                    Dim NewCol = Me.Columns(cols_DisplayIndex(i_col))
+                    Dim NewCol = Me.Columns(bgw(i_col))
                     If NewCol.ExportVisible Then
                         LastColumn += 1
                         If NewCol.SumVisible AndAlso (Me.RowTemplate.HeaderCell.Columns.ContainsValue(NewCol) = False) Then
@@ -213,15 +213,15 @@ Partial Public Class VSDataGridView
                             ' With a MaxValue the total becomes text such as "120 / 200" instead
                             ' of a number.
                             If NewCol.MaxValue IsNot Nothing Then
-                                value = Me.Emulated_BoundColumn.Value(NewCol.Index) & " / " & NewCol.MaxValue
+                                value = Me.DataGridViewSumBar.Value(NewCol.Index) & " / " & NewCol.MaxValue
                             Else
-                                value = Me.Emulated_BoundColumn.Value(NewCol.Index)
+                                value = Me.DataGridViewSumBar.Value(NewCol.Index)
                             End If
 
                             Ws_Target.Cells(row + i_row + 1, LastColumn).HorizontalAlignment = "-4108"
                             Ws_Target.Cells(row + i_row + 1, LastColumn).Value = value
                             Ws_Target.Cells(row + i_row + 1, LastColumn).Value = value
-                            Ws_Target.Cells(row + i_row + 1, LastColumn).Value = f___Cells_GetText(value, NewCol)
+                            Ws_Target.Cells(row + i_row + 1, LastColumn).Value = TransformData(value, NewCol)
                             Ws_Target.Cells(row + i_row + 1, LastColumn).HorizontalAlignment = -4152
                         End If
 
@@ -261,7 +261,7 @@ Partial Public Class VSDataGridView
         LastColumn = 0
 
         For i_col As Integer = 0 To Me.Columns.Count - 1
-            Dim NewCol = Me.Columns(cols_DisplayIndex(i_col))
+            Dim NewCol = Me.Columns(bgw(i_col))
             If NewCol.ExportVisible Then
                 LastColumn += 1
             Else

@@ -298,7 +298,7 @@ Partial Public Class VSDataGridView
 		' reports where the export failed.
 		p_FileName_PIC = "ENG"
 
-		If Not SecurityCheck(5, p_Excel_FileName_Extension) Then
+		If Not bShowProgressBar(5, p_Excel_FileName_Extension) Then
 			p_Cancelled = True
 			' This return comes before the Try, so no cleanup is needed.
 			Return True
@@ -359,7 +359,7 @@ Partial Public Class VSDataGridView
 			If p_IsCreateExcelSheet AndAlso Not String.IsNullOrEmpty(p_Export_Filename) Then
 
 				p_FileName_PIC = "CONVERTING DATA TO EXCEL"
-				If Not SecurityCheck(95, p_CSVUnicode_FileName_Extension) Then
+				If Not bShowProgressBar(95, p_CSVUnicode_FileName_Extension) Then
 					p_Cancelled = True
 					Return True
 				End If

@@ -1,5 +1,4 @@
 Imports System.Globalization
-Imports CalreVo.CtlLabels
 
 Partial Public Class VSDataGridView
     Inherits Windows.Forms.DataGridView
@@ -128,7 +127,7 @@ Partial Public Class VSDataGridView
 
         ' Centres the title over the data. Example: 5 columns → Ceiling(2.5) = 3 → zero-based
         ' column 2.
-        iDataColumn = CInt(Math.Ceiling(n_Data_ColumnCount() / 2))
+        iDataColumn = CInt(Math.Ceiling(bmk() / 2))
         Cell = _Sheet.Cell(iDataColumn - 1, 0)
 
         Cell.NumberFormat = iTextFormat
@@ -146,7 +145,7 @@ Partial Public Class VSDataGridView
         End If
 
         If Not _ReportParameterText.Equals("") Then
-            iDataColumn = CInt(Math.Ceiling(n_Data_ColumnCount() / 2))
+            iDataColumn = CInt(Math.Ceiling(bmk() / 2))
             Cell = _Sheet.Cell(iDataColumn - 1, 2)
             Cell.Value = _ReportParameterText
             Cell.FontWeight = 150
@@ -172,7 +171,7 @@ Partial Public Class VSDataGridView
             iHeaderRowCount = iHeaderRowCount + 1
         End If
 
-        iRowCount = n_Data_RowCount()
+        iRowCount = f_DGV_GetRowsCount()
         ' One-based last data row, which is also the zero-based row of the totals line.
         iDataRowCount = iRowCount + iHeaderRowCount
 
@@ -183,7 +182,7 @@ Partial Public Class VSDataGridView
         ' same column.
         iDataColumn = -1
         For iColumn = 0 To Me.Columns.Count - 1
-            Col = Me.GetColumnFromIndex(iColumn)
+            Col = Me.bmm(iColumn)
             If Col Is Nothing Then
                 Continue For
             End If
@@ -211,7 +210,7 @@ Partial Public Class VSDataGridView
 
         For iColumn = 0 To Me.Columns.Count - 1
 
-            Col = Me.GetColumnFromIndex(iColumn)
+            Col = Me.bmm(iColumn)
             If Col Is Nothing Then
                 Continue For
             End If
@@ -274,7 +273,7 @@ Partial Public Class VSDataGridView
                 _PercentStatus = _ProgressBar_ProgressValue_FromRecordCount.Replace(gs_RecordNumberMin, CStr(iRecord + 1))
                 _PercentStatus = _PercentStatus.Replace(gs_RecordNumberMax, CStr(Math.Min(iRecord + 100, iRowCount)))
                 ' A False return means the user cancelled, so the export stops here.
-                If Not fP_ProgressBar(_PercentTotal, _PercentStatus) Then
+                If Not bml(_PercentTotal, _PercentStatus) Then
                     Return False ' Cancel Click
                 End If
             End If
@@ -283,7 +282,7 @@ Partial Public Class VSDataGridView
 
             For iColumn = 0 To Me.Columns.Count - 1
 
-                Col = Me.GetColumnFromIndex(iColumn)
+                Col = Me.bmm(iColumn)
                 If Col Is Nothing Then
                     Continue For
                 End If
@@ -351,7 +350,7 @@ Partial Public Class VSDataGridView
         If bShowSumBar AndAlso oSumBar IsNot Nothing Then
             iDataColumn = 0
             For iColumn = 0 To Me.Columns.Count - 1
-                Col = Me.GetColumnFromIndex(iColumn)
+                Col = Me.bmm(iColumn)
                 If Col Is Nothing Then
                     Continue For
                 End If
@@ -392,7 +391,7 @@ Partial Public Class VSDataGridView
         iDataColumn = -1
 
         For iColumn = 0 To Me.Columns.Count - 1
-            Col = Me.GetColumnFromIndex(iColumn)
+            Col = Me.bmm(iColumn)
             If Col Is Nothing Then
                 Continue For
             End If

@@ -1,5 +1,4 @@
 Imports System.ComponentModel
-Imports VSCtl10cs
 Imports System.Drawing.Printing
 Imports System.Data.Common
 Imports ClosedXML.Excel
@@ -232,7 +231,7 @@ Partial Public Class VSDataGridView
 
 
     Public Overloads Sub ClearSelection()
-        Me.bnl(eDataGridViewTypeSelection.Tout, True)
+        Me.DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
         MyBase.ClearSelection()
         ' Update repaints at once, so the cleared state shows before the caller goes on.
         Update()
@@ -245,7 +244,7 @@ Partial Public Class VSDataGridView
     Protected Overloads Sub ClearSelection(p_intRow As Integer, p_intColumns As Integer, p_blnException As Boolean)
         ' The caller's flag is ignored: the base call always receives False.
         p_blnException = False
-        Me.bnl(eDataGridViewTypeSelection.Tout, True)
+        Me.DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
         MyBase.ClearSelection(p_intRow, p_intColumns, p_blnException)
         Update()
     End Sub

@@ -200,7 +200,7 @@ Partial Public Class VSDataGridView
                         mbSelectionChangePending = False
                         ColumnSelectionChange(p_EventArgs.ColumnIndex)
                     Case Else
-                        Select Case GetCellHitType(p_EventArgs)
+                        Select Case GetColumnHitTestMode(p_EventArgs)
                             Case DataGridViewHitTestType.Cell
                                 CellSelectionChange(p_EventArgs.RowIndex, p_EventArgs.ColumnIndex)
                             Case DataGridViewHitTestType.ColumnHeader
@@ -218,7 +218,7 @@ Partial Public Class VSDataGridView
         ' current cell is not selected takes this path. Right-button presses skip it.
         If Not MultiSelect OrElse MyBase.SelectionMode <> DataGridViewSelectionMode.FullRowSelect Then
             If (p_EventArgs.Button And MouseButtons.Right) <> MouseButtons.Right AndAlso CurrentCell IsNot Nothing AndAlso Not CurrentCell.Selected Then
-                Select Case GetCellHitType(p_EventArgs)
+                Select Case GetColumnHitTestMode(p_EventArgs)
                     Case DataGridViewHitTestType.ColumnHeader, DataGridViewHitTestType.RowHeader, DataGridViewHitTestType.TopLeftHeader
                         ' Header hits return without calling the base. The base header
                         ' behaviour and the CellLeftMouseDown and CellRightMouseDown events
@@ -272,7 +272,7 @@ Partial Public Class VSDataGridView
                 moLastCTRLMouseDownRow = p_EventArgs.RowIndex
                 moLastCTRLMouseDownEndRow = p_EventArgs.RowIndex
             Else
-                RowSelectionShiftRange(p_EventArgs.RowIndex, moLastCTRLMouseDownRow, moLastCTRLMouseDownEndRow)
+                blm(p_EventArgs.RowIndex, moLastCTRLMouseDownRow, moLastCTRLMouseDownEndRow)
             End If
             MyBase.OnCellMouseDown(p_EventArgs)
         ElseIf ModifierKeys = Keys.Control And (p_EventArgs.Button And MouseButtons.Left) <> 0 Then
@@ -797,7 +797,7 @@ Partial Public Class VSDataGridView
             Dim oCurControl As Object = Nothing
             oColumnIndex = -1
             oRowIndex = -1
-            oCurControl = EditingControlValue(EditingControl)
+            oCurControl = getEditingControlValue(EditingControl)
             If Not oCurControl Is Nothing Then
                 If Not CurrentCell Is Nothing Then
                     oColumnIndex = CurrentCell.ColumnIndex
@@ -850,7 +850,7 @@ Partial Public Class VSDataGridView
             oColumnIndex = -1
             oRowIndex = -1
             If Not Me.EditingControl Is Nothing Then
-                oCurControl = EditingControlValue(EditingControl)
+                oCurControl = getEditingControlValue(EditingControl)
                 If Not oCurControl Is Nothing Then
                     If Not CurrentCell Is Nothing Then
                         oColumnIndex = CurrentCell.ColumnIndex

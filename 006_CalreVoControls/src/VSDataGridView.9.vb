@@ -80,8 +80,8 @@ Partial Public Class VSDataGridView
                     ' This applies only to a plain click on a real cell; a header hit has -1 in
                     ' one index. With bip set, a right-click on an unselected item replaces the
                     ' selection before the menu is built.
-                    If Not d.cjp.Keyboard.ShiftKeyDown AndAlso Not d.cjp.Keyboard.CtrlKeyDown AndAlso destHitTestInfo.RowIndex <> -1 AndAlso destHitTestInfo.ColumnIndex <> -1 Then
-                        If CurrentSelectionType = eDataGridViewTypeSelection.Aucune OrElse (Me(destHitTestInfo.RowIndex)(destHitTestInfo.ColumnIndex).Selected = False AndAlso bip) Then
+                    If Not My.Computer.Keyboard.ShiftKeyDown AndAlso Not My.Computer.Keyboard.CtrlKeyDown AndAlso destHitTestInfo.RowIndex <> -1 AndAlso destHitTestInfo.ColumnIndex <> -1 Then
+                        If CurrentSelectionType = eDataGridViewTypeSelection.Aucun OrElse (Me(destHitTestInfo.RowIndex)(destHitTestInfo.ColumnIndex).Selected = False AndAlso bip) Then
                             If bip AndAlso (e.Button And MouseButtons.Right) <> 0 Then
                                 Select Case Me.SelectionMode
                                     Case DataGridViewSelectionMode.FullRowSelect
@@ -133,7 +133,7 @@ Partial Public Class VSDataGridView
                             End If
 
                         ElseIf (e.Button And MouseButtons.Left) <> 0 Then
-                            If d.cjp.Keyboard.ShiftKeyDown Then
+                            If My.Computer.Keyboard.ShiftKeyDown Then
 
                                 Select Case Me.SelectionMode
                                     Case DataGridViewSelectionMode.FullRowSelect
@@ -146,7 +146,7 @@ Partial Public Class VSDataGridView
                                         Me.CurrentCell = Me(destHitTestInfo.RowIndex)(destHitTestInfo.ColumnIndex)
                                 End Select
                                 bih = False
-                            ElseIf d.cjp.Keyboard.CtrlKeyDown Then
+                            ElseIf My.Computer.Keyboard.CtrlKeyDown Then
                                 ' Ctrl toggles the clicked item in or out of the selection. It
                                 ' returns early, so Ctrl+click builds no menu, prepares no drag
                                 ' and skips the base handler.
@@ -215,10 +215,10 @@ Partial Public Class VSDataGridView
                                 Me.ColumnSelectionChange(destHitTestInfo.ColumnIndex)
                             End If
                         ElseIf (e.Button And MouseButtons.Left) <> 0 Then
-                            If d.cjp.Keyboard.ShiftKeyDown Then
+                            If My.Computer.Keyboard.ShiftKeyDown Then
                                 Me.ColumnSelectionRange(destHitTestInfo.ColumnIndex)
                                 bih = False
-                            ElseIf d.cjp.Keyboard.CtrlKeyDown Then
+                            ElseIf My.Computer.Keyboard.CtrlKeyDown Then
                                 bih = False
                                 If Me.Columns(destHitTestInfo.ColumnIndex).Selected Then
                                     Me.ColumnSelectionRemove(destHitTestInfo.ColumnIndex)
@@ -251,10 +251,10 @@ Partial Public Class VSDataGridView
 
                             End If
                         ElseIf (e.Button And MouseButtons.Left) <> 0 Then
-                            If d.cjp.Keyboard.ShiftKeyDown Then
+                            If My.Computer.Keyboard.ShiftKeyDown Then
                                 Me.RowSelectionRange(destHitTestInfo.RowIndex, False)
                                 bih = False
-                            ElseIf d.cjp.Keyboard.CtrlKeyDown Then
+                            ElseIf My.Computer.Keyboard.CtrlKeyDown Then
                                 bih = False
                                 If Me(destHitTestInfo.RowIndex).Selected Then
                                     Me.RowSelectionRemove(destHitTestInfo.RowIndex)
@@ -277,7 +277,7 @@ Partial Public Class VSDataGridView
 
                     ElseIf destHitTestInfo.Type = DataGridViewHitTestType.None Then
                         bih = False
-                        bnl(eDataGridViewTypeSelection.Tout, True)
+                        DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
                     End If
 
                     ' Each menu item carries a numeric Tag that bna acts on. The same text gets a
@@ -295,23 +295,23 @@ Partial Public Class VSDataGridView
                             If Me.bhp Then
                                 ' The first group appears only when bhp is set. Tag 3 is added
                                 ' only when bhj holds entries.
-                                bhz.Items.Add(ag.cge(28440), Nothing, AddressOf bna).Tag = 1
+                                bhz.Items.Add(ag.cge(28440), Nothing, AddressOf SelectionMenu).Tag = 1
                                 If Me.bho = True Then
-                                    bhz.Items.Add(ag.cge(28527), Nothing, AddressOf bna).Tag = 15
+                                    bhz.Items.Add(ag.cge(28527), Nothing, AddressOf SelectionMenu).Tag = 15
                                 End If
-                                bhz.Items.Add(ag.cge(28481), Nothing, AddressOf bna).Tag = 2
+                                bhz.Items.Add(ag.cge(28481), Nothing, AddressOf SelectionMenu).Tag = 2
                                 If bhj.Count > 0 Then
-                                    bhz.Items.Add(ag.cge(28486), Nothing, AddressOf bna).Tag = 3
+                                    bhz.Items.Add(ag.cge(28486), Nothing, AddressOf SelectionMenu).Tag = 3
                                 End If
                             End If
 
                             If Me(destHitTestInfo.RowIndex)(destHitTestInfo.ColumnIndex).Selected Then
                                 bmj()
-                                bhz.Items.Add(ag.cge(28511), Nothing, AddressOf bna).Tag = 4
+                                bhz.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 4
 
                             Else
                                 bmj()
-                                bhz.Items.Add(ag.cge(26785), Nothing, AddressOf bna).Tag = 5
+                                bhz.Items.Add(ag.cge(26785), Nothing, AddressOf SelectionMenu).Tag = 5
 
                             End If
 
@@ -320,10 +320,10 @@ Partial Public Class VSDataGridView
                             If bhl.UndoPossible() OrElse bhl.RedoPossible() Then
                                 bmj()
                                 If bhl.UndoPossible() Then
-                                    bhz.Items.Add(ag.cge(26815), Nothing, AddressOf bna).Tag = 13
+                                    bhz.Items.Add(ag.cge(26815), Nothing, AddressOf SelectionMenu).Tag = 13
                                 End If
                                 If bhl.RedoPossible() Then
-                                    bhz.Items.Add(ag.cge(26807), Nothing, AddressOf bna).Tag = 14
+                                    bhz.Items.Add(ag.cge(26807), Nothing, AddressOf SelectionMenu).Tag = 14
                                 End If
                             End If
                             If Me.bhn = True Then
@@ -331,9 +331,9 @@ Partial Public Class VSDataGridView
                                 ' Tag 16 or Tag 17 is chosen according to EditMode, so the handler
                                 ' can tell which one was offered.
                                 If Me.EditMode <> DataGridViewEditMode.EditOnEnter Then
-                                    bhz.Items.Add(ag.cge(26767), Nothing, AddressOf bna).Tag = 16
+                                    bhz.Items.Add(ag.cge(26767), Nothing, AddressOf SelectionMenu).Tag = 16
                                 Else
-                                    bhz.Items.Add(ag.cge(26850), Nothing, AddressOf bna).Tag = 17
+                                    bhz.Items.Add(ag.cge(26850), Nothing, AddressOf SelectionMenu).Tag = 17
                                 End If
                             End If
 
@@ -354,13 +354,13 @@ Partial Public Class VSDataGridView
                             contextMenuEventArgs = New VSDataGridViewContextMenuEventArg(bhz, destHitTestInfo.Type, -1, destHitTestInfo.RowIndex, Nothing)
 
                             If Me(destHitTestInfo.RowIndex).Selected = True Then
-                                bhz.Items.Add(ag.cge(28511), Nothing, AddressOf bna).Tag = 6
+                                bhz.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 6
 
                             Else
-                                If bnt(destHitTestInfo.RowIndex) Then
-                                    bhz.Items.Add(ag.cge(28511), Nothing, AddressOf bna).Tag = 6
+                                If CelluleSelectionneLigne(destHitTestInfo.RowIndex) Then
+                                    bhz.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 6
                                 End If
-                                bhz.Items.Add(ag.cge(26785), Nothing, AddressOf bna).Tag = 7
+                                bhz.Items.Add(ag.cge(26785), Nothing, AddressOf SelectionMenu).Tag = 7
 
                             End If
                             bjc = New sDataGridViewCellCoordinate()
@@ -378,18 +378,18 @@ Partial Public Class VSDataGridView
                             ' neither ContextMenuShow nor the menu appears.
                             If bhq Then
                                 contextMenuEventArgs = New VSDataGridViewContextMenuEventArg(bhz, destHitTestInfo.Type, destHitTestInfo.ColumnIndex, -1, Nothing)
-                                bhz.Items.Add(ag.cge(26834), Nothing, AddressOf bna).Tag = 8
-                                bhz.Items.Add(ag.cge(26656), Nothing, AddressOf bna).Tag = 9
-                                bhz.Items.Add(ag.cge(26675), Nothing, AddressOf bna).Tag = 10
+                                bhz.Items.Add(ag.cge(26834), Nothing, AddressOf SelectionMenu).Tag = 8
+                                bhz.Items.Add(ag.cge(26656), Nothing, AddressOf SelectionMenu).Tag = 9
+                                bhz.Items.Add(ag.cge(26675), Nothing, AddressOf SelectionMenu).Tag = 10
                                 bmj()
                                 If Me.Columns(destHitTestInfo.ColumnIndex).Selected = True Then
-                                    bhz.Items.Add(ag.cge(28511), Nothing, AddressOf bna).Tag = 11
+                                    bhz.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 11
                                 Else
 
-                                    If bnu(destHitTestInfo.ColumnIndex) Then
-                                        bhz.Items.Add(ag.cge(28511), Nothing, AddressOf bna).Tag = 11
+                                    If CelluleSelectionneColonne(destHitTestInfo.ColumnIndex) Then
+                                        bhz.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 11
                                     End If
-                                    bhz.Items.Add(ag.cge(26785), Nothing, AddressOf bna).Tag = 12
+                                    bhz.Items.Add(ag.cge(26785), Nothing, AddressOf SelectionMenu).Tag = 12
 
                                 End If
 

@@ -63,7 +63,7 @@ Partial Public Class VSDataGridView
     Private m_ShowHeaderGroups As Boolean
     Private m_CopyCollection As VsDataGridViewCopyCollection
     Private m_CopyCell As DataGridViewCell
-    Private m_UndoRedo As vsDataGridViewUndoRedoCollection
+    Private m_UndoRedo As Boolean
     Private m_AssociatedGrids As List(Of VSDataGridView)
     Private m_AllowUndoRedo As Boolean
     Private m_AllowCopy As Boolean

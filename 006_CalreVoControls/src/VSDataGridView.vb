@@ -1,8 +1,6 @@
 Option Explicit On
 
-Imports CalreVo.Clipboard
 Imports System.Windows.Forms.VisualStyles.VisualStyleElement
-Imports CalreVo.FormsUtilities
 Imports System.ComponentModel
 Imports ClosedXML.Excel
 Imports System.Math
@@ -59,21 +57,19 @@ Partial Public Class VSDataGridView
   Private bgt As String = ""
   Private bgu As Boolean
   Private bgv As Font
-  Private bgw As Collections.Generic.List(Of VSDataGridViewSumItem)
+  Private bgw As Integer()
   Private bgx As VSDataGridViewFilterBar
   Private bgy As Integer
   Private bgz As Drawing.Point
   Private bha As VSDatagridViewHeaderGroupCollection
   Private bhb As Rectangle = Rectangle.Empty
   Private bhc As Size = SystemInformation.DragSize
-  Private bhd As vsDataGridViewRow = Nothing
+  Private bhd As VSDataGridViewDragEventArgs = Nothing
   Private bhe As Integer = -1
   Private bhf As Integer = -1
   Private bhg As Boolean
   Private bhh As VSDatagridViewHeaderGroupCollection
-  Private bhi As Collections.Generic.List(Of vsDataGridViewUndoRedoItemAction)
   Private bhj As VsDataGridViewCopyCollection
-  Private bhk As AnimateGridMessage
   Private WithEvents bhl As vsDataGridViewUndoRedoCollection
   Private bhm As Collections.Generic.List(Of VSDataGridView)
   Private bhn As Boolean
@@ -87,14 +83,12 @@ Partial Public Class VSDataGridView
   Private bhv As CalreVo.Controls.VSDataGridViewFilterBar
   Private bhw As Object
   Private bhx As String
-  Private bhy As vsGridUtilisation
   Private WithEvents bhz As New ContextMenuStrip
-  Private bia As MenuItem
+  Private bia As VSDatagridViewHeaderGroup
   Private bib As Integer
   Private bic As SortedList(Of Int32, int32)
   Private bid As SortedList(Of Int32, int32)
   Private bie As SortedList(Of Int32, sDataGridViewCellCoordinate)
-  Private bif As vsDataGridViewSelectionArea
   Private WithEvents bil As VSDataGridViewColumnCollection
   Private WithEvents big As VSDataGridViewColumn
   Private bih As Boolean
@@ -123,8 +117,12 @@ Partial Public Class VSDataGridView
   Private bjk As Boolean
   Private bkl As Boolean
   Private bkm As Integer = -1
-  Private bko As Rectangle
+  Private bko As Integer
   Private bkq As Integer = -1
+  Private biv As Boolean
+  Private biw As VSDataGridViewSumBar
+  Private bkh As Boolean
+  Private bij As Boolean
   Private bks As Point
 #End Region
 
@@ -135,10 +133,10 @@ Partial Public Class VSDataGridView
   ''' </summary>
   Public Sub New()
     Try
-      bld()
+      InitializeComponent()
       InitializeProperties()
-      AddHandler EditingControlShowing, AddressOf Me_EditingControlShowing
-      AddHandler CellValueChanged, AddressOf Me_CellValueChanged
+      AddHandler EditingControlShowing, AddressOf EditingControlShowingHandler
+      AddHandler CellValueChanged, AddressOf CommitCellValueToDataSource
       ' Replaces the AutoSize mode set by InitializeProperties, so the fixed header height of 30
       ' below is the one that applies.
       ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.EnableResizing
@@ -147,7 +145,7 @@ Partial Public Class VSDataGridView
       bhl = New vsDataGridViewUndoRedoCollection(Me)
       bhj = New VsDataGridViewCopyCollection(Me)
       bhs = False
-      AddHandler HorizontalScrollBar.Scroll, AddressOf vsDataGrid_Scroll
+      AddHandler HorizontalScrollBar.Scroll, AddressOf VsDataGridView_Scroll
       bhm = New Collections.Generic.List(Of VSDataGridView)
       bht = String.Empty
       bhu = String.Empty
@@ -196,10 +194,10 @@ Partial Public Class VSDataGridView
   End Sub
 
   ''' <summary>
-  ''' Shadows the base Dispose. Any edit is ended before the source is dropped, and the base
+  ''' Overloads the base Dispose with a parameterless one. Any edit is ended before the source is dropped, and the base
   ''' disposal runs last.
   ''' </summary>
-  Public Sub Dispose()
+  Public Overloads Sub Dispose()
     bis = True
     If Not CurrentCell Is Nothing Then
       If CurrentCell.IsInEditMode Then
@@ -219,8 +217,8 @@ Partial Public Class VSDataGridView
     Me.RowTemplate = Nothing
     Dim objGrid As VSDataGridView
     For Each objGrid In bhm
-      RemoveHandler objGrid.AssociationSelectionChanged, AddressOf vsgrid_AssociationSelectionChanged
-      RemoveHandler objGrid.AssociationCopyChanged, AddressOf vsgrid_AssociationCopyChanged
+      RemoveHandler objGrid.AssociationSelectionChanged, AddressOf DeselectionneTout
+      RemoveHandler objGrid.AssociationCopyChanged, AddressOf RecupereCopieEnCours
     Next
     bhm.Clear()
     Dim objTemp As Object
@@ -229,9 +227,9 @@ Partial Public Class VSDataGridView
       DirectCast(objTemp, VSDataGridViewRow).Dispose()
     Next
     Me.Columns.Dispose()
-    RemoveHandler EditingControlShowing, AddressOf Me_EditingControlShowing
-    RemoveHandler Me.CellValueChanged, AddressOf Me_CellValueChanged
-    RemoveHandler HorizontalScrollBar.Scroll, AddressOf vsDataGrid_Scroll
+    RemoveHandler EditingControlShowing, AddressOf EditingControlShowingHandler
+    RemoveHandler Me.CellValueChanged, AddressOf CommitCellValueToDataSource
+    RemoveHandler HorizontalScrollBar.Scroll, AddressOf VsDataGridView_Scroll
 
     bhw = Nothing
     bgx = Nothing
@@ -807,7 +805,7 @@ Partial Public Class VSDataGridView
 
   Public ReadOnly Property CurrentSelectionType() As eDataGridViewTypeSelection
     Get
-      Return bif.Type
+      Return m_TypeSelection
     End Get
   End Property
 
@@ -835,7 +833,7 @@ Partial Public Class VSDataGridView
   End Property
   Public ReadOnly Property IsSelectionAvailable() As Boolean
     Get
-      Return bif.Type <> eDataGridViewTypeSelection.Aucune
+      Return m_TypeSelection <> eDataGridViewTypeSelection.Aucun
     End Get
   End Property
 

@@ -1,6 +1,8 @@
 Imports System
 Imports System.ComponentModel
 Imports System.Resources
+Public Delegate Sub VSGridDragEventHandler(ByVal sender As Object, ByVal e As VSGridDragEventArgs)
+
 ''' <summary>
 ''' Drag data plus the grid hit-test position where it applies. Does not inherit EventArgs.
 ''' </summary>

@@ -589,6 +589,19 @@ Public Class VSPickerCalendar
 
     End Sub
 
+    ''' <summary>
+    ''' Moves the control so that it lies wholly on the working area of the screen it is on.
+    ''' </summary>
+    Private Sub FitToScreen(ByVal p_Control As Control)
+        Dim l_Area As Rectangle = Screen.FromPoint(p_Control.Location).WorkingArea
+        Dim l_Location As Point = p_Control.Location
+        If l_Location.X + p_Control.Width > l_Area.Right Then l_Location.X = l_Area.Right - p_Control.Width
+        If l_Location.Y + p_Control.Height > l_Area.Bottom Then l_Location.Y = l_Area.Bottom - p_Control.Height
+        If l_Location.X < l_Area.Left Then l_Location.X = l_Area.Left
+        If l_Location.Y < l_Area.Top Then l_Location.Y = l_Area.Top
+        p_Control.Location = l_Location
+    End Sub
+
     Private Sub host_DateChanged(ByVal sender As Object, ByVal e As DateRangeEventArgs)
     End Sub
 

@@ -4,6 +4,10 @@
 Public Class VsDataGridViewCheckBoxColumn
     Inherits VSDataGridViewColumn
 
+    Public Sub New()
+        MyBase.New(New VsDataGridViewCheckBoxCell())
+    End Sub
+
     Public Overrides Property CellTemplate() As DataGridViewCell
         Get
             Return MyBase.CellTemplate

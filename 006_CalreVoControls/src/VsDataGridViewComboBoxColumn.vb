@@ -1,6 +1,10 @@
 Public Class VsDataGridViewComboBoxColumn
     Inherits VSDataGridViewColumn
 
+    Public Sub New()
+        MyBase.New(New VsDataGridViewComboBoxCell())
+    End Sub
+
     Public Overrides Property CellTemplate() As DataGridViewCell
         Get
             Return MyBase.CellTemplate

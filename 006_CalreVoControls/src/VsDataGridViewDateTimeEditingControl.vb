@@ -1,7 +1,6 @@
 Imports System.Drawing
 Imports System.Windows.Forms
 
-Imports MelroRiocs
 
 ''' <summary>
 ''' Date/time box hosted by a DataGridView as a cell editor. dataGridView must be set before any

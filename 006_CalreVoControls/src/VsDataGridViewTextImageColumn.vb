@@ -4,6 +4,10 @@
 Public Class VsDataGridViewTextImageColumn
 	Inherits VSDataGridViewColumn
 
+	Public Sub New()
+		MyBase.New(New VsDataGridViewTextImageCell())
+	End Sub
+
 #Region "Propriétés"
 
 	''' <summary>

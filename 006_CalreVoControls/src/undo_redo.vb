@@ -98,7 +98,7 @@ Public Class VSDataGridColorTextBoxColumn
     End If
     MyBase.Paint(g, bounds, source, rowNum, backbrush, forebrush, alignToRight)
   End Sub
-  Friend Overrides Sub Draw(ByVal g As Graphics, ByVal e As VSFormatCellEventArgs, ByVal r As Rectangle, ByVal value As Object)
+  Friend Sub Draw(ByVal g As Graphics, ByVal e As VSFormatCellEventArgs, ByVal r As Rectangle, ByVal value As Object)
     g.FillRectangle(e.BackBrush, r)
     If _ValueVisible Then
       If e.ValueVisible Then

@@ -272,7 +272,7 @@ Public Class VsDataGridViewCell
         End If
         VsDataGridView.getCellFormat(Me, Me.ColumnIndex, rowIndex, value, Formater, advancedBorderStyle, cellState)
 
-        If OwningColumn.BackgroundColorType = eBackgroundColorType.Dynamique Then
+        If OwningColumn.BackgroundColorType = VSDataGridViewBackGroundColorType.Dynamique Then
             valeur = Nothing
             If OwningColumn.BackgroundColorReference = VSDataGridViewBackGroundColorReference.Column Then
                 valeur = Me.DataGridView.Rows(rowIndex).Cells(Me.ColumnIndex).Value
