@@ -144,10 +144,10 @@ public class sctZoneParametrable
     public eNumTypeZone Type_Zone { get { return _eTypeZone; } set { _eTypeZone = value; } }
 
     /// <summary>
-    /// A new zone defaults to eNumTypeZone.Txt, so reading XML without a TypeZone element yields a
+    /// A new zone defaults to eNumTypeZone.Texte, so reading XML without a TypeZone element yields a
     /// text zone.
     /// </summary>
-    public sctZoneParametrable() { _shtNumero = 0; _strlibelle = string.Empty; _eTypeZone = eNumTypeZone.Txt; }
+    public sctZoneParametrable() { _shtNumero = 0; _strlibelle = string.Empty; _eTypeZone = eNumTypeZone.Texte; }
 }
 #endregion
 

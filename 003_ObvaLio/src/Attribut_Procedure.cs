@@ -27,12 +27,12 @@ namespace ObvaLio
         /// <summary>
         /// If left out, Negation defaults to false, and Indice and Variable default to -1.
         /// </summary>
-        public Attribut_Procedure(string p_strNomPropriete, eObjetSource p_eObjetSource, bool p_blnNegation = false, int p_intIndice = -1, int p_intVariable = -1)
+        public Attribut_Procedure(string p_strNomPropriete, eObjetSource p_eObjetSource, bool p_blnNegation = false, int p_IndiceGlobal = -1, int p_intVariable = -1)
         {
             _strPropriete = p_strNomPropriete;
             _eObjetSource = p_eObjetSource;
             _blnNegationSortie = p_blnNegation;
-            _intIndice = p_intIndice;
+            _intIndice = p_IndiceGlobal;
             _intVariable = p_intVariable;
         }
     }

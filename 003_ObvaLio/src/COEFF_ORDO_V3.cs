@@ -1,4 +1,3 @@
-using ObvaLio.Framework;
 using Ionic.Zlib;
 using System;
 using System.ComponentModel;

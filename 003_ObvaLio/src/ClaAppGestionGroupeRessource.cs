@@ -518,13 +518,13 @@ namespace ObvaLio
             if (Enregistrement.COD_GROUPE_RESSOURCE.Length == 0)
             {
                 _strMessage = _oBag.Local.GetText(Asy.Id_Res, "_#0218", "Le champ '%1' doit être saisi.", strLabelCode);
-                f_Message_Court();
+                f_Message_Court(MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return false;
             }
             if (localControler_Code() == false)
             {
                 _strMessage = _oBag.Local.GetText(Asy.Id_Res, "_#0219", "Le code n'est pas conforme.");
-                f_Message_Court();
+                f_Message_Court(MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return false;
             }
             // Code uniqueness is checked only for a new record. A loaded record keeps the code it
@@ -534,7 +534,7 @@ namespace ObvaLio
                 if (_oPlanning.dsGroupeRessource.GROUPE_RESSOURCE.FindByCOD_GROUPE_RESSOURCE(Enregistrement.COD_GROUPE_RESSOURCE) != null)
                 {
                     _strMessage = _oBag.Local.GetText(Asy.Id_Res, "_#0330", "Le code '%1' existe déjà.", Enregistrement.COD_GROUPE_RESSOURCE);
-                    f_Message_Court();
+                    f_Message_Court(MessageBoxButtons.OK, MessageBoxIcon.Error);
                     return false;
                 }
             }
@@ -545,7 +545,7 @@ namespace ObvaLio
             if (Enregistrement.LIB_GROUPE_RESSOURCE.Length == 0)
             {
                 _strMessage = _oBag.Local.GetText(Asy.Id_Res, "_#0239", "Le champ '%1' doit être saisi", strLabelLib);
-                f_Message_Court();
+                f_Message_Court(MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return false;
             }
             // The record's own code is passed alongside the label, so the record is not reported
@@ -553,7 +553,7 @@ namespace ObvaLio
             if (_oPlanning.dsGroupeRessource.GROUPE_RESSOURCE.ExistsLibelle(Enregistrement.LIB_GROUPE_RESSOURCE, Enregistrement.COD_GROUPE_RESSOURCE) == true)
             {
                 _strMessage = _oBag.Local.GetText(Asy.Id_Res, "_#0221", "Le libellé '%1' existe déjà.", Enregistrement.LIB_GROUPE_RESSOURCE);
-                f_Message_Court();
+                f_Message_Court(MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return false;
             }
 
@@ -575,7 +575,7 @@ namespace ObvaLio
             if (l_RowGrpRessource == null)
             {
                 _strMessage = _oBag.Local.GetText(Asy.Id_Res, "_#0331", "Le code '%1' n'existe pas.", p_Code.ToString());
-                f_Message_Court();
+                f_Message_Court(MessageBoxButtons.OK, MessageBoxIcon.Error);
                 return false;
             }
 

@@ -97,7 +97,7 @@ namespace ObvaLio {
     /// <summary>
     /// Liste des valeurs à actualiser pour une tache
     /// </summary>
-    public enum eTypeActualisation {
+    public enum eTypeActualisation : long {
         /// <summary>
         /// Valeur de type "Enume" utilisée pour faire des "plus d'addition blindé" sans risquer de dépasser 
         /// la valeur attendu pour le résultat obtenu
@@ -151,6 +151,32 @@ namespace ObvaLio {
         /// Actualisation des besoins
         /// </summary>
         Besoins = 1 << 11,
+        // The displays that the management classes ask for, one flag each.
+        Affichage = 1L << 12,
+        AfficherTout = 1L << 13,
+        Select = 1L << 14,
+        ZP = 1L << 15,
+        TacheDate = 1L << 16,
+        TacheCommencer = 1L << 17,
+        TacheTempsPassage = 1L << 18,
+        TacheTempsReglage = 1L << 19,
+        DateDebutDeclaree = 1L << 20,
+        DateFinDeclaree = 1L << 21,
+        Fin_Tache_Ordo = 1L << 22,
+        Ordo_General = 1L << 23,
+        Saisie_Avancement = 1L << 24,
+        Arrets_Forcage_Dates = 1L << 25,
+        atQuantite = 1L << 26,
+        atQuantiteRealisee = 1L << 27,
+        atQuantiteEtDurees = 1L << 28,
+        vueArret = 1L << 29,
+        vueChangementTaches = 1L << 30,
+        vueDeplacementDebut = 1L << 31,
+        vueDeplacementFin = 1L << 32,
+        Maj_Gantt_Tache = 1L << 33,
+        Maj_Gantt_Echange_Besoin_OF = 1L << 34,
+        Rafraichir_Stat_Charge = 1L << 35,
+        Rafraichir_Tous_Les_Graphiques_Impliques = 1L << 36,
         /// <summary>
         /// Nécessaire pour toutes les autres modification (modification utilisateur, PRIO, FIXE, ... ou analyse de planification)
         /// </summary>
@@ -444,9 +470,11 @@ namespace ObvaLio {
     }
 
     /// <summary>
-    /// Values start at 1, so default(eTypeInterval) is 0 and matches no interval.
+    /// The intervals start at 1; aucun (0, the default) and Creneau (a slot) are calculated hourly
+    /// by the statistics.
     /// </summary>
     public enum eTypeInterval {
+        aucun = 0x0,
         [Attribut_Localisation("_#1826")]
         [Attribut_Source_Localisation("1")]
         [Description("15 minutes")]
@@ -470,7 +498,8 @@ namespace ObvaLio {
         [Attribut_Localisation("_#1829")]
         [Attribut_Source_Localisation("1")]
         [Description("Faction")]
-        Jour = 0x4
+        Jour = 0x4,
+        Creneau = 0x5
     }
 
     /// <summary>

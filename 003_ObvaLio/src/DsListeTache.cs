@@ -229,3 +229,20 @@ namespace ObvaLio {
         }
     }
 }
+
+namespace ObvaLio {
+
+    public partial class dsListeTache {
+
+        public partial class TACHEDataTable {
+
+            public TACHEDataTable() {
+                this.TableName = "TACHE";
+                this.BeginInit();
+                this.InitClass();
+                this.InitExpressions();
+                this.EndInit();
+            }
+        }
+    }
+}

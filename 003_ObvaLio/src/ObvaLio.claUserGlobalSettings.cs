@@ -5,7 +5,7 @@ using System.Data;
 using System.Drawing;
 using System.IO;
 using System.Linq;
-using VSOrdo;
+using obvalio.vsordo3;
 
 namespace ObvaLio;
 

@@ -4,10 +4,8 @@ using System.Collections.Generic;
 using System.Data;
 using System.Runtime.InteropServices;
 
-using VSNumericUpDown;
 using System.Windows.Forms;
 
-using Asy = ObvaLio.AppLayer.AppTools.ClaAppMessage;
 
 using ObvaLio.AppLayer;
 

@@ -1,7 +1,7 @@
 using System.Data.SqlClient;
 using Microsoft.VisualBasic.CompilerServices;
-using VSCtl10;
-using VSKernel10;
+using CalreVo.Controls;
+using CalreVo.Kernel;
 
 namespace ObvaLio
 {

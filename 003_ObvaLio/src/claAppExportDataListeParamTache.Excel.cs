@@ -1,6 +1,6 @@
 using System;
 
-using ToolsCS;
+using CalreVo.Tools;
 
 using static ObvaLio.dsListeConfig;
 

@@ -8,7 +8,7 @@ using System.Linq;
 
 
 using ClosedXML.Excel;
-using VSOrdo3;
+using obvalio.vsordo3;
 using CalreVo.Controls;
 using CalreVo.Kernel;
 
@@ -396,7 +396,7 @@ namespace ObvaLio
             // is at or below the requested one.
             if ((int)_oclaListe.Origine.ExportAutomatique.Mode <= (int)p_eModeExport)
             {
-                switch (_oclaListe.Origine.ExportAutomatique.Type)
+                switch ((eTypeExportFichier)_oclaListe.Origine.ExportAutomatique.Type)
                 {
                     // TXT_tab writes nothing and leaves the result false, so the purge below is
                     // skipped too.

@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Data;
 using System.Windows.Forms;
 using CalreVo.Kernel;
-using CalreVo.Kernel.Data;
 using ObvaLio.AppLayer;
 
 namespace ObvaLio
@@ -491,7 +490,7 @@ namespace ObvaLio
                 // validated.
                 if (objTache.Valider(ref intCodretour) == false)
                 {
-                  f_Message_Court(objTache.Dernier_Message, _strTitre);
+                  f_Message_Court(objTache.Dernier_Message, _strTitre, MessageBoxButtons.OK, MessageBoxIcon.Error);
                   objTache.Annuler();
                   objTache.Decharger();
                   blnValide = false;
@@ -608,7 +607,7 @@ namespace ObvaLio
               int intCodretour = -1;
               if (objTache.Valider(ref intCodretour) == false)
               {
-                f_Message_Court();
+                f_Message_Court(MessageBoxButtons.OK, MessageBoxIcon.Error);
                 blnValide = false;
                 break;
               }
@@ -711,7 +710,7 @@ namespace ObvaLio
               int i = -1;
               if (objTache.Valider(ref i) == false)
               {
-                f_Message_Court();
+                f_Message_Court(MessageBoxButtons.OK, MessageBoxIcon.Error);
                 blnValide = false;
                 break;
               }
@@ -1157,9 +1156,9 @@ namespace ObvaLio
         case "ZCM":
           {
             // p_intNumero is a 1-based zone number added as an offset to the first zone key. For
-            // example, 3 reads Zone_Ressource_1 + 2. A zone with no reference data (-1) returns
+            // example, 3 reads Type_Param_1 + 2. A zone with no reference data (-1) returns
             // null.
-            int intNumDonnee = claDataZoneParametrable.GetNumDonnee(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Taches.Zone_Ressource_1 + p_intNumero - 1));
+            int intNumDonnee = claDataZoneParametrable.GetNumDonnee((long)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Ressource.Type_Param_1 + p_intNumero - 1));
             if (intNumDonnee == -1)
             {
               break;
@@ -1170,7 +1169,7 @@ namespace ObvaLio
           break;
         case "ZCT":
           {
-            int intNumDonnee = claDataZoneParametrable.GetNumDonnee(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Zone_Tache_1 + p_intNumero - 1));
+            int intNumDonnee = claDataZoneParametrable.GetNumDonnee((long)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Type_Parametrable_1 + p_intNumero - 1));
             if (intNumDonnee == -1)
             {
               break;
@@ -1392,7 +1391,7 @@ namespace ObvaLio
         if (_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.FindByCOD_ACTIVITECOD_RESSOURCE(p_strCodeActivite, p_strCodeRessource) != null)
         {
           _strMessage = _oBag.Local.GetText(Asy.Id_Res, "_#0226", "Le code existe déjà");
-          f_Message_Court();
+          f_Message_Court(MessageBoxButtons.OK, MessageBoxIcon.Error);
           _rowDetail = null;
           _blnCharger = false;
           return false;
@@ -1945,7 +1944,7 @@ namespace ObvaLio
       if (Controle_Unicite() == false & _blnNouveau)
       {
         _strMessage = _oBag.Local.GetText(Asy.Id_Res, "_#0229", "L'enregistrement %1 existe déjà", Enregistrement.COD_ACTIVITE + " - " + Enregistrement.COD_RESSOURCE);
-        f_Message_Court();
+        f_Message_Court(MessageBoxButtons.OK, MessageBoxIcon.Error);
         return false;
       }
       _blnValide = true;
@@ -2029,9 +2028,9 @@ namespace ObvaLio
       }
 
       claAppGestionRoot.AddFiltreEgale(p_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.TYPE_DATA_PASSAGE_1Column, ref strFiltre, strType);
-      claAppGestionRoot.AddFiltreEgale(p_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.TYPE_DATA_PASSAGE_2Column, ref strFiltre, strType, blnEstOu: true);
-      claAppGestionRoot.AddFiltreEgale(p_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.TYPE_DATA_REGLAGE_1Column, ref strFiltre, strType, blnEstOu: true);
-      claAppGestionRoot.AddFiltreEgale(p_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.TYPE_DATA_REGLAGE_2Column, ref strFiltre, strType, blnEstOu: true);
+      claAppGestionRoot.AddFiltreEgale(p_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.TYPE_DATA_PASSAGE_2Column, ref strFiltre, strType, p_blnOR: true);
+      claAppGestionRoot.AddFiltreEgale(p_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.TYPE_DATA_REGLAGE_1Column, ref strFiltre, strType, p_blnOR: true);
+      claAppGestionRoot.AddFiltreEgale(p_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.TYPE_DATA_REGLAGE_2Column, ref strFiltre, strType, p_blnOR: true);
 
       dsActiviteRessource0.ACTIVITE_RESSOURCERow[] arowListe = (dsActiviteRessource0.ACTIVITE_RESSOURCERow[])p_oPlanning.dsActiviteRessource.ACTIVITE_RESSOURCE.Select(strFiltre, "", DataViewRowState.CurrentRows);
 

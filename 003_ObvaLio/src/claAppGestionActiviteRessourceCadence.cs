@@ -1,11 +1,8 @@
 using System;
 using System.Data;
 using System.Windows.Forms;
-using Talvelor.Tools;
-using Talvelor.Tools.Forms;
 using ObvaLio.AppLayer;
 using CalreVo.Kernel;
-using static ObvaLio.Planning;
 
 
 namespace ObvaLio

@@ -974,7 +974,7 @@ namespace ObvaLio
             {
                 if (!Semaines.Ajouter(CodeCalendrier, p_Date)) return false;
             }
-            _intJour = DateTimeExtensions.NumOfDay(p_Date);
+            _intJour = DateTimeTools.GetDayOfWeek(p_Date);
             // Est-ce un jour exceptionnel
             // Est-ce un jour ouvrable
             if (!Semaines.Est_Jour_Definit(_intJour, ref _strCodeJourType, ref _blnHoraireExceptionnel, _blnModif))

@@ -4,7 +4,6 @@ using System.Linq;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
 
-using Asy = Mellenia;
 
 namespace ObvaLio
 {

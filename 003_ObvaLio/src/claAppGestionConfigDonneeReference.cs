@@ -1,6 +1,5 @@
 using System.Data;
 using System.Windows.Forms;
-using DirectPlanning.My.Resources;
 
 namespace ObvaLio
 {

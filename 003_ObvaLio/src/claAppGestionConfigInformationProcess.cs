@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Data;
 using System.Windows.Forms;
 using ObvaLio.AppLayer;
-using DirectPlanning.BOLayer.Chaine;
 using CalreVo.Kernel;
 
 namespace ObvaLio

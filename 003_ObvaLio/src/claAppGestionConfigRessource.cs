@@ -1,6 +1,5 @@
 using System.Collections.Generic;
 using System.Windows.Forms;
-using DirectPlanning.My.Resources;
 
 namespace ObvaLio
 {
@@ -89,21 +88,21 @@ namespace ObvaLio
 
 		public bool Parametre_Actif(int p_intNumZone)
 		{
-			// Registry keys are consecutive from Libelle_ZP_01. For example, zone 3 reads
-			// Libelle_ZP_01 + 2. Any non-empty label, even blanks only, makes the zone active.
-			return !string.IsNullOrEmpty(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Ressource.Libelle_ZP_01 + (p_intNumZone - 1)).ToString());
+			// Registry keys are consecutive from Lib_Param_1. For example, zone 3 reads
+			// Lib_Param_1 + 2. Any non-empty label, even blanks only, makes the zone active.
+			return !string.IsNullOrEmpty(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Ressource.Lib_Param_1 + (p_intNumZone - 1)).ToString());
 		}
 
 		public eNumTypeZone Type_Parametre(int p_intNumZone)
 		{
 			// The value must be a boxed long. Unboxing a boxed value of any other type throws
 			// InvalidCastException.
-			return (eNumTypeZone)(int)(long)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Ressource.Type_ZP_01 + (p_intNumZone - 1));
+			return (eNumTypeZone)(int)(long)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Ressource.Type_Param_1 + (p_intNumZone - 1));
 		}
 
 		public string Label_Parametre(int p_intNumZone)
 		{
-			var strLabel = _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Ressource.Libelle_ZP_01 + (p_intNumZone - 1)).ToString();
+			var strLabel = _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, eCleSysRegistre_Ressource.Lib_Param_1 + (p_intNumZone - 1)).ToString();
 			if (string.IsNullOrEmpty(strLabel))
 			{
 				return string.Empty;

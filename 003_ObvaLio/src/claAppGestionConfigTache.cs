@@ -1,7 +1,6 @@
 using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
-using DirectPlanning.My.Resources;
 
 namespace ObvaLio
 {
@@ -99,7 +98,7 @@ namespace ObvaLio
 			string strLibelle = string.Empty;
 			if (_oPlanning is object && _oPlanning.SysRegistre is object)
 			{
-				strLibelle = _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Libelle_ZP_01 + (p_intNumZone - 1)).ToString();
+				strLibelle = _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Label_Parametrable_1 + (p_intNumZone - 1)).ToString();
 				if (string.IsNullOrEmpty(strLibelle))
 				{
 					return false;
@@ -115,7 +114,7 @@ namespace ObvaLio
 			eNumTypeZone enumTypeZone = eNumTypeZone.Texte;
 			if (_oPlanning is object && _oPlanning.SysRegistre is object)
 			{
-				enumTypeZone = (eNumTypeZone)(int)(long)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Type_ZP_01 + (p_intNumZone - 1));
+				enumTypeZone = (eNumTypeZone)(int)(long)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Type_Parametrable_1 + (p_intNumZone - 1));
 			}
 
 			return enumTypeZone;
@@ -129,7 +128,7 @@ namespace ObvaLio
 			string strLibelle = string.Empty;
 			if (_oPlanning is object && _oPlanning.SysRegistre is object)
 			{
-				strLibelle = _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Libelle_ZP_01 + (p_intNumZone - 1)).ToString();
+				strLibelle = _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Label_Parametrable_1 + (p_intNumZone - 1)).ToString();
 			}
 
 			return strLibelle;

@@ -1,6 +1,4 @@
 using ObvaLio.AppLayer;
-using DirectPlanning.dsCalendrierTableAdapters;
-using DirectPlanning.Planning;
 using System;
 using System.Windows.Forms;
 

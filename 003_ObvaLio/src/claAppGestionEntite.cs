@@ -5,19 +5,11 @@ using System.Data;
 using System.Linq;
 
 using CalreVo.Kernel;
-using CalreVo.Kernel.GroupDataSetIndRowProvider;
 
 using ObvaLio.AppLayer;
-using DirectPlanning.ClasseCommune;
-using DirectPlanning.DirectPlanningLib;
-using DirectPlanning.DPAppData.ExtendMethods;
-using DirectPlanning.DPAppData.DiverseTypes;
-using static ObvaLio.Base.Systeme.WindowsCnst;
 
 using Drawing = System.Drawing;
 using Windows = System.Windows.Forms;
-using VSControls = VSControl;
-using D = DebugTool.Debug;
 
 #pragma warning restore IDE1006 // Naming Styles
 
@@ -539,7 +531,7 @@ namespace ObvaLio
 
             strNomChampEntiteLiee = _oPlanning.dsEntite.ENTITE.COD_ENTITE_LIEE_1Column.ColumnName.Replace_Format_LastInt(p_NumEntite.ToString());
             // The code goes through PrepareString before it is placed in the Select expression.
-            return _oPlanning.dsEntite.ENTITE.Select(_oPlanning.dsEntite.ENTITE.NUM_ENTITEColumn.ColumnName + " = " + p_NumEntite + " AND " + strNomChampEntiteLiee + " = " + Code.PrepareString());
+            return _oPlanning.dsEntite.ENTITE.Select(_oPlanning.dsEntite.ENTITE.NUM_ENTITEColumn.ColumnName + " = " + p_NumEntite + " AND " + strNomChampEntiteLiee + " = " + SqlTools.PrepareString(Code));
         }
 
         /// <summary>
@@ -1151,7 +1143,7 @@ namespace ObvaLio
             foreach (dsConfigEntite.CONFIG_ENTITERow drConf in p_oPlanning.dsConfigEntite.CONFIG_ENTITE.Select(strNomChampTypeParam + " = " + p_intType_Param))
             {
                 // Pour toutes les entités utilisant la config trouvée, on teste si les zones paramétrables ont été valorisé avec le code passé en paramètre de la fonction
-                if (p_oPlanning.dsEntite.ENTITE.Select(p_oPlanning.dsEntite.ENTITE.NUM_ENTITEColumn.ColumnName + " = " + drConf.NUM_ENTITE + " AND " + strNomChampDonneeParam + " = " + p_strCode_Param.PrepareString()).Length != 0)
+                if (p_oPlanning.dsEntite.ENTITE.Select(p_oPlanning.dsEntite.ENTITE.NUM_ENTITEColumn.ColumnName + " = " + drConf.NUM_ENTITE + " AND " + strNomChampDonneeParam + " = " + SqlTools.PrepareString(p_strCode_Param)).Length != 0)
                 {
                     return true;
                 }

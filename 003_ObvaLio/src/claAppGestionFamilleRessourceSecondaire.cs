@@ -2,9 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Windows.Forms;
-using QuavoviaBaseDeDonnees;
-using QuavoviaOutils.Formatages;
-using QuavoviaOutils.Ressources;
 /// <summary>
 /// Classe de gestion d'une famille de ressource secondaire
 /// </summary>
@@ -304,6 +301,17 @@ namespace ObvaLio
             }
             Active_Evenement_Message = false;
             return true;
+        }
+
+        /// <summary>A family is told apart by its label alone.</summary>
+        public override bool Controle_Unicite(string p_Code, string p_Libelle)
+        {
+            return Controle_Unicite(p_Libelle);
+        }
+
+        public override bool Dupliquer(object p_Code)
+        {
+            return false;
         }
 
         /// <summary>

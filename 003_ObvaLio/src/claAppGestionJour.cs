@@ -5,11 +5,9 @@ using System.Windows.Forms;
 using System.Text.RegularExpressions;
 using CalreVo.Kernel;
 using CalreVo.Data;
-using CalreVo.ToolsCS;
-using CalreVo.Ressource;
+using CalreVo.Tools;
 
 using ObvaLio.AppLayer;
-using CalreVo.Data.dsSystemeTableAdapters;
 
 namespace ObvaLio
 {

@@ -493,7 +493,7 @@ Public Class claAppGestionJourOld
 
         Return True
     End Function
-    Public Overrides Function Valider(Optional ByRef p_intCodeRetour As Integer = -1) As Boolean
+    Public Overrides Function Valider(ByRef p_intCodeRetour As Integer) As Boolean
         _blnValide = False
 
         ' p_intCodeRetour identifies the failing check: 1 for the code, 2 for the label, 3 for the

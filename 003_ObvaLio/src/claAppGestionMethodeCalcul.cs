@@ -924,10 +924,6 @@ namespace ObvaLio
                 case eTypeMethodeCalcul.CalculReglageExpert:
 
                 case eTypeMethodeCalcul.CalculCadenceExpert:
-
-                case eTypeMethodeCalcul.CalculReglageExpertAvance:
-
-                case eTypeMethodeCalcul.CalculCadenceExpertAvance:
                     strFiltre=string.Empty;
                     // The expert types are looked up by ID in both expert columns of
                     // ACTIVITE_RESSOURCE, cadence and setting, with one filter.

@@ -5,10 +5,6 @@ using System.Windows.Forms;
 using System.Collections.Generic;
 using System.Collections;
 
-using VSDataCtl.DataClasses;
-using VSDataCtl.DataSetCompil;
-using VSDataCtl.DataClass;
-using VSCtl.GestionEvenement;
 using ObvaLio.AppLayer;
 
 namespace ObvaLio
@@ -1497,7 +1493,7 @@ namespace ObvaLio
                     }
                     else
                     {
-                        l_cleCouleur = this._oPaletteDP.CouleurDefaut.Color;
+                        l_cleCouleur = this._oPaletteDP.CouleurDefaut.Couleur;
                     }
                 }
                 else
@@ -1571,7 +1567,7 @@ namespace ObvaLio
                     }
                     else
                     {
-                        l_cleCouleur = this._oPaletteDP.CouleurDefaut.Color;
+                        l_cleCouleur = this._oPaletteDP.CouleurDefaut.Couleur;
                     }
                 }
                 else
@@ -1723,10 +1719,10 @@ namespace ObvaLio
                         }
 
                         // The registry keys for resource parameters are consecutive enum values,
-                        // so parameter n maps to Ressource_TypeConfigParam1 + (n - 1); NumParam 3
+                        // so parameter n maps to Type_Param_1 + (n - 1); NumParam 3
                         // gives the third key. The value read decides whether the parameter is a
                         // reference-data zone.
-                        eCleSysRegistre_Ressource l_eCleParam = (eCleSysRegistre_Ressource)(eCleSysRegistre_Ressource.Ressource_TypeConfigParam1 + p_Cle.NumParam - 1);
+                        eCleSysRegistre_Ressource l_eCleParam = (eCleSysRegistre_Ressource)(eCleSysRegistre_Ressource.Type_Param_1 + p_Cle.NumParam - 1);
                         Int64 l_lngTypeParam = (Int64)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, l_eCleParam);
 
                         return this.f_GetCouleur_DonneeRef(p_Cle, l_lngTypeParam, l_rowParam.get_DONNEE_PARAM(p_Cle.NumParam));
@@ -1788,7 +1784,7 @@ namespace ObvaLio
                 case "TACHE":
                     if (p_Cle.Prefixe == "PARAM")
                     {
-                        eCleSysRegistre_Taches l_eCleParam = (eCleSysRegistre_Taches)(eCleSysRegistre_Taches.Taches_TypeLayerParam1 + p_Cle.NumParam - 1);
+                        eCleSysRegistre_Taches l_eCleParam = (eCleSysRegistre_Taches)(eCleSysRegistre_Taches.Type_Parametrable_1 + p_Cle.NumParam - 1);
                         Int64 l_lngTypeParam = (Int64)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, l_eCleParam);
 
                         return this.f_GetCouleur_DonneeRef(p_Cle, l_lngTypeParam, p_rowTache.get_DONNEE_PARAM(p_Cle.NumParam).ToString());
@@ -2000,7 +1996,7 @@ namespace ObvaLio
                     claPaletteDP l_palette = new claPaletteDP();
                     // Any other colour passes through the palette's GetCouleurApprochante before
                     // use.
-                    return l_palette.GetCouleurApprochante(l_couleur.Value).Color;
+                    return l_palette.GetCouleurApprochante(l_couleur.Value).Couleur;
                 }
             }
         }

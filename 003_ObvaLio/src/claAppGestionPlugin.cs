@@ -8,7 +8,6 @@ using System.Windows.Forms;
 using System.Data;
 
 using ObvaLio.AppLayer;
-using DirectPlanning.ClassMetierDLL;
 
 namespace ObvaLio
 {

@@ -105,10 +105,10 @@ namespace ObvaLio
             if (EstCharger == false) return string.Empty;
             if (p_NumZone >= 1 && p_NumZone <= 10)
             {
-                // Zone n reads the registry key n - 1 places after Param_Type_CP_1: zone 1 uses
-                // Param_Type_CP_1 itself, zone 10 the key nine places on. That key holds the
+                // Zone n reads the registry key n - 1 places after Type_Param_1: zone 1 uses
+                // Type_Param_1 itself, zone 10 the key nine places on. That key holds the
                 // zone's type.
-                eCleSysRegistre_Ressource l_CleSysRegistre = (eCleSysRegistre_Ressource)((int)eCleSysRegistre_Ressource.Param_Type_CP_1 + (p_NumZone - 1));
+                eCleSysRegistre_Ressource l_CleSysRegistre = (eCleSysRegistre_Ressource)((int)eCleSysRegistre_Ressource.Type_Param_1 + (p_NumZone - 1));
                 eNumTypeZone l_NumTypeZone = (eNumTypeZone)(long)Planning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, l_CleSysRegistre);
                 object l_blnReturn = ObvaLio.claDataZoneParametrable.GetData(l_NumTypeZone, this.Enregistrement.get_DONNEE_PARAM(p_NumZone), false);
                 // When the stored text yields no value for the zone type, the type's default value
@@ -129,7 +129,7 @@ namespace ObvaLio
         {
             if (p_NumZone >= 1 && p_NumZone <= 10)
             {
-                eCleSysRegistre_Ressource l_CleSysRegistre = (eCleSysRegistre_Ressource)((int)eCleSysRegistre_Ressource.Param_Type_CP_1 + (p_NumZone - 1));
+                eCleSysRegistre_Ressource l_CleSysRegistre = (eCleSysRegistre_Ressource)((int)eCleSysRegistre_Ressource.Type_Param_1 + (p_NumZone - 1));
                 // The value is converted to its stored text by the zone type, and the row is
                 // touched only when that text changes. Zones outside 1 to 10 are ignored.
                 string l_strValeurParametre = ObvaLio.claDataZoneParametrable.SetData((eNumTypeZone)(long)Planning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, l_CleSysRegistre), value);
@@ -2435,7 +2435,7 @@ namespace ObvaLio
         {
             for (int i = 1; i <= 10; i++)
             {
-                eCleSysRegistre_Ressource l_oCleSysReg = (eCleSysRegistre_Ressource)((int)eCleSysRegistre_Ressource.Param_Type_CP_1 + (i - 1));
+                eCleSysRegistre_Ressource l_oCleSysReg = (eCleSysRegistre_Ressource)((int)eCleSysRegistre_Ressource.Type_Param_1 + (i - 1));
                 // The registry value and the type are compared as text, so type 7 matches a
                 // registry value whose text is 7.
                 if ((p_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, l_oCleSysReg).ToString() ?? "") == (p_intType_Param.ToString() ?? ""))
@@ -2466,7 +2466,7 @@ namespace ObvaLio
         /// <returns></returns>
         public static bool Existe_Donnee_ZP_1_Colonne(AppLayer.ClaAppPlanning p_oPlanning, int p_intNumColonne, int p_intType_Param, string p_strCode_Param)
         {
-            eCleSysRegistre_Ressource l_oCleSysReg = (eCleSysRegistre_Ressource)((int)eCleSysRegistre_Ressource.Param_Type_CP_1 + (p_intNumColonne - 1));
+            eCleSysRegistre_Ressource l_oCleSysReg = (eCleSysRegistre_Ressource)((int)eCleSysRegistre_Ressource.Type_Param_1 + (p_intNumColonne - 1));
             if ((p_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, l_oCleSysReg).ToString() ?? "") == (p_intType_Param.ToString() ?? ""))
             {
                 // The column for zone n is derived from the DONNEE_PARAM_1 column name and n.
@@ -2745,7 +2745,7 @@ namespace ObvaLio
         {
             List<int> lstIndexParam = new List<int>();
             // Eleven slots so zone numbers 1 to 10 index the array directly; slot 0 is unused.
-            ObvaLio.AppLayer.eNumTypeZone[] l_lstType = new eNumTypeZone[11];
+            eNumTypeZone[] l_lstType = new eNumTypeZone[11];
             int i;
             claAppGestionConfigRessource l_oConfigRes = new claAppGestionConfigRessource(p_oBag, p_oPlanning);
             i = 1;

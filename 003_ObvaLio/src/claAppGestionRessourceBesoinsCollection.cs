@@ -3,9 +3,6 @@ using System.Collections;
 using System.Collections.Generic;
 using System.Data;
 using System.Linq;
-using QuavoviaBaseDeDonnees;
-using QuavoviaOutils.Formatages;
-using QuavoviaOutils.Ressources;
 
 namespace ObvaLio
 {

@@ -25,13 +25,13 @@ Public Class claAppGestionStatistiqueWPF
 
 #Region "Propriétés"
 
-    ReadOnly Property DatesCreneaux() As Dictionary(Of Date, List(Of Integer)) Implements IStatistiques.DatesCreneaux
+    ReadOnly Property DatesCreneaux() As Dictionary(Of Date, List(Of Integer))
         Get
             Return _colDateCreneau
         End Get
     End Property
 
-    ReadOnly Property BesoinsRessourcesMiniJour() As Dictionary(Of Date, Dictionary(Of claBesoins, Integer)) Implements IStatistiques.BesoinsRessourcesMiniJour
+    ReadOnly Property BesoinsRessourcesMiniJour() As Dictionary(Of Date, Dictionary(Of claBesoins, Integer))
         Get
             Return _colMinJour
         End Get
@@ -75,7 +75,7 @@ Public Class claAppGestionStatistiqueWPF
     ''' _colMinJour is created only when the base initialisation succeeds. Each successful call
     ''' discards earlier minimums, and f_WPF needs this to have succeeded first.
     ''' </summary>
-    Public Overrides Function Initialiser(ByRef p_oBag As ObvaLio.claBag, ByRef p_oPlanning As ObvaLio.AppLayer.claAppPlanning, ByVal p_dteDateDeb As Date, ByVal p_dteDateFin As Date, ByVal p_eInterval As ObvaLio.eTypeInterval, ByVal p_lstSelectionBesoins As List(Of ObvaLio.claAppGestionBesoin)) As Boolean
+    Public Overrides Function Initialiser(ByVal p_oBag As ObvaLio.claBag, ByVal p_oPlanning As ObvaLio.AppLayer.claAppPlanning, ByVal p_dteDateDeb As Date, ByVal p_dteDateFin As Date, ByVal p_eInterval As ObvaLio.eTypeInterval, ByVal p_lstSelectionBesoins As List(Of ObvaLio.claAppGestionBesoin)) As Boolean Implements IStatistiques.Initialiser
         If Not MyBase.Initialiser(p_oBag, p_oPlanning, p_dteDateDeb, p_dteDateFin, p_eInterval, p_lstSelectionBesoins) Then
             Return False
         Else
@@ -155,21 +155,28 @@ Public Class claAppGestionStatistiqueWPF
     ''' <summary>
     ''' No file is used, so these interface members do nothing and always report success.
     ''' </summary>
-    Private Function OuvrirFichier() As Boolean Implements IStatistiques.OuvrirFichier
+    Private Function OuvrirFichier() As Boolean Implements IStatistiques.Ouvrir
         Return True
     End Function
 
-    Private Function FermerFichier() As Boolean Implements IStatistiques.FermerFichier
+    Private Function FermerFichier() As Boolean Implements IStatistiques.Fermer
         Return True
     End Function
 
-    Private Function EcrireFichier() As Boolean Implements IStatistiques.EcrireFichier
+    Private Function EcrireFichier() As Boolean Implements IStatistiques.Ecrire
         Return True
     End Function
 
     Private Function Sauvegarder() As Boolean Implements IStatistiques.Sauvegarder
         Return True
     End Function
+
+    Public Sub Run(Optional ByVal p_frmParent As Object = Nothing) Implements IStatistiques.Run
+        f_WPF()
+    End Sub
+
+    Public Sub Close() Implements IStatistiques.Close
+    End Sub
 
 #End Region
 

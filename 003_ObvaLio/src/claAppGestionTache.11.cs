@@ -4,18 +4,10 @@ using System.Data;
 using System.Linq;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
-using Chrono.Library;
-using Chrono.LibraryService;
 using Microsoft.Win32;
 using CalreVo.Kernel;
-using CalreVo.Kernel.AppLayer;
-using CalreVo.ProConso.BuilderOutils;
-using CalreVo.ProConso.ConsoDataAdapter;
-using CalreVo.ProConso.ServiceFinalWin8;
-using VSKernel10;
 using VSOrdo3;
-using VSOrdo3.Moteur;
-using static ObvaLio.AppLayer;
+using ObvaLio.AppLayer;
 
 namespace ObvaLio
 {

@@ -5,12 +5,7 @@ using System.Windows.Forms;
 using ClosedXML.Excel;
 
 using CalreVo.Kernel;
-using CalreVo.Kernel.SqlSelections;
-using CalreVo.Kernel.Callbacks;
 
-using ToolsCS.Messages;
-using ToolsCS.Controles.PE_MessageBox;
-using ToolsCS.Callbacks;
 
 
 namespace ObvaLio

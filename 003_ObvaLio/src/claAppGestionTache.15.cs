@@ -3,13 +3,11 @@ using System.Linq;
 using System.Linq.Expressions;
 using System.Collections.Generic;
 using System.Windows.Forms;
-using VSCtl10;
-using VSCtl10.Data;
-using VSData10;
+using CalreVo.Controls;
+using CalreVo.Data;
 using ClosedXML.Excel;
 using ObvaLio.AppLayer;
-using static ObvaLio.claAppGestionStandard;
-using static ObvaLio.claAppPlanning;
+using static ObvaLio.AppLayer.ClaAppPlanning;
 
 namespace ObvaLio
 {

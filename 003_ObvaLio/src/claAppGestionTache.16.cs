@@ -1,8 +1,6 @@
 using System;
-using ObvaLio.Properties;
 using System.Linq;
 using System.Windows.Forms;
-using ObvaLio.Tools;
 using ObvaLio.AppLayer;
 
 namespace ObvaLio

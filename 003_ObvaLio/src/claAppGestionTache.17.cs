@@ -3,8 +3,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using ObvaLio.AppLayer;
-using DirectPlanning.Eventing;
-using DirectPlanning.Portable;
 using CalreVo.Kernel;
 
 namespace ObvaLio
@@ -537,9 +535,9 @@ namespace ObvaLio
             for (int i = 1; i <= 10; i++)
             {
 
-                // Donnee_Param_ZP1 to ZP10 must be consecutive enum values. For example, i = 3
-                // reads Donnee_Param_ZP1 + 2.
-                eCleSysRegistre_Taches clé = (eCleSysRegistre_Taches)((int)eCleSysRegistre_Taches.Donnee_Param_ZP1 + i - 1);
+                // Type_Parametrable_1 to 10 must be consecutive enum values. For example, i = 3
+                // reads Type_Parametrable_1 + 2.
+                eCleSysRegistre_Taches clé = (eCleSysRegistre_Taches)((int)eCleSysRegistre_Taches.Type_Parametrable_1 + i - 1);
                 long val = (long)p_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, clé);
                 if (val == p_intType_Param)
                     return true;
@@ -556,7 +554,7 @@ namespace ObvaLio
 
         public static bool Existe_Donnee_ZP_1_Colonne(ClaAppPlanning p_oPlanning, int p_intNumColonne, int p_intType_Param, string p_strCode_Param)
         {
-            eCleSysRegistre_Taches clé = (eCleSysRegistre_Taches)((int)eCleSysRegistre_Taches.Donnee_Param_ZP1 + p_intNumColonne - 1);
+            eCleSysRegistre_Taches clé = (eCleSysRegistre_Taches)((int)eCleSysRegistre_Taches.Type_Parametrable_1 + p_intNumColonne - 1);
             object val = p_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, clé);
             // The registry value and the type are compared as text. val must not be null, or
             // ToString throws.

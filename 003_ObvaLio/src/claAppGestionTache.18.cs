@@ -3,13 +3,8 @@ using System.Collections.Generic;
 using System.Windows.Forms;
 using System.Drawing.Design;
 using System.Linq;
-using CalreVo.WinUI.Tools;
-using CalreVo.Kernel.Advanced;
-using CalreVo.DirectPlanning.ServerData;
-using CalreVo.SecurityManager;
 using CalreVo.Kernel;
-using VSKernel10;
-using VSCtl10;
+using CalreVo.Controls;
 
 namespace ObvaLio
 {

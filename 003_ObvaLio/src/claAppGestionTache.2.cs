@@ -5,7 +5,6 @@ using System.Collections.Concurrent;
 using System.Windows.Forms;
 using System.Data;
 using CalreVo.Kernel;
-using CalreVo.GanttWinControls;
 #endregion
 
 namespace ObvaLio

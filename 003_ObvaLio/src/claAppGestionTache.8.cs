@@ -2,11 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Linq;
-using DirectPlanning.Applicatif;
 using ObvaLio.AppLayer;
-using DirectPlanning.Record;
-using CalreVo.DirectPlanning;
-using CALREVO_RECORDS;
 using CalreVo.Kernel;
 
 namespace ObvaLio

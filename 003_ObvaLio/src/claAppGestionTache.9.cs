@@ -4,10 +4,7 @@ using System.Data.SqlClient;
 using System.Data.SqlTypes;
 using System.Linq;
 using System.Data.OleDb;
-using VSI = VSOrdo3.Interop;
 using static ObvaLio.claAppGestionRoot;
-using ObvaLioConstants;
-using ObvaLio.ElmeZa;
 
 namespace ObvaLio{
     public partial class claAppGestionTache : claAppGestionRoot, IDisposable {

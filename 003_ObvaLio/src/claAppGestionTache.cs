@@ -1,11 +1,10 @@
 using System;
 using System.Collections.Generic;
 using CalreVo.Kernel;
-using CalreVo.Shared;
 using VSOrdo3;
 using System.Windows.Forms;
 using System.Data;
-using VSCtl10;
+using CalreVo.Controls;
 using System.Linq;
 using ClosedXML.Excel;
 using Ionic.Zlib;

@@ -164,7 +164,7 @@ Public Class claAppGestionTacheBesoin
         Return True
     End Function
 
-    Public Overrides Function Valider(Optional ByRef p_intCodeRetour As Integer = -1) As Boolean
+    Public Overrides Function Valider(ByRef p_intCodeRetour As Integer) As Boolean
         Return False
     End Function
     Private Function f_Controle_Existe_Aucune_Donnee() As Boolean

@@ -1,4 +1,3 @@
-using Ordo.Maintenance.Entidll;
 using ObvaLio.AppLayer;
 
 namespace ObvaLio

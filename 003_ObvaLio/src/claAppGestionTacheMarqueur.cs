@@ -1,5 +1,5 @@
 using CalreVo.Kernel;
-using VSData10;
+using CalreVo.Data;
 using ObvaLio.AppLayer;
 using System;
 using System.Data;

@@ -2,10 +2,7 @@ using System;
 using System.Data;
 using System.Windows.Forms;
 using ObvaLio.AppLayer;
-using Talvelor.Tools;
-using Talvelor.Tools.Forms;
 using CalreVo.Kernel;
-using static ObvaLio.Planning;
 
 namespace ObvaLio
 {

@@ -7,10 +7,9 @@ using System.Data.OleDb;
 using System.Runtime.Serialization.Formatters.Binary;
 using Microsoft.VisualBasic;
 using ObvaLio.AppLayer;
-using VSOrdo3;
+using obvalio.vsordo3;
 using CalreVo.Controls;
 using ClosedXML.Excel;
-using System.Windows.Media; //Manque refence dans le premier projet selon dossiers et sous dossiers
 using Ionic.Zlib;
 using System.Linq;
 using System.Data.SqlClient;

@@ -5,8 +5,8 @@ using System.Globalization;
 using System.Text;
 using System.Text.RegularExpressions;
 using System.Data;
-using VSCtl10;
-using VSData10;
+using CalreVo.Controls;
+using CalreVo.Data;
 using CalreVo.Kernel;
 using ObvaLio.AppLayer;
 namespace ObvaLio
@@ -954,7 +954,7 @@ namespace ObvaLio
                         // Collection_IP is keyed by process-info number, then by task id.
                         if (p_Planning.Collection_IP.ContainsKey((short)_Info))
                         {
-                            p_Planning.Collection_IP[(short)_Info].Remove(id_Tache);
+                            ((Hashtable)p_Planning.Collection_IP[(short)_Info]).Remove(id_Tache);
                         }
 
                         if (p_Planning.Collection_Taches.ContainsKey(id_Tache))
@@ -1199,7 +1199,7 @@ namespace ObvaLio
                         if (p_Planning.Collection_Liens.ContainsKey(buff_ID))
                         {
                             //Ça peut arriver si on on avait que la tâche destination en mémoire et qu'elle ait fait appel au lien.
-                            p_Planning.Collection_Liens[buff_ID].DechargerInt();
+                            ((claAppGestionLien)p_Planning.Collection_Liens[buff_ID]).DechargerInt();
                             // The entry is dropped before Factory below, so the link manager is
                             // rebuilt from the restored row.
                             p_Planning.Collection_Liens.Remove(buff_ID);

@@ -5,7 +5,6 @@ using System.Data;
 using System.Windows.Forms;
 using CalreVo.Kernel;
 using ObvaLio.AppLayer;
-using IFViewer;
 using System.Drawing;
 using System.Drawing.Text;
 using System.Drawing.Drawing2D;
@@ -311,7 +310,7 @@ public class claAppgestionConfigMarqueur : claAppGestionRoot, IDisposable
                         if (objRow.NUM_ETAT > 0)
                         {
                             objRow.NUM_ETAT = 1;
-                            if (Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.Etat)
+                            if (Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.MultiEtat_Attente_Reception)
                             {
                                 objRow.FLAG_ACTIF = false;
                             }
@@ -342,13 +341,13 @@ public class claAppgestionConfigMarqueur : claAppGestionRoot, IDisposable
             if (_shtTypeInitial != Enregistrement.TYPE_MARQUEUR)
             {
                 // passage d'un type initial a type état
-                if (_shtTypeInitial == (int)eTypeMarqueur.Initial & Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.Etat)
+                if (_shtTypeInitial == (int)eTypeMarqueur.MultiEtat & Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.MultiEtat_Attente_Reception)
                 {
                     claAppGestionRoot.AddFiltreEgale(_oPlanning.dsTache.TACHE_MARQUEUR.NUM_MARQUEURColumn, ref strFiltre, Enregistrement.NUM_MARQUEUR, false);
                     foreach (dsTache1.TACHE_MARQUEURRow objRow in _oPlanning.dsTache.TACHE_MARQUEUR.Select(strFiltre, "", DataViewRowState.CurrentRows))
                     {
                         short shtEtat = objRow.NUM_ETAT;
-                        if (Enregistrement.get_RECEPTION_ELEMENT_ETAT(shtEtat) == (int)eEtatReceptionElement.Recu)
+                        if (Enregistrement.get_RECEPTION_ELEMENT_ETAT(shtEtat) == 1)
                         {
                             objRow.DATE_RECEPTION_EFFECTIVE = DateTime.Now;
                         }
@@ -514,7 +513,7 @@ public class claAppgestionConfigMarqueur : claAppGestionRoot, IDisposable
     {
         // Initial and state markers colour by state. State 0 or a state without a label gives
         // LightGray. Simple markers ignore the state.
-        if ((Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.Initial | Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.Etat))
+        if ((Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.MultiEtat | Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.MultiEtat_Attente_Reception))
         {
             if (p_shtEtat > 0 && Enregistrement.get_LABEL_ETAT(p_shtEtat).Trim().Length > 0)
             {
@@ -536,7 +535,7 @@ public class claAppgestionConfigMarqueur : claAppGestionRoot, IDisposable
         // The result may be this instance's own inactive brush, which is disposed when the marker
         // is unloaded or when the brush is rebuilt.
         Brush objBrush = _brushInactif;
-        if ((Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.Initial | Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.Etat))
+        if ((Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.MultiEtat | Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.MultiEtat_Attente_Reception))
         {
             if (p_shtEtat > 0 && Enregistrement.get_LABEL_ETAT(p_shtEtat).Trim().Length > 0)
             {
@@ -556,7 +555,7 @@ public class claAppgestionConfigMarqueur : claAppGestionRoot, IDisposable
     {
         // For state markers, state 0 or an unlabelled state gives an empty string. A simple marker
         // returns its label whatever the state.
-        if ((Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.Initial | Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.Etat))
+        if ((Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.MultiEtat | Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.MultiEtat_Attente_Reception))
         {
             if (p_shtEtat > 0 && Enregistrement.get_LABEL_ETAT(p_shtEtat).Trim().Length > 0)
             {
@@ -583,7 +582,7 @@ public class claAppgestionConfigMarqueur : claAppGestionRoot, IDisposable
         tableSimpleEtat.Columns.Add(strIndexeLibelle, System.Type.GetType("System.String"));
 
         // On ajoute inactif dans la liste, pour les marqueurs état ou initial
-        if ((Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.Initial | Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.Etat))
+        if ((Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.MultiEtat | Enregistrement.TYPE_MARQUEUR == (int)eTypeMarqueur.MultiEtat_Attente_Reception))
         {
             objRow = tableSimpleEtat.NewRow();
             objRow[strIndexeCode] = "0";

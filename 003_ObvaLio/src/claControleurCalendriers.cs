@@ -9,8 +9,6 @@ using ObvaLio.AppLayer;
 using ObvaLio.Helpers;
 using CalreVo.Controls;
 using CalreVo.Kernel;
-using dsCalendrier = ObvaLio.AppLayer.dsCalendrier;
-using dsRessource0 = ObvaLio.AppLayer.dsRessource;
 
 namespace ObvaLio;
 

@@ -1,6 +1,6 @@
 using System;
 using System.Windows.Forms;
-using VSOrdo3;
+using obvalio.vsordo3;
 using ObvaLio.AppLayer;
 using CalreVo.Controls;
 using ClosedXML.Excel;

@@ -1,12 +1,9 @@
 using System;
 using System.ComponentModel;
 using ClosedXML.Excel;
-using VSKernel;
-using VSOrdo;
-using VSTools;
-using VSKernel.APITools;
-using VSTools.CustomAttributes;
-using WebApiJsonObject;
+using CalreVo.Kernel;
+using obvalio.vsordo3;
+using CalreVo.Tools;
 
 namespace ObvaLio
 {

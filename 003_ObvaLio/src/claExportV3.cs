@@ -1,3 +1,8 @@
+// The exported properties are those of the task, link and comment objects.
+using claAppTache = ObvaLio.claAppGestionTache;
+using cLien = ObvaLio.claAppGestionLien;
+using cTache_Commentaire = ObvaLio.claAppGestionTacheCommentaire;
+
 namespace ObvaLio
 {
     /// <summary>

@@ -141,7 +141,7 @@ namespace ObvaLio
             {
                 // Looked up once before the loop. It supplies the resource's section code for the
                 // section rows.
-                DPServeur.dsRessource.RESSOURCERow row = ObvaLio.AppLayer.claAppGestionRessource.getRecord(this._oPlanning, p_strCodeRessource);
+                DPServeur.dsRessource.RESSOURCERow row = ObvaLio.claAppGestionRessource.getRecord(this._oPlanning, p_strCodeRessource);
                 foreach (dsModeAffichageRessource.MODE_AFFICHAGE_RESSOURCERow V in p_Ressources)
                 {
                     // The fields of a deleted DataRow cannot be read, so those rows are skipped.

@@ -22,7 +22,7 @@ namespace ObvaLio
             {
                 frmHtmlViewer l_Form = new frmHtmlViewer();
                 l_Form.Formulaire_Configurer(p_oBag);
-                l_Form.Titre = p_oBag.Local.GetText(MsgCodes_ObvaLioWin.Id_Res, "_#1695", "Visualisation du fichier 'lisez moi' de ObvaLio");
+                l_Form.Titre = p_oBag.Local.GetText(Asy.Id_Res, "_#1695", "Visualisation du fichier 'lisez moi' de ObvaLio");
                 l_Form.Contenu = File.ReadAllText(f_getHTMLFilePath(false), Encoding.UTF8);
                 // The first open form becomes the owner, so at least one form must be open.
                 l_Form.ShowDialog(Application.OpenForms[0]);

@@ -7,8 +7,6 @@ using System.Runtime.CompilerServices;
 using System.Runtime.InteropServices;
 using System.Text.RegularExpressions;
 using System.Windows.Forms;
-using General;
-using VBto.Converter;
 using Forms = System.Windows.Forms; 
 namespace ObvaLio
 {

@@ -1,4 +1,5 @@
 using System;
+using CalreVo.Kernel;
 
 namespace ObvaLio
 {

@@ -69,40 +69,6 @@ namespace ObvaLio
         public partial class MODE_AFFICHAGERow : global::System.Data.DataRow
         {
             /// <summary>
-            /// These are auto-properties. Their values are kept in the object's own fields, not in
-            /// the DataRow's columns, so setting them does not go through the row's column storage.
-            /// </summary>
-            public string ZONE_GROUPEMENT { get; set; }
-            public string ZONE_GROUPEMENT_TRI { get; set; }
-            public string ZONE_GROUPEMENT_AFFICHAGE { get; set; }
-            public string ZONE_PROJECTION { get; set; }
-            public string ZONE_PROJECTION_TRI { get; set; }
-            public string ZONE_PROJECTION_AFFICHAGE { get; set; }
-            public string ZONE_COULEUR_TACHE { get; set; }
-
-            public string ZONE_LAYER_1_A { get; set; }
-            public string ZONE_LAYER_1_B { get; set; }
-            public string ZONE_LAYER_1_C { get; set; }
-            public string ZONE_LAYER_2_A { get; set; }
-            public string ZONE_LAYER_2_B { get; set; }
-            public string ZONE_LAYER_2_C { get; set; }
-            public string ZONE_LAYER_3_A { get; set; }
-            public string ZONE_LAYER_3_B { get; set; }
-            public string ZONE_LAYER_3_C { get; set; }
-            public string ZONE_LAYER_4_A { get; set; }
-            public string ZONE_LAYER_4_B { get; set; }
-            public string ZONE_LAYER_4_C { get; set; }
-            public string ZONE_LAYER_5_A { get; set; }
-            public string ZONE_LAYER_5_B { get; set; }
-            public string ZONE_LAYER_5_C { get; set; }
-
-            public string ZONE_COULEUR_LAYER_1 { get; set; }
-            public string ZONE_COULEUR_LAYER_2 { get; set; }
-            public string ZONE_COULEUR_LAYER_3 { get; set; }
-            public string ZONE_COULEUR_LAYER_4 { get; set; }
-            public string ZONE_COULEUR_LAYER_5 { get; set; }
-
-            /// <summary>
             /// Reports whether p_Zone appears in any grouping, projection, task colour, layer label
             /// or layer colour field of this mode.
             /// </summary>
@@ -444,5 +410,74 @@ namespace ObvaLio
             }
         }
 
+    }
+}
+
+namespace ObvaLio {
+
+    public partial class dsModeAffichage0 {
+
+        public partial class MODE_AFFICHAGEDataTable {
+
+            /// <summary>
+            ///Remplit un row mode d'affichage (non ajouté à la table) : les colonnes obligatoires sans valeur par défaut prennent la valeur vide de leur type.
+            ///</summary>
+            public MODE_AFFICHAGERow InitNewRow(int p_Id_Mode_Affichage) {
+                MODE_AFFICHAGERow NewRow = this.NewMODE_AFFICHAGERow();
+                foreach (global::System.Data.DataColumn col in this.Columns) {
+                    if (col.AllowDBNull || !(col.DefaultValue is System.DBNull))
+                        continue;
+                    if (col.DataType == typeof(string))
+                        NewRow[col] = string.Empty;
+                    else if (col.DataType == typeof(bool))
+                        NewRow[col] = false;
+                    else
+                        NewRow[col] = System.Convert.ChangeType(0, col.DataType);
+                }
+                NewRow.ID_MODE_AFFICHAGE = p_Id_Mode_Affichage;
+                object oMax = this.Compute("MAX(" + ORDREColumn.ColumnName + ")", "");
+                NewRow.ORDRE = (oMax is System.DBNull) ? 1 : ((int)oMax + 1);
+                return NewRow;
+            }
+
+            /// <summary>
+            ///Si une zone est utilisée par au moins un mode d'affichage.
+            ///</summary>
+            public bool ZoneExists(string p_Zone) {
+                foreach (MODE_AFFICHAGERow row in this.Select("", "", System.Data.DataViewRowState.CurrentRows)) {
+                    if (row.ZoneExists(p_Zone))
+                        return true;
+                }
+                return false;
+            }
+
+            /// <summary>
+            ///Remplace une zone par une autre dans tous les modes d'affichage.
+            ///</summary>
+            public void MoveAllZones(string p_ZoneSource, string p_ZoneDest) {
+                foreach (MODE_AFFICHAGERow row in this.Select("", "", System.Data.DataViewRowState.CurrentRows))
+                    row.MoveAllZone(p_ZoneSource, p_ZoneDest);
+            }
+        }
+
+        public partial class MODE_AFFICHAGERow {
+
+            private static readonly string[] _tabPositionsLayer = new string[] { "A", "B", "C" };
+
+            /// <summary>
+            ///Zone n° p_Position (1 à 3) du layer p_Layer (1 à 5).
+            ///</summary>
+            public string get_ZONE_LAYER(int p_Layer, int p_Position) {
+                return (string)this["ZONE_LAYER_" + p_Layer.ToString() + "_" + _tabPositionsLayer[p_Position - 1]];
+            }
+
+            public bool get_IMPOSE_COULEUR_LAYER(int p_Layer) {
+                return (bool)this["FLAG_IMPOSE_COULEUR_LAYER_" + p_Layer.ToString()];
+            }
+
+            public string get_ZONE_COULEUR_LAYER(int p_Layer) {
+                return (string)this["ZONE_COULEUR_LAYER_" + p_Layer.ToString()];
+            }
+        }
     }
 }

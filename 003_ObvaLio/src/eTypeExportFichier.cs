@@ -1,4 +1,3 @@
-using VirModel;
 
 namespace ObvaLio {
     [System.Reflection.Obfuscation(Exclude = true)]

@@ -1,6 +1,5 @@
 using ObvaLio;
 using Microsoft.VisualBasic;
-using SdListeObjet;
 using System;
 using System.Collections.Generic;
 using System.Diagnostics;
@@ -8,7 +7,7 @@ using System.IO;
 using System.Reflection;
 using System.Text;
 using System.Windows.Forms;
-using VSOrdo3;
+using obvalio.vsordo3;
 using static ObvaLio.Asy;
 
 namespace ObvaLio

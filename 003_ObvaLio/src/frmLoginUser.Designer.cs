@@ -5,7 +5,7 @@ using System.Windows.Forms;
 using System.ComponentModel;
 using CalreVo.Controls;
 using CalreVo.Kernel;
-using CalreVo.ToolsCS;
+using CalreVo.Tools;
 using Microsoft.CSharp;
 using System.Drawing.Drawing2D;
 using System.Drawing.Imaging;

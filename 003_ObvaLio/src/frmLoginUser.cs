@@ -6,7 +6,7 @@ using System.Data.SqlClient;
 using System.Data;
 using CalreVo.Kernel;
 using CalreVo.Controls;
-using CalreVo.ToolsCS;
+using CalreVo.Tools;
 
 namespace ObvaLio
 {

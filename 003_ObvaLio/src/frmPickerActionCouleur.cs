@@ -5,16 +5,6 @@ using CalreVo.Data;
 
 namespace ObvaLio
 {
-    /// <summary>
-    /// The values match the three radio buttons in screen order.
-    /// </summary>
-    public enum eTypeActionCouleur
-    {
-        Action_Mettre_A_Blanc = 0,
-        Action_Couleur_Auto = 1,
-        Action_Seulement_Blanc = 2
-    }
-
     public partial class frmPickerActionCouleur : Form
     {
         public frmPickerActionCouleur(claBag p_oBag)

@@ -1,4 +1,3 @@
-using Crypto1;
 using System;
 
 namespace ObvaLio

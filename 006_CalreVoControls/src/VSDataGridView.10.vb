@@ -7,7 +7,6 @@ Partial Public Class VSDataGridView
     Inherits System.Windows.Forms.DataGridView
 
     'COPIE DES CELLULES
-    Private _EnAttenteCopier As VsDataGridViewCopyCollection
     Private _Cellule_Curseur As DataGridViewCell
 
     Private _EnModifString As Boolean
@@ -726,9 +725,9 @@ Partial Public Class VSDataGridView
                     ' sorted.
                     Me.Columns(p_Column.Name).GetHeaderCell.SortGlyphDirection = CType(IIf(p_Direction = ListSortDirection.Ascending, Windows.Forms.SortOrder.Ascending, Windows.Forms.SortOrder.Descending), System.Windows.Forms.SortOrder)
                     ' A pending copy is taken again once rows have moved, then cleared.
-                    If _EnAttenteCopier.Copie_En_Cours() Then
+                    If bhj.Copie_En_Cours() Then
                         CopierProgramme()
-                        _EnAttenteCopier.Clear()
+                        bhj.Clear()
                     End If
                     Me.OnSorted(EventArgs.Empty)
                 End If

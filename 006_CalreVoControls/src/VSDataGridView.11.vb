@@ -14,7 +14,6 @@ Partial Public Class VSDataGridView
     ''' Cell made current again after a sort, but only while it still belongs to a grid.
     ''' </summary>
     Private mCelluleACouvrir As DataGridViewCell
-    Private mlstDataGridViewAssocie As List(Of VSDataGridView)
     ''' <summary>
     ''' Rebound as DataSource after a sort that the grid cannot apply itself, so the grid reloads
     ''' the reordered data.
@@ -22,16 +21,6 @@ Partial Public Class VSDataGridView
     Private mDataSource As Object
     Private mblnInAssociation As Boolean
     Private mTypeSelectionEncours As eDataGridViewTypeSelection
-    ''' <summary>
-    ''' Keys come from an ever-increasing counter, so iteration follows the order rows were added;
-    ''' values are row indexes.
-    ''' </summary>
-    Private mdicLine As SortedList(Of Integer, Integer)
-    Private mdicColumn As SortedList(Of Integer, Integer)
-    ''' <summary>
-    ''' Same scheme as mdicLine; each value holds the row and column of one selected cell.
-    ''' </summary>
-    Private mdicCell As SortedList(Of Integer, sDataGridViewCellCoordinate)
     ''' <summary>
     ''' Anchor for range selection: Column is -1 for a row anchor and Row is -1 for a column anchor.
     ''' </summary>
@@ -372,17 +361,17 @@ Partial Public Class VSDataGridView
             If mblnInAssociation = False Then
                 'Evite la boucle infinie d'associations de datagridview
                 mblnInAssociation = True
-                If mlstDataGridViewAssocie.Contains(p_DataGridView) = False Then
+                If bhm.Contains(p_DataGridView) = False Then
                     ' Gives p_DataGridView this grid and this grid's existing partners before it
                     ' is added to the list below.
                     p_DataGridView.Associer(Me)
-                    For Each l_dataGrid As VSDataGridView In mlstDataGridViewAssocie
+                    For Each l_dataGrid As VSDataGridView In bhm
                         l_dataGrid.Associer(p_DataGridView)
                     Next
                     AddHandler p_DataGridView.AssociationSelectionChanged, AddressOf DeselectionneTout
                     AddHandler p_DataGridView.AssociationCopyChanged, AddressOf RecupereCopieEnCours
                     ''Ajouter le datagridview
-                    mlstDataGridViewAssocie.Add(p_DataGridView)
+                    bhm.Add(p_DataGridView)
                 End If
                 mblnInAssociation = False
             End If
@@ -437,8 +426,8 @@ Partial Public Class VSDataGridView
 
         ' Already the sole selected row: release the lock without raising SelectionChanged.
         If mTypeSelectionEncours = eDataGridViewTypeSelection.Ligne _
-            AndAlso mdicLine.Count = 1 _
-            AndAlso mdicLine.ContainsValue(p_RowIndex) Then
+            AndAlso bic.Count = 1 _
+            AndAlso bic.ContainsValue(p_RowIndex) Then
             If l_blnNotificationEvent Then
                 Me.mblnLockSelection = False
             End If
@@ -482,7 +471,7 @@ Partial Public Class VSDataGridView
 
         If mTypeSelectionEncours <> eDataGridViewTypeSelection.Ligne Then
             DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
-        ElseIf mdicLine.ContainsValue(p_RowIndex) Then
+        ElseIf bic.ContainsValue(p_RowIndex) Then
             If l_blnNotificationEvent Then
                 Me.mblnLockSelection = False
             End If
@@ -556,7 +545,7 @@ Partial Public Class VSDataGridView
         End If
     End Sub
     ''' <summary>
-    ''' Nothing here rejects a row already in mdicLine; callers that care check ContainsValue first.
+    ''' Nothing here rejects a row already in bic; callers that care check ContainsValue first.
     ''' </summary>
     Private Sub AjouteSelectionLigne(ByVal p_intRowIndex As Integer)
         If p_intRowIndex < 0 Then
@@ -565,7 +554,7 @@ Partial Public Class VSDataGridView
             Exit Sub
         End If
         mlngCptSelectionRow += 1
-        mdicLine.Add(mlngCptSelectionRow, p_intRowIndex)
+        bic.Add(mlngCptSelectionRow, p_intRowIndex)
         GereSelectionLigne(p_intRowIndex, True)
     End Sub
 
@@ -603,12 +592,12 @@ Partial Public Class VSDataGridView
         ElseIf p_RowIndex >= Me.Rows.Count Then
             Exit Sub
         End If
-        If mdicLine.ContainsValue(p_RowIndex) = False Then
+        If bic.ContainsValue(p_RowIndex) = False Then
             Exit Sub
         End If
         GereSelectionLigne(p_RowIndex, False)
         ' Only the first entry holding this row is removed.
-        mdicLine.RemoveAt(mdicLine.IndexOfValue(p_RowIndex))
+        bic.RemoveAt(bic.IndexOfValue(p_RowIndex))
         ''Flag pour exécuter l'événement SelectionChanged
         OnSelectionChanged(EventArgs.Empty)
         mblnNouvSelection = True
@@ -639,8 +628,8 @@ Partial Public Class VSDataGridView
         End If
         ' Already the sole selected column: release the lock without raising SelectionChanged.
         If mTypeSelectionEncours = eDataGridViewTypeSelection.Colonne _
-            AndAlso mdicColumn.Count = 1 _
-            AndAlso mdicColumn.ContainsValue(p_ColumnIndex) Then
+            AndAlso bid.Count = 1 _
+            AndAlso bid.ContainsValue(p_ColumnIndex) Then
             If l_blnNotificationEvent Then
 
                 Me.mblnLockSelection = False
@@ -678,7 +667,7 @@ Partial Public Class VSDataGridView
         ' with no event.
         If mTypeSelectionEncours <> eDataGridViewTypeSelection.Colonne Then
             DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
-        ElseIf mdicColumn.ContainsValue(p_ColumnIndex) Then
+        ElseIf bid.ContainsValue(p_ColumnIndex) Then
             If l_blnNotificationEvent Then
                 Me.mblnLockSelection = False
             End If
@@ -759,13 +748,13 @@ Partial Public Class VSDataGridView
         ElseIf p_ColumnIndex >= Me.Columns.Count Then
             Exit Sub
         End If
-        If mdicColumn.ContainsValue(p_ColumnIndex) Then
+        If bid.ContainsValue(p_ColumnIndex) Then
 
         Else
             Exit Sub
         End If
         GereSelectionColonne(p_ColumnIndex, False)
-        mdicColumn.RemoveAt(mdicColumn.IndexOfValue(p_ColumnIndex))
+        bid.RemoveAt(bid.IndexOfValue(p_ColumnIndex))
 
         ''Flag pour exécuter l'événement SelectionChanged
         mblnNouvSelection = True
@@ -778,7 +767,7 @@ Partial Public Class VSDataGridView
             Exit Sub
         End If
         mlngCptSelectionColumn += 1
-        mdicColumn.Add(mlngCptSelectionColumn, p_intColumnIndex)
+        bid.Add(mlngCptSelectionColumn, p_intColumnIndex)
         GereSelectionColonne(p_intColumnIndex, True)
     End Sub
 
@@ -844,8 +833,8 @@ Partial Public Class VSDataGridView
         Me.CurrentCell = Me(p_RowIndex)(p_ColumnIndex)
 
         ' Same sole cell: only the anchor is refreshed and no event is raised.
-        If mTypeSelectionEncours = eDataGridViewTypeSelection.Cellule AndAlso mdicCell.Count = 1 Then
-            For Each l_objCellule As sDataGridViewCellCoordinate In mdicCell.Values
+        If mTypeSelectionEncours = eDataGridViewTypeSelection.Cellule AndAlso bie.Count = 1 Then
+            For Each l_objCellule As sDataGridViewCellCoordinate In bie.Values
                 If l_objCellule.Column = p_ColumnIndex AndAlso l_objCellule.Row = p_RowIndex Then
                     mSelectionEnObjetCelluleTemp.Type = eDataGridViewTypeSelection.Cellule
                     mSelectionEnObjetCelluleTemp.Reference.Column = p_ColumnIndex
@@ -903,7 +892,7 @@ Partial Public Class VSDataGridView
         If mTypeSelectionEncours <> eDataGridViewTypeSelection.Cellule Then
             DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
         Else
-            For Each l_objCellule As sDataGridViewCellCoordinate In mdicCell.Values
+            For Each l_objCellule As sDataGridViewCellCoordinate In bie.Values
                 If l_objCellule.Column = p_ColumnIndex AndAlso l_objCellule.Row = p_RowIndex Then
                     Exit Sub
                 End If

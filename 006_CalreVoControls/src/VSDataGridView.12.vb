@@ -20,20 +20,6 @@ Partial Public Class VSDataGridView
     Private m_LignePrecedente As Integer
     Private m_InsererAvant As Boolean
 
-    Private m_Copier As VsDataGridViewCopyCollection
-
-    ''' MANAGE UNDO REDO ACTION'''
-    Private m_undoredoCollection As vsDataGridViewUndoRedoCollection
-
-    ''' <summary>
-    ''' Values are selected row indices.
-    ''' </summary>
-    Private m_ListeLigneSelectionne As SortedList(Of Integer, Integer)
-    Private m_ListeColonneSelectionne As SortedList(Of Integer, Integer)
-    ''' <summary>
-    ''' Values are selected cell coordinates, keyed by m_SelectedCellCount at insertion.
-    ''' </summary>
-    Private m_ListeCelluleSelectionne As SortedList(Of Integer, sDataGridViewCellCoordinate)
     ''' <summary>
     ''' Anchor for range extension; Type Aucun with -1 coordinates when there is none.
     ''' </summary>
@@ -161,12 +147,12 @@ Partial Public Class VSDataGridView
         Dim l_ListeCeluleADeselect As New List(Of sDataGridViewCellCoordinate)
         ' While dragging without Ctrl or Shift, cells outside the rectangle from the anchor to the
         ' pointer are dropped, so shrinking the drag shrinks the selection. They are gathered
-        ' first and removed afterwards because removing from m_ListeCelluleSelectionne while
+        ' first and removed afterwards because removing from bie while
         ' enumerating its Values would throw.
         If p_blnGlisser AndAlso Not My.Computer.Keyboard.CtrlKeyDown AndAlso Not My.Computer.Keyboard.ShiftKeyDown Then
             If l_ColumnIndexAncre < p_ColumnIndex Then
                 If l_RowIndexAncre < p_RowIndex Then
-                    For Each pCellule As sDataGridViewCellCoordinate In m_ListeCelluleSelectionne.Values
+                    For Each pCellule As sDataGridViewCellCoordinate In bie.Values
                         If pCellule.Column < l_ColumnIndexAncre OrElse pCellule.Column > p_ColumnIndex Then
                             l_ListeCeluleADeselect.Add(pCellule)
                         Else
@@ -177,7 +163,7 @@ Partial Public Class VSDataGridView
                     Next
 
                 Else
-                    For Each pCellule As sDataGridViewCellCoordinate In m_ListeCelluleSelectionne.Values
+                    For Each pCellule As sDataGridViewCellCoordinate In bie.Values
                         If pCellule.Column < l_ColumnIndexAncre OrElse pCellule.Column > p_ColumnIndex Then
                             l_ListeCeluleADeselect.Add(pCellule)
                         Else
@@ -189,7 +175,7 @@ Partial Public Class VSDataGridView
                 End If
             Else
                 If l_RowIndexAncre < p_RowIndex Then
-                    For Each pCellule As sDataGridViewCellCoordinate In m_ListeCelluleSelectionne.Values
+                    For Each pCellule As sDataGridViewCellCoordinate In bie.Values
                         If pCellule.Column < p_ColumnIndex OrElse pCellule.Column > l_ColumnIndexAncre Then
                             l_ListeCeluleADeselect.Add(pCellule)
                         Else
@@ -199,7 +185,7 @@ Partial Public Class VSDataGridView
                         End If
                     Next
                 Else
-                    For Each pCellule As sDataGridViewCellCoordinate In m_ListeCelluleSelectionne.Values
+                    For Each pCellule As sDataGridViewCellCoordinate In bie.Values
                         If pCellule.Column < p_ColumnIndex OrElse pCellule.Column > l_ColumnIndexAncre Then
                             l_ListeCeluleADeselect.Add(pCellule)
                         Else
@@ -265,11 +251,11 @@ Partial Public Class VSDataGridView
         l_CellIndex.Row = p_RowIndex
         l_CellIndex.Column = p_ColumnIndex
 
-        If m_ListeCelluleSelectionne.ContainsValue(l_CellIndex) Then
+        If bie.ContainsValue(l_CellIndex) Then
             SelectionChangeCell(p_RowIndex, p_ColumnIndex, False)
             ' The list is keyed by insertion counter, so the cell is found by value and removed
             ' through the key at that position.
-            m_ListeCelluleSelectionne.Remove(m_ListeCelluleSelectionne.Keys(m_ListeCelluleSelectionne.IndexOfValue(l_CellIndex)))
+            bie.Remove(bie.Keys(bie.IndexOfValue(l_CellIndex)))
             m_SelectionChanged = True
         End If
 
@@ -306,8 +292,8 @@ Partial Public Class VSDataGridView
             ' keep the order in which cells were first selected. A coordinate already present is
             ' not added twice.
             m_SelectedCellCount += 1
-            If Not (m_ListeCelluleSelectionne.ContainsValue(l_CellAdd)) Then
-                m_ListeCelluleSelectionne.Add(m_SelectedCellCount, l_CellAdd)
+            If Not (bie.ContainsValue(l_CellAdd)) Then
+                bie.Add(m_SelectedCellCount, l_CellAdd)
             End If
 
         End With
@@ -354,7 +340,7 @@ Partial Public Class VSDataGridView
             m_Selecting = True
             l_EventActive = True
         End If
-        For Each p_CellIndex As sDataGridViewCellCoordinate In m_ListeCelluleSelectionne.Values
+        For Each p_CellIndex As sDataGridViewCellCoordinate In bie.Values
             LigneCelluleExiste(p_CellIndex.Row).Cells(p_CellIndex.Column).Selected = True
         Next
         If l_EventActive Then
@@ -445,12 +431,12 @@ Partial Public Class VSDataGridView
 
         ' A copy is taken because the list is cleared below and is still needed to tell which rows
         ' were selected.
-        Dim listeLigneSelect As New SortedList(Of Integer, Integer)(m_ListeLigneSelectionne)
+        Dim listeLigneSelect As New SortedList(Of Integer, Integer)(bic)
 
-        For Each pRowIndex As Integer In m_ListeLigneSelectionne.Values
+        For Each pRowIndex As Integer In bic.Values
             GereSelectionLigne(pRowIndex, False)
         Next
-        m_ListeLigneSelectionne.Clear()
+        bic.Clear()
         Dim l_Row As VSDataGridViewRow
         For Each l_Row In Me.Rows
             If Not (listeLigneSelect.ContainsValue(l_Row.Index)) Then
@@ -462,12 +448,12 @@ Partial Public Class VSDataGridView
     Private Sub DeselectionneColonne()
         ' Suppresses one event per column; a single SelectionChanged is raised at the end.
         m_SuppressingSelectionChanged = True
-        Dim listeColonneSelected As New SortedList(Of Integer, Integer)(m_ListeColonneSelectionne)
+        Dim listeColonneSelected As New SortedList(Of Integer, Integer)(bid)
 
-        For Each pColIndex As Integer In m_ListeColonneSelectionne.Values
+        For Each pColIndex As Integer In bid.Values
             GereSelectionColonne(pColIndex, False)
         Next
-        m_ListeColonneSelectionne.Clear()
+        bid.Clear()
 
 
         Dim l_Col As VSDataGridViewColumn
@@ -485,13 +471,13 @@ Partial Public Class VSDataGridView
         ' Suppresses one event per row; a single SelectionChanged is raised at the end.
         m_SuppressingSelectionChanged = True
 
-        For Each pRowIndex As Integer In m_ListeLigneSelectionne.Values
+        For Each pRowIndex As Integer In bic.Values
             ' Rows removed since they were selected are skipped.
             If (Me.Rows.Count > pRowIndex) Then
                 GereSelectionLigne(pRowIndex, False)
             End If
         Next
-        m_ListeLigneSelectionne.Clear()
+        bic.Clear()
         m_SuppressingSelectionChanged = False
         OnSelectionChanged(New System.EventArgs)
     End Sub
@@ -499,10 +485,10 @@ Partial Public Class VSDataGridView
     Private Sub EffaceSelectionColonne()
         m_SuppressingSelectionChanged = True
 
-        For Each pColIndex As Integer In m_ListeColonneSelectionne.Values
+        For Each pColIndex As Integer In bid.Values
             GereSelectionColonne(pColIndex, False)
         Next
-        m_ListeColonneSelectionne.Clear()
+        bid.Clear()
         m_SuppressingSelectionChanged = False
         OnSelectionChanged(New System.EventArgs)
     End Sub
@@ -511,12 +497,12 @@ Partial Public Class VSDataGridView
 
         m_SuppressingSelectionChanged = True
 
-        For Each pCellIndex As sDataGridViewCellCoordinate In m_ListeCelluleSelectionne.Values
+        For Each pCellIndex As sDataGridViewCellCoordinate In bie.Values
             If (Me.Rows.Count > pCellIndex.Row) Then
                 Me(pCellIndex.Row)(pCellIndex.Column).Selected = False
             End If
         Next
-        m_ListeCelluleSelectionne.Clear()
+        bie.Clear()
         m_SuppressingSelectionChanged = False
         OnSelectionChanged(New System.EventArgs)
     End Sub
@@ -632,19 +618,19 @@ Partial Public Class VSDataGridView
             Return False
         Else
             m_UndoRedo = True
-            m_undoredoCollection.Add()
+            bhl.Add()
 
             ' A single copied value is written into every selected cell. The column must not be
             ' read-only, and its ValueType must be exactly the runtime type of the value, with no
             ' conversion.
-            If m_Copier.Count = 1 Then
-                p_objValue = m_Copier(0).Value
+            If bhj.Count = 1 Then
+                p_objValue = bhj(0).Value
                 For Each pc_cell In SelectedCells
 
                     If Not (DirectCast(pc_cell.OwningColumn, DataGridViewColumn).ReadOnly) AndAlso pc_cell.OwningColumn.ValueType Is p_objValue.GetType Then
                         ' The cell is recorded in the undo step before its value is replaced, so
                         ' the old value can be restored.
-                        m_undoredoCollection.CurrentModification.AddModification(pc_cell)
+                        bhl.CurrentModification.AddModification(pc_cell)
                         pc_cell.Value = p_objValue
                         l_StructPaste = New sDataGridViewPaste
                         l_StructPaste.Row = pc_cell.RowIndex
@@ -654,7 +640,7 @@ Partial Public Class VSDataGridView
                     End If
                 Next pc_cell
             Else
-                For Each pCellCopy As VsDataGridViewCopyElement In m_Copier
+                For Each pCellCopy As VsDataGridViewCopyElement In bhj
                     ' Each copied element lands at the target plus its offset. For example, target
                     ' row 4 column 2 with Decalage_Reference_Y 3 and Decalage_Reference_X 1 lands
                     ' on row 7 column 3. Positions outside the grid are skipped.
@@ -679,7 +665,7 @@ Partial Public Class VSDataGridView
                     ' Here the type test compares the runtime type of the target's current value
                     ' with the copied value, not the column's ValueType.
                     If Not (Me.Columns(pc_cell.ColumnIndex).ReadOnly) AndAlso (pc_cell.Value.GetType Is pCellCopy.Value.GetType) Then
-                        m_undoredoCollection.CurrentModification.AddModification(pc_cell)
+                        bhl.CurrentModification.AddModification(pc_cell)
                         pc_cell.Value = pCellCopy.Value
                         l_StructPaste = New sDataGridViewPaste
                         l_StructPaste.Row = pc_cell.RowIndex
@@ -693,7 +679,7 @@ Partial Public Class VSDataGridView
 
             ' All cells of one paste form a single undo step, committed once after the loop.
             ' CollerTerminer receives only the cells actually written.
-            m_undoredoCollection.CurrentModification.Valider()
+            bhl.CurrentModification.Valider()
             RaiseEvent CollerTerminer(Me, l_paste)
             m_UndoRedo = False
             Return True
@@ -725,7 +711,7 @@ Partial Public Class VSDataGridView
 
                 Next
             Case eDataGridViewTypeSelection.Colonne
-                For Each l_ColIndex As Integer In m_ListeColonneSelectionne.Values
+                For Each l_ColIndex As Integer In bid.Values
                     If l_ColIndex <= l_ColMin Then
                         If Me.Columns(l_ColIndex).Visible Then
                             ' The column minimum holds a DisplayIndex here, not a column Index,
@@ -740,7 +726,7 @@ Partial Public Class VSDataGridView
                 Next
             Case eDataGridViewTypeSelection.Ligne
 
-                For Each l_RowIndex As Integer In m_ListeLigneSelectionne.Values
+                For Each l_RowIndex As Integer In bic.Values
                     If l_RowIndex <= l_RowMin Then
                         If Me(l_RowIndex).Visible Then
                             l_RowMin = l_RowIndex
@@ -761,13 +747,13 @@ Partial Public Class VSDataGridView
     End Function
 
     Private Function ClearCopy() As Boolean
-        For Each pcopier As VsDataGridViewCopyElement In m_Copier
+        For Each pcopier As VsDataGridViewCopyElement In bhj
             pcopier.Cell.Copied = False
         Next
         ' Row and column copies also carry a flag on the row or column itself. Each flag is
         ' cleared and its row or column repainted so the copy marker disappears. A cell copy only
         ' needs the cell flags above.
-        Select Case m_Copier.CopyType
+        Select Case bhj.CopyType
             Case eDataGridViewTypeSelection.Ligne
                 For Each l_Row As VSDataGridViewRow In Me.Rows
                     l_Row.Copied = False
@@ -781,7 +767,7 @@ Partial Public Class VSDataGridView
                 Next
         End Select
 
-        m_Copier.Clear()
+        bhj.Clear()
     End Function
 
     Private Function AddNewCellToCopy(ByRef c As VsDataGridViewCell, blnWithHeader As Boolean) As Boolean
@@ -789,8 +775,8 @@ Partial Public Class VSDataGridView
 
         ClearCopy()
 
-        m_Copier.Point_Origine(c)
-        m_Copier.CopyType = Me.CurrentSelectionType
+        bhj.Point_Origine(c)
+        bhj.CopyType = Me.CurrentSelectionType
         For Each pc_Cell In Me.SelectedCells
             ' Stops at the first cell the copy collection refuses; cells added before it stay
             ' marked.
@@ -818,7 +804,7 @@ Partial Public Class VSDataGridView
 
     Private Function AddToCopy(ByRef c As VsDataGridViewCell, p_TypeSelect As eDataGridViewTypeSelection) As Boolean
         ' The cell is marked as copied only when the collection accepted it.
-        If m_Copier.Add(c) Then
+        If bhj.Add(c) Then
             c.Copied = True
             c.Type_Copy = p_TypeSelect
             Return True
@@ -862,13 +848,13 @@ Partial Public Class VSDataGridView
     Public Function Annuler() As Boolean
         ' m_UndoRedo is set only while the undo runs, as in Coller.
         m_UndoRedo = True
-        m_undoredoCollection.Undo()
+        bhl.Undo()
         m_UndoRedo = False
     End Function
 
     Public Function Refaire() As Boolean
         m_UndoRedo = True
-        m_undoredoCollection.Redo()
+        bhl.Redo()
         m_UndoRedo = False
     End Function
 
@@ -889,16 +875,16 @@ Partial Public Class VSDataGridView
 
         ' Opens a new undo step and records the cell before it changes. Valide_Modification
         ' commits it.
-        m_undoredoCollection.Add()
-        m_undoredoCollection.CurrentModification.AddModification(p_cell)
+        bhl.Add()
+        bhl.CurrentModification.AddModification(p_cell)
 
 
     End Sub
 
     Public Sub Valide_Modification()
         ' Without an open step there is nothing to commit.
-        If Not (m_undoredoCollection.CurrentModification Is Nothing) Then
-            m_undoredoCollection.CurrentModification.Valider()
+        If Not (bhl.CurrentModification Is Nothing) Then
+            bhl.CurrentModification.Valider()
         End If
 
     End Sub

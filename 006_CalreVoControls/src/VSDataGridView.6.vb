@@ -20,12 +20,12 @@ Partial Public Class VSDataGridView
     Private sExcelMessageExportEncours As String = "Export des lignes {0} à {1}"
     Private sExcelMessageFin As String
     Private bInhibeExcel As Boolean
-    Private sPosition As String
-    Private sModuleComment As String
-    Private sModuleTitle As String
+    Private sPosition As String = ""
+    Private sModuleComment As String = ""
+    Private sModuleTitle As String = ""
     Private mContextSort As ContextMenuStrip
 
-    Private mGroupesHeaders As List(Of String)
+    Private mGroupesHeaders As New List(Of String)
     Private mSumbar As VSDataGridViewSumBar
     Private bJamais0 As Boolean
 #End Region
@@ -80,7 +80,7 @@ Partial Public Class VSDataGridView
         Try
             'Write column header
             sModuleAction = "add sheet"
-            excelSheet = excelApp.Worksheets.Add("")
+            excelSheet = excelApp.Worksheets.Add("Data")
 
             Select Case p_OutputMode
                 Case 0 'FicheXls To Grid

@@ -49,12 +49,10 @@ Partial Public Class VSDataGridView
     ''' Tableau des ligne sélectionnée en cours
     ''' </summary>
     ''' <remarks></remarks>
-    Private moRowSelectionList As SortedList(Of Integer, Integer)
     ''' <summary>
     ''' Tableau des colonnes(header) sélectionnée en cours
     ''' </summary>
     ''' <remarks></remarks>
-    Private moColumnSelectionList As SortedList(Of Integer, Integer)
     ''' <summary>
     ''' KeyUp looks up this list by value (ContainsValue), not by key.
     ''' </summary>
@@ -353,7 +351,7 @@ Partial Public Class VSDataGridView
                     ' mbLastKeyUp tracks only Up, so Down, Left, Right and any other key all
                     ' count as "not up".
                     If mbKeyUpDownCursorCallOnSelectionChanged AndAlso ((mbLastKeyUp AndAlso e.KeyCode = Keys.Down) OrElse (Not mbLastKeyUp AndAlso e.KeyCode = Keys.Up)) Then
-                        If moRowSelectionList IsNot Nothing AndAlso moRowSelectionList.ContainsValue(moLastUserSelection.Reference.Row) Then
+                        If bic IsNot Nothing AndAlso bic.ContainsValue(moLastUserSelection.Reference.Row) Then
                             RowSelectionRemove(moLastUserSelection.Reference.Row)
                         Else
                             mbCallOnSelectionChanged = True
@@ -375,7 +373,7 @@ Partial Public Class VSDataGridView
             ElseIf SelectionMode = DataGridViewSelectionMode.FullColumnSelect OrElse CurrentSelectionType = eDataGridViewTypeSelection.Colonne Then
                 If e.Shift Then
                     If mbKeyUpDownCursorCallOnSelectionChanged AndAlso ((mbLastKeyUp AndAlso e.KeyCode = Keys.Down) OrElse (Not mbLastKeyUp AndAlso e.KeyCode = Keys.Up)) Then
-                        If moColumnSelectionList IsNot Nothing AndAlso moColumnSelectionList.ContainsValue(moLastUserSelection.Reference.Column) Then
+                        If bid IsNot Nothing AndAlso bid.ContainsValue(moLastUserSelection.Reference.Column) Then
                             ColumnSelectionRemove(moLastUserSelection.Reference.Column)
                         Else
                             mbCallOnSelectionChanged = True

@@ -25,8 +25,6 @@ Partial Public Class VSDataGridView
     Private m_LastMouseDownColumn As Integer = -1
     ' Frame drawn under the mouse while a row is dragged over the grid (screen coordinates).
     Private m_RectDrag As Rectangle = Rectangle.Empty
-    ' Cell key of the next cell added to the selection of cells.
-    Private mlngCptSelectionCell As Integer
 #End Region
 
 #Region "Rows"
@@ -116,15 +114,15 @@ Partial Public Class VSDataGridView
         Dim l_Cellule As New sDataGridViewCellCoordinate
         l_Cellule.Row = p_RowIndex
         l_Cellule.Column = p_ColumnIndex
-        mlngCptSelectionCell += 1
-        mdicCell.Add(mlngCptSelectionCell, l_Cellule)
+        m_SelectedCellCount += 1
+        bie.Add(m_SelectedCellCount, l_Cellule)
         Me(p_RowIndex)(p_ColumnIndex).Selected = True
         mblnNouvSelection = True
     End Sub
 
     ''' <summary>Repaints the selected cells.</summary>
     Private Sub ImageCellule()
-        For Each l_Cellule As sDataGridViewCellCoordinate In mdicCell.Values
+        For Each l_Cellule As sDataGridViewCellCoordinate In bie.Values
             If l_Cellule.Row < Me.Rows.Count AndAlso l_Cellule.Column < Me.Columns.Count Then
                 Me.InvalidateCell(l_Cellule.Column, l_Cellule.Row)
             End If

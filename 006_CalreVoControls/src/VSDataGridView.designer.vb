@@ -61,7 +61,6 @@ Partial Public Class VSDataGridView
     Private m_IsDragging As Boolean
     Private m_HeaderGroups As VSDatagridViewHeaderGroupCollection
     Private m_ShowHeaderGroups As Boolean
-    Private m_CopyCollection As VsDataGridViewCopyCollection
     Private m_CopyCell As DataGridViewCell
     Private m_UndoRedo As Boolean
     Private m_AssociatedGrids As List(Of VSDataGridView)

@@ -86,6 +86,8 @@ Partial Public Class VSDataGridView
   Private WithEvents bhz As New ContextMenuStrip
   Private bia As VSDatagridViewHeaderGroup
   Private bib As Integer
+  ' Selected row indices (bic), column indices (bid) and cell coordinates (bie). Keys come from
+  ' ever-increasing counters, so iteration follows the order of selection.
   Private bic As SortedList(Of Int32, int32)
   Private bid As SortedList(Of Int32, int32)
   Private bie As SortedList(Of Int32, sDataGridViewCellCoordinate)

@@ -15,8 +15,9 @@ namespace AppConnect
 	class DataBaseConnect : claDataBase
 	{
 		private const string ctNomBase = "Connect";
-		private claCollectionBasesSQLSERVER _collectionBases;
-		public claCollectionBasesSQLSERVER collectionBases { get { return _collectionBases; } }
+		private const string ServiceName = "MSSQL$SQLEXPRESS_VSW";
+		private Bases.claCollectionBasesSQLSERVER _collectionBases;
+		public Bases.claCollectionBasesSQLSERVER collectionBases { get { return _collectionBases; } }
 		private string _DernierCodeErreur;
 		public string CodeErreur { get { return _DernierCodeErreur; } }
 
@@ -114,15 +115,15 @@ namespace AppConnect
 				return false;
 			}
 
-			_collectionBases = new claCollectionBasesSQLSERVER((claSQLConnection)_oDataConnection, "");
+			_collectionBases = new Bases.claCollectionBasesSQLSERVER(new Bases.claInstanceSQLSERVER() { NomServeur = _oDataConnection.DataSourceName }, "");
 			claDataCommand oDataCommande = new claDataObjectProvider(_oDataConnection).NewDataCommand();
-			foreach (claBaseSQLSERVER oBaseSQLSERVER in _collectionBases.ListeBases)
+			foreach (Bases.claBaseSQLSERVER oBaseSQLSERVER in _collectionBases.ListeBases)
 			{
 				// Lecture de la description de la base
 				oDataCommande.CommandText = string.Format("Select {0} ,{1}, {2}  from {3}.dbo.SYSREGISTRE",
-					claEnumAcces.GetDescription(eChapitreSysRegistre.cInformations),
-					claEnumAcces.GetDescription(eSousChapitreSysRegistre_Information.Identite),
-					claEnumAcces.GetDescription(eCleSysRegistre_Information_Base.DescriptionBase),
+					claEnumAcces.GetDescription(eChapitreSysRegistre.Information_Base),
+					claEnumAcces.GetDescription(eSousChapitreSysRegistre_Information.Information_Base),
+					claEnumAcces.GetDescription(eCleSysRegistre_Information_Base.Nom_Courant_Base),
 					oBaseSQLSERVER.Nom_Base);
 
 				oBaseSQLSERVER.Description_Base = oBaseSQLSERVER.Nom_Base;

@@ -634,8 +634,22 @@ namespace AppConnect {
 
         #region Manipulation des Environnements
 
+        /// <summary>
+        /// Importer un environnement depuis son fichier de configuration (cfg_env_NNNN.xml écrit par la sauvegarde).
+        /// </summary>
+        /// <remarks>Un numéro déjà pris par un environnement chargé reçoit le numéro libre suivant.</remarks>
         public bool Importer_Environnement(string p_strChemin) {
-            return false;
+            if (string.IsNullOrWhiteSpace(p_strChemin) || !File.Exists(p_strChemin)) {
+                return false;
+            }
+
+            string strConfigXML = File.ReadAllText(p_strChemin);
+
+            if (string.IsNullOrWhiteSpace(strConfigXML)) {
+                return false;
+            }
+
+            return f_Charger_Environnement(strConfigXML, true) != null;
         }
 
         public bool Supprimer_Base() {
@@ -703,7 +717,7 @@ namespace AppConnect {
 
             if (this._oXMLSessions == null) {
                 this._oXMLSessions = new XML_Sessions();
-                this.f_setSessiontXML(_oXMLSessions);
+                f_setSessiontXML(_oXMLSessions);
             }
 
             this.Environnements.Items.Clear();
@@ -760,7 +774,7 @@ namespace AppConnect {
                                     oEnv.setConfiguration(strConfigXML, Bag);
 
                                     if (!ObvaLio.claGlobalInfo.ModeBatch) {
-                                        _ = this.Bag.Progression.Start();
+                                        this.Bag.Progression.Start();
                                     }
 
                                     Assembly imp = oEnv.Compilateur.Compile();
@@ -794,7 +808,7 @@ namespace AppConnect {
                 }
 
                 if (!ObvaLio.claGlobalInfo.ModeBatch) {
-                    _ = this.Bag.Progression.Stop();
+                    this.Bag.Progression.Stop();
                 }
             }
         }
@@ -810,7 +824,7 @@ namespace AppConnect {
         private string f_getRepertoire_Final(string p_strPath) {
             string strRepertoire = string.Empty;
             int intPosBack = -1;
-            intPosBack = p_strPath.LastIndexOf("\\");
+            intPosBack = p_strPath.LastIndexOf(Path.DirectorySeparatorChar);
             strRepertoire = p_strPath.Substring(intPosBack + 1);
             return strRepertoire;
         }
@@ -843,32 +857,46 @@ namespace AppConnect {
                         string strConfigXML = File.ReadAllText(strFichier);
 
                         if (!string.IsNullOrWhiteSpace(strConfigXML)) {
-                            AppConnect.Classes.claEnvironnement oEnv = new AppConnect.Classes.claEnvironnement();
-                            oEnv.Application = this;
-                            oEnv.setConfiguration(strConfigXML, Bag);
-
-                            Assembly imp = oEnv.Compilateur.Compile();
-                            if (imp == null) {
-                                if (oEnv.Compilateur.Errors != null) {
-                                    foreach (var strError in oEnv.Compilateur.Errors) {
-                                        this.AjouterJournalApplication(strError);
-                                        oEnv.EnErreur = true;
-                                        oEnv.Erreur = this.Bag.Local.GetText(Asy.IdRes, DataBase_Localise.id_ErreurCompilation, "Erreur de compilation : pour plus d'information consultez le journal d'application");
-                                    }
-                                }
-                            }
-
-                            oEnv.Configurations.Lire_Donnees();
-                            oEnv.Active_Relations();
-
-                            if (Environnements[oEnv.Numero] == null) {
-                                Environnements.Add(oEnv.Numero, oEnv);
-                                oEnv.Application = this;
-                            }
+                            f_Charger_Environnement(strConfigXML, false);
                         }
                     }
                 }
             }
+        }
+
+        /// <summary>
+        /// Chargement d'un environnement à partir du contenu de son fichier de configuration.
+        /// </summary>
+        /// <param name="p_blnImport">Import : un numéro déjà pris reçoit le numéro libre suivant.</param>
+        private AppConnect.Classes.claEnvironnement f_Charger_Environnement(string strConfigXML, bool p_blnImport) {
+            AppConnect.Classes.claEnvironnement oEnv = new AppConnect.Classes.claEnvironnement();
+            oEnv.Application = this;
+            oEnv.setConfiguration(strConfigXML, Bag);
+
+            if (p_blnImport && Environnements[oEnv.Numero] != null) {
+                oEnv.Numero = Environnements.getNumeroSuivant();
+            }
+
+            Assembly imp = oEnv.Compilateur.Compile();
+            if (imp == null) {
+                if (oEnv.Compilateur.Errors != null) {
+                    foreach (var strError in oEnv.Compilateur.Errors) {
+                        this.AjouterJournalApplication(strError);
+                        oEnv.EnErreur = true;
+                        oEnv.Erreur = this.Bag.Local.GetText(Asy.IdRes, DataBase_Localise.id_ErreurCompilation, "Erreur de compilation : pour plus d'information consultez le journal d'application");
+                    }
+                }
+            }
+
+            oEnv.Configurations.Lire_Donnees();
+            oEnv.Active_Relations();
+
+            if (Environnements[oEnv.Numero] == null) {
+                Environnements.Add(oEnv.Numero, oEnv);
+                oEnv.Application = this;
+            }
+
+            return oEnv;
         }
 
         /// <summary>
@@ -952,7 +980,7 @@ namespace AppConnect {
 
             try {
                 strRepertoire = getRepertoire_Environnement(p_Env);
-                strFichier = Path.Combine(strRepertoire, "dpconnect.unlock");
+                strFichier = Path.Combine(strRepertoire, "dpconnect.lck");
 
                 //Vérification sur la signature du lock
                 //Si c'est le même le lock est plus nécessaire donc suppression du fichier 
@@ -986,7 +1014,7 @@ namespace AppConnect {
 
             try {
                 strRepertoire = getRepertoire_Environnement(p_Env);
-                strFichier = Path.Combine(strRepertoire, "dpconnect.unlock");
+                strFichier = Path.Combine(strRepertoire, "dpconnect.lck");
 
                 if (File.Exists(strFichier)) {
                     return true;
@@ -1026,9 +1054,9 @@ namespace AppConnect {
         public short getNumeroEnvironnementFromRepertoire(string p_strRepertoire) {
             short shtNumero = 0;
 
-            int lastBackSlash = p_strRepertoire.LastIndexOf("\\");
+            int lastBackSlash = p_strRepertoire.LastIndexOf(Path.DirectorySeparatorChar);
 
-            if (!short.TryParse(p_strRepertoire.Substring(lastBackSlash + 1), out shtNumero)) {
+            if (!short.TryParse(p_strRepertoire.Substring(lastBackSlash + 1).Replace("env_", string.Empty), out shtNumero)) {
                 throw new Exception(this.Bag.Local.GetText(Asy.IdRes, DataBase_Localise.id_ErreurChargementConvertir, "Impossible de convertir le répertoire en numéro"));
             }
 
@@ -1089,7 +1117,7 @@ namespace AppConnect {
         /// </summary>
         public void Affiche_Notes() {
             ObvaLio.claBag p_Bag = _oBag;
-            ObvaLio.claMarkDown.ShowHTMLFichierReadme(ref p_Bag);
+            ObvaLio.claMarkDown.ShowHTMLFichierReadme(p_Bag);
         }
 
         #endregion

@@ -7,10 +7,6 @@ using System.Collections.Generic;
 using CalreVo;
 using CalreVo.Kernel;
 using ObvaLio.DataLayer;
-using CalreVo.Handler;
-using DirectPlanning.Exchange;
-using Welvinia.VisualStudio;
-using VSConsole;
 
 namespace ObvaLio.AppLayer
 {

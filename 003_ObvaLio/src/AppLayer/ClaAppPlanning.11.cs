@@ -1,10 +1,6 @@
 using System;
 using System.Collections.Generic;
-using CalreVo.Planning.Data;
-using CalreVo.Planning.ReadWrite;
-using CalreVo.Planning.AppEventLog;
 using CalreVo.Kernel;
-using CalreVo.Planning.AppLib;
 
 
 namespace ObvaLio.AppLayer

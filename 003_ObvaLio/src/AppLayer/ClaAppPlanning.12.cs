@@ -2,23 +2,9 @@ namespace ObvaLio.AppLayer
 {
     using System.IO;
 
-    using Matrix.License;
 
-    using CalreVo.ACQ.Data.DataSetVS;
-    using CalreVo.CustomControls;
-    using CalreVo.DatabaseAccess.DataAccess;
-    using CalreVo.DatabaseAccess.DataAccess.Utilities;
-    using CalreVo.DatabaseAccess.DataSetVS;
-    using CalreVo.DirectPlanning.DataSet.GanttPlan;
-    using CalreVo.DirectPlanning.DataSet.GanttPlan.dsParLocalDataTableAdapters;
-    using CalreVo.DirectPlanning.DataSet.General;
-    using CalreVo.DirectPlanning.User;
-    using CalreVo.Declarations;
     using CalreVo.Kernel;
-    using CalreVo.License.Model;
     using CalreVo.Tools;
-    using CalreVo.Tools.Communs.Commun;
-    using ObvaLio.AppLayer.Utilities;
     using ObvaLio.DataLayer;
     using System.Data;
     using System.Data.Common;
@@ -26,7 +12,6 @@ namespace ObvaLio.AppLayer
     using System.Collections;
     using System.Collections.Generic;
     using Microsoft.VisualBasic;
-    using CalreVo.Kernel.ACCESS;
 
     public partial class ClaAppPlanning : claAppRoot
     {
@@ -58,32 +43,6 @@ namespace ObvaLio.AppLayer
         private string _WarningMsg = "";
 
         private Dictionary<int, bool> _tabHasChange = new Dictionary<int, bool>();
-
-        public delegate void Import_RAZEventHandler(bool p_blnConsole);
-
-        public delegate void Import_Max_DatasetsEventHandler(int p_intNbTables);
-
-        public delegate void Import_DataSetSuivantEventHandler();
-
-        public delegate void MessageEventHandler(string p_strMessage, bool p_Fin);
-
-        public delegate void Evt_Fermer_PlanningEventHandler();
-
-        public delegate void Evt_Afficher_Fenetre_AproposEventHandler(string p_strMessageLicenceInstalle);
-
-        public delegate void Fin_AidePlanificationEventHandler();
-
-        public delegate void Evt_Afficher_Selection_ModeAffichageEventHandler();
-
-        public delegate void Debut_AidePlanificationEventHandler();
-
-        public delegate void ChargementSemaineEventHandler(int p_intIndSemaine);
-
-        public delegate void Fin_Chargement_DataSetEventHandler();
-
-        public delegate void Fin_Creation_DataSetEventHandler();
-
-        public delegate void GetCompilateurEventHandler(int p_IdTache, ref string strTexte);
 
         #endregion
 

@@ -9,7 +9,6 @@ using ObvaLio.DataLayer;
 using System.IO;
 using CalreVo.Data;
 using CalreVo.Tools;
-using ObvaLio.AppLayer.Tools;
 using System.Diagnostics;
 using System.Runtime.InteropServices;
 namespace ObvaLio.AppLayer

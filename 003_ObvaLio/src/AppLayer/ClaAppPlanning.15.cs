@@ -4,7 +4,6 @@ using System.IO;
 using System.Reflection;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
-using VSServices;
 using CalreVo.Tools;
 using ObvaLio.DataLayer;
 using System.Globalization;

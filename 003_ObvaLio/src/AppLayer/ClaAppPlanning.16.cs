@@ -4,7 +4,6 @@ using System.Data.SqlClient;
 using System.Globalization;
 using System.Windows.Forms;
 using System.Xml.Serialization;
-using static ObvaLio.DataLayer.DirectPlanningEnums;
 
 namespace ObvaLio.AppLayer
 {

@@ -2,7 +2,7 @@ using ObvaLio.DataLayer;
 using System;
 using System.Drawing;
 using System.Threading.Tasks;
-using ToolsCS;
+using CalreVo.Tools;
 using CalreVo.Kernel;
 
 namespace ObvaLio.AppLayer

@@ -5,11 +5,9 @@ using System.Data;
 
 using CalreVo.Kernel;
 using CalreVo.Data;
-using CalreVo.Kernel.Linq;
 using System.Linq;
 
 using ObvaLio.DataLayer;
-using CalreVo.Windows.Presentation;
 
 namespace ObvaLio.AppLayer
 {

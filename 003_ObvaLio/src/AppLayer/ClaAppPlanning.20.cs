@@ -4,16 +4,11 @@ using System.Data;
 using System.Xml;
 using System.IO;
 using System.Windows.Forms;
-using ToolsCS;
+using CalreVo.Tools;
 
-using DirectPlanning.Tools;
 using ObvaLio.DataLayer;
-using DirectPlanning.Applications;
-using DirectPlanning.Tools.Forms;
-using TorlaTixDAO;
 using CalreVo.Controls;
 using System.Text.RegularExpressions;
-using DirectPlanning.Exception;
 using System.Xml.Serialization;
 
 namespace ObvaLio.AppLayer

@@ -10,21 +10,17 @@ using System.IO.Pipes;
 
 
 using CalreVo.Controls;
-using VSData10;
+using CalreVo.Data;
 using VSOrdo3;
-using VSV5.Langue;
-using ToolsCS;
+using CalreVo.Tools;
 
 
 
 using static ObvaLio.AppLayer.ClaAppMrp;
 using static ObvaLio.AppLayer.ClaAppPlanning;
-using DirectPlanning.ActivityLayer;
 using ObvaLio.DataLayer;
-using DirectPlanning.ProductionLayer;
 
 
-using static ToolsCS.OLE_DB;
 using static CalreVo.Controls.CalreVoTools.Exceptions;
 
 using Timer = System.Windows.Forms.Timer;

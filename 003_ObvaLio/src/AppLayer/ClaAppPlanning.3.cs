@@ -1,7 +1,6 @@
 using System.Windows.Forms;
 using Microsoft.VisualBasic;
 using VSOrdo3;
-using static ObvaLio.AppLayer.ConstWeb;
 
 namespace ObvaLio.AppLayer
 {

@@ -1,7 +1,5 @@
 using System;
 using CalreVo.Kernel;
-using Asy = AppLayer.modAppKernel;
-using CalreVo.BcsData;
 
 namespace ObvaLio.AppLayer
 {

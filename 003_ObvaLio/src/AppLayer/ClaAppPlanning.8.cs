@@ -6,7 +6,6 @@ using System.Windows.Forms;
 using System.Data.OleDb;
 using System.Xml.Serialization;
 using CalreVo.Kernel;
-using CalreVo.Kernel.Bag;
 namespace ObvaLio.AppLayer
 {
 	public partial class ClaAppPlanning : claAppRoot

@@ -9,17 +9,6 @@ using System.Windows.Forms;
 using CalreVo.Kernel;
 
 #region aliases
-using cAppGeneral = DirectPlanning.claAppGeneral;
-using cAppCalendrier = DirectPlanning.modAppCalendrier;
-using cBaseMap = DirectPlanning.clsBaseMap;
-using cPlanning = DirectPlanning.frmPlanning;
-using cUtilitaires = DirectPlanning.clsUtilitaires;
-using cAppVersion = DirectPlanning.claAppVersion;
-using DirectPlanning.TicModifierTaches;
-using DirectPlanning.ChargeurDeDonnees;
-using DirectPlanning.ImportExport;
-using DirectPlanning.Utilitaires;
-using VSKernel10.Log;
 #endregion
 
 namespace ObvaLio.AppLayer

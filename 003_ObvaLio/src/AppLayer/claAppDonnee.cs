@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using CalreVo.Kernel;
-using Oblalix.Orga.Kernel;
 using System.Windows.Forms;
 using System.Drawing;
 
@@ -1375,7 +1374,7 @@ namespace ObvaLio.AppLayer
 			// palette colours.
 			if (retour != null && retour.Value.ToArgb() != 0 && retour != Color.Black)
 			{
-				return _oPalette.GetCouleurApprochante(retour.Value).Color.ToArgb();
+				return _oPalette.GetCouleurApprochante(retour.Value).Couleur.ToArgb();
 			}
 			return NO_COLOR;
 		}
@@ -1397,7 +1396,7 @@ namespace ObvaLio.AppLayer
 			}
 			if (retour != null && retour.Value.ToArgb() != 0 && retour != Color.Black)
 			{
-				return _oPalette.GetCouleurApprochante(retour.Value).Color.ToArgb();
+				return _oPalette.GetCouleurApprochante(retour.Value).Couleur.ToArgb();
 			}
 			return NO_COLOR;
 		}

@@ -1,6 +1,5 @@
 using System;
 using ObvaLio.AppLayer;
-using DirectPlanning.My.Resources;
 using CalreVo.Kernel;
 
 namespace ObvaLio.AppLayer
@@ -337,13 +336,13 @@ namespace ObvaLio.AppLayer
                 if (Message.Length == 0)
                 {
                     // %1 is replaced by the description of the refused plan type.
-                    _Message = _oBag.Local.GetText(Ressources_resdirectplanning.Id_Res, "_#0024", "Votre licence ne permet pas d'ouvrir un planning de type '%1'.", new[] { claEnumAcces.GetDescription(p_TypePlanning) });
+                    _Message = _oBag.Local.GetText(Asy.Id_Res, "_#0024", "Votre licence ne permet pas d'ouvrir un planning de type '%1'.", new[] { claEnumAcces.GetDescription(p_TypePlanning) });
                 }
                 else
                 {
                     _Message = Message;
                 }
-                _Message = _Message + Environment.NewLine + _oBag.Local.GetText(Ressources_resdirectplanning.Id_Res, "_#0025", "Merci de contacter votre administrateur.");
+                _Message = _Message + Environment.NewLine + _oBag.Local.GetText(Asy.Id_Res, "_#0025", "Merci de contacter votre administrateur.");
             }
             return blnAutorise;
         }
@@ -374,7 +373,7 @@ namespace ObvaLio.AppLayer
         /// <param name="p_oPlanning"> le planning à ouvrir </param>
         public bool Charger(ClaAppPlanning p_oPlanning)
         {
-            if (p_oPlanning.ModeSaisie == clsTools.claInterop.eModeSaisie.Consultation)
+            if (p_oPlanning.ModeSaisie == eModeSaisie.Consultation)
             {
                 // A restricted user still asks for edit access, even when the plan's input mode is
                 // consultation.
@@ -652,7 +651,7 @@ namespace ObvaLio.AppLayer
                 // makes f_Demarrer_Session_VLS fail instead.
                 if ((_ModeAccesRequis == eModeAccesLicence.Modification) && (Local.ModeAcces == eModeAccesLicence.Consultation))
                 {
-                    _Message = _oBag.Local.GetText(Ressources_resdirectplanning.Id_Res, "_#0026", "Votre licence ne permet pas d'ouvrir un planning en modification.");
+                    _Message = _oBag.Local.GetText(Asy.Id_Res, "_#0026", "Votre licence ne permet pas d'ouvrir un planning en modification.");
                     return false;
                 }
             }

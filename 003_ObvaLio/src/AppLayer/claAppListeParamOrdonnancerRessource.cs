@@ -83,12 +83,12 @@ namespace ObvaLio.AppLayer
 
 
             // Each entity code column is added only when its key exists in the field table.
-            string strClef = claZoneDonnee.BuildUniqueKey(eNomLien.COD.ToString(), eNomTable.ENTITE.ToString(), eRang.ENT1, eRole.SKIP);
+            string strClef = claZoneDonnee.BuildUniqueKey("COD", "ENTITE", 1, 0);
             if (_dsListeConfig.dtListeChamp.FindByFieldName(strClef) != null)
             {
                 f_Ajouter_Champ_New_ListeParam(cRoot, strClef, 100);
             }
-            strClef = claZoneDonnee.BuildUniqueKey(eNomLien.COD.ToString(), eNomTable.ENTITE.ToString(), eRang.ENT2, eRole.SKIP);
+            strClef = claZoneDonnee.BuildUniqueKey("COD", "ENTITE", 2, 0);
             if (_dsListeConfig.dtListeChamp.FindByFieldName(strClef) != null)
             {
                 f_Ajouter_Champ_New_ListeParam(cRoot, strClef, 100);

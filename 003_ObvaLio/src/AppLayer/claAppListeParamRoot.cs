@@ -2,9 +2,9 @@ using System;
 using System.Data;
 using System.Resources;
 using System.IO;
-using ToolsCS;
+using CalreVo.Tools;
 using System.Windows.Forms;
-using VSKernel10;
+using CalreVo.Kernel;
 
 
 namespace ObvaLio.AppLayer

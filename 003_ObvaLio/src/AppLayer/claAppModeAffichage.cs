@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Linq;
-using DirectPlanning.My.Resources;
 
 namespace ObvaLio.AppLayer
 {
@@ -39,16 +38,16 @@ namespace ObvaLio.AppLayer
                 switch (_zone)
                 {
                     case "ZONE_PROJECTION":
-                        _retour.Add(p_lib_zone + " : " + _oBag.Local.GetText(Ressources_resdirectplanning.Id_Res, "_#1529", "La projection"));
+                        _retour.Add(p_lib_zone + " : " + _oBag.Local.GetText(Asy.Id_Res, "_#1529", "La projection"));
                         break;
                     case "ZONE_COULEUR_TACHE":
-                        _retour.Add(p_lib_zone + " : " + _oBag.Local.GetText(Ressources_resdirectplanning.Id_Res, "_#1530", "La couleur principale"));
+                        _retour.Add(p_lib_zone + " : " + _oBag.Local.GetText(Asy.Id_Res, "_#1530", "La couleur principale"));
                         break;
                     default:
                         if (_zone.StartsWith("ZONE_LAYER"))
                         {
                             //Retire le préfixe 'ZONE_LAYER et récupérer l'ordre
-                            _retour.Add(p_lib_zone + " : " + _oBag.Local.GetText(Ressources_resdirectplanning.Id_Res, "_#1531", "La ligne %1", new[] { _zone.Substring(11) }));
+                            _retour.Add(p_lib_zone + " : " + _oBag.Local.GetText(Asy.Id_Res, "_#1531", "La ligne %1", new[] { _zone.Substring(11) }));
                         }
                         else
                         {
@@ -79,7 +78,7 @@ namespace ObvaLio.AppLayer
             // The display mode with ID 1 is the default and can never be deleted.
             if (p_Id == 1)
             {
-                _MessageRefus = _oLocal.GetText(Ressources_resdirectplanning.Id_Res, "_#0027", "Impossible de supprimer le mode d'affichage par défaut");
+                _MessageRefus = _oLocal.GetText(Asy.Id_Res, "_#0027", "Impossible de supprimer le mode d'affichage par défaut");
                 return false;
             }
             return true;

@@ -14,9 +14,7 @@ using System.Threading;
 using System.Threading.Tasks;
 using System.Windows.Forms;
 using CalreVo;
-using CalreVo.Commun;
 using CalreVo.Controls;
-using VSStdLib;
 
 
 using File = System.IO.File;
@@ -164,7 +162,7 @@ namespace ObvaLio.AppLayer
             }
 
             //Vérification des données informations process
-            foreach(ObvaLio.AppLayer.claAppGestionConfigInformationProcess w_oGestionConfigInformationProcess in this.get_Donnee_Informations_Process_Actives())
+            foreach(ObvaLio.claAppGestionConfigInformationProcess w_oGestionConfigInformationProcess in this.get_Donnee_Informations_Process_Actives())
             {
                 if(w_oGestionConfigInformationProcess != null && w_oGestionConfigInformationProcess.EstCharger)
                 {
@@ -218,7 +216,7 @@ namespace ObvaLio.AppLayer
                     // The registry value is unboxed as long before the enum cast, so it must be
                     // stored as a boxed long. Any other boxed numeric type throws
                     // InvalidCastException.
-                    w_oTypeParamComplexe.Decode((CalreVo.eNumTypeZone)(long)this.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eEnumColor));
+                    w_oTypeParamComplexe.Decode((eNumTypeZone)(long)this.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eEnumColor));
                     if (w_oTypeParamComplexe.TypeZone == eNumTypeZone.Donnee_Programmable)
                     {
                         if (w_oTypeParamComplexe.NumFonction == p_idMethode)
@@ -252,7 +250,7 @@ namespace ObvaLio.AppLayer
                 {
                     eCleSysRegistre_Ressource eEnumColor;
                     eEnumColor = (eCleSysRegistre_Ressource)(16 + w_nNumParam - 1);
-                    w_oTypeParamComplexe.Decode((CalreVo.eNumTypeZone)(long)this.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, eEnumColor));
+                    w_oTypeParamComplexe.Decode((eNumTypeZone)(long)this.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, eEnumColor));
                     if (w_oTypeParamComplexe.TypeZone == eNumTypeZone.Donnee_Programmable)
                     {
                         if (w_oTypeParamComplexe.NumFonction == p_idMethode)
@@ -813,7 +811,7 @@ namespace ObvaLio.AppLayer
             List<claAppGestionConfigDonneeReference> w_donneesReferenceActives = new List<claAppGestionConfigDonneeReference>();
             foreach (dsDonneesReference.CONFIG_DONNEE_REFRow w_row in _dsDonneesReference.CONFIG_DONNEE_REF.Select("", _dsDonneesReference.CONFIG_DONNEE_REF.ORDREColumn.ColumnName, DataViewRowState.CurrentRows))
             {
-                ObvaLio.AppLayer.claAppGestionConfigDonneeReference w_ConfigDonneeReference = new ObvaLio.AppLayer.claAppGestionConfigDonneeReference(this._oBag, this);
+                ObvaLio.claAppGestionConfigDonneeReference w_ConfigDonneeReference = new ObvaLio.claAppGestionConfigDonneeReference(this._oBag, this);
                 w_ConfigDonneeReference.Charger(w_row.NUM_DONNEE_REF);
                 w_ConfigDonneeReference.Lecture_Seule = p_LectureSeule;
                 w_donneesReferenceActives.Add(w_ConfigDonneeReference);
@@ -826,7 +824,7 @@ namespace ObvaLio.AppLayer
             List<claAppGestionConfigInformationProcess> w_donneesInformationsProcessActives = new List<claAppGestionConfigInformationProcess>();
             foreach (dsConfigInfoProcess.CONFIG_INFO_PROCESSRow w_row in _dsConfigInfoProcess.CONFIG_INFO_PROCESS.Select("", "", DataViewRowState.CurrentRows))
             {
-                ObvaLio.AppLayer.claAppGestionConfigInformationProcess w_ConfigInformationProcess;
+                ObvaLio.claAppGestionConfigInformationProcess w_ConfigInformationProcess;
                 // The Factory result is not checked, so callers test each entry for null and
                 // EstCharger.
                 claAppGestionConfigInformationProcess.Factory(this,w_row.NUM_INFO_PROCESS, out w_ConfigInformationProcess, false);

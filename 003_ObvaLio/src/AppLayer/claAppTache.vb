@@ -1,6 +1,5 @@
 Imports System.Drawing
 Imports ObvaLio.AppLayer
-Imports ObvaLio.Tables
 
 
 Namespace ObvaLio.AppLayer

@@ -1,7 +1,5 @@
 Imports System.Drawing
 Imports CalreVo.Kernel
-Imports DirectPlanning.Interface
-Imports DirectPlanning.Traduction_Langue
 
 Namespace ObvaLio.AppLayer
     Partial Public Class claConvDoc

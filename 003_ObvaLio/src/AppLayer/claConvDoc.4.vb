@@ -1,6 +1,5 @@
 Imports System.Data.SqlTypes
 Imports CalreVo.Kernel
-Imports CalreVo.Ordo
 
 Namespace ObvaLio.AppLayer
 Partial Public Class claConvDoc

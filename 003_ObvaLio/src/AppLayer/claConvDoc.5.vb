@@ -1,6 +1,5 @@
 Imports System.ServiceProcess
 Imports CalreVo.Kernel
-Imports CalreVo.Ordo
 
 Namespace ObvaLio.AppLayer
 Partial Public Class claConvDoc

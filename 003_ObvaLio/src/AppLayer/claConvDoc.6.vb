@@ -1,6 +1,5 @@
 Imports System.Windows.Forms
 Imports VB = Microsoft.VisualBasic
-Imports VSOD = CalreVo.OrdoData
 Imports ClosedXML.Excel
 Imports CalreVo.Kernel
 

@@ -1,4 +1,3 @@
-Imports DirectPlanning.Kernel
 Imports CalreVo.Kernel
 
 Namespace ObvaLio.AppLayer

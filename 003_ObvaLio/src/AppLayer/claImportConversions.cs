@@ -4,11 +4,9 @@ using System.Globalization;
 using System.Linq;
 using ObvaLio.AppLayer;
 using CalreVo.Kernel;
-using D_DPAppLayer.Properties;
 using System.Data;
 using System.Windows;
 using ObvaLio.DataLayer;
-using static ObvaLio.AppLayer.ClaAppPlanning_Taches_Liens_Saisie_Complet;
 
 namespace ObvaLio.AppLayer
 {

@@ -2,14 +2,6 @@ using System;
 using System.Data;
 using System.Windows.Forms;
 using ObvaLio;
-using DirectPlanning.BDDState.DataSet.Core;
-using VSAppRoot.Controls;
-using VSAppRoot.Kernel;
-using VSData10.CMD;
-using VSData10.Kernel;
-using VSKernel10;
-using VSKernel10.ArchiTecture.Viewer;
-using VSKernel10.SysRegistre;
 using CalreVo.Kernel;
 namespace ObvaLio.AppLayer;
 

@@ -5,14 +5,12 @@ using System.Linq;
 
 
 using ObvaLio.AppLayer;
-using DirectPlanning.Tools;
-using VSCtl10;
+using CalreVo.Controls;
 
 
 using System.Runtime.InteropServices;
 using System.Data;
 
-using VSDataBag10;
 using CalreVo.Kernel;
 using System.Runtime.CompilerServices;
 using Microsoft.VisualBasic;

@@ -4,7 +4,6 @@ using System.Data;
 using System.Linq;
 using Microsoft.VisualBasic;
 using CalreVo.Kernel;
-using claTools = CalreVo.Kernel.claTools;
 
 namespace ObvaLio.AppLayer
 {

@@ -1,14 +1,9 @@
 using ObvaLio.DataLayer;
-using ObvaLio.DataLayer.Ressources;
-using DPAppData.OrdonnanceAppClient;
-using DPMesAppData.DataLayer;
 using System;
 using System.Collections.Concurrent;
 using System.Collections.Generic;
 using System.Windows.Forms;
-using VsKernel.errors;
-using VsKernel.flush;
-using static ObvaLio.AppLayer.claAppGestionRessource;
+using static ObvaLio.claAppGestionRessource;
 
 namespace ObvaLio.AppLayer
 {

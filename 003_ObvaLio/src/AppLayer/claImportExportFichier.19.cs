@@ -3,9 +3,6 @@ using System.Data;
 using System.Reflection;
 using System.Runtime.InteropServices;
 using System.Windows.Forms;
-using VSOBDIN3;
-using VSYbm21;
-using VSAsy10;
 
 namespace ObvaLio.AppLayer
 {
@@ -592,7 +589,7 @@ namespace ObvaLio.AppLayer
                     p_couleur = System.Drawing.Color.FromArgb(int.Parse(array[0]), int.Parse(array[1]), int.Parse(array[2]));
                 }
                 claPaletteDP claPaletteDP = new claPaletteDP();
-                return claPaletteDP.GetCouleurApprochante(p_couleur).Color;
+                return claPaletteDP.GetCouleurApprochante(p_couleur).Couleur;
             }
             catch
             {

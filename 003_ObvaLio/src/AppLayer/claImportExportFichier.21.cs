@@ -1,5 +1,5 @@
 using ObvaLio.AppLayer;
-using ObvaLio.ToolsCS;
+using CalreVo.Tools;
 using Microsoft.IO;
 using System;
 using System.ComponentModel;

@@ -8,8 +8,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using System.IO;
-using VsTools.VsIoTools;
-using VsTools.VsIoTools.ZipCompression;
 using Color = System.Drawing.Color;
 using Microsoft.VisualBasic;
 

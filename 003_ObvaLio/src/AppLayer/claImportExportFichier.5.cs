@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Security.Policy;
 using System.Windows.Forms;
-using static ObvaLio.AppLayer.claAppGestionPlanning;
 namespace ObvaLio.AppLayer
 {
 	public partial class claImportExportFichier : claAppRoot

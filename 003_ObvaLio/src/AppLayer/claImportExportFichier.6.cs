@@ -3,7 +3,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.ServiceProcess;
 
-using VSKernel10;
 using CalreVo.Kernel;
 
 using Microsoft.VisualBasic.FileIO;
@@ -12,11 +11,9 @@ using System.Runtime.Serialization.Formatters.Binary;
 using System.Data;
 using System.Runtime.InteropServices;
 using System.Security.Principal;
-using VSData10.DataClasser;
 using ClosedXML.Excel;
 using static ClosedXML.Excel.XLPredefinedFormat;
 using CalreVo;
-using DirectPlanning.DataBag;
 
 namespace ObvaLio.AppLayer
 {

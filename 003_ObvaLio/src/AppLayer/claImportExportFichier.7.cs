@@ -1,13 +1,10 @@
-using DirectPlanning.ToolsCS;
+using CalreVo.Tools;
 using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Drawing;
 using System.Linq;
 using System.Runtime.CompilerServices;
-using VSKernel;
-using VSOrdo.Kernel;
-using VSOrdo.Tools;
 using CalreVo.Kernel;
 using static System.Collections.Specialized.BitVector32;
 

@@ -5,7 +5,6 @@ using System.Windows.Forms;
 
 using CalreVo.Kernel;
 
-using Asy = DirectPlanning.DBTableDesigner.Asys_AppSettings;
 
 
 namespace ObvaLio.AppLayer

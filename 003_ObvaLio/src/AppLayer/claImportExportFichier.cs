@@ -2,10 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Windows.Forms;
 using CalreVo.Kernel;
-using CalreVo.VSCtl.Utility;
-using CalreVo.VSData;
-using CalreVo.VSKernel.Data;
-using CalreVo.VSKernel.DataAccess;
+using CalreVo.Data;
 using System.Reflection;
 using ClosedXML.Excel;
 namespace ObvaLio.AppLayer

@@ -4,7 +4,6 @@ using System.Linq;
 using System.Windows.Forms;
 
 using CalreVo.Kernel;
-using CalreVo.DbData;
 
 namespace ObvaLio.AppLayer
 {

@@ -4,24 +4,13 @@ using System.Collections.Generic;
 using System.Globalization;
 using System.Linq;
 using CalreVo.Kernel;
-using DirectPlanning.DataAccessLayer;
-using CalreVo.AppCtl;
 using CalreVo.Tools;
 using System.Data.SqlClient;
 
-using TypesMarqueur = ObvaLio.AppLayer.ClaAppPlanning.Calcul.ClaTypes.Marqueur;
-using TypeAlerte = ObvaLio.AppLayer.ClaAppPlanning.Alerte.ClaType;
-using ClassIntervenants = ObvaLio.AppLayer.ClaAppPlanning.IntervenantInfoForce;
 
-using TypeSignal = ObvaLio.AppLayer.ClaAppPlanning.Calcul.ClaTypes.Signal;
-using TypesSignal = ObvaLio.AppLayer.ClaAppPlanning.Calcul.ClaTypes.Signal;
 
-using TypeDependances = ObvaLio.AppLayer.ClaAppPlanning.Calcul.ClaTypes.Dependances;
-using CalreVo.Tools.Files;
 using System.Net.Sockets;
 using System.ServiceProcess;
-using ObvaLio.AppLayer.Shedule;
-using DGestionAppli.ClaUtilkitMaths;
 using ClosedXML.Excel;
 using System.Data.SqlTypes;
 using Microsoft.IO;

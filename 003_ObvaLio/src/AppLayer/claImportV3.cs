@@ -1,9 +1,7 @@
 using System;
 using System.Collections.Generic;
 
-using CalreVo.DirectPlanning.Win;
 
-using tallavik.DP.Kernel.Aps.Tables;
 
 namespace ObvaLio.AppLayer
 {

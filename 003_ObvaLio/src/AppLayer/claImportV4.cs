@@ -1,4 +1,3 @@
-using DPAppData.My.Resources;
 using System;
 using CalreVo.Kernel;
 

@@ -1,9 +1,6 @@
 using System;
 using System.Data;
 using System.Data.SqlClient;
-using CalreVo.ToolsCS.DataLayer;
-using DirectPlanning.BusinessLayer;
-using DirectPlanning.CommonDataSet;
 
 namespace ObvaLio.DataLayer
 {

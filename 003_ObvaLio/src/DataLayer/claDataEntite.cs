@@ -2,7 +2,6 @@ using System.Data;
 using System.Windows.Forms;
 using CalreVo.Kernel;
 using CalreVo.Data;
-using CalreVo.DrvChannel;
 
 
 namespace ObvaLio.DataLayer

@@ -1,30 +1,20 @@
-using DalvoTo.DAL;
 using System.Data;
-using DalvoTo.Report;
-using DalvoTo.Data;
 using CalreVo.Data;
 
-using dsGroupeRessource0 = DalvoTo.GroupeRessources.DataModel.dsGroupeRessource0;
-using GROUPE_RESSOURCEDataTable = DalvoTo.GroupeRessources.DataModel.dsGroupeRessource0.GROUPE_RESSOURCEDataTable;
+using GROUPE_RESSOURCEDataTable = ObvaLio.dsGroupeRessource0.GROUPE_RESSOURCEDataTable;
 
-using dsRessource0 = DalvoTo.Ressources.DataModel.dsRessource0;
-using RESSOURCEDataTable = DalvoTo.Ressources.DataModel.dsRessource0.RESSOURCEDataTable;
-using RESSOURCE_INFO_PROCESSDataTable = DalvoTo.Ressources.DataModel.dsRessource0.RESSOURCE_INFO_PROCESSDataTable;
+using RESSOURCEDataTable = ObvaLio.dsRessource0.RESSOURCEDataTable;
+using RESSOURCE_INFO_PROCESSDataTable = ObvaLio.dsRessource0.RESSOURCE_INFO_PROCESSDataTable;
 
-using dsActivite0 = DalvoTo.Activites.DataModel.dsActivite0;
-using ACTIVITEDataTable = DalvoTo.Activites.DataModel.dsActivite0.ACTIVITEDataTable;
+using ACTIVITEDataTable = ObvaLio.dsActivite0.ACTIVITEDataTable;
 
-using dsActivite_Famille_Ressource1 = DalvoTo.ActiviteFamilleResource.DataModel.dsActivite_Famille_Ressource1;
-using ACTIVITE_FAMILLE_RESSOURCEDataTable = DalvoTo.ActiviteFamilleResource.DataModel.dsActivite_Famille_Ressource1.ACTIVITE_FAMILLE_RESSOURCEDataTable;
+using ACTIVITE_FAMILLE_RESSOURCEDataTable = ObvaLio.dsActivite_Famille_Ressource1.ACTIVITE_FAMILLE_RESSOURCEDataTable;
 
-using dsActiviteRessource0 = DirectPlanning.DataModel.dsActiviteRessource0;
-using ACTIVITE_RESSOURCEDataTable = DirectPlanning.DataModel.dsActiviteRessource0.ACTIVITE_RESSOURCEDataTable;
+using ACTIVITE_RESSOURCEDataTable = ObvaLio.dsActiviteRessource0.ACTIVITE_RESSOURCEDataTable;
 
-using dsActiviteRessourceReglage0 = DirectPlanning.DataModel.dsActiviteRessourceReglage0;
-using ACTIVITE_RESSOURCE_REGLAGEDataTable = DirectPlanning.DataModel.dsActiviteRessourceReglage0.ACTIVITE_RESSOURCE_REGLAGEDataTable;
+using ACTIVITE_RESSOURCE_REGLAGEDataTable = ObvaLio.dsActiviteRessourceReglage0.ACTIVITE_RESSOURCE_REGLAGEDataTable;
 
-using dsActiviteRessourceCadence0 = DirectPlanning.DataModel.dsActiviteRessourceCadence0;
-using ACTIVITE_RESSOURCE_CADENCEDataTable = DirectPlanning.DataModel.dsActiviteRessourceCadence0.ACTIVITE_RESSOURCE_CADENCEDataTable;
+using ACTIVITE_RESSOURCE_CADENCEDataTable = ObvaLio.dsActiviteRessourceCadence0.ACTIVITE_RESSOURCE_CADENCEDataTable;
 
 namespace ObvaLio.DataLayer
 {

@@ -3,7 +3,6 @@ using System.Data;
 using System.Windows.Forms;
 using CalreVo.Kernel;
 using CalreVo.Data;
-using CalreVo.DrvChannel;
 
 
 namespace ObvaLio.DataLayer {

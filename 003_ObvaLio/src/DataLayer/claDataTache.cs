@@ -2,19 +2,16 @@ using System;
 using System.Data;
 using CalreVo.Data;
 
-using dsTache1 = DirectPlanning.DataModel.dsTache1;
-using TACHEDataTable = DirectPlanning.DataModel.dsTache1.TACHEDataTable;
-using TACHE_INFO_PROCESSDataTable = DirectPlanning.DataModel.dsTache1.TACHE_INFO_PROCESSDataTable;
-using TACHE_MARQUEURDataTable = DirectPlanning.DataModel.dsTache1.TACHE_MARQUEURDataTable;
-using TACHE_ALERTESDataTable = DirectPlanning.DataModel.dsTache1.TACHE_ALERTESDataTable;
-using TACHE_ELEMENT_TECHNIQUEDataTable = DirectPlanning.DataModel.dsTache1.TACHE_ELEMENT_TECHNIQUEDataTable;
+using TACHEDataTable = ObvaLio.dsTache1.TACHEDataTable;
+using TACHE_INFO_PROCESSDataTable = ObvaLio.dsTache1.TACHE_INFO_PROCESSDataTable;
+using TACHE_MARQUEURDataTable = ObvaLio.dsTache1.TACHE_MARQUEURDataTable;
+using TACHE_ALERTESDataTable = ObvaLio.dsTache1.TACHE_ALERTESDataTable;
+using TACHE_ELEMENT_TECHNIQUEDataTable = ObvaLio.dsTache1.TACHE_ELEMENT_TECHNIQUEDataTable;
 
-using dsLien0 = DirectPlanning.DataModel.dsLien0;
-using LIENDataTable = DirectPlanning.DataModel.dsLien0.LIENDataTable;
+using LIENDataTable = ObvaLio.dsLien0.LIENDataTable;
 
-using dsRessourceSecondaire = DalvoTo.RessourcesSecondaire.DataModel.dsRessourceSecondaire;
-using TACHE_BESOINDataTable = DalvoTo.RessourcesSecondaire.DataModel.dsRessourceSecondaire.TACHE_BESOINDataTable;
-using TACHE_ACTIONDataTable = DirectPlanning.DataModel.dsTache1.TACHE_ACTIONDataTable;
+using TACHE_BESOINDataTable = ObvaLio.dsRessourceSecondaire.TACHE_BESOINDataTable;
+using TACHE_ACTIONDataTable = ObvaLio.dsTache1.TACHE_ACTIONDataTable;
 
 namespace ObvaLio.DataLayer
 {

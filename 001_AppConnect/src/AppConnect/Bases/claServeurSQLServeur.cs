@@ -137,6 +137,11 @@ namespace AppConnect.Bases
             }
         }
 
+        /// <summary>
+        /// Description de la base, lue dans son registre (par défaut son nom).
+        /// </summary>
+        public string Description_Base { get; set; }
+
         public int Numero_Base
         {
             get

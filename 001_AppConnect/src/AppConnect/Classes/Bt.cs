@@ -222,43 +222,43 @@ namespace AppConnect.Classes
                 return false;
             }
 
-            if (!(oTable.Columns.Contains(nameof(co.Monoproduit))))
+            if (!(oTable.Columns.Contains("Monoproduit")))
             {
                 return false;
             }
 
-            if (!(oTable.Columns.Contains(nameof(co.Quantity_Required))))
+            if (!(oTable.Columns.Contains("Quantity_Required")))
             {
                 return false;
             }
 
-            if (!(oTable.Columns.Contains(nameof(co.Quantity_Cycle))))
+            if (!(oTable.Columns.Contains("Quantity_Cycle")))
             {
                 return false;
             }
 
-            if (!(oTable.Columns.Contains(nameof(co.componentId))))
+            if (!(oTable.Columns.Contains("componentId")))
             {
                 return false;
             }
 
-            if (!(oTable.Columns.Contains(nameof(co.stepSeq))))
+            if (!(oTable.Columns.Contains("stepSeq")))
             {
                 return false;
             }
   
 
-            if (!(oTable.Columns.Contains(nameof(co.Cycle_Time))))
+            if (!(oTable.Columns.Contains("Cycle_Time")))
             {
                 return false;
             }
 
-            if (!(oTable.Columns.Contains(nameof(co.Ressource_Primaire))))
+            if (!(oTable.Columns.Contains("Ressource_Primaire")))
             {
                 return false;
             }
 
-            if (!(oTable.Columns.Contains(nameof(co.IdRessourcePrimaire))))
+            if (!(oTable.Columns.Contains("IdRessourcePrimaire")))
             {
                 return false;
             }

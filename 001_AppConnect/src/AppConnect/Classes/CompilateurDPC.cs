@@ -157,13 +157,12 @@ namespace AppConnect.Classes
                 
 
                 #region Résultat de la compilation
-                MyAssemblyLocation = System.Reflection.Assembly.GetEntryAssembly().Location;
+                MyAssemblyLocation = typeof(CompilateurDPC).Assembly.Location;
                 MyAssemblyLocation = System.IO.Path.GetDirectoryName(MyAssemblyLocation);
                 _oAssembly = base.Compile("System.dll", "System.Data.dll", "System.Core.dll",
                     "ClosedXML.dll", "System.ServiceProcess.dll", "Microsoft.CSharp.dll", "System.Xml.dll",
-                    MyAssemblyLocation + "\\WelvoMex.dll",
-                    MyAssemblyLocation + "\\AppConnect.exe",
-                    MyAssemblyLocation + "\\DirectPlanning.dll");
+                    System.IO.Path.Combine(MyAssemblyLocation, "AppConnect.dll"),
+                    System.IO.Path.Combine(MyAssemblyLocation, "ObvaLio.dll"));
 
                 if (_oAssembly == null || base.Errors.Count > 0)
                     return null;
@@ -550,7 +549,8 @@ namespace AppConnect.Classes
             oMeth.Type = eTypeMethodeCalcul.Row_Function;
             oMeth.Type_Retour = p_TypeRetour;
 
-            CodeEntour = "return null;" + Environment.NewLine;
+            if (String.IsNullOrWhiteSpace(p_strCode))
+                CodeEntour = "return null;" + Environment.NewLine;
             CodeEntour = CodeEntour + "int IntTemp = 0;" + Environment.NewLine;
             CodeEntour = CodeEntour + "DateTime DateTemp;" + Environment.NewLine;
 
@@ -645,7 +645,8 @@ namespace AppConnect.Classes
             oMeth.Nom_Fonction = strNom;
             oMeth.Type = eTypeMethodeCalcul.Source_Traitement;
 
-            CodeEntour = "return false;" + Environment.NewLine;
+            if (String.IsNullOrWhiteSpace(p_strCode))
+                CodeEntour = "return false;" + Environment.NewLine;
             CodeEntour = CodeEntour + "int IntTemp = 0;" + Environment.NewLine;
             CodeEntour = CodeEntour + "object ObjTemp;" + Environment.NewLine;
 
@@ -693,7 +694,8 @@ namespace AppConnect.Classes
             oMeth.Nom_Fonction = strNom;
             oMeth.Type = eTypeMethodeCalcul.Gamme;
 
-            CodeEntour = "return false;" + Environment.NewLine;
+            if (String.IsNullOrWhiteSpace(p_strCode))
+                CodeEntour = "return false;" + Environment.NewLine;
             CodeEntour = CodeEntour + "int IntTemp = 0;" + Environment.NewLine;
 
             CodeEntour += p_strCode;
@@ -742,7 +744,8 @@ namespace AppConnect.Classes
             oMeth.Nom_Fonction = strNom;
             oMeth.Type = eTypeMethodeCalcul.Lien;
 
-            CodeEntour = "return false;" + Environment.NewLine;
+            if (String.IsNullOrWhiteSpace(p_strCode))
+                CodeEntour = "return false;" + Environment.NewLine;
             CodeEntour = CodeEntour + "AppConnect.Sources.claSourceDonnee SrcDonnee = (AppConnect.Sources.claSourceDonnee)Source;" + Environment.NewLine;
             CodeEntour = CodeEntour + "int ID = -1;" + Environment.NewLine;
             CodeEntour = CodeEntour + "string StrTemp = string.Empty;" + Environment.NewLine;
@@ -1051,13 +1054,12 @@ namespace AppConnect.Classes
             try
             {
                 Formule.Test = true;
-                string MyAssemblyLocation = System.Reflection.Assembly.GetEntryAssembly().Location;
+                string MyAssemblyLocation = typeof(CompilateurDPC).Assembly.Location;
                 MyAssemblyLocation = System.IO.Path.GetDirectoryName(MyAssemblyLocation);
                 if (Formule.Compile("System.dll", "System.Data.dll", "System.Core.dll",
                                         "ClosedXML.dll", "System.ServiceProcess.dll", "Microsoft.CSharp.dll",
-                                        MyAssemblyLocation + "\\WelvoMex.dll",
-                                        MyAssemblyLocation + "\\AppConnect.exe",
-                                        MyAssemblyLocation + "\\DirectPlanning.dll") == null
+                                        System.IO.Path.Combine(MyAssemblyLocation, "AppConnect.dll"),
+                                        System.IO.Path.Combine(MyAssemblyLocation, "ObvaLio.dll")) == null
                     || Formule.Errors.Count > 0)
                 {
                     p_Errors = Formule.Errors.ToArray();

@@ -2,7 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Xml.Serialization;
-using ToolsCS;
+using CalreVo.Tools;
 using AppConnect.Sources;
 using AppConnect.Interfaces;
 using ObvaLio;
@@ -465,7 +465,7 @@ namespace AppConnect.Classes
             }
         }
 
-        public bool Charger()
+        public bool Charger(string p_strConfig)
         {
             return true;
         }

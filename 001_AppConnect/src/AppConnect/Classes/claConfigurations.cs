@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.Linq;
-using Calrevo.Bag;
 using System.Xml.XPath;
 
 namespace AppConnect.Classes

@@ -6,7 +6,6 @@ using System.Linq;
 using AppConnect.Classes;
 using WelvoMex.Entity;
 using CalreVo.Kernel;
-using CalreVo.Kernel.Data;
 using AppConnect.Historiques;
 using WelvoMex.Classes;
 

@@ -226,7 +226,7 @@ namespace AppConnect.Classes
 
                         claTypeParamComplexe oTypeZone = new claTypeParamComplexe((long)oEnt.Items[n].TypeZone);
 
-                        if (oTypeZone.TypeZone == eNumTypeZone.DonneeReference)
+                        if (oTypeZone.TypeZone == eNumTypeZone.Donnees_Reference)
                         {
                             Int16 shtNumDon = (Int16)oTypeZone.NumDonneeRef;
 
@@ -341,7 +341,7 @@ namespace AppConnect.Classes
 
                         claTypeParamComplexe oTypeZone = new claTypeParamComplexe((long)oProc.Items[n].TypeZone);
 
-                        if (oTypeZone.TypeZone == eNumTypeZone.DonneeReference)
+                        if (oTypeZone.TypeZone == eNumTypeZone.Donnees_Reference)
                         {
                             int shtNumDon = oTypeZone.NumDonneeRef;
 
@@ -545,7 +545,7 @@ namespace AppConnect.Classes
 
                     claTypeParamComplexe oTypeZone = new claTypeParamComplexe((long)_oPlanninglier.Configuration_Taches.Items[n].TypeZone);
 
-                    if (oTypeZone.TypeZone == eNumTypeZone.DonneeReference)
+                    if (oTypeZone.TypeZone == eNumTypeZone.Donnees_Reference)
                     {
                         int shtNumDon = oTypeZone.NumDonneeRef;
 
@@ -786,7 +786,7 @@ namespace AppConnect.Classes
 
                         claTypeParamComplexe oTypeZone = new claTypeParamComplexe((long)oItem.TypeZone);
 
-                        if (oTypeZone.TypeZone == eNumTypeZone.DonneeReference)
+                        if (oTypeZone.TypeZone == eNumTypeZone.Donnees_Reference)
                         {
                             int shtNumDon = oTypeZone.NumDonneeRef;
 

@@ -472,39 +472,39 @@ namespace AppConnect.Classes
 
             _oApplication.Bag.Progression.ModifierProgression1(0, _oApplication.Bag.Local.GetText(Asy.IdRes, Asy.Progression_00002, Asy.TypeMessage_Texte));
             strRepertoire = _oApplication.getRepertoire_Historique(Numero);
-            if (File.Exists(Path.Combine(strRepertoire, "HTACHE_0" + Numero.ToString("000") + ".OTH")))
+            if (File.Exists(Path.Combine(strRepertoire, "HTACHE" + Numero.ToString("0000") + ".OTH")))
             {
-                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HTACHE_0" + Numero.ToString("000") + ".OTH"));
+                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HTACHE" + Numero.ToString("0000") + ".OTH"));
                 _oHistoriques.Charger_Historique(strHistorique, eTypeHistorique.Tache);
             }
-            if (File.Exists(Path.Combine(strRepertoire, "HPROCES_0" + Numero.ToString("000") + ".OTH")))
+            if (File.Exists(Path.Combine(strRepertoire, "HPROCES" + Numero.ToString("0000") + ".OTH")))
             {
-                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HPROCES_0" + Numero.ToString("000") + ".OTH"));
+                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HPROCES" + Numero.ToString("0000") + ".OTH"));
                 _oHistoriques.Charger_Historique(strHistorique, eTypeHistorique.Information_Process);
             }
-            if (File.Exists(Path.Combine(strRepertoire, "HENTITE_0" + Numero.ToString("000") + ".OTH")))
+            if (File.Exists(Path.Combine(strRepertoire, "HENTITE" + Numero.ToString("0000") + ".OTH")))
             {
-                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HENTITE_0" + Numero.ToString("000") + ".OTH"));
+                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HENTITE" + Numero.ToString("0000") + ".OTH"));
                 _oHistoriques.Charger_Historique(strHistorique, eTypeHistorique.Entite);
             }
-            if (File.Exists(Path.Combine(strRepertoire, "HREFERE_0" + Numero.ToString("000") + ".OTH")))
+            if (File.Exists(Path.Combine(strRepertoire, "HREFERE" + Numero.ToString("0000") + ".OTH")))
             {
-                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HREFERE_0" + Numero.ToString("000") + ".OTH"));
+                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HREFERE" + Numero.ToString("0000") + ".OTH"));
                 _oHistoriques.Charger_Historique(strHistorique, eTypeHistorique.Donnee_Reference);
             }
-            if (File.Exists(Path.Combine(strRepertoire, "HLIENS__0" + Numero.ToString("000") + ".OTH")))
+            if (File.Exists(Path.Combine(strRepertoire, "HLIENS_" + Numero.ToString("0000") + ".OTH")))
             {
-                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HLIENS__0" + Numero.ToString("000") + ".OTH"));
+                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HLIENS_" + Numero.ToString("0000") + ".OTH"));
                 _oHistoriques.Charger_Historique(strHistorique, eTypeHistorique.Lien);
             }
-            if (File.Exists(Path.Combine(strRepertoire, "HGAMME__0" + Numero.ToString("000") + ".OTH")))
+            if (File.Exists(Path.Combine(strRepertoire, "HGAMME_" + Numero.ToString("0000") + ".OTH")))
             {
-                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HGAMME__0" + Numero.ToString("000") + ".OTH"));
+                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HGAMME_" + Numero.ToString("0000") + ".OTH"));
                 _oHistoriques.Charger_Historique(strHistorique, eTypeHistorique.Gamme);
             }
-            if (File.Exists(Path.Combine(strRepertoire, "HCALEND_0" + Numero.ToString("000") + ".OTH")))
+            if (File.Exists(Path.Combine(strRepertoire, "HCALEND" + Numero.ToString("0000") + ".OTH")))
             {
-                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HCALEND_0" + Numero.ToString("000") + ".OTH"));
+                strHistorique = File.ReadAllText(Path.Combine(strRepertoire, "HCALEND" + Numero.ToString("0000") + ".OTH"));
                 _oHistoriques.Charger_Historique(strHistorique, eTypeHistorique.Calendrier);
             }
             return true;

@@ -5,7 +5,7 @@ using System.Linq;
 using System.Xml.Serialization;
 using ObvaLio;
 using ObvaLio.AppLayer;
-using VSTools10;
+using CalreVo.Tools;
 using static System.Collections.Specialized.BitVector32;
 
 namespace AppConnect.Classes
@@ -38,7 +38,7 @@ namespace AppConnect.Classes
 
             _oPlanning = null;
             _oBag = null;
-            _typePlanning = eTypePlanning.ORDONNANCEMENT;
+            _typePlanning = eTypePlanning.Industrie;
             _DictionnaireDP = new claDictionnaireDonneesDP();
             _VersionPlanning = new Version();
             _blnConfigurationChargee = false;
@@ -78,7 +78,7 @@ namespace AppConnect.Classes
         int _IDPlanningLie;
         string _strServeur;
         eTypePlanning _typePlanning;
-        claAppPlanning _oPlanning;
+        ClaAppPlanning _oPlanning;
         claBag _oBag;
         bool _blnConfigurationChargee;
         TimeSpan _heureDebutAuPlutTot;
@@ -810,7 +810,7 @@ namespace AppConnect.Classes
             }
 
             f_Controle_Connexion_Planning_Ouverte();
-            return _oPlanning.Code_Environnement_Lier;
+            return _oPlanning.get_Code_Environnement_Lier();
         }
 
         /// <summary>
@@ -924,7 +924,7 @@ namespace AppConnect.Classes
             this._IDPlanningLie = 0;
             this._strServeur = string.Empty;
 
-            return _oPlanning.Supprime_Environnement(_oPlanning.Code_Environnement_Lier);
+            return _oPlanning.Supprime_Environnement(_oPlanning.get_Code_Environnement_Lier());
         }
 
         /// <summary>
@@ -936,7 +936,7 @@ namespace AppConnect.Classes
         {
             System.Windows.Forms.Form form = null;
             var oFileInfo = new claFileInfo();
-            _oPlanning = new claAppPlanning(ref this._oBag, false);
+            _oPlanning = new ClaAppPlanning(this._oBag, false);
 
             if (!_strServeur.ToUpper().Contains(@".FR"))
             {
@@ -948,7 +948,7 @@ namespace AppConnect.Classes
             oFileInfo.Password = @"<password>";
             oFileInfo.FilePath = @"DirectPlanning_" + p_ID.ToString();
 
-            return _oPlanning.Ouvrir(oFileInfo, ref form, true);
+            return _oPlanning.Ouvrir(oFileInfo, form, true);
         }
 
         /// <summary>
@@ -978,7 +978,7 @@ namespace AppConnect.Classes
         {
             sctEntite s = null;
 
-            claAppGestionConfigEntite cm = new claAppGestionConfigEntite(ref this._oBag, ref _oPlanning);
+            claAppGestionConfigEntite cm = new claAppGestionConfigEntite(this._oBag, _oPlanning);
             cm.Lecture_Seule = true;
 
             for (short i = 1; i <= 10; i++)
@@ -1020,7 +1020,7 @@ namespace AppConnect.Classes
         {
             sctInformationProcess i = null;
 
-            claAppGestionConfigInformationProcess mcip = new claAppGestionConfigInformationProcess(ref this._oBag, ref _oPlanning);
+            claAppGestionConfigInformationProcess mcip = new claAppGestionConfigInformationProcess(this._oBag, _oPlanning);
             mcip.Lecture_Seule = true;
 
             for (short n = 1; n <= 999; n++)
@@ -1054,7 +1054,7 @@ namespace AppConnect.Classes
         {
             sctDonneeReference dr = null;
 
-            claAppGestionConfigDonneeReference mdr = new claAppGestionConfigDonneeReference(ref this._oBag, ref _oPlanning);
+            claAppGestionConfigDonneeReference mdr = new claAppGestionConfigDonneeReference(this._oBag, _oPlanning);
             mdr.Lecture_Seule = true;
 
             for (short n = 1; n <= 999; n++)
@@ -1075,7 +1075,7 @@ namespace AppConnect.Classes
         {
             sctMarqueur k = null;
 
-            claAppgestionConfigMarqueur cmqr = new claAppgestionConfigMarqueur(ref this._oBag, ref _oPlanning);
+            claAppgestionConfigMarqueur cmqr = new claAppgestionConfigMarqueur(this._oBag, _oPlanning);
             cmqr.Lecture_Seule = true;
 
             for (short i = 1; i <= 10; i++)
@@ -1107,7 +1107,7 @@ namespace AppConnect.Classes
 
         private void f_Chargement_ZCTache()
         {
-            claAppGestionConfigTache m = new claAppGestionConfigTache(ref this._oBag, ref _oPlanning);
+            claAppGestionConfigTache m = new claAppGestionConfigTache(this._oBag, _oPlanning);
             m.Lecture_Seule = true;
 
             if (m.Charger(""))
@@ -1129,7 +1129,7 @@ namespace AppConnect.Classes
         {
             sctElementTechnique s = null;
 
-            claAppGestionConfigElementTechnique mel = new claAppGestionConfigElementTechnique(ref this._oBag, ref _oPlanning);
+            claAppGestionConfigElementTechnique mel = new claAppGestionConfigElementTechnique(this._oBag, _oPlanning);
             mel.Lecture_Seule = true;
 
             for (short i = 1; i <= 20; i++)
@@ -1157,7 +1157,7 @@ namespace AppConnect.Classes
             for (int i = 0; i < this._oPlanning.dsRessource.RESSOURCE.Rows.Count; i++)
             {
                 row = (dsRessource0.RESSOURCERow)this._oPlanning.dsRessource.RESSOURCE.Rows[i];
-                var manccen = new claAppGestionRessource(ref this._oBag, ref this._oPlanning);
+                var manccen = new claAppGestionRessource(this._oBag, this._oPlanning);
                 manccen.Lecture_Seule = true;
 
                 if (manccen.Charger(row.COD_RESSOURCE))
@@ -1182,18 +1182,18 @@ namespace AppConnect.Classes
         {
             //chapitre general
             //version de planning
-            this.Planning_Version = _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Base, eSousChapitreSysRegistre_Information.General, eCleSysRegistre_Information_Base.DPVersion).ToString();
+            this.Planning_Version = _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information_Base, eSousChapitreSysRegistre_Information.Information_Base, eCleSysRegistre_Information_Base.Version_Base).ToString();
 
             //repertoire import
-            this._strRepertoire_Destination = _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.DirectPlanning, eSousChapitreSysRegistre_General.Paths, eCleSysRegistre_Import.ImportFile).ToString();
+            this._strRepertoire_Destination = _oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Import, eCleSysRegistre_Import.Dossier_Import).ToString();
 
             //chapitre taches
             //heure debut au plus tot
-            this._heureDebutAuPlutTot = TimeSpan.FromMinutes(Convert.ToDouble(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Taches, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.TauxOccupation_Horaire_Debut_Global)));
-            this._heureFinAuplusTard = TimeSpan.FromMinutes(Convert.ToDouble(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Taches, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.TauxOccupation_Horaire_Fin_Global)));
-            this._heureDebutAuPlutTotReception = TimeSpan.FromMinutes(Convert.ToDouble(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Taches, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.TauxOccupation_Horaire_Debut_Reception)));
-            this._blnMethodeSaisieDefaut = (bool)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Taches, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.MethodeSaisieTempsAuto);
-            this._intMethodeSaisieDefaut = (int)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Taches, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.MethodeSaisieTemps);
+            this._heureDebutAuPlutTot = TimeSpan.FromMinutes(Convert.ToDouble(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.TauxOccupation_Horaire_Debut_Global)));
+            this._heureFinAuplusTard = TimeSpan.FromMinutes(Convert.ToDouble(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.TauxOccupation_Horaire_Fin_Global)));
+            this._heureDebutAuPlutTotReception = TimeSpan.FromMinutes(Convert.ToDouble(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.TauxOccupation_Horaire_Debut_Reception)));
+            this._blnMethodeSaisieDefaut = (bool)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.MethodeSaisieTempsAuto);
+            this._intMethodeSaisieDefaut = (int)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.MethodeSaisieTemps);
 
         }
         #endregion

@@ -1,6 +1,6 @@
 using System;
 using System.Xml.Serialization;
-using ToolsCS;
+using CalreVo.Tools;
 using System.Windows.Forms;
 
 namespace AppConnect.Classes

@@ -11,6 +11,7 @@ using WelvoMex.Classes;
 using System.IO;
 
 using AppConnect.Sources;
+using Colonne = AppConnect.Sources.Colonne;
 using System.Windows.Forms;
 
 using AppConnect.Classes;
@@ -47,19 +48,19 @@ namespace AppConnect.Classes
 
             strDebut = string.Empty;
 
-            if (Invoke_TraitementDebut != null)
+            if (Debut_Traitement_Event != null)
             {
-                Invoke_TraitementDebut();
+                Debut_Traitement_Event();
             }
 
-            if (Invoke_StepProgressBarTraitement != null)
+            if (RAZ_Avancement_Event != null)
             {
-                Invoke_StepProgressBarTraitement();
+                RAZ_Avancement_Event();
             }
 
-            if (Invoke_UpdateProgression != null)
+            if (Message_Avancement_Event != null)
             {
-                Invoke_UpdateProgression("Initialisation du traitement");
+                Message_Avancement_Event("Initialisation du traitement");
             }
 
             Int64 lngNbRows;
@@ -76,17 +77,17 @@ namespace AppConnect.Classes
 
                     if (DateTime.Now > datDebutAttente.AddMinutes(5))
                     {
-                        string strT_Lock_Synchro = claAppConnect.Instance().Bag.Local.GetText(40034, "Le traitement de la configuration {0} sur l'environnement {1} a été abandonné car une autre synchro est en cours.", false, new object[] { p_config.Libelle, _oEnvironnement.Libelle });
+                        string strT_Lock_Synchro = claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "40034", "Le traitement de la configuration {0} sur l'environnement {1} a été abandonné car une autre synchro est en cours.", new object[] { p_config.Libelle, _oEnvironnement.Libelle });
                         _oEnvironnement.Application.AjouterJournalApplication(strT_Lock_Synchro);
                         _oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, strT_Lock_Synchro); 
 
-                        string strT_Lock_Synchro_2 = claAppConnect.Instance().Bag.Local.GetText(40035, "AppConnect est déjà en cours d'utilisation.", false);
+                        string strT_Lock_Synchro_2 = claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "40035", "AppConnect est déjà en cours d'utilisation.");
                         _oEnvironnement.Application.AjouterJournalApplication(strT_Lock_Synchro_2);
                         _oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, strT_Lock_Synchro_2); 
 
-                        if (Invoke_TraitementFin != null)
+                        if (Fin_Traitement_Event != null)
                         {
-                            Invoke_TraitementFin();
+                            Fin_Traitement_Event();
                         }
 
                         return (false);
@@ -95,16 +96,16 @@ namespace AppConnect.Classes
 
                 if (f_PoseLock_Synchro(p_config.Numero, p_config.getEnvironnement().Repertoire_Destination) == false)
                 {
-                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(40034, "Le traitement de la configuration {0} sur l'environnement {1} a été abandonné car une autre synchro est en cours.", false, new object[] { p_config.Libelle, _oEnvironnement.Libelle }));
+                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "40034", "Le traitement de la configuration {0} sur l'environnement {1} a été abandonné car une autre synchro est en cours.", new object[] { p_config.Libelle, _oEnvironnement.Libelle }));
 
-                    string strT_Lock_Synchro_2 = claAppConnect.Instance().Bag.Local.GetText(40035, "AppConnect est déjà en cours d'utilisation.", false);
+                    string strT_Lock_Synchro_2 = claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "40035", "AppConnect est déjà en cours d'utilisation.");
 
                     _oEnvironnement.Application.AjouterJournalApplication(strT_Lock_Synchro_2);
                     _oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, strT_Lock_Synchro_2);
 
-                    if (Invoke_TraitementFin != null)
+                    if (Fin_Traitement_Event != null)
                     {
-                        Invoke_TraitementFin();
+                        Fin_Traitement_Event();
                     }
 
                     return (false);
@@ -119,7 +120,7 @@ namespace AppConnect.Classes
 
                 if (p_config.Lire_Donnees() == false)
                 {
-                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(40034, "Le traitement de la configuration {0} sur l'environnement {1} a été abandonné car une autre synchro est en cours.", false, new object[] { p_config.Libelle, _oEnvironnement.Libelle }));
+                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "40034", "Le traitement de la configuration {0} sur l'environnement {1} a été abandonné car une autre synchro est en cours.", new object[] { p_config.Libelle, _oEnvironnement.Libelle }));
                     _oEnvironnement.Application.AjouterJournalApplication(p_config.LastError);
                     _oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, p_config.LastError);
 
@@ -131,7 +132,7 @@ namespace AppConnect.Classes
                             claAppConnect.Instance().Bag.Progression.Stop();
                         }
 
-                        System.Windows.Forms.MessageBox.Show(System.Windows.Forms.Application.OpenForms[0], claAppConnect.Instance().Bag.Local.GetText(37242, "Le fichier de sortie est déjà ouvert. Pour exécuter la synchronisation, fermez le fichier dans l'application affectée, sélectionnez l'option de synchronisation souhaitée, puis relancez la synchronisation.", false), "/!\\ Avertissement", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning);
+                        System.Windows.Forms.MessageBox.Show(System.Windows.Forms.Application.OpenForms[0], claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "37242", "Le fichier de sortie est déjà ouvert. Pour exécuter la synchronisation, fermez le fichier dans l'application affectée, sélectionnez l'option de synchronisation souhaitée, puis relancez la synchronisation."), "/!\\ Avertissement", System.Windows.Forms.MessageBoxButtons.OK, System.Windows.Forms.MessageBoxIcon.Warning);
 
                         if (claGlobalInfo.ModeBatch == false)
                         {
@@ -139,9 +140,9 @@ namespace AppConnect.Classes
                         }
                     }
 
-                    if (Invoke_TraitementFin != null)
+                    if (Fin_Traitement_Event != null)
                     {
-                        Invoke_TraitementFin();
+                        Fin_Traitement_Event();
                     }
 
                     return (false);
@@ -170,7 +171,7 @@ namespace AppConnect.Classes
                     _oEnvironnement.Application.Ouvrir_JournalVerbeux();
                 }
 
-                if (p_config.Type == eTypeConfiguration.Ordonnancement || p_config.Type == eTypeConfiguration.Actualisation)
+                if (p_config.Type == eTypeConfiguration.Principale || p_config.Type == eTypeConfiguration.Actualisation)
                 {
                     claSource oSource = p_config.Sources(p_config.getSourceLieePrincipale().Numero);
 
@@ -199,36 +200,36 @@ namespace AppConnect.Classes
                         // On récupère les colonnes clé
                         foreach (claMappageLien oLienMappage in arrLiensOrdered)
                         {
-                            if (oLienMappage.Destination.Libelle_Champs == ObvaLio.PlanningDataTable.Entities.Tache.ColumnNames.IDERP.ToString())
+                            if (oLienMappage.Destination.Libelle_Champs == "IDERP")
                             {
                                 strNomColIDERP = oLienMappage.Source.Libelle;
                             }
 
-                            if (oLienMappage.Destination.Libelle_Champs == ObvaLio.PlanningDataTable.Entities.Tache.ColumnNames.Ressource.ToString())
+                            if (oLienMappage.Destination.Libelle_Champs == "Ressource")
                             {
                                 strNomColRessource = oLienMappage.Source.Libelle;
                             }
-                            if (oLienMappage.Destination.Libelle_Champs == ObvaLio.PlanningDataTable.Entities.Tache.ColumnNames.TACHE.ToString())
+                            if (oLienMappage.Destination.Libelle_Champs == "TACHE")
                             {
                                 strNomColOperation = oLienMappage.Source.Libelle;
                             }
 
-                            if (oLienMappage.Destination.Libelle_Champs == ObvaLio.PlanningDataTable.Entities.Tache.ColumnNames.Gamme.ToString())
+                            if (oLienMappage.Destination.Libelle_Champs == "Gamme")
                             {
                                 strNomColGamme = oLienMappage.Source.Libelle;
                             }
 
-                            if (oLienMappage.Destination.Libelle_Champs == ObvaLio.PlanningDataTable.Entities.Tache.ColumnNames.QTE_A_AJOUTER.ToString())
+                            if (oLienMappage.Destination.Libelle_Champs == "QTE_A_AJOUTER")
                             {
                                 strNomColQteAAjouter = oLienMappage.Source.Libelle;
                             }
 
-                            if (oLienMappage.Destination.Libelle_Champs == ObvaLio.PlanningDataTable.Entities.Tache.ColumnNames.PERIODE.ToString())
+                            if (oLienMappage.Destination.Libelle_Champs == "PERIODE")
                             {
                                 strNomColPeriode = oLienMappage.Source.Libelle;
                             }
 
-                            if (oLienMappage.Destination.Libelle_Champs == ObvaLio.PlanningDataTable.Entities.Lien.ColumnNames.Groupe_Visualisation.ToString())
+                            if (oLienMappage.Destination.Libelle_Champs == "Groupe_Visualisation")
                             {
                                 strNomColGV = oLienMappage.Source.Libelle;
                             }
@@ -237,17 +238,17 @@ namespace AppConnect.Classes
                         if (_oEnvironnement.Application.Mode_Verbeux == true)
                         {
                             _oEnvironnement.Application.AjouterJournalVerbeux("Nombre de lignes dans le fichier - Tache : " + oSourceDatatable.Rows.Count);
-                            _oEnvironnement.Application.AjouterJournalVerbeux(global.strNewLigneCSV);
+                            _oEnvironnement.Application.AjouterJournalVerbeux(Environment.NewLine);
                         }
 
                         if (oSource.Colonne_Arret == null || string.IsNullOrWhiteSpace(oSource.Colonne_Arret.Libelle))
                         {
-                            _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(38630, "Aucune ligne arrêt définie.", false), false);
-                            _oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, claAppConnect.Instance().Bag.Local.GetText(38630, "Aucune ligne arrêt définie.", false));
+                            _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "38630", "Aucune ligne arrêt définie."), false);
+                            _oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "38630", "Aucune ligne arrêt définie."));
 
-                            if (Invoke_TraitementFin != null)
+                            if (Fin_Traitement_Event != null)
                             {
-                                Invoke_TraitementFin();
+                                Fin_Traitement_Event();
                             }
 
                             return (false);
@@ -255,9 +256,9 @@ namespace AppConnect.Classes
 
                         if (p_config.Gammes.Actif == true)
                         {
-                            if (Invoke_UpdateProgression != null)
+                            if (Message_Avancement_Event != null)
                             {
-                                Invoke_UpdateProgression("Interprétation des gammes");
+                                Message_Avancement_Event("Interprétation des gammes");
                             }
 
                             // C'est ici que Gamme intervient directement dans les données.
@@ -360,12 +361,12 @@ namespace AppConnect.Classes
 
                                 if (String.IsNullOrWhiteSpace(strNomColGamme) == true)
                                 {
-                                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(37692, "Aucune colonne gamme trouvée.", false), false);
-                                    _oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, claAppConnect.Instance().Bag.Local.GetText(37692, "Aucune colonne gamme trouvée.", false));
+                                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "37692", "Aucune colonne gamme trouvée."), false);
+                                    _oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "37692", "Aucune colonne gamme trouvée."));
 
-                                    if (Invoke_TraitementFin != null)
+                                    if (Fin_Traitement_Event != null)
                                     {
-                                        Invoke_TraitementFin();
+                                        Fin_Traitement_Event();
                                     }
 
                                     return (false);
@@ -375,19 +376,19 @@ namespace AppConnect.Classes
 
                                 strNomColQte = "NOM_Champs_Quantite";
 
-                                if (Invoke_UpdateProgression != null)
+                                if (Message_Avancement_Event != null)
                                 {
-                                    Invoke_UpdateProgression("Calcul des gammes");
+                                    Message_Avancement_Event("Calcul des gammes");
                                 }
 
-                                if (Invoke_StepProgressBarTraitement != null)
+                                if (RAZ_Avancement_Event != null)
                                 {
-                                    Invoke_StepProgressBarTraitement();
+                                    RAZ_Avancement_Event();
                                 }
 
-                                if (Invoke_InitMaximum_Sous_Progression != null)
+                                if (Initialise_Maximum_Event != null)
                                 {
-                                    Invoke_InitMaximum_Sous_Progression(oSourceDatatable.Rows.Count + 1);
+                                    Initialise_Maximum_Event(oSourceDatatable.Rows.Count + 1);
                                 }
 
                                 foreach (DataRow oLigneSource in oSourceDatatable.Rows)
@@ -401,11 +402,11 @@ namespace AppConnect.Classes
                                     {
                                         if (oSource.Colonne_A_Ignorer == null
                                             || oLigneSource[oSource.Colonne_A_Ignorer.Libelle] == DBNull.Value
-                                            || oLigneSource[oSource.Colonne_A_Ignorer.Libelle].ToString() != Ignorees.Oui)
+                                            || oLigneSource[oSource.Colonne_A_Ignorer.Libelle].ToString() != "X")
                                         {
                                             if (_oEnvironnement.Application.Mode_Verbeux == true)
                                             {
-                                                _oEnvironnement.Application.AjouterJournalVerbeux(_oEnvironnement.Bag.Local.GetText(38160, "La ressource {0} est décochée - Elle n'est pas à traiter.", false, new object[] { oLigneSource[p_config.Gammes.Nom_Colonne_Racine_IDERP].ToString() }));
+                                                _oEnvironnement.Application.AjouterJournalVerbeux(_oEnvironnement.Bag.Local.GetText(Asy.IdRes, "38160", "La ressource {0} est décochée - Elle n'est pas à traiter.", new object[] { oLigneSource[p_config.Gammes.Nom_Colonne_Racine_IDERP].ToString() }));
                                             }
 
                                             List<DataRow> arrLignes;
@@ -419,13 +420,13 @@ namespace AppConnect.Classes
 
                                                 if (_oEnvironnement.Application.Mode_Verbeux == true)
                                                 {
-                                                    _oEnvironnement.Application.AjouterJournalVerbeux(_oEnvironnement.Bag.Local.GetText(39224, "La ressource {0} a été traitée avec succès.", false, new object[] { oLigne[strNomColIDERP].ToString() }));
+                                                    _oEnvironnement.Application.AjouterJournalVerbeux(_oEnvironnement.Bag.Local.GetText(Asy.IdRes, "39224", "La ressource {0} a été traitée avec succès.", new object[] { oLigne[strNomColIDERP].ToString() }));
                                                 }
                                             }
 
-                                            if (Invoke_IncrementSousProgression != null)
+                                            if (Incremente_Avancement_Event != null)
                                             {
-                                                Invoke_IncrementSousProgression();
+                                                Incremente_Avancement_Event();
                                             }
                                         }
                                     }
@@ -435,8 +436,8 @@ namespace AppConnect.Classes
                             {
                                 if (_oEnvironnement.Application.Mode_Verbeux == true)
                                 {
-                                    _oEnvironnement.Application.AjouterJournalVerbeux(_oEnvironnement.Bag.Local.GetText(40950, "Aucune gamme n'a été trouvée.", false));
-                                    _oEnvironnement.Application.AjouterJournalVerbeux(global.strNewLigneCSV);
+                                    _oEnvironnement.Application.AjouterJournalVerbeux(_oEnvironnement.Bag.Local.GetText(Asy.IdRes, "40950", "Aucune gamme n'a été trouvée."));
+                                    _oEnvironnement.Application.AjouterJournalVerbeux(Environment.NewLine);
                                 }
                             }
 
@@ -446,7 +447,7 @@ namespace AppConnect.Classes
                             if (_oEnvironnement.Application.Mode_Verbeux == true)
                             {
                                 _oEnvironnement.Application.AjouterJournalVerbeux("Nombre de lignes dans le fichier - Après la gamme : " + oSourceDatatable.Rows.Count);
-                                _oEnvironnement.Application.AjouterJournalVerbeux(global.strNewLigneCSV);
+                                _oEnvironnement.Application.AjouterJournalVerbeux(Environment.NewLine);
                             }
 
                             if (p_config.MethodeGamme != null)
@@ -458,11 +459,11 @@ namespace AppConnect.Classes
 
                                 if (blnResultat == false)
                                 {
-                                    _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(38638, "La méthode {0} du bouton Gamme ne s'est pas correctement déroulée.", false, new object[] { p_config.MethodeGamme.Libelle }));
+                                    _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(Asy.IdRes, "38638", "La méthode {0} du bouton Gamme ne s'est pas correctement déroulée.", new object[] { p_config.MethodeGamme.Libelle }));
 
-                                    if (Invoke_TraitementFin != null)
+                                    if (Fin_Traitement_Event != null)
                                     {
-                                        Invoke_TraitementFin();
+                                        Fin_Traitement_Event();
                                     }
 
                                     return (false);
@@ -482,51 +483,51 @@ namespace AppConnect.Classes
                         {
                             _oEnvironnement.Application.AjouterJournalApplication("Aucune ligne arrêt définie.", false);
 
-                            if (Invoke_TraitementFin != null)
+                            if (Fin_Traitement_Event != null)
                             {
-                                Invoke_TraitementFin();
+                                Fin_Traitement_Event();
                             }
 
                             return (false);
                         }
 
-                        if (Invoke_UpdateProgression != null)
+                        if (Message_Avancement_Event != null)
                         {
-                            Invoke_UpdateProgression(claAppConnect.Instance().Bag.Local.GetText(39945, "Interprétation des données", false, new object[] { }));
+                            Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "39945", "Interprétation des données", new object[] { }));
                         }
 
                         if (_oEnvironnement.Application.Mode_Verbeux == true)
                         {
                             _oEnvironnement.Application.AjouterJournalVerbeux(string.Empty);
-                            _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(37803, "Affichage des mappages :", false));
-                            _oEnvironnement.Application.AjouterJournalVerbeux(global.strNewLigneCSV);
+                            _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "37803", "Affichage des mappages :"));
+                            _oEnvironnement.Application.AjouterJournalVerbeux(Environment.NewLine);
                             foreach (claMappageLien oLien in arrLiensOrdered)
                             {
                                 _oEnvironnement.Application.AjouterJournalVerbeux(oLien.Source.Libelle + "<->" + oLien.Destination.Libelle);
                             }
 
                             _oEnvironnement.Application.AjouterJournalVerbeux(string.Empty);
-                            _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(36293, "Affichage des mappages dans les informations processes :", false));
-                            _oEnvironnement.Application.AjouterJournalVerbeux(global.strNewLigneCSV);
+                            _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "36293", "Affichage des mappages dans les informations processes :"));
+                            _oEnvironnement.Application.AjouterJournalVerbeux(Environment.NewLine);
                             foreach (claMappageLien oLien in p_config.Mappage.Mappages.Where(x => x.Destination.Destination == eDestination.Information_Process).ToList())
                             {
-                                _oEnvironnement.Application.AjouterJournalVerbeux(oLien.Source.Libelle + "<->" + oLien.Destination.Libelle + claAppConnect.Instance().Bag.Local.GetText(35081, "qui pointe sur l'information process n°", false) + oLien.Destination.Numero_Element);
+                                _oEnvironnement.Application.AjouterJournalVerbeux(oLien.Source.Libelle + "<->" + oLien.Destination.Libelle + claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "35081", "qui pointe sur l'information process n°") + oLien.Destination.Numero_Element);
                             }
 
                             _oEnvironnement.Application.AjouterJournalVerbeux(string.Empty);
-                            _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(40462, "Affichage des mappages dans les niveaux d'entité :", false));
-                            _oEnvironnement.Application.AjouterJournalVerbeux(global.strNewLigneCSV);
+                            _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "40462", "Affichage des mappages dans les niveaux d'entité :"));
+                            _oEnvironnement.Application.AjouterJournalVerbeux(Environment.NewLine);
                             foreach (claMappageLien oLien in p_config.Mappage.Mappages.Where(x => x.Destination.Destination == eDestination.Entite).ToList())
                             {
-                                _oEnvironnement.Application.AjouterJournalVerbeux(oLien.Source.Libelle + "<->" + oLien.Destination.Libelle + claAppConnect.Instance().Bag.Local.GetText(40117, "qui pointe sur le niveau d'entité n°", false) + oLien.Destination.Numero_Element);
+                                _oEnvironnement.Application.AjouterJournalVerbeux(oLien.Source.Libelle + "<->" + oLien.Destination.Libelle + claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "40117", "qui pointe sur le niveau d'entité n°") + oLien.Destination.Numero_Element);
                             }
 
                             _oEnvironnement.Application.AjouterJournalVerbeux(string.Empty);
-                            _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(41103, "Affichage des mappages dans les données de référence :", false));
-                            _oEnvironnement.Application.AjouterJournalVerbeux(global.strNewLigneCSV);
+                            _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "41103", "Affichage des mappages dans les données de référence :"));
+                            _oEnvironnement.Application.AjouterJournalVerbeux(Environment.NewLine);
                             foreach (claMappageLien oLien in p_config.Mappage.Mappages.Where(x => x.Destination.Destination == eDestination.Donnees_Reference).ToList())
                             {
-                                _oEnvironnement.Application.AjouterJournalVerbeux(oLien.Source.Libelle + "<->" + oLien.Destination.Libelle + claAppConnect.Instance().Bag.Local.GetText(39065, "qui pointe sur la donnée de référence n°", false) + oLien.Destination.Numero_Element);
+                                _oEnvironnement.Application.AjouterJournalVerbeux(oLien.Source.Libelle + "<->" + oLien.Destination.Libelle + claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "39065", "qui pointe sur la donnée de référence n°") + oLien.Destination.Numero_Element);
                             }
 
                             _oEnvironnement.Application.AjouterJournalVerbeux(string.Empty);
@@ -534,35 +535,35 @@ namespace AppConnect.Classes
 
                         if (String.IsNullOrWhiteSpace(strNomColIDERP) == true)
                         {
-                            _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(37537, "Erreur lors du traitement de la configuration, la colonne contenant l'IDERP n'a pas pu être trouvée. Interruption du traitement. Veuillez mettre à jour la configuration.", false), false);
-                            _oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, claAppConnect.Instance().Bag.Local.GetText(37537, "Erreur lors du traitement de la configuration, la colonne contenant l'IDERP n'a pas pu être trouvée. Interruption du traitement. Veuillez mettre à jour la configuration.", false));
+                            _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "37537", "Erreur lors du traitement de la configuration, la colonne contenant l'IDERP n'a pas pu être trouvée. Interruption du traitement. Veuillez mettre à jour la configuration."), false);
+                            _oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "37537", "Erreur lors du traitement de la configuration, la colonne contenant l'IDERP n'a pas pu être trouvée. Interruption du traitement. Veuillez mettre à jour la configuration."));
 
-                            if (Invoke_TraitementFin != null)
+                            if (Fin_Traitement_Event != null)
                             {
-                                Invoke_TraitementFin();
+                                Fin_Traitement_Event();
                             }
 
                             return (false);
                         }
 
 
-                        if (Invoke_StepProgressBarTraitement != null)
+                        if (RAZ_Avancement_Event != null)
                         {
-                            Invoke_StepProgressBarTraitement();
+                            RAZ_Avancement_Event();
                         }
 
-                        if (Invoke_InitMaximum_Sous_Progression != null)
+                        if (Initialise_Maximum_Event != null)
                         {
-                            Invoke_InitMaximum_Sous_Progression(oSourceDatatable.Rows.Count + 1);
+                            Initialise_Maximum_Event(oSourceDatatable.Rows.Count + 1);
                         }
 
-                        if (Invoke_UpdateProgression != null)
+                        if (Message_Avancement_Event != null)
                         {
-                            Invoke_UpdateProgression(claAppConnect.Instance().Bag.Local.GetText(34931, "Envoi des modifications", false, new object[] { }));
+                            Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "34931", "Envoi des modifications", new object[] { }));
                         }
 
 
-                        if (p_config.Type == eTypeConfiguration.Ordonnancement)
+                        if (p_config.Type == eTypeConfiguration.Principale)
                         {
                             /// Etape d'AVANT ! - Liste de toutes les suppressions pour effacer les valeurs déjà en historiques !
                             /// Permet ensuite de correctement les mettre à jour dans les méthodes 'f_Traiter_Suppression_Taches' et 'f_Traiter_Liens'
@@ -592,9 +593,9 @@ namespace AppConnect.Classes
 
                         foreach (DataRow oLigneSource in oSourceDatatable.Rows)
                         {
-                            if (Invoke_IncrementSousProgression != null)
+                            if (Incremente_Avancement_Event != null)
                             {
-                                Invoke_IncrementSousProgression();
+                                Incremente_Avancement_Event();
                             }
 
                             if (_oEnvironnement.Application.Mode_Verbeux == true)
@@ -602,16 +603,16 @@ namespace AppConnect.Classes
                                 lngNbRows++;
 
                                 _oEnvironnement.Application.AjouterJournalVerbeux(string.Empty);
-                                _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(36111, "Manipulation de la ligne {0} :", false, new object[] { lngNbRows.ToString() }));
-                                _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(34762, "Contenu de la ligne :", false));
+                                _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "36111", "Manipulation de la ligne {0} :", new object[] { lngNbRows.ToString() }));
+                                _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "34762", "Contenu de la ligne :"));
 
 
                                 for (int iCpt_Col = 0; iCpt_Col < oLigneSource.Table.Columns.Count; iCpt_Col++)
                                 {
-                                    _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(37459, "Colonne {0} : {1}", false, new object[] { oLigneSource.Table.Columns[iCpt_Col].ColumnName, oLigneSource[oLigneSource.Table.Columns[iCpt_Col].ColumnName].ToString() }));
+                                    _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "37459", "Colonne {0} : {1}", new object[] { oLigneSource.Table.Columns[iCpt_Col].ColumnName, oLigneSource[oLigneSource.Table.Columns[iCpt_Col].ColumnName].ToString() }));
                                 }
 
-                                _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(38358, "Fin du contenu de la ligne :", false));
+                                _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "38358", "Fin du contenu de la ligne :"));
                             }
 
 
@@ -620,7 +621,7 @@ namespace AppConnect.Classes
                                 // On est dans la ligne d'arret.
                                 if (_oEnvironnement.Application.Mode_Verbeux == true)
                                 {
-                                    _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(39430, "C'est la dernière ligne valide car la ligne {0} est la première vide.", false, new object[] { lngNbRows.ToString() }));
+                                    _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "39430", "C'est la dernière ligne valide car la ligne {0} est la première vide.", new object[] { lngNbRows.ToString() }));
                                 }
 
                                 break;
@@ -639,14 +640,14 @@ namespace AppConnect.Classes
                                 oSource.Colonne_A_Ignorer != null 
                                 && !string.IsNullOrWhiteSpace(oSource.Colonne_A_Ignorer.Libelle)
                                 && oLigneSource[oSource.Colonne_A_Ignorer.Libelle] != DBNull.Value 
-                                && oLigneSource[oSource.Colonne_A_Ignorer.Libelle].ToString() == Ignorees.Oui
+                                && oLigneSource[oSource.Colonne_A_Ignorer.Libelle].ToString() == "X"
                                 )
                             {
                                 // Cette ligne est décochée en environnement.
                                 // On l'ignore !
                                 if (_oEnvironnement.Application.Mode_Verbeux == true)
                                 {
-                                    _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(38491, "Ligne ignorée car décochée en environnement {0}.", false, new object[] { lngNbRows.ToString() }));
+                                    _oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "38491", "Ligne ignorée car décochée en environnement {0}.", new object[] { lngNbRows.ToString() }));
                                 }
                             }
                             else
@@ -655,7 +656,7 @@ namespace AppConnect.Classes
 
                                 oHistoTacheTempType.ItemRow["IDERPHisto"] = eTypeDerniereAction.Modification;
 
-                                if (p_config.Type == eTypeConfiguration.Ordonnancement)
+                                if (p_config.Type == eTypeConfiguration.Principale)
                                 {
 
                                     f_Traiter_Annulation_Cloture(p_config,
@@ -687,17 +688,17 @@ namespace AppConnect.Classes
                         List<claHistoriqueElement_Lien> arrLiensMemorises = new List<claHistoriqueElement_Lien>();
                         Dictionary<short, claHistoriqueElement_IP> arrIPMemorises = new Dictionary<short, claHistoriqueElement_IP>();
 
-                        if (Invoke_StepProgressBarTraitement != null)
+                        if (RAZ_Avancement_Event != null)
                         {
-                            Invoke_StepProgressBarTraitement();
+                            RAZ_Avancement_Event();
                         }
 
-                        if (Invoke_UpdateProgression != null)
+                        if (Message_Avancement_Event != null)
                         {
-                            Invoke_UpdateProgression(claAppConnect.Instance().Bag.Local.GetText(34680, "Traitement des suppressions", false, new object[] { }));
+                            Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "34680", "Traitement des suppressions", new object[] { }));
                         }
 
-                        if (p_config.Type == eTypeConfiguration.Ordonnancement
+                        if (p_config.Type == eTypeConfiguration.Principale
                             && p_config.Test_Methode_Annulation(eMethode_Annulation.Ligne_supprimee) == true)
                         {
                             if (f_Traiter_Suppression_Taches(p_config, oSourceDatatable, strNomColIDERP, // FOOLINK
@@ -709,7 +710,7 @@ namespace AppConnect.Classes
                                 blnProblemeData = true;
                             }
                         }
-                        else if (p_config.Type == eTypeConfiguration.Ordonnancement
+                        else if (p_config.Type == eTypeConfiguration.Principale
                                  && p_config.Gammes.Actif == true)
                         {
                             if (f_Traiter_Gamme(arrNomGammes, oHistoGammes) == false)
@@ -719,12 +720,12 @@ namespace AppConnect.Classes
                         }
 
 
-                        if (Invoke_UpdateProgression != null)
+                        if (Message_Avancement_Event != null)
                         {
-                            Invoke_UpdateProgression(claAppConnect.Instance().Bag.Local.GetText(36243, "Traitement des liens", false, new object[] { }));
+                            Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "36243", "Traitement des liens", new object[] { }));
                         }
 
-                        if (p_config.Type == eTypeConfiguration.Ordonnancement
+                        if (p_config.Type == eTypeConfiguration.Principale
                             && p_config.Liens.Actif == true)
                         {
                             if (f_Traiter_Liens(p_config, oSourceDatatable, oSource, strNomColIDERP, // IDERP
@@ -738,7 +739,7 @@ namespace AppConnect.Classes
                         }
 
 
-                        if (p_config.Type == eTypeConfiguration.Ordonnancement)
+                        if (p_config.Type == eTypeConfiguration.Principale)
                         {
                             _oApplication.Regeneration.Traiter_Regenerations(_oEnvironnement.Numero, _oSessionTraitement.ID_Traitement);
                         }
@@ -753,31 +754,31 @@ namespace AppConnect.Classes
 
                     DataTable oSourceDatatable = p_config.getEnvironnement().Dataset.Tables[oSource.NomTableEnvironnement];
 
-                    if (Invoke_StepProgressBarTraitement != null)
+                    if (RAZ_Avancement_Event != null)
                     {
-                        Invoke_StepProgressBarTraitement();
+                        RAZ_Avancement_Event();
                     }
 
-                    if (Invoke_InitMaximum_Sous_Progression != null)
+                    if (Initialise_Maximum_Event != null)
                     {
-                        Invoke_InitMaximum_Sous_Progression(oSourceDatatable.Rows.Count + 1);
+                        Initialise_Maximum_Event(oSourceDatatable.Rows.Count + 1);
                     }
 
-                    if (Invoke_UpdateProgression != null)
+                    if (Message_Avancement_Event != null)
                     {
-                        Invoke_UpdateProgression(claAppConnect.Instance().Bag.Local.GetText(34931, "Envoi des modifications", false, new object[] { }));
+                        Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "34931", "Envoi des modifications", new object[] { }));
                     }
 
 
 
                     if (oSource.Colonne_Arret == null || string.IsNullOrWhiteSpace(oSource.Colonne_Arret.Libelle))
                     {
-                        _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(38630, "Aucune ligne arrêt définie.", false), false);
-                        _oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, claAppConnect.Instance().Bag.Local.GetText(38630, "Aucune ligne arrêt définie.", false));
+                        _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "38630", "Aucune ligne arrêt définie."), false);
+                        _oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "38630", "Aucune ligne arrêt définie."));
 
-                        if (Invoke_TraitementFin != null)
+                        if (Fin_Traitement_Event != null)
                         {
-                            Invoke_TraitementFin();
+                            Fin_Traitement_Event();
                         }
 
                         return (false);
@@ -795,9 +796,9 @@ namespace AppConnect.Classes
                             f_Traiter_Ligne_Ent(p_config, oSource.Numero, arrLstLieNiveau, oHistoEntites, oLigneSource);
                             f_Traiter_Ligne_DREF(p_config, oSource.Numero, arrLstLieDREF, oHistoDREF, oLigneSource);
 
-                            if (Invoke_IncrementSousProgression != null)
+                            if (Incremente_Avancement_Event != null)
                             {
-                                Invoke_IncrementSousProgression();
+                                Incremente_Avancement_Event();
                             }
                         }
                     }
@@ -811,19 +812,19 @@ namespace AppConnect.Classes
                     DataTable oSourceDatatable = p_config.getEnvironnement().Dataset.Tables[oSource.NomTableEnvironnement];
                     Dictionary<Tuple<string, string, DateTime>, claHistoriqueElement_Calendrier> arrLstLieCalendrier = new Dictionary<Tuple<string, string, DateTime>, claHistoriqueElement_Calendrier>(oSourceDatatable.Rows.Count + 1);
 
-                    if (Invoke_StepProgressBarTraitement != null)
+                    if (RAZ_Avancement_Event != null)
                     {
-                        Invoke_StepProgressBarTraitement();
+                        RAZ_Avancement_Event();
                     }
 
-                    if (Invoke_InitMaximum_Sous_Progression != null)
+                    if (Initialise_Maximum_Event != null)
                     {
-                        Invoke_InitMaximum_Sous_Progression(oSourceDatatable.Rows.Count + 1);
+                        Initialise_Maximum_Event(oSourceDatatable.Rows.Count + 1);
                     }
 
-                    if (Invoke_UpdateProgression != null)
+                    if (Message_Avancement_Event != null)
                     {
-                        Invoke_UpdateProgression(claAppConnect.Instance().Bag.Local.GetText(34931, "Envoi des modifications", false, new object[] { }));
+                        Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "34931", "Envoi des modifications", new object[] { }));
                     }
 
 
@@ -838,9 +839,9 @@ namespace AppConnect.Classes
                         {
                             f_Traiter_Ligne_Calendrier(p_config, oSource.Numero, arrLstLieCalendrier, oHistoCalendriers, oLigneSource);
 
-                            if (Invoke_IncrementSousProgression != null)
+                            if (Incremente_Avancement_Event != null)
                             {
-                                Invoke_IncrementSousProgression();
+                                Incremente_Avancement_Event();
                             }
                         }
                     }
@@ -848,9 +849,9 @@ namespace AppConnect.Classes
                     f_Traiter_Ajout_Historique(null, null, null, null, null, oHistoCalendriers);
                 }
 
-                if (Invoke_UpdateProgression != null)
+                if (Message_Avancement_Event != null)
                 {
-                    Invoke_UpdateProgression(claAppConnect.Instance().Bag.Local.GetText(38514, "Enregistrement des rapports", false, new object[] { }));
+                    Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "38514", "Enregistrement des rapports", new object[] { }));
                 }
 
                 StringBuilder strFichierSortie = new StringBuilder(200000);
@@ -867,53 +868,53 @@ namespace AppConnect.Classes
                 { // ind_Bloc - On calcule le compte rendu
                     if (_colHistoTraitement[eTypeHistorique.Donnee_Reference].Count > 0)
                     {
-                        strDebut += claAppConnect.Instance().Bag.Local.GetText(34601, "Nombre de Références de données : {0}", false, new object[] { _colHistoTraitement[eTypeHistorique.Donnee_Reference].Count.ToString() });
+                        strDebut += claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "34601", "Nombre de Références de données : {0}", new object[] { _colHistoTraitement[eTypeHistorique.Donnee_Reference].Count.ToString() });
 
                         blnEcritRapport = true;
                     }
 
                     if (_colHistoTraitement[eTypeHistorique.Entite].Count > 0)
                     {
-                        strDebut += claAppConnect.Instance().Bag.Local.GetText(40386, "Nombre de Niveaux d'entité : {0}", false, new object[] { _colHistoTraitement[eTypeHistorique.Entite].Count.ToString() });
+                        strDebut += claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "40386", "Nombre de Niveaux d'entité : {0}", new object[] { _colHistoTraitement[eTypeHistorique.Entite].Count.ToString() });
                         blnEcritRapport = true;
                     }
 
                     if (_colHistoTraitement[eTypeHistorique.Tache].Count > 0)
                     {
-                        strDebut += claAppConnect.Instance().Bag.Local.GetText(38395, "Nombre de Taches : {0}", false, new object[] { _colHistoTraitement[eTypeHistorique.Tache].Count.ToString() });
+                        strDebut += claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "38395", "Nombre de Taches : {0}", new object[] { _colHistoTraitement[eTypeHistorique.Tache].Count.ToString() });
                         blnEcritRapport = true;
                     }
 
                     if (_colHistoTraitement[eTypeHistorique.Information_Process].Count > 0)
                     {
-                        strDebut += claAppConnect.Instance().Bag.Local.GetText(36048, "Nombre d'Informations process : {0}", false, new object[] { _colHistoTraitement[eTypeHistorique.Information_Process].Count.ToString() });
+                        strDebut += claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "36048", "Nombre d'Informations process : {0}", new object[] { _colHistoTraitement[eTypeHistorique.Information_Process].Count.ToString() });
                         blnEcritRapport = true;
                     }
 
                     if (_colHistoTraitement[eTypeHistorique.Lien].Count > 0)
                     {
-                        strDebut += claAppConnect.Instance().Bag.Local.GetText(36900, "Nombre de Liens : {0}", false, new object[] { _colHistoTraitement[eTypeHistorique.Lien].Count.ToString() });
+                        strDebut += claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "36900", "Nombre de Liens : {0}", new object[] { _colHistoTraitement[eTypeHistorique.Lien].Count.ToString() });
                         blnEcritRapport = true;
                     }
 
                     if (_colHistoTraitement[eTypeHistorique.Calendrier].Count > 0)
                     {
-                        strDebut += claAppConnect.Instance().Bag.Local.GetText(40750, "Nombre de calendrier : {0}", false, new object[] { _colHistoTraitement[eTypeHistorique.Calendrier].Count.ToString() });
+                        strDebut += claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "40750", "Nombre de calendrier : {0}", new object[] { _colHistoTraitement[eTypeHistorique.Calendrier].Count.ToString() });
                         blnEcritRapport = true;
                     }
                 } // ~ind_Bloc - On calcule le compte rendu
 
 
-                if (Invoke_UpdateProgression != null)
+                if (Message_Avancement_Event != null)
                 {
-                    Invoke_UpdateProgression(claAppConnect.Instance().Bag.Local.GetText(37994, "Ecriture du fichier", false, new object[] { }));
+                    Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "37994", "Ecriture du fichier", new object[] { }));
                 }
 
                 _oApplication.Session_Management.ValideTransaction();
 
-                if (Invoke_TraitementFin != null)
+                if (Fin_Traitement_Event != null)
                 {
-                    Invoke_TraitementFin();
+                    Fin_Traitement_Event();
                 }
 
                 int i_NumFichier = 0;
@@ -921,7 +922,7 @@ namespace AppConnect.Classes
 
                 if (!blnEcritRapport)
                 {
-                    strDebut = claAppConnect.Instance().Bag.Local.GetText(37293, "Aucune modification en attente, vérifiez le contenu du fichier ou de vos données puis réesayer.", false);
+                    strDebut = claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "37293", "Aucune modification en attente, vérifiez le contenu du fichier ou de vos données puis réesayer.");
                     _oSessionTraitement.Traitement_Fichier = string.Empty;
                 }
                 else
@@ -964,12 +965,12 @@ namespace AppConnect.Classes
                 if (f_RetireLock_Synchro(p_config.Numero, p_config.getEnvironnement().Repertoire_Destination) == false)
                 {
                     // Message à écrire dans les journaux
-                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(36455, "Le traitement n'a pas pu être marqué comme fini car ce fichier n'existe plus dans le répertoire de traitement du planning.", false));
+                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "36455", "Le traitement n'a pas pu être marqué comme fini car ce fichier n'existe plus dans le répertoire de traitement du planning."));
                 }
 
                 if (blnProblemeData == false && _blnAvertissement == false)
                 {
-                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(41986, "Le traitement de la configuration {0} sur l'environnement {1} s'est déroulé avec succès !", false, new object[] { p_config.Libelle, _oEnvironnement.Libelle }));
+                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "41986", "Le traitement de la configuration {0} sur l'environnement {1} s'est déroulé avec succès !", new object[] { p_config.Libelle, _oEnvironnement.Libelle }));
                     string[] arrRapport = strDebut.Split(new string[] { System.Environment.NewLine }, StringSplitOptions.RemoveEmptyEntries);
 
                     foreach (string strLigne in arrRapport)
@@ -981,9 +982,9 @@ namespace AppConnect.Classes
                     {
                         string strT_FelicitationsTraitement = string.Empty;
 
-                        strT_FelicitationsTraitement = Local.GetText(37756, "Le traitement s'est déroulé avec succès ! Voici le détail : {0}", false, new object[] { strDebut });
+                        strT_FelicitationsTraitement = claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "37756", "Le traitement s'est déroulé avec succès ! Voici le détail : {0}", new object[] { strDebut });
 
-                        System.Windows.Forms.MessageBox.Show(System.Windows.Forms.Application.OpenForms[0], strT_FelicitationsTraitement, claAppConnect.Instance().Bag.Local.GetText(42067, "AppConnect > Felications", false), MessageBoxButtons.OK, MessageBoxIcon.Information);
+                        System.Windows.Forms.MessageBox.Show(System.Windows.Forms.Application.OpenForms[0], strT_FelicitationsTraitement, claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "42067", "AppConnect > Felications"), MessageBoxButtons.OK, MessageBoxIcon.Information);
                     }
                 }
                 else if (_blnAvertissement == true)
@@ -997,22 +998,22 @@ namespace AppConnect.Classes
                 }
                 else
                 {
-                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(36462, "Le traitement de la configuration {0} sur l'environnement {1} a échoué ! Veuillez parcourir les journaux pour obtenir plus d'informations.", false, new object[] { p_config.Libelle, _oEnvironnement.Libelle }));
+                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "36462", "Le traitement de la configuration {0} sur l'environnement {1} a échoué ! Veuillez parcourir les journaux pour obtenir plus d'informations.", new object[] { p_config.Libelle, _oEnvironnement.Libelle }));
 
                     if (this.Mode_Interactif == true)
                     {
-                        System.Windows.Forms.MessageBox.Show(System.Windows.Forms.Application.OpenForms[0], claAppConnect.Instance().Bag.Local.GetText(35017, "Le traitement a échoué. Veuillez parcourir les journaux pour obtenir plus d'informations.", false), claAppConnect.Instance().Bag.Local.GetText(36009, "/!\\ Avertissement", false), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                        System.Windows.Forms.MessageBox.Show(System.Windows.Forms.Application.OpenForms[0], claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "35017", "Le traitement a échoué. Veuillez parcourir les journaux pour obtenir plus d'informations."), claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "36009", "/!\\ Avertissement"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     }
                 }
             }
             catch (Exception e)
             {
-                if (Invoke_TraitementFin != null)
+                if (Fin_Traitement_Event != null)
                 {
-                    Invoke_TraitementFin();
+                    Fin_Traitement_Event();
                 }
 
-                _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(40034, "Le traitement de la configuration {0} sur l'environnement {1} a été abandonné car une autre synchro est en cours.", false, new object[] { p_config.Libelle, _oEnvironnement.Libelle }));
+                _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "40034", "Le traitement de la configuration {0} sur l'environnement {1} a été abandonné car une autre synchro est en cours.", new object[] { p_config.Libelle, _oEnvironnement.Libelle }));
 
                 _oEnvironnement.Application.AjouterJournalApplication(e.Message);
                 _oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, e.StackTrace);
@@ -1024,7 +1025,7 @@ namespace AppConnect.Classes
 
                 if (this.Mode_Interactif == true)
                 {
-                    System.Windows.Forms.MessageBox.Show(System.Windows.Forms.Application.OpenForms[0], claAppConnect.Instance().Bag.Local.GetText(37242, "Le fichier de sortie est déjà ouvert. Pour exécuter la synchronisation, fermez le fichier dans l'application affectée, sélectionnez l'option de synchronisation souhaitée, puis relancez la synchronisation.", false), claAppConnect.Instance().Bag.Local.GetText(36009, "/!\\ Avertissement", false), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                    System.Windows.Forms.MessageBox.Show(System.Windows.Forms.Application.OpenForms[0], claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "37242", "Le fichier de sortie est déjà ouvert. Pour exécuter la synchronisation, fermez le fichier dans l'application affectée, sélectionnez l'option de synchronisation souhaitée, puis relancez la synchronisation."), claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "36009", "/!\\ Avertissement"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 }
 
                 _oSessionTraitement.Traitement_EnErreur = 1;
@@ -1032,9 +1033,9 @@ namespace AppConnect.Classes
                 _oSessionTraitement.Traitement_Erreur += e.StackTrace;
                 _oApplication.Session_Management.ValideTransaction();
 
-                if (Invoke_TraitementFin != null)
+                if (Fin_Traitement_Event != null)
                 {
-                    Invoke_TraitementFin();
+                    Fin_Traitement_Event();
                 }
 
                 return (false);

@@ -5,7 +5,6 @@ using System.Linq;
 using System.ServiceProcess;
 using System.Text.RegularExpressions;
 using AppConnect;
-using AppConnect.Format;
 using AppConnect.Historiques;
 using AppConnect.Sources;
 using WelvoMex;
@@ -13,7 +12,6 @@ using WelvoMex.Classes;
 using WelvoMex.Entity;
 using CalreVo.Kernel;
 using static AppConnect.claAppConnect;
-using EVLETRA_ConnectCore;
 using System.Xml.Serialization;
 using System.Runtime.ConstrainedExecution;
 
@@ -23,31 +21,28 @@ namespace AppConnect.Classes
 	{
 
 
-		private claEnvironnement _oEnvironnement;
-		private claHistoriques _colHistoTraitement;
-		private Traitement _oSessionTraitement;
 
 		private bool f_Traiter_Suppression_Taches(claConfiguration p_Config, DataTable p_dtSrc, string p_strColonneERPSRC, List<claHistoriqueElement_Lien> p_ColHist_Lien, claHisto_Tache p_Histo_Env_Tache, claHisto_Liens p_Histo_Env_Liens, Dictionary<Int16, claHistoriqueElement_IP> p_ColHist_IP, claHisto_IP p_Histo_Env_IP)
 		{
-			Regex rgx = new Regex(VSKernel10cs.cc.oj("", 57665));
+			Regex rgx = new Regex(cc.oj("", 57665));
 
 			try
 			{
 				foreach (DataRow item in p_Histo_Env_Tache.DataSource.Tables[p_Histo_Env_Tache.NomTable].Rows)
 				{
 
-					if (item.RowState != DataRowState.Deleted && ((eTypeDerniereAction)Enum.ToObject(typeof(eTypeDerniereAction), item[VSKernel10cs.cc.oj("", 58859)]) & (eTypeDerniereAction.Suppression | eTypeDerniereAction.Cloture)) == 0 && !item[VSKernel10cs.cc.oj("", 61748)].ToString().StartsWith(VSKernel10cs.cc.oj("", 63560)) && !rgx.Match(item[VSKernel10cs.cc.oj("", 61748)].ToString()).Success && p_dtSrc.Select(VSKernel10cs.cc.oj("", 57807) + p_strColonneERPSRC + VSKernel10cs.cc.oj("", 61556) + SqlTools.PrepareString(item[VSKernel10cs.cc.oj("", 61748)].ToString(), true)).Length == 0)
+					if (item.RowState != DataRowState.Deleted && ((eTypeDerniereAction)Enum.ToObject(typeof(eTypeDerniereAction), item[cc.oj("", 58859)]) & (eTypeDerniereAction.Suppression | eTypeDerniereAction.Cloture)) == 0 && !item[cc.oj("", 61748)].ToString().StartsWith(cc.oj("", 63560)) && !rgx.Match(item[cc.oj("", 61748)].ToString()).Success && p_dtSrc.Select(cc.oj("", 57807) + p_strColonneERPSRC + cc.oj("", 61556) + SqlTools.PrepareString(item[cc.oj("", 61748)].ToString(), true)).Length == 0)
 					{
 						claHistoriqueElement_Tache l_oHistoElement = (claHistoriqueElement_Tache)_colHistoTraitement[eTypeHistorique.Tache].getNewElement();
 
-						l_oHistoElement.ItemRow[VSKernel10cs.cc.oj("", 61748)] = item[VSKernel10cs.cc.oj("", 61748)];
+						l_oHistoElement.ItemRow[cc.oj("", 61748)] = item[cc.oj("", 61748)];
 						l_oHistoElement.Derniere_Action = eTypeDerniereAction.Suppression;
 						_colHistoTraitement[eTypeHistorique.Tache].Ajouter(l_oHistoElement);
 
-						item[VSKernel10cs.cc.oj("", 58859)] = eTypeDerniereAction.Suppression;
+						item[cc.oj("", 58859)] = eTypeDerniereAction.Suppression;
 						item.EndEdit();
 
-						Tache l_oTache = GetAppConnect().Session_Management.Ajouter_Tache(_oSessionTraitement, l_oHistoElement.ItemRow[VSKernel10cs.cc.oj("", 61748)].ToString());
+						Tache l_oTache = GetAppConnect().Session_Management.Ajouter_Tache(_oSessionTraitement, l_oHistoElement.ItemRow[cc.oj("", 61748)].ToString());
 						claHistoriqueElement_Tache l_oHist_Env = (claHistoriqueElement_Tache)p_Histo_Env_Tache.Rechercher(l_oHistoElement);
 						if (l_oHist_Env != null)
 						{
@@ -58,12 +53,12 @@ namespace AppConnect.Classes
 						l_oTache.Modifications = l_oHistoElement.ToFullCSV();
 
 						// Effacer les historiques des IP
-						f_Traiter_Ligne_IP_Tache_Supprimer(p_ColHist_IP, p_Histo_Env_Tache, p_Histo_Env_IP, item[VSKernel10cs.cc.oj("", 61748)].ToString());
+						f_Traiter_Ligne_IP_Tache_Supprimer(p_ColHist_IP, p_Histo_Env_Tache, p_Histo_Env_IP, item[cc.oj("", 61748)].ToString());
 
 						// Suppression des liens de la ligne assciée à la tache suppprimée
 						if (p_Config.Liens.Actif)
 						{
-							f_Traiter_Ligne_Lien_Tache_Supprimer(p_ColHist_Lien, p_Histo_Env_Tache, p_Histo_Env_Liens, item[VSKernel10cs.cc.oj("", 61748)].ToString());
+							f_Traiter_Ligne_Lien_Tache_Supprimer(p_ColHist_Lien, p_Histo_Env_Tache, p_Histo_Env_Liens, item[cc.oj("", 61748)].ToString());
 						}
 
 					}
@@ -92,20 +87,20 @@ namespace AppConnect.Classes
 			{
 
 				// Traitement si flag d'annulation dans l'ERP
-				if (p_srcPrinc.Colonne_Annuler != null && item[p_srcPrinc.Colonne_Annuler.Libelle] != DBNull.Value && item[p_srcPrinc.Colonne_Annuler.Libelle].ToString() == VSKernel10cs.cc.oj("", 60199))
+				if (p_srcPrinc.Colonne_Annuler != null && item[p_srcPrinc.Colonne_Annuler.Libelle] != DBNull.Value && item[p_srcPrinc.Colonne_Annuler.Libelle].ToString() == cc.oj("", 60199))
 				{
-					p_Hist_Tache.ItemRow[VSKernel10cs.cc.oj("", 60245)] = eTypeDerniereAction.Suppression;
+					p_Hist_Tache.ItemRow[cc.oj("", 60245)] = eTypeDerniereAction.Suppression;
 					p_blnAnnuler = true;
 					if (_oEnvironnement.Application.Mode_Verbeux)
 					{
-						_oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, VSKernel10cs.cc.oj("", 60721), VSKernel10cs.cc.oj("", 61736), p_lngNumLigne.ToString()));
+						_oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("", 60721), cc.oj("", 61736), p_lngNumLigne.ToString()));
 					}
 				}
 				else if (p_srcPrinc.Colonne_Annuler != null)
 				{
 
 					// Traitement si le flag disparait de l'ERP pour une tache annulé précedement
-					if (item[p_srcPrinc.Colonne_Annuler.Libelle] == DBNull.Value || item[p_srcPrinc.Colonne_Annuler.Libelle].ToString() == VSKernel10cs.cc.oj("", 59335) || string.IsNullOrWhiteSpace(item[p_srcPrinc.Colonne_Annuler.Libelle].ToString()))
+					if (item[p_srcPrinc.Colonne_Annuler.Libelle] == DBNull.Value || item[p_srcPrinc.Colonne_Annuler.Libelle].ToString() == cc.oj("", 59335) || string.IsNullOrWhiteSpace(item[p_srcPrinc.Colonne_Annuler.Libelle].ToString()))
 					{
 
 						claHistoriqueElement_Tache l_Hist_Tache = (claHistoriqueElement_Tache)p_Histo_Env_Tache.get_Historique(item[p_strColonneERPSRC].ToString());
@@ -114,7 +109,7 @@ namespace AppConnect.Classes
 							if (l_Hist_Tache == null || ((l_Hist_Tache.Derniere_Action & eTypeDerniereAction.Suppression) == eTypeDerniereAction.Suppression))
 							{
 
-								p_Hist_Tache.ItemRow[VSKernel10cs.cc.oj("", 60245)] = eTypeDerniereAction.Ajout;
+								p_Hist_Tache.ItemRow[cc.oj("", 60245)] = eTypeDerniereAction.Ajout;
 
 								// Pour les liens on efface les moins mais les plus ne sont pas réinvités. Il faut pas les rejouer
 								Efface_Historique_Liens_Ajout_Tache_Supprimer(item[p_strColonneERPSRC].ToString());
@@ -125,7 +120,7 @@ namespace AppConnect.Classes
 
 								if (_oEnvironnement.Application.Mode_Verbeux)
 								{
-									_oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, VSKernel10cs.cc.oj("", 57475), VSKernel10cs.cc.oj("", 60592), p_lngNumLigne.ToString()));
+									_oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("", 57475), cc.oj("", 60592), p_lngNumLigne.ToString()));
 								}
 							}
 						}
@@ -141,7 +136,7 @@ namespace AppConnect.Classes
 				{
 					foreach (claMappageLien item1 in p_lstTache)
 					{
-						if (item1.Destination.Libelle_Champs == VSKernel10cs.cc.oj("", 57390))
+						if (item1.Destination.Libelle_Champs == cc.oj("", 57390))
 						{
 							p_strColonneQuantite_0 = item1.Source.Libelle;
 							l_blnTrouve_erp_qtt_0 = true;
@@ -157,16 +152,16 @@ namespace AppConnect.Classes
 					// Traitement si la quantité vaut 0
 					if (l_intQuantite == 0)
 					{
-						p_Hist_Tache.ItemRow[VSKernel10cs.cc.oj("", 60245)] = eTypeDerniereAction.Suppression;
+						p_Hist_Tache.ItemRow[cc.oj("", 60245)] = eTypeDerniereAction.Suppression;
 						if (_oEnvironnement.Application.Mode_Verbeux)
 						{
-							_oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, VSKernel10cs.cc.oj("", 61653), VSKernel10cs.cc.oj("", 63419), p_lngNumLigne.ToString()));
+							_oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("", 61653), cc.oj("", 63419), p_lngNumLigne.ToString()));
 						}
 					}
 					// Traitement si le quantité passe de 0 à autre chose
 					else if ((p_Hist_Tache.Derniere_Action & eTypeDerniereAction.Suppression) == eTypeDerniereAction.Suppression)
 					{
-						p_Hist_Tache.ItemRow[VSKernel10cs.cc.oj("", 60245)] = eTypeDerniereAction.Ajout;
+						p_Hist_Tache.ItemRow[cc.oj("", 60245)] = eTypeDerniereAction.Ajout;
 
 						// Pour les liens on efface les moins mais les plus ne sont pas réinvités. Il faut pas les rejouer
 						Efface_Historique_Liens_Ajout_Tache_Supprimer(item[p_strColonneERPSRC].ToString());
@@ -176,7 +171,7 @@ namespace AppConnect.Classes
 						f_Ajoute_Dref_Tache(p_Hist_Tache.ItemRow);
 						if (_oEnvironnement.Application.Mode_Verbeux)
 						{
-							_oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, VSKernel10cs.cc.oj("", 62808), VSKernel10cs.cc.oj("", 59232), p_lngNumLigne.ToString()));
+							_oEnvironnement.Application.AjouterJournalVerbeux(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("", 62808), cc.oj("", 59232), p_lngNumLigne.ToString()));
 						}
 					}
 				}
@@ -184,7 +179,7 @@ namespace AppConnect.Classes
 
 			if (p_blnCloturer)
 			{
-				p_Hist_Tache.ItemRow[VSKernel10cs.cc.oj("", 60245)] = p_Hist_Tache.Derniere_Action | eTypeDerniereAction.Cloture;
+				p_Hist_Tache.ItemRow[cc.oj("", 60245)] = p_Hist_Tache.Derniere_Action | eTypeDerniereAction.Cloture;
 			}
 
 			return !l_blnErreur;
@@ -192,7 +187,7 @@ namespace AppConnect.Classes
 
 		private void Efface_Historique_Liens_Ajout_Tache_Supprimer(string p_strERPSRC)
 		{
-			foreach (DataRow dr in _oEnvironnement.Historiques[eTypeHistorique.Lien].DataSource.Tables[_oEnvironnement.Historiques[eTypeHistorique.Lien].NomTable].Select(VSKernel10cs.cc.oj("", 60867) + SqlTools.PrepareString(p_strERPSRC, true) + VSKernel10cs.cc.oj("", 58590) + SqlTools.PrepareString(p_strERPSRC, true)))
+			foreach (DataRow dr in _oEnvironnement.Historiques[eTypeHistorique.Lien].DataSource.Tables[_oEnvironnement.Historiques[eTypeHistorique.Lien].NomTable].Select(cc.oj("", 60867) + SqlTools.PrepareString(p_strERPSRC, true) + cc.oj("", 58590) + SqlTools.PrepareString(p_strERPSRC, true)))
 			{
 				dr.Delete();
 			}
@@ -214,16 +209,16 @@ namespace AppConnect.Classes
 					l_EnrHistoGammes = p_Histo_Env_Gammes.Rechercher_OF(strOF);
 					foreach (claHistoriqueElement_Gamme w_Histo in l_EnrHistoGammes)
 					{
-						if (l_oGammeCourante.FirstOrDefault(x => x.Code_Phase == w_Histo.ItemRow[VSKernel10cs.cc.oj("", 61024)].ToString()) == null)
+						if (l_oGammeCourante.FirstOrDefault(x => x.Code_Phase == w_Histo.ItemRow[cc.oj("", 61024)].ToString()) == null)
 						{
-							l_gam = (claHistoriqueElement_Gamme)p_Histo_Env_Gammes.Rechercher(strOF, w_Histo.ItemRow[VSKernel10cs.cc.oj("", 57587)].ToString());
+							l_gam = (claHistoriqueElement_Gamme)p_Histo_Env_Gammes.Rechercher(strOF, w_Histo.ItemRow[cc.oj("", 57587)].ToString());
 							if ((l_gam.Derniere_Action & eTypeDerniereAction.Suppression) != eTypeDerniereAction.Suppression)
 							{
 								l_gam.Derniere_Action = eTypeDerniereAction.Suppression;
 								l_gam.ItemRow.EndEdit();
 
 								claHistoriqueElement_Tache l_His_tac = (claHistoriqueElement_Tache)_colHistoTraitement[eTypeHistorique.Tache].getNewElement();
-								l_His_tac.ItemRow[VSKernel10cs.cc.oj("", 58508)] = strOF + VSKernel10cs.cc.oj("", 58169) + w_Histo.ItemRow[VSKernel10cs.cc.oj("", 57587)].ToString();
+								l_His_tac.ItemRow[cc.oj("", 58508)] = strOF + cc.oj("", 58169) + w_Histo.ItemRow[cc.oj("", 57587)].ToString();
 								l_His_tac.Derniere_Action = eTypeDerniereAction.Suppression;
 								_colHistoTraitement[eTypeHistorique.Tache].Ajouter(l_His_tac);
 
@@ -234,15 +229,15 @@ namespace AppConnect.Classes
 					foreach (claGammeElement item in l_oGammeCourante)
 					{
 						// Vérification si l'élément de la gamme est présent dans l'historique
-						if (l_EnrHistoGammes.Length == 0 || (l_EnrHistoGammes.FirstOrDefault(x => x.ItemRow[VSKernel10cs.cc.oj("", 57668)].ToString() == item.Code_Phase)) == null)
+						if (l_EnrHistoGammes.Length == 0 || (l_EnrHistoGammes.FirstOrDefault(x => x.ItemRow[cc.oj("", 57668)].ToString() == item.Code_Phase)) == null)
 						{
 
 							l_gam = (claHistoriqueElement_Gamme)p_Histo_Env_Gammes.getNewElement();
 
 							l_gam.Derniere_Action = eTypeDerniereAction.Ajout;
 							l_gam.Date_Action = DateTime.Now;
-							l_gam.ItemRow[VSKernel10cs.cc.oj("", 57911)] = (object)strOF;
-							l_gam.ItemRow[VSKernel10cs.cc.oj("", 57587)] = (object)item.Code_Phase;
+							l_gam.ItemRow[cc.oj("", 57911)] = (object)strOF;
+							l_gam.ItemRow[cc.oj("", 57587)] = (object)item.Code_Phase;
 
 							p_Histo_Env_Gammes.Ajouter(l_gam);
 						}
@@ -251,7 +246,7 @@ namespace AppConnect.Classes
 			}
 			catch (Exception e)
 			{
-				_oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, VSKernel10cs.cc.oj("", 59802), VSKernel10cs.cc.oj("", 59577)), false);
+				_oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("", 59802), cc.oj("", 59577)), false);
 				_oEnvironnement.Application.AjouterJournalApplication(e.Message, false);
 
 				l_blnErreur = true;

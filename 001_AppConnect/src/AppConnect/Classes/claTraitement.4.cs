@@ -4,9 +4,6 @@ using System.Collections.Generic;
 using System.Data;
 using System.Linq;
 using System.Text.RegularExpressions;
-using AppData.Common;
-using AppData.Logs;
-using AppData.Relay;
 
 namespace AppConnect.Classes
 {
@@ -154,7 +151,7 @@ namespace AppConnect.Classes
                             }
 
                             // Traitement pour les liens
-                            if (p_config.Liens.Type_Generation_Lien == eMethode_Lien.Standard)
+                            if (p_config.Liens.Type_Generation_Lien == eMethode_Lien.Lineaire)
                             {
                                 if (!string.IsNullOrWhiteSpace(p_strColonneDateFinPlusTard))
                                 {
@@ -173,7 +170,7 @@ namespace AppConnect.Classes
                                             // on déclare l'avertissement que pour l'ordonnancement suivant
                                             if (!blnAvertissementSource)
                                             {
-                                                _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(ConstantesPerso.IdRes,
+                                                _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(Asy.IdRes,
                                                     "erMainTraitementDateFinGammeManquante", "erTraitementDateFinGammeManquante", new string[] { p_RowSource[p_config.Gammes.Nom_Colonne_Racine_IDERP].ToString() }), false);
                                                 blnAvertissementSource = true;
                                                 _blnAvertissement = true;
@@ -203,7 +200,7 @@ namespace AppConnect.Classes
                                             // on déclare l'avertissement que pour l'ordonnancement suivant
                                             if (!blnAvertissementSource)
                                             {
-                                                _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(ConstantesPerso.IdRes,
+                                                _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(Asy.IdRes,
                                                     "erMainTraitementDateDebutGammeManquante", "erTraitementDateDebutGammeManquante", new string[] { p_RowSource[p_config.Gammes.Nom_Colonne_Racine_IDERP].ToString() }), false);
                                                 blnAvertissementSource = true;
                                                 _blnAvertissement = true;
@@ -245,7 +242,7 @@ namespace AppConnect.Classes
             }
             catch (Exception ex)
             {
-                _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(ConstantesPerso.IdRes,
+                _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(Asy.IdRes,
                     "erMainGenereGammeFromRowKO", "erGenereGammeFromRowKO", new string[] { p_RowSource[p_config.Gammes.Nom_Colonne_Racine_IDERP].ToString() }), false);
                 throw ex;
             }
@@ -280,7 +277,7 @@ namespace AppConnect.Classes
 
                 if (string.IsNullOrWhiteSpace(strColonne))
                 {
-                    _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(ConstantesPerso.IdRes,
+                    _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(Asy.IdRes,
                         "erMainGetValeurSourceVide", "erGetValeurSourceVide", new string[] { p_strValeur }), false);
                     return null;
                 }
@@ -294,7 +291,7 @@ namespace AppConnect.Classes
                 }
                 else
                 {
-                    _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(ConstantesPerso.IdRes,
+                    _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(Asy.IdRes,
                         "erMainGetValeurSourceVide", "erGetValeurSourceColonneInconnue", new string[] { strColonne }), false);
                 }
             }
@@ -314,7 +311,7 @@ namespace AppConnect.Classes
                             }
                             else
                             {
-                                _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(ConstantesPerso.IdRes,
+                                _oEnvironnement.Application.AjouterJournalApplication(_oEnvironnement.Bag.Local.GetText(Asy.IdRes,
                                     "erMainGetValeurSourceVide", "erGetValeurSourceColonneInconnue",
                                     new string[] { strColonne }), false);
                                 oRet = null;

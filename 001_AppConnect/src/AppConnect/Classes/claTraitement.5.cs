@@ -4,16 +4,10 @@ using System.Data;
 using System.Linq;
 using System.Text.RegularExpressions;
 using CalreVo.Kernel;
-using AppConnect.Messaging;
 using AppConnect.Sources;
 
-using FichiersPG_Demarrage;
-using CalreVo.AppData.DataIHM;
 using ClosedXML.Excel;
-using CalreVo.Kernel.Compiler.compilingSupport;
 
-using AppConnect.ExceptionAppConnect;
-using WelvoMex.Messaging;
 using WelvoMex.Classes;
 
 namespace AppConnect.Classes
@@ -149,7 +143,7 @@ namespace AppConnect.Classes
                             }
                             w_oGammeElement.NbPoses = w_dcmNbPoses;
 
-                            if ((int)p_config.Gammes.Methode_Calcul_Quantite_Gamme == (int)eMethode_Caclul_Quantite_Gamme.Avec_nombre_de_pièces)
+                            if ((int)p_config.Gammes.Methode_Calcul_Quantite_Gamme == (int)eMethode_Caclul_Quantite_Gamme.Retroactif)
                             {
                                 if (w_oGammeElementPrecedent == null) // On arrive à la premiere phase
                                 {

@@ -11,7 +11,6 @@ using System.Linq.Expressions;
 using WelvoMex;
 using AppConnect.Classes;
 using AppConnect.Historiques;
-using DNA.Source.Model;
 using CalreVo.Kernel;
 
 
@@ -37,14 +36,14 @@ namespace AppConnect.Classes
 
             // Pour chaque enregistrement inséré dans la base, j'ajoute une ligne dans l'historique [Ajour]
             // ... côté IHM, on affiche l'écran d'avancement à 0%...
-            if (iv != null)
-                iv();
+            if (RAZ_Avancement_Event != null)
+                RAZ_Avancement_Event();
             // ...et on initialise la barre de progression
-            if (iy != null)
-                iy(eChampsAvancement.Source);
+            if (Initialise_Maximum_Event != null)
+                Initialise_Maximum_Event(5); // une étape par historique après celui des tâches
             // On signale que l'on est en train de traiter un type d'information
-            if (iz != null)
-                iz(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("3921D9C615A6424A", 58204), cc.oj("4387CED131ADE8DF", 60982), new string[0]));
+            if (Message_Avancement_Event != null)
+                Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("3921D9C615A6424A", 58204), cc.oj("4387CED131ADE8DF", 60982), new string[0]));
             // On parcours les enregistrements sources
             if (p_Histo_Env_Tache != null)
             {
@@ -59,12 +58,12 @@ namespace AppConnect.Classes
             }
 
             // On signale qu'on a progressé sur les l'avancement
-            if (iu != null)
-                iu();
+            if (Incremente_Avancement_Event != null)
+                Incremente_Avancement_Event();
 
             // On signale que l'on est en train de traiter un type d'information
-            if (iz != null)
-                iz(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("39CB0EA672A6048B", 60192), cc.oj("4E57B0AD22CC7846", 60755), new string[0]));
+            if (Message_Avancement_Event != null)
+                Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("39CB0EA672A6048B", 60192), cc.oj("4E57B0AD22CC7846", 60755), new string[0]));
 
             if (p_Histo_Env_IP != null)
             {
@@ -81,12 +80,12 @@ namespace AppConnect.Classes
             }
 
             // On signale qu'on a progressé sur les l'avancement
-            if (iu != null)
-                iu();
+            if (Incremente_Avancement_Event != null)
+                Incremente_Avancement_Event();
 
             // On signale que l'on est en train de traiter un type d'information
-            if (iz != null)
-                iz(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("3C7D0D2A45D16F57", 57934), cc.oj("3A0EBFC75DBF6A95", 60569), new string[0]));
+            if (Message_Avancement_Event != null)
+                Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("3C7D0D2A45D16F57", 57934), cc.oj("3A0EBFC75DBF6A95", 60569), new string[0]));
 
             if (p_Histo_Env_Entite != null)
             {
@@ -103,12 +102,12 @@ namespace AppConnect.Classes
             }
 
             // On signale qu'on a progressé sur les l'avancement
-            if (iu != null)
-                iu();
+            if (Incremente_Avancement_Event != null)
+                Incremente_Avancement_Event();
 
             // On signale que l'on est en train de traiter un type d'information
-            if (iz != null)
-                iz(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("533E019ADD21238D", 63381), cc.oj("4980021A80B949EC", 59053), new string[0]));
+            if (Message_Avancement_Event != null)
+                Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("533E019ADD21238D", 63381), cc.oj("4980021A80B949EC", 59053), new string[0]));
 
             if (p_Histo_Env_DREF != null)
             {
@@ -125,12 +124,12 @@ namespace AppConnect.Classes
             }
 
             // On signale qu'on a progressé sur les l'avancement
-            if (iu != null)
-                iu();
+            if (Incremente_Avancement_Event != null)
+                Incremente_Avancement_Event();
 
             // On signale que l'on est en train de traiter un type d'information
-            if (iz != null)
-                iz(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("573BEA40E50EB287", 60392), cc.oj("CCB359C1FD18A6F5", 62422), new string[0]));
+            if (Message_Avancement_Event != null)
+                Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("573BEA40E50EB287", 60392), cc.oj("CCB359C1FD18A6F5", 62422), new string[0]));
 
             if (p_Histo_Env_Lien != null)
             {
@@ -147,12 +146,12 @@ namespace AppConnect.Classes
             }
 
             // On signale qu'on a progressé sur les l'avancement
-            if (iu != null)
-                iu();
+            if (Incremente_Avancement_Event != null)
+                Incremente_Avancement_Event();
 
             // On signale que l'on est en train de traiter un type d'information
-            if (iz != null)
-                iz(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("58F4102565825167", 62471), cc.oj("92B8DD413B09CBF4", 59189), new string[0]));
+            if (Message_Avancement_Event != null)
+                Message_Avancement_Event(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("58F4102565825167", 62471), cc.oj("92B8DD413B09CBF4", 59189), new string[0]));
 
             if (p_Histo_Env_Calendrier != null)
             {
@@ -185,7 +184,7 @@ namespace AppConnect.Classes
             Dictionary<string, DataRow[]> p_Relations = new Dictionary<string, DataRow[]>();
             AppConnect.Historiques.claHistoriqueElement_IP oElement = null;
             /* recherche des destinations correspondant à un id process */
-            List<AppConnect.Sources.claMappageLien> colMappageLien = p_config.Mappage.Mappages.OrderBy(o => (o.Destination.Groupe_Parent != null) ? o.Destination.Groupe_Parent.Ordre : 1).ThenBy(o => o.Destination.Ordre).Where(x => x.Destination.Destination == AppConnect.Sources.eDestination.Information_Process).ToList<AppConnect.Sources.claMappageLien>();
+            List<AppConnect.Sources.claMappageLien> colMappageLien = p_config.Mappage.Mappages.OrderBy(o => (o.Destination.Groupe_Parent != null) ? o.Destination.Groupe_Parent.Ordre : 1).ThenBy(o => o.Destination.Ordre).Where(x => x.Destination.Destination == AppConnect.Classes.eDestination.Information_Process).ToList<AppConnect.Sources.claMappageLien>();
             foreach (AppConnect.Sources.claMappageLien _destcompo in colMappageLien)
             {
                 if (!_oEnvironnement.PlanningLier.Tester_IP_Ressource(p_strCode_Ressource, _destcompo.Destination.Numero_Element))

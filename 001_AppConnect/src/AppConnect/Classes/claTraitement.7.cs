@@ -1,4 +1,3 @@
-using AppConnect.Classes.Connexion_Programme;
 using AppConnect.Historiques;
 using AppConnect.Sources;
 using WelvoMex.Entity;
@@ -29,7 +28,7 @@ namespace AppConnect.Classes
             {
                 if (!p_ColHist_ENT.ContainsKey(itemMapage.Destination.Numero_Element))
                 {
-                    p_ColHist_ENT.Add(itemMapage.Destination.Numero_Element, p_Histo_Env_ENT.getNewElement());
+                    p_ColHist_ENT.Add(itemMapage.Destination.Numero_Element, (claHistoriqueElement_Entite)p_Histo_Env_ENT.getNewElement());
                 }
                 Hist_ENT = p_ColHist_ENT[itemMapage.Destination.Numero_Element];
 
@@ -229,7 +228,7 @@ namespace AppConnect.Classes
                 if (!p_ColHist_DREF.ContainsKey(new Tuple<int, string>(itemLien.Destination.Numero_Element, _Reference)))
                 {
                     Nouveau = true;
-                    Hist_DREF = p_Histo_Env_DREF.getNewElement();
+                    Hist_DREF = (claHistoriqueElement_DREF)p_Histo_Env_DREF.getNewElement();
                 }
                 else
                 {

@@ -1,11 +1,7 @@
 using AppConnect;
-using AppConnect.BD_Sources;
-using AppConnect.Configurations;
-using AppConnect.Forms;
 using AppConnect.Historiques;
 using AppConnect.Sources;
 using WelvoMex.Classes;
-using WelvoMex.CompteCertificat;
 using WelvoMex.Entity;
 using System;
 using System.Collections.Generic;

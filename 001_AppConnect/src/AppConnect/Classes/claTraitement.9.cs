@@ -5,7 +5,6 @@ using System.Data;
 using WelvoMex.Entity;
 using AppConnect.Historiques;
 using AppConnect.Sources;
-using AppConnect.Resources;
 namespace AppConnect.Classes;
 
 public partial class claTraitement
@@ -45,7 +44,7 @@ public partial class claTraitement
 				continue;
 			}
 			claTypeParamComplexe oTypeParam = new claTypeParamComplexe(itemZone.TypeZone);
-			if (oTypeParam.TypeZone != eNumTypeZone.eValeur_Parametrable)
+			if (oTypeParam.TypeZone != eNumTypeZone.Donnee_Programmable)
 			{
 				continue;
 			}
@@ -119,7 +118,7 @@ public partial class claTraitement
 				{
 					oElementTache.ItemRow["DerniereAction"] = eTypeDerniereAction.Modification;
 					oHistoElement.Derniere_Action ^= eTypeDerniereAction.Cloture;
-					if (oHistoElement.Derniere_Action == eTypeDerniereAction.Inconnu)
+					if (oHistoElement.Derniere_Action == eTypeDerniereAction.Aucune)
 					{
 						oHistoElement.Derniere_Action = eTypeDerniereAction.Modification;
 					}
@@ -244,7 +243,7 @@ public partial class claTraitement
 		}
 		catch (Exception ex)
 		{
-			_oEnvironnement.Application!.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "2593", "Erreur lors du traitement: {MissionFrom_Exception}", ex.Message), p_bln_ecrit_fichier: false);
+			_oEnvironnement.Application!.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "2593", "Erreur lors du traitement: {MissionFrom_Exception}", ex.Message), false);
 			if (GetAppConnect().SessionManagement_Actif && _oSessionTraitement != null)
 			{
 				_oApplication.Creation_FichierErreurTraitement(_oSessionTraitement.ID_Traitement, ex.StackTrace);

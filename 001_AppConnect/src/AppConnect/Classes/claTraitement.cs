@@ -3,10 +3,9 @@ using System.IO;
 using System.Collections.Generic;
 using System.Linq;
 using WelvoMex.Entity;
-using ToolsCS;
+using CalreVo.Tools;
 using AppConnect.Historiques;
 using static AppConnect.claAppConnect;
-using AppConnect.Process;
 
 namespace AppConnect.Classes
 {

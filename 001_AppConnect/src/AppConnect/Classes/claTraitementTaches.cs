@@ -3,21 +3,18 @@ using System.Collections.Generic;
 using System.Data;
 using System.IO;
 
-using VSKernel10;
+using CalreVo.Kernel;
 
-using ToolsCS;
+using CalreVo.Tools;
 
 using ObvaLio;
 using WelvoMex.Entity;
 
 using AppConnect.Historiques;
 using AppConnect.Sources;
+using Colonne = AppConnect.Sources.Colonne;
 
-using static AppConnect.Classes.claDataConfiguration;
 
-using DirectPlanning.Framework;
-using DirectPlanning.Data;
-using AppConnect.Externalisation;
 
 
 namespace AppConnect.Classes
@@ -354,7 +351,7 @@ namespace AppConnect.Classes
 
             foreach (sctEntite wEntite in _oEnvironnement.PlanningLier.Entites)
             {
-                String rowHeader = Table_Entite.ChampsCle.Entite1.ToString() + wEntite.Numero.ToString();
+                String rowHeader = "Entite1" + wEntite.Numero.ToString();
                 claHistoriqueElement_Entite wHist_Entite = (claHistoriqueElement_Entite)wHistoEnv_Entite.Rechercher(wEntite.Numero, p_rowTache[rowHeader]);
 
                 if (wHist_Entite != null)
@@ -386,9 +383,9 @@ namespace AppConnect.Classes
                 if (wZone != null)
                 {
                     claTypeParamComplexe wParametreComplexe = new claTypeParamComplexe((Int64)(wZone.TypeZone));
-                    if (wParametreComplexe.TypeZone == eNumTypeZone.teDonneeReference)
+                    if (wParametreComplexe.TypeZone == eNumTypeZone.Donnees_Reference)
                     {
-                        String rowHeader = Table_Entite.ChampsCle.Entite1.ToString() + wZone.Numero.ToString();
+                        String rowHeader = "Entite1" + wZone.Numero.ToString();
                         claHistoriqueElement_DREF wHist_Dref = (claHistoriqueElement_DREF)wHistoEnv_Dref.Rechercher(wParametreComplexe.NumDonneeRef, p_rowTache[rowHeader]);
 
                         if (wHist_Dref != null)
@@ -431,9 +428,9 @@ namespace AppConnect.Classes
                 if (wZone != null)
                 {
                     claTypeParamComplexe wParametreComplexe = new claTypeParamComplexe((Int64)(wZone.TypeZone));
-                    if (wParametreComplexe.TypeZone == eNumTypeZone.teDonneeReference)
+                    if (wParametreComplexe.TypeZone == eNumTypeZone.Donnees_Reference)
                     {
-                        String rowHeader = Table_Entite.ChampsCle.ValeurAVM.ToString() + wZone.Numero.ToString();
+                        String rowHeader = "ValeurAVM" + wZone.Numero.ToString();
                         claHistoriqueElement_DREF wHist_Dref = (claHistoriqueElement_DREF)wHistoEnv_Dref.Rechercher(wParametreComplexe.NumDonneeRef, p_rowEntite[rowHeader]);
 
                         if (wHist_Dref != null)

@@ -4,7 +4,6 @@ using System.Collections.Generic;
 using System.Data;
 using System.Linq;
 using CalreVo.Kernel;
-using static AppConnect.Classes.baCommun;
 
 namespace AppConnect.Classes
 {
@@ -38,7 +37,7 @@ namespace AppConnect.Classes
                 strColonneGamme = p_Config.Gammes.Nom_Colonne_Gamme;
             }
 
-            if (p_Config.Liens.Type_Generation_Lien == eMethode_Lien.Ligne)
+            if (p_Config.Liens.Type_Generation_Lien == eMethode_Lien.Lineaire)
             {
                 // Pre traitement dans le cas d'une récupération des liens par ligne.
                 foreach (DataRow row in p_dtSrc.Rows)
@@ -355,7 +354,7 @@ namespace AppConnect.Classes
 
                                 catch (Exception e)
                                 {
-                                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, eResLocStr.eResMsgBox, "1667", new string[] { p_Config.MethodeLiens.ID.ToString() }), false);
+                                    _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "eResMsgBox", "1667", new string[] { p_Config.MethodeLiens.ID.ToString() }), false);
                                     _oEnvironnement.Application.AjouterJournalApplication(e.Message, false);
                                     bIsError = true;
                                 }

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Collections;
 using System.Text.RegularExpressions;
-using System.Windows.Controls;
 using System.Linq;
 using CalreVo.Controls;
 using System.Windows.Forms;
@@ -160,7 +159,7 @@ namespace AppConnect.Generique
                             break;
                         case ">=":
                             _objFilterToExec.Operation = Op.GreaterThanOrEqual;
-                            if (p_typDonnee == eTextBoxColumnType.Chaine || p_typDonnee == eTextBoxColumnType.Numerique)
+                            if (p_typDonnee == eTextBoxColumnType.String || p_typDonnee == eTextBoxColumnType.Text)
                                 _objFilterToExec.Operation = Op.StartsWith;
                             break;
                         case "<":
@@ -176,7 +175,7 @@ namespace AppConnect.Generique
                         case "!=":
                         case "=!":
                             _objFilterToExec.Operation = Op.NotEquals;
-                            if (p_typDonnee == eTextBoxColumnType.Chaine || p_typDonnee == eTextBoxColumnType.Numerique)
+                            if (p_typDonnee == eTextBoxColumnType.String || p_typDonnee == eTextBoxColumnType.Text)
                             {
                                 _bToAdd = false;
                                 _objFilterToExec.Operation = Op.NotEquals;
@@ -191,7 +190,7 @@ namespace AppConnect.Generique
                                 _objFilterToExec.Value = _match.Value.Replace("*", "%");
                             }
                             // Cas ou on a directement le filtre sans opérateur pour les champs de type texte ou nombre (on met donc LIKE xxx et on autorise %)
-                            else if (p_typDonnee == eTextBoxColumnType.Numerique && !_objFilterToExec.Value.ToString().StartsWith("0"))
+                            else if (p_typDonnee == eTextBoxColumnType.Text && !_objFilterToExec.Value.ToString().StartsWith("0"))
                             {
                                 _objFilterToExec.Operation = Op.Like;
                                 _objFilterToExec.Value = _objFilterToExec.Value + "%";
@@ -281,22 +280,19 @@ namespace AppConnect.Generique
         {
             switch (code)
             {
-                case eTextBoxColumnType.Bool:
+                case eTextBoxColumnType.Boolean:
                     return (typeof(Boolean));
-                case eTextBoxColumnType.EntierPositif:
-                case eTextBoxColumnType.EntierSigne:
-                case eTextBoxColumnType.EntierNegatif:
+                case eTextBoxColumnType.Integer:
                     return (typeof(long));
                 case eTextBoxColumnType.Decimal:
-                case eTextBoxColumnType.DecimalPositif:
                     return (typeof(Decimal));
                 case eTextBoxColumnType.Date:
-                case eTextBoxColumnType.DateHeure:
+                case eTextBoxColumnType.DateTime:
                     return (typeof(DateTime));
-                case eTextBoxColumnType.Chaine:
-                case eTextBoxColumnType.Numerique:
+                case eTextBoxColumnType.String:
+                case eTextBoxColumnType.Text:
                     return (typeof(string));
-                case eTextBoxColumnType.Heure:
+                case eTextBoxColumnType.TimeSpan:
                     return (typeof(TimeSpan));
                 default:
                     return (typeof(string));
@@ -321,7 +317,7 @@ namespace AppConnect.Generique
                     {
                         VSDataGridViewColumn _colFiltre = (VSDataGridViewColumn)p_DataGridFilter.DataGridView.Columns.Columns[i];
                         //on tranforme la valeur textuel en valeur reconnaissable avant le getFilters
-                        if (_colFiltre.ColumnType == eTextBoxColumnType.Bool)
+                        if (_colFiltre.ColumnType == eTextBoxColumnType.Boolean)
                             _strFiltreLigne = f_Convertir_TextetoBooleen(_strFiltreLigne);
 
                         _lstReturn.AddRange(Filter.getFilters(p_DataGridFilter.DataGridView.Columns.Columns[i].DataPropertyName, _strFiltreLigne, _colFiltre.ColumnType));

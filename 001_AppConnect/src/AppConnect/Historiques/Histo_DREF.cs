@@ -1,5 +1,3 @@
-using AppConnect.Classes.Histos;
-using AppConnect.Mdl;
 using System;
 using System.Collections.Generic;
 using System.Data;

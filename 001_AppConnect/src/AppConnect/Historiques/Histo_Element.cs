@@ -4,7 +4,6 @@ using System.Linq;
 using System.Text;
 using AppConnect.Classes;
 using System.Data;
-using fi.fenteza.form;
 
 namespace AppConnect.Historiques
 {

@@ -2,7 +2,6 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using AppConnect.Classes;
-using Calrevo.Sql;
 
 namespace AppConnect.Historiques
 {

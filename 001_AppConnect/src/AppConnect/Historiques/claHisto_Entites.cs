@@ -1,6 +1,4 @@
 using AppConnect.Classes;
-using AppConnect.Classes.Histos;
-using AppConnect.Mdl;
 using System;
 using System.Collections.Generic;
 using System.Data;

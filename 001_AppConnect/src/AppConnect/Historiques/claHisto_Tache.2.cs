@@ -1,12 +1,7 @@
 using System;
-using DataAccess;
 using System.Collections.Generic;
 using AppConnect.Classes;
-using AppConnect.Parametres;
-using SQLBase;
-using AppConnect.BDD;
 using System.IO;
-using AppConnect.Process;
 
 namespace AppConnect.Historiques
 {

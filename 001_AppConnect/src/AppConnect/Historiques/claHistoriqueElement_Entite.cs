@@ -1,5 +1,5 @@
 using System;
-using ToolsCS;
+using CalreVo.Tools;
 using CalreVo.Kernel;
 using System.Xml.Serialization;
 

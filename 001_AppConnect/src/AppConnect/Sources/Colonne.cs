@@ -1,7 +1,7 @@
 using System;
 using System.Xml.Serialization;
 
-using ToolsCS;
+using CalreVo.Tools;
 
 namespace AppConnect.Sources
 {

@@ -8,7 +8,6 @@ using System.IO;
 using Calrevo.Controls;
 using CalreVo.Data;
 using CalreVo.Kernel;
-using CalreVo.VSException;
 using System.Data.Common;
 using System.Data.SqlClient;
 
@@ -116,7 +115,7 @@ namespace AppConnect.Sources
 
             if (string.IsNullOrWhiteSpace(_strServeur))
             {
-                if (_oType == eTypeServeurBase.NonUtilise)
+                if (_oType == eTypeServeurBase.Aucun)
                 {
                     return "Source non configuré";
 
@@ -314,7 +313,7 @@ namespace AppConnect.Sources
 
 			if (string.IsNullOrWhiteSpace(((Configuration_Base)_claConfig).Serveur))
 			{
-				if (((Configuration_Base)_claConfig).Type == eTypeServeurBase.NonUtilise)
+				if (((Configuration_Base)_claConfig).Type == eTypeServeurBase.Aucun)
 				{
 					return "Source non configuré";
 				}

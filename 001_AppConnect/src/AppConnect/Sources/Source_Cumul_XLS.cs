@@ -327,7 +327,7 @@ namespace AppConnect.Sources
                         }
                         catch (Exception e)
                         {
-                            claAppConnect.Instance().AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Constants.IdRes, "Erreur lorsque vous tentez d'accéder à la feuille N° {0} de la source {1}. Le message d'erreur initial est suivant {2}", "", new string[] { this.Numero.ToString(), Libelle, e.Message }), false);
+                            claAppConnect.Instance().AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "Erreur lorsque vous tentez d'accéder à la feuille N° {0} de la source {1}. Le message d'erreur initial est suivant {2}", "", new string[] { this.Numero.ToString(), Libelle, e.Message }), false);
                             throw;
                         }
 

@@ -9,7 +9,6 @@ using System.Globalization;
 using System.IO;
 using System.IO.Compression;
 using System.Xml.Serialization;
-using ToolsStandard;
 using Calrevo.Controls;
 
 namespace AppConnect.Sources

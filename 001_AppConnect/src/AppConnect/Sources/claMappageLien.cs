@@ -1,10 +1,7 @@
-using CalreVo.Kernel.Data;
 
 using CalreVo.Kernel;
 using System.Xml.Serialization;
 
-using CalreVo.Kernel.Data.DAC;
-using AppConnect.GrilleExcel;
 using AppConnect.Classes;
 
 using WelvoMex.Classes;

@@ -8,7 +8,6 @@ using Calrevo.Controls;
 using CalreVo.Data;
 using CalreVo.Kernel;
 using AppConnect.Classes;
-using CalreVo.VSException;
 
 namespace AppConnect.Sources
 {

@@ -122,7 +122,7 @@ namespace AppConnect.Sources
             this.cbo_Encodage.DropDownWidth = 200;
             this.cbo_Encodage.ImageList = null;
             this.cbo_Encodage.Item0ForeColor = System.Drawing.Color.Blue;
-            this.cbo_Encodage.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.None;
+            this.cbo_Encodage.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Encodage.LabelFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Encodage.LabelText = "Encodage";
             this.cbo_Encodage.Location = new System.Drawing.Point(12, 64);

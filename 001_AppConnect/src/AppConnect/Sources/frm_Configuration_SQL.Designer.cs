@@ -93,7 +93,7 @@ namespace AppConnect.Sources
             this.cbo_Type.DropDownWidth = 300;
             this.cbo_Type.ImageList = null;
             this.cbo_Type.Item0ForeColor = System.Drawing.Color.Blue;
-            this.cbo_Type.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ItemData;
+            this.cbo_Type.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Type.LabelFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Type.LabelText = "Type";
             this.cbo_Type.Location = new System.Drawing.Point(12, 12);

@@ -134,7 +134,7 @@ namespace AppConnect.Sources
             this.cbo_Feuilles.DropDownWidth = 300;
             this.cbo_Feuilles.ImageList = null;
             this.cbo_Feuilles.Item0ForeColor = System.Drawing.Color.Blue;
-            this.cbo_Feuilles.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.UseKeyObject;
+            this.cbo_Feuilles.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Feuilles.LabelFont = new System.Drawing.Font("Tahoma", 8.25F);
             this.cbo_Feuilles.LabelText = "Feuille:";
             this.cbo_Feuilles.Location = new System.Drawing.Point(12, 64);
@@ -150,7 +150,7 @@ namespace AppConnect.Sources
             this.txt_Index_Titre_Column.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left) 
             | System.Windows.Forms.AnchorStyles.Right)));
             this.txt_Index_Titre_Column.Autoscaling = true;
-            this.txt_Index_Titre_Column.BoxDataType = CalreVo.Controls.eTextBoxDataType.Number;
+            this.txt_Index_Titre_Column.BoxDataType = CalreVo.Controls.eTextBoxDataType.Integer;
             this.txt_Index_Titre_Column.BoxLeft = 243;
             this.txt_Index_Titre_Column.LabelFont = new System.Drawing.Font("Tahoma", 8.25F);
             this.txt_Index_Titre_Column.LabelText = "Index titre:";
@@ -169,7 +169,7 @@ namespace AppConnect.Sources
             this.txt_Index_1_Ligne.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left) 
             | System.Windows.Forms.AnchorStyles.Right)));
             this.txt_Index_1_Ligne.Autoscaling = true;
-            this.txt_Index_1_Ligne.BoxDataType = CalreVo.Controls.eTextBoxDataType.Number;
+            this.txt_Index_1_Ligne.BoxDataType = CalreVo.Controls.eTextBoxDataType.Integer;
             this.txt_Index_1_Ligne.BoxLeft = 243;
             this.txt_Index_1_Ligne.LabelFont = new System.Drawing.Font("Tahoma", 8.25F);
             this.txt_Index_1_Ligne.LabelText = "Index 1 ligne:";

@@ -1,4 +1,3 @@
-using ElmeZa.Data;
 using System;
 using System.Collections.Generic;
 using System.ComponentModel;
@@ -8,7 +7,6 @@ using System.Xml.Serialization;
 using CalreVo.Tools;
 using System.IO;
 using System.Diagnostics;
-using AppConnect.Sources.lang;
 using CalreVo.Controls;
 
 namespace AppConnect.Sources
@@ -235,7 +233,7 @@ namespace AppConnect.Sources
             // Est-ce un partage ou un lecteur reseau ?
             if (vl_claShare != null)
             {
-                if (vl_claShare.ShareType == ShareType.DiskDrive || vl_claShare.ShareType == ShareType.NetworkDrive)
+                if (vl_claShare.ShareType == ShareType.Disk || vl_claShare.ShareType == ShareType.SpecialDisk)
                 {
                     if (vl_claShare.Path.Trim().Length > 0)
                     {

@@ -125,7 +125,7 @@ namespace AppConnect.Sources
             this.cbo_Feuilles.DropDownWidth = 300;
             this.cbo_Feuilles.ImageList = null;
             this.cbo_Feuilles.Item0ForeColor = System.Drawing.Color.Blue;
-            this.cbo_Feuilles.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.None;
+            this.cbo_Feuilles.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Feuilles.LabelFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Feuilles.LabelText = "Feuille";
             this.cbo_Feuilles.Location = new System.Drawing.Point(12, 207);
@@ -141,7 +141,7 @@ namespace AppConnect.Sources
             // 
             this.txt_Index_Titre_Column.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left) | System.Windows.Forms.AnchorStyles.Right)));
             this.txt_Index_Titre_Column.Autoscaling = true;
-            this.txt_Index_Titre_Column.BoxDataType = CalreVo.Controls.eTextBoxDataType.Numeric;
+            this.txt_Index_Titre_Column.BoxDataType = CalreVo.Controls.eTextBoxDataType.Integer;
             this.txt_Index_Titre_Column.BoxLeft = 243;
             this.txt_Index_Titre_Column.LabelFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.txt_Index_Titre_Column.LabelText = "Index ligne titre";
@@ -159,7 +159,7 @@ namespace AppConnect.Sources
             // 
             this.txt_Index_1_Ligne.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left) | System.Windows.Forms.AnchorStyles.Right)));
             this.txt_Index_1_Ligne.Autoscaling = true;
-            this.txt_Index_1_Ligne.BoxDataType = CalreVo.Controls.eTextBoxDataType.Numeric;
+            this.txt_Index_1_Ligne.BoxDataType = CalreVo.Controls.eTextBoxDataType.Integer;
             this.txt_Index_1_Ligne.BoxLeft = 243;
             this.txt_Index_1_Ligne.LabelFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.txt_Index_1_Ligne.LabelText = "Index 1iere ligne";
@@ -177,7 +177,7 @@ namespace AppConnect.Sources
             // 
             this.txt_Format.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left) | System.Windows.Forms.AnchorStyles.Right)));
             this.txt_Format.Autoscaling = true;
-            this.txt_Format.BoxDataType = CalreVo.Controls.eTextBoxDataType.Numeric;
+            this.txt_Format.BoxDataType = CalreVo.Controls.eTextBoxDataType.String;
             this.txt_Format.BoxLeft = 243;
             this.txt_Format.LabelFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.txt_Format.LabelText = "Format date";
@@ -195,7 +195,7 @@ namespace AppConnect.Sources
             // 
             this.txt_Cellule_Identifiant.Anchor = ((System.Windows.Forms.AnchorStyles)(((System.Windows.Forms.AnchorStyles.Top | System.Windows.Forms.AnchorStyles.Left) | System.Windows.Forms.AnchorStyles.Right)));
             this.txt_Cellule_Identifiant.Autoscaling = true;
-            this.txt_Cellule_Identifiant.BoxDataType = CalreVo.Controls.eTextBoxDataType.Numeric;
+            this.txt_Cellule_Identifiant.BoxDataType = CalreVo.Controls.eTextBoxDataType.String;
             this.txt_Cellule_Identifiant.BoxLeft = 243;
             this.txt_Cellule_Identifiant.LabelFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.txt_Cellule_Identifiant.LabelText = "Cellule pour identifiant";

@@ -234,7 +234,7 @@ namespace AppConnect.Sources
             this.List_Feuilles.Items.Clear();
             if (System.IO.File.Exists(System.IO.Path.Combine(this.txt_Repertoire.Text, this.txt_Fichier.Text)))
             {
-                string[] values = Source_XLS.Liste_Feuille(System.IO.Path.Combine(this.txt_Repertoire.Text, this.txt_Fichier.Text));
+                var values = Source_XLS.Liste_Feuille(System.IO.Path.Combine(this.txt_Repertoire.Text, this.txt_Fichier.Text));
                 foreach (string feuille in values)
                 {
                     int index =this.List_Feuilles.Items.Add(feuille);
@@ -261,7 +261,7 @@ namespace AppConnect.Sources
         }
         private void f_Positionne_Exclusion_Feuilles()
         {
-            foreach (System.Windows.Controls.ListBoxItem objElement in this.List_Feuilles.Items)
+            foreach (object objElement in this.List_Feuilles.Items)
             {
                 if (this._claConfig.Liste_Feuilles_Exclues.Contains(objElement.ToString()))
                     this.List_Feuilles.SetItemChecked(this.List_Feuilles.Items.IndexOf(objElement), true);

@@ -20,7 +20,7 @@ namespace WelvoMex.Entity
         {
             List<Type_Action> lstTa = new List<Type_Action>()
             {
-                new Type_Action() { ID_Type_Action = (long)eTypeAction.Ajout,        COD_Type_Action = "CREATION",       LIB_Type_Action = "Création" },
+                new Type_Action() { ID_Type_Action = (long)eTypeAction.Creation,        COD_Type_Action = "CREATION",       LIB_Type_Action = "Création" },
                 new Type_Action() { ID_Type_Action = (long)eTypeAction.Modification,  COD_Type_Action = "MODIFICATION", LIB_Type_Action = "Modification"},
                 new Type_Action() { ID_Type_Action = (long)eTypeAction.Suppression,  COD_Type_Action = "SUPPRESSION",  LIB_Type_Action = "Suppression" }
             };
@@ -33,11 +33,11 @@ namespace WelvoMex.Entity
 
             List<Type_Element> lstTe = new List<Type_Element>()
             {
-                new Type_Element() { ID_Type_Element = (long)eTypeElement.Entête, COD_Type_Element = "ENTETE", LIB_Type_Element = "Entête" },
-                new Type_Element() { ID_Type_Element = (long)eTypeElement.Lien, COD_Type_Element = "LIEN", LIB_Type_Element = "Lien" },
-                new Type_Element() { ID_Type_Element = (long)eTypeElement.Tache, COD_Type_Element = "TACHE", LIB_Type_Element = "Tâche" },
-                new Type_Element() { ID_Type_Element = (long)eTypeElement.Entité, COD_Type_Element = "ENTITE", LIB_Type_Element = "Entité" },
-                new Type_Element() { ID_Type_Element = (long)eTypeElement.DREF, COD_Type_Element = "DREF", LIB_Type_Element = "DREF" },
+                new Type_Element() { ID_Type_Element = (long)eTypeElement.Environnement, COD_Type_Element = ConstantsDatabase.COD_Environnement, LIB_Type_Element = "Environnement" },
+                new Type_Element() { ID_Type_Element = (long)eTypeElement.Configuration, COD_Type_Element = ConstantsDatabase.COD_Configuration, LIB_Type_Element = "Configuration" },
+                new Type_Element() { ID_Type_Element = (long)eTypeElement.Source, COD_Type_Element = ConstantsDatabase.COD_Source, LIB_Type_Element = "Source" },
+                new Type_Element() { ID_Type_Element = (long)eTypeElement.Relation, COD_Type_Element = "RELATION", LIB_Type_Element = "Relation" },
+                new Type_Element() { ID_Type_Element = (long)eTypeElement.Historiques, COD_Type_Element = "HISTORIQUES", LIB_Type_Element = "Historiques" },
             };
 
             foreach (var item in lstTe)

@@ -10,7 +10,6 @@ using AppConnect;
 using AppConnect.Generique;
 using ObvaLio;
 using WelvoMex.Entity;
-using DPAppData;
 using Action = WelvoMex.Entity.Action;
 
 namespace WelvoMex.Sessions

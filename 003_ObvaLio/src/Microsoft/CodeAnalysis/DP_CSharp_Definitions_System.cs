@@ -24,6 +24,8 @@ namespace System.Runtime.CompilerServices
                     AttributeTargets.GenericParameter, AllowMultiple = false, Inherited = false)]
     internal sealed partial class NullableAttribute : Attribute
     {
+        public readonly byte[] NullableFlags;
+
         /// <summary>
         /// One byte applies the same nullability to the whole type.
         /// </summary>

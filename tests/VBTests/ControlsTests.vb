@@ -1,0 +1,77 @@
+Imports Xunit
+Imports System.IO
+Imports CalreVo.Controls
+
+''' <summary>
+''' The controls of 006: the grid's export to CSV through VSCtlCSVStreamWriter, and the typed
+''' value of a VSTextBox.
+''' </summary>
+Public Class ControlsTests
+
+    Private Shared Function Table() As DataTable
+        Dim dt As New DataTable("Taches")
+        dt.Columns.Add("Code", GetType(String))
+        dt.Columns.Add("Quantite", GetType(Integer))
+        dt.Columns.Add("Prix", GetType(Decimal))
+        dt.Rows.Add("A1", 3, 12.5D)
+        dt.Rows.Add("B2", DBNull.Value, 0.75D)
+        Return dt
+    End Function
+
+    <Fact>
+    Public Sub ExportCSV_EcritUneLigneParLigneDeLaGrille()
+        Dim sFichier As String = Path.Combine(Path.GetTempPath(), "ctl_" & Guid.NewGuid.ToString("N") & ".csv")
+        Using oForm As New Form, oGrille As New VSDataGridView
+            oForm.Controls.Add(oGrille)
+            oGrille.AddColumn("Code", "Code", eTextBoxColumnType.String)
+            oGrille.AddColumn("Quantité", "Quantite", eTextBoxColumnType.Integer)
+            oGrille.AddColumn("Prix", "Prix", eTextBoxColumnType.Decimal)
+            oGrille.AutoGenerateColumns = False
+            oGrille.DataSource = Table()
+            oForm.CreateControl()
+
+            Assert.True(oGrille.ExportCSV(sFichier, ";"))
+        End Using
+        Try
+            Dim lignes As String() = File.ReadAllLines(sFichier)
+            Assert.Equal(New String() {"A1;3;12.5", "B2;;0.75"}, lignes)
+        Finally
+            File.Delete(sFichier)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub CSVStreamWriter_ChampsVidesEtLigneVide()
+        Dim sFichier As String = Path.Combine(Path.GetTempPath(), "ctl_" & Guid.NewGuid.ToString("N") & ".csv")
+        Dim oCSV As New VSCtlCSVStreamWriter(sFichier, ",", False)
+        oCSV.AddValue(CObj(DBNull.Value))
+        oCSV.AddValue(CObj(1.5D))
+        oCSV.NewLine()
+        ' A row with no value writes no line; Close writes the pending row.
+        oCSV.NewLine()
+        oCSV.AddValue(CObj(7))
+        oCSV.Close()
+        Try
+            Assert.Equal(New String() {",1.5", "7"}, File.ReadAllLines(sFichier))
+        Finally
+            File.Delete(sFichier)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub VSTextBox_ValeurSuitLeTypeDeDonnees()
+        Using oBox As New VSTextBox
+            oBox.BoxDataType = eTextBoxDataType.Integer
+            oBox.BoxText = "1234"
+            Assert.Equal(1234, oBox.Value)
+            ' Text that is not an integer reads as zero.
+            oBox.BoxText = "12.5"
+            Assert.Equal(0, oBox.Value)
+
+            oBox.BoxDataType = eTextBoxDataType.String
+            oBox.BoxText = "12.5"
+            Assert.Equal("12.5", oBox.Value)
+        End Using
+    End Sub
+
+End Class
