@@ -149,13 +149,13 @@ internal static class Program {
 				}
 			}
 			if ((arguments.Length > 0)) {
-				// A double quote must follow the option somewhere. Without one the malformed path
-				// is logged and the program quits.
+				// The path stands between two double quotes after the option. Without them the
+				// malformed path is logged and the program quits.
 				int index = sparams.IndexOf("--ENVIRON=");
 				int index2 = 0;
 				string sEnvFile = string.Empty;
 				if (sparams.Contains("--ENVIRON=")) {
-					index2 = sparams.IndexOf("\"", (index + 1));
+					index2 = sparams.IndexOf("\"", (index + 11));
 					if (index2 == -1) {
 						appConnect.AjouterJournalApplication(appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Le chemin du fichier d\'environnement à importer est mal structuré. Veuillez ajouter des guillemets {0}aux extrémités du chemin d\'accès.", "Le chemin du fichier d\'environnement à importer est mal structuré. Veuillez ajouter des guillemets aux extrémités du chemin d\'accès.", sparams), false);
 						glbJournalDemarrage.AjouterChrono(appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Le chemin du fichier d\'environnement à importer est mal structuré. Veuillez ajouter des guillemets {0}aux extrémités du chemin d\'accès.", "Le chemin du fichier d\'environnement à importer est mal structuré. Veuillez ajouter des guillemets aux extrémités du chemin d\'accès.", sparams));
@@ -163,7 +163,7 @@ internal static class Program {
 						Application.Exit();
 						return;
 					}
-					sEnvFile = sparams.Substring((index + 3), (index2 - (index + 3)));
+					sEnvFile = sparams.Substring((index + 10), (index2 - (index + 10)));
 					string sEnvPath = string.Empty;
 					sEnvPath = sEnvFile.Replace("\"", "");
 					appConnect.AjouterJournalApplication(appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Mode d\'opération définit sur le répertoire de travail : {0}", "Mode d\'opération définit sur le répertoire de travail : {0}", sEnvPath), false);
@@ -231,7 +231,7 @@ internal static class Program {
 				if ((appConnect.Session_Courante != null)) appConnect.Session_Courante.Type_Session = 1;
 				appConnect.AjouterJournalApplication(appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Utilisation en mode batch.", "Utilisation de WelvoMex en mode batch."), false);
 				appConnect.AjouterJournalApplication(appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Environnement choisit à l\'aide des paramétres {0}", "Environnement choisit à l\'aide des paramétres {0}", sparams), false);
-				// Each argument starting with --environ or -e, in any case, opens an environment
+				// Each argument starting with --environ= or -e=, in any case, opens an environment
 				// whose number follows the "=", e.g. -e=3. A number that does not parse leaves 0,
 				// and that argument is then skipped.
 				int i = 0;
@@ -241,11 +241,11 @@ internal static class Program {
 					List<string> environList2Load = new List<string>();
 					short currEnrioNbr = 0;
 					List<short> configList2Load = new List<short>();
-					if (sCmd.ToLower().StartsWith("--environ") | sCmd.ToLower().StartsWith("-e")) {
+					if (sCmd.ToLower().StartsWith("--environ=") | sCmd.ToLower().StartsWith("-e=")) {
 						short.TryParse(getStrDiv(sCmd), out currEnrioNbr);
 						for (int j = (i + 1); j < arguments.Length; j++) {
 							sCmd = arguments[j];
-							if (sCmd.ToLower().StartsWith("--environ") | sCmd.ToLower().StartsWith("-e")) {
+							if (sCmd.ToLower().StartsWith("--environ=") | sCmd.ToLower().StartsWith("-e=")) {
 								// Set to j - 1 so that the outer loop's increment resumes at
 								// argument j.
 								i = (j - 1);

@@ -4,7 +4,7 @@ using System.Windows.Forms;
 using ObvaLio;
 using WelvoMex.Classes;
 using CalreVo.Controls;
-using ToolsCS;
+using CalreVo.Tools;
 using AppConnect.Sources;
 
 namespace WelvoMex

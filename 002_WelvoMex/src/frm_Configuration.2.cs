@@ -8,6 +8,7 @@ using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
 using CalreVo.Controls;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

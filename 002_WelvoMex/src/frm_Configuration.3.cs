@@ -11,6 +11,7 @@ using WelvoMex;
 using WelvoMex.Entity;
 using WelvoMex;
 using CalreVo.Kernel;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

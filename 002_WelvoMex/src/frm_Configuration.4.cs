@@ -8,6 +8,7 @@ using AppConnect.Sources;
 using System.Drawing;
 using ObvaLio;
 using WelvoMex;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

@@ -4,18 +4,14 @@ using System.Drawing;
 using System.Windows.Forms;
 
 
-using VSMesGen;
-using CalreVo.DataAccess;
 
 using ObvaLio;
 using AppConnect.Classes;
 
-using WelvoMex.My.Resources;
 
 using CalreVo.Controls;
 
-using AppConnect.Sources.SourcesOdbc;
-using CalreVo.Outils;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

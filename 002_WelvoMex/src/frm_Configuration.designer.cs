@@ -10,6 +10,7 @@ namespace WelvoMex
     using System.Linq;
     using System.Windows.Forms;
     using CalreVo.Controls;
+    using ApplicationBag = ObvaLio.claBag;
 
     public partial class frm_Configuration : Form
     {

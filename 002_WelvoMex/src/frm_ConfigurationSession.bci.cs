@@ -5,14 +5,12 @@ using System.Windows.Forms;
 
 using AppConnect;
 using ObvaLio;
-using CalreVo.Component;
 using CalreVo.Controls;
 using CalreVo.Data;
 using CalreVo.Kernel;
 using CalreVo.Tools;
-using CalreVo.XView;
 
-using VSData10.Data;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex {
 	/// <summary>

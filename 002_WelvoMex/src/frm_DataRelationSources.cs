@@ -6,9 +6,9 @@ using System.Windows.Forms;
 
 using AppConnect;
 using AppConnect.Classes;
-using AppConnect.Liaisons;
 using AppConnect.Sources;
 using ObvaLio;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

@@ -4,15 +4,12 @@ using System.Drawing;
 using System.Windows.Forms;
 using System.Reflection;
 using ObvaLio;
-using CalreVo.Component;
 using CalreVo.Controls;
 using CalreVo.Data;
 using CalreVo.Kernel;
 using CalreVo.Tools;
-using CalreVo.XView;
 
 using ObvaLio;
-using VSData10.Data;
 
 namespace WelvoMex {
 	public class frm_Demarrage : Form {

@@ -1,7 +1,6 @@
 using System;
 using System.Windows.Forms;
 using AppConnect;
-using AppConnect.Install;
 using AppConnect.Classes;
 
 using CalreVo;

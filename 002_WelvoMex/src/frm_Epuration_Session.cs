@@ -1,6 +1,7 @@
 using System;
 using System.Windows.Forms;
 using ObvaLio;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

@@ -10,6 +10,7 @@ using CalreVo.Controls;
 using Calrevo.Controls;
 using WelvoMex;
 using System.Reflection;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

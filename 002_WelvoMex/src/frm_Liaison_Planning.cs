@@ -14,6 +14,7 @@ using ObvaLio;
 using ObvaLio.DataLayer;
 
 using WelvoMex;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

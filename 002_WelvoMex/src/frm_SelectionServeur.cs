@@ -3,6 +3,7 @@ using System.Windows.Forms;
 using ObvaLio;
 using AppConnect.Bases;
 using AppConnect;
+using ApplicationBag = ObvaLio.claBag;
 
 
 namespace WelvoMex

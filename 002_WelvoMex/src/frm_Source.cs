@@ -13,6 +13,7 @@ using WelvoMex;
 using WelvoMex.Classes;
 using System.Data;
 using CalreVo.Controls;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

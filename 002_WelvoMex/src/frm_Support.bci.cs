@@ -3,17 +3,14 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Windows.Forms;
 using ObvaLio;
-using CalreVo.Component;
 using CalreVo.Controls;
 using CalreVo.Data;
 using CalreVo.Kernel;
 using CalreVo.Tools;
-using CalreVo.XView;
 
 using AppConnect;
 using ObvaLio;
-using VSData10.Data;
-using ToolsCS;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex {
 	/// <summary>

@@ -5,7 +5,6 @@ using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
 using CalreVo.Controls;
-using WelvoMex.Controls;
 using WelvoMex.Entity;
 namespace WelvoMex
 {
@@ -48,19 +47,19 @@ namespace WelvoMex
 
             // Data property names must match the Demande properties the grid binds to. The ID
             // column stays bound but hidden.
-            VSDataGridViewColumn columnId = this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "ID Demande"), "ID_Demande", eTextBoxColumnType.STRING, 0);
+            VSDataGridViewColumn columnId = this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "ID Demande"), "ID_Demande", eTextBoxColumnType.String, 0);
             columnId.Visible = false;
-            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "ID Session"), "ID_Session", eTextBoxColumnType.STRING, 70);
+            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "ID Session"), "ID_Session", eTextBoxColumnType.String, 70);
 
-            columnLieu = this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "Environnement"), "Libelle_Complet_Environnement", eTextBoxColumnType.STRING, 150);
+            columnLieu = this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "Environnement"), "Libelle_Complet_Environnement", eTextBoxColumnType.String, 150);
             columnLieu.Autosize = true;
             columnLieu.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
-            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0164", "Date Demande"), "Date_Demande", eTextBoxColumnType.DATETIME, 100);
-            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0129", "Type"), "Libelle_Demande", eTextBoxColumnType.STRING, 100);
-            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0398", "Portée"), "Libelle_Etendue", eTextBoxColumnType.STRING, 100);
-            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0166", "Code"), "Code", eTextBoxColumnType.STRING, 100);
-            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0399", "Traité"), "EstTraiter", eTextBoxColumnType.BOOLEAN, 80);
-            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0168", "Date Traitement"), "Date_Traitement", eTextBoxColumnType.DATETIME, 100);
+            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0164", "Date Demande"), "Date_Demande", eTextBoxColumnType.DateTime, 100);
+            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0129", "Type"), "Libelle_Demande", eTextBoxColumnType.String, 100);
+            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0398", "Portée"), "Libelle_Etendue", eTextBoxColumnType.String, 100);
+            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0166", "Code"), "Code", eTextBoxColumnType.String, 100);
+            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0399", "Traité"), "EstTraiter", eTextBoxColumnType.Boolean, 80);
+            this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0168", "Date Traitement"), "Date_Traitement", eTextBoxColumnType.DateTime, 100);
 
             // filtrer la grille
             dgf_Demandes.DataGridView = dgt_Demandes;

@@ -10,6 +10,7 @@ using System.ComponentModel;
 using System.Linq;
 using System.Windows.Forms;
 using CalreVo.Controls;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

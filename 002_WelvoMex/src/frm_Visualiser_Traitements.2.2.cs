@@ -8,7 +8,7 @@ using AppConnect.Generique;
 using AppConnect.Classes;
 using WelvoMex.Entity;
 using CalreVo.Controls;
-using ToolsCS;
+using CalreVo.Tools;
 using System.Text.RegularExpressions;
 using AppConnect;
 

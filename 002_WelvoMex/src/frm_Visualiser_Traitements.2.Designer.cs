@@ -914,5 +914,44 @@ namespace WelvoMex
             this.PerformLayout();
 
         }
+
+        private System.ComponentModel.IContainer components = null;
+        private System.Windows.Forms.Button btn_Fermer;
+        private System.Windows.Forms.Button btn_Demandes;
+        private System.Windows.Forms.Button btn_Visu_Historiques;
+        private CalreVo.Controls.VSTextBox txt_Code_ERP;
+        private System.Windows.Forms.RadioButton rdo_Modifier;
+        private System.Windows.Forms.RadioButton rdo_Tous;
+        private CalreVo.Controls.VSCheckBox chk_EnErreur;
+        private CalreVo.Controls.VSCheckBox chkAIntegrer;
+        private System.Windows.Forms.SplitContainer Split_Grilles;
+        private CalreVo.Controls.VSDataGridView dtg_Traitements;
+        private CalreVo.Controls.VSDataGridViewFilterBar dgf_Traitements;
+        private System.Windows.Forms.SplitContainer split_Detail;
+        private System.Windows.Forms.TabControl tab_Details;
+        private System.Windows.Forms.TabPage pag_Taches;
+        private CalreVo.Controls.VSDataGridView dtg_Taches;
+        private CalreVo.Controls.VSDataGridViewFilterBar grf_Taches;
+        private System.Windows.Forms.TabPage pag_IP;
+        private CalreVo.Controls.VSDataGridView dtg_IP;
+        private CalreVo.Controls.VSDataGridViewFilterBar grf_IP;
+        private System.Windows.Forms.TabPage pag_Entites;
+        private CalreVo.Controls.VSDataGridView dtg_Entites;
+        private CalreVo.Controls.VSDataGridViewFilterBar grf_Entites;
+        private System.Windows.Forms.TabPage pag_Dref;
+        private CalreVo.Controls.VSDataGridView dtg_Dref;
+        private CalreVo.Controls.VSDataGridViewFilterBar grf_Dref;
+        private System.Windows.Forms.TabPage pag_Liens;
+        private CalreVo.Controls.VSDataGridView dtg_Liens;
+        private CalreVo.Controls.VSDataGridViewFilterBar grf_Liens;
+        private CalreVo.Controls.VSDataGridView dtg_Detail;
+        private CalreVo.Controls.VSTextBox txtPage;
+        private System.Windows.Forms.Label label1;
+        private CalreVo.Controls.VSTextBox txt_TotPage;
+        private System.Windows.Forms.Button btn_First;
+        private System.Windows.Forms.Button btn_Prev;
+        private System.Windows.Forms.Button btn_Next;
+        private System.Windows.Forms.Button btn_Last;
+        private System.Windows.Forms.Label lbl_Totaux;
     }
 }

@@ -13,6 +13,7 @@ using System.Text.RegularExpressions;
 using System.Windows.Forms;
 
 using CalreVo.Controls;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

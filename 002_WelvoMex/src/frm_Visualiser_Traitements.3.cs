@@ -6,6 +6,7 @@ using System;
 using System.Drawing;
 using System.Windows.Forms;
 using CalreVo.Controls;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

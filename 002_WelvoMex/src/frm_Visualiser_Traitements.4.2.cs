@@ -4,7 +4,6 @@ using System.ComponentModel;
 using System.Linq;
 using System.Windows.Forms;
 using WelvoMex.Entity;
-using WelvoMex.Repository;
 using CalreVo.Controls;
 
 

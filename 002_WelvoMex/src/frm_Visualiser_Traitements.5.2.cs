@@ -3,8 +3,6 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Linq;
 using System.Windows.Forms;
-using WelvoMex.BDD;
-using WelvoMex.Class;
 using WelvoMex.Entity;
 using WelvoMex.Properties;
 using CalreVo.Controls;

@@ -8,6 +8,7 @@ using AppConnect.Classes;
 using ObvaLio;
 using WelvoMex.Entity;
 using CalreVo.Controls;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

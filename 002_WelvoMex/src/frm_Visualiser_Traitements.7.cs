@@ -6,12 +6,9 @@ using AppConnect;
 using System.Collections.Generic;
 using AppConnect.Classes;
 using ObvaLio;
-using DPAppData;
 using System.Linq;
-using WelvoMex.Modules.VisualiseurTraitement;
 using CalreVo.Controls;
 using WelvoMex.Entity;
-using DPData;
 
 namespace WelvoMex
 {

@@ -5,6 +5,7 @@ using System.Windows.Forms;
 using System.ComponentModel;
 using ObvaLio;
 using WelvoMex.Entity;
+using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

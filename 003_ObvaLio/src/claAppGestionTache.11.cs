@@ -200,7 +200,7 @@ namespace ObvaLio
                                     oHisto1 = (claAppHistorique)null;
                                 }
                                 oclaGestionTache1.Calcul_Temps_Reglage_Prevu(false);
-                                oclaGestionTache1.Calcul_Temps_Passage_Prevue();
+                                oclaGestionTache1.Calcul_Temps_Passage_Prevue(false);
                                 if (oclaGestionTache1.EstModifie)
                                 {
                                     int p_iReponse = -1;
@@ -220,7 +220,7 @@ namespace ObvaLio
                                     oHisto2 = (claAppHistorique)null;
                                 }
                                 oclaGestionTache2.Calcul_Temps_Reglage_Prevu(false);
-                                oclaGestionTache2.Calcul_Temps_Passage_Prevue();
+                                oclaGestionTache2.Calcul_Temps_Passage_Prevue(false);
                                 if (oclaGestionTache2.EstModifie)
                                 {
                                     int p_iReponse = -1;
@@ -262,8 +262,8 @@ namespace ObvaLio
             this.Enregistrement.SetField<bool>("FLAG_TACHE_A_PLANIFIER", false);
             this.Enregistrement.SetField<string>("SUP_COD_CALENDRIER", this.Ressource.Calendrier.CodeCalendrier);
             // Setup and run are recomputed before the end date, which is derived from them.
-            this.Calcul_Temps_Reglage_Prevu();
-            this.Calcul_Temps_Passage_Prevue();
+            this.Calcul_Temps_Reglage_Prevu(false);
+            this.Calcul_Temps_Passage_Prevue(false);
             this.Calcul_Date_Fin_Tache();
             this.Alertes.Supprimer_Alerte(eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.NCT_Notification_UnPlanif, 0);
             this.f_Actualise_Affichage(eTypeActualisation.Maj_Gantt_Tache | eTypeActualisation.Maj_Gantt_Echange_Besoin_OF | eTypeActualisation.Rafraichir_Tous_Les_Graphiques_Impliques);
@@ -290,7 +290,7 @@ namespace ObvaLio
             // An unplanned task is moved onto the fixed calendar code "BaseCalendar".
             this.Enregistrement.SetField<string>("SUP_COD_CALENDRIER", "BaseCalendar");
             this.Calcul_Cadence_Prevue(false);
-            this.Calcul_Temps_Reglage_Prevu();
+            this.Calcul_Temps_Reglage_Prevu(false);
             this.Calcul_Date_Fin_Tache();
             this.f_Actualise_Affichage(eTypeActualisation.Maj_Gantt_Tache | eTypeActualisation.Maj_Gantt_Echange_Besoin_OF | eTypeActualisation.Rafraichir_Tous_Les_Graphiques_Impliques);
             this.setModified = true;
@@ -561,7 +561,7 @@ namespace ObvaLio
                 // A programmable zone runs its compiled function with this task, the preceding
                 // task and the zone's default data. Other zones convert the stored value.
                 if (claTypeParamComplexe.NumFonction > 0 && claTypeParamComplexe.TypeZone == eNumTypeZone.Donnee_Programmable)
-                    return this._oPlanning.Compilateur.ExecuteMethode(claTypeParamComplexe.NumFonction, (object)this, (object)this.GetTachePrecedente(), claDataZoneParametrable.GetData(this.get_Type_Parametre((object)p_intNumParam), "", false));
+                    return this._oPlanning.Compilateur.ExecuteMethode(claTypeParamComplexe.NumFonction, new object[] { this, this.GetTachePrecedente(), claDataZoneParametrable.GetData(this.get_Type_Parametre((object)p_intNumParam), "", false) });
                 else
                     return claDataZoneParametrable.GetData(typeParametre, this.get_Valeur_Parametrable(p_intNumParam), p_NoNothing);
             }

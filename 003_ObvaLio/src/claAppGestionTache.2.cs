@@ -636,7 +636,7 @@ namespace ObvaLio
                             if (_dteDebutplusTotReelle.Value > this.Date_Debut_Tache)
                             {
                                 _lstListeTacheModifiees = new List<DataRow>();
-                                Replace_Tache_Gamme_Date_Debut_PlusTot(_lstListeTacheModifiees);
+                                Replace_Tache_Gamme_Date_Debut_PlusTot(_lstListeTacheModifiees, true);
                             }
                         }
 
@@ -805,7 +805,7 @@ namespace ObvaLio
                     {
                         // Reopening removes the alert about the declared end, since the end no
                         // longer applies.
-                        Alertes.Supprimer_Alerte(eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.NCT_Erreur_Task_End_Declare);
+                        Alertes.Supprimer_Alerte(eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.NCT_Erreur_Task_End_Declare, 0);
                     }
 
                     Calcul_Temps_Reglage_Actualise();
@@ -893,8 +893,8 @@ namespace ObvaLio
                         Enregistrement.DUREE_PASSAGE_PLANIFIEE = 0;
                         Enregistrement.DUREE_TACHE_PLANIFIEE = 0;
 
-                        Alertes.Supprimer_Alerte(eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.NCT_Erreur_Task_Start_Declare);
-                        Alertes.Supprimer_Alerte(eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.NCT_Erreur_Task_End_Declare);
+                        Alertes.Supprimer_Alerte(eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.NCT_Erreur_Task_Start_Declare, 0);
+                        Alertes.Supprimer_Alerte(eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.NCT_Erreur_Task_End_Declare, 0);
                     }
                     else // L'utilisateur place la tâche en état commencé
                     {
@@ -1004,7 +1004,7 @@ namespace ObvaLio
                     // Only in planning or preparation modes, and only with automatic calculation,
                     // does a value that differs from the automatic setup time mark the duration as
                     // imposed. The flag is not cleared here when the value matches again.
-                    if (Mode == eModeGestionTache.Planification || Mode == eModeGestionTache.Preparation)
+                    if (Mode == (short)eModeGestionTache.Planification || Mode == (short)eModeGestionTache.Preparation)
                     {
                         if (Calcul_Automatique && value != Calcul_Temps_Reglage_Automatique(0))
                             Enregistrement.FLAG_DUREE_REGLAGE_PREVUE_IMPOSEE = true;
@@ -1046,7 +1046,7 @@ namespace ObvaLio
 
                     Enregistrement.DUREE_PASSAGE_PREVUE = value;
 
-                    if (Mode == eModeGestionTache.Planification || Mode == eModeGestionTache.Preparation)
+                    if (Mode == (short)eModeGestionTache.Planification || Mode == (short)eModeGestionTache.Preparation)
                     {
                         // Same rule for passage. A value that differs from the automatic passage
                         // time marks it as imposed.

@@ -432,7 +432,7 @@ namespace ObvaLio
             // Sens du déplacement vers la droite
             blnDesactiveVerrou = false;
 
-            dttDateTacheVerrouillee = GetDate_TacheVerrouilleCommencee(true, out blnDesactiveVerrou, true);
+            dttDateTacheVerrouillee = GetDate_TacheVerrouilleCommencee(true, blnDesactiveVerrou, true);
 
 
             // MinValue or MaxValue means no locked started task limits the move.
@@ -459,7 +459,7 @@ namespace ObvaLio
             // Sens du déplacement vers la gauche
             blnDesactiveVerrou = false;
 
-            dttDateTacheVerrouillee = GetDate_TacheVerrouilleCommencee(false, out blnDesactiveVerrou, true);
+            dttDateTacheVerrouillee = GetDate_TacheVerrouilleCommencee(false, blnDesactiveVerrou, true);
 
             // Moving left: only MaxValue means no limit in this direction.
             if (dttDateTacheVerrouillee == DateTime.MaxValue) return true;
@@ -945,8 +945,8 @@ namespace ObvaLio
                 int intDureePauses = 0, intDureeInactivites=0;
 
                 // Pauses are measured over the new planned span. The return value becomes the
-                // pause total, and the inactivity out value is kept separately.
-                _intDuree_Pauses = Calcul_Duree_Pauses(Enregistrement.DATE_DEBUT_TACHE, Enregistrement.DATE_FIN_TACHE, out intDureePauses, out intDureeInactivites);
+                // pause total; the pause and inactivity values are passed by value (Calcul_Duree_Pauses).
+                _intDuree_Pauses = Calcul_Duree_Pauses(Enregistrement.DATE_DEBUT_TACHE, Enregistrement.DATE_FIN_TACHE, intDureePauses, intDureeInactivites);
                 _intDuree_Inactivites = intDureeInactivites;
 
                 //Changement de la date de début déclaré d'une tache ,on recalcul  les taches dependante de lui.
@@ -1267,7 +1267,7 @@ namespace ObvaLio
                             {
                                 get
                                 {
-                                    if (Mode == claAppGestionRessource.CALC_PAR_RESSOURCE)
+                                    if (Mode == (short)eMode_Tache.Mode_Qte_Heure_Cumul)
                                     {
                                         // In per-resource mode, reading this property can write
                                         // the flag. Once the task's planned setup differs from the
@@ -1292,7 +1292,7 @@ namespace ObvaLio
                                     }
                                     // Per-operation mode returns the stored flag. Any other mode
                                     // treats setup as imposed.
-                                    if (Mode == claAppGestionRessource.CALC_PAR_OPERATION)
+                                    if (Mode == (short)eMode_Tache.Temps_Passage)
                                     {
                                         return Enregistrement.FLAG_DUREE_REGLAGE_PREVUE_IMPOSEE;
                                     }
@@ -1326,12 +1326,12 @@ namespace ObvaLio
                                     // or setup is imposed. Per operation it is allowed only when
                                     // setup is not imposed and the operation is not compatible.
                                     // Any other mode allows it.
-                                    if (Mode == claAppGestionRessource.AUCUN_CALCUL)
+                                    if (Mode == (short)eMode_Tache.Aucun_Mode)
                                     {
                                         return false;
                                     }
 
-                                    if (Mode == claAppGestionRessource.CALC_PAR_RESSOURCE)
+                                    if (Mode == (short)eMode_Tache.Mode_Qte_Heure_Cumul)
                                     {
                                         if (!Calcul_Automatique)
                                         {
@@ -1343,7 +1343,7 @@ namespace ObvaLio
                                         }
                                     }
 
-                                    if (Mode == claAppGestionRessource.CALC_PAR_OPERATION)
+                                    if (Mode == (short)eMode_Tache.Temps_Passage)
                                     {
                                         if (!Enregistrement.FLAG_DUREE_REGLAGE_PREVUE_IMPOSEE)
                                         {
@@ -1374,7 +1374,7 @@ namespace ObvaLio
                                     // automatic calculation. Per operation it is offered when
                                     // already imposed, or when calculation is automatic and the
                                     // operation compatible. It is never offered in other modes.
-                                    if (Mode == claAppGestionRessource.CALC_PAR_RESSOURCE)
+                                    if (Mode == (short)eMode_Tache.Mode_Qte_Heure_Cumul)
                                     {
                                         if (!Calcul_Automatique)
                                         {
@@ -1386,7 +1386,7 @@ namespace ObvaLio
                                         }
                                     }
 
-                                    if (Mode == claAppGestionRessource.CALC_PAR_OPERATION)
+                                    if (Mode == (short)eMode_Tache.Temps_Passage)
                                     {
                                         if (Enregistrement.FLAG_DUREE_REGLAGE_PREVUE_IMPOSEE)
                                         {
@@ -1417,7 +1417,7 @@ namespace ObvaLio
                                         {
                                             get
                                             {
-                                                if (Mode == claAppGestionRessource.CALC_PAR_RESSOURCE)
+                                                if (Mode == (short)eMode_Tache.Mode_Qte_Heure_Cumul)
                                                 {
                                                     // Per-resource and unflagged: reports imposed when
                                                     // automatic calculation gives a run time other than
@@ -1447,7 +1447,7 @@ namespace ObvaLio
                                                     }
                                                 }
 
-                                                if (Mode == claAppGestionRessource.CALC_PAR_OPERATION)
+                                                if (Mode == (short)eMode_Tache.Temps_Passage)
                                                 {
                                                     return Enregistrement.FLAG_IMPOSE_DUREE_PASSAGE_PREVUE;
                                                 }

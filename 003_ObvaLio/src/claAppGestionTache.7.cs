@@ -69,7 +69,7 @@ namespace ObvaLio
 					// is off, or in o_Arrets mode when there is no operation. In every other
 					// compatible or no-operation case both durations are recalculated without
 					// asking.
-					if(!ModeCalculAutomatique || _shtMode == Modeonnees.o_Arrets && shtResultat == claAppGestionCalcultemps.TACHE_CHANGEMENT_OPERATION.AUCUNE_OPERATION )
+					if(!ModeCalculAutomatique || _shtMode == (short)Modeonnees.o_Arrets && shtResultat == claAppGestionCalcultemps.TACHE_CHANGEMENT_OPERATION.AUCUNE_OPERATION )
 					{
 						if (shtResultat == claAppGestionCalcultemps.TACHE_CHANGEMENT_OPERATION.AUCUNE_OPERATION)
 						{
@@ -81,7 +81,7 @@ namespace ObvaLio
 						}
 
 						// In mode Aucun no dialog is shown and the answer counts as Yes.
-						if(_shtMode != Modeonnees.Aucun)
+						if(_shtMode != (short)Modeonnees.Aucun)
 						{
 							oRetourMessage = f_Message_Court( MessageBoxButtons.YesNoCancel, MessageBoxIcon.Question );
 						}
@@ -126,7 +126,7 @@ namespace ObvaLio
 				// without displaying it.
 				case claAppGestionCalcultemps.TACHE_CHANGEMENT_OPERATION.OPERATION_NON_COMPATIBLE :
 					// La durée Reste la durée actuelle !
-					if(Mode == Modeonnees.o_Arrets || Mode == Modeonnees.Transition)
+					if(Mode == (short)Modeonnees.o_Arrets || Mode == (short)Modeonnees.Transition)
 					{
 						_strMessage = this._oBag.Local.GetText(Asy.Id_Res,"_#0408","Vous avez sélectionné une opération NON compatible avec la machine courante. La durée de la tâche sera conservée.%/%/Confirmez-vous la modification ?");
 						if( f_Message_Court( MessageBoxButtons.YesNo, MessageBoxIcon.Warning ) == DialogResult.No )
@@ -813,7 +813,7 @@ namespace ObvaLio
 			}
 
 			//Calcul domaine tache
-			switch (Methode_Saisie_Temps)
+			switch ((eMethode_Saisie_Temps)Methode_Saisie_Temps)
 			{
 				case eMethode_Saisie_Temps.EnregEcran : //enregistraemetn direct
 					if (Terminer == true)

@@ -670,8 +670,8 @@ namespace ObvaLio
                     w_Historique1 = null;
                 }
 
-                w_oclaTacheEnfant.Calcul_Temps_Reglage_Prevu();
-                w_oclaTacheEnfant.Calcul_Temps_Passage_Prevue();
+                w_oclaTacheEnfant.Calcul_Temps_Reglage_Prevu(false);
+                w_oclaTacheEnfant.Calcul_Temps_Passage_Prevue(false);
                 if (w_oclaTacheEnfant.EstModifie)
                 {
                     int iErr = -1;
@@ -692,8 +692,8 @@ namespace ObvaLio
                     w_Historique2 = null;
                 }
 
-                w_Tâche1.Calcul_Temps_Reglage_Prevu();
-                w_Tâche1.Calcul_Temps_Passage_Prevue();
+                w_Tâche1.Calcul_Temps_Reglage_Prevu(false);
+                w_Tâche1.Calcul_Temps_Passage_Prevue(false);
                 // A started or locked new follower keeps the child limit from being extended to
                 // this task's end.
                 blnVerrouille = w_Tâche1.Commencer | w_Tâche1.Verrouiller;
@@ -707,8 +707,8 @@ namespace ObvaLio
                 }
             }
 
-            Calcul_Temps_Reglage_Prevu();
-            Calcul_Temps_Passage_Prevue();
+            Calcul_Temps_Reglage_Prevu(false);
+            Calcul_Temps_Passage_Prevue(false);
             if (!_oPlanning.SysRegistre.Mode_Aide_Planification)
             {
                 Calcul_Alertes_Position(true);

@@ -258,7 +258,7 @@ namespace ObvaLio{
                 
             } else {
                 foreach (claAppGestionLien w_claLien in p_tache.LiensSortants(false)) {
-                    if (w_claLien.EstCharger && this.Factory(_oPlanning, w_claLien.Identifiant_Destination, out var tempForOut, false)) {
+                    if (w_claLien.EstCharger && claAppGestionTache.Factory(_oPlanning, w_claLien.Identifiant_Destination, out var tempForOut, false)) {
                         w_claTache = tempForOut;
                         f_RechercheDernieresTache(w_claTache, p_lstTaches);
                     }
@@ -290,7 +290,7 @@ namespace ObvaLio{
 
             } else {
                 foreach (claAppGestionLien w_claLien in p_tache.LiensEntrants(false)) {
-                    if (w_claLien.EstCharger && this.Factory(_oPlanning, w_claLien.Identifiant_Source, out var tempForOut, false)) {
+                    if (w_claLien.EstCharger && claAppGestionTache.Factory(_oPlanning, w_claLien.Identifiant_Source, out var tempForOut, false)) {
                         w_claTache = tempForOut;
                         f_RecherchePremieresTache(w_claTache, p_lstTaches);
                     }

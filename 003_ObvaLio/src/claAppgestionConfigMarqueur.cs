@@ -347,7 +347,7 @@ public class claAppgestionConfigMarqueur : claAppGestionRoot, IDisposable
                     foreach (dsTache1.TACHE_MARQUEURRow objRow in _oPlanning.dsTache.TACHE_MARQUEUR.Select(strFiltre, "", DataViewRowState.CurrentRows))
                     {
                         short shtEtat = objRow.NUM_ETAT;
-                        if (Enregistrement.get_RECEPTION_ELEMENT_ETAT(shtEtat) == 1)
+                        if (Enregistrement.get_RECEPTION_ELEMENT_ETAT(shtEtat) == (int)eEtatReceptionElement.Recu)
                         {
                             objRow.DATE_RECEPTION_EFFECTIVE = DateTime.Now;
                         }

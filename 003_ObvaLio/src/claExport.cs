@@ -251,7 +251,7 @@ namespace ObvaLio
 
                 // Column 3 of a task line holds the task ID and column 4 its last update date. A
                 // line whose ID does not parse is removed.
-                if (Int32.TryParse(w_oInfoFichier[3], out w_numID))
+                if (Int32.TryParse(w_oInfoFichier.get_Item(3), out w_numID))
                 {
                   dsTache1.TACHERow w_drTache = p_oPlanning.dsTache.TACHE.FindByID_TACHE(w_numID);
 
@@ -264,7 +264,7 @@ namespace ObvaLio
                   else
                   {
                     // si les dates sont identiques, on ne fait rien sinon on met a jour les infos
-                    if (DateTime.TryParse(w_oInfoFichier[4], out w_dteMAJTache))
+                    if (DateTime.TryParse(w_oInfoFichier.get_Item(4), out w_dteMAJTache))
                     {
                       // When the task has no update date the line is always rewritten. Identical
                       // dates leave the line untouched.
@@ -406,7 +406,7 @@ namespace ObvaLio
               // Link lines carry the source task ID in column 2, the destination ID in column 3,
               // the link type in column 7 and the update date in column 4. If any of the three
               // keys fails to parse, the line is removed.
-              if (Int32.TryParse(w_oInfoFichier[2], out w_numIDTacheSource) && Int32.TryParse(w_oInfoFichier[3], out w_numIDTacheDest) && short.TryParse(w_oInfoFichier[7], out w_numTypeLien))
+              if (Int32.TryParse(w_oInfoFichier.get_Item(2), out w_numIDTacheSource) && Int32.TryParse(w_oInfoFichier.get_Item(3), out w_numIDTacheDest) && short.TryParse(w_oInfoFichier.get_Item(7), out w_numTypeLien))
               {
                 dsLien0.LIENRow w_drLien = p_oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(w_numIDTacheSource, w_numIDTacheDest, 1);
 
@@ -418,7 +418,7 @@ namespace ObvaLio
                 else
                 {
                   // si les dates sont identiques, on ne fait rien sinon on met à jour les infos
-                  if (DateTime.TryParse(w_oInfoFichier[4], out w_dteMAJLien))
+                  if (DateTime.TryParse(w_oInfoFichier.get_Item(4), out w_dteMAJLien))
                   {
                     if(w_drLien.IsDATE_MISE_A_JOURNull() || w_dteMAJLien != w_drLien.DATE_MISE_A_JOUR)
                     {

@@ -34,12 +34,12 @@ namespace ObvaLio
             if (this._Row == null)
             {
                 this._Row = this._oPlanning.dsModeAffichage.MODE_AFFICHAGE.FindByID_MODE_AFFICHAGE(1);
-                this._Cle = claStrModeAffichage.BuildKey(this._Row.ID_MODE_AFFICHAGE);
+                this._Cle = claStrDonnee.BuildKey("MODE_AFFICHAGE", this._Row.ID_MODE_AFFICHAGE);
                 this._Id_Mode_Affichage = 1;
             }
             else
             {
-                this._Cle = claStrModeAffichage.BuildKey(this._Row.ID_MODE_AFFICHAGE);
+                this._Cle = claStrDonnee.BuildKey("MODE_AFFICHAGE", this._Row.ID_MODE_AFFICHAGE);
                 this._Id_Mode_Affichage = p_Id_Mode_affichage;
             }
 
@@ -141,7 +141,7 @@ namespace ObvaLio
             {
                 // Looked up once before the loop. It supplies the resource's section code for the
                 // section rows.
-                DPServeur.dsRessource.RESSOURCERow row = ObvaLio.claAppGestionRessource.getRecord(this._oPlanning, p_strCodeRessource);
+                dsRessource0.RESSOURCERow row = ObvaLio.claAppGestionRessource.getRecord(this._oPlanning, p_strCodeRessource);
                 foreach (dsModeAffichageRessource.MODE_AFFICHAGE_RESSOURCERow V in p_Ressources)
                 {
                     // The fields of a deleted DataRow cannot be read, so those rows are skipped.
@@ -436,6 +436,16 @@ namespace ObvaLio
         // 1e+06
         private const int CONST_TYPE_RETOUR = 1000000;
         private const int CONST_DECALAGE_FONCTION_SEC = 1000;
+
+        // Return type numbers of a computed zone (NumTypeRetour), as NumTypeRetourVersDPTypeCode
+        // reads them; 7 (Decimal2) is shown with 2 decimals.
+        public const int TYPERETOUR_TEXTE = 1;
+        public const int TYPERETOUR_DATEHEURE = 2;
+        public const int TYPERETOUR_BOOLEEN = 3;
+        public const int TYPERETOUR_ENTIER = 4;
+        public const int TYPERETOUR_CHIFFRE = 5;
+        public const int TYPERETOUR_DATE = 6;
+        public const int TYPERETOUR_DUREE = 7;
 
         public claTypeParamComplexe()
         {

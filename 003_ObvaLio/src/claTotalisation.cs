@@ -54,7 +54,7 @@ namespace ObvaLio
             }
             catch (Exception ex)
             {
-                _oBag.AjouterJournalEtTrace(ex.StackTrace, TypeMessage.Erreur);
+                _oBag.AjouterJournalEtTrace(ex.StackTrace);
                 return false;
             }
 
@@ -79,7 +79,7 @@ namespace ObvaLio
             }
             catch (Exception ex)
             {
-                _oBag.AjouterJournalEtTrace(ex.StackTrace, TypeMessage.Erreur);
+                _oBag.AjouterJournalEtTrace(ex.StackTrace);
                 return false;
             }
 

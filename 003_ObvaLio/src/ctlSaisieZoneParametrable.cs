@@ -428,7 +428,7 @@ namespace ObvaLio
                         identificateurTextBox.LabelText = _strLabel;
                         identificateurTextBox.DecimalDigits = 2;
                         identificateurTextBox.ThousandsVisible = true;
-                        identificateurTextBox.ZeroValue = eTextBoxZero.ShowingRegular;
+                        identificateurTextBox.ZeroValue = eTextBoxZero.ZeroYesVisible;
                         identificateurTextBox.MinValue = int.MinValue;
                         identificateurTextBox.MaxValue = int.MaxValue;
                         _objValue = 0;
@@ -447,7 +447,7 @@ namespace ObvaLio
                         identificateurTextBox.LabelText = _strLabel;
                         identificateurTextBox.DecimalDigits = 3;
                         identificateurTextBox.ThousandsVisible = true;
-                        identificateurTextBox.ZeroValue = eTextBoxZero.ShowingRegular;
+                        identificateurTextBox.ZeroValue = eTextBoxZero.ZeroYesVisible;
                         identificateurTextBox.MinValue = int.MinValue;
                         identificateurTextBox.MaxValue = int.MaxValue;
                         _objValue = 0;
@@ -466,7 +466,7 @@ namespace ObvaLio
                         identificateurTextBox.LabelText = _strLabel;
                         identificateurTextBox.DecimalDigits = 0;
                         identificateurTextBox.ThousandsVisible = true;
-                        identificateurTextBox.ZeroValue = eTextBoxZero.ShowingRegular;
+                        identificateurTextBox.ZeroValue = eTextBoxZero.ZeroYesVisible;
                         identificateurTextBox.MinValue = int.MinValue;
                         identificateurTextBox.MaxValue = int.MaxValue;
                         _objValue = null;
@@ -481,7 +481,7 @@ namespace ObvaLio
                         var identificateurTextBox = new VSTextBox();
                         _ctlControle = identificateurTextBox;
 
-                        identificateurTextBox.BoxDataType = eTextBoxDataType.Text;
+                        identificateurTextBox.BoxDataType = eTextBoxDataType.String;
                         identificateurTextBox.LabelText = _strLabel;
                         _objValue = string.Empty;
 
@@ -536,7 +536,7 @@ namespace ObvaLio
                         var identificateurTextBox = new VSTextBox();
                         _ctlControle = identificateurTextBox;
 
-                        identificateurTextBox.BoxDataType = eTextBoxDataType.Text;
+                        identificateurTextBox.BoxDataType = eTextBoxDataType.String;
                         identificateurTextBox.LabelText = _strLabel;
                         identificateurTextBox.LbtnVisible = true;
                         // Url zones get no browse button. Folder and file zones use the right
@@ -664,7 +664,7 @@ namespace ObvaLio
                                     identificateurTextBox.ReadOnly = true;
                                     identificateurTextBox.BoxWidth = 100;
                                     identificateurTextBox.ThousandsVisible = true;
-                                    identificateurTextBox.ZeroValue = eTextBoxZero.ShowingRegular;
+                                    identificateurTextBox.ZeroValue = eTextBoxZero.ZeroYesVisible;
                                     identificateurTextBox.MinValue = int.MinValue;
                                     identificateurTextBox.MaxValue = int.MaxValue;
                                     _ctlControle = identificateurTextBox;
@@ -684,12 +684,12 @@ namespace ObvaLio
                             case claTypeParamComplexe.TYPERETOUR_ENTIER:
                                 {
                                     var identificateurTextBox = new VSTextBox();
-                                    identificateurTextBox.BoxDataType = eTextBoxDataType.HoursAndMinutes;
+                                    identificateurTextBox.BoxDataType = eTextBoxDataType.MinTimeSpan;
                                     identificateurTextBox.LabelText = _strLabel;
                                     identificateurTextBox.LbtnVisible = false;
                                     identificateurTextBox.ReadOnly = true;
                                     identificateurTextBox.BoxWidth = 100;
-                                    identificateurTextBox.ZeroValue = eTextBoxZero.ShowingRegular;
+                                    identificateurTextBox.ZeroValue = eTextBoxZero.ZeroYesVisible;
                                     identificateurTextBox.ThousandsVisible = true;
                                     identificateurTextBox.MinValue = int.MinValue;
                                     identificateurTextBox.MaxValue = int.MaxValue;
@@ -700,7 +700,7 @@ namespace ObvaLio
                             default:
                                 {
                                     var identificateurTextBox = new VSTextBox();
-                                    identificateurTextBox.BoxDataType = eTextBoxDataType.Text;
+                                    identificateurTextBox.BoxDataType = eTextBoxDataType.String;
                                     identificateurTextBox.LabelText = _strLabel;
                                     identificateurTextBox.LbtnVisible = false;
                                     identificateurTextBox.ReadOnly = true;
@@ -729,7 +729,7 @@ namespace ObvaLio
         /// Supplies the picker form that a reference-list box asks for. It is limited to this
         /// zone's list number and titled with Label.
         /// </summary>
-        private void Nouveau_Picker_Donnee(System.Object sender, System.EventArgs e)
+        private void Nouveau_Picker_Donnee(ref System.Object sender, System.EventArgs e)
         {
             var w_PickerCodeLib = new frmPickerCodeLib(_oBag);
             w_PickerCodeLib.Nom_Colonne_Code = _oPlanning.dsDonneesReference.DONNEE_REF.COD_DONNEE_REFColumn.ColumnName;
@@ -2105,7 +2105,7 @@ namespace ObvaLio
         /// Ignored unless the zone is a reference list. The new code is stored before
         /// Changement_CodePicker fires, so handlers read the updated Valeur.
         /// </summary>
-        private void Changement_Code(object p_sender, EventArgs p_e)
+        private void Changement_Code(ref object p_sender, ref EventArgs p_e)
         {
             if (_TypeZone != eNumTypeZone.Donnees_Reference)
                 return;

@@ -131,7 +131,7 @@ public class ctlZoneParametrable : System.Windows.Forms.UserControl
         this.cbo_typeZone.DropDownWidth = 200;
         this.cbo_typeZone.ImageList = null;
         this.cbo_typeZone.Item0ForeColor = System.Drawing.Color.Blue;
-        this.cbo_typeZone.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Internal;
+        this.cbo_typeZone.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
         this.cbo_typeZone.LabelFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25f);
         this.cbo_typeZone.LabelText = "de Type";
         this.cbo_typeZone.LineColor = System.Drawing.Color.White;

@@ -190,32 +190,32 @@ public partial class frmAfficheDonnees : Form
                 dataType == typeof(long))
                 grd_Table.AddColumn(column.ColumnName,
                     column.ColumnName,
-                    eTextBoxColumnType.DECIMAL,
-                    eDataGridViewTypeSaisie.NO_CAPITALE,
+                    eTextBoxColumnType.Decimal,
+                    eDataGridViewTypeSaisie.Standard,
                     100).ReadOnly = true;
             else if (dataType == typeof(string))
                 grd_Table.AddColumn(column.ColumnName,
                     column.ColumnName,
-                    eTextBoxColumnType.ALPHA_FREE,
-                    eDataGridViewTypeSaisie.NO_CAPITALE,
+                    eTextBoxColumnType.String,
+                    eDataGridViewTypeSaisie.Standard,
                     150).ReadOnly = true;
             else if (dataType == typeof(bool))
                 grd_Table.AddColumn(column.ColumnName,
                     column.ColumnName,
-                    eTextBoxColumnType.BOOLEAN,
-                    eDataGridViewTypeSaisie.NO_CAPITALE,
+                    eTextBoxColumnType.Boolean,
+                    eDataGridViewTypeSaisie.Standard,
                     100).ReadOnly = true;
             else if (dataType == typeof(DateTime))
                 grd_Table.AddColumn(column.ColumnName,
                     column.ColumnName,
-                    eTextBoxColumnType.DATETIME,
-                    eDataGridViewTypeSaisie.NO_CAPITALE,
+                    eTextBoxColumnType.DateTime,
+                    eDataGridViewTypeSaisie.Standard,
                     100).ReadOnly = true;
             else
                 grd_Table.AddColumn(column.ColumnName,
                     column.ColumnName,
-                    eTextBoxColumnType.ALPHA_FREE,
-                    eDataGridViewTypeSaisie.NO_CAPITALE,
+                    eTextBoxColumnType.String,
+                    eDataGridViewTypeSaisie.Standard,
                     150).ReadOnly = true;
         }
     }

@@ -627,10 +627,10 @@ namespace ObvaLio
 
         private void gri_ListeCodes_LeftClick(object sender, CalreVo.Controls.VSCellPositionEventArgs e)
         {
-            if (!(gri_ListeCodes[e.Row, e.Column] is DBNull))
+            if (!(((DataGrid)gri_ListeCodes)[e.Row, e.Column] is DBNull))
             {
                 // The cell value must be a string here. DBNull cells are skipped.
-                _ToolTip.SetToolTip(gri_ListeCodes, (string)gri_ListeCodes[e.Row, e.Column]);
+                _ToolTip.SetToolTip(gri_ListeCodes, (string)((DataGrid)gri_ListeCodes)[e.Row, e.Column]);
             }
         }
 

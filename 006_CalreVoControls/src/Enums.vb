@@ -2,15 +2,18 @@
 ''' The enumerations the controls of this library share (column, box and selection kinds).
 ''' </summary>
 
-''' <summary>Kind of the values a grid column holds, and so how they are shown, edited and summed.</summary>
+''' <summary>
+''' Kind of the values a grid column holds, and so how they are shown, edited and summed. The
+''' program also passes Integer as 2 and DateTime as 5.
+''' </summary>
 Public Enum eTextBoxColumnType
     [String]
     Text
     [Integer]
     [Decimal]
-    Pourcent
     [Date]
     DateTime
+    Pourcent
     TimeSpan
     MinTimeSpan
     IntTimeSpan

@@ -651,7 +651,7 @@ Partial Public Class VSDataGridView
     ''' La chaine de caractère à ajouter comme filtre(par vue ou table ou bdd)
     ''' </param>
     Public Sub SetFilter(ByVal p_Filtre As String)
-        ' bht must not be Nothing. Example: "Actif = 1" and "Code = 'A'" give "Actif = 1", a
+        ' The permanent filter (bht) must not be Nothing. Example: "Actif = 1" and "Code = 'A'" give "Actif = 1", a
         ' line break, then " And Code = 'A'".
         If bht.Trim.Length > 0 Then
             If p_Filtre.Trim.Length > 0 Then

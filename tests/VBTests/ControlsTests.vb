@@ -3,8 +3,8 @@ Imports System.IO
 Imports CalreVo.Controls
 
 ''' <summary>
-''' The controls of 006: the grid's export to CSV through VSCtlCSVStreamWriter, and the typed
-''' value of a VSTextBox.
+''' The controls of 006: the grid's exports to CSV (through VSCtlCSVStreamWriter) and to Excel
+''' (ClosedXML) on a small DataTable, and the typed value of a VSTextBox.
 ''' </summary>
 Public Class ControlsTests
 
@@ -35,6 +35,33 @@ Public Class ControlsTests
         Try
             Dim lignes As String() = File.ReadAllLines(sFichier)
             Assert.Equal(New String() {"A1;3;12.5", "B2;;0.75"}, lignes)
+        Finally
+            File.Delete(sFichier)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExportOpenXML_EcritLEnteteEtLesLignes()
+        Dim sFichier As String = Path.Combine(Path.GetTempPath(), "ctl_" & Guid.NewGuid.ToString("N") & ".xlsx")
+        Using oForm As New Form, oGrille As New VSDataGridView
+            oForm.Controls.Add(oGrille)
+            oGrille.AddColumn("Code", "Code", eTextBoxColumnType.String)
+            oGrille.AddColumn("Quantité", "Quantite", eTextBoxColumnType.Integer)
+            oGrille.AutoGenerateColumns = False
+            oGrille.DataSource = Table()
+            oForm.CreateControl()
+
+            Assert.True(oGrille.ExportOpenXML(sFichier))
+        End Using
+        Try
+            Using oClasseur As New ClosedXML.Excel.XLWorkbook(sFichier)
+                Dim oFeuille = oClasseur.Worksheet(1)
+                ' Without title lines the column headers stand on row 3 and the rows follow.
+                Assert.Equal("Code", oFeuille.Cell(3, 1).GetString())
+                Assert.Equal("Quantité", oFeuille.Cell(3, 2).GetString())
+                Assert.Equal("A1", oFeuille.Cell(4, 1).GetString())
+                Assert.Equal("B2", oFeuille.Cell(5, 1).GetString())
+            End Using
         Finally
             File.Delete(sFichier)
         End Try

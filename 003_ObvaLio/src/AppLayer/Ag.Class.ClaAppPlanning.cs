@@ -146,7 +146,7 @@ namespace ObvaLio.AppLayer
                 // session; the planning is forced to close and the pending edits are dropped.
                 if ((_oClaLock.Get_Lock()) && (!_oClaLock.Lock_Obtenu))
                 {
-                    if (_oClaLock.Lock_Courant.Type_Lock == eTypeLockPlanning.Inexistant)
+                    if (_oClaLock.Lock_Courant.Type_Lock == eTypeLock.Aucun)
                     {
                         _oBag.Progression.Stop();
                         strMsg = _oBag.Local.GetText(Asy.Id_Res, "_#0078", "Une anomalie a été détectée : le verrou du planning en modification n'existe plus.%/Il a peut-être été supprimé par votre administrateur.%/%/Vous allez perdre les éventuelles modifications en cours et le planning va être fermé.");

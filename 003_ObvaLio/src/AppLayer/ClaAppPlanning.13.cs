@@ -969,7 +969,7 @@ namespace ObvaLio.AppLayer
             foreach (dsConfigMarqueur0.CONFIG_MARQUEURRow oRow in dsConfigMarqueur.CONFIG_MARQUEUR.Select("", dsConfigMarqueur.CONFIG_MARQUEUR.NUM_MARQUEURColumn.ColumnName,
                                                                 DataViewRowState.CurrentRows))
             {
-                if (oRow.TYPE_MARQUEUR == (int)eTypeConfigMarqueur.Alerte_Temps_Parametrage)
+                if (oRow.TYPE_MARQUEUR == (int)eTypeMarqueur.MultiEtat_Attente_Reception)
                 {
                     this.SysRegistre.Couleur_Alerte_Marqueurs = oRow.COULEUR_ALERTE;
                     break;

@@ -43,14 +43,14 @@ namespace ObvaLio.AppLayer
                 return false;
             }
 
-            _oBag.AjouterJournalEtTrace("Ouverture base de données " + _oDataBasePlanning.FileInfo.DataBaseName, eGestionTrace.gestion_trace_non_filtre);
+            _oBag.AjouterJournalEtTrace("Ouverture base de données " + _oDataBasePlanning.FileInfo.DataBaseName, (int)eGestionTrace.gestion_trace_non_filtre);
 
             if (p_blnSansControl)
                 _oDataBasePlanning.BloqueCreationUtilisateur = true;
 
             if (_oDataBasePlanning.Open(false) == false)
             {
-                _oBag.AjouterJournalEtTrace(_oDataBasePlanning.ErrorMsg + " (ClaAppPlanning.f_planning_ouvrir_base)", eGestionTrace.gestion_trace_non_gerable);
+                _oBag.AjouterJournalEtTrace(_oDataBasePlanning.ErrorMsg + " (ClaAppPlanning.f_planning_ouvrir_base)", (int)eGestionTrace.gestion_trace_non_gerable);
 
                 _FirstMsg = _oLocal.GetText(Asy.Id_Res, "_#0046", "L'ouverture du planning '%2' a échoué.%/%/Soit le planning n'existe plus ou il est inaccessible.%/Merci de contacter votre administrateur.%/%/(Code de l'anomalie à communiquer : %1)", _oDataBasePlanning.CodeErreur, _oFileInfo.Nom_Courant);
 
@@ -66,7 +66,7 @@ namespace ObvaLio.AppLayer
                 return false;
             }
             else
-                _oBag.AjouterJournalEtTrace("Fermeture base de données " + _oDataBasePlanning.FileInfo.DataBaseName, eGestionTrace.gestion_trace_non_filtre);
+                _oBag.AjouterJournalEtTrace("Fermeture base de données " + _oDataBasePlanning.FileInfo.DataBaseName, (int)eGestionTrace.gestion_trace_non_filtre);
 
             if (!f_Controle_Maintenance())
             {
@@ -415,7 +415,7 @@ namespace ObvaLio.AppLayer
 
             if (_oDataBasePlanning.Open(false) == false)
             {
-                _oBag.AjouterJournalEtTrace(_oDataBasePlanning.ErrorMsg + " (ClaAppPlanning.f_planning_actualiser)", eGestionTrace.gestion_trace_non_gerable);
+                _oBag.AjouterJournalEtTrace(_oDataBasePlanning.ErrorMsg + " (ClaAppPlanning.f_planning_actualiser)", (int)eGestionTrace.gestion_trace_non_gerable);
                 MessageBox.Show(_oLocal.GetText(Asy.Id_Res, "_#0064", "L'ouverture du planning a échoué."), "DirectPlanning 4", MessageBoxButtons.OK, MessageBoxIcon.Stop);
                 return false;
             }

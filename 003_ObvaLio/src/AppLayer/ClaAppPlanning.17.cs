@@ -675,7 +675,7 @@ namespace ObvaLio.AppLayer
 			srNewUser.LOGIN = "Admin";
 			srNewUser.PASSWORD = "admin";
 			srNewUser.PRIVILEGES = Convert.ToInt64(31);
-			srNewUser.NIVEAU_ACCES_PLANNING = Convert.ToInt32(4);
+			srNewUser.NIVEAU_ACCES_PLANNING = Convert.ToInt16(4);
 			srNewUser.EMAIL = "";
 			srNewUser.ID_MODE_AFFICHAGE_DEFAUT = 1;
 

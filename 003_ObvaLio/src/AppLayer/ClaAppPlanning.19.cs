@@ -191,7 +191,7 @@ namespace ObvaLio.AppLayer
 
                 if (objOption.ExportAutomatique.Activer)
                 {
-                    if (objOption.ExportAutomatique.Mode == eModeExportAutomatique.Automatique)
+                    if (objOption.ExportAutomatique.Mode == (int)eModeExportAutomatique.Automatique)
                     {
                         rowListeParamerables.SUP_MODE_EXPORT = _oLocal.GetText(Asy.Id_Res, "_#4092", "Automatique");
                     }
@@ -200,14 +200,14 @@ namespace ObvaLio.AppLayer
                         rowListeParamerables.SUP_MODE_EXPORT = _oLocal.GetText(Asy.Id_Res, "_#4093", "Manuel");
                     }
 
-                    eTypeExportFichier typeExport = objOption.ExportAutomatique.Type;
+                    eTypeExportFichier typeExport = (eTypeExportFichier)objOption.ExportAutomatique.Type;
                     string description = claEnumAcces.GetDescription(typeExport);
                     string code = claEnumAcces.GetCodeLocalisation(typeExport);
                     // This part is outside the try block. A source text that int.Parse cannot read
                     // throws out of Recopie_Datasets.
                     int source = int.Parse(claEnumAcces.GetSourceLocalisation(typeExport, "0"));
 
-                    if (objOption.ExportAutomatique.Type == eTypeExportFichier.Excel)
+                    if (objOption.ExportAutomatique.Type == (int)eTypeExportFichier.Tableur)
                     {
                         object vntTableurLogiciel = _oBag.UserGlobalSettings.Get_Valeur(eUserGlobalSettings.Tableur_Logiciel);
                         // Only an int value of 1 selects the OpenOffice label. A missing, non-int
@@ -436,9 +436,9 @@ namespace ObvaLio.AppLayer
                     if (blnServiceActif)
                     {
                         rowTache.NUM_ALERTE_CYCLE = 0; // CodingPatch zero by default
-                        Supprime_AlerteTache(rowTache, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.CYCL_Erreur_Deplacement_Impossible);
-                        Supprime_AlerteTache(rowTache, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.CYCL_Erreur_Cycle_Detecter);
-                        Supprime_AlerteTache(rowTache, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.CYCL_Erreur_Cycle);
+                        Supprime_AlerteTache(rowTache, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.CYCL_Erreur_Deplacement_Impossible, 0);
+                        Supprime_AlerteTache(rowTache, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.CYCL_Erreur_Cycle_Detecter, 0);
+                        Supprime_AlerteTache(rowTache, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.CYCL_Erreur_Cycle, 0);
                     }
                 }
             }
@@ -468,7 +468,7 @@ namespace ObvaLio.AppLayer
 
                 if (objOption.ExportAutomatique.Activer)
                 {
-                    if (objOption.ExportAutomatique.Mode == eModeExportAutomatique.Automatique)
+                    if (objOption.ExportAutomatique.Mode == (int)eModeExportAutomatique.Automatique)
                     {
                         rowListeParamerables.SUP_MODE_EXPORT = _oLocal.GetText(Asy.Id_Res, "_#1809", "Automatique");
                     }
@@ -477,12 +477,12 @@ namespace ObvaLio.AppLayer
                         rowListeParamerables.SUP_MODE_EXPORT = _oLocal.GetText(Asy.Id_Res, "_#1810", "Manuel");
                     }
 
-                    eTypeExportFichier typeExport = objOption.ExportAutomatique.Type;
+                    eTypeExportFichier typeExport = (eTypeExportFichier)objOption.ExportAutomatique.Type;
                     string description = claEnumAcces.GetDescription(typeExport);
                     string code = claEnumAcces.GetCodeLocalisation(typeExport);
                     int source = int.Parse(claEnumAcces.GetSourceLocalisation(typeExport, "0"));
 
-                    if (objOption.ExportAutomatique.Type == eTypeExportFichier.Excel)
+                    if (objOption.ExportAutomatique.Type == (int)eTypeExportFichier.Tableur)
                     {
                         object vntTableurLogiciel = _oBag.UserGlobalSettings.Get_Valeur(eUserGlobalSettings.Tableur_Logiciel);
                         if ((vntTableurLogiciel is int) && ((int)vntTableurLogiciel == 1))

@@ -862,8 +862,8 @@ namespace ObvaLio.AppLayer
                     // Mode <= p_Mode compares the numeric order of eModeExportAutomatique.
                     // Reordering its members changes which lists are exported for a given mode.
                     if (w_alpExport.Origine.ExportAutomatique.Activer &&
-                        (w_alpExport.Origine.ExportAutomatique.Mode != eModeExportAutomatique.Aucun) &&
-                        (w_alpExport.Origine.ExportAutomatique.Mode <= p_Mode))
+                        (w_alpExport.Origine.ExportAutomatique.Mode != (int)eModeExportAutomatique.Aucun) &&
+                        (w_alpExport.Origine.ExportAutomatique.Mode <= (int)p_Mode))
                     {
                         // The list's data is loaded before its name is announced and before it is
                         // exported.

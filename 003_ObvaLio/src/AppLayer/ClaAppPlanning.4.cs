@@ -490,7 +490,7 @@ namespace ObvaLio.AppLayer
             if (!vOServTache.Terminer)
             {
                 // The p_dureeReglage passed in is replaced by the setup time read from the task.
-                p_dureeReglage = vOServTache.get_Temps_Reglage_Prevu(TypeTemps.Global, p_idTachePrec);
+                p_dureeReglage = vOServTache.get_Temps_Reglage_Prevu(-1, p_idTachePrec);
                 vReponse = p_dureeReglage + vOServTache.Duree_Passage_Planifie;
             }
             else

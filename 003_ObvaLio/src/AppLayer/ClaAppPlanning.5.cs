@@ -1162,7 +1162,7 @@ public partial class ClaAppPlanning
 
                         var rs = -1;
                         tache_Temp.Valider (ref rs);
-                        tache_Temp.EnregistrerFull ();
+                        tache_Temp.EnregistrerFull(false, false);
 
 
                         ColModifTache.Add(cls_ModifTache);
@@ -1230,7 +1230,7 @@ public partial class ClaAppPlanning
 
                 var rs = -1;
                 if (cls_GestTache.Valider (ref rs))
-                    cls_GestTache.EnregistrerFull ();
+                    cls_GestTache.EnregistrerFull(false, false);
             }
         }
 

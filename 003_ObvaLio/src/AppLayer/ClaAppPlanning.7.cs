@@ -836,7 +836,7 @@ namespace ObvaLio.AppLayer
                             var intRetour = -1;
                             if (oTache.Valider(ref intRetour))
                             {
-                                oTache.EnregistrerFull();
+                                oTache.EnregistrerFull(false, false);
                             }
                         }
                     }
@@ -1084,7 +1084,7 @@ namespace ObvaLio.AppLayer
                         // loop continues.
                         if (oTache.Valider(ref intRetour))
                         {
-                            oTache.EnregistrerFull();
+                            oTache.EnregistrerFull(false, false);
                         }
                     }
                 }

@@ -942,7 +942,7 @@ namespace ObvaLio.AppLayer
 									int nNbDep = -1;
 									if (oTacheDerniere.Valider(ref nNbDep))
 									{
-										oTacheDerniere.EnregistrerFull(true);
+										oTacheDerniere.EnregistrerFull(true, false);
 									}
 								}
 								nDebut++;
@@ -978,7 +978,7 @@ namespace ObvaLio.AppLayer
 				int nb = -1;
 				if (oTache.Valider(ref nb))
 				{
-					oTache.EnregistrerFull(true);
+					oTache.EnregistrerFull(true, false);
 				}
 				// The ids of processed tasks are collected for the caller.
 				p_ListDejaTraiter.Add(oTache.Identifiant);

@@ -838,7 +838,7 @@ namespace ObvaLio.AppLayer
 					oRow.Width = 50;
 
 					// Markers without states get no state label and no state picker.
-					if (row_marqueur.TYPE_MARQUEUR != (int)eNumTypeMarqueur.TypeSansEtat)
+					if (row_marqueur.TYPE_MARQUEUR != (int)eTypeMarqueur.Simple)
 					{
 						strZoneData = "LIB_ETAT_MARQUEUR_" + intNumMarqueur.ToString();
 						oRow = Schema_Ajouter_1_Champ(strKey, strZoneData, _oLocal.GetText(Asy.Id_Res, "_#0459", "%1 : Etat", row_marqueur.LABEL_MARQUEUR));
@@ -859,7 +859,7 @@ namespace ObvaLio.AppLayer
 						oRow.GridEnabled = false;
 					}
 
-					if (row_marqueur.TYPE_MARQUEUR == (int)eNumTypeMarqueur.Reception)
+					if (row_marqueur.TYPE_MARQUEUR == (int)eTypeMarqueur.MultiEtat_Attente_Reception)
 					{
 						strZoneData = "RECEPTION_ETAT_MARQUEUR_" + intNumMarqueur.ToString();
 						oRow = Schema_Ajouter_1_Champ(strKey, strZoneData, _oLocal.GetText(Asy.Id_Res, "_#0460", "%1 : Reçu", row_marqueur.LABEL_MARQUEUR));
@@ -1143,7 +1143,7 @@ namespace ObvaLio.AppLayer
 			{
 				// Only active methods in the task context with TYPE 4 become fields; they are
 				// offered in every planning type.
-				if (rowMethode.FLAG_ACTIF && rowMethode.CONTEXTE == (int)eMethodeCalculContexte.Tache && rowMethode.TYPE == 4)
+				if (rowMethode.FLAG_ACTIF && rowMethode.CONTEXTE == (int)eContexteExecution.Tache && rowMethode.TYPE == 4)
 				{
 					iCle = (int)rowMethode.ID;
 					strKeyGroupe = claZoneDonnee.BuildUniqueKey(string.Empty, strTypeMethode, iCle, 0);

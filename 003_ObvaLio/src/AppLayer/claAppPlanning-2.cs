@@ -119,12 +119,12 @@ namespace ObvaLio.AppLayer
         public bool Recherche_Utilisation_Formule_Donnee_Programmable(long p_idMethode)
         {
             bool w_blnFind = false;
-            ObvaLio.AppLayer.claAppGestionConfigEntite w_oGestionConfigEntite = null;
+            ObvaLio.claAppGestionConfigEntite w_oGestionConfigEntite = null;
 
 
             // One decoder is reused for every parameter. Each Decode overwrites TypeZone and
             // NumFonction.
-            claTypeParamComplexe w_oTypeParamComplexe = new claTypeParamComplexe(0);
+            claTypeParamComplexe w_oTypeParamComplexe = new claTypeParamComplexe(0L);
             //Ressource parametre 1 par 1
             for (int w_nNumParam = 1; w_nNumParam <= 10; w_nNumParam++)
             {

@@ -977,7 +977,7 @@ public partial class claImportExportFichier : claAppRoot
             _gestionTacheModif.PropagerContraintes(blnGestionContraintes: false);
             _gestionTacheModif.Calcul_Alertes();
             _gestionTacheModif.Active_Evenement_Message = true;
-            _gestionTacheModif.Calcul_Temps_Passage_Prevue();
+            _gestionTacheModif.Calcul_Temps_Passage_Prevue(false);
             string message = string.Empty;
             bool intToConsommer = false;
             // An incompatible resource does not block the save. It only adds an incoherence alert

@@ -527,7 +527,7 @@ namespace ObvaLio.AppLayer
 			// si les deux tâches liées existent, on essaie de récupérer le lien dans la base
 			var blnLienExiste = false;
 			if (blnSrcExiste && blnDstExiste)
-				if (claAppGestionLien.Factory(_oPlanning, oTacheSrc.Identifiant, oTacheDst.Identifiant, (short)claDefLien.Enum_TypeLien.FIN_DEBUT, out oAppLien))
+				if (claAppGestionLien.Factory(_oPlanning, oTacheSrc.Identifiant, oTacheDst.Identifiant, (short)eTypeLien.Direct, out oAppLien))
 				{
 					f_AddHandlers(oAppLien);
 					blnLienExiste = true;
@@ -615,7 +615,7 @@ namespace ObvaLio.AppLayer
 			// si les deux tâches liées existent, on essaie de récupérer le lien dans la base
 			var blnLienExiste = false;
 			if (blnSrcExiste && blnDstExiste)
-				if (claAppGestionLien.Factory(_oPlanning, oTacheSrc.Identifiant, oTacheDst.Identifiant, (short)claDefLien.Enum_TypeLien.FIN_DEBUT, out oAppLien))
+				if (claAppGestionLien.Factory(_oPlanning, oTacheSrc.Identifiant, oTacheDst.Identifiant, (short)eTypeLien.Direct, out oAppLien))
 				{
 					f_AddHandlers(oAppLien);
 					blnLienExiste = true;
@@ -728,7 +728,7 @@ namespace ObvaLio.AppLayer
 			}
             
             // si problème 
-            if (oAppLien.Ajouter(lSrcExiste, lDstExiste, (short)claDefLien.Enum_TypeLien.FIN_DEBUT) == false)
+            if (oAppLien.Ajouter(lSrcExiste, lDstExiste, (short)eTypeLien.Direct) == false)
 			{
 				message = v_strLogHeadPattern  + oAppLien.Dernier_Message;
 				fm_Ecrire_Error_Journal(message, p_lien.numLigne, p_lien.NomFichier, IsNoLogError);
@@ -748,7 +748,7 @@ namespace ObvaLio.AppLayer
 			if (oAppLien.Valider(ref pNbErreur))
 			{
 				message = _oLocal.GetText(Asy.Id_Res, "_#0171", "Création  lien : entre tâches [%1] vers [%2] (n° %3 vers n° %4)", p_lien.listObjets[3].ToString(), p_lien.listObjets[4].ToString(), oAppLien.Enregistrement.ID_TACHE_SOURCE.ToString(),oAppLien.Enregistrement.ID_TACHE_DESTINATION.ToString());
-				fm_Ecrire_Info_Journal((short)claDefInfo.Enum_TypeInfo.MODIFICATION, (short)claDefInfo.Enum_ClasseInfo.LIEN, -1, string.Empty, message);
+				fm_Ecrire_Info_Journal(2, 5, -1, string.Empty, message);
 				
 				// Ecriture des données dans la base 
 				f_enregistre1Liens(p_lien, oAppLien);

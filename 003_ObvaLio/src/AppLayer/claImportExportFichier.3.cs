@@ -824,7 +824,7 @@ namespace ObvaLio.AppLayer
             }
             catch (Exception exception)
             {
-                fm_Ecrire_Error_Journal(_oLocal.GetText(Asy.Id_Res, "_#1698", "Accès impossible au fichier : %1 : %2", new string[] { p_nomFichier, exception.Message }), -1, "");
+                fm_Ecrire_Error_Journal(_oLocal.GetText(Asy.Id_Res, "_#1698", "Accès impossible au fichier : %1 : %2", new string[] { p_nomFichier, exception.Message }), -1, "", _noError);
                 return false;
             }
         }

@@ -592,7 +592,7 @@ namespace ObvaLio.AppLayer
 
                         if (p_ElementImport.listObjets[wIndice] != null && !p_ElementImport.listObjets[wIndice].ToString().StartsWith("@")) {
                             if (p_oGestionConfigInfoProcess.get_Param_Actif(_wCpt)) {
-                                eTypeParamInfoProc w_Type = p_oGestionConfigInfoProcess.get_Type_Parametre(_wCpt);
+                                eNumTypeZone w_Type = p_oGestionConfigInfoProcess.get_Type_Parametre(_wCpt);
                                 string _wErreur = string.Empty;
 
                                 // _wErreur is always empty here, so the invalid-zone warning below
@@ -634,8 +634,8 @@ namespace ObvaLio.AppLayer
                 }
 
                 p_oGestionTache.InformationsProcess.Active_Gestion_Evenements_Calculs();
-                p_oGestionTache.Calcul_Temps_Reglage_Prevu();
-                p_oGestionTache.Calcul_Temps_Passage_Prevue();
+                p_oGestionTache.Calcul_Temps_Reglage_Prevu(false);
+                p_oGestionTache.Calcul_Temps_Passage_Prevue(false);
                
                 int _wErreurIndex=-1;
 

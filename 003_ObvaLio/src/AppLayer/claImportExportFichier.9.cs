@@ -51,7 +51,7 @@ namespace ObvaLio.AppLayer
                 v_objTache = new claAppGestionTache(_oBag, _oPlanning);
 
                 // Activer la tache en instance
-                v_objTache.Ajouter();
+                v_objTache.Ajouter(string.Empty);
                 // Automatic calculation stays blocked while fields are assigned one by one. It is
                 // released further down, before the non-imposed durations are recalculated. Moving
                 // that release would change when the recalculation sees the imported values.
@@ -886,7 +886,7 @@ p_tache.listObjets[(int)eTache.ID_ERP].ToString(),
                         v_strError = _oLocal.GetText(Asy.Id_Res, "_#1042", "[ID: %2] (n° %1) sur la ressource %3", new string[] {
         v_intIndex.ToString(), v_strIdErp, v_strCodeRessource });
 
-                        fm_Ecrire_Info_Journal((short)1, (short)ObvaLio.AppLayer.claGlobalInfo.eTypeSeverityMessageLog.Success, 0, "", v_strError);
+                        fm_Ecrire_Info_Journal((short)1, (short)eTypeMessageJournal.Log, 0, "", v_strError);
                     }
                     else
                     {
