@@ -653,7 +653,7 @@ namespace WelvoMex
             cbxBasesdedonnees.DropDownWidth = 200;
             cbxBasesdedonnees.ImageList = null;
             cbxBasesdedonnees.Item0ForeColor = System.Drawing.Color.Blue;
-            cbxBasesdedonnees.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.None;
+            cbxBasesdedonnees.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             cbxBasesdedonnees.LabelFont = new System.Drawing.Font(ResourceStringDecoder.LookupString(4654), 8.25F);
             cbxBasesdedonnees.LabelText = ResourceStringDecoder.LookupString(4618);
             cbxBasesdedonnees.Location = new System.Drawing.Point(12, 62);

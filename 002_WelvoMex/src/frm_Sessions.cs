@@ -83,27 +83,27 @@ namespace WelvoMex
         /// </summary>
         private void Configurer_Datagridview()
         {
-            this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4452), ResourceStringDecoder.LookupString(4477)), ResourceStringDecoder.LookupString(4470), eTextBoxColumnType.ctLong, 100, true, null);
-            this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4419), ResourceStringDecoder.LookupString(4440)), ResourceStringDecoder.LookupString(4433), eTextBoxColumnType.ctDate, 100, true, null);
-            this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4736), ResourceStringDecoder.LookupString(4761)), ResourceStringDecoder.LookupString(4761), eTextBoxColumnType.ctDate, 100, true, null);
-            VSDataGridViewColumn column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4765), ResourceStringDecoder.LookupString(4754)), ResourceStringDecoder.LookupString(4754), eTextBoxColumnType.ctString, 100, true, null);
+            this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4452), ResourceStringDecoder.LookupString(4477)), ResourceStringDecoder.LookupString(4470), eTextBoxColumnType.Integer, 100, true, null);
+            this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4419), ResourceStringDecoder.LookupString(4440)), ResourceStringDecoder.LookupString(4433), eTextBoxColumnType.Date, 100, true, null);
+            this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4736), ResourceStringDecoder.LookupString(4761)), ResourceStringDecoder.LookupString(4761), eTextBoxColumnType.Date, 100, true, null);
+            VSDataGridViewColumn column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4765), ResourceStringDecoder.LookupString(4754)), ResourceStringDecoder.LookupString(4754), eTextBoxColumnType.String, 100, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 
-            column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4858), ResourceStringDecoder.LookupString(4851)), ResourceStringDecoder.LookupString(4851), eTextBoxColumnType.ctString, 100, true, null);
+            column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4858), ResourceStringDecoder.LookupString(4851)), ResourceStringDecoder.LookupString(4851), eTextBoxColumnType.String, 100, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 
-            column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4803), ResourceStringDecoder.LookupString(4968)), ResourceStringDecoder.LookupString(4975), eTextBoxColumnType.ctString, 100, true, null);
+            column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4803), ResourceStringDecoder.LookupString(4968)), ResourceStringDecoder.LookupString(4975), eTextBoxColumnType.String, 100, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 
             // The two count columns are not sortable, so clicking their headers does not sort by
             // them.
-            column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4986), ResourceStringDecoder.LookupString(4936)), ResourceStringDecoder.LookupString(5173), eTextBoxColumnType.ctInteger, 80, true, null);
+            column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4986), ResourceStringDecoder.LookupString(4936)), ResourceStringDecoder.LookupString(5173), eTextBoxColumnType.Integer, 80, true, null);
             column.SortMode = DataGridViewColumnSortMode.NotSortable;
 
-            column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(5142), ResourceStringDecoder.LookupString(5567)), ResourceStringDecoder.LookupString(5529), eTextBoxColumnType.ctInteger, 80, true, null);
+            column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(5142), ResourceStringDecoder.LookupString(5567)), ResourceStringDecoder.LookupString(5529), eTextBoxColumnType.Integer, 80, true, null);
             column.SortMode = DataGridViewColumnSortMode.NotSortable;
 
             // The list must be bound before the filter bar is attached and before the sort, which

@@ -124,13 +124,13 @@ namespace WelvoMex
 
 
             vsCol = this.grdActions.AddColumn(((ApplicationBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Visual2005", "BTN_Form"), "Form",
-                eTextBoxColumnType.mTEXT, 100, true);
+                eTextBoxColumnType.Text, 100, true);
             vsCol.Autosize = true;
             vsCol.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
             vsCol.SortMode = DataGridViewColumnSortMode.NotSortable;
 
             vsCol = this.grdActions.AddColumn(((ApplicationBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "form", "Title_wait"), "IsBusy",
-                eTextBoxColumnType.mTEXT, 100, true);
+                eTextBoxColumnType.Text, 100, true);
             vsCol.Autosize = true;
             vsCol.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
             vsCol.SortMode = DataGridViewColumnSortMode.NotSortable;

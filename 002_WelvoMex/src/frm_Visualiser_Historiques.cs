@@ -348,16 +348,16 @@ namespace WelvoMex
                 ResourceStringDecoder.LookupString(3923), (eTextBoxColumnType)5, 100, true, null);
             dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(185), ResourceStringDecoder.LookupString(190)),
-                ResourceStringDecoder.LookupString(190), eTextBoxColumnType.etbNormal, 40, true, null);
+                ResourceStringDecoder.LookupString(190), eTextBoxColumnType.Text, 40, true, null);
             VSDataGridViewColumn column = dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(183), ResourceStringDecoder.LookupString(452)),
-                ResourceStringDecoder.LookupString(477), eTextBoxColumnType.etbNormal, 120, true, null);
+                ResourceStringDecoder.LookupString(477), eTextBoxColumnType.Text, 120, true, null);
             // This column fills the width left by the fixed columns.
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
             dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(312), ResourceStringDecoder.LookupString(305)),
-                ResourceStringDecoder.LookupString(305), eTextBoxColumnType.etbNormal, 100, true, null);
+                ResourceStringDecoder.LookupString(305), eTextBoxColumnType.Text, 100, true, null);
             dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(312), ResourceStringDecoder.LookupString(267)),
                 ResourceStringDecoder.LookupString(1166), (eTextBoxColumnType)2, 60, true, null);
@@ -379,13 +379,13 @@ namespace WelvoMex
                 ResourceStringDecoder.LookupString(1568), (eTextBoxColumnType)5, 100, true, null);
             dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1590), ResourceStringDecoder.LookupString(1551)),
-                ResourceStringDecoder.LookupString(1551), eTextBoxColumnType.etbNormal, 40, true, null);
+                ResourceStringDecoder.LookupString(1551), eTextBoxColumnType.Text, 40, true, null);
             dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1605), ResourceStringDecoder.LookupString(1626)),
                 ResourceStringDecoder.LookupString(1618), (eTextBoxColumnType)2, 140, true, null);
             VSDataGridViewColumn column = dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1954), ResourceStringDecoder.LookupString(1979)),
-                ResourceStringDecoder.LookupString(1982), eTextBoxColumnType.etbNormal, 120, true, null);
+                ResourceStringDecoder.LookupString(1982), eTextBoxColumnType.Text, 120, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
         }
@@ -406,13 +406,13 @@ namespace WelvoMex
                 ResourceStringDecoder.LookupString(2020), (eTextBoxColumnType)5, 100, true, null);
             dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(14757), ResourceStringDecoder.LookupString(14771)),
-                ResourceStringDecoder.LookupString(14771), eTextBoxColumnType.etbNormal, 40, true, null);
+                ResourceStringDecoder.LookupString(14771), eTextBoxColumnType.Text, 40, true, null);
             dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(14728), ResourceStringDecoder.LookupString(14726)),
                 ResourceStringDecoder.LookupString(14831), (eTextBoxColumnType)2, 140, true, null);
             VSDataGridViewColumn column = dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(14847), ResourceStringDecoder.LookupString(14836)),
-                ResourceStringDecoder.LookupString(14795), eTextBoxColumnType.etbNormal, 120, true, null);
+                ResourceStringDecoder.LookupString(14795), eTextBoxColumnType.Text, 120, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
         }
@@ -433,10 +433,10 @@ namespace WelvoMex
                 ResourceStringDecoder.LookupString(13308), (eTextBoxColumnType)5, 100, true, null);
             dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13250), ResourceStringDecoder.LookupString(13275)),
-                ResourceStringDecoder.LookupString(13275), eTextBoxColumnType.etbNormal, 40, true, null);
+                ResourceStringDecoder.LookupString(13275), eTextBoxColumnType.Text, 40, true, null);
             VSDataGridViewColumn column = dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13264), ResourceStringDecoder.LookupString(13090)),
-                ResourceStringDecoder.LookupString(13134), eTextBoxColumnType.etbNormal, 120, true, null);
+                ResourceStringDecoder.LookupString(13134), eTextBoxColumnType.Text, 120, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
             dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
@@ -459,16 +459,16 @@ namespace WelvoMex
                 ResourceStringDecoder.LookupString(13542), (eTextBoxColumnType)5, 80, true, null);
             dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13516), ResourceStringDecoder.LookupString(13509)),
-                ResourceStringDecoder.LookupString(13509), eTextBoxColumnType.etbNormal, 40, true, null);
+                ResourceStringDecoder.LookupString(13509), eTextBoxColumnType.Text, 40, true, null);
             VSDataGridViewColumn column = dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13530), ResourceStringDecoder.LookupString(13348)),
-                ResourceStringDecoder.LookupString(13362), eTextBoxColumnType.etbNormal, 120, true, null);
+                ResourceStringDecoder.LookupString(13362), eTextBoxColumnType.Text, 120, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
             // Links have two fill columns, and they share the remaining width.
             column = dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13317), ResourceStringDecoder.LookupString(13408)),
-                ResourceStringDecoder.LookupString(13378), eTextBoxColumnType.etbNormal, 120, true, null);
+                ResourceStringDecoder.LookupString(13378), eTextBoxColumnType.Text, 120, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
             dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
@@ -679,19 +679,19 @@ namespace WelvoMex
                     nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                     nameof(Resources.grdChamp_HeaderText)),
                 "Nom",
-                eTextBoxColumnType.etbNormal, 200);
+                eTextBoxColumnType.Text, 200);
             this.dgwModifications.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                     nameof(Resources.grdModif_HeaderText)),
-                "Modif", eTextBoxColumnType.etbNormal, 100);
+                "Modif", eTextBoxColumnType.Text, 100);
             this.dgwModifications.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                     nameof(Resources.grdAvant_HeaderText)),
-                "Avant", eTextBoxColumnType.etbNormal, 100);
+                "Avant", eTextBoxColumnType.Text, 100);
             this.dgwModifications.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                     nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                     nameof(Resources.grdApres_HeaderText)),
-                "Apres", eTextBoxColumnType.etbNormal, 100);
+                "Apres", eTextBoxColumnType.Text, 100);
         }
 
         /// <summary>

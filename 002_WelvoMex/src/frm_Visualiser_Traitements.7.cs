@@ -194,35 +194,35 @@ namespace WelvoMex
 
 		private void f_Configurer_Grille_Traitements()
 		{
-			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "ID Session"), "ID_Session", eTextBoxColumnType.Int, 70, true);
-			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "ID Trait."), "ID_Traitement", eTextBoxColumnType.Int, 50, true);
-			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0200", "Debut"), "Debut_Traitement", eTextBoxColumnType.DateAndTime, 100, true);
-			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0064", "Environnement"), "Libelle_Complet_Environnement", eTextBoxColumnType.HTMLText, 200, true);
-			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0139", "Configuration"), "Libelle_Complet_Configuration", eTextBoxColumnType.HTMLText, 200, true);
+			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "ID Session"), "ID_Session", eTextBoxColumnType.Integer, 70, true);
+			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "ID Trait."), "ID_Traitement", eTextBoxColumnType.Integer, 50, true);
+			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0200", "Debut"), "Debut_Traitement", eTextBoxColumnType.DateTime, 100, true);
+			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0064", "Environnement"), "Libelle_Complet_Environnement", eTextBoxColumnType.Text, 200, true);
+			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0139", "Configuration"), "Libelle_Complet_Configuration", eTextBoxColumnType.Text, 200, true);
 
 			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0141", "En Erreur"), "EnErreur", eTextBoxColumnType.Boolean, 60, true);
-			VSDataGridViewColumn vcol = this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0140", "Durée"), "Temps_Traitement", eTextBoxColumnType.Time, 60, true);
+			VSDataGridViewColumn vcol = this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0140", "Durée"), "Temps_Traitement", eTextBoxColumnType.TimeSpan, 60, true);
 			// Quoting each colon makes it a literal character whatever the culture's time
 			// separator is, so a duration of 1 h 2 min 3 s shows as 01:02:03.
 			vcol.Format = "hh':'mm':'ss";
 
-			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0143", "Nb. Taches"), "NbTaches", eTextBoxColumnType.Int, 65, true);
-			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0144", "Nb. Entites"), "NbEntites", eTextBoxColumnType.Int, 60, true);
-			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0145", "Nb. Dref"), "NbDref", eTextBoxColumnType.Int, 60, true);
+			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0143", "Nb. Taches"), "NbTaches", eTextBoxColumnType.Integer, 65, true);
+			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0144", "Nb. Entites"), "NbEntites", eTextBoxColumnType.Integer, 60, true);
+			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0145", "Nb. Dref"), "NbDref", eTextBoxColumnType.Integer, 60, true);
 
-			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0128", "Login"), "Login", eTextBoxColumnType.HTMLText, 100, true);
-			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0127", "Machine"), "Machine", eTextBoxColumnType.HTMLText, 100, true);
+			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0128", "Login"), "Login", eTextBoxColumnType.Text, 100, true);
+			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0127", "Machine"), "Machine", eTextBoxColumnType.Text, 100, true);
 
-			VSDataGridViewColumn vcolFichier = this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0201", "Fichier"), "Traitement_Fichier", eTextBoxColumnType.HTMLText, 200, true);
+			VSDataGridViewColumn vcolFichier = this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0201", "Fichier"), "Traitement_Fichier", eTextBoxColumnType.Text, 200, true);
 			vcolFichier.Autosize = true;
 			vcol.MinimumWidth = 60;
 			vcolFichier.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 			vcolFichier.AutoSizeWidth = true;
 
-			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0380", "Statut Integ."), "Libelle_Statut_Integration", eTextBoxColumnType.HTMLText, 120, true);
+			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0380", "Statut Integ."), "Libelle_Statut_Integration", eTextBoxColumnType.Text, 120, true);
 			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0407", "Intégré"), "EstIntegrer", eTextBoxColumnType.Boolean, 60, true);
 
-			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0202", "Date Integ."), "Date_Integration", eTextBoxColumnType.DateAndTime, 110, true);
+			this.dtg_Traitements.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0202", "Date Integ."), "Date_Integration", eTextBoxColumnType.DateTime, 110, true);
 			// Index 12 is zero-based and points at Traitement_Fichier only while the columns above
 			// are added in this order. Inserting or removing an earlier column moves this minimum
 			// width onto another column.
@@ -231,72 +231,72 @@ namespace WelvoMex
 
 		private void f_Configurer_Grille_Taches()
 		{
-			this.dtg_Taches.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0137", "Action"), "Action", eTextBoxColumnType.HTMLText, 80, true);
+			this.dtg_Taches.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0137", "Action"), "Action", eTextBoxColumnType.Text, 80, true);
 			// The ERP identifier caption is bound to the task code, and this column takes the
 			// remaining width.
-			VSDataGridViewColumn col = this.dtg_Taches.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0203", "ID_ERP"), "COD_Tache", eTextBoxColumnType.HTMLText, 150, true);
+			VSDataGridViewColumn col = this.dtg_Taches.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0203", "ID_ERP"), "COD_Tache", eTextBoxColumnType.Text, 150, true);
 			col.Autosize = true;
 			col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
-			this.dtg_Taches.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0174", "Ressource"), "Ressource", eTextBoxColumnType.HTMLText, 100, true);
-			this.dtg_Taches.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0381", "Quantité"), "Quantite", eTextBoxColumnType.Int, 80, true);
-			this.dtg_Taches.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0204", "Code OF"), "Code_OF", eTextBoxColumnType.HTMLText, 120, true);
+			this.dtg_Taches.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0174", "Ressource"), "Ressource", eTextBoxColumnType.Text, 100, true);
+			this.dtg_Taches.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0381", "Quantité"), "Quantite", eTextBoxColumnType.Integer, 80, true);
+			this.dtg_Taches.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0204", "Code OF"), "Code_OF", eTextBoxColumnType.Text, 120, true);
 		}
 
 		private void f_Configurer_Grille_Liens()
 		{
-			this.dtg_Liens.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0137", "Action"), "Action", eTextBoxColumnType.HTMLText, 80, true);
-			VSDataGridViewColumn col = this.dtg_Liens.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0205", "ID Source"), "ID_Source", eTextBoxColumnType.HTMLText, 150, true);
+			this.dtg_Liens.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0137", "Action"), "Action", eTextBoxColumnType.Text, 80, true);
+			VSDataGridViewColumn col = this.dtg_Liens.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0205", "ID Source"), "ID_Source", eTextBoxColumnType.Text, 150, true);
 			col.Autosize = true;
 			col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 
-			col = this.dtg_Liens.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0206", "ID Dest."), "ID_Destination", eTextBoxColumnType.HTMLText, 150, true);
+			col = this.dtg_Liens.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0206", "ID Dest."), "ID_Destination", eTextBoxColumnType.Text, 150, true);
 			col.Autosize = true;
 			col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 
-			this.dtg_Liens.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0140", "Durée"), "Duree_Lien", eTextBoxColumnType.NumericKeyboardAll, 80, true);
+			this.dtg_Liens.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0140", "Durée"), "Duree_Lien", eTextBoxColumnType.Integer, 80, true);
 		}
 
 		private void f_Configurer_Grille_IP()
 		{
-			this.dtg_IP.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0137", "Action"), "Action", eTextBoxColumnType.HTMLText, 80, true);
+			this.dtg_IP.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0137", "Action"), "Action", eTextBoxColumnType.Text, 80, true);
 			// Shows the full label of the process information, next to its ERP identifier.
-			this.dtg_IP.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0382", "Information Process"), "Libelle_Complet", eTextBoxColumnType.Int, 200, true);
-			VSDataGridViewColumn col = this.dtg_IP.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0203", "ID_ERP"), "ID_ERP", eTextBoxColumnType.HTMLText, 150, true);
+			this.dtg_IP.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0382", "Information Process"), "Libelle_Complet", eTextBoxColumnType.Integer, 200, true);
+			VSDataGridViewColumn col = this.dtg_IP.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0203", "ID_ERP"), "ID_ERP", eTextBoxColumnType.Text, 150, true);
 			col.Autosize = true;
 			col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 		}
 
 		private void f_Configurer_Grille_Entites()
 		{
-			this.dtg_Entites.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0137", "Action"), "Action", eTextBoxColumnType.HTMLText, 80, true);
-			VSDataGridViewColumn col = this.dtg_Entites.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0383", "Entité"), "Libelle_Complet", eTextBoxColumnType.Int, 200, true);
+			this.dtg_Entites.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0137", "Action"), "Action", eTextBoxColumnType.Text, 80, true);
+			VSDataGridViewColumn col = this.dtg_Entites.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0383", "Entité"), "Libelle_Complet", eTextBoxColumnType.Integer, 200, true);
 			col.Autosize = true;
 			col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 
-			col = this.dtg_Entites.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0166", "Code"), "COD_Entite", eTextBoxColumnType.HTMLText, 150, true);
+			col = this.dtg_Entites.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0166", "Code"), "COD_Entite", eTextBoxColumnType.Text, 150, true);
 			col.Autosize = true;
 			col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 		}
 
 		private void f_Configurer_Grille_Dref()
 		{
-			this.dtg_Dref.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0137", "Action"), "Action", eTextBoxColumnType.HTMLText, 80, true);
-			VSDataGridViewColumn col = this.dtg_Dref.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0384", "Donnée Référence"), "Libelle_Complet", eTextBoxColumnType.HTMLText, 200, true);
+			this.dtg_Dref.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0137", "Action"), "Action", eTextBoxColumnType.Text, 80, true);
+			VSDataGridViewColumn col = this.dtg_Dref.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0384", "Donnée Référence"), "Libelle_Complet", eTextBoxColumnType.Text, 200, true);
 			col.Autosize = true;
 			col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 
-			col = this.dtg_Dref.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0166", "Code"), "COD_DREF", eTextBoxColumnType.HTMLText, 150, true);
+			col = this.dtg_Dref.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0166", "Code"), "COD_DREF", eTextBoxColumnType.Text, 150, true);
 			col.Autosize = true;
 			col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 		}
 
 		private void f_Configurer_Grille_Detail()
 		{
-			VSDataGridViewColumn col = this.dtg_Detail.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0138", "Nom"), "Complement", eTextBoxColumnType.HTMLText, 250, true);
+			VSDataGridViewColumn col = this.dtg_Detail.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0138", "Nom"), "Complement", eTextBoxColumnType.Text, 250, true);
 			// Detail rows stay in the order they are supplied, because neither column can be
 			// sorted.
 			col.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
-			col = this.dtg_Detail.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0208", "Valeur"), "Valeur", eTextBoxColumnType.HTMLText, 100, true);
+			col = this.dtg_Detail.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0208", "Valeur"), "Valeur", eTextBoxColumnType.Text, 100, true);
 			col.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 			col.SortMode = System.Windows.Forms.DataGridViewColumnSortMode.NotSortable;
 		}

@@ -169,11 +169,11 @@ namespace ObvaLio
                                     uneCalibration1 = DateTimeTools.GetMaxDate(uneCalibration1, p_DateLimite);
                             }
                             if (p_SensReport == 0)
-                                claAppGestionTacheList2 = w_Tache.Reporter(true, p_SensReport, eTypeReport.En_Premier, (object)uneCalibration1, true, p_blnForcer, true, true, p_lstDejaTraiter, new DateTime(), new DateTime(), true);
+                                claAppGestionTacheList2 = w_Tache.Reporter(true, p_SensReport, eTypeReport.Date, (object)uneCalibration1, true, p_blnForcer, true, true, p_lstDejaTraiter, new DateTime(), new DateTime(), true);
                             else if (p_SensReport == 1)
-                                claAppGestionTacheList2 = w_Tache.Reporter(true, p_SensReport, eTypeReport.En_Premier, (object)uneCalibration1, true, p_blnForcer, false, true, p_lstDejaTraiter, new DateTime(), new DateTime(), true);
+                                claAppGestionTacheList2 = w_Tache.Reporter(true, p_SensReport, eTypeReport.Date, (object)uneCalibration1, true, p_blnForcer, false, true, p_lstDejaTraiter, new DateTime(), new DateTime(), true);
                             else if (p_SensReport == 2)
-                                claAppGestionTacheList2 = w_Tache.Reporter(true, p_SensReport, eTypeReport.En_Premier, (object)uneCalibration1, true, p_blnForcer, true, false, p_lstDejaTraiter, new DateTime(), new DateTime(), true);
+                                claAppGestionTacheList2 = w_Tache.Reporter(true, p_SensReport, eTypeReport.Date, (object)uneCalibration1, true, p_blnForcer, true, false, p_lstDejaTraiter, new DateTime(), new DateTime(), true);
                             if (claAppGestionTacheList2 != null)
                             {
                                 foreach (claAppGestionTache claAppGestionTache in claAppGestionTacheList2)

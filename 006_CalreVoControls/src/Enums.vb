@@ -82,6 +82,7 @@ Public Enum eFilterTextBoxColumnType
     MinTimeSpan
     IntTimeSpan
     [Boolean]
+    Time
 End Enum
 
 ''' <summary>Unit a VSDurationBox shows its duration in.</summary>

@@ -10,12 +10,12 @@ namespace CalreVo.Kernel
     /// </summary>
     public static class DateTimeTools
     {
-        public static DateTime GetMaxDate(DateTime p_Date1, DateTime p_Date2)
+        public static DateTime GetMaxDate(this DateTime p_Date1, DateTime p_Date2)
         {
             return p_Date1 >= p_Date2 ? p_Date1 : p_Date2;
         }
 
-        public static DateTime GetMinDate(DateTime p_Date1, DateTime p_Date2)
+        public static DateTime GetMinDate(this DateTime p_Date1, DateTime p_Date2)
         {
             return p_Date1 <= p_Date2 ? p_Date1 : p_Date2;
         }

@@ -26,5 +26,25 @@ namespace CalreVo.Kernel
         {
             ConcatNewLine(ref p_strTexte, SEPARATEUR);
         }
+
+        /// <summary>
+        /// Le texte réduit à ses p_intLongueur premiers caractères (tel quel s'il est plus court ou nul).
+        /// </summary>
+        public static string Truncate(this string p_strTexte, int p_intLongueur)
+        {
+            if (string.IsNullOrEmpty(p_strTexte) || p_strTexte.Length <= p_intLongueur)
+                return p_strTexte;
+            return p_strTexte.Substring(0, p_intLongueur);
+        }
+
+        /// <summary>
+        /// Le texte avec sa première lettre en majuscule (tel quel s'il est vide ou nul).
+        /// </summary>
+        public static string FirstLetterToUpper(this string p_strTexte)
+        {
+            if (string.IsNullOrEmpty(p_strTexte))
+                return p_strTexte;
+            return char.ToUpper(p_strTexte[0]) + p_strTexte.Substring(1);
+        }
     }
 }

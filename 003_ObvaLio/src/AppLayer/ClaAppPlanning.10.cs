@@ -18,7 +18,7 @@ public partial class ClaAppPlanning : claAppRoot
         bool result = false;
         claAppGestionTache claAppGestionTache = new claAppGestionTache(_oBag, this);
         DateTime p_DateRef = default(DateTime);
-        if (ObvaLio.claAppGestionTache.Factory(this, p_idTache, out claAppGestionTache, p_Charger: true))
+        if (ObvaLio.claAppGestionTache.Factory(this, p_idTache, out claAppGestionTache, true))
         {
             bool blnModif = false;
             claModifTache claModifTache;
@@ -27,7 +27,7 @@ public partial class ClaAppPlanning : claAppRoot
             if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && claAppGestionTache.getDateDebutTachePrecedente(p_DateRef) > claAppGestionTache.Date_Debut_Tache)
             {
                 bool blEnv = false;
-                if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true, ref blEnv))
+                if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true, ref blEnv))
                 {
                     claAppHistorique claAppHistorique = new claAppHistorique();
                     claAppHistorique.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, _oAlertes.Dernier_Ajouter.Enregistrement);
@@ -42,7 +42,7 @@ public partial class ClaAppPlanning : claAppRoot
             else if (SysRegistre.Active_Alerte_Notification_Tache_Amont && claAppGestionTache.getDateFinTachePrecedente(p_DateRef) > claAppGestionTache.Date_Debut_Tache)
             {
                 bool blEnv2 = false;
-                if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true, ref blEnv2))
+                if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true, ref blEnv2))
                 {
                     claAppHistorique claAppHistorique2 = new claAppHistorique();
                     claAppHistorique2.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, _oAlertes.Dernier_Ajouter.Enregistrement);
@@ -68,7 +68,7 @@ public partial class ClaAppPlanning : claAppRoot
                 if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && tacheSuivanteGamme.Date_Debut_Tache < claAppGestionTache.Date_Debut_Tache)
                 {
                     bool blEnv3 = false;
-                    if (Ajoute_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true, ref blEnv3))
+                    if (Ajoute_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true, ref blEnv3))
                     {
                         claAppHistorique claAppHistorique3 = new claAppHistorique();
                         claAppHistorique3.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, tacheSuivanteGamme.Alertes.Dernier_Ajouter.Enregistrement);
@@ -81,11 +81,11 @@ public partial class ClaAppPlanning : claAppRoot
                     }
                     // The opposite alert kind is always removed, so a task never keeps both an
                     // error and a notification for the same upstream check.
-                    Supprime_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true);
+                    Supprime_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
                 }
                 else if (SysRegistre.Active_Alerte_Notification_Tache_Amont && tacheSuivanteGamme.Date_Debut_Tache < _oChronoDP.Calendrier_AddDuration(claAppGestionTache.Date_Fin_Tache, num, tacheSuivanteGamme.GetCodeCalendrier()))
                 {
-                    if (Ajoute_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true, ref blEnvoye))
+                    if (Ajoute_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true, ref blEnvoye))
                     {
                         claAppHistorique claAppHistorique4 = new claAppHistorique();
                         claAppHistorique4.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, tacheSuivanteGamme.Alertes.Dernier_Ajouter.Enregistrement);
@@ -100,12 +100,12 @@ public partial class ClaAppPlanning : claAppRoot
                     {
                         blnModif = true;
                     }
-                    Supprime_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true);
+                    Supprime_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
                 }
                 else
                 {
-                    Supprime_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true);
-                    Supprime_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true);
+                    Supprime_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
+                    Supprime_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
                     // When neither condition holds, both alerts are removed and the task is always
                     // marked changed.
                     blnModif = true;
@@ -118,14 +118,14 @@ public partial class ClaAppPlanning : claAppRoot
                     claModifTache.ModifAlerte = true;
                     ColModifTache.Add(claModifTache);
                 }
-                tacheSuivanteGamme.Calcul_Alertes(p_NotifierModification: true);
+                tacheSuivanteGamme.Calcul_Alertes(true);
                 tacheSuivanteGamme.Decharger();
             }
             else
             {
                 // With no loaded next task, both upstream alerts are removed from this task.
-                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true);
-                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true);
+                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
+                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
             }
             blEnvoye = false;
             claAppGestionTache tachePrecedenteGamme = claAppGestionTache.GetTachePrecedenteGamme(num);
@@ -134,7 +134,7 @@ public partial class ClaAppPlanning : claAppRoot
                 if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && tachePrecedenteGamme.Date_Debut_Tache > claAppGestionTache.Date_Debut_Tache)
                 {
                     bool blEnv4 = false;
-                    if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true, ref blEnv4))
+                    if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true, ref blEnv4))
                     {
                         claAppHistorique claAppHistorique5 = new claAppHistorique();
                         claAppHistorique5.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, claAppGestionTache.Alertes.Dernier_Ajouter.Enregistrement);
@@ -145,11 +145,11 @@ public partial class ClaAppPlanning : claAppRoot
                         }
                         blnModif = true;
                     }
-                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true);
+                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
                 }
                 else if (SysRegistre.Active_Alerte_Notification_Tache_Amont && _oChronoDP.Calendrier_AddDuration(tachePrecedenteGamme.Date_Fin_Tache, num, tachePrecedenteGamme.GetCodeCalendrier()) > claAppGestionTache.Date_Debut_Tache)
                 {
-                    if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true, ref blEnvoye))
+                    if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true, ref blEnvoye))
                     {
                         claAppHistorique claAppHistorique6 = new claAppHistorique();
                         claAppHistorique6.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, claAppGestionTache.Alertes.Dernier_Ajouter.Enregistrement);
@@ -164,12 +164,12 @@ public partial class ClaAppPlanning : claAppRoot
                     {
                         blnModif = true;
                     }
-                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true);
+                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
                 }
                 else
                 {
-                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true);
-                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true);
+                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
+                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
                 }
                 if (blnModif)
                 {
@@ -181,14 +181,14 @@ public partial class ClaAppPlanning : claAppRoot
             }
             else
             {
-                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, p_Historique: true);
-                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, p_Historique: true);
+                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
+                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
             }
             // Alerts are recomputed when this task got a new alert or any neighbour was changed.
             // The task is released in every case.
             if (result | blnModif)
             {
-                claAppGestionTache.Calcul_Alertes(p_NotifierModification: true);
+                claAppGestionTache.Calcul_Alertes(true);
             }
             claAppGestionTache.Decharger();
         }
@@ -217,10 +217,10 @@ public partial class ClaAppPlanning : claAppRoot
                 {
                     return false;
                 }
-                if (ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_NTache].RowTache.ID_TACHE, out claAppGestionTache, p_Charger: false) && ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_tabTaches[p_NTache].NumPred].RowTache.ID_TACHE, out claAppGestionTache2, p_Charger: false))
+                if (ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_NTache].RowTache.ID_TACHE, out claAppGestionTache, false) && ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_tabTaches[p_NTache].NumPred].RowTache.ID_TACHE, out claAppGestionTache2, false))
                 {
                     int duree_Reglage_Prevue = claAppGestionTache.Duree_Reglage_Prevue;
-                    claAppGestionTache.Calcul_Temps_Reglage_Prevu(p_Marge: false, -1, claAppGestionTache2.Identifiant);
+                    claAppGestionTache.Calcul_Temps_Reglage_Prevu(false, -1, claAppGestionTache2.Identifiant);
                     // Also saves when the database value is unchanged but the table still holds a
                     // different setup time, so the table and the record agree again.
                     if (duree_Reglage_Prevue != claAppGestionTache.Duree_Reglage_Prevue || p_tabTaches[p_NTache].DureeReglage != claAppGestionTache.Duree_Reglage_Prevue)
@@ -228,7 +228,7 @@ public partial class ClaAppPlanning : claAppRoot
                         int p_iRet = -1;
                         if (claAppGestionTache.Valider(ref p_iRet))
                         {
-                            claAppGestionTache.EnregistrerFull(p_Alertes: true, p_AvecTransaction: true);
+                            claAppGestionTache.EnregistrerFull(true, true);
                         }
                         // The table is updated even when validation fails, so the table can hold a
                         // value that was not saved.
@@ -300,7 +300,7 @@ public partial class ClaAppPlanning : claAppRoot
             {
                 if (flag2)
                 {
-                    if (ObvaLio.claAppGestionTache.Factory(this, tACHERow2.ID_TACHE, out claAppGestionTache, p_Charger: false))
+                    if (ObvaLio.claAppGestionTache.Factory(this, tACHERow2.ID_TACHE, out claAppGestionTache, false))
                     {
                         claAppGestionTache tachePrecedente = claAppGestionTache.GetTachePrecedente();
                         if (tachePrecedente != null && tachePrecedente.EstCharger)
@@ -529,7 +529,7 @@ public partial class ClaAppPlanning : claAppRoot
         }
         if (Collection_Taches.ContainsKey(p_tabTaches[p_numTache].RowTache.ID_TACHE))
         {
-            if (!ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_numTache].RowTache.ID_TACHE, out claAppGestionTache, p_Charger: true))
+            if (!ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_numTache].RowTache.ID_TACHE, out claAppGestionTache, true))
             {
                 return result;
             }
@@ -617,13 +617,13 @@ public partial class ClaAppPlanning : claAppRoot
             result = true;
             if (p_Alertes)
             {
-                claAppGestionTache.Calcul_Alertes(p_NotifierModification: false);
+                claAppGestionTache.Calcul_Alertes(false);
                 claAppGestionTache.Calcul_Alertes_Position(SysRegistre.Mode_Aide_Planification);
             }
             int p_iRet = -1;
             if (claAppGestionTache.Valider(ref p_iRet))
             {
-                claAppGestionTache.EnregistrerFull(p_Alertes: true, p_AvecTransaction: true);
+                claAppGestionTache.EnregistrerFull(true, true);
             }
             claAppHistorique claAppHistorique2 = new claAppHistorique();
             claAppHistorique claAppHistorique3 = new claAppHistorique();
@@ -634,7 +634,7 @@ public partial class ClaAppPlanning : claAppRoot
                 if (p_tabTaches[p_numTache].TacheSuivante > -1)
                 {
                     long iD_TACHE = p_tabTaches[p_tabTaches[p_numTache].TacheSuivante].IdXgantt;
-                    if (!ObvaLio.claAppGestionTache.Factory(this, iD_TACHE, out claAppGestionTache3, p_Charger: true))
+                    if (!ObvaLio.claAppGestionTache.Factory(this, iD_TACHE, out claAppGestionTache3, true))
                     {
                     }
                 }
@@ -656,8 +656,8 @@ public partial class ClaAppPlanning : claAppRoot
                     claAppHistorique2.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, claAppGestionTache2.Enregistrement);
                     // The old successor lost this task as its predecessor, so its setup and
                     // passage times are recalculated without a given predecessor.
-                    claAppGestionTache2.Calcul_Temps_Reglage_Prevu(p_Marge: false, -1, 0L);
-                    claAppGestionTache2.Calcul_Temps_Passage_Prevue(p_Marge: false);
+                    claAppGestionTache2.Calcul_Temps_Reglage_Prevu(false, -1, 0L);
+                    claAppGestionTache2.Calcul_Temps_Passage_Prevue(false);
                     if (claAppGestionTache2.EstModifie)
                     {
                         if (claAppGestionTache2.Verrouiller)
@@ -667,7 +667,7 @@ public partial class ClaAppPlanning : claAppRoot
                         int p_iRet2 = -1;
                         if (claAppGestionTache2.Valider(ref p_iRet2))
                         {
-                            claAppGestionTache2.EnregistrerFull(p_Alertes: true, p_AvecTransaction: true);
+                            claAppGestionTache2.EnregistrerFull(true, true);
                             if (!Historique.Ajouter_Element(claAppHistorique2))
                             {
                                 claAppHistorique2.Dispose();
@@ -701,14 +701,14 @@ public partial class ClaAppPlanning : claAppRoot
                     // and the successor is not.
                     if ((p_tabTaches[p_numTache].Commencer && !claAppGestionTache3.Commencer) || (p_tabTaches[p_numTache].Terminer && !claAppGestionTache3.Terminer))
                     {
-                        claAppGestionTache3.Calcul_Temps_Reglage_Prevu(p_Marge: false, -1, p_tabTaches[p_numTache].IdXgantt);
-                        claAppGestionTache3.Calcul_Temps_Passage_Prevue(p_Marge: false);
+                        claAppGestionTache3.Calcul_Temps_Reglage_Prevu(false, -1, p_tabTaches[p_numTache].IdXgantt);
+                        claAppGestionTache3.Calcul_Temps_Passage_Prevue(false);
                         if (claAppGestionTache3.EstModifie)
                         {
                             int p_iRet3 = -1;
                             if (claAppGestionTache3.Valider(ref p_iRet3))
                             {
-                                claAppGestionTache3.EnregistrerFull(p_Alertes: true, p_AvecTransaction: true);
+                                claAppGestionTache3.EnregistrerFull(true, true);
                                 if (!Historique.Ajouter_Element(claAppHistorique3))
                                 {
                                     claAppHistorique3.Dispose();
@@ -727,28 +727,28 @@ public partial class ClaAppPlanning : claAppRoot
                 // This branch is reached only when old and new successors are the same object,
                 // which includes both being null. The task itself is then recalculated and saved
                 // again.
-                claAppGestionTache.Calcul_Temps_Reglage_Prevu(p_Marge: false, -1, 0L);
-                claAppGestionTache.Calcul_Temps_Passage_Prevue(p_Marge: false);
+                claAppGestionTache.Calcul_Temps_Reglage_Prevu(false, -1, 0L);
+                claAppGestionTache.Calcul_Temps_Passage_Prevue(false);
                 if (p_Alertes)
                 {
-                    claAppGestionTache.Calcul_Alertes(p_NotifierModification: false);
+                    claAppGestionTache.Calcul_Alertes(false);
                 }
                 int p_iRet4 = -1;
                 if (claAppGestionTache.Valider(ref p_iRet4))
                 {
-                    claAppGestionTache.EnregistrerFull(p_Alertes: true, p_AvecTransaction: true);
+                    claAppGestionTache.EnregistrerFull(true, true);
                 }
                 if (claAppGestionTache3 != null && claAppGestionTache3.EstCharger && claAppGestionTache3 != claAppGestionTache2)
                 {
                     claAppHistorique3.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, claAppGestionTache3.Enregistrement);
-                    claAppGestionTache3.Calcul_Temps_Reglage_Prevu(p_Marge: false, -1, p_tabTaches[p_numTache].IdXgantt);
-                    claAppGestionTache3.Calcul_Temps_Passage_Prevue(p_Marge: false);
+                    claAppGestionTache3.Calcul_Temps_Reglage_Prevu(false, -1, p_tabTaches[p_numTache].IdXgantt);
+                    claAppGestionTache3.Calcul_Temps_Passage_Prevue(false);
                     if (claAppGestionTache3.EstModifie)
                     {
                         int p_iRet5 = -1;
                         if (claAppGestionTache3.Valider(ref p_iRet5))
                         {
-                            claAppGestionTache3.EnregistrerFull(p_Alertes: true, p_AvecTransaction: true);
+                            claAppGestionTache3.EnregistrerFull(true, true);
                             if (!Historique.Ajouter_Element(claAppHistorique3))
                             {
                                 claAppHistorique3.Dispose();

@@ -95,7 +95,7 @@ namespace ObvaLio.AppLayer
 
             // Verifier compatibilité mode du planning et modes accessible par la licence
             _iMode_Planning = (eTypePlanning)Get_Valeur_Registre(eChapitreSysRegistre.Information_Base, eSousChapitreSysRegistre_Information.Information_Base, eCleSysRegistre_Information_Base.Mode_Planning);
-            if (!_oBag.Licence.Autoriser_TypePlanning(_iMode_Planning))
+            if (!_oBag.Licence.Autoriser_TypePlanning(_iMode_Planning, false))
             {
                 _oDataBasePlanning.Close();
                 f_Afficher_Message(_oBag.Licence.Message, "DirectPlanning 4", MessageBoxButtons.OK, MessageBoxIcon.Stop);
@@ -516,7 +516,7 @@ namespace ObvaLio.AppLayer
             f_Datasets_Completer_Taches();
             f_Completer_ListeParametrables();
             Recopie_Datasets();
-            if ((_FichierExport.Type_Fichier ?? "") == (((int)claFichierDP.eTypeFichier.fichier_modele).ToString() ?? ""))
+            if ((_FichierExport.Type_Fichier ?? "") == (((int)eTypeFichierDP.Modele).ToString() ?? ""))
             {
                 _blnEstModele = true;
             }
@@ -615,7 +615,7 @@ namespace ObvaLio.AppLayer
             _oBag.Progression.Stop();
 
             //Controle de LOGIN PASSWORD
-            if ((_FichierExport.Type_Fichier ?? "") == (((int)claFichierDP.eTypeFichier.fichier_complet).ToString() ?? ""))
+            if ((_FichierExport.Type_Fichier ?? "") == (((int)eTypeFichierDP.Export).ToString() ?? ""))
             {
                 if (!f_Controle_Utilisateur_Memoire(p_FrmMain))
                 {
@@ -645,7 +645,7 @@ namespace ObvaLio.AppLayer
                 ModeSaisie = eModeSaisie.Consultation;
 
             eModeAccesLicence _oModeAcces;
-            if ((_FichierExport.Type_Fichier ?? "") == (((int)claFichierDP.eTypeFichier.fichier_modele).ToString() ?? ""))
+            if ((_FichierExport.Type_Fichier ?? "") == (((int)eTypeFichierDP.Modele).ToString() ?? ""))
             {
                 _oModeAcces = eModeAccesLicence.Modification;
                 // Réinitialisation du modèle

@@ -36,7 +36,7 @@ namespace ObvaLio.AppLayer
 				strFileNameTemp += FileInfo.FilePath.Replace("directplanning", ".");
 				strFileNameTemp = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\\TelviRia\\DirectPlanning 4\\Backup\\" + strFileNameTemp + ".backup.dpl2";
 				claFichierDP oFichier = new claFichierDP(this, false);
-				oFichier.Type_Fichier = ((int)eTypeFichierDP.eBaseDonnee).ToString();
+				oFichier.Type_Fichier = ((int)eTypeFichierDP.Export).ToString();
 				oFichier.Titre_Document = (string)SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information_Base, eSousChapitreSysRegistre_Information.Information_Base, eCleSysRegistre_Information_Base.Nom_Courant_Base);
 				oFichier.Base_Origine = FileInfo.DataBaseName;
 				oFichier.Machine_Origine = FileInfo.HostName;
@@ -177,7 +177,7 @@ namespace ObvaLio.AppLayer
 
 			// Unlike the regular backup, this saves with the second constructor flag set to true.
 			claFichierDP oFichier = new claFichierDP(this, true);
-			oFichier.Type_Fichier = ((int)eTypeFichierDP.eBaseDonnee).ToString();
+			oFichier.Type_Fichier = ((int)eTypeFichierDP.Export).ToString();
 			oFichier.Titre_Document = (string)SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information_Base, eSousChapitreSysRegistre_Information.Information_Base, eCleSysRegistre_Information_Base.Nom_Courant_Base);
 			oFichier.Base_Origine = FileInfo.DataBaseName;
 			oFichier.Machine_Origine = FileInfo.HostName;

@@ -480,32 +480,32 @@ namespace ObvaLio.AppLayer
             // Il a un bug dans le merge Dataset : le merge ne met pas à jour ses schémas. Nous creeons nos dataset temporaires apres la copy.
             // Source : https://developercommunity.visualstudio.com/t/datasetmerge-incorrect-behavior/458430
 
-            dsActivite dtActivite = new dsActivite();
-            dsActivite_Famille_Ressource dtActivite_Famille_Ressource = new dsActivite_Famille_Ressource();
-            dsActiviteRessource dtActiviteRessource = new dsActiviteRessource();
-            dsActiviteRessourceCadence dtActiviteRessourceCadence = new dsActiviteRessourceCadence();
-            dsActiviteRessourceReglage dtActiviteRessourceReglage = new dsActiviteRessourceReglage();
+            dsActivite0 dtActivite = new dsActivite0();
+            dsActivite_Famille_Ressource1 dtActivite_Famille_Ressource = new dsActivite_Famille_Ressource1();
+            dsActiviteRessource0 dtActiviteRessource = new dsActiviteRessource0();
+            dsActiviteRessourceCadence0 dtActiviteRessourceCadence = new dsActiviteRessourceCadence0();
+            dsActiviteRessourceReglage0 dtActiviteRessourceReglage = new dsActiviteRessourceReglage0();
             dsCalendrier dtCalendrier = new dsCalendrier();
-            dsConfigElementTechnique dtConfigElementTechnique = new dsConfigElementTechnique();
-            dsConfigEntite dtConfigEntite = new dsConfigEntite();
+            dsConfigElementTechnique0 dtConfigElementTechnique = new dsConfigElementTechnique0();
+            dsConfigEntite0 dtConfigEntite = new dsConfigEntite0();
             dsConfigInfoProcess dtConfigInfoProcess = new dsConfigInfoProcess();
-            dsConfigMarqueur dtConfigMarqueur = new dsConfigMarqueur();
+            dsConfigMarqueur0 dtConfigMarqueur = new dsConfigMarqueur0();
             dsDonneesReference dtDonneesReference = new dsDonneesReference();
-            dsElementTechnique dtElementTechnique = new dsElementTechnique();
-            dsEntite dtEntite = new dsEntite();
-            dsGroupeRessource dtGroupeRessource = new dsGroupeRessource();
-            dsLien dtLien = new dsLien();
-            dsListeParametrable dtListeParametrable = new dsListeParametrable();
+            dsElementTechnique0 dtElementTechnique = new dsElementTechnique0();
+            dsEntite0 dtEntite = new dsEntite0();
+            dsGroupeRessource0 dtGroupeRessource = new dsGroupeRessource0();
+            dsLien0 dtLien = new dsLien0();
+            dsListeParametrable0 dtListeParametrable = new dsListeParametrable0();
             dsMethodesCalcul dtMethodesCalcul = new dsMethodesCalcul();
-            dsModeAffichage dtModeAffichage = new dsModeAffichage();
-            dsModeAffichageRessource dtModeAffichageRessource = new dsModeAffichageRessource();
+            dsModeAffichage0 dtModeAffichage = new dsModeAffichage0();
+            dsModeAffichageRessource0 dtModeAffichageRessource = new dsModeAffichageRessource0();
             dsPlugin dtPlugin = new dsPlugin();
-            dsRessource dtRessource = new dsRessource();
+            dsRessource0 dtRessource = new dsRessource0();
             dsSysRegistre dtSysRegistre = new dsSysRegistre();
             dsSysUser dtSysUser = new dsSysUser();
-            dsTache dtTache = new dsTache();
-            dsTacheMarqueur dtTacheMarqueur = new dsTacheMarqueur();
-            dsUniteOeuvre dtUniteOeuvre = new dsUniteOeuvre();
+            dsTache1 dtTache = new dsTache1();
+            dsTacheMarqueur0 dtTacheMarqueur = new dsTacheMarqueur0();
+            dsUniteOeuvre0 dtUniteOeuvre = new dsUniteOeuvre0();
             dsRessourceSecondaire dtRessourceSecondaire = new dsRessourceSecondaire();
 
             // Holds the name of the dataset being processed, so the error says which one failed.
@@ -517,52 +517,52 @@ namespace ObvaLio.AppLayer
                 StrNomDataset = "dsActivite";
                 // Copy() duplicates both the schema and the rows. The local instance created above
                 // is then discarded.
-                dtActivite = (dsActivite)_dsActivite.Copy();
+                dtActivite = (dsActivite0)_dsActivite.Copy();
 
                 StrNomDataset = "dsActiviteFamilleRessource";
-                dtActivite_Famille_Ressource = (dsActivite_Famille_Ressource)_dsActiviteFamilleRessource.Copy();
+                dtActivite_Famille_Ressource = (dsActivite_Famille_Ressource1)_dsActiviteFamilleRessource.Copy();
 
                 StrNomDataset = "dsActiviteRessource";
-                dtActiviteRessource = (dsActiviteRessource)_dsActiviteRessource.Copy();
+                dtActiviteRessource = (dsActiviteRessource0)_dsActiviteRessource.Copy();
 
                 StrNomDataset = "dsActiviteRessourceCadence";
-                dtActiviteRessourceCadence = (dsActiviteRessourceCadence)_dsActiviteRessourceCadence.Copy();
+                dtActiviteRessourceCadence = (dsActiviteRessourceCadence0)_dsActiviteRessourceCadence.Copy();
 
                 StrNomDataset = "dsActiviteRessourceReglage";
-                dtActiviteRessourceReglage = (dsActiviteRessourceReglage)_dsActiviteRessourceReglage.Copy();
+                dtActiviteRessourceReglage = (dsActiviteRessourceReglage0)_dsActiviteRessourceReglage.Copy();
 
                 StrNomDataset = "dsCalendrier";
                 dtCalendrier = (dsCalendrier)_dsCalendrier.Copy();
 
                 StrNomDataset = "dsConfigElementTechnique";
-                dtConfigElementTechnique = (dsConfigElementTechnique)_dsConfigElementTechnique.Copy();
+                dtConfigElementTechnique = (dsConfigElementTechnique0)_dsConfigElementTechnique.Copy();
 
                 StrNomDataset = "dsConfigEntite";
-                dtConfigEntite = (dsConfigEntite)_dsConfigEntite.Copy();
+                dtConfigEntite = (dsConfigEntite0)_dsConfigEntite.Copy();
 
                 StrNomDataset = "dsConfigInfoProcess";
                 dtConfigInfoProcess = (dsConfigInfoProcess)_dsConfigInfoProcess.Copy();
 
                 StrNomDataset = "dsConfigMarqueur";
-                dtConfigMarqueur = (dsConfigMarqueur)_dsConfigMarqueur.Copy();
+                dtConfigMarqueur = (dsConfigMarqueur0)_dsConfigMarqueur.Copy();
 
                 StrNomDataset = "dsDonneesReference";
                 dtDonneesReference = (dsDonneesReference)_dsDonneesReference.Copy();
 
                 StrNomDataset = "dsElementTechnique";
-                dtElementTechnique = (dsElementTechnique)_dsElementTechnique.Copy();
+                dtElementTechnique = (dsElementTechnique0)_dsElementTechnique.Copy();
 
                 StrNomDataset = "dsEntite";
-                dtEntite = (dsEntite)_dsEntite.Copy();
+                dtEntite = (dsEntite0)_dsEntite.Copy();
 
                 StrNomDataset = "dsGroupeRessource";
-                dtGroupeRessource = (dsGroupeRessource)_dsGroupeRessource.Copy();
+                dtGroupeRessource = (dsGroupeRessource0)_dsGroupeRessource.Copy();
 
                 StrNomDataset = "dsLien";
-                dtLien = (dsLien)_dsLien.Copy();
+                dtLien = (dsLien0)_dsLien.Copy();
 
                 StrNomDataset = "dsListeParametrable";
-                dtListeParametrable = (dsListeParametrable)_dsListeParametrable.Copy();
+                dtListeParametrable = (dsListeParametrable0)_dsListeParametrable.Copy();
 
                 StrNomDataset = "dsMatriceTransition";
 
@@ -570,16 +570,16 @@ namespace ObvaLio.AppLayer
                 dtMethodesCalcul = (dsMethodesCalcul)_dsMethodesCalcul.Copy();
 
                 StrNomDataset = "dsModeAffichage";
-                dtModeAffichage = (dsModeAffichage)_dsModeAffichage.Copy();
+                dtModeAffichage = (dsModeAffichage0)_dsModeAffichage.Copy();
 
                 StrNomDataset = "dsModeAffichageRessource";
-                dtModeAffichageRessource = (dsModeAffichageRessource)_dsModeAffichageRessource.Copy();
+                dtModeAffichageRessource = (dsModeAffichageRessource0)_dsModeAffichageRessource.Copy();
 
                 StrNomDataset = "dsPlugin";
                 dtPlugin = (dsPlugin)_dsPlugin.Copy();
 
                 StrNomDataset = "dsRessource";
-                dtRessource = (dsRessource)_dsRessource.Copy();
+                dtRessource = (dsRessource0)_dsRessource.Copy();
 
                 StrNomDataset = "dsSysRegistre";
                 dtSysRegistre = (dsSysRegistre)_dsSysRegistre.Copy();
@@ -588,13 +588,13 @@ namespace ObvaLio.AppLayer
                 dtSysUser = (dsSysUser)_dsSysUser.Copy();
 
                 StrNomDataset = "dsTache";
-                dtTache = (dsTache)_dsTache.Copy();
+                dtTache = (dsTache1)_dsTache.Copy();
 
                 StrNomDataset = "dsTacheMarqueur";
-                dtTacheMarqueur = (dsTacheMarqueur)_dsTacheMarqueur.Copy();
+                dtTacheMarqueur = (dsTacheMarqueur0)_dsTacheMarqueur.Copy();
 
                 StrNomDataset = "dsUniteOeuvre";
-                dtUniteOeuvre = (dsUniteOeuvre)_dsUniteOeuvre.Copy();
+                dtUniteOeuvre = (dsUniteOeuvre0)_dsUniteOeuvre.Copy();
 
                 StrNomDataset = "dsResssourcesSecondaires";
                 dtRessourceSecondaire = (dsRessourceSecondaire)_dsRessourceSecondaire.Copy();

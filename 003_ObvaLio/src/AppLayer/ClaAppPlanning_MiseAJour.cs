@@ -823,25 +823,25 @@ namespace ObvaLio.AppLayer
                                             , eSousChapitreSysRegistre_Information.Information_Base
                                             , eCleSysRegistre_Information_Base.Date_Creation
                                              , dteCreation
-                                                , ajouter_si_absent: true
+                                                , p_blnAppelInterne: true
                                             );
             _oSysRegistre.f_Set_Valeur_Registre(eChapitreSysRegistre.Information_Base
                                              , eSousChapitreSysRegistre_Information.Information_Base
                                              , eCleSysRegistre_Information_Base.Date_Modification
                                              , oDateMiseAjour
-                                              , ajouter_si_absent: true
+                                              , p_blnAppelInterne: true
                                               );
             _oSysRegistre.f_Set_Valeur_Registre(eChapitreSysRegistre.Configuration_General
                                                     , eSousChapitreSysRegistre_General.Planification
                                                     , eCleSysRegistre_Planification.Date_Debut_Ordonnancement
                                                     , dteDebutOrdo
-                                                    , ajouter_si_absent: true
+                                                    , p_blnAppelInterne: true
                                                     );
             _oSysRegistre.f_Set_Valeur_Registre(eChapitreSysRegistre.Configuration_General
                                                     , eSousChapitreSysRegistre_General.Planification
                                                     , eCleSysRegistre_Planification.Date_Fin_Ordonnancement
                                                     , dteFinOrdo
-                                                         , ajouter_si_absent: true
+                                                         , p_blnAppelInterne: true
                                                     );
 
             // réinitialisation de la dernière date de planning des utilisateurs

@@ -89,7 +89,7 @@ namespace ObvaLio.AppLayer
             {
                 // The error is logged and then rethrown, so callers still see the failure.
                 if (_oBag != null)
-                    _oBag.AjouterJournal("Internal error while initialise calendars : " + ex.Message, (short)Ordo.VS_NIVEAU_JOURNAL.niveauErr);
+                    _oBag.AjouterJournal("Internal error while initialise calendars : " + ex.Message, 0);
                 throw;
             }
         }
@@ -285,8 +285,8 @@ namespace ObvaLio.AppLayer
             {
                 if (_oBag != null)
                 {
-                    _oBag.AjouterJournal("Internal error while creating calendars : " + ex.Message, (short)Ordo.VS_NIVEAU_JOURNAL.niveauErr);
-                    _oBag.AjouterJournal(ex.StackTrace, (short)Ordo.VS_NIVEAU_JOURNAL.niveauErr);
+                    _oBag.AjouterJournal("Internal error while creating calendars : " + ex.Message, 0);
+                    _oBag.AjouterJournal(ex.StackTrace, 0);
                 }
                 throw;
             }

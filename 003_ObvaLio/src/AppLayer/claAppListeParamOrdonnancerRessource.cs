@@ -102,7 +102,7 @@ namespace ObvaLio.AppLayer
                 f_Ajouter_Champ_New_ListeParam(cRoot, eTacheField.LIB_ACTIVITE.ToString(), 130);
             }
             f_Ajouter_Champ_New_ListeParam(cRoot, eTacheField.LIB_ALERTE_MANUELLE.ToString(), 130);
-            f_Ajouter_Tri_New_ListeParam(cRoot, eTacheField.DATE_DEBUT_TACHE.ToString());
+            f_Ajouter_Tri_New_ListeParam(cRoot, eTacheField.DATE_DEBUT_TACHE.ToString(), 0);
             return cRoot;
         }
 

@@ -274,7 +274,7 @@ namespace ObvaLio.AppLayer
         {
             // Needs Initialiser to have filled _dt_ChampRef and _ds_Liste to hold at least one
             // table.
-            Fill_Liste(_ds_Liste, _dt_ChampRef, eDemandeRequeteSQL.FILL);
+            Fill_Liste(_ds_Liste, _dt_ChampRef, eDemandeRequeteSQL.Execution);
         }
 
 
@@ -283,7 +283,7 @@ namespace ObvaLio.AppLayer
             Fill_DataTable_Primaire(dt_Champs, p_Demande_Requete);
             // Only FILL copies rows into the list; any other request only runs
             // Fill_DataTable_Primaire, which applies the primary filter.
-            if (p_Demande_Requete != eDemandeRequeteSQL.FILL) return;
+            if (p_Demande_Requete != eDemandeRequeteSQL.Execution) return;
 
             // Le filtre primaire est exécuté dans le Fill_DataTable_Primaire
             DataView dv = new DataView(_dt_Primaire, _Filtre_Secondaire, "", DataViewRowState.CurrentRows);

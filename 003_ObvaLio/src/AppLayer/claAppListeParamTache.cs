@@ -66,7 +66,7 @@ namespace ObvaLio.AppLayer
 		private dsListeConfig.dtListeChampRow[] _Tab_champs_annexes;
 
 		// Attributs pour l'utilisation du ChartFilterTextBoxEngine
-		private CalreVo.Controls.eFilterTextBoxEngine _Engine = CalreVo.Controls.eFilterTextBoxEngine.DefaultEngine;
+		private CalreVo.Controls.eFilterTextBoxEngine _Engine = CalreVo.Controls.eFilterTextBoxEngine.DataSet;
 		private string _Engine_Joker = string.Empty;
 		private string _TableAlias = string.Empty;
 		private string _Engine_True = string.Empty;
@@ -317,7 +317,7 @@ namespace ObvaLio.AppLayer
 					oRow = (dsListeConfig.dtListeChampRow)_dsListeConfig.dtListeChamp.NewRow();
 					oRow.ItemArray = row.ItemArray;
 
-					oRow.id_Style = (int)eSchemaStyleChampListe.PetitEntier;
+					oRow.id_Style = (int)eSchemaStyleChampListe.Integer;
 					// +0.1 keeps the week field right after its date in PickerPosition order, e.g.
 					// 12 then 12.1.
 					oRow.PickerPosition = oRow.PickerPosition + 0.1m;
@@ -498,7 +498,7 @@ namespace ObvaLio.AppLayer
 			oRow.CodColumn = strZoneCode;
 			oRow.JoinTable = "GROUPE_RESSOURCE";
 			oRow.JoinDataColumn = "ORDRE";
-			oRow.id_Style = (int)eSchemaStyleChampListe.PetitEntier;
+			oRow.id_Style = (int)eSchemaStyleChampListe.Integer;
 			oRow.FilterEnabled = false;
 
 			// Ressources
@@ -553,7 +553,7 @@ namespace ObvaLio.AppLayer
 			oRow.CodColumn = strZoneCode;
 			oRow.JoinTable = "RESSOURCE";
 			oRow.JoinDataColumn = "ORDRE";
-			oRow.id_Style = (int)eSchemaStyleChampListe.PetitEntier;
+			oRow.id_Style = (int)eSchemaStyleChampListe.Integer;
 			oRow.FilterEnabled = false;
 			intPosition++;
 			oRow.PickerPosition = (decimal)intPosition;
@@ -826,7 +826,7 @@ namespace ObvaLio.AppLayer
 					oRow.JoinDataColumn = "NUM_ETAT";
 					oRow.GridEnabled = false;
 					oRow.FilterEnabled = false;
-					oRow.id_Style = (int)eSchemaStyleChampListe.PetitEntier;
+					oRow.id_Style = (int)eSchemaStyleChampListe.Integer;
 
 					strZoneData = "MARQUEUR_ACTIF_" + intNumMarqueur.ToString();
 					oRow = Schema_Ajouter_1_Champ(strKey, strZoneData, _oLocal.GetText(Asy.Id_Res, "_#0458", "%1 : Actif", row_marqueur.LABEL_MARQUEUR));
@@ -885,7 +885,7 @@ namespace ObvaLio.AppLayer
 						oRowData = (dsListeConfig.dtListeChampRow)_dsListeConfig.dtListeChamp.NewRow();
 						oRowData.ItemArray = oRow.ItemArray;
 
-						oRowData.id_Style = (int)eSchemaStyleChampListe.PetitEntier;
+						oRowData.id_Style = (int)eSchemaStyleChampListe.Integer;
 						oRowData.PickerPosition = oRowData.PickerPosition + 0.1m;
 						oRowData.FieldName = oRowData.FieldName + "_NS";
 						oRowData.LongName = oRowData.LongName + _oBag.Local.GetText(Asy.Id_Res, "_#1170", " (Numéro de semaine)");
@@ -922,7 +922,7 @@ namespace ObvaLio.AppLayer
 						oRowData = (dsListeConfig.dtListeChampRow)_dsListeConfig.dtListeChamp.NewRow();
 						oRowData.ItemArray = oRow.ItemArray;
 
-						oRowData.id_Style = (int)eSchemaStyleChampListe.PetitEntier;
+						oRowData.id_Style = (int)eSchemaStyleChampListe.Integer;
 						oRowData.PickerPosition = oRowData.PickerPosition + 0.1m;
 						oRowData.FieldName = oRowData.FieldName + "_NS";
 						oRowData.LongName = oRowData.LongName + _oBag.Local.GetText(Asy.Id_Res, "_#1170", " (Numéro de semaine)");
@@ -1044,7 +1044,7 @@ namespace ObvaLio.AppLayer
 				{
 					oRow = (dsListeConfig.dtListeChampRow)_dsListeConfig.dtListeChamp.NewRow();
 					oRow.ItemArray = p_row_Champ.ItemArray;
-					oRow.id_Style = (int)eSchemaStyleChampListe.PetitEntier;
+					oRow.id_Style = (int)eSchemaStyleChampListe.Integer;
 					oRow.PickerPosition = oRow.PickerPosition + 0.1m;
 					oRow.FieldName = oRow.FieldName + "_NS";
 					oRow.LongName = oRow.LongName + _oBag.Local.GetText(Asy.Id_Res, "_#1170", " (Numéro de semaine)");
@@ -1102,7 +1102,7 @@ namespace ObvaLio.AppLayer
 				{
 					oRow = (dsListeConfig.dtListeChampRow)_dsListeConfig.dtListeChamp.NewRow();
 					oRow.ItemArray = p_row_Champ.ItemArray;
-					oRow.id_Style = (int)eSchemaStyleChampListe.Texte;
+					oRow.id_Style = (int)eSchemaStyleChampListe.String;
 					oRow.PickerPosition = oRow.PickerPosition + 0.2m;
 					oRow.FieldName = claZoneDonnee.BuildTableKey("LIB", oRow.FieldName);
 					oRow.LongName = _oBag.Local.GetText(Asy.Id_Res, "_#1461", "Désignation") + " " + oRow.LongName;
@@ -1169,10 +1169,10 @@ namespace ObvaLio.AppLayer
 			{
 				case DPTypeCode.Empty: // "?"
 				case DPTypeCode.String: // "Texte"
-					p_row_Champ.id_Style = (int)eSchemaStyleChampListe.Texte;
+					p_row_Champ.id_Style = (int)eSchemaStyleChampListe.String;
 					break;
 				case DPTypeCode.Int64: // "Nombre (entier)"
-					p_row_Champ.id_Style = (int)eSchemaStyleChampListe.PetitEntier;
+					p_row_Champ.id_Style = (int)eSchemaStyleChampListe.Integer;
 					p_row_Champ.SumVisible = true;
 					break;
 				case DPTypeCode.Decimal: // "Nombre (decimal)"
@@ -1242,11 +1242,11 @@ namespace ObvaLio.AppLayer
 							p_row_Champ.SumVisible = true;
 							break;
 						case eNumTypeZone.Entier: // "Entier"
-							p_row_Champ.id_Style = (int)eSchemaStyleChampListe.PetitEntier;
+							p_row_Champ.id_Style = (int)eSchemaStyleChampListe.Integer;
 							p_row_Champ.SumVisible = true;
 							break;
 						default: // "Texte"
-							p_row_Champ.id_Style = (int)eSchemaStyleChampListe.Texte;
+							p_row_Champ.id_Style = (int)eSchemaStyleChampListe.String;
 							break;
 					}
 					break;
@@ -1257,10 +1257,10 @@ namespace ObvaLio.AppLayer
 					{
 						case DPTypeCode.Empty: // "?"
 						case DPTypeCode.String: // "Texte"
-							p_row_Champ.id_Style = (int)eSchemaStyleChampListe.Texte;
+							p_row_Champ.id_Style = (int)eSchemaStyleChampListe.String;
 							break;
 						case DPTypeCode.Int64: // "Nombre (entier)"
-							p_row_Champ.id_Style = (int)eSchemaStyleChampListe.PetitEntier;
+							p_row_Champ.id_Style = (int)eSchemaStyleChampListe.Integer;
 							p_row_Champ.SumVisible = true;
 							break;
 						case DPTypeCode.Decimal: // "Nombre (decimal)"
@@ -1843,7 +1843,7 @@ namespace ObvaLio.AppLayer
 								break;
 							}
 
-							claAppGestionTacheMarqueur oMarqueur = oGestionnaire.Marqueurs.GetMarqueur(row_Champ.NumDonnee);
+							claAppGestionTacheMarqueur oMarqueur = oGestionnaire.Marqueurs.GetMarqueur((short)row_Champ.NumDonnee);
 							short shtNumZone = (short.Parse(row_Champ.JoinDataColumn.Replace("DONNEE_PARAM_", "")));
 
 							oTmp = oMarqueur.get_DONNEE_PARAM(shtNumZone);
@@ -1865,8 +1865,8 @@ namespace ObvaLio.AppLayer
 									case (int)eSchemaStyleChampListe.Boolean:
 										oTmp = false;
 										break;
-									case (int)eSchemaStyleChampListe.Texte:
-									case (int)eSchemaStyleChampListe.MultilignesTexte:
+									case (int)eSchemaStyleChampListe.String:
+									case (int)eSchemaStyleChampListe.Text:
 										oTmp = string.Empty;
 										break;
 									case (int)eSchemaStyleChampListe.Date:
@@ -1949,8 +1949,8 @@ namespace ObvaLio.AppLayer
 									case (int)eSchemaStyleChampListe.Boolean:
 										oTmp = false;
 										break;
-									case (int)eSchemaStyleChampListe.Texte:
-									case (int)eSchemaStyleChampListe.MultilignesTexte:
+									case (int)eSchemaStyleChampListe.String:
+									case (int)eSchemaStyleChampListe.Text:
 										oTmp = string.Empty;
 										break;
 									case (int)eSchemaStyleChampListe.Date:
@@ -2577,7 +2577,7 @@ namespace ObvaLio.AppLayer
 				// loaded row unchanged, so only later edits show as modifications.
 				try
 				{
-					Fill_Liste(_ds_Liste, _dt_ChampRef, eDemandeRequeteSQL.ChargerListeComplete);
+					Fill_Liste(_ds_Liste, _dt_ChampRef, eDemandeRequeteSQL.Execution);
 				}
 				catch (Exception ex)
 				{
@@ -2683,7 +2683,7 @@ namespace ObvaLio.AppLayer
 
 			oFiltre.DefaultOperatorIsEqual = true;
 
-			oFiltre.Engine = eFilterTextBoxEngine.DefaultEngine;
+			oFiltre.Engine = eFilterTextBoxEngine.DataSet;
 
 			//Reinitialiser le filtre
 			if (((CalreVo.Controls.VSTextBox)oFiltre).BoxText.ToLower() == "n_a")
@@ -2728,46 +2728,46 @@ namespace ObvaLio.AppLayer
 			{
 				case eSchemaStyleChampListe.Date:
 				case eSchemaStyleChampListe.DateTime:
-					return eFilterTextBoxColumnType.DateType;
+					return eFilterTextBoxColumnType.Date;
 
 				case eSchemaStyleChampListe.Integer:
-					return eFilterTextBoxColumnType.IntType;
+					return eFilterTextBoxColumnType.Integer;
 
 				case eSchemaStyleChampListe.Decimal:
-					return eFilterTextBoxColumnType.DecimalType;
+					return eFilterTextBoxColumnType.Decimal;
 
 				case eSchemaStyleChampListe.Montant:
-					return eFilterTextBoxColumnType.DecimalType;
+					return eFilterTextBoxColumnType.Decimal;
 
 				case eSchemaStyleChampListe.Montant2d:
-					return eFilterTextBoxColumnType.DecimalType;
+					return eFilterTextBoxColumnType.Decimal;
 
 				case eSchemaStyleChampListe.PoidsT:
-					return eFilterTextBoxColumnType.DecimalType;
+					return eFilterTextBoxColumnType.Decimal;
 
 				case eSchemaStyleChampListe.PoidsKG:
-					return eFilterTextBoxColumnType.DecimalType;
+					return eFilterTextBoxColumnType.Decimal;
 
 				case eSchemaStyleChampListe.Surface:
-					return eFilterTextBoxColumnType.DecimalType;
+					return eFilterTextBoxColumnType.Decimal;
 
 				case eSchemaStyleChampListe.Boolean:
-					return eFilterTextBoxColumnType.BooleanType;
+					return eFilterTextBoxColumnType.Boolean;
 
 				case eSchemaStyleChampListe.Pourcent:
-					return eFilterTextBoxColumnType.DecimalType;
+					return eFilterTextBoxColumnType.Decimal;
 
 				case eSchemaStyleChampListe.Text:
-					return eFilterTextBoxColumnType.MemoType;
+					return eFilterTextBoxColumnType.Text;
 
 				case eSchemaStyleChampListe.DureeH:
-					return eFilterTextBoxColumnType.MinTimeSpanType;
+					return eFilterTextBoxColumnType.MinTimeSpan;
 
 				case eSchemaStyleChampListe.DureeJ:
-					return eFilterTextBoxColumnType.IntType;
+					return eFilterTextBoxColumnType.Integer;
 
 				default:
-					return eFilterTextBoxColumnType.StringType;
+					return eFilterTextBoxColumnType.String;
 			}
 		}
 
@@ -2851,7 +2851,7 @@ namespace ObvaLio.AppLayer
 			// The Access engine uses '%' as wildcard and 1/0 for booleans. Otherwise DataColumn
 			// expression syntax is used, with '*' and True/False. With _ColumnCast the column is
 			// compared as text, so booleans become '1'/'0'.
-			if (_Engine == eFilterTextBoxEngine.AccessEngine)
+			if (_Engine == eFilterTextBoxEngine.SQLServer)
 			{
 				_Engine_Joker = "%";
 				if (_ColumnCast)
@@ -2960,19 +2960,19 @@ namespace ObvaLio.AppLayer
 
 			switch (_ColumnType)
 			{
-				case eFilterTextBoxColumnType.StringType:
-				case eFilterTextBoxColumnType.MemoType:
+				case eFilterTextBoxColumnType.String:
+				case eFilterTextBoxColumnType.Text:
 					strFilter = f_Construire_filtrage_liste_string(p_Text, p_ColumnName);
 					break;
-				case eFilterTextBoxColumnType.IntType:
-				case eFilterTextBoxColumnType.DecimalType:
-				case eFilterTextBoxColumnType.DurationType:
+				case eFilterTextBoxColumnType.Integer:
+				case eFilterTextBoxColumnType.Decimal:
+				case eFilterTextBoxColumnType.IntTimeSpan:
 					// Spaces are removed and a decimal comma becomes a point, so "1 234,5" reads
 					// as 1234.5.
 					p_Text = p_Text.Replace(" ", "").Replace(",", ".");
 					strFilter = f_Construire_filtrage_liste_numeric(p_Text, p_ColumnName);
 					break;
-				case eFilterTextBoxColumnType.DateType:
+				case eFilterTextBoxColumnType.Date:
 					p_Text = f_Preparer_Dates_Filtre(p_Text);
 					strFilter = f_Construire_filtrage_liste_date(p_Text, p_ColumnName);
 					break;
@@ -3313,7 +3313,7 @@ namespace ObvaLio.AppLayer
 		{
 			string f_Date_ToLitteral;
 
-			if (_Engine == eFilterTextBoxEngine.AccessEngine)
+			if (_Engine == eFilterTextBoxEngine.SQLServer)
 			{
 				if (_ColumnCast)
 				{
@@ -3345,7 +3345,7 @@ namespace ObvaLio.AppLayer
 			string f_DateTime_ToLitteral;
 			f_DateTime_ToLitteral = "";
 
-			if (_Engine == eFilterTextBoxEngine.AccessEngine)
+			if (_Engine == eFilterTextBoxEngine.SQLServer)
 			{
 				if (_ColumnCast)
 				{
@@ -3411,7 +3411,7 @@ namespace ObvaLio.AppLayer
 
 			chrCharZero = char.ToUpper(p_Valeur[0]);
 
-			if (_Engine == eFilterTextBoxEngine.AccessEngine)
+			if (_Engine == eFilterTextBoxEngine.SQLServer)
 			{
 				if (Char.IsDigit(chrCharZero))
 				{
@@ -3548,15 +3548,15 @@ namespace ObvaLio.AppLayer
 
 			switch (_Engine)
 			{
-				case eFilterTextBoxEngine.AccessEngine:
+				case eFilterTextBoxEngine.SQLServer:
 
 					switch (_ColumnType)
 					{
-						case eFilterTextBoxColumnType.IntType:
+						case eFilterTextBoxColumnType.Integer:
 							strColumnName = "CAST([" + p_ColumnName + "] AS integer)";
 							break;
-						case eFilterTextBoxColumnType.DecimalType:
-						case eFilterTextBoxColumnType.DurationType:
+						case eFilterTextBoxColumnType.Decimal:
+						case eFilterTextBoxColumnType.IntTimeSpan:
 							strColumnName = "CAST([" + p_ColumnName + "] AS decimal(15,2))";
 							break;
 						default:
@@ -3564,14 +3564,14 @@ namespace ObvaLio.AppLayer
 							break;
 					}
 					break;
-				case eFilterTextBoxEngine.DefaultEngine:
+				case eFilterTextBoxEngine.DataSet:
 					switch (_ColumnType)
 					{
-						case eFilterTextBoxColumnType.IntType:
+						case eFilterTextBoxColumnType.Integer:
 							strColumnName = "CONVERT([" + p_ColumnName + "],'System.Int32')";
 							break;
-						case eFilterTextBoxColumnType.DecimalType:
-						case eFilterTextBoxColumnType.DurationType:
+						case eFilterTextBoxColumnType.Decimal:
+						case eFilterTextBoxColumnType.IntTimeSpan:
 							strColumnName = "CONVERT([" + p_ColumnName + "],'System.Decimal')";
 							break;
 						default:
@@ -3623,7 +3623,7 @@ namespace ObvaLio.AppLayer
 					chrNum = p_Text[intIndex];
 					if (chrNum == '.')
 					{
-						if (_ColumnType == eFilterTextBoxColumnType.DecimalType || _ColumnType == eFilterTextBoxColumnType.DurationType)
+						if (_ColumnType == eFilterTextBoxColumnType.Decimal || _ColumnType == eFilterTextBoxColumnType.IntTimeSpan)
 						{
 							if (blnFoundDelimiter == false)
 							{
@@ -3660,31 +3660,31 @@ namespace ObvaLio.AppLayer
 			string strFilter = "";
 			switch (_ColumnType)
 			{
-				case eFilterTextBoxColumnType.StringType:
-				case eFilterTextBoxColumnType.MemoType:
+				case eFilterTextBoxColumnType.String:
+				case eFilterTextBoxColumnType.Text:
 					p_Text = p_Text.Replace("%", _Engine_Joker).Replace("*", _Engine_Joker);
 					strFilter = f_Construire_filtrage_simple_string(p_Text, p_ColumnName);
 					break;
-				case eFilterTextBoxColumnType.IntType:
-				case eFilterTextBoxColumnType.DecimalType:
-				case eFilterTextBoxColumnType.DurationType:
+				case eFilterTextBoxColumnType.Integer:
+				case eFilterTextBoxColumnType.Decimal:
+				case eFilterTextBoxColumnType.IntTimeSpan:
 					p_Text = p_Text.Replace(" ", "").Replace(",", ".");
 					strFilter = f_Construire_filtrage_simple_numeric_date(p_Text, p_ColumnName);
 					break;
-				case eFilterTextBoxColumnType.DateType:
-				case eFilterTextBoxColumnType.MinDateType:
+				case eFilterTextBoxColumnType.Date:
+				case eFilterTextBoxColumnType.DateTime:
 					// Simple date filters bypass the parser below: the operator text and the
 					// prepared date are appended to the column name as they are.
 					strFilter = p_ColumnName + " " + f_Preparer_Dates_Filtre(p_Text);
 					break;
-				case eFilterTextBoxColumnType.MinTimeSpanType:
-				case eFilterTextBoxColumnType.TimeType:
+				case eFilterTextBoxColumnType.MinTimeSpan:
+				case eFilterTextBoxColumnType.Time:
 					// Unit words are shortened to the letters the duration parser knows and spaces
 					// are removed: "1 jour 2h" becomes "1j2h".
 					p_Text = p_Text.ToLower().Replace("min", "m").Replace("day", "d").Replace("jour", "j").Replace(" ", "");
 					strFilter = f_Construire_filtrage_simple_numeric_date(p_Text, p_ColumnName);
 					break;
-				case eFilterTextBoxColumnType.BooleanType:
+				case eFilterTextBoxColumnType.Boolean:
 					strFilter = f_Construire_filtrage_simple_boolean(p_Text, p_ColumnName);
 					break;
 				default:
@@ -3732,7 +3732,7 @@ namespace ObvaLio.AppLayer
 			// Reset on each call; f_Analyser_Dates_SQL records here the first date-part letter it
 			// meets and rejects a second, different one.
 			_DatePartCharacter = '\0';
-			if (_ColumnType != eFilterTextBoxColumnType.MinTimeSpanType && _ColumnType != eFilterTextBoxColumnType.TimeType)
+			if (_ColumnType != eFilterTextBoxColumnType.MinTimeSpan && _ColumnType != eFilterTextBoxColumnType.Time)
 			{
 				// The range shortcuts are rewritten before parsing: "5::10" becomes ">5<10"
 				// (bounds excluded) and "5:10" becomes ">=5<=10" (bounds included). Duration types
@@ -3751,7 +3751,7 @@ namespace ObvaLio.AppLayer
 			// has a value to read, and the column is wrapped in ISNULL.
 			if (p_Text == "=" || p_Text == "<>")
 			{
-				if (_ColumnType == eFilterTextBoxColumnType.DateType || _ColumnType == eFilterTextBoxColumnType.MinDateType)
+				if (_ColumnType == eFilterTextBoxColumnType.Date || _ColumnType == eFilterTextBoxColumnType.DateTime)
 				{
 					p_Text += _MinDate.ToString("yyyy'-'MM'-'dd");
 				}
@@ -3802,7 +3802,7 @@ namespace ObvaLio.AppLayer
 					// operator so each bound may carry its own point.
 					if (chrCaracter == '.')
 					{
-						if (_ColumnType == eFilterTextBoxColumnType.DecimalType || _ColumnType == eFilterTextBoxColumnType.DurationType)
+						if (_ColumnType == eFilterTextBoxColumnType.Decimal || _ColumnType == eFilterTextBoxColumnType.IntTimeSpan)
 						{
 							if (blnDejaUnPoint == false)
 							{
@@ -3880,7 +3880,7 @@ namespace ObvaLio.AppLayer
 						// it as part of the value; other types reject it.
 						if (chrCaracter == '-')
 						{
-							if (_ColumnType == eFilterTextBoxColumnType.DecimalType | _ColumnType == eFilterTextBoxColumnType.IntType)
+							if (_ColumnType == eFilterTextBoxColumnType.Decimal | _ColumnType == eFilterTextBoxColumnType.Integer)
 							{
 								bool blnErreur = false;
 								switch (shtPhaseConstruction)
@@ -3933,7 +3933,7 @@ namespace ObvaLio.AppLayer
 							}
 							else
 							{
-								if (_ColumnType == eFilterTextBoxColumnType.DateType || _ColumnType == eFilterTextBoxColumnType.MinDateType || _ColumnType == eFilterTextBoxColumnType.TimeType || _ColumnType == eFilterTextBoxColumnType.MinTimeSpanType)
+								if (_ColumnType == eFilterTextBoxColumnType.Date || _ColumnType == eFilterTextBoxColumnType.DateTime || _ColumnType == eFilterTextBoxColumnType.Time || _ColumnType == eFilterTextBoxColumnType.MinTimeSpan)
 								{
 									switch (shtPhaseConstruction)
 									{
@@ -4088,7 +4088,7 @@ namespace ObvaLio.AppLayer
 							}
 							else
 							{
-								if (_ColumnType == eFilterTextBoxColumnType.DateType || _ColumnType == eFilterTextBoxColumnType.MinDateType || _ColumnType == eFilterTextBoxColumnType.TimeType || _ColumnType == eFilterTextBoxColumnType.MinTimeSpanType)
+								if (_ColumnType == eFilterTextBoxColumnType.Date || _ColumnType == eFilterTextBoxColumnType.DateTime || _ColumnType == eFilterTextBoxColumnType.Time || _ColumnType == eFilterTextBoxColumnType.MinTimeSpan)
 								{
 									switch (shtPhaseConstruction)
 									{
@@ -4121,8 +4121,8 @@ namespace ObvaLio.AppLayer
 
 			switch (_ColumnType)
 			{
-				case eFilterTextBoxColumnType.DateType:
-				case eFilterTextBoxColumnType.MinDateType:
+				case eFilterTextBoxColumnType.Date:
+				case eFilterTextBoxColumnType.DateTime:
 
 					// Controler que le filtrage est correctement encadre
 					// et construire l'expression en temps qu'expression SQL.
@@ -4178,8 +4178,8 @@ namespace ObvaLio.AppLayer
 						blnStillMatch = f_Analyser_Dates_SQL(strThirdColumn, strSecondValueOperator, strOneValeur);
 					}
 					break;
-				case eFilterTextBoxColumnType.TimeType:
-				case eFilterTextBoxColumnType.MinTimeSpanType:
+				case eFilterTextBoxColumnType.Time:
+				case eFilterTextBoxColumnType.MinTimeSpan:
 					f_Preparer_MinTimeSpan_SQL(ref strOneValeur);
 					f_Preparer_MinTimeSpan_SQL(ref strSecondValue);
 					f_Preparer_MinTimeSpan_SQL(ref strThirdValue);
@@ -4288,7 +4288,7 @@ namespace ObvaLio.AppLayer
 			if (p_Text.StartsWith("="))
 			{
 				//  xxxText = xxx----  ' Unique
-				if (_ColumnType == eFilterTextBoxColumnType.StringType)
+				if (_ColumnType == eFilterTextBoxColumnType.String)
 				{
 					strFilter = p_ColumnName + strEgal + "'" + p_Text.Substring(1).TrimStart() + "'";
 				}
@@ -4300,7 +4300,7 @@ namespace ObvaLio.AppLayer
 			else if (p_Text.StartsWith(">") || p_Text.StartsWith("<"))
 			{
 				//  xxxText = xxx--<xxx--  ' Borne
-				if (_ColumnType == eFilterTextBoxColumnType.StringType)
+				if (_ColumnType == eFilterTextBoxColumnType.String)
 				{
 					strFilter = f_Construire_filtrage_simple_string_bornes(p_Text, p_ColumnName);
 				}
@@ -4312,7 +4312,7 @@ namespace ObvaLio.AppLayer
 			else if (p_Text == _Engine_Joker)
 			{
 				// xxxText = * ' ne controle que sil a du texte dans la zone
-				if (_Engine == eFilterTextBoxEngine.AccessEngine)
+				if (_Engine == eFilterTextBoxEngine.SQLServer)
 				{
 					// A lone wildcard only requires some non-blank text in the column.
 					strFilter = "LEN(RTRIM(" + p_ColumnName + "))>0";
@@ -4337,7 +4337,7 @@ namespace ObvaLio.AppLayer
 				}
 
 			} // Utiliser l'operateur Like au lieu de '=' lorsque filtrage par colonne est actif
-			else if (_ColumnType == eFilterTextBoxColumnType.StringType)
+			else if (_ColumnType == eFilterTextBoxColumnType.String)
 			{
 				// With _DefaultOperatorIsEqual set, or for an empty value, the comparison is
 				// exact. Otherwise it is a prefix match: "abc" gives [X] LIKE 'abc*' with the

@@ -46,6 +46,9 @@ namespace ObvaLio.AppLayer
         protected const int TYPE_DONNEE = 0;
         protected const int VERSION = 1;
         protected const int ACTION = 2;
+        /// <summary>Action codes of a line: creation, modification.</summary>
+        protected const string CST_DP_CREATION = "C";
+        protected const string CST_DP_MODIFICATION = "M";
         /// <summary>
         /// Used in convertirDuree both as the whole value, meaning leave unchanged, and as a prefix
         /// marking a locked duration.

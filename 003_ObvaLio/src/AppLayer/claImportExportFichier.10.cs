@@ -595,7 +595,7 @@ namespace ObvaLio.AppLayer
 						// imported against a completed subdivision holding 50 gives 0, not -20;
 						// the next test then sees 0 and switches to -1.
 						if (task.Terminer && qteRealisee > 0)
-							qteRealisee = (int)Math.Round(Math.Max(qteRealisee - task.QTE_REALISEE, 0));
+							qteRealisee = (int)Math.Round((decimal)Math.Max(qteRealisee - task.QTE_REALISEE, 0));
 						else
 							qteRealisee = -1;
 						if (task.Terminer && quteNonConforme > 0)

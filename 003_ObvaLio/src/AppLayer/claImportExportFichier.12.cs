@@ -293,7 +293,7 @@ public partial class claImportExportFichier : claAppRoot
                     _dlgResultat = ((!blnDureePassageVide) ? DialogResult.No : DialogResult.Yes);
                     if (p_tache.listObjets[9].ToString().Length == 0)
                     {
-                        if (!_gestionTacheModif.ChangeQuantitePrevue(0L, blnDeclencheEvenementRessource: true) && !blnNoWarning && p_tache.listObjets[21].ToString().StartsWith("@"))
+                        if (!_gestionTacheModif.ChangeQuantitePrevue(0) && !blnNoWarning && p_tache.listObjets[21].ToString().StartsWith("@"))
                         {
                             string messageErreur7 = strAction + " " + _oLocal.GetText(Convert.ToInt32(Asy.Id_Res), "_#1599", "Le changement de quantité, n'a pas entrainé le recalcul de la durée de passage, car celle-ci était imposée.", _gestionTacheModif.ID_TACHE_ERP);
                             fm_Ecrire_Warning_Journal(messageErreur7, p_tache.numLigne);
@@ -313,7 +313,7 @@ public partial class claImportExportFichier : claAppRoot
                             }
                         }
 
-                        if (_gestionTacheModif.Quantite_Prevue != (int)p_tache.listObjets[9] && !_gestionTacheModif.ChangeQuantitePrevue((int)p_tache.listObjets[9], blnDeclencheEvenementRessource: true) && !blnNoWarning && p_tache.listObjets[21].ToString().StartsWith("@"))
+                        if (_gestionTacheModif.Quantite_Prevue != (int)p_tache.listObjets[9] && !_gestionTacheModif.ChangeQuantitePrevue((int)p_tache.listObjets[9]) && !blnNoWarning && p_tache.listObjets[21].ToString().StartsWith("@"))
                         {
                             string messageErreur8 = strAction + " " + _oLocal.GetText(Convert.ToInt32(Asy.Id_Res), "_#1599", "Le changement de quantité, n'a pas entrainé le recalcul de la durée de passage, car celle-ci était imposée.", _gestionTacheModif.ID_TACHE_ERP);
                             fm_Ecrire_Warning_Journal(messageErreur8, p_tache.numLigne);
@@ -378,7 +378,7 @@ public partial class claImportExportFichier : claAppRoot
                     {
                         if (string.IsNullOrEmpty(p_tache.listObjets[14].ToString()))
                         {
-                            _gestionTacheModif.Quantite_Non_Conforme = 0L;
+                            _gestionTacheModif.Quantite_Non_Conforme = 0;
                             if (stc != null)
                             {
                                 stc.intQteNonConforme = 0;
@@ -974,7 +974,7 @@ public partial class claImportExportFichier : claAppRoot
             // alerts, and messages are switched back on only before the run-time calculation and
             // the validation.
             _gestionTacheModif.Calcul_Date_Plus_Tot_Marqueurs();
-            _gestionTacheModif.PropagerContraintes(blnGestionContraintes: false);
+            _gestionTacheModif.PropagerContraintes();
             _gestionTacheModif.Calcul_Alertes();
             _gestionTacheModif.Active_Evenement_Message = true;
             _gestionTacheModif.Calcul_Temps_Passage_Prevue(false);

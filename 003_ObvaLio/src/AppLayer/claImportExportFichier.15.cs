@@ -141,7 +141,7 @@ namespace ObvaLio.AppLayer
                 !l_gestLien.Ajouter(
                     l_idTacheSource,
                     l_idTacheDestination,
-                    (short)claAppGestionLien.ModificationOrigine.FormatFichier
+                    (short)eTypeLien.Direct
                 )
             )
             {
@@ -344,7 +344,7 @@ namespace ObvaLio.AppLayer
                                         l_Str = string.Empty;
                                         string l_idtacheSource =
                                             l_tacheSource.Identifiant_ERP.Trim();
-                                        string l_idTacheDestination =
+                                        string l_idTacheDestinationERP =
                                             l_tacheDestination.Identifiant_ERP.Trim();
                                         string l_idtacheSourceCourant =
                                             l_tacheSource.Identifiant.ToString();
@@ -358,7 +358,7 @@ namespace ObvaLio.AppLayer
                                             new string[]
                                             {
                                                 l_idtacheSource,
-                                                l_idTacheDestination,
+                                                l_idTacheDestinationERP,
                                                 l_idtacheSourceCourant,
                                                 l_idtacheDestCourant
                                             }
@@ -468,7 +468,7 @@ namespace ObvaLio.AppLayer
                                         l_Str = string.Empty;
                                         string l_idtacheSource =
                                             l_tacheSource.Identifiant_ERP.Trim();
-                                        string l_idTacheDestination =
+                                        string l_idTacheDestinationERP =
                                             l_tacheDestination.Identifiant_ERP.Trim();
                                         string l_idtacheSourceCourant =
                                             l_tacheSource.Identifiant.ToString();
@@ -482,7 +482,7 @@ namespace ObvaLio.AppLayer
                                             new string[]
                                             {
                                                 l_idtacheSource,
-                                                l_idTacheDestination,
+                                                l_idTacheDestinationERP,
                                                 l_idtacheSourceCourant,
                                                 l_idtacheDestCourant
                                             }
@@ -720,7 +720,7 @@ namespace ObvaLio.AppLayer
                         _oPlanning,
                         l_idTacheSource,
                         l_idTacheDestination,
-                        (int)claAppGestionLien.ModificationOrigine.FormatFichier,
+                        (short)eTypeLien.Direct,
                         out l_gestLien
                     )
                 )
@@ -806,7 +806,7 @@ namespace ObvaLio.AppLayer
                     if ((l_tacheSource != null) && (l_tacheDestination != null))
                     {
                         string l_idtacheSource = l_tacheSource.Identifiant_ERP.Trim();
-                        string l_idTacheDestination = l_tacheDestination.Identifiant_ERP.Trim();
+                        string l_idTacheDestinationERP = l_tacheDestination.Identifiant_ERP.Trim();
                         string l_idtacheSourceCourant = l_tacheSource.Identifiant.ToString();
                         string l_idtacheDestCourant = l_tacheDestination.Identifiant.ToString();
 
@@ -819,7 +819,7 @@ namespace ObvaLio.AppLayer
                                 new string[]
                                 {
                                     l_idtacheSource,
-                                    l_idTacheDestination,
+                                    l_idTacheDestinationERP,
                                     l_idtacheSourceCourant,
                                     l_idtacheDestCourant
                                 }
@@ -841,7 +841,7 @@ namespace ObvaLio.AppLayer
                                 new string[]
                                 {
                                     l_idtacheSource,
-                                    l_idTacheDestination,
+                                    l_idTacheDestinationERP,
                                     l_idtacheSourceCourant,
                                     l_idtacheDestCourant
                                 }
@@ -1108,7 +1108,7 @@ namespace ObvaLio.AppLayer
                         _oPlanning,
                         l_idTacheSource,
                         l_idTacheDestination,
-                        (int)claAppGestionLien.ModificationOrigine.FormatFichier,
+                        (short)eTypeLien.Direct,
                         out l_gestLien
                     )
                 )
@@ -1235,7 +1235,7 @@ namespace ObvaLio.AppLayer
                         if ((l_tacheSource != null) && (l_tacheDestination != null))
                         {
                             string l_idtacheSource = l_tacheSource.Identifiant_ERP.Trim();
-                            string l_idTacheDestination =
+                            string l_idTacheDestinationERP =
                                 l_tacheDestination.Identifiant_ERP.Trim();
                             string l_idtacheSourceCourant =
                                 l_tacheSource.Identifiant.ToString();
@@ -1250,7 +1250,7 @@ namespace ObvaLio.AppLayer
                                     new string[]
                                     {
                                         l_idtacheSource,
-                                        l_idTacheDestination,
+                                        l_idTacheDestinationERP,
                                         l_idtacheSourceCourant,
                                         l_idtacheDestCourant
                                     }
@@ -1272,7 +1272,7 @@ namespace ObvaLio.AppLayer
                                     new string[]
                                     {
                                         l_idtacheSource,
-                                        l_idTacheDestination,
+                                        l_idTacheDestinationERP,
                                         l_idtacheSourceCourant,
                                         l_idtacheDestCourant
                                     }

@@ -35,7 +35,7 @@ namespace ObvaLio.AppLayer
                 else if (flag)
                 {
                     ++this._NbLink.Create.OkCounter;
-                    claModifLien instance = new claModifLien(p_lien.Enregistrement.ID_TACHE_SOURCE, p_lien.Enregistrement.ID_TACHE_DESTINATION, _batchMode: 1, p_action: eTypeActionModification.Ajout);
+                    claModifLien instance = new claModifLien(p_lien.Enregistrement.ID_TACHE_SOURCE, p_lien.Enregistrement.ID_TACHE_DESTINATION, 1, eTypeActionModification.Ajout);
                     this._oPlanning.ColModifLiens.Add(instance);
                 }
                 else if (p_lien.ASupprimer)
@@ -46,7 +46,7 @@ namespace ObvaLio.AppLayer
                     if (p_lien.Enregistrement.HasVersion(DataRowVersion.Original))
                     {
                         ++this._NbLink.Delete.OkCounter;
-                        claModifLien instance = new claModifLien((long)p_lien.Enregistrement["ID_TACHE_SOURCE", DataRowVersion.Original], (long)p_lien.Enregistrement["ID_TACHE_DESTINATION", DataRowVersion.Original], _batchMode: 1, p_action: eTypeActionModification.Suppression);
+                        claModifLien instance = new claModifLien((long)p_lien.Enregistrement["ID_TACHE_SOURCE", DataRowVersion.Original], (long)p_lien.Enregistrement["ID_TACHE_DESTINATION", DataRowVersion.Original], 1, eTypeActionModification.Suppression);
                         this._oPlanning.ColModifLiens.Add(instance);
                     }
                     else
@@ -56,7 +56,7 @@ namespace ObvaLio.AppLayer
                         // row, because the live row can no longer be read.
                         dsLien0.LIENRow lienRow = (dsLien0.LIENRow)this._oPlanning.dsLien.LIEN.NewRow();
                         lienRow.ItemArray = p_lien.Tableau_Sauvegarde;
-                        claModifLien instance = new claModifLien((long)lienRow["ID_TACHE_SOURCE"], (long)lienRow["ID_TACHE_DESTINATION"], _batchMode: 1, p_action: eTypeActionModification.Suppression);
+                        claModifLien instance = new claModifLien((long)lienRow["ID_TACHE_SOURCE"], (long)lienRow["ID_TACHE_DESTINATION"], 1, eTypeActionModification.Suppression);
                         // Scans backwards so that RemoveAt cannot shift the entries still to be
                         // visited. Only the most recent matching Ajout entry is removed.
                         for (int index = this._oPlanning.ColModifLiens.Count - 1; index >= 0; index += -1)
@@ -78,7 +78,7 @@ namespace ObvaLio.AppLayer
                 else
                 {
                     ++this._NbLink.Modify.OkCounter;
-                    claModifLien instance = new claModifLien(p_lien.Enregistrement.ID_TACHE_SOURCE, p_lien.Enregistrement.ID_TACHE_DESTINATION, _batchMode: 1, p_action: eTypeActionModification.Modification);
+                    claModifLien instance = new claModifLien(p_lien.Enregistrement.ID_TACHE_SOURCE, p_lien.Enregistrement.ID_TACHE_DESTINATION, 1, eTypeActionModification.Modification);
                     this._oPlanning.ColModifLiens.Add(instance);
                 }
             }

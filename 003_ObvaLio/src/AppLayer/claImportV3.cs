@@ -15,7 +15,7 @@ namespace ObvaLio.AppLayer
    {
       /// <summary>
       /// Column positions inside a V3 line, one block per line type. Every block starts at index 3;
-      /// lower indices are read through inherited constants such as COD_ENTITE and COD_ACTION. The
+      /// lower indices are read through inherited constants such as TYPE_DONNEE and ACTION. The
       /// same number names different fields on different line types, e.g. 5 is
       /// ZONE_CONFIGURABLE_1_ENTITE on an entity line and ID_RESSOURCE_TACHE on a task line.
       /// </summary>
@@ -494,20 +494,20 @@ namespace ObvaLio.AppLayer
          int iTmp = 0;
 
          // Contrôle du code de l'entité :
-         if (p_ligneImport[COD_ENTITE].StartsWith("ENT")) {
+         if (p_ligneImport[TYPE_DONNEE].StartsWith("ENT")) {
             // The text after the "ENT" prefix must parse as an integer from 0 to 10, so eleven
             // entity numbers are accepted. "ENT3" passes, while "ENT11", "ENTX" and a bare "ENT"
             // (empty suffix) are rejected. int.TryParse with the default style also accepts
             // surrounding whitespace and a leading sign, so "ENT+3" passes too.
-            if (!int.TryParse(p_ligneImport[COD_ENTITE].Substring(3), out iTmp)               // Extraire le numéro d'entité
+            if (!int.TryParse(p_ligneImport[TYPE_DONNEE].Substring(3), out iTmp)               // Extraire le numéro d'entité
                  || (iTmp < 0) || (iTmp > 10) ) {                                             // et voir s'il correspond à un entité supportée
-               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0201", "Type entité non connu", p_ligneImport[COD_ENTITE]);
+               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0201", "Type entité non connu", p_ligneImport[TYPE_DONNEE]);
                fm_Ecrire_Error_Journal(ref strMessage, p_NumLigne, p_strFichier);
                return false;
             }
          }
          else {
-            string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0201", "Type entité non connu", p_ligneImport[COD_ENTITE]);
+            string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0201", "Type entité non connu", p_ligneImport[TYPE_DONNEE]);
             fm_Ecrire_Error_Journal(ref strMessage, p_NumLigne, p_strFichier);
             return false;
          }
@@ -521,7 +521,7 @@ namespace ObvaLio.AppLayer
          }
 
          // Vérifier le type d'action :
-         switch (p_ligneImport[COD_ACTION]) {
+         switch (p_ligneImport[ACTION]) {
             // Entity lines accept only creation codes, plain or with the CM form, each with its
             // -NOWARNING and -NOERROR variants. "M" and "S" are rejected. The match is exact and
             // case-sensitive, so "c" or "C " fail.
@@ -533,7 +533,7 @@ namespace ObvaLio.AppLayer
             case "CM-NOERROR":
                break;
             default:
-               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0195", "Type d'action inconnu : %1", p_ligneImport[COD_ACTION]);
+               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0195", "Type d'action inconnu : %1", p_ligneImport[ACTION]);
                fm_Ecrire_Error_Journal(ref strMessage, p_NumLigne, p_strFichier);
                return false;
          }
@@ -563,13 +563,13 @@ namespace ObvaLio.AppLayer
             // gives twenty-one accepted numbers: "TEC0" and "TEC20" pass, "TEC21" does not.
             if (!int.TryParse(p_ligneImport[0].Substring(3), out iTmp)              // Extraire le numéro d'entité
                  || (iTmp < 0) || (iTmp > 20)) {                                    // et voir s'il correspond à un entité supportée
-               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0201", "Type entité non connu", p_ligneImport[COD_ENTITE]);
+               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0201", "Type entité non connu", p_ligneImport[TYPE_DONNEE]);
                fm_Ecrire_Error_Journal(ref strMessage, p_NumLigne, p_strFichier);
                return false;
             }
          }
          else {
-            string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0201", "Type entité non connu", p_ligneImport[COD_ENTITE]);
+            string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0201", "Type entité non connu", p_ligneImport[TYPE_DONNEE]);
             fm_Ecrire_Error_Journal(ref strMessage, p_NumLigne, p_strFichier);
             return false;
          }
@@ -583,7 +583,7 @@ namespace ObvaLio.AppLayer
          }
 
          // Vérifier le type d'action :
-         switch (p_ligneImport[COD_ACTION]) {
+         switch (p_ligneImport[ACTION]) {
             // Technical elements accept the same six creation codes as entities and nothing else.
             case "C":
             case "C-NOWARNING":
@@ -593,7 +593,7 @@ namespace ObvaLio.AppLayer
             case "CM-NOERROR":
                break;
             default:
-               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0195", "Type d'action inconnu : %1", p_ligneImport[COD_ACTION]);
+               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0195", "Type d'action inconnu : %1", p_ligneImport[ACTION]);
                fm_Ecrire_Error_Journal(ref strMessage, p_NumLigne, p_strFichier);
                return false;
          }
@@ -638,7 +638,7 @@ namespace ObvaLio.AppLayer
          }
 
          // Vérifier le type d'action :
-         switch (p_ligneImport[COD_ACTION]) {
+         switch (p_ligneImport[ACTION]) {
             // Links accept C, M and S with their -NOWARNING and -NOERROR variants. Unlike entities
             // they do not accept "CM". Any other code is logged to the general journal rather than
             // against a field.
@@ -651,19 +651,19 @@ namespace ObvaLio.AppLayer
             case "C":
             case "M":
             case "S":
-               if (((p_ligneImport[COD_ACTION] == CST_DP_CREATION)
-                     | (p_ligneImport[COD_ACTION] != CST_CODE_VIDE))
+               if (((p_ligneImport[ACTION] == CST_DP_CREATION)
+                     | (p_ligneImport[ACTION] != ZONE_A_NE_PAS_MODIFIER))
                     && !convertirDuree(ref p_ligneImport[DUREE_LIEN])) {    // La durée n'est pas donnée au format HH:MM
                   // convertirDuree receives the duration column by ref and may rewrite it in
                   // place. When it returns false the line is rejected and the error is attached to
                   // the DUREE_LIEN column.
-                  string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0202", "Durée de lien incorrecte : %1", p_ligneImport[DUREE_LIEN]);
-                  fm_Ecrire_Error_Champ(DUREE_LIEN, strMessage, p_NumLigne, p_strFichier);
+                  string strMessageDuree = _oLocal.GetText(Asy.Id_Res, "_#0202", "Durée de lien incorrecte : %1", p_ligneImport[DUREE_LIEN]);
+                  fm_Ecrire_Error_Champ(DUREE_LIEN, strMessageDuree, p_NumLigne, p_strFichier);
                   return false;
                }
                break;
             default:
-               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0197", "Code action incorrect : %1", p_ligneImport[COD_ACTION]);
+               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0197", "Code action incorrect : %1", p_ligneImport[ACTION]);
                fm_Ecrire_Error_Journal(ref strMessage, p_NumLigne, p_strFichier);
                return false;
          }
@@ -680,7 +680,7 @@ namespace ObvaLio.AppLayer
       //*-------------------------------------------------------*
       public override bool controleDonneesTache(ref string[] p_ligneImport, int p_NumLigne, string p_strFichier) {
          // Vérifier le type d'action :
-         switch (p_ligneImport[COD_ACTION]) {
+         switch (p_ligneImport[ACTION]) {
             // Tasks accept C, M and S, plus the M-PLAN form, each with -NOWARNING and -NOERROR
             // variants. "CM" is not a valid task code.
             case "C-NOWARNING":
@@ -697,7 +697,7 @@ namespace ObvaLio.AppLayer
             case "S":
                break;
             default:
-               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0197", "Code action incorrect : %1", p_ligneImport[COD_ACTION]);
+               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0197", "Code action incorrect : %1", p_ligneImport[ACTION]);
                fm_Ecrire_Error_Journal(ref strMessage, p_NumLigne, p_strFichier);
                return false;
          }
@@ -714,7 +714,7 @@ namespace ObvaLio.AppLayer
          // This is a prefix test, so every action code that begins with CST_DP_CREATION gets the
          // same checks as the plain code. Lines that do not match skip the forbidden-value and
          // resource checks entirely.
-         if (p_ligneImport[COD_ACTION].StartsWith(CST_DP_CREATION)) {  // A l'initialisation du planning et en ajout
+         if (p_ligneImport[ACTION].StartsWith(CST_DP_CREATION)) {  // A l'initialisation du planning et en ajout
             char[] strCaracteresInterdits = { ';', ',', '"', '#'};
             // On creation, "0" and any identifier containing ';', ',', '"' or '#' are refused. For
             // example, "A;12" is rejected, while "A-12" passes.
@@ -733,12 +733,12 @@ namespace ObvaLio.AppLayer
                return false;
             }
          }
-         else if((p_ligneImport[COD_ACTION].StartsWith(CST_DP_MODIFICATION))
-                  && (p_ligneImport[ID_ERP_TACHE].StartsWith(CST_CODE_VIDE))) {
+         else if((p_ligneImport[ACTION].StartsWith(CST_DP_MODIFICATION))
+                  && (p_ligneImport[ID_ERP_TACHE].StartsWith(ZONE_A_NE_PAS_MODIFIER))) {
                                                    // idERP obligatoire en modification
             string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0154", "La zone ID ERP doit être renseignée.");
             // Modification codes (prefix test on CST_DP_MODIFICATION) are refused when the
-            // identifier starts with CST_CODE_VIDE.
+            // identifier starts with ZONE_A_NE_PAS_MODIFIER.
             fm_Ecrire_Error_Champ(ID_ERP_TACHE, strMessage, p_NumLigne, p_strFichier);
             return false;
          }
@@ -746,8 +746,8 @@ namespace ObvaLio.AppLayer
          // Cohérence des dates de début et de fin, seule la date de début sera prise en compte si les deux dates sont données :
          if ((p_ligneImport[DEBUT_TACHE].Length > 0)
                && (p_ligneImport[FIN_TACHE].Length > 0)
-               && (p_ligneImport[DEBUT_TACHE] != CST_CODE_VIDE)
-               && (p_ligneImport[FIN_TACHE] != CST_CODE_VIDE)) {
+               && (p_ligneImport[DEBUT_TACHE] != ZONE_A_NE_PAS_MODIFIER)
+               && (p_ligneImport[FIN_TACHE] != ZONE_A_NE_PAS_MODIFIER)) {
 
             // When both start and end are given, the message is written through the error channel
             // but the method does not return. The line stays accepted and both date columns are
@@ -819,11 +819,11 @@ namespace ObvaLio.AppLayer
          }
          
          // Conversion de l'avancement en entier
-         if ((p_ligneImport[AVANCEMENT_TACHE] != CST_CODE_VIDE)                      // Le champ n'est pas vide
+         if ((p_ligneImport[AVANCEMENT_TACHE] != ZONE_A_NE_PAS_MODIFIER)                      // Le champ n'est pas vide
                   && (p_ligneImport[QTE_REALISE_TACHE].Length == 0                     // Il est déjà géré par la qté réalisée
-                        || p_ligneImport[QTE_REALISE_TACHE] == CST_CODE_VIDE)) {
+                        || p_ligneImport[QTE_REALISE_TACHE] == ZONE_A_NE_PAS_MODIFIER)) {
             // Progress is normalised only when it is present and the realised quantity is empty or
-            // CST_CODE_VIDE. When a realised quantity is given, the progress column is left
+            // ZONE_A_NE_PAS_MODIFIER. When a realised quantity is given, the progress column is left
             // untouched. The parsed value is written back as plain integer text.
             int iAvc = Convertir_Integer(p_ligneImport[AVANCEMENT_TACHE]);
 
@@ -884,7 +884,7 @@ namespace ObvaLio.AppLayer
          }
 
          // Vérifier le type d'action :
-         switch (p_ligneImport[COD_ACTION]) {
+         switch (p_ligneImport[ACTION]) {
             // Memos accept the same nine codes as links plus "CM".
             case "CM":
             case "C-NOWARNING":
@@ -896,19 +896,19 @@ namespace ObvaLio.AppLayer
             case "C":
             case "M":
             case "S":
-               // The check for an identifier starting with CST_CODE_VIDE applies only to codes
+               // The check for an identifier starting with ZONE_A_NE_PAS_MODIFIER applies only to codes
                // beginning with "M": M, M-NOWARNING and M-NOERROR. "CM" begins with "C" and is not
                // subject to it.
-               if (p_ligneImport[COD_ACTION].StartsWith("M")
-                     && p_ligneImport[MEMO_ID_ERP_TACHE].StartsWith(CST_CODE_VIDE)) {       // idERP obligatoire en modification
-                  string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0154",
+               if (p_ligneImport[ACTION].StartsWith("M")
+                     && p_ligneImport[MEMO_ID_ERP_TACHE].StartsWith(ZONE_A_NE_PAS_MODIFIER)) {       // idERP obligatoire en modification
+                  string strMessageIdErp = _oLocal.GetText(Asy.Id_Res, "_#0154",
                                                 "La zone ID ERP doit être renseignée.");
-                  fm_Ecrire_Error_Champ(MEMO_ID_ERP_TACHE, strMessage, p_NumLigne, p_strFichier);
+                  fm_Ecrire_Error_Champ(MEMO_ID_ERP_TACHE, strMessageIdErp, p_NumLigne, p_strFichier);
                   return false;
                }
                break;
             default:
-               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0197", "Code action incorrect : %1", p_ligneImport[COD_ACTION]);
+               string strMessage = _oLocal.GetText(Asy.Id_Res, "_#0197", "Code action incorrect : %1", p_ligneImport[ACTION]);
                fm_Ecrire_Error_Journal(ref strMessage, p_NumLigne, p_strFichier);
                return false;
          }
@@ -1029,9 +1029,9 @@ namespace ObvaLio.AppLayer
          // These three empty markers take V4 positions 10, 11 and 12. That shift is why every
          // later V3 column k lands at k + 3. For example, V3 QTE_REALISE_TACHE (10) becomes V4
          // column 13, and V3 ZONE_CONFIGURABLE_10_MARQUEUR_10_TACHE (198) becomes V4 column 201.
-         liste.Add(CST_CODE_VIDE);                                   //  NBRE_UNITE_OCCUPEE_TACHE = 10;
-         liste.Add(CST_CODE_VIDE);                                   //  NBRE_UNITE_SALAIRE_TACHE = 11;
-         liste.Add(CST_CODE_VIDE);                                   //  NBRE_UNITE_FACTURE_TACHE = 12;
+         liste.Add(ZONE_A_NE_PAS_MODIFIER);                                   //  NBRE_UNITE_OCCUPEE_TACHE = 10;
+         liste.Add(ZONE_A_NE_PAS_MODIFIER);                                   //  NBRE_UNITE_SALAIRE_TACHE = 11;
+         liste.Add(ZONE_A_NE_PAS_MODIFIER);                                   //  NBRE_UNITE_FACTURE_TACHE = 12;
          liste.Add(p_ligneImport[10]);
          liste.Add(p_ligneImport[11]);
          liste.Add(p_ligneImport[12]);
@@ -1242,9 +1242,9 @@ namespace ObvaLio.AppLayer
          p_ligneImport = liste.ToArray();
 
          // Contrôles de base
-         if (!(p_ligneImport[AVANCEMENT_TACHE] == CST_CODE_VIDE)
+         if (!(p_ligneImport[AVANCEMENT_TACHE] == ZONE_A_NE_PAS_MODIFIER)
                   && ((p_ligneImport[QTE_REALISE_TACHE].Length == 0 
-                        || p_ligneImport[QTE_REALISE_TACHE] == CST_CODE_VIDE))) {
+                        || p_ligneImport[QTE_REALISE_TACHE] == ZONE_A_NE_PAS_MODIFIER))) {
             int iTmp;
             if (int.TryParse(p_ligneImport[AVANCEMENT_TACHE], out iTmp)) {      // Ctrl que c'est un entier
                if (iTmp > ZONE_CONFIGURABLE_3_MARQUEUR_3_TACHE || iTmp < 0)
