@@ -331,7 +331,7 @@ namespace WelvoMex
             this.cmbTypes.DropDownWidth = 200;
             this.cmbTypes.ImageList = null;
             this.cmbTypes.Item0ForeColor = System.Drawing.Color.Blue;
-            this.cmbTypes.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.none;
+            this.cmbTypes.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cmbTypes.LabelFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cmbTypes.LabelText = "Type donnée";
             this.cmbTypes.Location = new System.Drawing.Point(12, 90);

@@ -62,7 +62,7 @@ namespace WelvoMex
             this.cb_Source_A.DropDownWidth = 200;
             this.cb_Source_A.ImageList = null;
             this.cb_Source_A.Item0ForeColor = System.Drawing.Color.Blue;
-            this.cb_Source_A.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.null0;
+            this.cb_Source_A.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cb_Source_A.LabelFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cb_Source_A.LabelText = "Source d\'origine :";
             this.cb_Source_A.Location = new System.Drawing.Point(12, 38);
@@ -79,7 +79,7 @@ namespace WelvoMex
             this.cb_Source_B.DropDownWidth = 200;
             this.cb_Source_B.ImageList = null;
             this.cb_Source_B.Item0ForeColor = System.Drawing.Color.Blue;
-            this.cb_Source_B.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.null0;
+            this.cb_Source_B.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cb_Source_B.LabelFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cb_Source_B.LabelText = "Source de destination :";
             this.cb_Source_B.Location = new System.Drawing.Point(362, 38);

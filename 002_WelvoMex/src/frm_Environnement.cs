@@ -454,7 +454,7 @@ namespace WelvoMex
 			if (Config != null)
 			{
 				Suspendre_Formulaire(true);
-				Entity.Action unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Configuration, eTypeAction.Modifier);
+				Entity.Action unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Configuration, eTypeAction.Modification);
 				unHistorique.Etat_Avant = "";
 				unHistorique.ID_Element = Config.Numero;
 				frm_Configuration unFormulaire = new frm_Configuration(Config);
@@ -486,7 +486,7 @@ namespace WelvoMex
 			// Getting the previous source in case of cancel
 			claSource p_SourceOld = Source;
 
-			Entity.Action unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Source, eTypeAction.Ajouter);
+			Entity.Action unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Source, eTypeAction.Creation);
 			unHistorique.Etat_Avant = null;
 
 			frm_SelectionTypeSource unFormulaire = new frm_SelectionTypeSource();
@@ -536,7 +536,7 @@ namespace WelvoMex
 			{
 				if (p_Historique == null)
 				{
-					unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Source, eTypeAction.Modifier);
+					unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Source, eTypeAction.Modification);
 					unHistorique.Etat_Avant = Source.Configuration;
 					unHistorique.ID_Element = Source.Numero;
 				}
@@ -814,7 +814,7 @@ namespace WelvoMex
 			}
 			else if (MessageBox.Show(this, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Supprimer la source:'{0}' ?", "원본 삭제:'{0}' ?", Source.Libelle), AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Source", "원본"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
 			{
-				Entity.Action unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Source, eTypeAction.Supprimer);
+				Entity.Action unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Source, eTypeAction.Suppression);
 				// Etat_Avant is read before Supprimer_Source, while the source's configuration
 				// still exists.
 				unHistorique.Etat_Avant = Source.Configuration;
@@ -850,7 +850,7 @@ namespace WelvoMex
 			if (!Confirmation)
 				return;
 
-			unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Environnement, eTypeAction.Supprimer);
+			unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Environnement, eTypeAction.Suppression);
 
 			unHistorique.Etat_Avant = null;
 			unHistorique.ID_Element = Source.Numero;
@@ -882,7 +882,7 @@ namespace WelvoMex
 			unFormulaire.Formulaire_Configurer(eTypeSaisie.Ajout, new claDataRelation());
 			if (unFormulaire.ShowDialog(this) == DialogResult.OK)
 			{
-				unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Environnement, eTypeAction.Supprimer);
+				unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Environnement, eTypeAction.Suppression);
 				unHistorique.Etat_Avant = null;
 				unHistorique.ID_Element = Source.Numero;
 				unHistorique.Etat_Apres = unFormulaire.Relation.Configuration();
@@ -917,7 +917,7 @@ namespace WelvoMex
 			lsLibelleOld = laRelation.Libelle;
 			
 
-			var unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Relation, eTypeAction.Modifier);
+			var unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Relation, eTypeAction.Modification);
 			unHistorique.ID_Element = -1;
 			// Etat_Avant is captured before ShowDialog, because after the dialog laRelation
 			// already holds the new state.
@@ -989,7 +989,7 @@ namespace WelvoMex
 
 				Liste_Remarque_de_Modification(Env.Bag.Local.GetText(TextKeys.ResourceCategory, "Supprimer une Relation => {0}", "Supprimer une Relation => {0}", sLibelleRelation));
 				// Historique
-				unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Relation, eTypeAction.Supprimer);
+				unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Relation, eTypeAction.Suppression);
 				unHistorique.ID_Element = -1;
 				unHistorique.Etat_Avant = laRelation.Configuration();
 
@@ -1014,7 +1014,7 @@ namespace WelvoMex
 			{
 				if (MessageBox.Show(this, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Êtes vous sur de vouloir effacer la Configuration: '{0}'", "특성에 기록을 삭제하시겠습니까?: '{0}'", Env.Configurations[CarID].ToString()), AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "	Supprimer une Configuration", "	구성 삭제"), MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
 				{
-					Entity.Action unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Configuration, eTypeAction.Supprimer);
+					Entity.Action unHistorique = Env.Application.Session_Management.Ajouter_Action(Env.Numero, eTypeElement.Configuration, eTypeAction.Suppression);
 					unHistorique.ID_Element = CarID;
 					unHistorique.Etat_Avant = Env.Configurations[CarID].ToString();
 					Env.Supprime_Configuration(CarID);

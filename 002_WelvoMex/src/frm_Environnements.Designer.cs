@@ -313,7 +313,7 @@ namespace WelvoMex
             this.cboEnvironnements.ImageItemVisible = true;
             this.cboEnvironnements.ImageList = this.imageList1;
             this.cboEnvironnements.Item0ForeColor = System.Drawing.Color.Blue;
-            this.cboEnvironnements.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ItemIndex;
+            this.cboEnvironnements.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.DirectStore;
             this.cboEnvironnements.LabelFont = new System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cboEnvironnements.LabelText = "Liste";
             this.cboEnvironnements.Location = new System.Drawing.Point(25, 77);

@@ -464,7 +464,7 @@ namespace WelvoMex
             // is replaced by the share's own string form. Any other share type is refused.
             if (m_Share != null)
             {
-                if (m_Share.ShareType == ShareType.FileSystemDirectory || m_Share.ShareType == ShareType.WindowsLocalPath)
+                if (m_Share.ShareType == ShareType.Disk || m_Share.ShareType == ShareType.SpecialDisk)
                 {
                     // String.Replace is ordinal and case-sensitive, and it replaces every
                     // occurrence of m_Share.Path in the text.
@@ -599,7 +599,7 @@ namespace WelvoMex
             // form returned through caller is not checked again.
             if (m_Share != null)
             {
-                if (m_Share.ShareType == ShareType.FileSystemDirectory || m_Share.ShareType == ShareType.WindowsLocalPath)
+                if (m_Share.ShareType == ShareType.Disk || m_Share.ShareType == ShareType.SpecialDisk)
                 {
                     caller = caller.Replace(m_Share.Path, m_Share.ToString());
                 }

@@ -94,17 +94,17 @@ namespace WelvoMex
             get
             {
                 if (optColonne.Checked)
-                    return eTypeColonne.ctlCalculee;
+                    return eTypeColonne.Colonne_Calculee;
                 else
-                    return eTypeColonne.ctlClassique;
+                    return eTypeColonne.Fonction;
 
             }
             set
             {
                 // Values other than the two known types fall back to column mode.
-                if (value == eTypeColonne.ctlCalculee)
+                if (value == eTypeColonne.Colonne_Calculee)
                     optColonne.Checked = true;
-                else if (value == eTypeColonne.ctlClassique)
+                else if (value == eTypeColonne.Fonction)
                     optFormule.Checked = true;
                 else
                     optColonne.Checked = true;
@@ -424,7 +424,7 @@ namespace WelvoMex
                 return false;
 
             }
-            else if (Type_Colonne == eTypeColonne.ctlClassique)
+            else if (Type_Colonne == eTypeColonne.Fonction)
                 if (!ControlerFormule(true)) return false;
 
             return true;

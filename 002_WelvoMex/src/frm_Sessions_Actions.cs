@@ -150,13 +150,13 @@ namespace WelvoMex
             // Criteria from the filter bar are added after them.
             oFiltre = new AppConnect.Generique.Filter();
             oFiltre.PropertyName = "ID_Session";
-            oFiltre.Operation = Op.Equal;
+            oFiltre.Operation = Op.Equals;
             oFiltre.Value = cle;
             LstFiltre.Add(oFiltre);
 
             oFiltre = new AppConnect.Generique.Filter();
             oFiltre.PropertyName = "Visible";
-            oFiltre.Operation = Op.Equal;
+            oFiltre.Operation = Op.Equals;
             oFiltre.Value = true;
             LstFiltre.Add(oFiltre);
 

@@ -246,7 +246,7 @@ namespace WelvoMex
             vsTreeView1.Nodes.Add(_Calculees);
             foreach (Colonne _met in m_Source.Colonnes_Calculees)
             {
-                if (_met.Colonne_Type != eTypeColonne.Colonne)
+                if (_met.Colonne_Type != eTypeColonne.Standard)
                 {
                     _nd = new TreeNode(_met.Libelle);
                     _Calculees.Nodes.Add(_nd);
@@ -390,7 +390,7 @@ namespace WelvoMex
 
             _obj = (Colonne)vsTreeView1.SelectedNode.Tag;
 
-            if (_obj.Colonne_Type == eTypeColonne.Colonne) return;
+            if (_obj.Colonne_Type == eTypeColonne.Standard) return;
 
             _met = new claMethodeCalcul();
             _met.Libelle = _obj.Libelle;
@@ -436,7 +436,7 @@ namespace WelvoMex
 
             _obj = (Colonne)vsTreeView1.SelectedNode.Tag;
 
-            if (_obj.Colonne_Type == eTypeColonne.Colonne) return;
+            if (_obj.Colonne_Type == eTypeColonne.Standard) return;
 
             vsTreeView1.Nodes.Remove(vsTreeView1.SelectedNode);
 
@@ -696,7 +696,7 @@ namespace WelvoMex
                     vtb_nomtype.Visible = true;
                     // Source columns can only be edited through frm_Colonne. Computed columns can
                     // be modified or removed.
-                    if (_obj.Colonne_Type == eTypeColonne.Colonne)
+                    if (_obj.Colonne_Type == eTypeColonne.Standard)
                     {
                         btn_colonne.Enabled = true;
                         btn_modifier.Enabled = false;
@@ -746,7 +746,7 @@ namespace WelvoMex
             _obj = (Colonne)vsTreeView1.SelectedNode.Tag;
             if (_obj == null) return;
 
-            if (_obj.Colonne_Type == eTypeColonne.Colonne)
+            if (_obj.Colonne_Type == eTypeColonne.Standard)
             {
                 _fcolonne = new frm_Colonne(_obj, m_Source);
                 _fcolonne.Source = m_Source;
@@ -757,7 +757,7 @@ namespace WelvoMex
                 }
                 _fcolonne.Dispose();
             }
-            if (_obj.Colonne_Type == eTypeColonne.Calculee || _obj.Colonne_Type == eTypeColonne.Methode)
+            if (_obj.Colonne_Type == eTypeColonne.Colonne_Calculee || _obj.Colonne_Type == eTypeColonne.Fonction)
             {
                 Formulaire_Modifier_Methode();
             }

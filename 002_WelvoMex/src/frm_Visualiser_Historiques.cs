@@ -295,13 +295,13 @@ namespace WelvoMex
                 case eTypeHistorique.Tache:
                     AfficheColonnes_Tache();
                     break;
-                case eTypeHistorique.IP:
+                case eTypeHistorique.Information_Process:
                     AfficheColonnes_IP();
                     break;
                 case eTypeHistorique.Entite:
                     AfficheColonnes_Entites();
                     break;
-                case eTypeHistorique.DREF:
+                case eTypeHistorique.Donnee_Reference:
                     AfficheColonnes_DREF();
                     break;
                 case eTypeHistorique.Lien:
@@ -496,7 +496,7 @@ namespace WelvoMex
             // query is restricted to lngIdEnvironnement.
             lstFilter = Filter.getFilterGrid(uscVSDataGridViewFilterBar);
 
-            fltEnv.Operation = Op.eq;
+            fltEnv.Operation = Op.Equals;
             fltEnv.PropertyName = "ID_Environnement";
             fltEnv.Value = lngIdEnvironnement;
             lstFilter.Add(fltEnv);
@@ -517,13 +517,13 @@ namespace WelvoMex
                         nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                         nameof(Resources.txtNbreLignes_Entites_LabelText));
                     break;
-                case eTypeHistorique.DREF:
+                case eTypeHistorique.Donnee_Reference:
                     LoadHistoriqueDemandeIntervention(lstFilter);
                     txtNbreLignes.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                         nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                         nameof(Resources.txtNbreLignes_DREF_LabelText));
                     break;
-                case eTypeHistorique.IP:
+                case eTypeHistorique.Information_Process:
                     LoadHistoriqueIP(lstFilter);
                     txtNbreLignes.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
                         nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
@@ -642,10 +642,10 @@ namespace WelvoMex
                 case eTypeHistorique.Entite:
                     txtCurrentPage.Value = nbMaxPageEntites;
                     break;
-                case eTypeHistorique.IP:
+                case eTypeHistorique.Information_Process:
                     txtCurrentPage.Value = nbMaxPageIP;
                     break;
-                case eTypeHistorique.DREF:
+                case eTypeHistorique.Donnee_Reference:
                     txtCurrentPage.Value = nbMaxPageDemandes;
                     break;
                 case eTypeHistorique.Lien:
@@ -743,7 +743,7 @@ namespace WelvoMex
                         else return;
 
                         break;
-                    case eTypeHistorique.DREF:
+                    case eTypeHistorique.Donnee_Reference:
                         Entity.DREF clsDREF = (Entity.DREF)dgwHistorique.CurrentRow.DataBoundItem;
                         if (clsDREF != null)
                         {
@@ -754,7 +754,7 @@ namespace WelvoMex
                         else return;
 
                         break;
-                    case eTypeHistorique.IP:
+                    case eTypeHistorique.Information_Process:
                         Entity.IP clsInformProc = (Entity.IP)dgwHistorique.CurrentRow.DataBoundItem;
                         if (clsInformProc != null)
                         {
@@ -990,9 +990,9 @@ namespace WelvoMex
                                 break;
                             // Request and link field names are shown as stored; no lookup is done
                             // for them.
-                            case eTypeHistorique.DREF:
+                            case eTypeHistorique.Donnee_Reference:
                                 break;
-                            case eTypeHistorique.IP:
+                            case eTypeHistorique.Information_Process:
                                 Entity.IP clsiP_info =
                                     (Entity.IP)dgwHistorique.CurrentRow.DataBoundItem;
                                 //Vérifie si le fameux "Code" est un Informations Process
@@ -1346,10 +1346,10 @@ namespace WelvoMex
                 case eTypeHistorique.Entite:
                     SortColumnEntities(propertyName, direction, filterGrid);
                     break;
-                case eTypeHistorique.DREF:
+                case eTypeHistorique.Donnee_Reference:
                     SortColumnDREFs(propertyName, direction, filterGrid);
                     break;
-                case eTypeHistorique.IP:
+                case eTypeHistorique.Information_Process:
                     SortColumnIPs(propertyName, direction, filterGrid);
                     break;
                 case eTypeHistorique.Lien:
@@ -1852,11 +1852,11 @@ namespace WelvoMex
                     pagingEntite++;
                     txtPage.Value = pagingEntite;
                     break;
-                case eTypeHistorique.IP:
+                case eTypeHistorique.Information_Process:
                     pagingIP++;
                     txtPage.Value = pagingIP;
                     break;
-                case eTypeHistorique.DREF:
+                case eTypeHistorique.Donnee_Reference:
                     pagingDemande++;
                     txtPage.Value = pagingDemande;
                     break;
@@ -1892,11 +1892,11 @@ namespace WelvoMex
                     pagingEntite = nbMaxPageEntites;
                     txtPage.Value = pagingEntite;
                     break;
-                case eTypeHistorique.IP:
+                case eTypeHistorique.Information_Process:
                     pagingIP = nbMaxPageIP;
                     txtPage.Value = pagingIP;
                     break;
-                case eTypeHistorique.DREF:
+                case eTypeHistorique.Donnee_Reference:
                     pagingDemande = nbMaxPageDemandes;
                     txtPage.Value = pagingDemande;
                     break;
@@ -1932,11 +1932,11 @@ namespace WelvoMex
                     pagingEntite--;
                     txtPage.Value = pagingEntite;
                     break;
-                case eTypeHistorique.IP:
+                case eTypeHistorique.Information_Process:
                     pagingIP--;
                     txtPage.Value = pagingIP;
                     break;
-                case eTypeHistorique.DREF:
+                case eTypeHistorique.Donnee_Reference:
                     pagingDemande--;
                     txtPage.Value = pagingDemande;
                     break;
@@ -1972,11 +1972,11 @@ namespace WelvoMex
                     pagingEntite = 1;
                     txtPage.Value = pagingEntite;
                     break;
-                case eTypeHistorique.IP:
+                case eTypeHistorique.Information_Process:
                     pagingIP = 1;
                     txtPage.Value = pagingIP;
                     break;
-                case eTypeHistorique.DREF:
+                case eTypeHistorique.Donnee_Reference:
                     pagingDemande = 1;
                     txtPage.Value = pagingDemande;
                     break;

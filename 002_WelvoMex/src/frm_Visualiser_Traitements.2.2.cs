@@ -60,7 +60,7 @@ namespace WelvoMex
             // On ajoute le filtre sur la tache que s'il a été composé
             if (!string.IsNullOrWhiteSpace(txt_Code_ERP.Value.ToString()))
             {
-                oFiltreCodeOf.Operation = Op.LIKE;
+                oFiltreCodeOf.Operation = Op.Like;
                 // The task code is matched through the run's task collection, so a run is listed
                 // when any of its tasks matches.
                 oFiltreCodeOf.PropertyName = "Taches[COD_Tache]";             // Propriété de l'objet Entité dans lequel chercher la valeur.
@@ -72,14 +72,14 @@ namespace WelvoMex
             // A fixed run or session ID of 0 or less means no restriction on that field.
             if (_lngTraitementIDFixe > 0)
             {
-                oFiltreNumTraitement.Operation = Op.EQUAL;
+                oFiltreNumTraitement.Operation = Op.Equals;
                 oFiltreNumTraitement.PropertyName = "ID_Traitement";                 // Propriété de l'objet Entité dans lequel chercher la valeur.
                 oFiltreNumTraitement.Value = _lngTraitementIDFixe;
                 lstFiltre.Add(oFiltreNumTraitement);
             }
             if (_lngSessionIDFixe > 0)
             {
-                oFiltreNumSession.Operation = Op.EQUAL;
+                oFiltreNumSession.Operation = Op.Equals;
                 oFiltreNumSession.PropertyName = "Session_Environnement.ID_Session";                 // Propriété de l'objet Entité dans lequel chercher la valeur.
                 oFiltreNumSession.Value = _lngSessionIDFixe;
                 lstFiltre.Add(oFiltreNumSession);
@@ -90,13 +90,13 @@ namespace WelvoMex
             {
                 // Traitement non intégré
                 Filter oFiltreNonIntegre = new Filter();
-                oFiltreNonIntegre.Operation = Op.NOT_EQUAL;
+                oFiltreNonIntegre.Operation = Op.NotEquals;
                 oFiltreNonIntegre.PropertyName = "EstIntegrer";                 // Propriété de l'objet Entité dans lequel chercher la valeur.
                 oFiltreNonIntegre.Value = true;
                 lstFiltre.Add(oFiltreNonIntegre);
                 // Traitement restant à faire sur le fichier
                 oFiltreNonIntegre = new Filter();
-                oFiltreNonIntegre.Operation = Op.NOT_EQUAL;
+                oFiltreNonIntegre.Operation = Op.NotEquals;
                 oFiltreNonIntegre.PropertyName = "Traitement_Fichier";                 // Propriété de l'objet Entité dans lequel chercher la valeur.
                 oFiltreNonIntegre.Value = string.Empty;
                 lstFiltre.Add(oFiltreNonIntegre);
@@ -105,7 +105,7 @@ namespace WelvoMex
             {
                 // Erreur d'import
                 Filter oFiltreEnErreur = new Filter();
-                oFiltreEnErreur.Operation = Op.EQUAL;
+                oFiltreEnErreur.Operation = Op.Equals;
                 oFiltreEnErreur.PropertyName = "EnErreur";                 // Propriété de l'objet Entité dans lequel chercher la valeur.
                 oFiltreEnErreur.Value = true;
                 lstFiltre.Add(oFiltreEnErreur);
@@ -135,7 +135,7 @@ namespace WelvoMex
             int iNbSuppressions = 0;
 
             // On définit un Filtre basé sur l'ID du traitement
-            oFiltreTraitement.Operation = Op.EQUAL;
+            oFiltreTraitement.Operation = Op.Equals;
             oFiltreTraitement.PropertyName = "ID_Traitement";                 // Propriété de l'objet Entité dans lequel chercher la valeur.
             oFiltreTraitement.Value = p_lngIdTraitement;
             lstFiltreTraitement.Add(oFiltreTraitement);
@@ -144,7 +144,7 @@ namespace WelvoMex
             Filter oFiltreTache = new Filter();
             if (!string.IsNullOrWhiteSpace(txt_Code_ERP.Value.ToString()))
             {
-                oFiltreTache.Operation = Op.LIKE;
+                oFiltreTache.Operation = Op.Like;
                 oFiltreTache.PropertyName = "COD_Tache";             // Propriété de l'objet Entité dans lequel chercher la valeur.
                 oFiltreTache.Value = txt_Code_ERP.Value;
                 // Same wildcard conversion as on the runs filter, here on the task's own code.
@@ -180,7 +180,7 @@ namespace WelvoMex
             List<Filter> lstFiltreTraitement = new List<Filter>();
 
             // On définit un Filtre basé sur l'ID du traitement
-            oFiltreTraitement.Operation = Op.EQUAL;
+            oFiltreTraitement.Operation = Op.Equals;
             oFiltreTraitement.PropertyName = "ID_Traitement";                 // Propriété de l'objet Entité dans lequel chercher la valeur.
             oFiltreTraitement.Value = p_lngIdTraitement;
             lstFiltreTraitement.Add(oFiltreTraitement);
@@ -190,7 +190,7 @@ namespace WelvoMex
             // This filter passes the code as typed, without turning "*" into "%".
             if (!string.IsNullOrWhiteSpace(txt_Code_ERP.Value.ToString()))
             {
-                oFiltreTache.Operation = Op.LIKE;
+                oFiltreTache.Operation = Op.Like;
                 oFiltreTache.PropertyName = "COD_Tache";             // Propriété de l'objet Entité dans lequel chercher la valeur.
                 oFiltreTache.Value = txt_Code_ERP.Value;
                 lstFiltreTraitement.Add(oFiltreTache);
@@ -216,7 +216,7 @@ namespace WelvoMex
             List<Filter> lstFiltreTraitement = new List<Filter>();
 
             // On définit un Filtre basé sur l'ID du traitement
-            oFiltreTraitement.Operation = Op.EQUAL;
+            oFiltreTraitement.Operation = Op.Equals;
             oFiltreTraitement.PropertyName = "ID_Traitement";                 // Propriété de l'objet Entité dans lequel chercher la valeur.
             oFiltreTraitement.Value = p_lngIdTraitement;
             lstFiltreTraitement.Add(oFiltreTraitement);
@@ -243,7 +243,7 @@ namespace WelvoMex
             List<Filter> lstFiltreTraitement = new List<Filter>();
 
             // On définit un Filtre basé sur l'ID du traitement
-            oFiltreTraitement.Operation = Op.EQUAL;
+            oFiltreTraitement.Operation = Op.Equals;
             oFiltreTraitement.PropertyName = "ID_Traitement";                 // Propriété de l'objet Entité dans lequel chercher la valeur.
             oFiltreTraitement.Value = p_lngIdTraitement;
             lstFiltreTraitement.Add(oFiltreTraitement);
@@ -270,7 +270,7 @@ namespace WelvoMex
             List<Filter> lstFiltreTraitement = new List<Filter>();
 
             // On définit un Filtre basé sur l'ID du traitement
-            oFiltreTraitement.Operation = Op.EQUAL;
+            oFiltreTraitement.Operation = Op.Equals;
             oFiltreTraitement.PropertyName = "ID_Traitement";                 // Propriété de l'objet Entité dans lequel chercher la valeur.
             oFiltreTraitement.Value = p_lngIdTraitement;
             lstFiltreTraitement.Add(oFiltreTraitement);

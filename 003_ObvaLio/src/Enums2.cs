@@ -324,6 +324,17 @@ namespace ObvaLio {
 		CYCL_Erreur_Cycle = 200, // task cycle
 		CYCL_Erreur_Cycle_Detecter = 201,// task cycle
 		CYCL_Erreur_Deplacement_Impossible = 202,// task cycle
+
+		// Named by claAppGestionTacheAlerte, ClaAppPlanning and claAppListeParamTache; each takes an
+		// unused number of its band.
+		Aucune = 0, // no alert
+		FONCT_Erreur_Disponibilite = 141, // resource not available
+		MAN_Notification_Contrainte_De_Marche = 152, // running constraint
+		IHM_Notification_Composition_Intervention = 153, // intervention composition
+		OUV_Contrainte_Debut_Anterieure_Fin_Precedent = 162, // start before the previous end
+		INI_ChargementInitial = 190, // initial load
+		MAIL_SHOPMVT_Alerte_Generique = 191, // shop movement mail
+		MAIL_SHOPMVT_Alerte_Massif = 192, // shop movement mail, bulk
 	}
 
 	#endregion

@@ -878,6 +878,16 @@ namespace ObvaLio.AppLayer
         }
 
         /// <summary>
+        /// Export des calendriers: the repo holds no format for it (only the import of the "CAL-ST"
+        /// lines) and nothing calls Signaler_Modifications, so nothing is written and the export
+        /// reports that it did not run.
+        /// </summary>
+        private bool exportDonnees()
+        {
+            return false;
+        }
+
+        /// <summary>
         /// Reconstitue la liste de mise en évidence complète avec les informations d'import des taches
         /// </summary>
         public void Maj_Liste_Mise_En_Evidence()
