@@ -114,18 +114,6 @@ Partial Public Class claAppGestionBesoinsCollection
         ' The array needs room for Count entries from index onward.
         DirectCast(_oDicRessourceBesoin, ICollection).CopyTo(array, index)
     End Sub
-
-    Function Contains(key As Object) As Boolean Implements IDictionary.Contains
-        Return DirectCast(_oDicRessourceBesoin, IDictionary).Contains(key)
-    End Function
-
-    Function GetEnumerator() As IDictionaryEnumerator Implements IDictionary.GetEnumerator
-        Return DirectCast(_oDicRessourceBesoin, IDictionary).GetEnumerator()
-    End Function
-
-    Function GetEnumerator1() As IEnumerator Implements IEnumerable.GetEnumerator
-        Return DirectCast(_oDicRessourceBesoin, IEnumerable).GetEnumerator()
-    End Function
 #End Region
 
 

@@ -18,7 +18,6 @@ namespace ObvaLio
         private claBag _oBag;
         private ClaAppPlanning _oPlanning;
         private eNumTypeZone _eTypeZone;
-        private eTypeElementSource _eTypeElementAttache;
 
         internal VSComboBox cbo_Type;
         internal Button btn_OK;
@@ -79,12 +78,11 @@ namespace ObvaLio
         }
 
         /// <summary>
-        /// Fills the list for a zone of the given element and selects the current type.
+        /// Fills the list for a zone of the given element (every element is offered the same
+        /// types) and selects the current type.
         /// </summary>
         public void Formulaire_Configurer(eTypeElementSource p_eTypeElement)
         {
-            _eTypeElementAttache = p_eTypeElement;
-
             Text = _oBag.Local.GetText(Asy.Id_Res, "_#0998", "type");
             btn_OK.Text = _oBag.Local.GetText(Asy.Id_Res, "_#0566", "OK");
             btn_Annuler.Text = _oBag.Local.GetText(Asy.Id_Res, "_#1109", "Annuler");

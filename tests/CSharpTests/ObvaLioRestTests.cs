@@ -6,7 +6,8 @@ namespace Tests
     /// <summary>
     /// 003 ObvaLio (the rest of the layer): what AppConnect (001) reads through it. DataBaseConnect
     /// names the columns of a planning base's SYSREGISTRE by the descriptions of the registry enums
-    /// (claEnumAcces.GetDescription) to show each base under its common name.
+    /// (claEnumAcces.GetDescription) to show each base under its common name, and opens the
+    /// master base by setting the FilePath of the planning's claFileInfo to "MASTER".
     /// </summary>
     public class ObvaLioRestTests
     {
@@ -22,6 +23,21 @@ namespace Tests
         public void EnumAcces_MembreSansDescription_DonneSonNom()
         {
             Assert.Equal("Direct", claEnumAcces.GetDescription(eTypeLien.Direct));
+        }
+
+        [Fact]
+        public void FileInfo_FilePath_DonneLaBase()
+        {
+            claFileInfo oFileInfo = new claFileInfo();
+            oFileInfo.HostName = "srv-planning";
+            oFileInfo.FilePath = "DirectPlanning_12";
+            Assert.Equal("DirectPlanning_12", oFileInfo.DataBaseName);
+
+            oFileInfo.FilePath = "MASTER";
+            Assert.Equal("MASTER", oFileInfo.DataBaseName);
+            oFileInfo.FilePath = "DirectPlanning_12";
+            Assert.Equal("DirectPlanning_12", oFileInfo.DataBaseName);
+            Assert.False(oFileInfo.Est_Base_Locale());
         }
     }
 }

@@ -269,7 +269,7 @@ Public Class claAppTache
                 p_lib_alerte = alerte.GetLibAlerte_Tache(intNumAlertePrioritaire, intIdReference, p_couleur_alerte, p_blnCourt, p_rowTache.ID_TACHE, Nothing)
             End If
 
-            Index = alerte.Count(False)
+            Index = alerte.get_Count(False)
 
 
             ' Alerts numbered at or below AP_Erreur_Inco_Tache_Amont are flagged as forced.

@@ -1,7 +1,9 @@
 Option Strict On
 Option Explicit On
 
-Namespace My.Resources
+' In the namespace of the C# side's My/Resources.cs (ObvaLio.My.Resources), which is the one the
+' files of Namespace ObvaLio see as My.Resources.
+Namespace ObvaLio.My.Resources
 
     '''<summary>
     '''  Une classe de ressource fortement typée destinée, entre autres, à la consultation des chaînes localisées.
