@@ -56,7 +56,7 @@ Public Class claAppGestionTacheBesoin
     ''' Sets the default filter and then calls the single-argument overload. For example, 12 gives
     ''' "NUM_RESSOURCE_SEC = 12". The filter stays set after the call returns.
     ''' </summary>
-    Public Function Action_Gestion_Couleur(ByVal p_intNumRessourceSec As Integer, ByVal p_Action As eTypeActionCouleur) As Boolean
+    Public Overloads Function Action_Gestion_Couleur(ByVal p_intNumRessourceSec As Integer, ByVal p_Action As eTypeActionCouleur) As Boolean
         _strFiltreDefaut = "NUM_RESSOURCE_SEC = " & p_intNumRessourceSec
         Return Action_Gestion_Couleur(p_Action)
     End Function
