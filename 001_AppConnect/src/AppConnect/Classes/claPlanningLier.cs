@@ -1189,11 +1189,11 @@ namespace AppConnect.Classes
 
             //chapitre taches
             //heure debut au plus tot
-            this._heureDebutAuPlutTot = TimeSpan.FromMinutes(Convert.ToDouble(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.TauxOccupation_Horaire_Debut_Global)));
-            this._heureFinAuplusTard = TimeSpan.FromMinutes(Convert.ToDouble(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.TauxOccupation_Horaire_Fin_Global)));
-            this._heureDebutAuPlutTotReception = TimeSpan.FromMinutes(Convert.ToDouble(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.TauxOccupation_Horaire_Debut_Reception)));
-            this._blnMethodeSaisieDefaut = (bool)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.MethodeSaisieTempsAuto);
-            this._intMethodeSaisieDefaut = (int)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.MethodeSaisieTemps);
+            this._heureDebutAuPlutTot = TimeSpan.FromMinutes(Convert.ToDouble(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Heure_defaut_debut_au_plus_tot)));
+            this._heureFinAuplusTard = TimeSpan.FromMinutes(Convert.ToDouble(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Heure_defaut_fin_au_plus_tard)));
+            this._heureDebutAuPlutTotReception = TimeSpan.FromMinutes(Convert.ToDouble(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Heure_defaut_reception_prevue)));
+            this._blnMethodeSaisieDefaut = (bool)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Activer_Methode_Saisie_Temps_Defaut);
+            this._intMethodeSaisieDefaut = (int)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Methode_Saisie_Temps_Defaut);
 
         }
         #endregion

@@ -216,8 +216,8 @@ namespace AppConnect.Sources
 		{
 			string l_strRetValue = string.Empty;
 
-			ClaCryptographie l_claCrypto;
-			l_claCrypto = new ClaCryptographie(CRY_KEY, CRY_VEC);
+			ObvaLio.ClaCryptographie l_claCrypto;
+			l_claCrypto = new ObvaLio.ClaCryptographie(CRY_KEY, CRY_VEC);
 
 			if (l_claCrypto.EncrypteChaine(p_strDecrypt))
 			{
@@ -231,8 +231,8 @@ namespace AppConnect.Sources
 		{
 			string l_strRetValue = string.Empty;
 
-			ClaCryptographie l_claCrypto;
-			l_claCrypto = new ClaCryptographie(CRY_KEY, CRY_VEC);
+			ObvaLio.ClaCryptographie l_claCrypto;
+			l_claCrypto = new ObvaLio.ClaCryptographie(CRY_KEY, CRY_VEC);
 
 			if (l_claCrypto.DecrypteChaine(p_strEncypt))
 			{

@@ -1,0 +1,139 @@
+using System;
+using System.Data;
+using System.IO;
+using Xunit;
+using AppConnect;
+using AppConnect.Classes;
+using AppConnect.Sources;
+
+namespace Tests
+{
+    /// <summary>
+    /// AppConnect (001): the single claAppConnect instance, as the program joins it, on a temporary
+    /// storage folder.
+    /// </summary>
+    public class AppConnectTests
+    {
+        private static claAppConnect Application()
+        {
+            ObvaLio.claGlobalInfo.ModeBatch = true;
+            claAppConnect app = claAppConnect.Instance(new claBagDPC());
+            string rep = Path.Combine(Path.GetTempPath(), "apc_" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(rep);
+            app.Repertoire_Stockage = rep;
+            app.Chargement_Environnements();
+            return app;
+        }
+
+        [Fact]
+        public void Environnement_Cree_Est_Relu_Depuis_Son_Fichier()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Essai");
+
+            Assert.True(app.Sauvegarde_Environnements());
+            string fichier = Path.Combine(app.Repertoire_Stockage, "env_" + env.Numero.ToString("0000"), "cfg_env_" + env.Numero.ToString("0000") + ".xml");
+            Assert.True(File.Exists(fichier));
+
+            app.Chargement_Environnements();
+            Assert.Equal("Essai", app.Environnements[env.Numero].Libelle);
+        }
+
+        [Fact]
+        public void Import_D_Un_Environnement_Prend_Le_Numero_Suivant_S_Il_Est_Pris()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Source");
+            app.Sauvegarde_Environnements();
+            string fichier = Path.Combine(app.getRepertoire_Environnement(env.Numero), app.getNomFichier_Environnement(env.Numero));
+
+            Assert.True(app.Importer_Environnement(fichier));
+            Assert.Equal(2, app.Environnements.Items.Count);
+            Assert.Equal("Source", app.Environnements[(short)(env.Numero + 1)].Libelle);
+        }
+
+        private static Source_CSV Source_Csv(claEnvironnement env, string contenu)
+        {
+            string rep = Path.Combine(Path.GetTempPath(), "apc_csv_" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(rep);
+            File.WriteAllText(Path.Combine(rep, "taches.csv"), contenu);
+            Source_CSV source = (Source_CSV)env.Liste_Sources.Nouvelle_Source(typeof(Source_CSV));
+            source.Libelle = "Taches";
+            Configuration_XLS config = new Configuration_XLS { Repertoire = rep, Fichier = "taches.csv", Separateur = ';' };
+            StringWriter xml = new StringWriter();
+            new System.Xml.Serialization.XmlSerializer(typeof(Configuration_XLS)).Serialize(xml, config);
+            source.Configuration = xml.ToString();
+            return source;
+        }
+
+        [Fact]
+        public void Source_Csv_Est_Lue_Dans_Sa_Table()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Csv");
+            Source_CSV source = Source_Csv(env, "CODE;LIBELLE;QTE\nT1;Tache un;10\nT2;Tache deux;20\n");
+
+            Assert.True(source.Lire_Donnees());
+            DataTable table = env.Dataset.Tables[source.NomTableEnvironnement];
+            Assert.Equal(2, table.Rows.Count);
+            Assert.Equal("Tache deux", table.Rows[1]["LIBELLE"].ToString());
+        }
+
+        [Fact]
+        public void Source_Csv_Signale_Une_Ligne_Avec_Trop_De_Colonnes()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("CsvFaux");
+            Source_CSV source = Source_Csv(env, "CODE;LIBELLE\nT1;Un\nT2;Deux;en trop\nT3;Trois\n");
+
+            source.Lire_Donnees();
+            Assert.True(source.SourceEnErreur);
+            Assert.Contains("Ligne 3", source.LastError);
+        }
+
+        [Fact]
+        public void Formule_Compilee_Est_Evaluee_Sur_Une_Ligne()
+        {
+            DataTable table = new DataTable();
+            table.Columns.Add("QTE", typeof(int));
+            DataRow ligne = table.Rows.Add(21);
+            CompilateurDPC compilateur = new CompilateurDPC();
+            compilateur.AjouteMethodeRow("Double", "return (int)Row[\"QTE\"] * 2;", TypeCode.Int32);
+
+            Assert.NotNull(compilateur.Compile());
+            object[] arguments = { null, null, ligne, null };
+            Assert.Equal(42, compilateur.ExecuteMethode(compilateur.get_MethodeID_ByLibelle("Double"), ref arguments));
+        }
+
+        [Fact]
+        public void Formule_Qui_Ne_Compile_Pas_Est_Signalee_Dans_Errors()
+        {
+            CompilateurDPC compilateur = new CompilateurDPC();
+            compilateur.AjouteMethodeRow("Faux", "return inconnue + 1;", TypeCode.Int32);
+
+            Assert.Null(compilateur.Compile());
+            Assert.NotEmpty(compilateur.Errors);
+        }
+
+        [Fact]
+        public void Verrou_Du_Repertoire_Est_Pose_Puis_Leve()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Verrou");
+            string verrou = Path.Combine(app.getRepertoire_Environnement(env.Numero), "dpconnect.lck");
+
+            Assert.True(app.getLockEnvironnement(env.Numero));
+            Assert.True(app.Controle_LockEnvironnement(env.Numero));
+            Assert.True(app.letLockEnvironnement(env.Numero));
+            Assert.False(File.Exists(verrou));
+            Assert.False(app.Controle_LockEnvironnement(env.Numero));
+
+            // Un verrou d'un autre poste refuse la pose, et ne se lève que forcé.
+            File.WriteAllText(verrou, "AUTRE-POSTE-1");
+            Assert.False(app.getLockEnvironnement(env.Numero));
+            Assert.False(app.letLockEnvironnement(env.Numero));
+            Assert.True(app.letLockEnvironnement(env.Numero, true));
+            Assert.True(app.getLockEnvironnement(env.Numero));
+        }
+    }
+}
