@@ -31,7 +31,7 @@ namespace CalreVo.Kernel
         /// </summary>
         public Brush GetBrush(short p_shtMotif)
         {
-            if (p_shtMotif < (short)HatchStyle.Min || p_shtMotif > (short)HatchStyle.Max)
+            if (p_shtMotif < (short)HatchStyle.Min || p_shtMotif > (short)HatchStyle.SolidDiamond)
                 return new SolidBrush(Couleur);
             return new HatchBrush((HatchStyle)p_shtMotif, Couleur, Color.White);
         }

@@ -16,6 +16,9 @@ namespace Tests
     {
         private static claAppConnect Application()
         {
+            // The settings file (dpc2setting.xml) goes under the application data folder: a
+            // temporary one here, so that the user's own settings stay as they are.
+            Environment.SetEnvironmentVariable("XDG_CONFIG_HOME", Path.Combine(Path.GetTempPath(), "apc_config"));
             ObvaLio.claGlobalInfo.ModeBatch = true;
             claAppConnect app = claAppConnect.Instance(new claBagDPC());
             string rep = Path.Combine(Path.GetTempPath(), "apc_" + Guid.NewGuid().ToString("N"));

@@ -645,7 +645,6 @@ namespace ObvaLio.AppLayer
 
         private bool f_Datasets_Charger_Fichier()
         {
-            StreamReader w_srFichier = new StreamReader(_oFileInfo.FilePath);
             // _FichierExport is replaced by a new claFichierDP on every load.
             _FichierExport = new claFichierDP(this, false);
             return ((claFichierDP)_FichierExport).Chargement(_oFileInfo.FilePath);

@@ -60,50 +60,50 @@ Partial Public Class claConvDoc
 			Input(Me._FileNumber, str_temp)
 
 			loc_oEnr.FLAG_PLAGE_1_ACTIVE = IIf(str_temp.Chars(0) = "1", True, False)
-			loc_oEnr.DP_PLAGE_1_DEBUT = TimeSpan.Parse("00:00")
-			loc_oEnr.DP_PLAGE_1_FIN = TimeSpan.Parse("00:00")
+			loc_oEnr.DP_PLAGE_1_DEBUT = "00:00"
+			loc_oEnr.DP_PLAGE_1_FIN = "00:00"
 			' The range field is always read, even when the range is inactive, to keep later
 			' fields aligned. Active ranges use "HH:MM" at 0 and 6.
 			Input(Me._FileNumber, str_plage)
 			If loc_oEnr.FLAG_PLAGE_1_ACTIVE Then
-				loc_oEnr.DP_PLAGE_1_DEBUT = TimeSpan.Parse(str_plage.Substring(0, 5))
-				loc_oEnr.DP_PLAGE_1_FIN = TimeSpan.Parse(str_plage.Substring(6, 5))
+				loc_oEnr.DP_PLAGE_1_DEBUT = TimeSpan.Parse(str_plage.Substring(0, 5)).ToString("hh':'mm")
+				loc_oEnr.DP_PLAGE_1_FIN = TimeSpan.Parse(str_plage.Substring(6, 5)).ToString("hh':'mm")
 			End If
 
 			loc_oEnr.FLAG_PLAGE_2_ACTIVE = IIf(str_temp.Chars(1) = "1", True, False)
-			loc_oEnr.DP_PLAGE_2_DEBUT = TimeSpan.Parse("00:00")
-			loc_oEnr.DP_PLAGE_2_FIN = TimeSpan.Parse("00:00")
+			loc_oEnr.DP_PLAGE_2_DEBUT = "00:00"
+			loc_oEnr.DP_PLAGE_2_FIN = "00:00"
 			Input(Me._FileNumber, str_plage)
 			If loc_oEnr.FLAG_PLAGE_2_ACTIVE Then
-				loc_oEnr.DP_PLAGE_2_DEBUT = TimeSpan.Parse(str_plage.Substring(0, 5))
-				loc_oEnr.DP_PLAGE_2_FIN = TimeSpan.Parse(str_plage.Substring(6, 5))
+				loc_oEnr.DP_PLAGE_2_DEBUT = TimeSpan.Parse(str_plage.Substring(0, 5)).ToString("hh':'mm")
+				loc_oEnr.DP_PLAGE_2_FIN = TimeSpan.Parse(str_plage.Substring(6, 5)).ToString("hh':'mm")
 			End If
 
 			loc_oEnr.FLAG_PLAGE_3_ACTIVE = IIf(str_temp.Chars(2) = "1", True, False)
-			loc_oEnr.DP_PLAGE_3_DEBUT = TimeSpan.Parse("00:00")
-			loc_oEnr.DP_PLAGE_3_FIN = TimeSpan.Parse("00:00")
+			loc_oEnr.DP_PLAGE_3_DEBUT = "00:00"
+			loc_oEnr.DP_PLAGE_3_FIN = "00:00"
 			Input(Me._FileNumber, str_plage)
 			If loc_oEnr.FLAG_PLAGE_3_ACTIVE Then
-				loc_oEnr.DP_PLAGE_3_DEBUT = TimeSpan.Parse(str_plage.Substring(0, 5))
-				loc_oEnr.DP_PLAGE_3_FIN = TimeSpan.Parse(str_plage.Substring(6, 5))
+				loc_oEnr.DP_PLAGE_3_DEBUT = TimeSpan.Parse(str_plage.Substring(0, 5)).ToString("hh':'mm")
+				loc_oEnr.DP_PLAGE_3_FIN = TimeSpan.Parse(str_plage.Substring(6, 5)).ToString("hh':'mm")
 			End If
 
 			loc_oEnr.FLAG_PLAGE_4_ACTIVE = IIf(str_temp.Chars(3) = "1", True, False)
-			loc_oEnr.DP_PLAGE_4_DEBUT = TimeSpan.Parse("00:00")
-			loc_oEnr.DP_PLAGE_4_FIN = TimeSpan.Parse("00:00")
+			loc_oEnr.DP_PLAGE_4_DEBUT = "00:00"
+			loc_oEnr.DP_PLAGE_4_FIN = "00:00"
 			Input(Me._FileNumber, str_plage)
 			If loc_oEnr.FLAG_PLAGE_4_ACTIVE Then
-				loc_oEnr.DP_PLAGE_4_DEBUT = TimeSpan.Parse(str_plage.Substring(0, 5))
-				loc_oEnr.DP_PLAGE_4_FIN = TimeSpan.Parse(str_plage.Substring(6, 5))
+				loc_oEnr.DP_PLAGE_4_DEBUT = TimeSpan.Parse(str_plage.Substring(0, 5)).ToString("hh':'mm")
+				loc_oEnr.DP_PLAGE_4_FIN = TimeSpan.Parse(str_plage.Substring(6, 5)).ToString("hh':'mm")
 			End If
 
 			loc_oEnr.FLAG_PLAGE_5_ACTIVE = IIf(str_temp.Chars(4) = "1", True, False)
-			loc_oEnr.DP_PLAGE_5_DEBUT = TimeSpan.Parse("00:00")
-			loc_oEnr.DP_PLAGE_5_FIN = TimeSpan.Parse("00:00")
+			loc_oEnr.DP_PLAGE_5_DEBUT = "00:00"
+			loc_oEnr.DP_PLAGE_5_FIN = "00:00"
 			Input(Me._FileNumber, str_plage)
 			If loc_oEnr.FLAG_PLAGE_5_ACTIVE Then
-				loc_oEnr.DP_PLAGE_5_DEBUT = TimeSpan.Parse(str_plage.Substring(0, 5))
-				loc_oEnr.DP_PLAGE_5_FIN = TimeSpan.Parse(str_plage.Substring(6, 5))
+				loc_oEnr.DP_PLAGE_5_DEBUT = TimeSpan.Parse(str_plage.Substring(0, 5)).ToString("hh':'mm")
+				loc_oEnr.DP_PLAGE_5_FIN = TimeSpan.Parse(str_plage.Substring(6, 5)).ToString("hh':'mm")
 			End If
 			loc_oEnr.FLAG_SUPPRIMABLE = IIf(str_temp.Chars(5) = "1", False, True)
 		Catch ex As Exception

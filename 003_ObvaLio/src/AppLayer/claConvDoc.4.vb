@@ -410,10 +410,37 @@ Partial Public Class claConvDoc
             Throw New claException(ex, "f_ajouterTache")
         End Try
     End Sub
+
+    ''' <summary>
+    ''' Adds marker p_NumMarqueur (1 to 5) of the task of a padded record: active when its size is
+    ''' above 0, its two dates as planned and actual reception dates, its information as memo, and
+    ''' each character of its check list ("N": not checked) in the check box zone of that number.
+    ''' </summary>
+    Private Sub f_ajouterTacheMarqueur(ByRef p_tabData() As String, ByRef p_ds As dsTache1, ByVal p_NumMarqueur As Short)
+        Dim iChamp As Integer = NODE_MARQ_1_TAILLE + (p_NumMarqueur - 1) * (NODE_MARQ_2_TAILLE - NODE_MARQ_1_TAILLE)
+        Dim rowConfig As dsConfigMarqueur0.CONFIG_MARQUEURRow = _oPlanning.dsConfigMarqueur.CONFIG_MARQUEUR.FindByNUM_MARQUEUR(p_NumMarqueur)
+        Dim ligneMarqueur As dsTache1.TACHE_MARQUEURRow
+        Dim vDate As Date
+        Try
+            ligneMarqueur = p_ds.TACHE_MARQUEUR.InitNewRow(CType(p_tabData(NODE_TACHE_ID), Integer), p_NumMarqueur)
+            ligneMarqueur.FLAG_ACTIF = Val(p_tabData(iChamp)) > 0
+            If f_Convertir_Date(p_tabData(iChamp + 2), vDate) Then ligneMarqueur.DATE_RECEPTION_PREVUE = vDate
+            If f_Convertir_Date(p_tabData(iChamp + 3), vDate) Then ligneMarqueur.DATE_RECEPTION_EFFECTIVE = vDate
+            ligneMarqueur.MEMO_MARQUEUR = p_tabData(iChamp + 4)
+            For i As Integer = 1 To 10
+                If rowConfig.get_TYPE_PARAM(i) = eNumTypeZone.CheckBox Then
+                    ligneMarqueur.set_DONNEE_PARAM(i, claDataZoneParametrable.SetData(eNumTypeZone.CheckBox, p_tabData(NODE_MARQ_1_LISTE_CTRL + p_NumMarqueur - 1).Chars(i - 1) <> "N"c))
+                End If
+            Next
+            p_ds.TACHE_MARQUEUR.Rows.Add(ligneMarqueur)
+        Catch ex As Exception
+            Throw New claException(ex, "f_ajouterTacheMarqueur")
+        End Try
+    End Sub
 #End Region
     ''' <summary>
     ''' Fields 0 and 1 are the two task ids. Field 2 is not read. An empty field 3 gives a zero
-    ''' delay. The link type is always DEPEND_24_H. The record needs at least four fields, since no
+    ''' delay. The link type is always Direct. The record needs at least four fields, since no
     ''' padding is done here.
     ''' </summary>
     Private Sub f_ajouterLien(ByRef p_tabData() As String, ByRef p_ds As dsLien0)
@@ -422,7 +449,7 @@ Partial Public Class claConvDoc
 
         ligneLien = p_ds.LIEN.InitNewRow(CType(p_tabData(0), Integer),
                                          CType(p_tabData(1), Integer),
-                                         TypeLien.DEPEND_24_H)
+                                         eTypeLien.Direct)
         If p_tabData(3) = "" Then
             ligneLien.DUREE_LIEN = 0
         Else

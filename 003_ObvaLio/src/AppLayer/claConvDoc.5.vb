@@ -341,6 +341,44 @@ Partial Public Class claConvDoc
         Next
     End Sub
 
+    ''' <summary>
+    ''' Reads one marker record (tag "MARQUEUR" and the index 0 to 4, label, colour, pattern number,
+    ''' then the labels of the ten check boxes) and adds the simple marker p_NumMarqueur + 1. Each
+    ''' labelled check box becomes the check box zone of the same number; a marker without a
+    ''' label is inactive.
+    ''' </summary>
+    Private Sub f_ajouterConfigMarqueur(ByVal p_NumMarqueur As Short)
+        Dim s_Context As String = "", s_Libelle As String = "", s_Couleur As String = "", i_Motif As Integer
+        Dim s_Controle As String = ""
+        Dim o_NewRow As dsConfigMarqueur0.CONFIG_MARQUEURRow
+
+        _FileEnreg += 1
+        Input(_FileNumber, s_Context)
+        Input(_FileNumber, s_Libelle)
+        Input(_FileNumber, s_Couleur)
+        Input(_FileNumber, i_Motif)
+        o_NewRow = _oPlanning.dsConfigMarqueur.CONFIG_MARQUEUR.InitNewRow(p_NumMarqueur + 1)
+        For i As Integer = 1 To 10
+            Input(_FileNumber, s_Controle)
+            If Len(s_Controle) > 0 Then
+                f_couperChaine(s_Controle, NODE_MARQ_3_LISTE_CTRL)
+                o_NewRow.set_TYPE_PARAM(i, eNumTypeZone.CheckBox)
+                o_NewRow.set_LABEL_PARAM(i, s_Controle)
+            End If
+        Next
+        If s_Context <> "MARQUEUR" & p_NumMarqueur Then
+            Throw New claException(_oLocal.GetText(My.Resources.ID_RES, "_#1086", "Lecture incorrecte des libellés utilisateur"), "f_ajouterConfigMarqueur")
+        End If
+
+        f_couperChaine(s_Libelle, NODE_MARQ_3_LISTE_CTRL)
+        o_NewRow.LABEL_MARQUEUR = s_Libelle
+        o_NewRow.FLAG_ACTIF = Len(s_Libelle) > 0
+        o_NewRow.COULEUR_SIMPLE = f_Convertir_Couleur(s_Couleur)
+        o_NewRow.MOTIF_SIMPLE = f_Convertir_Motif(i_Motif)
+
+        _oPlanning.dsConfigMarqueur.CONFIG_MARQUEUR.Rows.Add(o_NewRow)
+    End Sub
+
     Private Sub f_ReadFile_ConfigAlerte_v1()
         Dim s_Context As String
         Dim p_i_Jour_Avant_Fin As Short

@@ -141,7 +141,7 @@ Partial Public Class claConvDoc
 
     ' permet de lire les enregistrements [Listes] avec [ZonesLibres]
     Private Sub f_ReadFile_Listes_v6()
-        Dim oLoc As CalreVo.Kernel.claLocalisation
+        Dim oLoc As String
         Dim strLine As String
         Dim lngPos As Long
         'enregistrement [Listes]
@@ -195,12 +195,12 @@ Partial Public Class claConvDoc
     Private Function f_Convertir_Motif(ByVal p_NumMotif As Integer) As Short
         'Conversion pour le motif
         Select Case p_NumMotif
-            Case 2 : Return eSfHatchStyle.MEDIUM_SCALE
-            Case 3 : Return eSfHatchStyle.SPHERE
-            Case 4 : Return eSfHatchStyle.CHECKER
-            Case 5 : Return eSfHatchStyle.DIAMOND
-            Case 6 : Return eSfHatchStyle.WAVE
-            Case 7 : Return eSfHatchStyle.SQUARE
+            Case 2 : Return Drawing2D.HatchStyle.Shingle
+            Case 3 : Return Drawing2D.HatchStyle.Sphere
+            Case 4 : Return Drawing2D.HatchStyle.LargeCheckerBoard
+            Case 5 : Return Drawing2D.HatchStyle.SolidDiamond
+            Case 6 : Return Drawing2D.HatchStyle.Wave
+            Case 7 : Return Drawing2D.HatchStyle.SmallGrid
             Case Else : Return -1
         End Select
     End Function
