@@ -6,6 +6,7 @@ using WelvoMex.Classes;
 using CalreVo.Controls;
 using CalreVo.Tools;
 using AppConnect.Sources;
+using Colonne = AppConnect.Sources.Colonne;
 
 namespace WelvoMex
 {

@@ -12,6 +12,7 @@ using WelvoMex.Entity;
 using WelvoMex;
 using CalreVo.Kernel;
 using ApplicationBag = ObvaLio.claBag;
+using Colonne = AppConnect.Sources.Colonne;
 
 namespace WelvoMex
 {

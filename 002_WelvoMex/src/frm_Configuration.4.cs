@@ -9,6 +9,7 @@ using System.Drawing;
 using ObvaLio;
 using WelvoMex;
 using ApplicationBag = ObvaLio.claBag;
+using Colonne = AppConnect.Sources.Colonne;
 
 namespace WelvoMex
 {

@@ -11,6 +11,7 @@ namespace WelvoMex
     using System.Windows.Forms;
     using CalreVo.Controls;
     using ApplicationBag = ObvaLio.claBag;
+    using Colonne = AppConnect.Sources.Colonne;
 
     public partial class frm_Configuration : Form
     {

@@ -9,6 +9,7 @@ using AppConnect.Classes;
 using AppConnect.Sources;
 using ObvaLio;
 using ApplicationBag = ObvaLio.claBag;
+using Colonne = AppConnect.Sources.Colonne;
 
 namespace WelvoMex
 {
@@ -276,7 +277,7 @@ namespace WelvoMex
             foreach (Colonne v_Colonne in nSource.Colonnes_Calculees)
             {
                 // Only entries of Colonnes_Calculees whose type is not Colonne_Calculee are shown.
-                if (v_Colonne.Colonne_Type != TypeColonne.Colonne_Calculee)
+                if (v_Colonne.Colonne_Type != eTypeColonne.Colonne_Calculee)
                 {
                     nTreeNode = new TreeNode(v_Colonne.Libelle);
                     nTreeNodeTempRacine.Nodes.Add(nTreeNode);

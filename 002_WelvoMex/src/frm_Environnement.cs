@@ -12,6 +12,7 @@ using ObvaLio;
 using WelvoMex;
 using CalreVo.Controls;
 using CalreVo.Kernel;
+using Colonne = AppConnect.Sources.Colonne;
 
 namespace WelvoMex
 {
@@ -241,7 +242,7 @@ namespace WelvoMex
 				cboItem oItem = (cboItem)cbo_Relation.Items[i];
 				if (oItem.Valeur == (object)p_Relation)
 				{
-					cbo_Relation.set_ItemImageIndex(i, iEtat);
+					cbo_Relation[i] = iEtat;
 				}
 			}
 		}
@@ -258,7 +259,7 @@ namespace WelvoMex
 				cboItem oItem = (cboItem)cbo_ConfigurationEnCours.Items[i];
 				if ((short)oItem.Valeur == p_Config.Numero)
 				{
-					cbo_ConfigurationEnCours.set_ItemImageIndex(i, iEtat);
+					cbo_ConfigurationEnCours[i] = iEtat;
 				}
 			}
 		}
@@ -1179,7 +1180,7 @@ namespace WelvoMex
 				{
 					// Items.Count - 1 is the index of the item just added, and 1 is the warning
 					// image.
-					cbo_Source.set_ItemImageIndex(cbo_Source.Items.Count - 1, 1);
+					cbo_Source[cbo_Source.Items.Count - 1] = 1;
 				}
 			}
 
@@ -1208,7 +1209,7 @@ namespace WelvoMex
 				idx = cbo_ConfigurationEnCours.Items.Add(new cboItem(iConfig.Numero.ToString() + " - " + iConfig.Libelle, iConfig.Numero));
 				if (!iConfig.Valide)
 				{
-					cbo_ConfigurationEnCours.set_ItemImageIndex(cbo_ConfigurationEnCours.Items.Count - 1, 1);
+					cbo_ConfigurationEnCours[cbo_ConfigurationEnCours.Items.Count - 1] = 1;
 				}
 			}
 
@@ -1249,7 +1250,7 @@ namespace WelvoMex
 				cbo_Relation.Items.Add(new cboItem(iRelation.ToString(), iRelation));
 				if (!iRelation.Valide)
 				{
-					cbo_Relation.set_ItemImageIndex(cbo_Relation.Items.Count - 1, 1);
+					cbo_Relation[cbo_Relation.Items.Count - 1] = 1;
 				}
 			}
 

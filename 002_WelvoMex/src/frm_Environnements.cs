@@ -230,9 +230,9 @@ namespace WelvoMex
                 Int32 m_Index = cboEnvironnements.Items.Add(m_Item);
                 //
                 if (m_Env.EnErreur)
-                    cboEnvironnements.set_ItemImageIndex(cboEnvironnements.Items.Count - 1, 1);
+                    cboEnvironnements[cboEnvironnements.Items.Count - 1] = 1;
                 else
-                    cboEnvironnements.set_ItemImageIndex(cboEnvironnements.Items.Count - 1, 0);
+                    cboEnvironnements[cboEnvironnements.Items.Count - 1] = 0;
             }
 
             // Raffraichissement de la liste des sources
@@ -755,9 +755,9 @@ namespace WelvoMex
             Int32 m_Index = cboEnvironnements.Items.Add(m_Item);
             //
             if (m_Env.EnErreur)
-                cboEnvironnements.set_ItemImageIndex(cboEnvironnements.Items.Count - 1, 1);
+                cboEnvironnements[cboEnvironnements.Items.Count - 1] = 1;
             else
-                cboEnvironnements.set_ItemImageIndex(cboEnvironnements.Items.Count - 1, 0);
+                cboEnvironnements[cboEnvironnements.Items.Count - 1] = 0;
             //
             cboEnvironnements.SelectedIndex = m_Index;
             //
@@ -1014,9 +1014,9 @@ namespace WelvoMex
                 // just below.
                 cboEnvironnements.SelectedIndex = m_Index;
                 if (m_Env.EnErreur)
-                    cboEnvironnements.set_ItemImageIndex(cboEnvironnements.Items.Count - 1, 1);
+                    cboEnvironnements[cboEnvironnements.Items.Count - 1] = 1;
                 else
-                    cboEnvironnements.set_ItemImageIndex(cboEnvironnements.Items.Count - 1, 0);
+                    cboEnvironnements[cboEnvironnements.Items.Count - 1] = 0;
                 //
                 _AppConnect.Sauvegarde_Environnements();
                 //

@@ -11,6 +11,7 @@ using Calrevo.Controls;
 using WelvoMex;
 using System.Reflection;
 using ApplicationBag = ObvaLio.claBag;
+using Colonne = AppConnect.Sources.Colonne;
 
 namespace WelvoMex
 {
@@ -544,7 +545,7 @@ namespace WelvoMex
             this.cboTypeRetour.ValueMember = "Valeur";
             this.cboTypeRetour.Items.Clear();
 
-            claTypeDonnees myTypeDonnee = new global::WelvoMex.Classes.claTypeDonnees();
+            global::WelvoMex.Classes.claTypeDonnees myTypeDonnee = new global::WelvoMex.Classes.claTypeDonnees();
             foreach (TypeCode c in myTypeDonnee.Keys)
             {
                 cboItem icboitem = new cboItem(myTypeDonnee[c], c);

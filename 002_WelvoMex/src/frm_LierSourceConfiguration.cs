@@ -153,12 +153,12 @@ namespace WelvoMex
         /// </summary>
         private void DatagridSetting()
         {
-            CalreVo.Controls.VSDataGridViewColumn clmNumSource = Grid_Data.AddColumn("NUMSOURCE", "NUMSOURCE", CalreVo.Controls.eTextBoxColumnType.Integer, CalreVo.Controls.eDataGridViewTypeSaisie.Affichage, 70, false, null, 0);
+            CalreVo.Controls.VSDataGridViewColumn clmNumSource = Grid_Data.AddColumn("NUMSOURCE", "NUMSOURCE", CalreVo.Controls.eTextBoxColumnType.Integer, CalreVo.Controls.eDataGridViewTypeSaisie.Standard, 70, false, null, 0);
             CalreVo.Controls.VSDataGridViewColumn clmCochee = clmNumSource;
             clmCochee.ReadOnly = false;
             clmCochee.Bascule = true;
             clmCochee.EditOnSelect = true;
-            clmCochee = Grid_Data.AddColumn("COCHEE", "COCHEE", CalreVo.Controls.eTextBoxColumnType.Integer, CalreVo.Controls.eDataGridViewTypeSaisie.Affichage, 70, false, null, 0);
+            clmCochee = Grid_Data.AddColumn("COCHEE", "COCHEE", CalreVo.Controls.eTextBoxColumnType.Integer, CalreVo.Controls.eDataGridViewTypeSaisie.Standard, 70, false, null, 0);
             clmCochee.ReadOnly = false;
             clmCochee.Bascule = true;
             clmCochee.EditOnSelect = true;

@@ -144,8 +144,8 @@ namespace WelvoMex
             }
 
 
-            claCollectionSQLSERVER instance = new claCollectionSQLSERVER();
-            foreach (claInstanceSQLSERVER i in instance.Instances)
+            AppConnect.Bases.claCollectionSQLSERVER instance = new AppConnect.Bases.claCollectionSQLSERVER();
+            foreach (AppConnect.Bases.claInstanceSQLSERVER i in instance.Instances)
             {
                 // Only instances with this one NomInstance are kept, and only their server name is
                 // listed.

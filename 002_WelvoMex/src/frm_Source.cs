@@ -14,6 +14,7 @@ using WelvoMex.Classes;
 using System.Data;
 using CalreVo.Controls;
 using ApplicationBag = ObvaLio.claBag;
+using Colonne = AppConnect.Sources.Colonne;
 
 namespace WelvoMex
 {

@@ -157,9 +157,9 @@ namespace WelvoMex
                 // Items.Count - 1 is the item just added. Image 1 marks an environment in error
                 // and image 0 the others.
                 if (cEnvironnement.EnErreur)
-                    cboEnvironnements.set_ItemImageIndex(cboEnvironnements.Items.Count - 1, 1);
+                    cboEnvironnements[cboEnvironnements.Items.Count - 1] = 1;
                 else
-                    cboEnvironnements.set_ItemImageIndex(cboEnvironnements.Items.Count - 1, 0);
+                    cboEnvironnements[cboEnvironnements.Items.Count - 1] = 0;
             }
 
             this.blnEnCours = false;

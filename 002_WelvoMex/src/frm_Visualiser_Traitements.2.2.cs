@@ -618,8 +618,8 @@ namespace WelvoMex
             if (dtg_Taches.CurrentRow != null)
             {
                 Tache oTache = (Tache)dtg_Taches.CurrentRow.DataBoundItem;
-                int? iIdDemande = _oApplication.Regeneration.Ajoute_Generation_OF(_shtEnvironnement, oTache.Code_OF);
-                // A null request ID means a similar request is already pending, so nothing new was
+                Demande iIdDemande = _oApplication.Regeneration.Ajoute_Generation_OF(_shtEnvironnement, oTache.Code_OF);
+                // A null request means a similar request is already pending, so nothing new was
                 // queued.
                 if (iIdDemande == null)
                 {
@@ -640,7 +640,7 @@ namespace WelvoMex
             if (dtg_Taches.CurrentRow != null)
             {
                 Tache oTache = (Tache)dtg_Taches.CurrentRow.DataBoundItem;
-                int? iIdDemande = _oApplication.Regeneration.Ajoute_Generation_Tache(_shtEnvironnement, oTache.COD_Tache);
+                Demande iIdDemande = _oApplication.Regeneration.Ajoute_Generation_Tache(_shtEnvironnement, oTache.COD_Tache);
                 if (iIdDemande == null)
                 {
                     MessageBox.Show(this, AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0491", "La demande n'a pas été traitée car une demande similaire est déjà en cours.%/" + "Veuillez vérifier dans l'écran de visualisation des demandes spéciales."), AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0084", "Attention"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
@@ -660,8 +660,8 @@ namespace WelvoMex
             if (dtg_Taches.CurrentRow != null)
             {
                 Tache oTache = (Tache)dtg_Taches.CurrentRow.DataBoundItem;
-                // A null request ID again means a similar request is already pending.
-                int? iIdDemande = _oApplication.Regeneration.Ajoute_Suppression_OF(_shtEnvironnement, oTache.Code_OF);
+                // A null request again means a similar request is already pending.
+                Demande iIdDemande = _oApplication.Regeneration.Ajoute_Suppression_OF(_shtEnvironnement, oTache.Code_OF);
                 if (iIdDemande == null)
                 {
                     MessageBox.Show(this, AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0491", "La demande n'a pas été traitée car une demande similaire est déjà en cours.%/" + "Veuillez vérifier dans l'écran de visualisation des demandes spéciales."), AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0084", "Attention"), MessageBoxButtons.OK, MessageBoxIcon.Warning);

@@ -106,33 +106,33 @@ namespace WelvoMex
 		{
 			// The remembered column is cleared before the reload below runs.
 			_strLastColumnSort = string.Empty;
-			f_Afficher_Donnees_Taches(_lngIdTraitementCur, blnChargementInitial: false);
+			f_Afficher_Donnees_Taches(_lngIdTraitementCur, p_blnCompteur: false);
 		}
 
 		private void grf_Taches_FilterChanged(object sender, EventArgs e)
 		{
 			// Reloads the current run's tasks as a later load, not the initial one.
-			f_Afficher_Donnees_Taches(_lngIdTraitementCur, blnChargementInitial: false);
+			f_Afficher_Donnees_Taches(_lngIdTraitementCur, p_blnCompteur: false);
 		}
 
 		private void grf_IP_FilterChanged(object sender, EventArgs e)
 		{
-			f_Afficher_Donnees_IP(_lngIdTraitementCur, blnChargementInitial: false);
+			f_Afficher_Donnees_IP(_lngIdTraitementCur, p_blnCompteur: false);
 		}
 
 		private void grf_Entites_FilterChanged(object sender, EventArgs e)
 		{
-			f_Afficher_Donnees_Entites(_lngIdTraitementCur, blnChargementInitial: false);
+			f_Afficher_Donnees_Entites(_lngIdTraitementCur, p_blnCompteur: false);
 		}
 
 		private void grf_Dref_FilterChanged(object sender, EventArgs e)
 		{
-			f_Afficher_Donnees_DREF(_lngIdTraitementCur, blnChargementInitial: false);
+			f_Afficher_Donnees_DREF(_lngIdTraitementCur, p_blnCompteur: false);
 		}
 
 		private void grf_Liens_FilterChanged(object sender, EventArgs e)
 		{
-			f_Afficher_Donnees_Liens(_lngIdTraitementCur, blnChargementInitial: false);
+			f_Afficher_Donnees_Liens(_lngIdTraitementCur, p_blnCompteur: false);
 		}
 
 		private void VisualiserErreur(object sender, EventArgs e)
