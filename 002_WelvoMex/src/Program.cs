@@ -102,10 +102,12 @@ internal static class Program {
 				appConnect.Recharge_Session_Management();
 			}
 			else if ((string.IsNullOrWhiteSpace(appConnect.Repertoire_Stockage) == false & string.IsNullOrWhiteSpace(appConnect.Serveur_SQL) == true)) {
-				// In batch mode with no server, sessions are not reloaded here.
+				// In batch mode with no server, sessions are reloaded here unless --ENVIRON= names
+				// the folder: they are then reloaded further down, for that folder.
 				if (ObvaLio.claGlobalInfo.ModeBatch == true) {
 					glbJournalDemarrage.AjouterChrono("Mode Batch - Pas de base de donnée.");
 					appConnect.AjouterJournalApplication(appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Mode Batch - Pas de base de donnée.", "Le mode batch n'a pas de base de donnée."), false);
+					if (!sparams.Contains("--ENVIRON=")) appConnect.Recharge_Session_Management();
 				}
 				else {
 					appConnect.AjouterJournalApplication(appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Création d'une nouvelle base.", "Il n'y a pas de base de donnée sélectionné, Création d'une nouvelle base."), false);

@@ -134,7 +134,7 @@ namespace WelvoMex
             this.cbo_Sources.DropDownWidth = 200;
             this.cbo_Sources.ImageList = null;
             this.cbo_Sources.Item0ForeColor = global::System.Drawing.Color.Blue;
-            this.cbo_Sources.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ColourAttribute;
+            this.cbo_Sources.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Sources.LabelFont = new global::System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Sources.LabelText = "Sources";
             this.cbo_Sources.Location = new global::System.Drawing.Point(6, 6);
@@ -303,7 +303,7 @@ namespace WelvoMex
             this.cbo_Type_Configuration.DropDownWidth = 400;
             this.cbo_Type_Configuration.ImageList = null;
             this.cbo_Type_Configuration.Item0ForeColor = global::System.Drawing.Color.Blue;
-            this.cbo_Type_Configuration.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ColourAttribute;
+            this.cbo_Type_Configuration.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Type_Configuration.LabelFont = new global::System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Type_Configuration.LabelText = "Type de configuration";
             this.cbo_Type_Configuration.Location = new global::System.Drawing.Point(8, 38);
@@ -321,7 +321,7 @@ namespace WelvoMex
             this.cbo_Relation.DropDownWidth = 400;
             this.cbo_Relation.ImageList = null;
             this.cbo_Relation.Item0ForeColor = global::System.Drawing.Color.Blue;
-            this.cbo_Relation.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ColourAttribute;
+            this.cbo_Relation.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Relation.LabelFont = new global::System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Relation.LabelText = "Relation";
             this.cbo_Relation.Location = new global::System.Drawing.Point(6, 36);
@@ -377,11 +377,11 @@ namespace WelvoMex
             this.tab_Principal.Anchor = ((global::System.Windows.Forms.AnchorStyles)((((global::System.Windows.Forms.AnchorStyles.Top | global::System.Windows.Forms.AnchorStyles.Bottom) 
             | global::System.Windows.Forms.AnchorStyles.Left) 
             | global::System.Windows.Forms.AnchorStyles.Right)));
-            this.tab_Principal.ColorTabManager = CalreVo.Controls.VSCustomTabControl.eTabColorManager.User;
+            this.tab_Principal.ColorTabManager = CalreVo.Controls.VSCustomTabControl.eTabColorManager.Default;
             this.tab_Principal.Controls.Add(this.pag_General);
             this.tab_Principal.Controls.Add(this.pag_Options);
             this.tab_Principal.Controls.Add(this.pag_Liens);
-            this.tab_Principal.DisplayManager = CalreVo.Controls.VSCustomTabControl.TabControlDisplayManager.Display1;
+            this.tab_Principal.DisplayManager = CalreVo.Controls.VSCustomTabControl.TabControlDisplayManager.Default;
             this.tab_Principal.Font = new global::System.Drawing.Font("Microsoft Sans Serif", 8F, global::System.Drawing.FontStyle.Regular, global::System.Drawing.GraphicsUnit.Point, ((byte)(0)));
             this.tab_Principal.HotTrack = true;
             this.tab_Principal.Location = new global::System.Drawing.Point(8, 123);
@@ -390,7 +390,7 @@ namespace WelvoMex
             this.tab_Principal.Size = new global::System.Drawing.Size(937, 698);
             this.tab_Principal.TabIndex = 5;
             this.tab_Principal.TabStop = false;
-            this.tab_Principal.TabStyle = CalreVo.Controls.VSCustomTabControl.eTabStyle.CustomPainting;
+            this.tab_Principal.TabStyle = CalreVo.Controls.VSCustomTabControl.eTabStyle.Default;
             this.tab_Principal.SelectedIndexChanged += new global::System.EventHandler(this.tab_Principal_SelectedIndexChanged);
             // 
             // pag_General
@@ -407,7 +407,7 @@ namespace WelvoMex
             this.pag_General.Padding = new global::System.Windows.Forms.Padding(3);
             this.pag_General.Size = new global::System.Drawing.Size(929, 672);
             this.pag_General.TabIndex = 0;
-            this.pag_General.TabState = CalreVo.Controls.VSCustomTabPage.eTabState.Normal;
+            this.pag_General.TabState = CalreVo.Controls.VSCustomTabPage.eTabState.Default;
             this.pag_General.Text = "Général";
             // 
             // splitContainer1
@@ -469,7 +469,7 @@ namespace WelvoMex
             this.pag_Options.Padding = new global::System.Windows.Forms.Padding(3);
             this.pag_Options.Size = new global::System.Drawing.Size(929, 672);
             this.pag_Options.TabIndex = 1;
-            this.pag_Options.TabState = CalreVo.Controls.VSCustomTabPage.eTabState.Normal;
+            this.pag_Options.TabState = CalreVo.Controls.VSCustomTabPage.eTabState.Default;
             this.pag_Options.Text = "Options";
             this.pag_Options.Resize += new global::System.EventHandler(this.pag_Options_Resize);
             // 
@@ -509,7 +509,7 @@ namespace WelvoMex
             this.cbo_Annule.DropDownWidth = 200;
             this.cbo_Annule.ImageList = null;
             this.cbo_Annule.Item0ForeColor = global::System.Drawing.Color.Blue;
-            this.cbo_Annule.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ColourAttribute;
+            this.cbo_Annule.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Annule.LabelFont = new global::System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Annule.LabelText = "Colonne \"Annulé\" (O/N)";
             this.cbo_Annule.Location = new global::System.Drawing.Point(29, 94);
@@ -527,7 +527,7 @@ namespace WelvoMex
             this.cbo_Cloture.DropDownWidth = 200;
             this.cbo_Cloture.ImageList = null;
             this.cbo_Cloture.Item0ForeColor = global::System.Drawing.Color.Blue;
-            this.cbo_Cloture.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ColourAttribute;
+            this.cbo_Cloture.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Cloture.LabelFont = new global::System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Cloture.LabelText = "Colonne \"Cloturé\" (O/N)";
             this.cbo_Cloture.Location = new global::System.Drawing.Point(29, 42);
@@ -780,7 +780,7 @@ namespace WelvoMex
             this.pag_Liens.Padding = new global::System.Windows.Forms.Padding(3);
             this.pag_Liens.Size = new global::System.Drawing.Size(929, 672);
             this.pag_Liens.TabIndex = 2;
-            this.pag_Liens.TabState = CalreVo.Controls.VSCustomTabPage.eTabState.Normal;
+            this.pag_Liens.TabState = CalreVo.Controls.VSCustomTabPage.eTabState.Default;
             this.pag_Liens.Text = "Tâches & liens     ";
             // 
             // grp_Gammes
@@ -893,7 +893,7 @@ namespace WelvoMex
             this.cbo_Gamme_Racine_IDERP.DropDownWidth = 200;
             this.cbo_Gamme_Racine_IDERP.ImageList = null;
             this.cbo_Gamme_Racine_IDERP.Item0ForeColor = global::System.Drawing.Color.Blue;
-            this.cbo_Gamme_Racine_IDERP.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ColourAttribute;
+            this.cbo_Gamme_Racine_IDERP.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Gamme_Racine_IDERP.LabelFont = new global::System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Gamme_Racine_IDERP.LabelText = "Colonne \"Racine ID ERP\"";
             this.cbo_Gamme_Racine_IDERP.Location = new global::System.Drawing.Point(471, 42);
@@ -953,7 +953,7 @@ namespace WelvoMex
             this.cbo_Gamme_Source.DropDownWidth = 200;
             this.cbo_Gamme_Source.ImageList = null;
             this.cbo_Gamme_Source.Item0ForeColor = global::System.Drawing.Color.Blue;
-            this.cbo_Gamme_Source.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ColourAttribute;
+            this.cbo_Gamme_Source.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Gamme_Source.LabelFont = new global::System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Gamme_Source.LabelText = "Source de donnée \"Gammes\"";
             this.cbo_Gamme_Source.Location = new global::System.Drawing.Point(26, 71);
@@ -971,7 +971,7 @@ namespace WelvoMex
             this.cbo_Gamme_Colonne.DropDownWidth = 200;
             this.cbo_Gamme_Colonne.ImageList = null;
             this.cbo_Gamme_Colonne.Item0ForeColor = global::System.Drawing.Color.Blue;
-            this.cbo_Gamme_Colonne.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ColourAttribute;
+            this.cbo_Gamme_Colonne.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Gamme_Colonne.LabelFont = new global::System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Gamme_Colonne.LabelText = "Colonne \"Code gamme\"";
             this.cbo_Gamme_Colonne.Location = new global::System.Drawing.Point(26, 42);
@@ -1052,7 +1052,7 @@ namespace WelvoMex
             this.cbo_Lien_Colonne_Enum_Duree_Lien.DropDownWidth = 200;
             this.cbo_Lien_Colonne_Enum_Duree_Lien.ImageList = null;
             this.cbo_Lien_Colonne_Enum_Duree_Lien.Item0ForeColor = global::System.Drawing.Color.Blue;
-            this.cbo_Lien_Colonne_Enum_Duree_Lien.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ColourAttribute;
+            this.cbo_Lien_Colonne_Enum_Duree_Lien.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Lien_Colonne_Enum_Duree_Lien.LabelFont = new global::System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Lien_Colonne_Enum_Duree_Lien.LabelText = "Colonne énumérant les durées des liens  ";
             this.cbo_Lien_Colonne_Enum_Duree_Lien.Location = new global::System.Drawing.Point(471, 133);
@@ -1081,7 +1081,7 @@ namespace WelvoMex
             this.cbo_Lien_Colonne_Enum_ID_Destination.DropDownWidth = 200;
             this.cbo_Lien_Colonne_Enum_ID_Destination.ImageList = null;
             this.cbo_Lien_Colonne_Enum_ID_Destination.Item0ForeColor = global::System.Drawing.Color.Blue;
-            this.cbo_Lien_Colonne_Enum_ID_Destination.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ColourAttribute;
+            this.cbo_Lien_Colonne_Enum_ID_Destination.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Lien_Colonne_Enum_ID_Destination.LabelFont = new global::System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Lien_Colonne_Enum_ID_Destination.LabelText = "Colonne \"OF\"";
             this.cbo_Lien_Colonne_Enum_ID_Destination.Location = new global::System.Drawing.Point(243, 133);
@@ -1133,7 +1133,7 @@ namespace WelvoMex
             this.cbo_Lien_Colonne_Duree_Lien.DropDownWidth = 200;
             this.cbo_Lien_Colonne_Duree_Lien.ImageList = null;
             this.cbo_Lien_Colonne_Duree_Lien.Item0ForeColor = global::System.Drawing.Color.Blue;
-            this.cbo_Lien_Colonne_Duree_Lien.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ColourAttribute;
+            this.cbo_Lien_Colonne_Duree_Lien.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Lien_Colonne_Duree_Lien.LabelFont = new global::System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Lien_Colonne_Duree_Lien.LabelText = "Colonne \"Durée de lien\"";
             this.cbo_Lien_Colonne_Duree_Lien.Location = new global::System.Drawing.Point(471, 102);
@@ -1151,7 +1151,7 @@ namespace WelvoMex
             this.cbo_Lien_Colonne_OF.DropDownWidth = 200;
             this.cbo_Lien_Colonne_OF.ImageList = null;
             this.cbo_Lien_Colonne_OF.Item0ForeColor = global::System.Drawing.Color.Blue;
-            this.cbo_Lien_Colonne_OF.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.ColourAttribute;
+            this.cbo_Lien_Colonne_OF.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.Standard;
             this.cbo_Lien_Colonne_OF.LabelFont = new global::System.Drawing.Font("Microsoft Sans Serif", 8.25F);
             this.cbo_Lien_Colonne_OF.LabelText = "Colonne \"OF\"";
             this.cbo_Lien_Colonne_OF.Location = new global::System.Drawing.Point(28, 42);

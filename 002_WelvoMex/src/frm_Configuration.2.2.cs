@@ -2,9 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Linq;
 using System.Windows.Forms;
-using CalreVo.Utilitaires.Outils;
 using AppConnect.Classes;
-using CalreVo.Forfaitaire.UI;
 using WelvoMex;
 using AppConnect.Sources;
 using WelvoMex.Properties;
@@ -141,14 +139,14 @@ namespace WelvoMex
             cbo_Type_Configuration.DisplayMember = "Affichage";
             cbo_Type_Configuration.ValueMember = "Valeur";
 
-            w_Config = _Configuration.getEnvironnement().Configurations.getByType(eTypeConfiguration.Creation);
+            w_Config = _Configuration.getEnvironnement().Configurations.getByType(eTypeConfiguration.Principale);
 
             // Creation is offered only when no Creation configuration exists or the first one
             // returned is this configuration. Only index 0 is checked, so a second Creation
             // configuration is not looked at.
             if (w_Config.Count == 0 || w_Config[0].Numero == _Configuration.Numero)
             { 
-                w_cboItem = new cboItem("Création de tâche", eTypeConfiguration.Creation);
+                w_cboItem = new cboItem("Création de tâche", eTypeConfiguration.Principale);
                 cbo_Type_Configuration.Items.Add(w_cboItem);
             }
 
@@ -158,10 +156,10 @@ namespace WelvoMex
             w_cboItem = new cboItem("Création / Modification des entités", eTypeConfiguration.Entite);
             cbo_Type_Configuration.Items.Add(w_cboItem);
 
-            w_cboItem = new cboItem("Création / Modification des données de référence", eTypeConfiguration.DonneesRef);
+            w_cboItem = new cboItem("Création / Modification des données de référence", eTypeConfiguration.Donnee_Reference);
             cbo_Type_Configuration.Items.Add(w_cboItem);
 
-            w_cboItem = new cboItem("Création / Modification des informations process", eTypeConfiguration.Process);
+            w_cboItem = new cboItem("Création / Modification des informations process", eTypeConfiguration.Information_Process);
             cbo_Type_Configuration.Items.Add(w_cboItem);
 
             // Selects Creation when it was offered, otherwise Actualisation.
@@ -185,14 +183,14 @@ namespace WelvoMex
             _blnChargement_options = true;
 
             //Options d'annulation
-            if (_Configuration.Methode_Annulation == eMethode_Annulation.AUCUNE)
+            if (_Configuration.Methode_Annulation == eMethode_Annulation.Aucune)
             {
                 _Configuration.Methode_Annulation = w_Envt.Methode_Annulation;
             }
 
-            chk_Annulation_ColonneAnnulee.Checked = _Configuration.Test_Methode_Annulation(eMethode_Annulation.COLONNE_ANNULEE);
-            chk_Annulation_LigneSupprimee.Checked = _Configuration.Test_Methode_Annulation(eMethode_Annulation.LIGNE_SUPPRIMEE);
-            chk_Annulation_Quantite0.Checked = _Configuration.Test_Methode_Annulation(eMethode_Annulation.QUANTITE_0);
+            chk_Annulation_ColonneAnnulee.Checked = _Configuration.Test_Methode_Annulation(eMethode_Annulation.Colonne_annulee);
+            chk_Annulation_LigneSupprimee.Checked = _Configuration.Test_Methode_Annulation(eMethode_Annulation.Ligne_supprimee);
+            chk_Annulation_Quantite0.Checked = _Configuration.Test_Methode_Annulation(eMethode_Annulation.Quantite_0);
 
             chk_ErreurCreation.Checked = _Configuration.CreationSansErreur;
             chk_WarningCreation.Checked = _Configuration.CreationSansWarning;
@@ -231,7 +229,7 @@ namespace WelvoMex
         private void f_Agencer_Controles_Options()
         {
             //Méthode d'annulation
-            if (_Configuration.Type != eTypeConfiguration.Creation)
+            if (_Configuration.Type != eTypeConfiguration.Principale)
             {
                 grp_Methode_Annulation.Visible = false;
 
@@ -501,7 +499,7 @@ namespace WelvoMex
                 foreach (Colonne w_Col in _srcCourante.Colonnes_Calculees)
                 {
                     // Computed columns of type COLONNE are not listed under this node.
-                    if (w_Col.Colonne_Type == eTypeColonne.COLONNE) continue;
+                    if (w_Col.Colonne_Type == eTypeColonne.Colonne_Calculee) continue;
 
                     w_Noeud = new TreeNode(w_Col.Libelle);
                     w_NoeudCol.Nodes.Add(w_Noeud);
@@ -700,7 +698,7 @@ namespace WelvoMex
                                             break;
 
                                         case "Identifiant":
-                                            if (w_Donnees.Destination == eDestination.OPERATION)
+                                            if (w_Donnees.Destination == eDestination.Tache)
                                             {
                                                 w_Noeud_Fils.Text += " (Génération de gamme activée)";
                                                 w_Noeud_Fils.ForeColor = Color.Red;
@@ -886,7 +884,7 @@ namespace WelvoMex
                                                 break;
 
                                             case "Identifiant":
-                                                if (w_Donnees.Destination == eDestination.OPERATION)
+                                                if (w_Donnees.Destination == eDestination.Tache)
                                                 {
                                                     w_Noeud.Text += " (Génération de gamme activée)";
                                                     w_Noeud.ForeColor = Color.Red;

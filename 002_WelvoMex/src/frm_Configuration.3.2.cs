@@ -10,6 +10,7 @@ using System.Collections.Generic;
 using System.ComponentModel;
 using System.Linq;
 using System.Windows.Forms;
+using Colonne = AppConnect.Sources.Colonne;
 
 #endregion
 
@@ -220,30 +221,30 @@ namespace WelvoMex
             AppConnect.Historiques.claHistorique histo = null;
             int NumElm = -1;
 
-            // Operation, OtAff and Occupation histories are kept per element, so the element
-            // number is passed. Affectation and Situation pass -1. RessourceEtendu and any other
-            // destination have no history, and nothing is cleared.
+            // Information process, entity and reference-data histories are kept per element, so the
+            // element number is passed. Tasks and links pass -1. Calendars and any other
+            // destination have no history here, and nothing is cleared.
             switch (p_Donnee.Destination)
             {
-                case eDestination.dstAffectation:
-                    histo = _Configuration.getEnvironnement().Historiques[AppConnect.Historiques.eTypeHistorique.HistoriqueAffectation];
+                case eDestination.Tache:
+                    histo = _Configuration.getEnvironnement().Historiques[AppConnect.Historiques.eTypeHistorique.Tache];
                     break;
-                case eDestination.dstOperation:
-                    histo = _Configuration.getEnvironnement().Historiques[AppConnect.Historiques.eTypeHistorique.HistoriqueOperation];
+                case eDestination.Information_Process:
+                    histo = _Configuration.getEnvironnement().Historiques[AppConnect.Historiques.eTypeHistorique.Information_Process];
                     NumElm = p_Donnee.Numero_Element;
                     break;
-                case eDestination.dstOtAffectation:
-                    histo = _Configuration.getEnvironnement().Historiques[AppConnect.Historiques.eTypeHistorique.HistoriqueOtAff];
+                case eDestination.Entite:
+                    histo = _Configuration.getEnvironnement().Historiques[AppConnect.Historiques.eTypeHistorique.Entite];
                     NumElm = p_Donnee.Numero_Element;
                     break;
-                case eDestination.dstRessourceOccupation:
-                    histo = _Configuration.getEnvironnement().Historiques[AppConnect.Historiques.eTypeHistorique.HistoriqueOccupation];
+                case eDestination.Donnees_Reference:
+                    histo = _Configuration.getEnvironnement().Historiques[AppConnect.Historiques.eTypeHistorique.Donnee_Reference];
                     NumElm = p_Donnee.Numero_Element;
                     break;
-                case eDestination.dstSituationOrdre:
-                    histo = _Configuration.getEnvironnement().Historiques[AppConnect.Historiques.eTypeHistorique.HistoriqueSituation];
+                case eDestination.Liens:
+                    histo = _Configuration.getEnvironnement().Historiques[AppConnect.Historiques.eTypeHistorique.Lien];
                     break;
-                case eDestination.dstRessourceEtendu:
+                case eDestination.Calendrier:
                     break;
                 default:
                     break;
@@ -636,11 +637,11 @@ namespace WelvoMex
                         // kept.
                         if (rdo_Gamme_Standard.Checked)
                         {
-                            _Configuration.Gammes.Type_Generation_Gamme = eMethode_Gamme.Material;
+                            _Configuration.Gammes.Type_Generation_Gamme = eMethode_Gamme.Standard;
                         }
                         else if (rdo_Gamme_Sans_Phases.Checked)
                         {
-                            _Configuration.Gammes.Type_Generation_Gamme = eMethode_Gamme.DisplayOnOperation;
+                            _Configuration.Gammes.Type_Generation_Gamme = eMethode_Gamme.Desactivation_Phase;
                         }
                     }
                 }
@@ -669,7 +670,7 @@ namespace WelvoMex
 
                 if (rdo_Lien_Lineaire.Checked)
                 {
-                    _Configuration.Liens.Type_Generation_Lien = eMethode_Lien.Linear;
+                    _Configuration.Liens.Type_Generation_Lien = eMethode_Lien.Lineaire;
                     if (cbo_Lien_Colonne_Duree_Lien.SelectedItem != null)
                     {
                         _Nom_Col_Plage = (Colonne)((cboItem)cbo_Lien_Colonne_Duree_Lien.SelectedItem).Valeur;
@@ -687,7 +688,7 @@ namespace WelvoMex
                 else
                     if (rdo_Lien_ID_Destination.Checked)
                 {
-                    _Configuration.Liens.Type_Generation_Lien = eMethode_Lien.EnumSameIndexInAlltab;
+                    _Configuration.Liens.Type_Generation_Lien = eMethode_Lien.Enumeration;
                     if (cbo_Lien_Colonne_Enum_Duree_Lien.SelectedItem != null)
                     {
                         _Nom_Col_Plage = (Colonne)((cboItem)cbo_Lien_Colonne_Enum_Duree_Lien.SelectedItem).Valeur;
@@ -714,7 +715,7 @@ namespace WelvoMex
                 }
                 else
                 {
-                    _Configuration.Liens.Type_Generation_Lien = eMethode_Lien.Tunning;
+                    _Configuration.Liens.Type_Generation_Lien = eMethode_Lien.Formule;
                     // Only this method keeps a method id. Linear and same-index generation reset
                     // it to -1.
                     _Configuration.Liens.ID_Methode = _intIDMethode_Lien;
@@ -781,7 +782,7 @@ namespace WelvoMex
             cboItem _cboItem = (cboItem)cbo_Type_Configuration.SelectedItem;
             _Configuration.Type = (eTypeConfiguration)_cboItem.Valeur;
 
-            if (_Configuration.Type == eTypeConfiguration.Annulation)
+            if (_Configuration.Type == eTypeConfiguration.Principale)
             {
                 grp_Methode_Annulation.Visible = true;
                 // The Contains check keeps the links page from being added twice. The Import type
@@ -796,7 +797,7 @@ namespace WelvoMex
             {
                 grp_Methode_Annulation.Visible = false;
 
-                if (_Configuration.Type != eTypeConfiguration.Import)
+                if (_Configuration.Type != eTypeConfiguration.Actualisation)
                     tab_Principal.TabPages.Remove(pag_Liens);
             }
 
@@ -819,7 +820,7 @@ namespace WelvoMex
 
             // The action is recorded before the dialog opens, so Etat_Avant holds the
             // configuration as it was before the edit.
-            _act = _Configuration.getEnvironnement().Application.Session_Management.Ajouter_Action(_Configuration.getEnvironnement().Numero, eTypeElement.Source, eTypeAction.Modifier);
+            _act = _Configuration.getEnvironnement().Application.Session_Management.Ajouter_Action(_Configuration.getEnvironnement().Numero, eTypeElement.Source, eTypeAction.Modification);
             _act.Etat_Avant = _srcCourante.Configuration;
             _act.ID_Element = _srcCourante.Numero;
 

@@ -97,13 +97,13 @@ namespace WelvoMex
             if (Methode == null)
             {
                 Methode = new AppConnect.Classes.claMethodeCalcul();
-                Methode.Type = AppConnect.Classes.eTypeMethodeCalcul.Condition_Boolean;
+                Methode.Type = AppConnect.Classes.eTypeMethodeCalcul.Configuration_Traitement;
                 Methode.Type_Retour = TypeCode.Boolean;
             }
 
             Methode.CopyTo(frm_Formule_New.Methode);
 
-            frm_Formule_New.Formulaire_Configurer(AppConnect.Classes.eTypeMethodeCalcul.Metier, blnAjoute_Methode);
+            frm_Formule_New.Formulaire_Configurer(AppConnect.Classes.eTypeMethodeCalcul.Configuration_Traitement, blnAjoute_Methode);
             frm_Formule_New.Formulaire_Charger(_Configuration);
 
             if (frm_Formule_New.ShowDialog(this) == System.Windows.Forms.DialogResult.OK)
@@ -116,7 +116,7 @@ namespace WelvoMex
                         if (_Configuration.MethodeAvantLectureDonnees == null)
                             _Configuration.MethodeAvantLectureDonnees = new AppConnect.Classes.claMethodeCalcul();
                         frm_Formule_New.Methode.CopyTo(_Configuration.MethodeAvantLectureDonnees);
-                        _Configuration.MethodeAvantLectureDonnees.Type = AppConnect.Classes.eTypeMethodeCalcul.Metier;
+                        _Configuration.MethodeAvantLectureDonnees.Type = AppConnect.Classes.eTypeMethodeCalcul.Configuration_Traitement;
                         txt_Methode_Avant_Donnees.Text = _Configuration.MethodeAvantLectureDonnees.Libelle;
                         string strNomMethodeAvantLecture = "Methode_Avant_Lecture_Configuration_" + _Configuration.Numero.ToString();
                         if (!_Configuration.getEnvironnement().Compilateur.Methode_Existe(strNomMethodeAvantLecture))
@@ -132,7 +132,7 @@ namespace WelvoMex
                         if (_Configuration.MethodeApresLectureDonnees == null)
                             _Configuration.MethodeApresLectureDonnees = new AppConnect.Classes.claMethodeCalcul();
                         frm_Formule_New.Methode.CopyTo(_Configuration.MethodeApresLectureDonnees);
-                        _Configuration.MethodeApresLectureDonnees.Type = AppConnect.Classes.eTypeMethodeCalcul.Metier;
+                        _Configuration.MethodeApresLectureDonnees.Type = AppConnect.Classes.eTypeMethodeCalcul.Configuration_Traitement;
                         txt_Methode_Apres_Donnees.Text = _Configuration.MethodeApresLectureDonnees.Libelle;
                         string strNomMethodeApresLecture = "Methode_Apres_Lecture_Configuration_" + _Configuration.Numero.ToString();
                         if (!_Configuration.getEnvironnement().Compilateur.Methode_Existe(strNomMethodeApresLecture))
@@ -218,7 +218,7 @@ namespace WelvoMex
         private void tab_Principal_SelectedIndexChanged(object sender, EventArgs e)
 #pragma warning restore IDE1006 // Styles de dénomination
         {
-            if (tab_Principal.SelectedTab.Text.Trim() == "Tâches & liens")
+            if (tab_Principal.SelectedTab?.Text.Trim() == "Tâches & liens")
             {
                 f_Active_Creation_Liens(chk_Active_Liens_Automatiques.Checked);
             }
@@ -364,15 +364,6 @@ namespace WelvoMex
             f_Supprime_Methode_Apres_Generation_Gamme();
 
             _blnActionEnCours = false;
-        }
-
-        protected override void Dispose(bool disposing)
-        {
-            if (disposing && (components != null))
-            {
-                components.Dispose();
-            }
-            base.Dispose(disposing);
         }
     }
 }

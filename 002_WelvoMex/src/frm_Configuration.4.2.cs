@@ -40,7 +40,7 @@ namespace WelvoMex
 
             if (chk_Annulation_ColonneAnnulee.Checked)
             {
-                _Configuration.Methode_Annulation = _Configuration.Methode_Annulation | eMethode_Annulation.SET_COlonne_Annulee_A_1;
+                _Configuration.Methode_Annulation = _Configuration.Methode_Annulation | eMethode_Annulation.Colonne_annulee;
             }
             else
             {
@@ -48,26 +48,26 @@ namespace WelvoMex
                 // set. Without the test, unchecking an option whose bit was already clear would
                 // turn it on. For example, flags holding SET_COlonne_Annulee_A_1 alone plus an
                 // unguarded XOR of Supprimer_Ligne would end up holding both.
-                if ((_Configuration.Methode_Annulation & eMethode_Annulation.SET_COlonne_Annulee_A_1) == eMethode_Annulation.SET_COlonne_Annulee_A_1)
-                    _Configuration.Methode_Annulation = _Configuration.Methode_Annulation ^ eMethode_Annulation.SET_COlonne_Annulee_A_1;
+                if ((_Configuration.Methode_Annulation & eMethode_Annulation.Colonne_annulee) == eMethode_Annulation.Colonne_annulee)
+                    _Configuration.Methode_Annulation = _Configuration.Methode_Annulation ^ eMethode_Annulation.Colonne_annulee;
             }
             if (chk_Annulation_LigneSupprimee.Checked)
             {
-                _Configuration.Methode_Annulation = _Configuration.Methode_Annulation | eMethode_Annulation.Supprimer_Ligne;
+                _Configuration.Methode_Annulation = _Configuration.Methode_Annulation | eMethode_Annulation.Ligne_supprimee;
             }
             else
             {
-                if ((_Configuration.Methode_Annulation & eMethode_Annulation.Supprimer_Ligne) == eMethode_Annulation.Supprimer_Ligne)
-                    _Configuration.Methode_Annulation = _Configuration.Methode_Annulation ^ eMethode_Annulation.Supprimer_Ligne;
+                if ((_Configuration.Methode_Annulation & eMethode_Annulation.Ligne_supprimee) == eMethode_Annulation.Ligne_supprimee)
+                    _Configuration.Methode_Annulation = _Configuration.Methode_Annulation ^ eMethode_Annulation.Ligne_supprimee;
             }
             if (chk_Annulation_Quantite0.Checked)
             {
-                _Configuration.Methode_Annulation = _Configuration.Methode_Annulation | eMethode_Annulation.Modifier_Quantite_0;
+                _Configuration.Methode_Annulation = _Configuration.Methode_Annulation | eMethode_Annulation.Quantite_0;
             }
             else
             {
-                if ((_Configuration.Methode_Annulation & eMethode_Annulation.Modifier_Quantite_0) == eMethode_Annulation.Modifier_Quantite_0)
-                    _Configuration.Methode_Annulation = _Configuration.Methode_Annulation ^ eMethode_Annulation.Modifier_Quantite_0;
+                if ((_Configuration.Methode_Annulation & eMethode_Annulation.Quantite_0) == eMethode_Annulation.Quantite_0)
+                    _Configuration.Methode_Annulation = _Configuration.Methode_Annulation ^ eMethode_Annulation.Quantite_0;
             }
             // The separator is saved before the principal source lookups, so it is kept even when
             // one of the returns below is taken.
@@ -318,7 +318,7 @@ namespace WelvoMex
                 oMethode = _Configuration.getEnvironnement().Compilateur.Methodes[_Configuration.MethodeGamme.ID];
             }
             frm_Formule frmForm = new frm_Formule();
-            frmForm.Formulaire_Configurer(AppConnect.Classes.eTypeMethodeCalcul.MethodeCalcul, oMethode == null);
+            frmForm.Formulaire_Configurer(AppConnect.Classes.eTypeMethodeCalcul.Gamme, oMethode == null);
             frmForm.Methode = oMethode;
             frmForm.Formulaire_Charger(_Configuration);
             if (frmForm.ShowDialog(this) == DialogResult.OK)
@@ -340,7 +340,7 @@ namespace WelvoMex
         {
             claMethodeCalcul oMethode = _Configuration.MethodeLiens;
             frm_Formule frmForm = new frm_Formule();
-            frmForm.Formulaire_Configurer(AppConnect.Classes.eTypeMethodeCalcul.MethodeLien, oMethode == null);
+            frmForm.Formulaire_Configurer(AppConnect.Classes.eTypeMethodeCalcul.Lien, oMethode == null);
             frmForm.Methode = oMethode;
             frmForm.Formulaire_Charger(_Configuration);
             if (frmForm.ShowDialog(this) == DialogResult.OK)

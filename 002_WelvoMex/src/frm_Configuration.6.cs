@@ -4,13 +4,10 @@ using System.ComponentModel;
 using System.Drawing;
 using System.Text;
 using System.Windows.Forms;
-using VSCtl10;
-using VSKernel10;
-using VSData10;
+using CalreVo.Kernel;
+using CalreVo.Data;
 using ObvaLio;
-using DPAppData;
-using ToolsCS;
-using VSCtl10cs;
+using CalreVo.Tools;
 using WelvoMex;
 using AppConnect;
 using AppConnect.Sources;
@@ -36,7 +33,6 @@ namespace WelvoMex
         #endregion
 
         #region Contrôles
-        private IContainer components = null;
         VSComboBox cbo_Sources;
         Button btn_Fermer;
         Button btn_RetireMapping;
@@ -455,10 +451,10 @@ namespace WelvoMex
         {
             // All four column combos are filled before any saved column name is selected.
             // Selecting by name needs the items to be present.
-            f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_OF, p_Source);
-            f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Enum_ID_Destination, p_Source);
-            f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Duree_Lien, p_Source);
-            f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Enum_Duree_Lien, p_Source);
+            f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_OF, p_Source, null, false);
+            f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Enum_ID_Destination, p_Source, null, false);
+            f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Duree_Lien, p_Source, null, false);
+            f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Enum_Duree_Lien, p_Source, null, false);
 
             if (_Configuration != null)
             {
@@ -533,8 +529,8 @@ namespace WelvoMex
                 // Chargement de la combox des sources qui peuvent servir à la génération des gammes (Voir cas où source de type parallèle qui sert à la vue gammes différée)
                 f_Charger_Combobox_Source_Gamme();
 
-                f_Charger_Combox_Colonne_Source(cbo_Gamme_Colonne, p_Source);
-                f_Charger_Combox_Colonne_Source(cbo_Gamme_Racine_IDERP, p_Source);
+                f_Charger_Combox_Colonne_Source(cbo_Gamme_Colonne, p_Source, null, false);
+                f_Charger_Combox_Colonne_Source(cbo_Gamme_Racine_IDERP, p_Source, null, false);
 
                 // Here each item's Valeur holds a claSource object, whereas in cbo_Sources it
                 // holds only the number. The first source whose number matches is selected, and
@@ -562,7 +558,7 @@ namespace WelvoMex
                             rdo_Gamme_Standard.Checked = true;
                             break;
                         }
-                    case eMethode_Gamme.SansPhase:
+                    case eMethode_Gamme.Desactivation_Phase:
                         {
                             rdo_Gamme_Sans_Phases.Checked = true;
                             break;

@@ -347,7 +347,7 @@ namespace WelvoMex
             fic.HostName = colInstance.Serveur_Instance;
             fic.FilePath = ResourceStringDecoder.LookupString(6564);
 
-            claDataBasePlanning dataBase = new claDataBasePlanning(fic);
+            DataBaseConnect dataBase = new DataBaseConnect(fic);
 
             // If the server does not answer, the base combo becomes read-only and the reload stops
             // before the list is rebound.
@@ -363,7 +363,7 @@ namespace WelvoMex
 
             cbxBasesdedonnees.DataSource = null;
             //récupération des bases de données du serveur
-            claCollectionBasesSQLSERVER bases = dataBase.collectionBases;
+            AppConnect.Bases.claCollectionBasesSQLSERVER bases = dataBase.collectionBases;
 
             //il n'y a aucune base sur le serveur
             if (bases.ListeBases.Count == 0)

@@ -309,7 +309,7 @@ namespace WelvoMex
             TreeNode _nd = null;
             Colonne _obj = null;
             frm_Formule _Fmethode = new frm_Formule();
-            _Fmethode.Formulaire_Configurer(eTypeMethodeCalcul.Lecture, true);
+            _Fmethode.Formulaire_Configurer(eTypeMethodeCalcul.Row_Function, true);
             _Fmethode.Formulaire_Charger(m_Source);
             if (_Fmethode.ShowDialog(this) == DialogResult.OK)
             {
@@ -396,14 +396,14 @@ namespace WelvoMex
             _met = new claMethodeCalcul();
             _met.Libelle = _obj.Libelle;
             _met.Code = _obj.Formule_Code;
-            _met.Type = eTypeMethodeCalcul.Lecture;
+            _met.Type = eTypeMethodeCalcul.Row_Function;
             _met.Type_Retour = _obj.Data_Type_Code;
 
 
             frm_Formule _fmethode = new frm_Formule();
             _fmethode.Methode = _met;
             _fmethode.Colonne = _obj;
-            _fmethode.Formulaire_Configurer(eTypeMethodeCalcul.Lecture, false);
+            _fmethode.Formulaire_Configurer(eTypeMethodeCalcul.Row_Function, false);
             _fmethode.Type_Colonne = _obj.Colonne_Type;
             _fmethode.Formulaire_Charger(m_Source);
 
@@ -475,17 +475,17 @@ namespace WelvoMex
                 Nouvelle = true;
             }
             // For a value of _a other than 1 or 2, or when the method is not set, a fresh
-            // Initialisation method returning Boolean is edited.
+            // source method (Source_Traitement) returning Boolean is edited.
             if (_met == null)
             {
                 _met = new claMethodeCalcul();
-                _met.Type = eTypeMethodeCalcul.Initialisation;
+                _met.Type = eTypeMethodeCalcul.Source_Traitement;
                 _met.Type_Retour = TypeCode.Boolean;
             }
             // The dialog works on a copy. m_Source is only written after OK.
             _met.CopyTo(_fmethode.Methode);
 
-            _fmethode.Formulaire_Configurer(eTypeMethodeCalcul.Initialisation, Nouvelle);
+            _fmethode.Formulaire_Configurer(eTypeMethodeCalcul.Source_Traitement, Nouvelle);
             _fmethode.Formulaire_Charger(m_Source);
 
             if (_fmethode.ShowDialog(this) == DialogResult.OK)
@@ -495,7 +495,7 @@ namespace WelvoMex
                     case 1:
                         if (m_Source.MethodeAvantLectureDonnees == null) m_Source.MethodeAvantLectureDonnees = new claMethodeCalcul();
                         _fmethode.Methode.CopyTo(m_Source.MethodeAvantLectureDonnees);
-                        m_Source.MethodeAvantLectureDonnees.Type = eTypeMethodeCalcul.Initialisation;
+                        m_Source.MethodeAvantLectureDonnees.Type = eTypeMethodeCalcul.Source_Traitement;
                         vtb_meth_Avant.Text = m_Source.MethodeAvantLectureDonnees.Libelle;
                         // The compiler method name is a fixed prefix followed by the source's
                         // Numero, so each source has its own name. When a method of that name
@@ -520,7 +520,7 @@ namespace WelvoMex
                     case 2:
                         if (m_Source.MethodeApresLectureDonnees == null) m_Source.MethodeApresLectureDonnees = new claMethodeCalcul();
                         _fmethode.Methode.CopyTo(m_Source.MethodeApresLectureDonnees);
-                        m_Source.MethodeApresLectureDonnees.Type = eTypeMethodeCalcul.Initialisation;
+                        m_Source.MethodeApresLectureDonnees.Type = eTypeMethodeCalcul.Source_Traitement;
                         vtb_meth_Apres.Text = m_Source.MethodeApresLectureDonnees.Libelle;
                        
                         string _nommethodeA = string.Concat(ResourceStringDecoder.LookupString(14514), m_Source.Numero.ToString());

@@ -77,7 +77,7 @@ namespace WelvoMex
 			Traitement oTraitement = null;
 			frm_Visualiser_Historiques frm_Visualiser_Historiques = new frm_Visualiser_Historiques();
 			oTraitement = (Traitement)dtg_Traitements.CurrentRow.DataBoundItem;
-			frm_Visualiser_Historiques.Formulaire_Configurer(_oApplication, oTraitement.ID_Environnement, blnCirconstancial: false, oTraitement.ID_Traitement);
+			frm_Visualiser_Historiques.Formulaire_Configurer(_oApplication, oTraitement.ID_Environnement, p_blnVerrouiller: false, oTraitement.ID_Traitement);
 			frm_Visualiser_Historiques.ShowDialog(this);
 			frm_Visualiser_Historiques.Dispose();
 		}

@@ -444,7 +444,7 @@ Partial Public Class VSDataGridView
         Return Me.AddColumn(p_strLibelle, p_strChamp, p_eType, eDataGridViewTypeSaisie.Standard, p_intLargeur, p_blnReadOnly, p_List, CInt(p_NumGroup))
     End Function
 
-    Public Function AddColumn(p_strLibelle As String, p_strChamp As String, p_eType As eTextBoxColumnType, p_intLargeur As Integer, p_blnReadOnly As Boolean, Optional p_List As List(Of VSDataGridViewItemDataSource) = Nothing) As VSDataGridViewColumn
+    Public Function AddColumn(p_strLibelle As String, p_strChamp As String, p_eType As eTextBoxColumnType, p_intLargeur As Integer, Optional p_blnReadOnly As Boolean = True, Optional p_List As List(Of VSDataGridViewItemDataSource) = Nothing) As VSDataGridViewColumn
         Return Me.AddColumn(p_strLibelle, p_strChamp, p_eType, eDataGridViewTypeSaisie.Standard, p_intLargeur, p_blnReadOnly, p_List, CInt(0))
     End Function
 

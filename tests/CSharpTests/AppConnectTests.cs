@@ -119,6 +119,17 @@ namespace Tests
         }
 
         [Fact]
+        public void Langue_Par_Defaut_Des_Parametres_Donne_Une_Culture_Au_Demarrage()
+        {
+            Application();
+            // The settings' default language, as the first start writes it to dpc2setting.xml;
+            // the next start passes what getLanguage reads to new CultureInfo (Program.cs).
+            claAppConnect.setLanguage(new XML_Settings().Language);
+
+            Assert.NotNull(new System.Globalization.CultureInfo(claAppConnect.getLanguage()));
+        }
+
+        [Fact]
         public void Verrou_Du_Repertoire_Est_Pose_Puis_Leve()
         {
             claAppConnect app = Application();

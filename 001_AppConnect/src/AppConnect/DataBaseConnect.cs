@@ -12,7 +12,7 @@ namespace AppConnect
 {
 	// fonctions de connexion aux données
 
-	class DataBaseConnect : claDataBase
+	public class DataBaseConnect : claDataBase
 	{
 		private const string ctNomBase = "Connect";
 		private const string ServiceName = "MSSQL$SQLEXPRESS_VSW";

@@ -471,8 +471,13 @@ namespace AppConnect {
             XML_Settings oSettings = null;
             f_getSettings(out oSettings);
 
+            // Un code qui n'est pas un nom de culture donne la langue par défaut.
             if (oSettings != null) {
-                return oSettings.Language;
+                try {
+                    new System.Globalization.CultureInfo(oSettings.Language);
+                    return oSettings.Language;
+                } catch (ArgumentException) {
+                }
             }
 
             return "fr";

@@ -96,7 +96,7 @@ namespace AppConnect.Classes
 
             try
             {
-                switch (p_version.ToString(3))
+                switch (p_version.ToString(2))
                 {
                     case "3.0":
                     case "3.1":

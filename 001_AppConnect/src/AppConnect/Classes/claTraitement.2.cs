@@ -654,7 +654,7 @@ namespace AppConnect.Classes
                             {
                                 List<claMappageLien> arrLiensOrdonnesLigne = p_config.Mappage.Mappages.OrderBy(o => (o.Destination.Groupe_Parent != null) ? o.Destination.Groupe_Parent.Ordre : 1).ThenBy(o => o.Destination.Ordre).Where(x => x.Destination.Destination == eDestination.Tache).ToList();
 
-                                oHistoTacheTempType.ItemRow["IDERPHisto"] = eTypeDerniereAction.Modification;
+                                oHistoTacheTempType.Derniere_Action = eTypeDerniereAction.Modification;
 
                                 if (p_config.Type == eTypeConfiguration.Principale)
                                 {

@@ -116,7 +116,7 @@ public partial class claTraitement
 			{
 				if ((oHistoElement.Derniere_Action & eTypeDerniereAction.Cloture) == eTypeDerniereAction.Cloture)
 				{
-					oElementTache.ItemRow["DerniereAction"] = eTypeDerniereAction.Modification;
+					oElementTache.Derniere_Action = eTypeDerniereAction.Modification;
 					oHistoElement.Derniere_Action ^= eTypeDerniereAction.Cloture;
 					if (oHistoElement.Derniere_Action == eTypeDerniereAction.Aucune)
 					{
@@ -131,7 +131,7 @@ public partial class claTraitement
 			else
 			{
 				oHistoElement.Derniere_Action |= eTypeDerniereAction.Cloture;
-				oElementTache.ItemRow["DerniereAction"] = eTypeDerniereAction.Modification;
+				oElementTache.Derniere_Action = eTypeDerniereAction.Modification;
 				blnCloture = true;
 				if (_oEnvironnement.Application!.Mode_Verbeux)
 				{

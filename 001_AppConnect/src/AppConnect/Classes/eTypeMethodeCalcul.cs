@@ -16,6 +16,19 @@ namespace AppConnect.Classes
 		// Token: 0x04000144 RID: 324
 		Gamme,
 		// Token: 0x04000145 RID: 325
-		Lien
+		Lien,
+		// The types WelvoMex's frm_Formule and frm_ErreursMethodesCalculs test; CompilateurDPC gives none of them.
+		etmNULL,
+		etmValeur,
+		etmSubstitution,
+		etmActivation,
+		etmFormat,
+		etmColor,
+		etmCalculSpecifiqueV6,
+		eTestSurMesure,
+		eConditions,
+		eCalcVariable,
+		eCalcQtesEtVal,
+		eCalcStocks
 	}
 }

@@ -77,6 +77,14 @@ namespace AppConnect.Historiques
             if (!base.Generer_Colonnes())
                 return false;
 
+            // Colonnes écrites par le traitement (claTraitement) : la clé, le lien, et les champs des
+            // tâches du dictionnaire (claDictionnaireDonneesDP) sur lesquels on mappe.
+            this._DataTable.Columns.Add(new System.Data.DataColumn("IDERP", typeof(string)));
+            this._DataTable.Columns.Add(new System.Data.DataColumn("FOOLINK", typeof(string)));
+            for (int i = 1; i <= 14; i++)
+                this._DataTable.Columns.Add(new System.Data.DataColumn("TCH_Champ" + i.ToString(), typeof(string)));
+            for (int i = 1; i <= 3; i++)
+                this._DataTable.Columns.Add(new System.Data.DataColumn("TCH_Numero" + i.ToString(), typeof(int)));
             this._DataTable.Columns.Add(new System.Data.DataColumn("TY", typeof(string)));
             this._DataTable.Columns.Add(new System.Data.DataColumn("T1", typeof(string)));
             this._DataTable.Columns.Add(new System.Data.DataColumn("CODE", typeof(string)));

@@ -35,7 +35,7 @@ namespace AppConnect.Historiques
         public const string csSH0074 = "csSH0074";
         public const string csSH0076 = "csSH0076";
         public const string csSH0084 = "csSH0084";
-        public const string csSH0119 = "csSH0119";
+        public const string csSH0119 = "";   // fin du bloc des entités, écrite même sans entité (la sortie vide n'est pas écrite)
         public const string csST0012 = "csST0012";
         public const string csST0023 = "csST0023";
         public const string csST0028 = "csST0028";

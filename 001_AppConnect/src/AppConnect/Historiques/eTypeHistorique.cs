@@ -42,6 +42,9 @@ namespace AppConnect.Historiques
 		[ObvaLio.Attribut_Localisation("_#0000")]
 		[System.ComponentModel.Description("Calendriers")]
 		[ObvaLio.Attribut_Source_Localisation("2")]
-		Calendrier
+		Calendrier,
+		// Not listed by the history viewer.
+		Inconnu = -1,
+		IP_Log = 8
 	}
 }
