@@ -46,8 +46,8 @@ namespace WelvoMex
             VSDataGridViewColumn columnLieu;
 
             // Data property names must match the Demande properties the grid binds to. The ID
-            // column stays bound but hidden.
-            VSDataGridViewColumn columnId = this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "ID Demande"), "ID_Demande", eTextBoxColumnType.String, 0);
+            // column stays bound but hidden, at the minimum width (5) a column takes: Mono refuses less.
+            VSDataGridViewColumn columnId = this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "ID Demande"), "ID_Demande", eTextBoxColumnType.String, 5);
             columnId.Visible = false;
             this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "ID Session"), "ID_Session", eTextBoxColumnType.String, 70);
 
