@@ -10,7 +10,7 @@ rm -rf artifacts/test-results && mkdir -p artifacts/test-results
 projects=$(ls tests/*/*.csproj tests/*/*.vbproj 2>/dev/null)
 for p in $projects; do
   t=$(basename "${p%.*}")
-  timeout 1200 xvfb-run -a mono "$runner" "artifacts/bin/$t/debug/$t.dll" -noappdomain -nologo \
+  timeout 1200 xvfb-run -a -s "-screen 0 1280x1024x24 -noreset" mono "$runner" "artifacts/bin/$t/debug/$t.dll" -noappdomain -nologo \
     -xml "artifacts/test-results/$t.xml" || true
 done
 python3 - $(echo $projects | wc -w) <<'PY'

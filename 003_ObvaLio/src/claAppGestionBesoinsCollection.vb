@@ -33,6 +33,51 @@ Partial Public Class claAppGestionBesoinsCollection
         Return False
     End Function
 
+    Public Overrides Function Decharger() As Boolean
+        For Each w_oRessourceBesoin As claAppGestionRessourceBesoin In Values
+            w_oRessourceBesoin.Decharger()
+        Next
+        Clear()
+        Return True
+    End Function
+
+    ''' <summary>
+    ''' Stops at the first need that fails. p_intCodeRetour is never set.
+    ''' </summary>
+    Public Overrides Function Valider(ByRef p_intCodeRetour As Integer) As Boolean
+        For Each w_oRessourceBesoin As claAppGestionRessourceBesoin In Values
+            Dim w_intCodeRetour As Integer = -1
+            If Not w_oRessourceBesoin.Valider(w_intCodeRetour) Then Return False
+        Next
+        Return True
+    End Function
+
+    Public Overrides Function Ajouter(p_Code As String) As Boolean
+        Return False
+    End Function
+
+    Public Overrides Function Supprimer() As Boolean
+        For Each w_oRessourceBesoin As claAppGestionRessourceBesoin In Values
+            If Not w_oRessourceBesoin.Supprimer() Then Return False
+        Next
+        Return True
+    End Function
+
+    Public Overrides Function Enregistrer() As Boolean
+        For Each w_oRessourceBesoin As claAppGestionRessourceBesoin In Values
+            If Not w_oRessourceBesoin.Enregistrer() Then Return False
+        Next
+        Return True
+    End Function
+
+    Public Overrides Function Dupliquer(p_Code As Object) As Boolean
+        Return False
+    End Function
+
+    Public Overrides Function Controle_Unicite(p_Code As String, p_Libelle As String) As Boolean
+        Return False
+    End Function
+
 
 #Region "IDictionary"
     ''' <summary>
@@ -114,6 +159,18 @@ Partial Public Class claAppGestionBesoinsCollection
         ' The array needs room for Count entries from index onward.
         DirectCast(_oDicRessourceBesoin, ICollection).CopyTo(array, index)
     End Sub
+
+    Function Contains(key As Object) As Boolean Implements IDictionary.Contains
+        Return DirectCast(_oDicRessourceBesoin, IDictionary).Contains(key)
+    End Function
+
+    Function GetEnumerator() As IDictionaryEnumerator Implements IDictionary.GetEnumerator
+        Return DirectCast(_oDicRessourceBesoin, IDictionary).GetEnumerator()
+    End Function
+
+    Private Function IEnumerable_GetEnumerator() As IEnumerator Implements IEnumerable.GetEnumerator
+        Return GetEnumerator()
+    End Function
 #End Region
 
 

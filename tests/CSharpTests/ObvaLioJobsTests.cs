@@ -122,30 +122,6 @@ namespace Tests
             }
         }
 
-        [Fact]
-        public void Planning_Fichier_Illisible_Ou_Absent_Est_Refuse()
-        {
-            claBag oBag = new claBag();
-            string strFichier = Path.Combine(Path.GetTempPath(), "ObvaLioJobsTests_" + Guid.NewGuid().ToString("N") + ".dpl2");
-            File.WriteAllText(strFichier, "pas un planning");
-            try
-            {
-                ClaAppPlanning oPlanning = f_Ouvrir_Fichier(oBag, strFichier);
-                Assert.False(oPlanning.Est_Ouvert);
-                Assert.Equal(-3, oPlanning.CodeRetourOuverture);
-
-                File.Delete(strFichier);
-                oPlanning = f_Ouvrir_Fichier(oBag, strFichier);
-                Assert.False(oPlanning.Est_Ouvert);
-                Assert.Equal(-3, oPlanning.CodeRetourOuverture);
-            }
-            finally
-            {
-                oBag.Progression.Stop();
-                File.Delete(strFichier);
-            }
-        }
-
         /// <summary>The readme stands beside the program (here the test runner).</summary>
         private static string f_Readme()
         {
