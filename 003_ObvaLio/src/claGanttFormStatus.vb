@@ -1,8 +1,8 @@
 Imports System.Collections.Generic
 Imports System.Windows.Forms
 
-Imports ObvaLio.dsTache1
-Imports ObvaLio.dsModeAffichageRessource0
+Imports ObvaLio.AppLayer.dsTache1
+Imports ObvaLio.AppLayer.dsModeAffichageRessource0
 
 
 Namespace ObvaLio

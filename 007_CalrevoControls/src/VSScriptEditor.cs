@@ -32,7 +32,6 @@ namespace Calrevo.Controls
         private string _strLangue = string.Empty;
         private bool _blnLangageVB;         // Commentaires du script écrits en VB (')
         private bool _blnResultVisible;
-        private bool _blnExplorerVisible = true;
         private int _intMinimumRightPaneSize;
         private bool _blnMinimumRightPaneAppliquee = true;
 
@@ -132,12 +131,8 @@ namespace Calrevo.Controls
         /// </summary>
         public bool ExplorerVisible
         {
-            get { return _blnExplorerVisible; }
-            set
-            {
-                _blnExplorerVisible = value;
-                this.spcEditeur.Panel2Collapsed = !value;
-            }
+            get { return !this.spcEditeur.Panel2Collapsed; }
+            set { this.spcEditeur.Panel2Collapsed = !value; }
         }
 
         /// <summary>
