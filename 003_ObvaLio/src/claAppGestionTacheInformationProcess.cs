@@ -39,31 +39,9 @@ namespace ObvaLio
         #region "Propriétés"
         public new dsTache1.TACHE_INFO_PROCESSRow Enregistrement => (dsTache1.TACHE_INFO_PROCESSRow)_rowDetail;
 
-        public long Id_Tache
-        {
-            get { return EstCharger ? Enregistrement.ID_TACHE : 0; }
-            set
-            {
-                if (Enregistrement.ID_TACHE != value)
-                {
-                    Enregistrement.ID_TACHE = value;
-                    _blnModifier = true;
-                }
-            }
-        }
+        public long Id_Tache => EstCharger ? Enregistrement.ID_TACHE : 0;
 
-        public short Numero_Info_Process
-        {
-            get { return EstCharger ? Enregistrement.NUM_INFO_PROCESS : (short)-1; }
-            set
-            {
-                if (Enregistrement.NUM_INFO_PROCESS != value)
-                {
-                    Enregistrement.NUM_INFO_PROCESS = value;
-                    _blnModifier = true;
-                }
-            }
-        }
+        public short Numero_Info_Process => EstCharger ? Enregistrement.NUM_INFO_PROCESS : (short)-1;
 
         public claAppGestionTache TacheMaitre
         {

@@ -280,7 +280,7 @@ namespace ObvaLio.AppLayer
 						// Each deleted task gets its own journal record built from the file line
 						// and the task's internal id.
 						var Enreg = new strGestFichier(p_tache.Key.LigneFichier, p_tache.Key.NomFichier, p_tache.Key.NoError, p_tache.Key.NoWarning, 0, r.ID_TACHE);
-						fm_Ecrire_Info_Journal(3, 4, 0, "", _oLocal.GetText(Asy.Id_Res, "_#1164", "[%2] (n° %1) sur la ressource %3", new string[] { r.ID_TACHE.ToString(), r.ID_TACHE_ERP, r.COD_RESSOURCE }));
+						fm_Ecrire_Info_Journal((short)claAppJournal.TypeInfoJournal.Suppression, 4, 0, "", _oLocal.GetText(Asy.Id_Res, "_#1164", "[%2] (n° %1) sur la ressource %3", new string[] { r.ID_TACHE.ToString(), r.ID_TACHE_ERP, r.COD_RESSOURCE }));
 						f_enregistreTaches(Enreg, oTache, false, default(DateTime), default(DateTime));
 						f_RemoveHandlers(oTache);
 					} else {

@@ -748,7 +748,7 @@ namespace ObvaLio.AppLayer
 			if (oAppLien.Valider(ref pNbErreur))
 			{
 				message = _oLocal.GetText(Asy.Id_Res, "_#0171", "Création  lien : entre tâches [%1] vers [%2] (n° %3 vers n° %4)", p_lien.listObjets[3].ToString(), p_lien.listObjets[4].ToString(), oAppLien.Enregistrement.ID_TACHE_SOURCE.ToString(),oAppLien.Enregistrement.ID_TACHE_DESTINATION.ToString());
-				fm_Ecrire_Info_Journal(2, 5, -1, string.Empty, message);
+				fm_Ecrire_Info_Journal((short)claAppJournal.TypeInfoJournal.Modification, (short)claAppJournal.TypeObjetJournal.Lien, -1, string.Empty, message);
 				
 				// Ecriture des données dans la base 
 				f_enregistre1Liens(p_lien, oAppLien);
