@@ -11,8 +11,6 @@ using WelvoMex;
 using WelvoMex.Entity;
 using WelvoMex;
 using CalreVo.Kernel;
-using ApplicationBag = ObvaLio.claBag;
-using Colonne = AppConnect.Sources.Colonne;
 
 namespace WelvoMex
 {

@@ -8,8 +8,6 @@ using AppConnect.Sources;
 using System.Drawing;
 using ObvaLio;
 using WelvoMex;
-using ApplicationBag = ObvaLio.claBag;
-using Colonne = AppConnect.Sources.Colonne;
 
 namespace WelvoMex
 {

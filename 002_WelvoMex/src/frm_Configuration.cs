@@ -4,14 +4,18 @@ using System.Drawing;
 using System.Windows.Forms;
 
 
+using VSMesGen;
+using CalreVo.DataAccess;
 
 using ObvaLio;
 using AppConnect.Classes;
 
+using WelvoMex.My.Resources;
 
 using CalreVo.Controls;
 
-using ApplicationBag = ObvaLio.claBag;
+using AppConnect.Sources.SourcesOdbc;
+using CalreVo.Outils;
 
 namespace WelvoMex
 {

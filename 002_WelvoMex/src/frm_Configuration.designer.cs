@@ -10,8 +10,6 @@ namespace WelvoMex
     using System.Linq;
     using System.Windows.Forms;
     using CalreVo.Controls;
-    using ApplicationBag = ObvaLio.claBag;
-    using Colonne = AppConnect.Sources.Colonne;
 
     public partial class frm_Configuration : Form
     {

@@ -13,7 +13,6 @@ using System.Text.RegularExpressions;
 using System.Windows.Forms;
 
 using CalreVo.Controls;
-using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

@@ -6,7 +6,6 @@ using System;
 using System.Drawing;
 using System.Windows.Forms;
 using CalreVo.Controls;
-using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

@@ -8,7 +8,6 @@ using AppConnect.Classes;
 using ObvaLio;
 using WelvoMex.Entity;
 using CalreVo.Controls;
-using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

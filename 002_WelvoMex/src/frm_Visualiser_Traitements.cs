@@ -5,7 +5,6 @@ using System.Windows.Forms;
 using System.ComponentModel;
 using ObvaLio;
 using WelvoMex.Entity;
-using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {

@@ -14,7 +14,7 @@ namespace AppConnect.Support
         private string _strDossierSauvegarde;
 
         /// <summary>
-        /// Dossier où l'export a été écrit, ou dossier où un export a été restauré.
+        /// Dossier où l'export a été écrit.
         /// </summary>
         public string Dossier_Sauvegarde
         {
@@ -79,13 +79,10 @@ namespace AppConnect.Support
         }
 
         /// <summary>
-        /// Extrait un export dans un dossier (par défaut le répertoire de stockage).
+        /// Extrait un export dans un dossier.
         /// </summary>
-        public bool Restaure(string p_strFichier, string p_strDossier = null)
+        public bool Restaure(string p_strFichier, string p_strDossier)
         {
-            if (string.IsNullOrWhiteSpace(p_strDossier))
-                p_strDossier = _oApplication.Repertoire_Stockage;
-
             try
             {
                 using (ZipArchive oZip = ZipFile.OpenRead(p_strFichier))
@@ -106,7 +103,6 @@ namespace AppConnect.Support
                 return false;
             }
 
-            _strDossierSauvegarde = p_strDossier;
             return true;
         }
 
