@@ -6,9 +6,6 @@ Public Interface IfrmPickerCodeLib
     Delegate Sub Ajoute_ElementEventHandler(ByVal sender As Object, ByVal e As EventArgs)
     Delegate Sub Duplique_ElementEventHandler(ByVal sender As Object, ByVal e As CodeEventArg)
 
-    Event Ajoute_Element As Ajoute_ElementEventHandler
-    Event Duplique_Element As Duplique_ElementEventHandler
-
     Property FiltreGrille() As String
     Property ds_ListeCodes() As DataSet
     Property Nom_DataTable() As String

@@ -3,21 +3,13 @@
 ''' exported as such (Excel, CSV).
 ''' </summary>
 Public Class VSDatagridViewHeaderGroup
-    Private m_Nom As String
     Private m_Libelle As String
     Private m_NumGroup As Short
     Private m_Columns As New List(Of VsDataGridViewColumnHeaderCell)
 
     Public Sub New(ByVal p_strNom As String, ByVal p_strLibelle As String)
-        m_Nom = p_strNom
         m_Libelle = p_strLibelle
     End Sub
-
-    Public ReadOnly Property Nom() As String
-        Get
-            Return m_Nom
-        End Get
-    End Property
 
     ''' <summary>Title shown above the columns of the group.</summary>
     Public Property Libelle() As String
@@ -77,15 +69,7 @@ Public Class VSDatagridViewHeaderGroupCollection
     Public Sub New(ByVal p_Grid As VSDataGridView)
         m_Grid = p_Grid
     End Sub
-    Private m_HighLightGroup As VSDatagridViewHeaderGroup
     Private m_Scrolling As Boolean
-
-    ''' <summary>The group under the mouse, drawn highlighted (Nothing for none).</summary>
-    Public ReadOnly Property HighLightGroup() As VSDatagridViewHeaderGroup
-        Get
-            Return m_HighLightGroup
-        End Get
-    End Property
 
     ''' <summary>True while the grid scrolls; the groups are repainted once it stops.</summary>
     Public Property Scrolling() As Boolean
@@ -97,8 +81,8 @@ Public Class VSDatagridViewHeaderGroupCollection
         End Set
     End Property
 
+    ''' <summary>No group is drawn highlighted here, so there is nothing to change.</summary>
     Public Sub ChangeHighLightGroup(ByVal p_Group As VSDatagridViewHeaderGroup)
-        m_HighLightGroup = p_Group
     End Sub
 
     ''' <summary>Repaints the column headers the group titles are drawn in (not while scrolling).</summary>
@@ -118,8 +102,6 @@ Public Class VsDataGridViewColumnHeaderCell
 
     Private m_Groupe As VSDatagridViewHeaderGroup
     Private m_CurrentBounds As Rectangle = Rectangle.Empty
-    Private m_DrawTextVertical As Boolean
-    Private m_AddButtonVisible As Boolean
 
     ''' <summary>The column of the header, as the VSDataGridViewColumn it is.</summary>
     Public Shadows ReadOnly Property OwningColumn() As VSDataGridViewColumn
@@ -144,30 +126,9 @@ Public Class VsDataGridViewColumnHeaderCell
         End Get
     End Property
 
-    Public Property DrawTextVertical() As Boolean
-        Get
-            Return m_DrawTextVertical
-        End Get
-        Set(ByVal value As Boolean)
-            m_DrawTextVertical = value
-        End Set
-    End Property
-
-    Public Property AddButtonVisible() As Boolean
-        Get
-            Return m_AddButtonVisible
-        End Get
-        Set(ByVal value As Boolean)
-            m_AddButtonVisible = value
-        End Set
-    End Property
-
-    Public Overrides Function Clone() As Object
-        Dim l_Clone As VsDataGridViewColumnHeaderCell = CType(MyBase.Clone(), VsDataGridViewColumnHeaderCell)
-        l_Clone.m_DrawTextVertical = m_DrawTextVertical
-        l_Clone.m_AddButtonVisible = m_AddButtonVisible
-        Return l_Clone
-    End Function
+    ''' <summary>Set by AddColumn (always False); nothing reads them.</summary>
+    Public Property DrawTextVertical As Boolean
+    Public Property AddButtonVisible As Boolean
 
     Protected Overrides Sub Paint(ByVal graphics As Graphics, ByVal clipBounds As Rectangle, ByVal cellBounds As Rectangle, ByVal rowIndex As Integer,
                                   ByVal dataGridViewElementState As DataGridViewElementStates, ByVal value As Object, ByVal formattedValue As Object,

@@ -1,48 +1,29 @@
 ''' <summary>
 ''' A box of a VSDiagram1: a five-label box placed on a level of the diagram, which counts the
 ''' links and stacked boxes hanging on it and keeps the anchor points its links start or end at.
+''' The diagram and key it is built with are read by nothing and are not kept.
 ''' </summary>
 Public Class VSDiagramBox
     Inherits VS5LabelsBaseBox
 
-    Private m_Diagram As VSDiagram1
-    Private m_Key As String
     Private m_Level As Integer
     Private m_Id_Box As Integer
     Private m_Id_Box_StackHeader As Integer
     Private m_NbBoxesStack As Integer
     Private m_NbLinksIn As Integer
     Private m_NbLinksOut As Integer
-    Private m_NbStackLinksIn As Integer
-    Private m_NbStackLinksOut As Integer
     Private m_AnchorSpacingIn As Integer
     Private m_AnchorSpacingOut As Integer
     Private m_LinkAnchorIn As Integer
     Private m_LinkAnchorOut As Integer
     Private m_LinkBreakHeight As Integer
     Private m_Symetry As Integer
-    Private m_HelpTextEnabled As Boolean
 
     Public Sub New(ByVal p_Diagram As VSDiagram1, ByVal p_Key As String, ByVal p_Level As Integer, ByVal p_Id_Box As Integer)
         MyBase.New()
-        m_Diagram = p_Diagram
-        m_Key = p_Key
         m_Level = p_Level
         m_Id_Box = p_Id_Box
     End Sub
-
-    Public ReadOnly Property Diagram() As VSDiagram1
-        Get
-            Return m_Diagram
-        End Get
-    End Property
-
-    ''' <summary>Key of the box in the diagram ("level:relation:id").</summary>
-    Public ReadOnly Property Key() As String
-        Get
-            Return m_Key
-        End Get
-    End Property
 
     Public ReadOnly Property Level() As Integer
         Get
@@ -84,18 +65,6 @@ Public Class VSDiagramBox
         End Get
     End Property
 
-    Public ReadOnly Property NbStackLinksIn() As Integer
-        Get
-            Return m_NbStackLinksIn
-        End Get
-    End Property
-
-    Public ReadOnly Property NbStackLinksOut() As Integer
-        Get
-            Return m_NbStackLinksOut
-        End Get
-    End Property
-
     Public Sub IncBoxesStack()
         m_NbBoxesStack += 1
     End Sub
@@ -108,12 +77,11 @@ Public Class VSDiagramBox
         m_NbLinksOut += 1
     End Sub
 
+    ''' <summary>The links to stacked boxes are not counted: the layout reads no such count.</summary>
     Public Sub IncStackLinksIn()
-        m_NbStackLinksIn += 1
     End Sub
 
     Public Sub IncStackLinksOut()
-        m_NbStackLinksOut += 1
     End Sub
 
     ''' <summary>Horizontal step between the anchors of the incoming links.</summary>
@@ -176,13 +144,6 @@ Public Class VSDiagramBox
         End Set
     End Property
 
-    ''' <summary>True to show the box's help tip when it is clicked.</summary>
-    Public Property HelpTextEnabled() As Boolean
-        Get
-            Return m_HelpTextEnabled
-        End Get
-        Set(ByVal value As Boolean)
-            m_HelpTextEnabled = value
-        End Set
-    End Property
+    ''' <summary>True to show the box's help tip when it is clicked; nothing sets it.</summary>
+    Public ReadOnly Property HelpTextEnabled As Boolean
 End Class

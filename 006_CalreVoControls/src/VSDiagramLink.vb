@@ -5,16 +5,13 @@ Public Delegate Sub VSDiagramLinkClicEventHandler(ByVal sender As Object, ByVal 
 
 ''' <summary>
 ''' A link of a VSDiagram1 between two boxes: a line from Anchor1 through Break1 and Break2 to
-''' Anchor2, ended by an arrow on Anchor2.
+''' Anchor2, ended by an arrow on Anchor2. Its key and id are read by nothing and are not kept.
 ''' </summary>
 Public Class VSDiagramLink
 
     ''' <summary>Distance in pixels from the line within which a click hits the link.</summary>
     Private Const HitTolerance As Single = 3
 
-    Private m_Diagram As VSDiagram1
-    Private m_Key As String
-    Private m_Id_Link As Integer
     Private m_Id_Box1 As Integer
     Private m_Id_Box2 As Integer
     Private m_Key_Box1 As String
@@ -29,23 +26,8 @@ Public Class VSDiagramLink
     Private m_Break2 As Point
 
     Public Sub New(ByVal p_Diagram As VSDiagram1, ByVal p_Key As String, ByVal p_Id_Link As Integer)
-        m_Diagram = p_Diagram
-        m_Key = p_Key
-        m_Id_Link = p_Id_Link
         If p_Diagram IsNot Nothing Then m_Selectable = p_Diagram.LinkSelectable
     End Sub
-
-    Public ReadOnly Property Key() As String
-        Get
-            Return m_Key
-        End Get
-    End Property
-
-    Public ReadOnly Property Id_Link() As Integer
-        Get
-            Return m_Id_Link
-        End Get
-    End Property
 
     Public Property Id_Box1() As Integer
         Get
@@ -177,68 +159,18 @@ Public Class VSDiagramLink
     End Sub
 End Class
 
-''' <summary>A click on a box of a VSDiagram1.</summary>
+''' <summary>A click on a box of a VSDiagram1 (no handler reads the box, button or place).</summary>
 Public Class VSDiagramBoxClicEventArgs
     Inherits EventArgs
 
-    Private m_Box As VSDiagramBox
-    Private m_Button As MouseButtons
-    Private m_Location As Point
-
     Public Sub New(ByVal p_Box As VSDiagramBox, ByVal p_Button As MouseButtons, ByVal p_Location As Point)
-        m_Box = p_Box
-        m_Button = p_Button
-        m_Location = p_Location
     End Sub
-
-    Public ReadOnly Property Box() As VSDiagramBox
-        Get
-            Return m_Box
-        End Get
-    End Property
-
-    Public ReadOnly Property Button() As MouseButtons
-        Get
-            Return m_Button
-        End Get
-    End Property
-
-    Public ReadOnly Property Location() As Point
-        Get
-            Return m_Location
-        End Get
-    End Property
 End Class
 
-''' <summary>A click on a link of a VSDiagram1.</summary>
+''' <summary>A click on a link of a VSDiagram1 (no handler reads the link, button or place).</summary>
 Public Class VSDiagramLinkClicEventArgs
     Inherits EventArgs
 
-    Private m_Link As VSDiagramLink
-    Private m_Button As MouseButtons
-    Private m_Location As Point
-
     Public Sub New(ByVal p_Link As VSDiagramLink, ByVal p_Button As MouseButtons, ByVal p_Location As Point)
-        m_Link = p_Link
-        m_Button = p_Button
-        m_Location = p_Location
     End Sub
-
-    Public ReadOnly Property Link() As VSDiagramLink
-        Get
-            Return m_Link
-        End Get
-    End Property
-
-    Public ReadOnly Property Button() As MouseButtons
-        Get
-            Return m_Button
-        End Get
-    End Property
-
-    Public ReadOnly Property Location() As Point
-        Get
-            Return m_Location
-        End Get
-    End Property
 End Class

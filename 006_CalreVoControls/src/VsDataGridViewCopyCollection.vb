@@ -49,12 +49,10 @@ End Class
 Public Class VsDataGridViewCopyCollection
     Inherits List(Of VsDataGridViewCopyElement)
 
-    Private m_Grid As VSDataGridView
     Private m_Origine As VsDataGridViewCell
     Private m_CopyType As eDataGridViewTypeSelection = eDataGridViewTypeSelection.Aucun
 
     Public Sub New(ByVal p_Grid As VSDataGridView)
-        m_Grid = p_Grid
     End Sub
 
     ''' <summary>Kind of the selection the copy was made from.</summary>

@@ -62,16 +62,4 @@ Public Class VsDataGridViewDateTimeColumn
     Public Sub New()
         MyBase.New(New VsDataGridViewDateTimeCell())
     End Sub
-
-    Public Overrides Property CellTemplate() As DataGridViewCell
-        Get
-            Return MyBase.CellTemplate
-        End Get
-        Set(ByVal value As DataGridViewCell)
-            If value IsNot Nothing AndAlso Not value.GetType().IsAssignableFrom(GetType(VsDataGridViewDateTimeCell)) Then
-                Throw New InvalidCastException("Must be a VsDataGridViewDateTimeCell")
-            End If
-            MyBase.CellTemplate = value
-        End Set
-    End Property
 End Class

@@ -79,16 +79,4 @@ Public Class VsDataGridViewListeColumn
     Public Sub New()
         MyBase.New(New VsDataGridViewListeCell())
     End Sub
-
-    Public Overrides Property CellTemplate() As DataGridViewCell
-        Get
-            Return MyBase.CellTemplate
-        End Get
-        Set(ByVal value As DataGridViewCell)
-            If value IsNot Nothing AndAlso Not value.GetType().IsAssignableFrom(GetType(VsDataGridViewListeCell)) Then
-                Throw New InvalidCastException("Must be a VsDataGridViewListeCell")
-            End If
-            MyBase.CellTemplate = value
-        End Set
-    End Property
 End Class
