@@ -792,7 +792,7 @@ namespace obvalio.vsordo3
         }
         public void initialiserNouveauLancement()
         {
-            // Must run before gy or lancerAG: it creates clpareto and restores the count
+            // Must run before lancerTS or lancerAG: it creates clpareto and restores the count
             // that lancerAG sets to 1.
             this.int_nbSousPb = this.int_nbSousPbSauvegarde;
             this.clpareto = new cla_pareto(this.int_nbSousPb);

@@ -115,12 +115,6 @@ Public MustInherit Class claDataAdapter
         End Get
     End Property
 
-    Public ReadOnly Property ErrorRow As DataRow
-        Get
-            Return _ErrorRow
-        End Get
-    End Property
-
     Public ReadOnly Property StackTrace As String
         Get
             Return _StackTrace.ToString

@@ -81,33 +81,6 @@ Public MustInherit Class claDataConnection
         End Set
     End Property
 
-    Public Property ServerName As String
-        Get
-            Return _ServerName
-        End Get
-        Set(value As String)
-            _ServerName = value
-        End Set
-    End Property
-
-    Public Property ClientLocale As String
-        Get
-            Return _ClientLocale
-        End Get
-        Set(value As String)
-            _ClientLocale = value
-        End Set
-    End Property
-
-    Public Property DatabaseLocale As String
-        Get
-            Return _DatabaseLocale
-        End Get
-        Set(value As String)
-            _DatabaseLocale = value
-        End Set
-    End Property
-
     Public Property TimeOut As Integer
         Get
             Return _TimeOut

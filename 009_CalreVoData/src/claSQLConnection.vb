@@ -60,12 +60,8 @@ Public Class claSQLConnection
         Try
             Me._oSqlConnection.Open()
             Return True
-        Catch ex As SqlException
-            Me._ErrorMsg = SetErrorMsg(ex)
-            Me._oSqlConnection = Nothing
-            Return False
         Catch ex As Exception
-            Me._ErrorMsg = ex.Message
+            Me._ErrorMsg = f_Message(ex)
             Me._StackTrace = ex.StackTrace
             Me._oSqlConnection = Nothing
             Return False
@@ -97,11 +93,8 @@ Public Class claSQLConnection
             Me._oSqlTransaction = Me._oSqlConnection.BeginTransaction()
             Me._TransactionStarted = True
             Return True
-        Catch ex As SqlException
-            Me._ErrorMsg = SetErrorMsg(ex)
-            Return False
         Catch ex As Exception
-            Me._ErrorMsg = ex.Message
+            Me._ErrorMsg = f_Message(ex)
             Return False
         End Try
     End Function
@@ -117,11 +110,7 @@ Public Class claSQLConnection
             Me._TransactionStarted = False
             Return True
         Catch ex As Exception
-            If TypeOf ex Is SqlException Then
-                Me._ErrorMsg = SetErrorMsg(CType(ex, SqlException))
-            Else
-                Me._ErrorMsg = ex.Message
-            End If
+            Me._ErrorMsg = f_Message(ex)
             Try
                 Me._oSqlTransaction.Rollback()
             Catch
@@ -145,6 +134,26 @@ Public Class claSQLConnection
         Return e.Message & "  [Code erreur = " & e.Number.ToString & "]"
     End Function
 
+    ''' <summary>The message of ex: through SetErrorMsg for an error of the server.</summary>
+    Friend Function f_Message(ByVal ex As Exception) As String
+        If TypeOf ex Is SqlException Then Return SetErrorMsg(CType(ex, SqlException))
+        Return ex.Message
+    End Function
+
+    ''' <summary>Transaction, timeout and parameter values (name -> value) of p_oCommand before it runs.</summary>
+    Friend Sub f_Preparer(ByVal p_oCommand As SqlCommand, ByVal p_intTimeOut As Integer, ByVal p_Valeurs As Hashtable)
+        If Me._TransactionStarted Then
+            p_oCommand.Transaction = Me._oSqlTransaction
+        Else
+            p_oCommand.Transaction = Nothing
+        End If
+        p_oCommand.CommandTimeout = p_intTimeOut
+        Dim p As IDictionaryEnumerator = p_Valeurs.GetEnumerator
+        While p.MoveNext
+            p_oCommand.Parameters(CStr(p.Key)).Value = p.Value
+        End While
+    End Sub
+
     ''' <summary>A parameter named as in the SQL text (@name), trimmed and in lower case.</summary>
     Friend Shared Function NewParameter(Name As String, Column As String, Type As eDataType, Original As Boolean) As SqlParameter
         Dim p As New SqlParameter
@@ -165,11 +174,8 @@ Public Class claSQLConnection
                     oCommand.ExecuteNonQuery()
                 End Using
                 Return True
-            Catch ex As SqlException
-                Me._ErrorMsg = SetErrorMsg(ex)
-                Return False
             Catch ex As Exception
-                Me._ErrorMsg = ex.Message
+                Me._ErrorMsg = f_Message(ex)
                 Return False
             End Try
         End Using
@@ -200,11 +206,8 @@ Public Class claSQLConnection
                 End Using
             End Using
             Return True
-        Catch ex As SqlException
-            Me._ErrorMsg = SetErrorMsg(ex)
-            Return False
         Catch ex As Exception
-            Me._ErrorMsg = ex.Message
+            Me._ErrorMsg = f_Message(ex)
             Return False
         End Try
     End Function
@@ -238,19 +241,6 @@ Public Class claSQLCommand
         Me._ValParameters.Add(p.ParameterName, "")
     End Sub
 
-    Private Sub f_Preparer()
-        If Me._Connection.TransactionStarted Then
-            Me._oSqlCommand.Transaction = CType(Me._Connection, claSQLConnection).SqlTransaction
-        Else
-            Me._oSqlCommand.Transaction = Nothing
-        End If
-        Me._oSqlCommand.CommandTimeout = Me._TimeOut
-        Dim p As IDictionaryEnumerator = Me._ValParameters.GetEnumerator
-        While p.MoveNext
-            Me._oSqlCommand.Parameters(CStr(p.Key)).Value = p.Value
-        End While
-    End Sub
-
     Public Overrides Function ExecuteScalar() As Boolean
         Return f_Executer(True)
     End Function
@@ -265,18 +255,15 @@ Public Class claSQLCommand
         Me._Result = Nothing
         Me._RowCount = -1
         Try
-            f_Preparer()
+            CType(Me._Connection, claSQLConnection).f_Preparer(Me._oSqlCommand, Me._TimeOut, Me._ValParameters)
             If p_blnScalar Then
                 Me._Result = Me._oSqlCommand.ExecuteScalar()
             Else
                 Me._RowCount = Me._oSqlCommand.ExecuteNonQuery()
             End If
             Return True
-        Catch ex As SqlException
-            Me._ErrorMsg = CType(Me._Connection, claSQLConnection).SetErrorMsg(ex)
-            Return False
         Catch ex As Exception
-            Me._ErrorMsg = ex.Message
+            Me._ErrorMsg = CType(Me._Connection, claSQLConnection).f_Message(ex)
             Return False
         End Try
     End Function
@@ -331,23 +318,11 @@ Public Class claSQLReader
     Public Overrides Function ExecuteReader() As Boolean
         Me._ErrorMsg = ""
         Try
-            If Me._Connection.TransactionStarted Then
-                Me._oSqlCommand.Transaction = CType(Me._Connection, claSQLConnection).SqlTransaction
-            Else
-                Me._oSqlCommand.Transaction = Nothing
-            End If
-            Me._oSqlCommand.CommandTimeout = Me._TimeOut
-            Dim p As IDictionaryEnumerator = Me._ValParameters.GetEnumerator
-            While p.MoveNext
-                Me._oSqlCommand.Parameters(CStr(p.Key)).Value = p.Value
-            End While
+            CType(Me._Connection, claSQLConnection).f_Preparer(Me._oSqlCommand, Me._TimeOut, Me._ValParameters)
             Me._oSqlReader = Me._oSqlCommand.ExecuteReader()
             Return True
-        Catch ex As SqlException
-            Me._ErrorMsg = CType(Me._Connection, claSQLConnection).SetErrorMsg(ex)
-            Return False
         Catch ex As Exception
-            Me._ErrorMsg = ex.Message
+            Me._ErrorMsg = CType(Me._Connection, claSQLConnection).f_Message(ex)
             Return False
         End Try
     End Function
@@ -458,7 +433,6 @@ Public Class claSQLAdapter
 
     Public Overrides Function Fill(p_Dataset As DataSet) As Boolean
         Me._ErrorMsg = ""
-        Me._ErrorRow = Nothing
         Me._StackTrace.Clear()
         Try
             f_Preparer()
@@ -468,12 +442,8 @@ Public Class claSQLAdapter
             End While
             Me._oSqlAdapter.Fill(p_Dataset)
             Return True
-        Catch ex As SqlException
-            Me._ErrorMsg = CType(Me._Connection, claSQLConnection).SetErrorMsg(ex)
-            Me._StackTrace.Append(ex.StackTrace)
-            Return False
         Catch ex As Exception
-            Me._ErrorMsg = ex.Message
+            Me._ErrorMsg = CType(Me._Connection, claSQLConnection).f_Message(ex)
             Me._StackTrace.Append(ex.StackTrace)
             Return False
         End Try
@@ -484,11 +454,8 @@ Public Class claSQLAdapter
             f_Preparer()
             Me._oSqlAdapter.FillSchema(p_DataSet, SchemaType.Mapped, p_NewTableName)
             Return True
-        Catch ex As SqlException
-            Me._ErrorMsg = CType(Me._Connection, claSQLConnection).SetErrorMsg(ex)
-            Return False
         Catch ex As Exception
-            Me._ErrorMsg = ex.Message
+            Me._ErrorMsg = CType(Me._Connection, claSQLConnection).f_Message(ex)
             Return False
         End Try
     End Function
@@ -498,11 +465,8 @@ Public Class claSQLAdapter
             f_Preparer()
             Me._oSqlAdapter.FillSchema(p_DataTable, SchemaType.Mapped)
             Return True
-        Catch ex As SqlException
-            Me._ErrorMsg = CType(Me._Connection, claSQLConnection).SetErrorMsg(ex)
-            Return False
         Catch ex As Exception
-            Me._ErrorMsg = ex.Message
+            Me._ErrorMsg = CType(Me._Connection, claSQLConnection).f_Message(ex)
             Return False
         End Try
     End Function
@@ -522,35 +486,17 @@ Public Class claSQLAdapter
     Private Function f_Update(p_Dataset As DataSet, p_blnForce As Boolean) As Boolean
         Me._ErrorMsg = ""
         Me._WarningMsg = ""
-        Me._ErrorRow = Nothing
         Me._StackTrace.Clear()
         Try
             f_Preparer()
             Me._oSqlAdapter.ContinueUpdateOnError = p_blnForce
             Me._oSqlAdapter.Update(p_Dataset)
-        Catch ex As DBConcurrencyException
-            Me._ErrorMsg = ex.Message
-            Me._ErrorRow = ex.Row
-            Me._StackTrace.Append(ex.StackTrace)
-            Return False
-        Catch ex As SqlException
-            Me._ErrorMsg = CType(Me._Connection, claSQLConnection).SetErrorMsg(ex)
-            Me._StackTrace.Append(ex.StackTrace)
-            Return False
         Catch ex As Exception
-            Me._ErrorMsg = ex.Message
+            Me._ErrorMsg = CType(Me._Connection, claSQLConnection).f_Message(ex)
             Me._StackTrace.Append(ex.StackTrace)
             Return False
         End Try
-        If p_blnForce AndAlso p_Dataset.HasErrors Then
-            For Each oTable As DataTable In p_Dataset.Tables
-                For Each oRow As DataRow In oTable.GetErrors
-                    If Me._ErrorRow Is Nothing Then Me._ErrorRow = oRow
-                    If Me._WarningMsg.Length > 0 Then Me._WarningMsg &= Environment.NewLine
-                    Me._WarningMsg &= oTable.TableName & " : " & oRow.RowError
-                Next
-            Next
-        End If
+        If p_blnForce Then Me._WarningMsg = CalreVo.Kernel.DataTools.Find_Errors_In_Dataset(p_Dataset)
         Return True
     End Function
 

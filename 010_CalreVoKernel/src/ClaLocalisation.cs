@@ -69,11 +69,6 @@ namespace CalreVo.Kernel
             _dicRessources[p_intId] = new ResourceManager(p_strBaseName, oAssembly);
         }
 
-        public void AddRessource(int p_intId, string p_strBaseName, string p_strAssembly, ref Assembly[] p_Assemblies)
-        {
-            AddRessource(p_intId, p_strBaseName, p_strAssembly, p_Assemblies);
-        }
-
         private static Assembly f_Trouver_Assembly(string p_strAssembly, Assembly[] p_Assemblies)
         {
             if (string.IsNullOrEmpty(p_strAssembly) || p_Assemblies == null)

@@ -1,33 +1,3 @@
-namespace CalreVo.Kernel
-{
-    /// <summary>
-    /// Type d'un message de journal.
-    /// </summary>
-    public enum eTypeLog
-    {
-        ApplicationError = 0
-    }
-
-    /// <summary>
-    /// Nature d'un événement de journal.
-    /// </summary>
-    public enum eJournalEventType
-    {
-        Erreur = 0
-    }
-}
-
-namespace CalreVo.Kernel.Log
-{
-    /// <summary>
-    /// Niveau d'un message de journal.
-    /// </summary>
-    public enum elogLevelEnum
-    {
-        Information = 0
-    }
-}
-
 namespace CalreVo.Kernel.Erp.DataAccess
 {
     /// <summary>
@@ -50,16 +20,5 @@ namespace CalreVo.Tools
     {
         gestion_trace_non_filtre = 0,
         gestion_trace_non_gerable
-    }
-}
-
-namespace CalreVo.Tools.Debug
-{
-    /// <summary>
-    /// Niveau d'un message de trace.
-    /// </summary>
-    public enum eNiveauTrace
-    {
-        erreur = 0
     }
 }

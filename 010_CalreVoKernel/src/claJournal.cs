@@ -150,21 +150,6 @@ namespace CalreVo.Kernel
         }
 
         /// <summary>
-        /// Ouvre le fichier du journal avec l'application associée aux fichiers texte.
-        /// </summary>
-        public void AfficherJournal()
-        {
-            try
-            {
-                Process.Start(new ProcessStartInfo(_strCheminFichier) { UseShellExecute = true });
-            }
-            catch (Exception ex)
-            {
-                MessageBox.Show(_strCheminFichier + Environment.NewLine + ex.Message, "Journal", MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-            }
-        }
-
-        /// <summary>
         /// Ferme le journal : les écritures suivantes sont ignorées. Peut être appelé plusieurs fois.
         /// </summary>
         public void Dispose()

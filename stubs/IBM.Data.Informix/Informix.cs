@@ -3,7 +3,6 @@
 // PostgreSQL through Npgsql: the Informix connection string is read and its keys are turned into
 // Npgsql's, positional '?' markers become Npgsql parameters, and errors come back as IfxException.
 using System;
-using System.Collections;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.Common;
@@ -16,21 +15,12 @@ namespace IBM.Data.Informix
     /// <summary>The Informix types the callers name; 110 (outside the names) is binary data.</summary>
     public enum IfxType
     {
-        Char = 0,
         SmallInt = 1,
         Integer = 2,
-        Float = 3,
-        SmallFloat = 4,
         Decimal = 5,
-        Serial = 6,
-        Date = 7,
-        Money = 8,
         DateTime = 10,
-        Byte = 11,
         Text = 12,
         VarChar = 13,
-        BigInt = 52,
-        Boolean = 45,
     }
 
     public sealed class IfxError
@@ -44,13 +34,12 @@ namespace IBM.Data.Informix
         public string SQLState { get; }
     }
 
-    public sealed class IfxErrorCollection : IEnumerable
+    public sealed class IfxErrorCollection
     {
         private readonly List<IfxError> _errors = new List<IfxError>();
         internal void Add(IfxError e) { _errors.Add(e); }
         public int Count { get { return _errors.Count; } }
         public IfxError this[int i] { get { return _errors[i]; } }
-        public IEnumerator GetEnumerator() { return _errors.GetEnumerator(); }
     }
 
     public class IfxException : DbException
@@ -79,13 +68,11 @@ namespace IBM.Data.Informix
         }
     }
 
-    public sealed class IfxConnection : IDisposable
+    public sealed class IfxConnection
     {
         internal NpgsqlConnection Npgsql;
 
         public IfxConnection() { ConnectionString = ""; }
-
-        public IfxConnection(string connectionString) { ConnectionString = connectionString; }
 
         /// <summary>Informix keys (Database, Host, Service, User ID, Password...).</summary>
         public string ConnectionString { get; set; }
@@ -130,11 +117,6 @@ namespace IBM.Data.Informix
         {
             return IfxException.Run(() => new IfxTransaction(Npgsql.BeginTransaction()));
         }
-
-        public void Dispose()
-        {
-            if (Npgsql != null) Npgsql.Dispose();
-        }
     }
 
     public sealed class IfxTransaction
@@ -163,21 +145,12 @@ namespace IBM.Data.Informix
             {
                 switch (IfxType)
                 {
-                    case IfxType.Char:
                     case IfxType.VarChar: return NpgsqlDbType.Varchar;
                     case IfxType.Text: return NpgsqlDbType.Text;
                     case IfxType.SmallInt: return NpgsqlDbType.Smallint;
-                    case IfxType.Integer:
-                    case IfxType.Serial: return NpgsqlDbType.Integer;
-                    case IfxType.BigInt: return NpgsqlDbType.Bigint;
-                    case IfxType.Decimal:
-                    case IfxType.Money: return NpgsqlDbType.Numeric;
-                    case IfxType.Float:
-                    case IfxType.SmallFloat: return NpgsqlDbType.Double;
-                    case IfxType.Date: return NpgsqlDbType.Date;
+                    case IfxType.Integer: return NpgsqlDbType.Integer;
+                    case IfxType.Decimal: return NpgsqlDbType.Numeric;
                     case IfxType.DateTime: return NpgsqlDbType.Timestamp;
-                    case IfxType.Boolean: return NpgsqlDbType.Boolean;
-                    case IfxType.Byte:
                     case (IfxType)110: return NpgsqlDbType.Bytea;
                     default: return null;
                 }
@@ -185,7 +158,7 @@ namespace IBM.Data.Informix
         }
     }
 
-    public sealed class IfxParameterCollection : IEnumerable
+    public sealed class IfxParameterCollection
     {
         private readonly List<IfxParameter> _list = new List<IfxParameter>();
 
@@ -210,14 +183,11 @@ namespace IBM.Data.Informix
                 throw new IndexOutOfRangeException("Parameter not found: " + name);
             }
         }
-
-        public IEnumerator GetEnumerator() { return _list.GetEnumerator(); }
     }
 
     public sealed class IfxCommand
     {
         private readonly IfxParameterCollection _parameters = new IfxParameterCollection();
-        private NpgsqlCommand _running;
 
         public IfxCommand() { CommandText = ""; CommandTimeout = 30; }
 
@@ -242,7 +212,6 @@ namespace IBM.Data.Informix
                 IfxParameter p = _parameters[i];
                 cmd.Parameters.Add(NpgsqlBridge.NewParameter("p" + (i + 1), p.NpgsqlType, p.SourceColumn, p.SourceVersion, p.Value));
             }
-            _running = cmd;
             return cmd;
         }
 
@@ -260,35 +229,25 @@ namespace IBM.Data.Informix
         {
             return IfxException.Run(() => ToNpgsql().ExecuteNonQuery());
         }
-
-        public void Cancel()
-        {
-            if (_running != null) _running.Cancel();
-        }
     }
 
-    public sealed class IfxDataReader : IDisposable
+    public sealed class IfxDataReader
     {
         private readonly NpgsqlDataReader _r;
 
         internal IfxDataReader(NpgsqlDataReader r) { _r = r; }
 
         public object this[int i] { get { return _r[i]; } }
-        public object this[string name] { get { return _r[name]; } }
         public int FieldCount { get { return _r.FieldCount; } }
-        public bool HasRows { get { return _r.HasRows; } }
         public bool Read() { return IfxException.Run(() => _r.Read()); }
         public bool NextResult() { return IfxException.Run(() => _r.NextResult()); }
         public void Close() { _r.Close(); }
-        public void Dispose() { _r.Dispose(); }
         public bool IsDBNull(int i) { return _r.IsDBNull(i); }
         public object GetValue(int i) { return _r.GetValue(i); }
-        public string GetName(int i) { return _r.GetName(i); }
 
         // Informix hands numbers over in the type asked for, whatever the column's width.
         public byte GetByte(int i) { return Convert.ToByte(_r.GetValue(i)); }
         public short GetInt16(int i) { return Convert.ToInt16(_r.GetValue(i)); }
-        public int GetInt32(int i) { return Convert.ToInt32(_r.GetValue(i)); }
         public long GetInt64(int i) { return Convert.ToInt64(_r.GetValue(i)); }
         public decimal GetDecimal(int i) { return Convert.ToDecimal(_r.GetValue(i)); }
         public bool GetBoolean(int i) { return Convert.ToBoolean(_r.GetValue(i)); }

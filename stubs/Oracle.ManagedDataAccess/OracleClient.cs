@@ -4,7 +4,6 @@
 // host[:port][/service], USER ID, PASSWORD, CONNECTION_TIMEOUT) is turned into Npgsql's keys,
 // ':name' binds become Npgsql parameters, and errors come back as OracleException.
 using System;
-using System.Collections;
 using System.Collections.Generic;
 using System.Data;
 using System.Data.Common;
@@ -18,37 +17,21 @@ namespace Oracle.ManagedDataAccess.Client
     public enum OracleDbType
     {
         Blob = 102,
-        Char = 104,
-        Clob = 105,
         Date = 106,
         Decimal = 107,
-        Double = 108,
-        Int16 = 111,
-        Int32 = 112,
-        Int64 = 113,
         IntervalDS = 114,
         NClob = 116,
         NVarchar2 = 119,
-        TimeStamp = 123,
         TimeStampTZ = 125,
-        Varchar2 = 126,
     }
 
     public class OracleException : DbException
     {
         internal OracleException(NpgsqlException inner) : base(inner.Message, inner)
         {
-            var pg = inner as PostgresException;
-            SqlState = pg != null ? pg.SqlState : "";
-            Number = inner.ErrorCode;
         }
 
-        /// <summary>The PostgreSQL error code (SQLSTATE) behind the error.</summary>
-        public string SqlState { get; }
-
-        public int Number { get; }
-
-        public override int ErrorCode { get { return Number; } }
+        public override int ErrorCode { get { return ((NpgsqlException)InnerException).ErrorCode; } }
 
         internal static T Run<T>(Func<T> call)
         {
@@ -68,8 +51,6 @@ namespace Oracle.ManagedDataAccess.Client
         internal NpgsqlConnection Npgsql;
 
         public OracleConnection() { ConnectionString = ""; }
-
-        public OracleConnection(string connectionString) { ConnectionString = connectionString; }
 
         public string ConnectionString { get; set; }
 
@@ -163,19 +144,11 @@ namespace Oracle.ManagedDataAccess.Client
             {
                 switch (OracleDbType)
                 {
-                    case OracleDbType.Char:
-                    case OracleDbType.Varchar2:
                     case OracleDbType.NVarchar2: return NpgsqlDbType.Varchar;
-                    case OracleDbType.Clob:
                     case OracleDbType.NClob: return NpgsqlDbType.Text;
-                    case OracleDbType.Date:
-                    case OracleDbType.TimeStamp: return NpgsqlDbType.Timestamp;
+                    case OracleDbType.Date: return NpgsqlDbType.Timestamp;
                     case OracleDbType.TimeStampTZ: return NpgsqlDbType.TimestampTz;
                     case OracleDbType.Decimal: return NpgsqlDbType.Numeric;
-                    case OracleDbType.Double: return NpgsqlDbType.Double;
-                    case OracleDbType.Int16: return NpgsqlDbType.Smallint;
-                    case OracleDbType.Int32: return NpgsqlDbType.Integer;
-                    case OracleDbType.Int64: return NpgsqlDbType.Bigint;
                     case OracleDbType.Blob: return NpgsqlDbType.Bytea;
                     case OracleDbType.IntervalDS: return NpgsqlDbType.Interval;
                     default: return null;
@@ -184,7 +157,7 @@ namespace Oracle.ManagedDataAccess.Client
         }
     }
 
-    public sealed class OracleParameterCollection : IEnumerable
+    public sealed class OracleParameterCollection
     {
         private readonly List<OracleParameter> _list = new List<OracleParameter>();
 
@@ -217,8 +190,6 @@ namespace Oracle.ManagedDataAccess.Client
             }
             return null;
         }
-
-        public IEnumerator GetEnumerator() { return _list.GetEnumerator(); }
     }
 
     public sealed class OracleCommand
@@ -282,23 +253,19 @@ namespace Oracle.ManagedDataAccess.Client
         }
     }
 
-    public sealed class OracleDataReader : IDisposable
+    public sealed class OracleDataReader
     {
         private readonly NpgsqlDataReader _r;
 
         internal OracleDataReader(NpgsqlDataReader r) { _r = r; }
 
         public object this[int i] { get { return _r[i]; } }
-        public object this[string name] { get { return _r[name]; } }
         public int FieldCount { get { return _r.FieldCount; } }
         public bool HasRows { get { return _r.HasRows; } }
         public bool Read() { return OracleException.Run(() => _r.Read()); }
         public bool NextResult() { return OracleException.Run(() => _r.NextResult()); }
         public void Close() { _r.Close(); }
-        public void Dispose() { _r.Dispose(); }
         public bool IsDBNull(int i) { return _r.IsDBNull(i); }
-        public object GetValue(int i) { return _r.GetValue(i); }
-        public string GetName(int i) { return _r.GetName(i); }
 
         // Oracle hands every NUMBER over as a decimal.
         public decimal GetDecimal(int i) { return Convert.ToDecimal(_r.GetValue(i)); }

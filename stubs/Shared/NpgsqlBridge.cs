@@ -1,7 +1,7 @@
 // Part of the replacements in stubs/ of the Informix and Oracle drivers (not served for net48):
 // the bridge both use to hand their work on to PostgreSQL through Npgsql. It turns the drivers'
-// placeholders into Npgsql's @name form, brings parameter values to the declared type and wraps
-// the readers and adapters that both drivers expose under their own names.
+// placeholders into Npgsql's @name form, brings parameter values to the declared type and builds
+// the Npgsql adapter that both drivers' adapters run on.
 using System;
 using System.Collections.Generic;
 using System.Data;
@@ -101,14 +101,10 @@ namespace StubsNpgsql
             {
                 case NpgsqlDbType.Smallint: return Convert.ToInt16(value, inv);
                 case NpgsqlDbType.Integer: return Convert.ToInt32(value, inv);
-                case NpgsqlDbType.Bigint: return Convert.ToInt64(value, inv);
                 case NpgsqlDbType.Numeric: return Convert.ToDecimal(value, inv);
-                case NpgsqlDbType.Double: return Convert.ToDouble(value, inv);
-                case NpgsqlDbType.Boolean: return Convert.ToBoolean(value, inv);
                 case NpgsqlDbType.Varchar:
                 case NpgsqlDbType.Text: return Convert.ToString(value, inv);
-                case NpgsqlDbType.Timestamp:
-                case NpgsqlDbType.Date: return Convert.ToDateTime(value, inv);
+                case NpgsqlDbType.Timestamp: return Convert.ToDateTime(value, inv);
                 default: return value;
             }
         }

@@ -48,17 +48,6 @@ namespace CalreVo.Kernel
         }
 
         /// <summary>
-        /// Ajoute toutes les tables du DataSet ; p_strTitre précède le nom de chaque table.
-        /// </summary>
-        public void Ajouter_Dataset(DataSet p_ds, string p_strTitre)
-        {
-            if (p_ds == null)
-                return;
-            foreach (DataTable oTable in p_ds.Tables)
-                Ajouter_Datatable(oTable, string.IsNullOrEmpty(p_strTitre) ? oTable.TableName : p_strTitre + " - " + oTable.TableName);
-        }
-
-        /// <summary>
         /// Construit un onglet et sa grille par table ajoutée.
         /// </summary>
         public void Formulaire_Configurer()

@@ -7,7 +7,7 @@ namespace VSOrdo3.Properties {
         
         private static Settings defaultInstance = ((Settings)(global::System.Configuration.ApplicationSettingsBase.Synchronized(new Settings())));
         
-        public static Settings Default {
+        public static Settings mn {
             get {
                 return defaultInstance;
             }
