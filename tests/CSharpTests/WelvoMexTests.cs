@@ -101,6 +101,13 @@ namespace Tests
             Assert.Contains("Votre licence n'est pas valide.", File.ReadAllText(Path.Combine(storage, "Logs", "journal-directplanning-connect.txt")));
         }
 
+        [Fact]
+        public void Readme_Of_The_First_Start_Stands_Beside_The_Program()
+        {
+            // claMarkDown.ShowHTMLFichierReadme reads it from the program's folder.
+            Assert.True(File.Exists(Path.Combine(Path.GetDirectoryName(ExePath), "ReadMe_Update_fr.md")));
+        }
+
         /// <summary>The program's instance on a temporary storage folder, with its session manager (no SQL server).</summary>
         private static claAppConnect Application()
         {
