@@ -294,9 +294,18 @@ namespace Oracle.ManagedDataAccess.Client
                 Prepare(DeleteCommand), _mappings);
         }
 
+        /// <summary>
+        /// The source table of Fill(DataSet) and Update(DataSet): that of the first table mapping
+        /// (the caller names its own, "MapCol..."), "Table" without one.
+        /// </summary>
+        private string SourceTable
+        {
+            get { return _mappings.Count > 0 ? _mappings[0].SourceTable : "Table"; }
+        }
+
         public int Fill(DataSet dataSet)
         {
-            return OracleException.Run(() => ToNpgsql().Fill(dataSet));
+            return OracleException.Run(() => ToNpgsql().Fill(dataSet, SourceTable));
         }
 
         public DataTable[] FillSchema(DataSet dataSet, SchemaType schemaType, string srcTable)
@@ -311,7 +320,7 @@ namespace Oracle.ManagedDataAccess.Client
 
         public int Update(DataSet dataSet)
         {
-            return OracleException.Run(() => ToNpgsql().Update(dataSet));
+            return OracleException.Run(() => ToNpgsql().Update(dataSet, SourceTable));
         }
     }
 }

@@ -150,6 +150,46 @@ Public Class DataTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' The same adapter on the Oracle provider: it fills the DataSet's own table, then saves a new,
+    ''' a changed and a deleted row.
+    ''' </summary>
+    <Fact>
+    Public Sub Oracle_Adaptateur_Generique_Remplit_La_Table_Et_Enregistre()
+        Dim oProvider As New claDataObjectProvider
+        Dim oConnection As claDataConnection = Ouvrir(oProvider, eDataEngine.OracleManagedDataAccess)
+        Dim strTable As String = NomTable("omgen_")
+        Try
+            CreerEtLire(oProvider, strTable)
+            Dim dt As New DataTable(strTable)
+            dt.Columns.Add("id", GetType(Integer))
+            dt.Columns.Add("libelle", GetType(String))
+            dt.PrimaryKey = {dt.Columns("id")}
+            Dim ds As New DataSet
+            ds.Tables.Add(dt)
+
+            Dim oAdapter As claDataAdapter = oProvider.NewGenericDataAdapter(dt)
+            Assert.True(oAdapter.Fill(ds), oAdapter.ErrorMsg)
+            Assert.Equal(1, ds.Tables.Count)
+            Assert.Equal(2, dt.Rows.Count)
+            dt.Rows.Find(1).Delete()
+            dt.Rows.Find(2)("libelle") = "Rectifieuse"
+            dt.Rows.Add(3, "Presse")
+            Assert.True(oAdapter.ForceUpdate(ds), oAdapter.ErrorMsg)
+
+            Dim dsRelu As New DataSet
+            dsRelu.Tables.Add(dt.Clone)
+            Assert.True(oProvider.NewGenericDataAdapter(dt).Fill(dsRelu))
+            Dim oRelu As DataTable = dsRelu.Tables(0)
+            Assert.Equal(2, oRelu.Rows.Count)
+            Assert.Equal("Rectifieuse", oRelu.Rows.Find(2)("libelle"))
+            Assert.Equal("Presse", oRelu.Rows.Find(3)("libelle"))
+        Finally
+            Executer(oProvider, "DROP TABLE IF EXISTS " & strTable)
+            oConnection.Close()
+        End Try
+    End Sub
+
     <Fact>
     Public Sub Requete_Fautive_Rend_False_Et_Laisse_ErrorMsg()
         Dim oProvider As New claDataObjectProvider
