@@ -3,8 +3,8 @@ Imports System.IO
 Imports CalreVo.Controls
 
 ''' <summary>
-''' The controls of 006: the grid's exports to CSV (through VSCtlCSVStreamWriter) and to Excel
-''' (ClosedXML) on a small DataTable, and the typed value of a VSTextBox.
+''' The controls of 006: the grid's header menu, its exports to CSV (through VSCtlCSVStreamWriter)
+''' and to Excel (ClosedXML) on a small DataTable, and the typed value of a VSTextBox.
 ''' </summary>
 Public Class ControlsTests
 
@@ -65,6 +65,42 @@ Public Class ControlsTests
         Finally
             File.Delete(sFichier)
         End Try
+    End Sub
+
+    ''' <summary>Hands the grid a mouse press, as Windows does.</summary>
+    Private Class GrilleCliquee
+        Inherits VSDataGridView
+        Public Sub Appuyer(ByVal p_Bouton As MouseButtons, ByVal p_Point As Point)
+            OnMouseDown(New MouseEventArgs(p_Bouton, 1, p_Point.X, p_Point.Y, 0))
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub MenuEntete_TriDecroissant_TrieLaColonneCliquee()
+        Dim dt As New DataTable("Taches")
+        dt.Columns.Add("Code", GetType(String))
+        dt.Columns.Add("Quantite", GetType(Integer))
+        dt.Rows.Add("B", 1)
+        dt.Rows.Add("A", 3)
+        dt.Rows.Add("C", 2)
+        Using oForm As New Form, oGrille As New GrilleCliquee
+            oForm.Controls.Add(oGrille)
+            oGrille.AddColumn("Code", "Code", eTextBoxColumnType.String)
+            oGrille.AddColumn("Quantité", "Quantite", eTextBoxColumnType.Integer)
+            oGrille.AutoGenerateColumns = False
+            oGrille.DataSource = dt
+            oForm.Show()
+            Dim oMenu As ContextMenuStrip = Nothing
+            AddHandler oGrille.ContextMenuShow, Sub(s, e) oMenu = e.ContextMenu
+
+            ' Right press on the header of the second column, then its "sort descending" item (Tag 9).
+            Dim oEntete As Rectangle = oGrille.GetCellDisplayRectangle(1, -1, False)
+            oGrille.Appuyer(MouseButtons.Right, New Point(oEntete.X + oEntete.Width \ 2, oEntete.Y + oEntete.Height \ 2))
+            oMenu.Items.Cast(Of ToolStripItem).First(Function(i) CInt(i.Tag) = 9).PerformClick()
+            oMenu.Hide()
+
+            Assert.Equal(New String() {"A", "C", "B"}, Enumerable.Range(0, 3).Select(Function(i) CStr(oGrille(i)(0).Value)).ToArray())
+        End Using
     End Sub
 
     <Fact>
