@@ -1765,18 +1765,18 @@ Inherits DataGrid
         End Try
 
         ' COM references are released sheet first, then workbook, then application, whatever
-        ' happened above.
-        If Not (myExcel_Sheet Is Nothing) Then
+        ' happened above; only COM objects have a reference to release.
+        If Not (myExcel_Sheet Is Nothing) AndAlso System.Runtime.InteropServices.Marshal.IsComObject(myExcel_Sheet) Then
           System.Runtime.InteropServices.Marshal.ReleaseComObject(myExcel_Sheet)
           myExcel_Sheet = Nothing
         End If
 
-        If Not (myExcel_Workbook Is Nothing) Then
+        If Not (myExcel_Workbook Is Nothing) AndAlso System.Runtime.InteropServices.Marshal.IsComObject(myExcel_Workbook) Then
           System.Runtime.InteropServices.Marshal.ReleaseComObject(myExcel_Workbook)
           myExcel_Workbook = Nothing
         End If
 
-        If Not (myExcel_Application Is Nothing) Then
+        If Not (myExcel_Application Is Nothing) AndAlso System.Runtime.InteropServices.Marshal.IsComObject(myExcel_Application) Then
           System.Runtime.InteropServices.Marshal.ReleaseComObject(myExcel_Application)
           myExcel_Application = Nothing
         End If
@@ -2258,23 +2258,23 @@ Inherits DataGrid
         End Try
 
         ' References are released sheet, document, desktop, then service manager, whatever
-        ' happened above.
-        If Not (myFile_Sheet Is Nothing) Then
+        ' happened above; only COM objects have a reference to release.
+        If Not (myFile_Sheet Is Nothing) AndAlso System.Runtime.InteropServices.Marshal.IsComObject(myFile_Sheet) Then
           System.Runtime.InteropServices.Marshal.ReleaseComObject(myFile_Sheet)
           myFile_Sheet = Nothing
         End If
 
-        If Not (myFile_Document Is Nothing) Then
+        If Not (myFile_Document Is Nothing) AndAlso System.Runtime.InteropServices.Marshal.IsComObject(myFile_Document) Then
           System.Runtime.InteropServices.Marshal.ReleaseComObject(myFile_Document)
           myFile_Document = Nothing
         End If
 
-        If Not (myFile_Desktop Is Nothing) Then
+        If Not (myFile_Desktop Is Nothing) AndAlso System.Runtime.InteropServices.Marshal.IsComObject(myFile_Desktop) Then
           System.Runtime.InteropServices.Marshal.ReleaseComObject(myFile_Desktop)
           myFile_Desktop = Nothing
         End If
 
-        If Not (myFile_Application Is Nothing) Then
+        If Not (myFile_Application Is Nothing) AndAlso System.Runtime.InteropServices.Marshal.IsComObject(myFile_Application) Then
           System.Runtime.InteropServices.Marshal.ReleaseComObject(myFile_Application)
           myFile_Application = Nothing
         End If

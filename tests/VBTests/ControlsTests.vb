@@ -3,8 +3,9 @@ Imports System.IO
 Imports CalreVo.Controls
 
 ''' <summary>
-''' The controls of 006: the grid's header menu, its exports to CSV (through VSCtlCSVStreamWriter)
-''' and to Excel (ClosedXML) on a small DataTable, and the typed value of a VSTextBox.
+''' The controls of 006: the grid's header menu, its exports to CSV (through VSCtlCSVStreamWriter),
+''' to Excel (ClosedXML) and to Excel and OpenOffice (through their stand-ins of stubs/) on a small
+''' DataTable, and the typed value of a VSTextBox.
 ''' </summary>
 Public Class ControlsTests
 
@@ -101,6 +102,65 @@ Public Class ControlsTests
 
             Assert.Equal(New String() {"A", "C", "B"}, Enumerable.Range(0, 3).Select(Function(i) CStr(oGrille(i)(0).Value)).ToArray())
         End Using
+    End Sub
+
+    ''' <summary>A VSDataGrid of three rows, its columns given by a table style, as its callers build it.</summary>
+    Private Shared Function GrilleDeTroisLignes(ByVal p_Form As Form) As VSDataGrid
+        Dim dt As New DataTable("Taches")
+        dt.Columns.Add("Code", GetType(String))
+        dt.Columns.Add("Quantite", GetType(Integer))
+        dt.Rows.Add("A1", 3)
+        dt.Rows.Add("B2", 5)
+        dt.Rows.Add("C3", 7)
+        Dim oStyle As New DataGridTableStyle With {.MappingName = "Taches"}
+        oStyle.GridColumnStyles.Add(New VSDataGridTextBoxColumn(0) With {.MappingName = "Code", .HeaderText = "Code", .Width = 60})
+        oStyle.GridColumnStyles.Add(New VSDataGridTextBoxColumn(1) With {.MappingName = "Quantite", .HeaderText = "Quantité", .Width = 60, .ColumnType = eTextBoxColumnType.Integer})
+        Dim oGrille As New VSDataGrid
+        oGrille.TableStyles.Add(oStyle)
+        p_Form.Controls.Add(oGrille)
+        oGrille.DataSource = dt
+        Return oGrille
+    End Function
+
+    <Fact>
+    Public Sub ExportExcelData_EcritLesLignesParExcel()
+        Dim sFichier As String = Path.Combine(Path.GetTempPath(), "ctl_" & Guid.NewGuid.ToString("N") & ".xlsx")
+        Using oForm As New Form
+            Assert.True(GrilleDeTroisLignes(oForm).ExportExcelData(sFichier))
+        End Using
+        Try
+            Using oClasseur As New ClosedXML.Excel.XLWorkbook(sFichier)
+                Dim oFeuille = oClasseur.Worksheet("Page1")
+                ' Without a caption the headers stand on row 4 and the rows follow.
+                Assert.Equal("Quantité", oFeuille.Cell(4, 2).GetString())
+                Assert.Equal(New String() {"A1", "B2", "C3"}, {5, 6, 7}.Select(Function(r) oFeuille.Cell(r, 1).GetString()).ToArray())
+                Assert.Equal(New Double() {3, 5, 7}, {5, 6, 7}.Select(Function(r) oFeuille.Cell(r, 2).Value.GetNumber()).ToArray())
+            End Using
+        Finally
+            File.Delete(sFichier)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub ExportOpenOffice_MontreLesLignesDansLeTableur()
+        ' The stand-in shows the document by writing it in the folder STUBS_OFFICE_FOLDER names.
+        Dim sDossier As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ctl_" & Guid.NewGuid.ToString("N"))).FullName
+        Environment.SetEnvironmentVariable("STUBS_OFFICE_FOLDER", sDossier)
+        Try
+            Using oForm As New Form
+                GrilleDeTroisLignes(oForm).ExportOpenOffice()
+            End Using
+            Using oClasseur As New ClosedXML.Excel.XLWorkbook(Directory.GetFiles(sDossier).Single())
+                Dim oFeuille = oClasseur.Worksheet("Page1")
+                ' The headers stand on row 3 and the rows follow.
+                Assert.Equal("Quantité", oFeuille.Cell(3, 2).GetString())
+                Assert.Equal(New String() {"A1", "B2", "C3"}, {4, 5, 6}.Select(Function(r) oFeuille.Cell(r, 1).GetString()).ToArray())
+                Assert.Equal(New Double() {3, 5, 7}, {4, 5, 6}.Select(Function(r) oFeuille.Cell(r, 2).Value.GetNumber()).ToArray())
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("STUBS_OFFICE_FOLDER", Nothing)
+            Directory.Delete(sDossier, True)
+        End Try
     End Sub
 
     <Fact>
