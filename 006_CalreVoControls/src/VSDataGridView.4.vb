@@ -308,7 +308,7 @@ Partial Public Class VSDataGridView
 		p_FileName_PIC = "OPENING EXCEL"
 
 		Try
-			p_ExcelApp = CreateObject("Excel.Application")
+			p_ExcelApp = CreateObject("com.sun.star.ServiceManager")
 			p_CreateThisApp = True
 		Catch
 			p_ExcelApp = Nothing
