@@ -402,22 +402,22 @@ Partial Public Class VSDataGridView
 
 			' References are released in reverse order of creation: sheet, workbook, desktop, then
 			' application.
-			If Not p_ExcelWorksheet_Data Is Nothing Then
+			If Not p_ExcelWorksheet_Data Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(p_ExcelWorksheet_Data) Then
 				System.Runtime.InteropServices.Marshal.ReleaseComObject(p_ExcelWorksheet_Data)
 				p_ExcelWorksheet_Data = Nothing
 			End If
 
-			If Not p_ExcelWorkbook Is Nothing Then
+			If Not p_ExcelWorkbook Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(p_ExcelWorkbook) Then
 				System.Runtime.InteropServices.Marshal.ReleaseComObject(p_ExcelWorkbook)
 				p_ExcelWorkbook = Nothing
 			End If
 
-			If Not p_ExcelDesktop Is Nothing Then
+			If Not p_ExcelDesktop Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(p_ExcelDesktop) Then
 				System.Runtime.InteropServices.Marshal.ReleaseComObject(p_ExcelDesktop)
 				p_ExcelDesktop = Nothing
 			End If
 
-			If Not p_ExcelApp Is Nothing Then
+			If Not p_ExcelApp Is Nothing AndAlso System.Runtime.InteropServices.Marshal.IsComObject(p_ExcelApp) Then
 				System.Runtime.InteropServices.Marshal.ReleaseComObject(p_ExcelApp)
 				p_ExcelApp = Nothing
 			End If

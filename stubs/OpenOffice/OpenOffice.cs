@@ -1,6 +1,8 @@
 // Stand-in for OpenOffice's automation server (ProgId "com.sun.star.ServiceManager"), which is not
 // to be had here; Visual Basic's CreateObject finds it by its ProgId among the assemblies beside
-// the program. It has only the members that 006's VSDataGrid.ExportOpenOffice calls late-bound,
+// the program. It has only the members that 006's VSDataGrid.ExportOpenOffice and
+// VSDataGridView.ExportOpenOffice call late-bound (the latter's Sheets, Cell, Range and Column
+// stand for the bridge's getSheets, getCellByPosition, getCellRangeByName and getByIndex),
 // over a ClosedXML workbook: the sheet name and the cells' texts and values are written for real;
 // number formats, borders, alignment, weights and column widths are taken and left aside.
 // storeToURL writes the document (as .xlsx); a document whose window is made visible is shown
@@ -15,8 +17,11 @@ namespace StubsOpenOffice
     [ProgId("com.sun.star.ServiceManager")]
     public class ServiceManager
     {
-        /// <summary>The desktop is the one service asked for.</summary>
-        public object createInstance(string serviceName) { return new Desktop(); }
+        /// <summary>The desktop, or a border struct to fill (VSDataGridView asks for one by "").</summary>
+        public object createInstance(string serviceName)
+        {
+            return serviceName == "com.sun.star.frame.Desktop" ? (object)new Desktop() : new TableBorder();
+        }
 
         public object Bridge_GetStruct(string typeName)
         {
@@ -43,7 +48,8 @@ namespace StubsOpenOffice
         public object LineDistance { get; set; }
     }
 
-    public class TableBorder
+    /// <summary>A table border; VSDataGridView fills the same struct as a border line too.</summary>
+    public class TableBorder : BorderLine
     {
         public object TopLine { get; set; }
         public object IsTopLineValid { get; set; }
@@ -80,6 +86,7 @@ namespace StubsOpenOffice
         public object CharLocale { get; set; }
 
         public Sheets getSheets() { return new Sheets(Book); }
+        public Sheets Sheets { get { return getSheets(); } }
         public Window getCurrentController() { return new Window(this); }
         public void lockControllers() { }
         public void unlockControllers() { }
@@ -149,6 +156,9 @@ namespace StubsOpenOffice
 
         /// <summary>An A1 name ("A3:E3").</summary>
         public Cells getCellRangeByName(string name) { return new Cells(sheet.Range(name)); }
+
+        public Cells Cell(int column, int row) { return getCellByPosition(column, row); }
+        public Cells Range(string name) { return getCellRangeByName(name); }
     }
 
     /// <summary>A cell or a range of cells.</summary>
@@ -167,15 +177,21 @@ namespace StubsOpenOffice
         public object IsTextWrapped { get; set; }
         public object CellBackColor { get; set; }
         public object TableBorder { get; set; }
+        public object FontWeight { get; set; }
+        public object HorizontalAlignment { get; set; }
+        public object WrapText { get; set; }
+        public object BackgroundColor { get; set; }
     }
 
     public class Columns
     {
         public Column getByIndex(int index) { return new Column(); }
+        public Column Column(int index) { return getByIndex(index); }
     }
 
     public class Column
     {
         public object OptimalWidth { get; set; }
+        public object Bold { get; set; }
     }
 }

@@ -164,6 +164,33 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
+    Public Sub VSDataGridView_ExportOpenOffice_MontreLesLignesDansLeTableur()
+        ' The same stand-in, reached through the grid's own OpenOffice export and its sheet writer.
+        Dim sDossier As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ctl_" & Guid.NewGuid.ToString("N"))).FullName
+        Environment.SetEnvironmentVariable("STUBS_OFFICE_FOLDER", sDossier)
+        Try
+            Using oForm As New Form, oGrille As New VSDataGridView
+                oForm.Controls.Add(oGrille)
+                oGrille.AddColumn("Code", "Code", eTextBoxColumnType.String)
+                oGrille.AddColumn("Quantité", "Quantite", eTextBoxColumnType.Integer)
+                oGrille.AutoGenerateColumns = False
+                oGrille.DataSource = Table()
+                oForm.CreateControl()
+                oGrille.ExportOpenOffice()
+            End Using
+            Using oClasseur As New ClosedXML.Excel.XLWorkbook(Directory.GetFiles(sDossier).Single())
+                Dim oFeuille = oClasseur.Worksheet("Data")
+                ' Below the four title rows: the column headers, then the rows.
+                Assert.Equal(New String() {"Code", "A1", "B2"}, {4, 5, 6}.Select(Function(r) oFeuille.Cell(r, 1).GetString()).ToArray())
+                Assert.Equal(3.0, oFeuille.Cell(5, 2).Value.GetNumber())
+            End Using
+        Finally
+            Environment.SetEnvironmentVariable("STUBS_OFFICE_FOLDER", Nothing)
+            Directory.Delete(sDossier, True)
+        End Try
+    End Sub
+
+    <Fact>
     Public Sub CSVStreamWriter_ChampsVidesEtLigneVide()
         Dim sFichier As String = Path.Combine(Path.GetTempPath(), "ctl_" & Guid.NewGuid.ToString("N") & ".csv")
         Dim oCSV As New VSCtlCSVStreamWriter(sFichier, ",", False)
