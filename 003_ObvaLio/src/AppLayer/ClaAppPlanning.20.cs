@@ -538,7 +538,7 @@ namespace ObvaLio.AppLayer
                 // added first.
                 dsCalendrier.SEMAINE_TYPERow w_rowSemaineType = this.dsCalendrier.SEMAINE_TYPE.NewSEMAINE_TYPERow();
                 w_rowSemaineType.ItemArray = new object[] {"ST_24H", 1, _oBag.Local.GetText(Asy.Id_Res, "_#1122", "Travaillé 24h"), 1,
-                                                                                           0, "JT_24H", 1, 0, "JT_24H", 1, 0, "JT_24H", 1, 0,
+                                                                                           0, "JT_24H", 1, 0, "JT_24H", 1, 0,
                                                                                             "JT_24H", 1, 0, "JT_24H", 1, 0, "JT_24H", 1, 0, "JT_24H", 1, 0, "JT_24H", -1, 2 };
 
                 if (this.dsCalendrier.SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE(w_rowSemaineType.COD_SEMAINE_TYPE) == null)
@@ -548,7 +548,7 @@ namespace ObvaLio.AppLayer
 
                 w_rowSemaineType = this.dsCalendrier.SEMAINE_TYPE.NewSEMAINE_TYPERow();
                 w_rowSemaineType.ItemArray = new object[] {"ST_NT", 1, _oBag.Local.GetText(Asy.Id_Res, "_#1120", "Non travaillé"), 1,
-                                                                                           0, "JT_NT", 1, 0, "JT_NT", 1, 0, "JT_NT", 1, 0, "JT_NT",
+                                                                                           0, "JT_NT", 1, 0, "JT_NT", 1, 0, "JT_NT",
                                                                                             1, 0, "JT_NT", 1, 0, "JT_NT", 1, 0, "JT_NT", 1, 0, "JT_NT", -1, 1  };
 
                 if (this.dsCalendrier.SEMAINE_TYPE.FindByCOD_SEMAINE_TYPE(w_rowSemaineType.COD_SEMAINE_TYPE) == null)
