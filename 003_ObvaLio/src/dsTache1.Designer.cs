@@ -3078,6 +3078,7 @@ namespace ObvaLio {
                 NewRow.DATE_DEBUT_TACHE = System.DateTime.Today;
                 NewRow.DATE_FIN_TACHE = System.DateTime.Today;
                 NewRow.QTE_REALISEE = 0;
+                NewRow.METHODE_CALC_DUREE_RESTANTE = 0;
                 NewRow.COD_GROUPE_RESSOURCE = string.Empty;
                 NewRow.COD_RESSOURCE = string.Empty;
                 NewRow.COD_ACTIVITE = string.Empty;

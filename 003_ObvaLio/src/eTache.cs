@@ -26,6 +26,6 @@ namespace ObvaLio
         TEMPS_PASSAGE_REAL = 22,
         TEMPS_ARRET_PASSAGE_REAL = 23,
         DATE_DEBUT_PLUS_TOT = 24,
-        DATE_FIN_PLUS_TOT_MAX = 25
+        DATE_FIN_PLUS_TOT_MAX = 8
     }
 }

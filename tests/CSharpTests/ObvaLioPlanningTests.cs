@@ -1,5 +1,8 @@
 using System;
+using System.Data;
+using System.IO;
 using System.Linq;
+using System.Reflection;
 using System.Windows.Forms;
 using ObvaLio;
 using ObvaLio.AppLayer;
@@ -8,7 +11,8 @@ using Xunit;
 namespace Tests
 {
     /// <summary>
-    /// 003 ObvaLio: a new planning (ClaAppPlanning.Nouveau) with its base day and week types.
+    /// 003 ObvaLio: a new planning (ClaAppPlanning.Nouveau) with its base day and week types, and
+    /// the import of a folder's task file (claImportExportFichier.lanceImport) into it.
     /// </summary>
     public class ObvaLioPlanningTests
     {
@@ -49,6 +53,114 @@ namespace Tests
             finally
             {
                 oBag.Progression.Stop();
+            }
+        }
+
+        /// <summary>A row of the table with its not-null columns at their empty values.</summary>
+        private static DataRow f_Ligne(DataTable p_Table)
+        {
+            DataRow oRow = p_Table.NewRow();
+            foreach (DataColumn oCol in p_Table.Columns)
+            {
+                if (oCol.AllowDBNull || !(oRow[oCol] is DBNull)) continue;
+                if (oCol.DataType == typeof(string)) oRow[oCol] = string.Empty;
+                else if (oCol.DataType == typeof(bool)) oRow[oCol] = false;
+                else if (oCol.DataType == typeof(DateTime)) oRow[oCol] = DateTime.Today;
+                else oRow[oCol] = Convert.ChangeType(0, oCol.DataType);
+            }
+            return oRow;
+        }
+
+        /// <summary>
+        /// A new planning with its administrator as current user, one machine PRESSE1 and its
+        /// import folder; the folder holds one file with the given line.
+        /// </summary>
+        private static ClaAppPlanning f_Planning_Import(claBag p_oBag, string p_strDossier, string p_strLigne)
+        {
+            ClaAppPlanning oPlanning = new ClaAppPlanning(p_oBag, false);
+            oPlanning.Nouveau(eTypePlanning.Industrie);
+            typeof(ClaAppPlanning).GetMethod("f_Creer_Utilisateur", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(oPlanning, null);
+            p_oBag.LoginUser = "Admin";
+            Assert.True(oPlanning.Initialisation_Memoire());
+            DataRow oSection = f_Ligne(oPlanning.dsGroupeRessource.Tables["GROUPE_RESSOURCE"]);
+            oSection["COD_GROUPE_RESSOURCE"] = "SEC1";
+            oSection["LIB_GROUPE_RESSOURCE"] = "Section 1";
+            oPlanning.dsGroupeRessource.Tables["GROUPE_RESSOURCE"].Rows.Add(oSection);
+            DataRow oRessource = f_Ligne(oPlanning.dsRessource.Tables["RESSOURCE"]);
+            oRessource["COD_RESSOURCE"] = "PRESSE1";
+            oRessource["LIB_RESSOURCE"] = "Presse 1";
+            oRessource["COD_GROUPE_RESSOURCE"] = "SEC1";
+            oRessource["COD_CALENDRIER"] = "CA1";
+            oPlanning.dsRessource.Tables["RESSOURCE"].Rows.Add(oRessource);
+            oPlanning.SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Import, eCleSysRegistre_Import.Dossier_Import, p_strDossier);
+            File.WriteAllText(Path.Combine(p_strDossier, "import_conf1.csv"), p_strLigne + Environment.NewLine);
+            return oPlanning;
+        }
+
+        /// <summary>A version 4 task line: 202 fields, the given ones filled in.</summary>
+        private static string f_Ligne_Tache(int p_intNbChamps, params (int, string)[] p_Champs)
+        {
+            string[] tabChamps = Enumerable.Repeat(string.Empty, p_intNbChamps).ToArray();
+            tabChamps[0] = "TASK";
+            tabChamps[1] = "4";
+            tabChamps[2] = "C";
+            foreach (var oChamp in p_Champs) tabChamps[oChamp.Item1] = oChamp.Item2;
+            return string.Join(";", tabChamps);
+        }
+
+        [Fact]
+        public void Import_Fichier_Du_Dossier_Cree_Sa_Tache()
+        {
+            claBag oBag = new claBag();
+            string strDossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ObvaLioImport_" + Guid.NewGuid().ToString("N"))).FullName;
+            try
+            {
+                ClaAppPlanning oPlanning = f_Planning_Import(oBag, strDossier,
+                    f_Ligne_Tache(202, (3, "OF1-10"), (4, "Découpe"), (5, "presse1"), (9, "100"), (21, "2:30")));
+                claImportExportFichier oImport = new claImportExportFichier(oBag, oPlanning);
+
+                oImport.lanceImport(false);
+
+                DataRow oTache = oPlanning.dsTache.Tables["TACHE"].Select("ID_TACHE_ERP = 'OF1-10'").Single();
+                Assert.Equal("Découpe", oTache["LIB_TACHE"]);
+                Assert.Equal("PRESSE1", oTache["COD_RESSOURCE"]);
+                Assert.Equal(100, oTache["QTE_PREVUE"]);
+                Assert.Equal(150, oTache["DUREE_PASSAGE_PREVUE"]);
+                // The task's validation gives it the planning's remaining-time method.
+                Assert.Equal(oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Methode_Calcul_Temps_Restant), oTache["METHODE_CALC_DUREE_RESTANTE"]);
+                Assert.DoesNotContain("Warning", File.ReadAllText(Path.Combine(strDossier, "journal.log")));
+                Assert.Single(Directory.GetFiles(strDossier, "import_conf1.csv.ok", SearchOption.AllDirectories));
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+                Directory.Delete(strDossier, true);
+            }
+        }
+
+        [Fact]
+        public void Import_Fichier_Refuse_Est_Signale_Sans_Exception()
+        {
+            claBag oBag = new claBag();
+            string strDossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ObvaLioImport_" + Guid.NewGuid().ToString("N"))).FullName;
+            try
+            {
+                // 40 fields where version 4 reads 202: the conversion refuses the line.
+                ClaAppPlanning oPlanning = f_Planning_Import(oBag, strDossier,
+                    f_Ligne_Tache(40, (3, "OF1-10"), (4, "Découpe"), (5, "PRESSE1")));
+                claImportExportFichier oImport = new claImportExportFichier(oBag, oPlanning);
+
+                Assert.False(oImport.lanceImport(false));
+
+                Assert.True(oImport.ErreurRencontre);
+                Assert.Equal(0, oPlanning.dsTache.Tables["TACHE"].Rows.Count);
+                Assert.Contains("(40) devrait être égal à 202", File.ReadAllText(Path.Combine(strDossier, "journal.log")));
+                Assert.Single(Directory.GetFiles(strDossier, "import_conf1.csv.err", SearchOption.AllDirectories));
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+                Directory.Delete(strDossier, true);
             }
         }
     }

@@ -493,7 +493,7 @@ namespace ObvaLio.AppLayer
 
         private void f_Initialise_Classe_Import()
         {
-            Assembly oAssembly = Assembly.LoadFrom(Application.StartupPath + "\\DPAppData.dll");
+            Assembly oAssembly = typeof(claImportConversions).Assembly;
             Type[] oTypes = oAssembly.GetTypes();
 
             _lstClassesImport = new Dictionary<int, claImportConversions>();
@@ -793,8 +793,6 @@ namespace ObvaLio.AppLayer
         /// </summary>
         private string[] f_lireFichier(string p_nomFichier)
         {
-            FileSecurity oAutorisation = File.GetAccessControl(p_nomFichier);
-
             // Code page 1252 is passed as the default encoding when detection finds nothing
             // better. ReadAllLines loads the whole file into memory.
             var oEncodage = CalreVo.Tools.TextFileEncodingDetector.DetectTextFileEncoding(p_nomFichier, Encoding.GetEncoding(1252));
