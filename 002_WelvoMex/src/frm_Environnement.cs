@@ -49,14 +49,14 @@ namespace WelvoMex
 			ToolTip_Bouton.ShowAlways = true;
 			_formulaireSuspendu = false;
 			Initialiser_Liste_Info_fonction();
-			// "Valeur" and "Libelle" name the cboItem members the combos bind to: the stored value
+			// "Valeur" and "Affichage" name the cboItem members the combos bind to: the stored value
 			// and the displayed text.
 			cbo_ConfigurationEnCours.ValueMember = "Valeur";
-			cbo_ConfigurationEnCours.DisplayMember = "Libelle";
+			cbo_ConfigurationEnCours.DisplayMember = "Affichage";
 			cbo_Relation.ValueMember = "Valeur";
-			cbo_Relation.DisplayMember = "Libelle";
+			cbo_Relation.DisplayMember = "Affichage";
 			cbo_Source.ValueMember = "Valeur";
-			cbo_Source.DisplayMember = "Libelle";
+			cbo_Source.DisplayMember = "Affichage";
 			Remplir_liste_Images();
 			Traduire_Formulaire();
 		}

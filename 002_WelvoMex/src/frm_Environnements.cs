@@ -60,8 +60,8 @@ namespace WelvoMex
         {
             InitializeComponent();
             //  
-            cboEnvironnements.DisplayMember = "Text";
-            // Combo items are read through their Text and Valeur members.
+            cboEnvironnements.DisplayMember = "Affichage";
+            // Combo items are read through their Affichage and Valeur members.
             cboEnvironnements.ValueMember = "Valeur";
             // Tooltips
             toolTip1 = new ToolTip();

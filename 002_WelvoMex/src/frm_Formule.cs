@@ -541,7 +541,7 @@ namespace WelvoMex
         #region Methodes Privees
         private void Formulaire_InitCombo()
         {
-            this.cboTypeRetour.DisplayMember = "Libelle";
+            this.cboTypeRetour.DisplayMember = "Affichage";
             this.cboTypeRetour.ValueMember = "Valeur";
             this.cboTypeRetour.Items.Clear();
 

@@ -25,8 +25,8 @@ namespace WelvoMex
         {
             InitializeComponent();
             //On fixe texte et valeur de la combo
-            this.cmbTypes.DisplayMember = "Texte";
-            // These member names are set before Lister adds items, so each entry shows its Texte.
+            this.cmbTypes.DisplayMember = "Affichage";
+            // These member names are set before Lister adds items, so each entry shows its Affichage.
             this.cmbTypes.ValueMember = "Valeur";
 
             Lister();
@@ -69,9 +69,9 @@ namespace WelvoMex
         private void Lister_Rechercher()
         {
             //Rechercher les dlls
-            string[] fileList = System.IO.Directory.GetFiles(Path.GetDirectoryName(Application.ExecutablePath), "Source_DLL_*.dll");
-            // Only files named Source_DLL_*.dll in the program's own folder are scanned. The combo
-            // follows the order GetFiles returns them in.
+            List<string> fileList = new List<string>(System.IO.Directory.GetFiles(Path.GetDirectoryName(Application.ExecutablePath), "Source_DLL_*.dll")) { typeof(claSource).Assembly.Location };
+            // The files named Source_DLL_*.dll in the program's own folder are scanned, in the order
+            // GetFiles returns them, then the library that holds the program's own sources.
             foreach (string fileName in fileList)
             {
                 List<Type> Types = TypeGet(fileName);
@@ -139,8 +139,8 @@ namespace WelvoMex
                 foreach (Type ointerface in interfaces)
                 {
                     // Types are matched on the interface name only, so an interface named
-                    // IClaSource in any namespace qualifies.
-                    if (ointerface.Name == "IClaSource")
+                    // ISource in any namespace qualifies.
+                    if (ointerface.Name == nameof(ISource))
                     {
                         oList.Add(oType);
                     }

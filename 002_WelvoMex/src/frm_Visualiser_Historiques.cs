@@ -226,7 +226,7 @@ namespace WelvoMex
         /// </summary>
         private void Initialise_Combo_Environnements()
         {
-            this.cboEnvironnements.DisplayMember = "NomEnvironnement";
+            this.cboEnvironnements.DisplayMember = "Affichage";
             this.cboEnvironnements.ValueMember = "Valeur";
             this.cboEnvironnements.Items.Clear();
         }
@@ -238,7 +238,7 @@ namespace WelvoMex
         {
             // Type items are the same cboItem class as the environment items, so they use the same
             // DisplayMember.
-            this.cboTypeHistorique.DisplayMember = "NomEnvironnement";
+            this.cboTypeHistorique.DisplayMember = "Affichage";
             this.cboTypeHistorique.ValueMember = "Valeur";
             var info = typeof(eTypeHistorique).GetMembers(
                 System.Reflection.BindingFlags.Static |

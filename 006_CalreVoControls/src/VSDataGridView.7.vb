@@ -567,7 +567,7 @@ Partial Public Class VSDataGridView
             End If
             Column.HeaderText = p_strLibelle
             Column.ReadOnly = p_blnReadOnly
-            Column.Width = p_intLargeur
+            Column.Width = Math.Max(p_intLargeur, Column.MinimumWidth)
             Column.ColumnType = p_eType
             'modif 20oct2016 Par défaut toutes les colonnes sont triables
             ' cas par cas dans chaque appel on peut recoder la propriété sur false apr la suite si besoin.
