@@ -158,7 +158,7 @@ namespace WelvoMex
             clmCochee.ReadOnly = false;
             clmCochee.Bascule = true;
             clmCochee.EditOnSelect = true;
-            clmCochee = Grid_Data.AddColumn("COCHEE", "COCHEE", CalreVo.Controls.eTextBoxColumnType.Integer, CalreVo.Controls.eDataGridViewTypeSaisie.Standard, 70, false, null, 0);
+            clmCochee = Grid_Data.AddColumn("COCHEE", "COCHEE", CalreVo.Controls.eTextBoxColumnType.Boolean, CalreVo.Controls.eDataGridViewTypeSaisie.Standard, 70, false, null, 0);
             clmCochee.ReadOnly = false;
             clmCochee.Bascule = true;
             clmCochee.EditOnSelect = true;
@@ -272,9 +272,9 @@ namespace WelvoMex
             {
                 // -1 stands for no checked row.
                 Int16 l_Retour = -1;
-                foreach (DataRow dr in dsSources.Tables["LIST"].Rows)
+                foreach (DataRow dr in dsSources.Tables["SOURCES"].Rows)
                 {
-                    if ((Boolean)dr["ISCHECK"] == false) continue;
+                    if ((Boolean)dr["COCHEE"] == false) continue;
                     l_Retour = (Int16)dr["NUMSOURCE"];
                     break;
                 }
@@ -322,7 +322,7 @@ namespace WelvoMex
             this.btn_Ok.TabIndex = 1;
             this.btn_Ok.Text = "OK";
             this.btn_Ok.UseVisualStyleBackColor = true;
-            this.btn_Ok.Click += new System.EventHandler(this.btn_Annuler_Click);
+            this.btn_Ok.Click += new System.EventHandler(this.btn_Ok_Click);
             // 
             // btn_Cancel
             // 
@@ -334,7 +334,7 @@ namespace WelvoMex
             this.btn_Cancel.TabIndex = 2;
             this.btn_Cancel.Text = "Annuler";
             this.btn_Cancel.UseVisualStyleBackColor = true;
-            this.btn_Cancel.Click += new System.EventHandler(this.btn_Ok_Click);
+            this.btn_Cancel.Click += new System.EventHandler(this.btn_Annuler_Click);
             // 
             // Grid_Data
             // 
