@@ -130,6 +130,23 @@ namespace Tests
         }
 
         [Fact]
+        public void Ligne_D_Historique_De_Tache_Separe_Le_Code_D_Action_Du_Premier_Champ()
+        {
+            AppConnect.Historiques.claHisto_Tache histo = new AppConnect.Historiques.claHisto_Tache();
+            histo.Generer_Table();
+            histo.Generer_Colonnes();
+            AppConnect.Historiques.IHistorique_Element tache = histo.getNewElement();
+            tache.ItemRow["IDERP"] = "T1";
+            tache.Derniere_Action = AppConnect.Historiques.eTypeDerniereAction.Modification;
+            Assert.True(histo.Ajouter(tache));
+
+            // En-tête "IDTache", puis la ligne : résultat, code de l'action, puis la clé IDERP.
+            string[] champs = histo.ToCSV(false, false, false, false).Split(new[] { Environment.NewLine }, StringSplitOptions.None)[1].Split(';');
+            Assert.Equal("Resultat", champs[0]);
+            Assert.Equal("T1", champs[2]);
+        }
+
+        [Fact]
         public void Verrou_Du_Repertoire_Est_Pose_Puis_Leve()
         {
             claAppConnect app = Application();

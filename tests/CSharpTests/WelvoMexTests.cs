@@ -112,8 +112,12 @@ namespace Tests
             return app;
         }
 
-        /// <summary>Shows the screen, then disposes of it: an error in one of its handlers fails the test.</summary>
-        private static void Show(Form form)
+        /// <summary>
+        /// Shows the screen, lets the user's steps run on it, then disposes of it: an error in one of
+        /// its handlers fails the test, and so does a list whose DisplayMember its items lack
+        /// (VSImageComboBox draws "&lt;Erreur DisplayMember&gt;" for them).
+        /// </summary>
+        private static void Show(Form form, Action user = null)
         {
             Exception error = null;
             ThreadExceptionEventHandler handler = (s, e) => error = e.Exception;
@@ -125,10 +129,30 @@ namespace Tests
                     form.Show();
                     System.Windows.Forms.Application.DoEvents();
                     Assert.True(form.Visible);
+                    AssertListsShowTheirItems(form);
+                    if (user != null) user();
                 }
             }
             finally { System.Windows.Forms.Application.ThreadException -= handler; }
             Assert.Null(error);
+        }
+
+        private static void AssertListsShowTheirItems(Control control)
+        {
+            foreach (Control child in control.Controls)
+            {
+                CalreVo.Controls.VSComboBox list = child as CalreVo.Controls.VSComboBox;
+                if (list != null && !string.IsNullOrEmpty(list.DisplayMember))
+                    foreach (object item in list.Items)
+                        if (!(item is string) && !(item is System.Data.DataRowView))
+                            Assert.True(item.GetType().GetProperty(list.DisplayMember) != null, list.DisplayMember);
+                AssertListsShowTheirItems(child);
+            }
+        }
+
+        private static T Find<T>(Control form, string name) where T : Control
+        {
+            return (T)form.Controls.Find(name, true)[0];
         }
 
         [Fact]
@@ -137,12 +161,17 @@ namespace Tests
             claAppConnect app = Application();
             claEnvironnement env = app.Ajouter_Environnement("Ecrans");
             claConfiguration config = env.Ajoute_Configuration();
+            AppConnect.Sources.claSource csv = env.Liste_Sources.Nouvelle_Source(typeof(AppConnect.Sources.Source_CSV));
 
             Show(new WelvoMex.frm_Environnements(app));
             Show(new WelvoMex.frm_Environnement(env, app.Session_Management.Ajouter_Action(env.Numero, eTypeElement.Configuration, eTypeAction.Modification)));
             WelvoMex.frm_Source source = new WelvoMex.frm_Source();
-            source.Formulaire_Configurer(WelvoMex.eTypeSaisie.Modification, env.Liste_Sources.Nouvelle_Source(typeof(AppConnect.Sources.Source_CSV)));
+            source.Formulaire_Configurer(WelvoMex.eTypeSaisie.Modification, csv);
             Show(source);
+            WelvoMex.frm_Formule formule = new WelvoMex.frm_Formule();
+            formule.Formulaire_Configurer(eTypeMethodeCalcul.Row_Function, true);
+            formule.Formulaire_Charger(csv);
+            Show(formule);
             Show(new WelvoMex.frm_Configuration(config));
             WelvoMex.frm_Sessions sessions = new WelvoMex.frm_Sessions(app);
             sessions.Formulaire_Configurer();
@@ -153,6 +182,73 @@ namespace Tests
             WelvoMex.frm_Visualiser_Historiques historiques = new WelvoMex.frm_Visualiser_Historiques();
             historiques.Formulaire_Configurer(app, env.Numero, true, -1L);
             Show(historiques);
+        }
+
+        [Fact]
+        public void A_Csv_Source_Is_Configured_Then_Linked_To_A_Configuration_From_The_Screens()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Liaison");
+            string folder = NewFolder();
+            File.WriteAllText(Path.Combine(folder, "taches.csv"), "Code;Libelle;Duree\nT1;Un;10\nT2;Deux;20\nT3;Trois;30\n");
+
+            // The type list offers the CSV source (frm_Environnement.Creer_Nouvelle_Source).
+            Type type = null;
+            WelvoMex.frm_SelectionTypeSource types = new WelvoMex.frm_SelectionTypeSource();
+            Show(types, () =>
+            {
+                CalreVo.Controls.VSComboBox list = Find<CalreVo.Controls.VSComboBox>(types, "cmbTypes");
+                for (int i = 0; i < list.Items.Count; i++)
+                    if (((WelvoMex.cboItem)list.Items[i]).Affichage == "Fichier CSV") list.SelectedIndex = i;
+                type = types.Type;
+            });
+            Assert.Equal(typeof(AppConnect.Sources.Source_CSV), type);
+            AppConnect.Sources.claSource source = env.Liste_Sources.Nouvelle_Source(type);
+            source.Libelle = "Taches";
+
+            // Its configuration dialog, as frm_Source.Formulaire_Configurer_Source opens it.
+            AppConnect.Sources.Form_Configuration_Source dialog = source.getFormulaire();
+            dialog.Configurer();
+            dialog.Charger(source.Configuration);
+            Show(dialog, () =>
+            {
+                Find<CalreVo.Controls.VSTextBox>(dialog, "txt_Repertoire").Text = folder;
+                Find<CalreVo.Controls.VSTextBox>(dialog, "txt_Fichier").Text = "taches.csv";
+                Find<Button>(dialog, "btn_Valider").PerformClick();
+            });
+            source.Configuration = dialog.Configuration;
+            Assert.True(source.Relire_Donnee(true));
+            Assert.Equal(3, env.Dataset.Tables[source.NomTableEnvironnement].Rows.Count);
+            foreach (AppConnect.Sources.Colonne column in source.SchemaSource.Values) { source.Colonne_Arret = column; break; }
+
+            // Associer (frm_Configuration) opens frm_LierSourceConfiguration, where the user ticks
+            // the source and confirms.
+            claConfiguration config = env.Ajoute_Configuration();
+            System.Windows.Forms.Timer user = new System.Windows.Forms.Timer { Interval = 200 };
+            user.Tick += (s, e) =>
+            {
+                foreach (Form open in System.Windows.Forms.Application.OpenForms)
+                {
+                    WelvoMex.frm_LierSourceConfiguration link = open as WelvoMex.frm_LierSourceConfiguration;
+                    if (link == null || !link.Visible) continue;
+                    user.Stop();
+                    CalreVo.Controls.VSDataGridView grid = Find<CalreVo.Controls.VSDataGridView>(link, "Grid_Data");
+                    grid.CurrentCell = grid.Rows[0].Cells["COCHEE"];
+                    ((CalreVo.Controls.VsDataGridViewCell)grid.CurrentCell).Bascule();
+                    Find<Button>(link, "btn_Ok").PerformClick();
+                    return;
+                }
+            };
+            WelvoMex.frm_Configuration screen = new WelvoMex.frm_Configuration(config);
+            Show(screen, () =>
+            {
+                user.Start();
+                Find<Button>(screen, "btn_Lier_Source").PerformClick();
+            });
+            user.Dispose();
+
+            Assert.Same(source, config.Sources(source.Numero));
+            Assert.Equal(source.Numero, config.getSourceLieePrincipale().Numero);
         }
 
         /// <summary>Sends WM_DELETE_WINDOW to the top-level windows of the display (the child's splash, readme and message boxes).</summary>
