@@ -111,7 +111,7 @@ namespace WelvoMex
         /// </summary>
         private void AlimenterTypes()
         {
-            this.cmbTypes.DisplayMember = "Libelle";
+            this.cmbTypes.DisplayMember = "Affichage";
             this.cmbTypes.ValueMember = "Valeur";
             claTypeDonnees oTypes = new claTypeDonnees();
 

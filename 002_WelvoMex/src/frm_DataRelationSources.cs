@@ -41,14 +41,14 @@ namespace WelvoMex
             mRelation = null;
             mModeSaisie = eTypeSaisie.Consultation;
 
-            lsb_Source_A.DisplayMember = "Libelle";
+            lsb_Source_A.DisplayMember = "Affichage";
             lsb_Source_A.ValueMember = "Valeur";
-            lsb_Source_B.DisplayMember = "Libelle";
+            lsb_Source_B.DisplayMember = "Affichage";
             lsb_Source_B.ValueMember = "Valeur";
 
-            cb_Source_A.DisplayMember = "Libelle";
+            cb_Source_A.DisplayMember = "Affichage";
             cb_Source_A.ValueMember = "Valeur";
-            cb_Source_B.DisplayMember = "Libelle";
+            cb_Source_B.DisplayMember = "Affichage";
             cb_Source_B.ValueMember = "Valeur";
         }
 
