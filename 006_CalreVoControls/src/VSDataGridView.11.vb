@@ -291,7 +291,7 @@ Partial Public Class VSDataGridView
 
         ' HitTest gives -1 indexes outside the cell area, so the items that act on a cell need the
         ' menu to be opened over a cell.
-        Dim l_HitResult As HitTestInfo = HitTest(mMouseDownPos.X, mMouseDownPos.Y)
+        Dim l_HitResult As HitTestInfo = HitTest(bgz.X, bgz.Y)
         If sender.GetType Is GetType(System.Windows.Forms.ToolStripMenuItem) Then
             Select Case CInt(CType(sender, System.Windows.Forms.ToolStripMenuItem).Tag)
                 Case 11 'Aide

@@ -68,7 +68,6 @@ Partial Public Class VSDataGridView
 
 
                     bgz = e.Location
-                    mMouseDownPos = e.Location
                     bih = True
 
                     ' The menu is emptied on every press, so items from a previous right-click

@@ -169,9 +169,7 @@ Partial Public Class VSDataGridView
       bgu = True
       bis = False
       biu = New Collections.Generic.List(Of String)
-      ' The OpenOffice export (VSDataGridView.5.vb) reads the title lines as _HeaderLines, and its
-      ' progress text.
-      _HeaderLines = biu
+      ' Read by the OpenOffice export (VSDataGridView.5.vb).
       _ReportParameterText = ""
       _ProgressBar_ProgressValue_FromRecordCount = _ProgressBar_ProgressValue & " " & gs_RecordNumberMin & " - " & gs_RecordNumberMax
       biv = False

@@ -32,7 +32,7 @@ namespace Tests
         }
 
         /// <summary>A row of the table with its not-null columns at their empty values.</summary>
-        private static DataRow f_Ligne(DataTable p_Table)
+        internal static DataRow f_Ligne(DataTable p_Table)
         {
             DataRow oRow = p_Table.NewRow();
             foreach (DataColumn oCol in p_Table.Columns)

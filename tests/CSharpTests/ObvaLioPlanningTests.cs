@@ -56,21 +56,6 @@ namespace Tests
             }
         }
 
-        /// <summary>A row of the table with its not-null columns at their empty values.</summary>
-        private static DataRow f_Ligne(DataTable p_Table)
-        {
-            DataRow oRow = p_Table.NewRow();
-            foreach (DataColumn oCol in p_Table.Columns)
-            {
-                if (oCol.AllowDBNull || !(oRow[oCol] is DBNull)) continue;
-                if (oCol.DataType == typeof(string)) oRow[oCol] = string.Empty;
-                else if (oCol.DataType == typeof(bool)) oRow[oCol] = false;
-                else if (oCol.DataType == typeof(DateTime)) oRow[oCol] = DateTime.Today;
-                else oRow[oCol] = Convert.ChangeType(0, oCol.DataType);
-            }
-            return oRow;
-        }
-
         /// <summary>
         /// A new planning with its administrator as current user, one machine PRESSE1 and its
         /// import folder; the folder holds one file with the given line.
@@ -82,11 +67,11 @@ namespace Tests
             typeof(ClaAppPlanning).GetMethod("f_Creer_Utilisateur", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(oPlanning, null);
             p_oBag.LoginUser = "Admin";
             Assert.True(oPlanning.Initialisation_Memoire());
-            DataRow oSection = f_Ligne(oPlanning.dsGroupeRessource.Tables["GROUPE_RESSOURCE"]);
+            DataRow oSection = ObvaLioJobsTests.f_Ligne(oPlanning.dsGroupeRessource.Tables["GROUPE_RESSOURCE"]);
             oSection["COD_GROUPE_RESSOURCE"] = "SEC1";
             oSection["LIB_GROUPE_RESSOURCE"] = "Section 1";
             oPlanning.dsGroupeRessource.Tables["GROUPE_RESSOURCE"].Rows.Add(oSection);
-            DataRow oRessource = f_Ligne(oPlanning.dsRessource.Tables["RESSOURCE"]);
+            DataRow oRessource = ObvaLioJobsTests.f_Ligne(oPlanning.dsRessource.Tables["RESSOURCE"]);
             oRessource["COD_RESSOURCE"] = "PRESSE1";
             oRessource["LIB_RESSOURCE"] = "Presse 1";
             oRessource["COD_GROUPE_RESSOURCE"] = "SEC1";

@@ -41,18 +41,23 @@ Public Class ControlsTests
         End Try
     End Sub
 
+    ''' <summary>A VSDataGridView of Table()'s Code and Quantite, shown on p_Form.</summary>
+    Private Shared Function GrilleVue(ByVal p_Form As Form) As VSDataGridView
+        Dim oGrille As New VSDataGridView
+        p_Form.Controls.Add(oGrille)
+        oGrille.AddColumn("Code", "Code", eTextBoxColumnType.String)
+        oGrille.AddColumn("Quantité", "Quantite", eTextBoxColumnType.Integer)
+        oGrille.AutoGenerateColumns = False
+        oGrille.DataSource = Table()
+        p_Form.CreateControl()
+        Return oGrille
+    End Function
+
     <Fact>
     Public Sub ExportOpenXML_EcritLEnteteEtLesLignes()
         Dim sFichier As String = Path.Combine(Path.GetTempPath(), "ctl_" & Guid.NewGuid.ToString("N") & ".xlsx")
-        Using oForm As New Form, oGrille As New VSDataGridView
-            oForm.Controls.Add(oGrille)
-            oGrille.AddColumn("Code", "Code", eTextBoxColumnType.String)
-            oGrille.AddColumn("Quantité", "Quantite", eTextBoxColumnType.Integer)
-            oGrille.AutoGenerateColumns = False
-            oGrille.DataSource = Table()
-            oForm.CreateControl()
-
-            Assert.True(oGrille.ExportOpenXML(sFichier))
+        Using oForm As New Form
+            Assert.True(GrilleVue(oForm).ExportOpenXML(sFichier))
         End Using
         Try
             Using oClasseur As New ClosedXML.Excel.XLWorkbook(sFichier)
@@ -141,21 +146,19 @@ Public Class ControlsTests
         End Try
     End Sub
 
-    <Fact>
-    Public Sub ExportOpenOffice_MontreLesLignesDansLeTableur()
-        ' The stand-in shows the document by writing it in the folder STUBS_OFFICE_FOLDER names.
+    ''' <summary>
+    ''' Runs an export that shows its document: the stand-in writes it in the folder STUBS_OFFICE_FOLDER
+    ''' names, whose one file's sheet is then checked.
+    ''' </summary>
+    Private Shared Sub VerifierDocumentMontre(ByVal p_Export As Action(Of Form), ByVal p_Feuille As String, ByVal p_Verifier As Action(Of ClosedXML.Excel.IXLWorksheet))
         Dim sDossier As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ctl_" & Guid.NewGuid.ToString("N"))).FullName
         Environment.SetEnvironmentVariable("STUBS_OFFICE_FOLDER", sDossier)
         Try
             Using oForm As New Form
-                GrilleDeTroisLignes(oForm).ExportOpenOffice()
+                p_Export(oForm)
             End Using
             Using oClasseur As New ClosedXML.Excel.XLWorkbook(Directory.GetFiles(sDossier).Single())
-                Dim oFeuille = oClasseur.Worksheet("Page1")
-                ' The headers stand on row 3 and the rows follow.
-                Assert.Equal("Quantité", oFeuille.Cell(3, 2).GetString())
-                Assert.Equal(New String() {"A1", "B2", "C3"}, {4, 5, 6}.Select(Function(r) oFeuille.Cell(r, 1).GetString()).ToArray())
-                Assert.Equal(New Double() {3, 5, 7}, {4, 5, 6}.Select(Function(r) oFeuille.Cell(r, 2).Value.GetNumber()).ToArray())
+                p_Verifier(oClasseur.Worksheet(p_Feuille))
             End Using
         Finally
             Environment.SetEnvironmentVariable("STUBS_OFFICE_FOLDER", Nothing)
@@ -164,30 +167,25 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
+    Public Sub ExportOpenOffice_MontreLesLignesDansLeTableur()
+        VerifierDocumentMontre(Sub(oForm) GrilleDeTroisLignes(oForm).ExportOpenOffice(), "Page1",
+            Sub(oFeuille)
+                ' The headers stand on row 3 and the rows follow.
+                Assert.Equal("Quantité", oFeuille.Cell(3, 2).GetString())
+                Assert.Equal(New String() {"A1", "B2", "C3"}, {4, 5, 6}.Select(Function(r) oFeuille.Cell(r, 1).GetString()).ToArray())
+                Assert.Equal(New Double() {3, 5, 7}, {4, 5, 6}.Select(Function(r) oFeuille.Cell(r, 2).Value.GetNumber()).ToArray())
+            End Sub)
+    End Sub
+
+    <Fact>
     Public Sub VSDataGridView_ExportOpenOffice_MontreLesLignesDansLeTableur()
         ' The same stand-in, reached through the grid's own OpenOffice export and its sheet writer.
-        Dim sDossier As String = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ctl_" & Guid.NewGuid.ToString("N"))).FullName
-        Environment.SetEnvironmentVariable("STUBS_OFFICE_FOLDER", sDossier)
-        Try
-            Using oForm As New Form, oGrille As New VSDataGridView
-                oForm.Controls.Add(oGrille)
-                oGrille.AddColumn("Code", "Code", eTextBoxColumnType.String)
-                oGrille.AddColumn("Quantité", "Quantite", eTextBoxColumnType.Integer)
-                oGrille.AutoGenerateColumns = False
-                oGrille.DataSource = Table()
-                oForm.CreateControl()
-                oGrille.ExportOpenOffice()
-            End Using
-            Using oClasseur As New ClosedXML.Excel.XLWorkbook(Directory.GetFiles(sDossier).Single())
-                Dim oFeuille = oClasseur.Worksheet("Data")
+        VerifierDocumentMontre(Sub(oForm) GrilleVue(oForm).ExportOpenOffice(), "Data",
+            Sub(oFeuille)
                 ' Below the four title rows: the column headers, then the rows.
                 Assert.Equal(New String() {"Code", "A1", "B2"}, {4, 5, 6}.Select(Function(r) oFeuille.Cell(r, 1).GetString()).ToArray())
                 Assert.Equal(3.0, oFeuille.Cell(5, 2).Value.GetNumber())
-            End Using
-        Finally
-            Environment.SetEnvironmentVariable("STUBS_OFFICE_FOLDER", Nothing)
-            Directory.Delete(sDossier, True)
-        End Try
+            End Sub)
     End Sub
 
     <Fact>

@@ -112,6 +112,25 @@ Public Class DataTests
         End Try
     End Sub
 
+    ''' <summary>The table of CreerEtLire, keyed by id, in a DataSet of its own, as the data classes hold it.</summary>
+    Private Shared Function TableGenerique(ByVal p_strTable As String) As DataTable
+        Dim dt As New DataTable(p_strTable)
+        dt.Columns.Add("id", GetType(Integer))
+        dt.Columns.Add("libelle", GetType(String))
+        dt.PrimaryKey = {dt.Columns("id")}
+        Dim ds As New DataSet
+        ds.Tables.Add(dt)
+        Return dt
+    End Function
+
+    ''' <summary>The table's rows as a new generic adapter reads them back.</summary>
+    Private Shared Function Relire(ByVal p_oProvider As claDataObjectProvider, ByVal p_dt As DataTable) As DataTable
+        Dim dsRelu As New DataSet
+        dsRelu.Tables.Add(p_dt.Clone)
+        Assert.True(p_oProvider.NewGenericDataAdapter(p_dt).Fill(dsRelu))
+        Return dsRelu.Tables(0)
+    End Function
+
     ''' <summary>
     ''' The adapter the data classes build from a DataTable: it saves a new and a changed row by
     ''' the primary key, and reads them back.
@@ -123,12 +142,8 @@ Public Class DataTests
         Dim strTable As String = NomTable("gen_")
         Try
             CreerEtLire(oProvider, strTable)
-            Dim dt As New DataTable(strTable)
-            dt.Columns.Add("id", GetType(Integer))
-            dt.Columns.Add("libelle", GetType(String))
-            dt.PrimaryKey = {dt.Columns("id")}
-            Dim ds As New DataSet
-            ds.Tables.Add(dt)
+            Dim dt As DataTable = TableGenerique(strTable)
+            Dim ds As DataSet = dt.DataSet
 
             Dim oAdapter As claDataAdapter = oProvider.NewGenericDataAdapter(dt)
             Assert.True(oAdapter.Fill(ds), oAdapter.ErrorMsg)
@@ -137,10 +152,7 @@ Public Class DataTests
             dt.Rows.Add(3, "Presse")
             Assert.True(oAdapter.ForceUpdate(ds), oAdapter.ErrorMsg)
 
-            Dim dsRelu As New DataSet
-            dsRelu.Tables.Add(dt.Clone)
-            Assert.True(oProvider.NewGenericDataAdapter(dt).Fill(dsRelu))
-            Dim oRelu As DataTable = dsRelu.Tables(0)
+            Dim oRelu As DataTable = Relire(oProvider, dt)
             Assert.Equal(3, oRelu.Rows.Count)
             Assert.Equal("Rectifieuse", oRelu.Rows.Find(2)("libelle"))
             Assert.Equal("Presse", oRelu.Rows.Find(3)("libelle"))
@@ -161,12 +173,8 @@ Public Class DataTests
         Dim strTable As String = NomTable("omgen_")
         Try
             CreerEtLire(oProvider, strTable)
-            Dim dt As New DataTable(strTable)
-            dt.Columns.Add("id", GetType(Integer))
-            dt.Columns.Add("libelle", GetType(String))
-            dt.PrimaryKey = {dt.Columns("id")}
-            Dim ds As New DataSet
-            ds.Tables.Add(dt)
+            Dim dt As DataTable = TableGenerique(strTable)
+            Dim ds As DataSet = dt.DataSet
 
             Dim oAdapter As claDataAdapter = oProvider.NewGenericDataAdapter(dt)
             Assert.True(oAdapter.Fill(ds), oAdapter.ErrorMsg)
@@ -177,10 +185,7 @@ Public Class DataTests
             dt.Rows.Add(3, "Presse")
             Assert.True(oAdapter.ForceUpdate(ds), oAdapter.ErrorMsg)
 
-            Dim dsRelu As New DataSet
-            dsRelu.Tables.Add(dt.Clone)
-            Assert.True(oProvider.NewGenericDataAdapter(dt).Fill(dsRelu))
-            Dim oRelu As DataTable = dsRelu.Tables(0)
+            Dim oRelu As DataTable = Relire(oProvider, dt)
             Assert.Equal(2, oRelu.Rows.Count)
             Assert.Equal("Rectifieuse", oRelu.Rows.Find(2)("libelle"))
             Assert.Equal("Presse", oRelu.Rows.Find(3)("libelle"))
