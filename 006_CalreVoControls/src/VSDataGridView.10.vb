@@ -750,7 +750,7 @@ Partial Public Class VSDataGridView
             ElseIf Me.DataSource.GetType Is GetType(System.Data.DataTable) Then
                 CType(Me.DataSource, DataTable).DefaultView.Sort = String.Empty
             ElseIf Me.DataSource.GetType Is GetType(System.Data.DataSet) Then
-                CType(Me.DataSource, DataSet).Tables(MyBase.DataMember).DefaultView.Sort = String.Empty
+                CType(Me.DataSource, DataSet).Tables(DataMember).DefaultView.Sort = String.Empty
             End If
             If Not _Cellule_Curseur Is Nothing Then
                 If Not _Cellule_Curseur.DataGridView Is Nothing Then
@@ -775,7 +775,7 @@ Partial Public Class VSDataGridView
             ElseIf Me.DataSource.GetType Is GetType(DataTable) Then
                 strSort = CType(Me.DataSource, DataTable).DefaultView.Sort
             ElseIf Me.DataSource.GetType Is GetType(DataSet) Then
-                strSort = CType(Me.DataSource, DataSet).Tables(MyBase.DataMember).DefaultView.Sort
+                strSort = CType(Me.DataSource, DataSet).Tables(DataMember).DefaultView.Sort
             End If
 
             Dim intPosPropr As Integer
@@ -815,7 +815,7 @@ Partial Public Class VSDataGridView
             ElseIf Me.DataSource.GetType Is GetType(System.Data.DataTable) Then
                 CType(Me.DataSource, DataTable).DefaultView.Sort = strSort
             ElseIf Me.DataSource.GetType Is GetType(System.Data.DataSet) Then
-                CType(Me.DataSource, DataSet).Tables(MyBase.DataMember).DefaultView.Sort = strSort
+                CType(Me.DataSource, DataSet).Tables(DataMember).DefaultView.Sort = strSort
             End If
             If Not _Cellule_Curseur Is Nothing Then
                 If Not _Cellule_Curseur.DataGridView Is Nothing Then

@@ -75,7 +75,7 @@ Partial Public Class VSDataGridView
             ElseIf l_typeDataSource Is GetType(DataTable) Then
                 l_strSortString = CType(DataSource, DataTable).DefaultView.Sort
             ElseIf l_typeDataSource Is GetType(DataSet) Then
-                l_strSortString = CType(DataSource, DataSet).Tables(MyBase.DataMember).DefaultView.Sort
+                l_strSortString = CType(DataSource, DataSet).Tables(DataMember).DefaultView.Sort
             End If
 
             Dim l_strSortDirection As String = String.Empty
@@ -144,7 +144,7 @@ Partial Public Class VSDataGridView
             ElseIf l_typeDataSourceTri Is GetType(DataTable) Then
                 CType(DataSource, DataTable).DefaultView.Sort = l_strSortString
             ElseIf l_typeDataSourceTri Is GetType(DataSet) Then
-                CType(DataSource, DataSet).Tables(MyBase.DataMember).DefaultView.Sort = l_strSortString
+                CType(DataSource, DataSet).Tables(DataMember).DefaultView.Sort = l_strSortString
             Else
                 ' Any other source is sorted by the SortColumn handler; rebinding and invalidating
                 ' then show its result.
@@ -181,7 +181,7 @@ Partial Public Class VSDataGridView
             ElseIf datasourcetype Is GetType(DataTable) Then
                 l_strSortString = CType(DataSource, DataTable).DefaultView.Sort
             ElseIf datasourcetype Is GetType(DataSet) Then
-                l_strSortString = CType(DataSource, DataSet).Tables(MyBase.DataMember).DefaultView.Sort
+                l_strSortString = CType(DataSource, DataSet).Tables(DataMember).DefaultView.Sort
             Else
                 l_strSortString = String.Empty
             End If
@@ -249,7 +249,7 @@ Partial Public Class VSDataGridView
             ElseIf datasourcetype Is GetType(DataTable) Then
                 CType(DataSource, DataTable).DefaultView.Sort = String.Empty
             ElseIf datasourcetype Is GetType(DataSet) Then
-                CType(DataSource, DataSet).Tables(MyBase.DataMember).DefaultView.Sort = String.Empty
+                CType(DataSource, DataSet).Tables(DataMember).DefaultView.Sort = String.Empty
             End If
 
             ' Every column must be a VSDataGridViewColumn, or this cast fails.

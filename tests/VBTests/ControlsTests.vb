@@ -109,6 +109,27 @@ Public Class ControlsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub UnSort_GrilleSurUnDataSet_RendLOrdreDesLignes()
+        Dim ds As New DataSet
+        ds.Tables.Add(Table())
+        Using oForm As New Form, oGrille As New VSDataGridView
+            oForm.Controls.Add(oGrille)
+            oGrille.AddColumn("Code", "Code", eTextBoxColumnType.String)
+            oGrille.AutoGenerateColumns = False
+            oGrille.DataSource = ds
+            oGrille.DataMember = "Taches"
+            oForm.Show()
+            Dim Codes As Func(Of String()) = Function() Enumerable.Range(0, 2).Select(Function(i) CStr(oGrille(i)(0).Value)).ToArray()
+
+            oGrille.Sort(oGrille.Columns(0), System.ComponentModel.ListSortDirection.Descending)
+            Assert.Equal(New String() {"B2", "A1"}, Codes())
+            oGrille.UnSort(True)
+            Assert.Equal(New String() {"A1", "B2"}, Codes())
+            Assert.Equal("", oGrille.SortString)
+        End Using
+    End Sub
+
     ''' <summary>A VSDataGrid of three rows, its columns given by a table style, as its callers build it.</summary>
     Private Shared Function GrilleDeTroisLignes(ByVal p_Form As Form) As VSDataGrid
         Dim dt As New DataTable("Taches")
