@@ -33,7 +33,7 @@ Public Class claDataObjectProvider
     ''' </summary>
     Public Function NewDataConnection(ByVal p_DataEngine As eDataEngine, Optional ByVal p_strDataSourceName As String = "") As claDataConnection
         Select Case p_DataEngine
-            Case eDataEngine.SQLSERVER, eDataEngine.SQLOLEDB
+            Case eDataEngine.SQLSERVER, eDataEngine.SQLOLEDB, eDataEngine.OpenJET2007
                 _oDataConnection = New claSQLConnection(p_DataEngine)
             Case eDataEngine.Oracle, eDataEngine.OracleManagedDataAccess
                 _oDataConnection = New ClaOmdaConnection
@@ -154,8 +154,6 @@ Public Class claDataObjectProvider
                 Return "TO_DATE('" & strDate & "', 'YYYY-MM-DD HH24:MI:SS')"
             Case eDataEngine.Informix
                 Return "DATETIME(" & strDate & ") YEAR TO SECOND"
-            Case eDataEngine.OpenJET2007
-                Return "#" & strDate & "#"
             Case Else
                 Return "CONVERT(DATETIME, '" & strDate & "', 120)"
         End Select

@@ -1,8 +1,9 @@
 Imports System.Data.SqlClient
 
 ''' <summary>
-''' SQL Server provider (engines SQLSERVER and SQLOLEDB) over System.Data.SqlClient. It holds one
-''' SqlConnection and at most one running transaction, tracked by _TransactionStarted.
+''' SQL Server provider (engines SQLSERVER, SQLOLEDB and OpenJET2007, the planning bases) over
+''' System.Data.SqlClient. It holds one SqlConnection and at most one running transaction, tracked
+''' by _TransactionStarted.
 ''' </summary>
 Public Class claSQLConnection
     Inherits claDataConnection

@@ -166,5 +166,18 @@ namespace Tests
             Assert.True(app.letLockEnvironnement(env.Numero, true));
             Assert.True(app.getLockEnvironnement(env.Numero));
         }
+
+        [Fact]
+        public void Serveur_Local_Sans_Service_SQL_Est_Refuse_Avec_Son_Message()
+        {
+            // The link screen tests the local server first: with no SQL Server service on this
+            // machine, it is refused before any connection is tried.
+            ObvaLio.claFileInfo fic = new ObvaLio.claFileInfo();
+            fic.HostName = "localhost";
+            DataBaseConnect dataBase = new DataBaseConnect(fic);
+
+            Assert.False(dataBase.Test_Serveur());
+            Assert.Contains("Le service SQL Server n'est pas démarré.", dataBase.ErrorMsg);
+        }
     }
 }

@@ -31,7 +31,7 @@ namespace AppConnect
 			_UserId = "o";
 			_UserPassword = "PASSWORD_PLACEHOLDER";
 			_UserPasswordStrong = "STRONG_PASSWORD_PLACEHOLDER";
-			_DataEngine = eDataEngine.SQLSERVER;
+			_DataEngine = eDataEngine.OpenJET2007;
 		}
 
 		public bool Open(string p_strUser, string p_strPwd)
@@ -567,7 +567,9 @@ namespace AppConnect
 
 		public static bool TestServiceIsLaunch()
 		{
-			ServiceController[] ctl = ServiceController.GetServices();
+			ServiceController[] ctl;
+			// Mono has no service list (NotImplementedException): no SQL Server service runs there.
+			try { ctl = ServiceController.GetServices(); } catch (NotImplementedException) { return false; }
 			foreach (ServiceController sc in ctl)
 			{
 				if (string.Compare(sc.ServiceName, ServiceName, true) == 0)

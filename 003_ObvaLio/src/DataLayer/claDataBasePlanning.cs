@@ -86,7 +86,10 @@ namespace ObvaLio.DataLayer
         /// <summary>True when the service of the local SQL Server instance is running.</summary>
         public static bool TestServiceIsLaunch()
         {
-            foreach (ServiceController sc in ServiceController.GetServices())
+            ServiceController[] ctl;
+            // Mono has no service list (NotImplementedException): no SQL Server service runs there.
+            try { ctl = ServiceController.GetServices(); } catch (NotImplementedException) { return false; }
+            foreach (ServiceController sc in ctl)
             {
                 if (string.Compare(sc.ServiceName, ServiceName, true) == 0)
                     return sc.Status == ServiceControllerStatus.Running;
