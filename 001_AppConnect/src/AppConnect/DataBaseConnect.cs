@@ -567,20 +567,8 @@ namespace AppConnect
 
 		public static bool TestServiceIsLaunch()
 		{
-			ServiceController[] ctl;
-			// Mono has no service list (NotImplementedException): no SQL Server service runs there.
-			try { ctl = ServiceController.GetServices(); } catch (NotImplementedException) { return false; }
-			foreach (ServiceController sc in ctl)
-			{
-				if (string.Compare(sc.ServiceName, ServiceName, true) == 0)
-				{
-					if (sc.Status == ServiceControllerStatus.Running)
-					{
-						return true;
-					}
-				}
-			}
-			return false;
+			// The same service (MSSQL$SQLEXPRESS_VSW) as the plannings' own test, false where Mono lists no services.
+			return claDataBasePlanning.TestServiceIsLaunch();
 		}
 	}
 }
