@@ -15,7 +15,7 @@ namespace AppConnect.Classes
         private string _strEtatTexte = "";
         private bool _AfficherBoutonAnnuler = false;
 
-        private EventWaitHandle[] _EventHandle = new EventWaitHandle[0];
+        private EventWaitHandle[] _EventHandle = new EventWaitHandle[1];
         private System.Timers.Timer _oTimer = null;
 
         private int _Progression1_Valeur = 0;
