@@ -157,10 +157,10 @@ namespace WelvoMex
                 switch (order)
                 {
                     case ListSortDirection.Ascending:
-                        CalendriersGrid.Datasource = ((List<Lien>)CalendriersGrid.DataSource).OrderBy(l => l.ActualCycle).ToList();
+                        CalendriersGrid.Datasource = ((List<Calendrier>)CalendriersGrid.DataSource).OrderBy(l => l.ActualCycle).ToList();
                         break;
                     case ListSortDirection.Descending:
-                        CalendriersGrid.Datasource = ((List<Lien>)CalendriersGrid.DataSource).OrderByDescending(l => l.ActualCycle).ToList();
+                        CalendriersGrid.Datasource = ((List<Calendrier>)CalendriersGrid.DataSource).OrderByDescending(l => l.ActualCycle).ToList();
                         break;
                 }
             }
