@@ -81,12 +81,15 @@ namespace WelvoMex
                     // Serveur and Identifiant_Planning must be set before this call so these
                     // preselections have values to match.
                     cbo_Serveur.SelectedValue = _strServeur;
-                    cbo_Planning.SelectedValue = _strNomPlanning;
+                    cbo_Planning.SelectedValue = _IDPlanning;
                     break;
                 case WelvoMex.eTypeSaisie.Suppression:
                     break;
             }
             f_Charger_Liste_Planning_DP("Locahost");
+            // The load preselects the first base, so the saved planning is selected again.
+            if (p_ModeSaisie == WelvoMex.eTypeSaisie.Modification)
+                cbo_Planning.SelectedValue = _IDPlanning;
             // Layout runs after the planning list loads because it reads
             // cbo_Planning.SelectedIndex to decide whether the credential boxes are editable.
             f_Agencer_Formulaire();
@@ -175,8 +178,8 @@ namespace WelvoMex
             if (rdo_Local.Checked)
             {
                 oServer.NomServeur = Environment.MachineName;
-                // Storing the text here means a later remote load with the same text is skipped.
-                _strLastServeur = strServeur;
+                // Clearing the stored text means a later remote load always runs.
+                _strLastServeur = string.Empty;
             }
             else if (rdo_Distant.Checked)
             {
@@ -385,7 +388,7 @@ namespace WelvoMex
                     _strServeur = cbo_Serveur.Text;
                 // Stored before the check below, so a rejected value can still be left in the
                 // field.
-                _IDPlanning = (int)cbo_Planning.SelectedValue;
+                Identifiant_Planning = (int)cbo_Planning.SelectedValue;
 
                 if (string.IsNullOrWhiteSpace(_strServeur) || _IDPlanning <= 0)
                 { return false; }
@@ -478,8 +481,8 @@ namespace WelvoMex
             // A name that is typed but not in the list is loaded when focus leaves the box.
             if (cbo_Serveur.SelectedIndex == -1 && cbo_Serveur.Text != string.Empty)
             {
-                f_Charger_Liste_Planning_DP(cbo_Serveur.Text);
                 cbo_Planning.ReadOnly = false;
+                f_Charger_Liste_Planning_DP(cbo_Serveur.Text);
             }
         }
         #endregion Fin Evènements du formulaire
