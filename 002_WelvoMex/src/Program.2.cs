@@ -392,10 +392,11 @@ namespace WelvoMex
                                 // où chargement de tous les enregistrements necessaires à l'exécution
                                 foreach (string strConfig in lstConfig)
                                 {
-                                    // lstReqID is declared once per environment block, so each
-                                    // "/c" run receives every configuration number gathered so far
-                                    // in that block, not only its own.
+                                    // lstReqID is declared once per environment block and is
+                                    // emptied here, so each "/c" run receives only its own
+                                    // configuration numbers.
                                     AppConnect.Classes.claTraitement oTraitement;
+                                    lstReqID.Clear();
 
                                     // On récupère les informations de chaque requête
                                     if (strConfig.Contains("-"))                // Borne inf - borne sup
