@@ -76,13 +76,17 @@ namespace WelvoMex
                     if (_arguments.Contains("/P"))
                     {
                         // The /P value ends at the next space. If /P is the last argument, no
-                        // space follows and the application quits.
+                        // space follows and the value runs to the end.
                         _idxPath2 = _arguments.IndexOf(" ", _idxPath + 1);
                         if (_idxPath2 == -1)
                         {
-                            _app.Quitter();
-                            Application.Exit();
-                            return;
+                            _idxPath2 = _arguments.Length;
+                            if (_idxPath2 < _idxPath + 3)
+                            {
+                                _app.Quitter();
+                                Application.Exit();
+                                return;
+                            }
                         }
                         // The 3 skips "/P" and the separator after it. In " /B /P:C:\Data /E:3",
                         // /P is at 4, so the value spans 7 to 14 and gives "C:\Data". A path with
@@ -299,10 +303,11 @@ namespace WelvoMex
                                             }
                                         }
 
-                                        AppConnect.Classes.claTraitement _lanceur = new AppConnect.Classes.claTraitement(_environn);
-                                        _lanceur.Mode_Interactif = false;
-                                        _lanceur.Lancer_Traitement(_config);
                                     }
+
+                                    AppConnect.Classes.claTraitement _lanceur = new AppConnect.Classes.claTraitement(_environn);
+                                    _lanceur.Mode_Interactif = false;
+                                    _lanceur.Lancer_Traitement(_config);
 
                                 }
 
