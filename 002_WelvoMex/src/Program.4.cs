@@ -65,10 +65,10 @@ namespace WelvoMex
                 {
                     // The directory value ends at the next '/' in the joined parameter string, so
                     // "/d:'C:\Envs' /b" gives "'C:\Envs' " with its trailing space kept. A
-                    // directory given as the last parameter has no following '/', and the
-                    // application exits without loading anything.
+                    // directory given as the last parameter runs to the end of the string.
                     Index2 = Param.IndexOf("/", Index + 1);
-                    if (Index2 == -1) // pas de répertoire spécifié
+                    if (Index2 == -1) { Index2 = Param.Length; }
+                    if (Index2 == Index + 3) // pas de répertoire spécifié
                     { Environnements.Quitter(); Application.Exit(); return; }
                     Chemin = Param.Substring(Index + 3, Index2 - (Index + 3));
                     // Single quotes let a path with spaces survive being split into several args;
@@ -174,12 +174,13 @@ namespace WelvoMex
                                 else
                                 { // On lance le traitement pour les configurations spécifiées
                                     // ListeConfigurations is shared by every "/c" value of this
-                                    // environment and is never cleared. Each processing run
-                                    // therefore includes the configurations from the earlier
-                                    // values as well. With "/c:1" then "/c:3", the second run gets
-                                    // 1 and 3.
+                                    // environment and is cleared before each value. Each
+                                    // processing run therefore includes only the configurations
+                                    // of its own value. With "/c:1" then "/c:3", the second run
+                                    // gets 3.
                                     foreach (string TValeur in Configurations)
                                     {
+                                        ListeConfigurations.Clear();
                                         // A range "a-b" walks positions a to b inclusive. A bound
                                         // that does not parse becomes 0, so "-5" covers 0 to 5. If
                                         // a is greater than b, nothing is added.
