@@ -235,6 +235,8 @@ namespace WelvoMex
 
                 if (_Configuration.Type != eTypeConfiguration.Actualisation)
                     tab_Principal.TabPages.Remove(pag_Liens);
+                else if (!tab_Principal.TabPages.Contains(pag_Liens))
+                    tab_Principal.TabPages.Add(pag_Liens);
             }
             else
             {
@@ -281,14 +283,13 @@ namespace WelvoMex
         {
             List<String> w_Colonnes = new List<string>();
 
-            // The result is the exclusion list for the other link combos. Only the selection of
-            // p_Combo itself is collected. In destination-ID mode, a selection in the work order
-            // combo is added twice, which Contains tolerates.
+            // The result is the exclusion list for p_Combo. The selections of the other link
+            // combos are collected.
             if (p_Combo.Name != cbo_Lien_Colonne_OF.Name)
             {
-                if (p_Combo.SelectedIndex != -1)
+                if (cbo_Lien_Colonne_OF.SelectedIndex != -1)
                 {
-                    w_Colonnes.Add(f_getComboBoxSelectedText(p_Combo));
+                    w_Colonnes.Add(f_getComboBoxSelectedText(cbo_Lien_Colonne_OF));
                 }
             }
 
@@ -296,9 +297,9 @@ namespace WelvoMex
             {
                 if (p_Combo.Name != cbo_Lien_Colonne_Duree_Lien.Name)
                 {
-                    if (p_Combo.SelectedIndex != -1)
+                    if (cbo_Lien_Colonne_Duree_Lien.SelectedIndex != -1)
                     {
-                        w_Colonnes.Add(f_getComboBoxSelectedText(p_Combo));
+                        w_Colonnes.Add(f_getComboBoxSelectedText(cbo_Lien_Colonne_Duree_Lien));
                     }
                 }
             }
@@ -306,17 +307,17 @@ namespace WelvoMex
             {
                 if (p_Combo.Name != cbo_Lien_Colonne_Enum_ID_Destination.Name)
                 {
-                    if (p_Combo.SelectedIndex != -1)
+                    if (cbo_Lien_Colonne_Enum_ID_Destination.SelectedIndex != -1)
                     {
-                        w_Colonnes.Add(f_getComboBoxSelectedText(p_Combo));
+                        w_Colonnes.Add(f_getComboBoxSelectedText(cbo_Lien_Colonne_Enum_ID_Destination));
                     }
                 }
 
                 if (p_Combo.Name != cbo_Lien_Colonne_Enum_Duree_Lien.Name)
                 {
-                    if (p_Combo.SelectedIndex != -1)
+                    if (cbo_Lien_Colonne_Enum_Duree_Lien.SelectedIndex != -1)
                     {
-                        w_Colonnes.Add(f_getComboBoxSelectedText(p_Combo));
+                        w_Colonnes.Add(f_getComboBoxSelectedText(cbo_Lien_Colonne_Enum_Duree_Lien));
                     }
                 }
 
@@ -372,33 +373,33 @@ namespace WelvoMex
 
             wListeColonnesSelectionnees = f_Liste_Colonne_Selectionnee_Lien(p_Combo);
 
-            // Reloads the other link combos without the column just chosen, so one column cannot
-            // be picked in two of them. Their own selection is kept when it is still listed.
+            // Reloads the other link combos without the columns chosen in the other combos, so one
+            // column cannot be picked in two of them. Their own selection is kept when it is still listed.
             if (p_Combo == cbo_Lien_Colonne_OF)
             {
                 if (rdo_Lien_Lineaire.Checked)
                 {
-                    f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Duree_Lien, wSource, wListeColonnesSelectionnees, true);
+                    f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Duree_Lien, wSource, f_Liste_Colonne_Selectionnee_Lien(cbo_Lien_Colonne_Duree_Lien), true);
                 }
                 else if (rdo_Lien_ID_Destination.Checked)
                 {
-                    f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Enum_ID_Destination, wSource, wListeColonnesSelectionnees, true);
-                    f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Enum_Duree_Lien, wSource, wListeColonnesSelectionnees, true);
+                    f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Enum_ID_Destination, wSource, f_Liste_Colonne_Selectionnee_Lien(cbo_Lien_Colonne_Enum_ID_Destination), true);
+                    f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Enum_Duree_Lien, wSource, f_Liste_Colonne_Selectionnee_Lien(cbo_Lien_Colonne_Enum_Duree_Lien), true);
                 }
             }
             else if (p_Combo == cbo_Lien_Colonne_Duree_Lien)
             {
-                f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_OF, wSource, wListeColonnesSelectionnees, true);
+                f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_OF, wSource, f_Liste_Colonne_Selectionnee_Lien(cbo_Lien_Colonne_OF), true);
             }
             else if (p_Combo == cbo_Lien_Colonne_Enum_Duree_Lien)
             {
-                f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_OF, wSource, wListeColonnesSelectionnees, true);
-                f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Enum_ID_Destination, wSource, wListeColonnesSelectionnees, true);
+                f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_OF, wSource, f_Liste_Colonne_Selectionnee_Lien(cbo_Lien_Colonne_OF), true);
+                f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Enum_ID_Destination, wSource, f_Liste_Colonne_Selectionnee_Lien(cbo_Lien_Colonne_Enum_ID_Destination), true);
             }
             else if (p_Combo == cbo_Lien_Colonne_Enum_ID_Destination)
             {
-                f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_OF, wSource, wListeColonnesSelectionnees, true);
-                f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Enum_Duree_Lien, wSource, wListeColonnesSelectionnees, true);
+                f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_OF, wSource, f_Liste_Colonne_Selectionnee_Lien(cbo_Lien_Colonne_OF), true);
+                f_Charger_Combox_Colonne_Source(cbo_Lien_Colonne_Enum_Duree_Lien, wSource, f_Liste_Colonne_Selectionnee_Lien(cbo_Lien_Colonne_Enum_Duree_Lien), true);
             }
         }
 
