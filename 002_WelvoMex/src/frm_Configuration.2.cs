@@ -341,10 +341,9 @@ namespace WelvoMex
                                     List<AppConnect.Sources.claMappageLien> mappages1 = this.configuration.Mappage.get_Mappages_Existants(donnees);
                                     if (mappages1.Count == 1)
                                     {
-                                        // Only a single mapping whose destination has no linked
-                                        // datum marks this node. Otherwise it is left without an
-                                        // image.
-                                        if (mappages1[0].Destination.Donnee_Liee == null)
+                                        // A single mapping marks this node: 2 when its destination
+                                        // has no linked datum, 1 otherwise.
+                                        if (mappages1.Count == 1)
                                         {
                                             if (mappages1.Where<AppConnect.Sources.claMappageLien>(b => b.Destination.Donnee_Liee == null).Count<AppConnect.Sources.claMappageLien>() >= 1)
                                             {
