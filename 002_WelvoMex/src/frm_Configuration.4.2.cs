@@ -116,20 +116,21 @@ namespace WelvoMex
 
         /// <summary>
         /// Locks or unlocks the routing controls to match p_checked and records the change in the
-        /// modification list. The mapping check runs whenever a configuration exists, whatever the
-        /// value of p_checked. A conflict forces the box back off and ends the method.
+        /// modification list. The mapping check runs when a configuration exists and p_checked is
+        /// true. A conflict forces the box and the routing flag back off and ends the method.
         /// </summary>
         private void f_Active_Creation_Gamme(bool p_checked)
         {
             string strRetour = string.Empty;
 
             this.Cursor = Cursors.WaitCursor;
-            if (_Configuration != null && !f_Controle_Mappage_Activation_Gamme(out strRetour))
+            if (_Configuration != null && p_checked && !f_Controle_Mappage_Activation_Gamme(out strRetour))
             {
                 MessageBox.Show(this, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0414", "Certains mappages sont déjà affectés, ceci n'est pas conforme dans le cadre de la génération de gamme\r\nVeuillez-supprimer les mappages suivants :%/%1", strRetour), ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0084", "Attention"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 // Unchecking here raises CheckedChanged again. The handler returns straight away
                 // because the caller has already set _blnActionEnCours.
                 chk_Active_Creation_Gamme.Checked = false;
+                _Configuration.Gammes.Actif = false;
                 // The cursor is reset here because this early return skips the reset at the end of
                 // the method.
                 this.Cursor = Cursors.Default;
@@ -525,6 +526,7 @@ namespace WelvoMex
             frm_Source oSrc = new frm_Source();
             oSrc.Formulaire_Configurer(eTypeSaisie.Modification, _srcCourante);
             oSrc.ShowDialog(this);
+            oSrc.Dispose();
         }
 
         /// <summary>
