@@ -175,10 +175,11 @@ namespace WelvoMex
 
             f_Charger_Formulaire();
 
-            // By this point f_Charger_Formulaire has already set _blnChargement back to false. A
-            // selection handler that checks the flag will treat this selection as a normal change,
-            // and it replaces the one made for the main linked source.
-            if (_Configuration.Liste_Sources_Liees.Count > 0)
+            // By this point f_Charger_Formulaire has already set _blnChargement back to false, so
+            // it is set again here and selection handlers see this selection as loading. The first
+            // source is selected only when no source has been selected yet.
+            _blnChargement = true;
+            if (_Configuration.Liste_Sources_Liees.Count > 0 && cbo_Sources.SelectedIndex < 0 && cbo_Sources.Items.Count > 0)
                 cbo_Sources.SelectedIndex = 0;
 
             _blnChargement = false;
