@@ -204,10 +204,9 @@ namespace WelvoMex
             configuration = p_Configuration;
             LoadConfiguration();
             // p_Configuration must not be null. LoadConfiguration skips a null configuration, but
-            // this line then reads its linked-source list and throws. When the list is not empty,
-            // index 0 is selected here, after LoadConfiguration has already chosen a principal
-            // source.
-            if (configuration.Liste_Sources_Liees.Count > 0) { mainSourceCombo.SelectedIndex = 0; }
+            // this line then reads its linked-source list and throws. When the list is not empty
+            // and LoadConfiguration left no source selected, index 0 is selected here.
+            if (configuration.Liste_Sources_Liees.Count > 0 && mainSourceCombo.SelectedIndex < 0 && mainSourceCombo.Items.Count > 0) { mainSourceCombo.SelectedIndex = 0; }
 
             isLoadingData = false;
         }
