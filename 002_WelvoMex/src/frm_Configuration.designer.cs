@@ -221,15 +221,15 @@ namespace WelvoMex
         {
             List<string> l = new List<string>();
 
-            if (vcboSource.Name != "<Null>" && vcboSource.SelectedIndex != -1) l.Add(GetSelectedColumnLabel(vcboSource));
+            if (identifierColumnComboBox.Name != "<Null>" && identifierColumnComboBox.SelectedIndex != -1) l.Add(GetSelectedColumnLabel(identifierColumnComboBox));
             if (linkDurationRadio.Checked)
             {
-                if (vcboSource.Name != "<Null>" && vcboSource.SelectedIndex != -1) l.Add(GetSelectedColumnLabel(vcboSource));
+                if (durationColumnCombo.Name != "<Null>" && durationColumnCombo.SelectedIndex != -1) l.Add(GetSelectedColumnLabel(durationColumnCombo));
             }
             else if (doubleColumnRadioButton.Checked)
             {
-                if (vcboSource.Name != "<Null>" && vcboSource.SelectedIndex != -1) l.Add(GetSelectedColumnLabel(vcboSource));
-                if (vcboSource.Name != "<Null>" && vcboSource.SelectedIndex != -1) l.Add(GetSelectedColumnLabel(vcboSource));
+                if (destinationCombo.Name != "<Null>" && destinationCombo.SelectedIndex != -1) l.Add(GetSelectedColumnLabel(destinationCombo));
+                if (destinationDurationCombo.Name != "<Null>" && destinationDurationCombo.SelectedIndex != -1) l.Add(GetSelectedColumnLabel(destinationDurationCombo));
             }
 
             return l;
@@ -317,7 +317,7 @@ namespace WelvoMex
             for (int i = 0; i < lc.Count; i++)
             {
                 col = lc[i];
-                if (listeSelectionnes != null && listeSelectionnes.Contains(col.Libelle))
+                if (listeSelectionnes != null && listeSelectionnes.Contains(col.Libelle) && !(bMemeOrdre && col == t))
                 {
                 }
                 else
