@@ -346,17 +346,6 @@ namespace WelvoMex
             if (l_Col == null)
                 return;
 
-            switch (p_intType)
-            {
-                case 1:
-                    _oRelation.Colonnes_Source.Remove(l_Col);
-                    break;
-
-                case 2:
-                    _oRelation.Colonnes_Destination.Remove(l_Col);
-                    break;
-            }
-
             l_Lst.Items.Remove(l_Lst.SelectedItem);
             l_Lst.SelectedItem = null;
         }
