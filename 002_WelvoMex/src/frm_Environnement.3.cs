@@ -498,17 +498,20 @@ namespace WelvoMex
                 // The source is looked up again for each relation, although the number does not
                 // change inside the loop.
                 v_SourceTemp = this.m_Environnement.Sources(p_shtNumSource);
-                foreach (Colonne v_Col in v_Relation.Colonnes_Source)
-                {
-                    if (!v_SourceTemp.Contient_Colonne(v_Col))
-                    {
-                        v_bolColSouOrigine = false;
-                        break;
-                    }
-                }
-                if (v_bolColSouOrigine)
+                if (v_Relation.Source_Origine == p_shtNumSource)
                 {
                     foreach (Colonne v_Col in v_Relation.Colonnes_Source)
+                    {
+                        if (!v_SourceTemp.Contient_Colonne(v_Col))
+                        {
+                            v_bolColSouOrigine = false;
+                            break;
+                        }
+                    }
+                }
+                if (v_Relation.Source_Destination == p_shtNumSource)
+                {
+                    foreach (Colonne v_Col in v_Relation.Colonnes_Destination)
                     {
                         if (!v_SourceTemp.Contient_Colonne(v_Col))
                         {
@@ -518,7 +521,7 @@ namespace WelvoMex
                     }
                 }
 
-                if (!v_bolColSouOrigine && !v_bolColSouDestination)
+                if (!v_bolColSouOrigine || !v_bolColSouDestination)
                 {
                     v_Relations_Erreurs.Add(v_Relation);
                     MessageBox.Show(this,
@@ -1118,7 +1121,7 @@ namespace WelvoMex
                 }
                 else
                 {
-                    this.cboConfigurations.SelectedIndex = v_intIndex;
+                    this.cboConfigurations.SelectedIndex = Math.Min(v_intIndex, this.cboConfigurations.Items.Count - 1);
                 }
             }
         }
