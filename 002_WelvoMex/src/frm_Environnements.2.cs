@@ -360,6 +360,10 @@ namespace WelvoMex
                         _oApplication.Session_Management.Supprimer_Historique_Environnement(ind);
                         _oApplication.Sauvegarde_Environnements();
                     }
+                    else
+                    {
+                        _oApplication.letLockEnvironnement(ind, false);
+                    }
                     f_Agencer_bouton(!string.IsNullOrWhiteSpace(_oApplication.Repertoire_Stockage));
                 }
             }
@@ -1074,7 +1078,7 @@ namespace WelvoMex
 
         private void txt_Repertoire_ValidatingValue(object sender, VSCancelEventArgs e)
         {
-            f_Valide_Repertoire(ref txt_Repertoire);
+            e.Cancel = !f_Valide_Repertoire(ref txt_Repertoire);
         }
 
         private void btn_Erreur_Methodes_Click(object sender, EventArgs e)
