@@ -179,6 +179,10 @@ namespace WelvoMex
 				}
 				appConnect.Sauvegarde_Environnements();
 			}
+			else
+			{
+				appConnect.letLockEnvironnement(numero);
+			}
 		}
 
 		private void Modifier_Environnement()
@@ -199,9 +203,9 @@ namespace WelvoMex
 				MessageBox.Show(this, d.aaz(27830), d.aaz(27747), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
 				return;
 			}
-			environnement.Dataset.Clear();
 			if (environnement != null)
 			{
+				environnement.Dataset.Clear();
 				((ObvaLio.claBag)appConnect.Bag).Progression.Style = ObvaLio.eStyleProgression.Simple;
 				((ObvaLio.claBag)appConnect.Bag).Progression.Formulaire_Principal = this;
 				((ObvaLio.claBag)appConnect.Bag).Progression.Start();
@@ -337,6 +341,7 @@ namespace WelvoMex
 						{
 							appConnect.Repertoire_Stockage = tb_Repertoire.Text;
 							appConnect.Chargement_Environnements();
+							Formulaire_Charger();
 							cb_Environnements.Focus();
 							Activer_Boutons(true);
 						}
@@ -702,7 +707,7 @@ namespace WelvoMex
 
 		private void OnRepertoireValidating(object sender, VSCancelEventArgs e)
 		{
-			Verifier_Repertoire(ref tb_Repertoire);
+			e.Cancel = !Verifier_Repertoire(ref tb_Repertoire);
 		}
 
 		private void btnShowErreurs_Click(object sender, EventArgs e)
