@@ -480,13 +480,27 @@ namespace WelvoMex
             // The editor's precompiled code, not its raw text, is what gets checked and compiled.
             strCode = ctl_Script.GetPrecompiledCode();
             blnSuccess = f_Compilateur_Controler_Instructions(strCode, ref arrForbiden);
+            if (!blnSuccess)
+            {
+                String strInterdit = ((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0309", "Des erreurs existent dans le code de la formule : ") + System.Environment.NewLine;
+                foreach (String strInterdiction in arrForbiden)
+                {
+                    strInterdit += strInterdiction + System.Environment.NewLine;
+                }
+
+                MessageBox.Show(this, strInterdit,
+                                                    ((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0310", "Validation"),
+                                                    MessageBoxButtons.OK,
+                                                    MessageBoxIcon.Hand);
+                return false;
+            }
 
             claFonctionCalcul objFonctionCalcul;
             objFonctionCalcul = new claFonctionCalcul();
 
-            // The expected return type comes from the list's current item even when the list is
-            // hidden.
-            if (!objFonctionCalcul.Tester_Code(_TypeMethode, strCode, f_Converti_To_Type((TypeCode)((cboItem)cbo_TypeRetour.SelectedItem).Valeur), ref arrErrors))
+            // The expected return type comes from the list's current item when the list is
+            // visible, and is Boolean when it is hidden.
+            if (!objFonctionCalcul.Tester_Code(_TypeMethode, strCode, f_Converti_To_Type(cbo_TypeRetour.Visible ? (TypeCode)((cboItem)cbo_TypeRetour.SelectedItem).Valeur : TypeCode.Boolean), ref arrErrors))
             {
                 String strErreur = ((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0309", "Des erreurs existent dans le code de la formule : ") + System.Environment.NewLine;
                 foreach (String strError in arrErrors)
