@@ -457,11 +457,10 @@ namespace WelvoMex
             string strCode = sscFormule.GetPrecompiledCode();
             Verif_Nom_Script(strCode, out strColonneGen);
 
-            // The expected return type is always read from the combo, even when the combo is
-            // hidden. For hidden types it still holds the item chosen by Param_ComboType or by the
-            // user.
+            // The expected return type is read from the combo when it is visible. For hidden
+            // types the return type is Boolean.
             if (!CompilateurDPC.Tester_Code(tpm_Formule, strCode,
-                Type_Data_Convert((TypeCode)((cboItem)cbo_TypeRetour.SelectedItem).Valeur),
+                Type_Data_Convert(cbo_TypeRetour.Visible ? (TypeCode)((cboItem)cbo_TypeRetour.SelectedItem).Valeur : TypeCode.Boolean),
                 out strMessageErreur))
             {
                 string strMessage = "Erreur de compilation :" + Environment.NewLine;
