@@ -482,10 +482,10 @@ namespace WelvoMex
             strFormule = this.txtcode.GetPrecompiledCode();
             intRetour = FnCtrl_Bad_Constants(strFormule, ref strControle);
 
-            // The expected return type is read from the combo's current selection even when the
-            // combo is hidden. Formulaire_InitCombo must therefore have run, or SelectedItem is
-            // null and the cast throws.
-            if (!CompilateurDPC.Tester_Code(this.pTypeMethode, strFormule, GetTypeFromTypeCode((System.TypeCode)((cboItem)(this.cboTypeRetour.SelectedItem)).Valeur), ref arrErrors))
+            // The expected return type is read from the combo's current selection when the combo
+            // is visible, and is Boolean when it is hidden. Formulaire_InitCombo must therefore
+            // have run, or SelectedItem is null and the cast throws.
+            if (!CompilateurDPC.Tester_Code(this.pTypeMethode, strFormule, GetTypeFromTypeCode(this.cboTypeRetour.Visible ? (System.TypeCode)((cboItem)(this.cboTypeRetour.SelectedItem)).Valeur : System.TypeCode.Boolean), ref arrErrors))
             {
                 string strMsg = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ERREUR_VALIDATION", "Votre code n'a pas pu être validé, veuillez comprendre les erreurs de compilation suivantes:") + Environment.NewLine;
                 foreach (String s in arrErrors)
