@@ -110,13 +110,15 @@ namespace WelvoMex
                     // Modification mode preselects the values set through Serveur and
                     // Identifiant_Planning beforehand.
                     this.cbo_Serveur.SelectedValue = this.m_Serveur;
-                    this.cbo_Planning.SelectedValue = this.m_NomPlanning;
+                    this.cbo_Planning.SelectedValue = this.m_IdentifiantPlanning;
                     break;
                 case eTypeSaisie.Suppression:
                     break;
             }            
             // Which server is queried depends on the radio buttons and the server combo text.
             this.m_Call_Liste_Planning_Affichage("");
+            if (this.m_ModeSaisie == eTypeSaisie.Modification)
+                this.cbo_Planning.SelectedValue = this.m_IdentifiantPlanning;
             this.m_Actualiser_Controles();
         }        
         private void m_Charger_Serveurs()
@@ -292,7 +294,7 @@ namespace WelvoMex
             {
                 if (this.cbo_Serveur.SelectedItem == null)
                     return false;                
-                server = ((cboItem)this.cbo_Serveur.SelectedItem).Valeur.ToString();
+                server = ((cboItem)this.cbo_Serveur.SelectedItem).Valeur.ToString() + "\\Direct_Planning";
             }            
             // SelectedValue is an int only while a bound schedule is selected. This guards the
             // cast below.
@@ -370,7 +372,7 @@ namespace WelvoMex
                 this.m_Serveur = (string)this.cbo_Serveur.Text;
             }            
             // With no selected schedule the number becomes 0, and this check rejects it.
-            this.m_IdentifiantPlanning = (this.cbo_Planning.SelectedValue is int) ? (int)this.cbo_Planning.SelectedValue : 0;
+            this.Identifiant_Planning = (this.cbo_Planning.SelectedValue is int) ? (int)this.cbo_Planning.SelectedValue : 0;
             if (System.String.IsNullOrWhiteSpace(this.m_Serveur) == true || this.m_IdentifiantPlanning <= 0)
                 return false;
             return true;
