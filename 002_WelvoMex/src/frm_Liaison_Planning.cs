@@ -153,7 +153,7 @@ namespace WelvoMex
                 case WelvoMex.eTypeSaisie.Modification :
                     
                     cbxServeur.SelectedValue = this._Serveur;
-                    cbxBasesdedonnees.SelectedValue = this._NomPlanning;
+                    cbxBasesdedonnees.SelectedValue = this._IdPlanning;
                     break;
 
                 case WelvoMex.eTypeSaisie.Suppression :
@@ -164,6 +164,8 @@ namespace WelvoMex
             // The reload must run before the display settings, since those read the base selection
             // the reload leaves behind.
             this.pRechargerListeBDD(ResourceStringDecoder.LookupString(58216));
+            if (p_ModeSaisie == WelvoMex.eTypeSaisie.Modification)
+                cbxBasesdedonnees.SelectedValue = this._IdPlanning;
             this.pConfigurerAffichageFormulaire();
         }
 
@@ -270,7 +272,7 @@ namespace WelvoMex
             if (rdbActuelneLocal.Checked)
             {
                 colInstance.NomServeur = Environment.MachineName;
-                _Temp = strNomServeur;
+                _Temp = String.Empty;
             }
             else if (rdbServeurDistant.Checked)
             {
@@ -349,13 +351,15 @@ namespace WelvoMex
 
             DataBaseConnect dataBase = new DataBaseConnect(fic);
 
-            // If the server does not answer, the base combo becomes read-only and the reload stops
-            // before the list is rebound.
+            // If the server does not answer, the base list is emptied, the combo becomes read-only
+            // and the reload stops.
             if (dataBase.Test_Serveur() == false)
             {
                 MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6589), ResourceStringDecoder.LookupString(6578)) + Environment.NewLine + dataBase.ErrorMsg, this.Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
 
                 this.Cursor = Cursors.Default;
+
+                cbxBasesdedonnees.DataSource = null;
 
                 cbxBasesdedonnees.ReadOnly = true;
                 return;
@@ -388,8 +392,8 @@ namespace WelvoMex
         }
 
         /// <summary>
-        /// Tests the login against the chosen base. It returns false only when remote mode has no
-        /// list item selected, and true whether or not the login passed.
+        /// Tests the login against the chosen base. It returns false when remote mode has no
+        /// list item selected or no base is selected, and true whether or not the login passed.
         /// </summary>
         private bool pConnecterPlanning()
         {
@@ -413,6 +417,9 @@ namespace WelvoMex
                 // tested.
                 strNomInstance = ((cboItem)cbxServeur.SelectedItem).Valeur.ToString();
             }
+
+            if (cbxBasesdedonnees.SelectedValue == null)
+                return false;
 
             intIdBase = (int)cbxBasesdedonnees.SelectedValue;
 
@@ -602,8 +609,8 @@ namespace WelvoMex
             // Leaving the box with typed text that matches no list item loads that server's bases.
             if (cbxServeur.SelectedIndex == -1 && cbxServeur.Text != String.Empty)
             {
-                pRechargerListeBDD(cbxServeur.Text);
                 cbxBasesdedonnees.ReadOnly = false;
+                pRechargerListeBDD(cbxServeur.Text);
             }
         }
         #endregion
