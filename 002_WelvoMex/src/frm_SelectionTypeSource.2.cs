@@ -52,7 +52,7 @@ namespace WelvoMex
                 List<Type> tListeClasse = f_getSources(strFile);
                 foreach (Type tClasse in tListeClasse)
                 {
-                    if (tClasse.IsAbstract == false && tClasse.BaseType == typeof(claSource) || (tClasse.BaseType != null && tClasse.BaseType.BaseType == typeof(claSource)))
+                    if (tClasse.IsAbstract == false && (tClasse.BaseType == typeof(claSource) || (tClasse.BaseType != null && tClasse.BaseType.BaseType == typeof(claSource))))
                     {
                         // Each candidate is instantiated to read EstActive, so it needs a public
                         // parameterless constructor. An exception thrown here propagates out of
