@@ -79,8 +79,8 @@ namespace WelvoMex
                 foreach (Type oType in Types)
                 {
                     //Ne garder que les classes derivees de claSource (directement ou au second niveau)
-                    if ((oType.IsAbstract || oType.BaseType != typeof(claSource)) &&
-                        !(oType.BaseType != null && oType.BaseType.BaseType == typeof(claSource)))
+                    if (oType.IsAbstract || (oType.BaseType != typeof(claSource) &&
+                        !(oType.BaseType != null && oType.BaseType.BaseType == typeof(claSource))))
                     {
                         continue;
                     }
