@@ -468,6 +468,7 @@ namespace WelvoMex
 
                         titre = ((ApplicationBag)this._Application.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(3323), ResourceStringDecoder.LookupString(3294));
                         message = ((ApplicationBag)this._Application.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(3126), ResourceStringDecoder.LookupString(3094));
+                        MessageBox.Show(this, message, titre, MessageBoxButtons.OK, MessageBoxIcon.Error);
 
                         // The list is reloaded without filters even on failure, because part of
                         // the data may have changed. The filter bar is reattached only after the
