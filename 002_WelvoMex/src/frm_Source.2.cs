@@ -321,9 +321,14 @@ namespace WelvoMex
                 t_column.Data_Type_Code = Type.GetTypeCode(t_frmFormule.Retour_DataType);
                 t_column.Data_Type = t_frmFormule.Retour_DataType;
 
-                if (_srcCourante.Ajoute_Colonne_Calculee(t_frmFormule.Methode.Libelle, t_frmFormule.Methode.Code,
-                    t_frmFormule.Type_Colonne, t_frmFormule.Retour_DataType) == null)
+                t_column = _srcCourante.Ajoute_Colonne_Calculee(t_frmFormule.Methode.Libelle, t_frmFormule.Methode.Code,
+                    t_frmFormule.Type_Colonne, t_frmFormule.Retour_DataType);
+                if (t_column == null)
                 {
+                    this.ResumeLayout();
+                    this.Cursor = Cursors.Default;
+                    t_frmFormule.Dispose();
+                    return;
                 }
 
                 t_tvn.Text = t_frmFormule.Methode.Libelle;
@@ -470,7 +475,7 @@ namespace WelvoMex
             if (t_frmFormule.Methode == null)
             {
                 t_frmFormule.Methode = new AppConnect.Classes.claMethodeCalcul();
-                blnPlusdeMethode = true;
+                blnPlusdeMethode = (t_methode == null);
             }
             // Default for a source with no function yet: a source-level method that returns
             // Boolean.
@@ -1040,6 +1045,8 @@ namespace WelvoMex
 
         protected override void Dispose(bool disposing)
         {
+            if (disposing && _srcCourante != null)
+                _srcCourante.Error -= _srcCourante_Error;
             if (disposing && (components != null))
             {
                 components.Dispose();
