@@ -221,7 +221,7 @@ namespace WelvoMex
                 cln.Data_Type = fm_formule.Retour_DataType;
                 Colonne c = this.m_Source.Ajoute_Colonne_Calculee(fm_formule.Methode.Libelle, fm_formule.Methode.Code, fm_formule.Type_Colonne, fm_formule.Retour_DataType);
                 tn.Text = fm_formule.Methode.Libelle;
-                tn.Tag = cln;
+                tn.Tag = c;
                 this.Noeud_Colonnes_Calculees().Nodes.Add(tn);
                 this.Recalculer_Formules();
                 this.ResumeLayout();
