@@ -205,7 +205,7 @@ namespace WelvoMex
              
                 vtb_configSource.Text = m_Source.Configuration_ToString();
 
-                // M_Source_Error is attached on each load and removed in the finalizer.
+                // M_Source_Error is attached on each load and removed when the form is disposed.
                 m_Source.Error += M_Source_Error;
             }
             Formulaire_DesactiverTraitement(false);
@@ -325,14 +325,15 @@ namespace WelvoMex
                 _obj.Data_Type_Code = Type.GetTypeCode(_Fmethode.Retour_DataType);
                 _obj.Data_Type = _Fmethode.Retour_DataType;
 
-                // The tree node carries the local _obj, not what this call returns. The node is
-                // added and logged whatever the result.
-                if (m_Source.Ajoute_Colonne_Calculee(_Fmethode.Methode.Libelle,
+                // The tree node carries the column returned by this call, or the local _obj when
+                // it returns null. The node is added and logged whatever the result.
+                Colonne _ajout = m_Source.Ajoute_Colonne_Calculee(_Fmethode.Methode.Libelle,
                        _Fmethode.Methode.Code,
                        _Fmethode.Type_Colonne,
-                       _Fmethode.Retour_DataType) == null)
+                       _Fmethode.Retour_DataType);
+                if (_ajout != null)
                 {
-  
+                    _obj = _ajout;
                 }
                 _nd.Text = _Fmethode.Methode.Libelle;
                 _nd.Tag = _obj;
@@ -467,12 +468,12 @@ namespace WelvoMex
                     break;
             }
 
-            // Nouvelle is true only when the freshly created dialog has no Methode yet. It picks
+            // Nouvelle is true only when the source has no method of that kind yet. It picks
             // the "new" or "modified" log entry and the dialog mode.
             if (_fmethode.Methode == null)
             {
                 _fmethode.Methode = new claMethodeCalcul();
-                Nouvelle = true;
+                Nouvelle = (_met == null);
             }
             // For a value of _a other than 1 or 2, or when the method is not set, a fresh
             // source method (Source_Traitement) returning Boolean is edited.
@@ -964,6 +965,10 @@ namespace WelvoMex
             if (disposing && (components != null))
             {
                 components.Dispose();
+            }
+            if (disposing && m_Source != null)
+            {
+                m_Source.Error -= M_Source_Error;
             }
             base.Dispose(disposing);
         }
