@@ -21,6 +21,11 @@ namespace WelvoMex
             this.f_Formulaire_Localiser();
 	}
         
+        private void btn_Fermer_Click(object sender, System.EventArgs e)
+        {
+            this.Close();
+        }
+
         void f_Formulaire_Localiser()
         {
 
@@ -77,6 +82,7 @@ namespace WelvoMex
             this.btn_Fermer.TabIndex = 0;
             this.btn_Fermer.Text = "Fermer";
             this.btn_Fermer.UseVisualStyleBackColor = true;
+            this.btn_Fermer.Click += new System.EventHandler(this.btn_Fermer_Click);
             // 
             // txt_Erreur
             // 
