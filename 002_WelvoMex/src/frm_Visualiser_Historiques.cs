@@ -190,6 +190,7 @@ namespace WelvoMex
             pagingEntite = 1;
             pagingIP = 1;
             pagingLien = 1;
+            txtPage.Value = 1;
 
             if (cboItem != null)
             {
@@ -562,7 +563,7 @@ namespace WelvoMex
                 .OrderByDescending(h => h.ID_Traitement).ToList();
             // The page count rounds up: 25000 rows give 3 pages, 10000 give 1, and 0 give 0. It is
             // recomputed on each load, which is why HistoPaging runs after the load.
-            nbMaxPageTaches = Convert.ToInt32(Math.Ceiling(clsAppConnect.Session_Management.getNbTaches(new List<Filter>()) / 10000d));
+            nbMaxPageTaches = Convert.ToInt32(Math.Ceiling(clsAppConnect.Session_Management.getNbTaches(p_lstFilter) / 10000d));
             dgwHistorique.ResumeLayout(true);
         }
 
@@ -577,7 +578,7 @@ namespace WelvoMex
             // Same paging as the task history: page n skips (n - 1) * 10000 rows and takes 10000.
             dgwHistorique.DataSource = clsAppConnect.Session_Management.getListeEntites(p_lstFilter, (pagingEntite - 1) * 10000, 10000)
            .OrderByDescending(h => h.ID_Traitement).ToList();
-            nbMaxPageEntites = Convert.ToInt32(Math.Ceiling(clsAppConnect.Session_Management.getNbEntites(new List<Filter>()) / 10000d));
+            nbMaxPageEntites = Convert.ToInt32(Math.Ceiling(clsAppConnect.Session_Management.getNbEntites(p_lstFilter) / 10000d));
             dgwHistorique.ResumeLayout(true);
         }
 
@@ -592,7 +593,7 @@ namespace WelvoMex
             // Same paging as the task history: page n skips (n - 1) * 10000 rows and takes 10000.
             dgwHistorique.DataSource = clsAppConnect.Session_Management.getListeDREFs(p_lstFilter, (pagingDemande - 1) * 10000, 10000)
             .OrderByDescending(h => h.ID_Traitement).ToList();
-            nbMaxPageDemandes = Convert.ToInt32(Math.Ceiling(clsAppConnect.Session_Management.getNbDREFs(new List<Filter>()) / 10000d));
+            nbMaxPageDemandes = Convert.ToInt32(Math.Ceiling(clsAppConnect.Session_Management.getNbDREFs(p_lstFilter) / 10000d));
             dgwHistorique.ResumeLayout(true);
         }
 
@@ -607,7 +608,7 @@ namespace WelvoMex
             // Same paging as the task history: page n skips (n - 1) * 10000 rows and takes 10000.
             dgwHistorique.DataSource = clsAppConnect.Session_Management.getListeIps(p_lstFilter, (pagingIP - 1) * 10000, 10000)
                 .OrderByDescending(h => h.ID_Traitement).ToList();
-            nbMaxPageIP = Convert.ToInt32(Math.Ceiling(clsAppConnect.Session_Management.getNbIPs(new List<Filter>()) / 10000d));
+            nbMaxPageIP = Convert.ToInt32(Math.Ceiling(clsAppConnect.Session_Management.getNbIPs(p_lstFilter) / 10000d));
             dgwHistorique.ResumeLayout(true);
         }
 
@@ -622,7 +623,7 @@ namespace WelvoMex
             // Same paging as the task history: page n skips (n - 1) * 10000 rows and takes 10000.
             dgwHistorique.DataSource = clsAppConnect.Session_Management.getListeLiens(p_lstFilter, (pagingLien - 1) * 10000, 10000)
                 .OrderByDescending(h => h.ID_Traitement).ToList();
-            nbMaxPageLien = Convert.ToInt32(Math.Ceiling(clsAppConnect.Session_Management.getNbLiens(new List<Filter>()) / 10000d));
+            nbMaxPageLien = Convert.ToInt32(Math.Ceiling(clsAppConnect.Session_Management.getNbLiens(p_lstFilter) / 10000d));
             dgwHistorique.ResumeLayout(true);
         }
 
@@ -1027,6 +1028,8 @@ namespace WelvoMex
             }
             catch (Exception ex)
             {
+                dgwModifications.DataSource = null;
+                MessageBox.Show(this, ex.Message, this.Text, MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 return;
             }
             finally
@@ -2025,9 +2028,16 @@ namespace WelvoMex
             bool blnNonNulle = cboItem != null;
             if (blnNonNulle)
             {
-                // Any filter change reloads from the database on the current page of the selected
-                // type; the page is not reset.
+                // Any filter change reloads the selected type from the database, starting again
+                // at page 1.
+                pagingTache = 1;
+                pagingDemande = 1;
+                pagingEntite = 1;
+                pagingIP = 1;
+                pagingLien = 1;
+                txtPage.Value = 1;
                 VisualiserHistoriqueSelectionType((eTypeHistorique)cboItem.Valeur);
+                HistoPaging();
             }
         }
 
