@@ -25,20 +25,29 @@ namespace WelvoMex
             switch (tab_Details.SelectedTab.Name)
             {
                 case "pag_Taches":
-                    Clipboard.SetText(dtg_Taches.CurrentRow.Cells[_currentColumn].Value.ToString());
+                    f_Copier_Texte(dtg_Taches.CurrentRow.Cells[_currentColumn].Value);
                     break;
                 case "pag_IP":
-                    Clipboard.SetText(dtg_IP.CurrentRow.Cells[_currentColumn].Value.ToString());
+                    f_Copier_Texte(dtg_IP.CurrentRow.Cells[_currentColumn].Value);
                     break;
                 case "pag_Entites":
-                    Clipboard.SetText(dtg_Entites.CurrentRow.Cells[_currentColumn].Value.ToString());
+                    f_Copier_Texte(dtg_Entites.CurrentRow.Cells[_currentColumn].Value);
                     break;
                 case "pag_Liens":
-                    Clipboard.SetText(dtg_Liens.CurrentRow.Cells[_currentColumn].Value.ToString());
+                    f_Copier_Texte(dtg_Liens.CurrentRow.Cells[_currentColumn].Value);
                     break;
                 case "pag_Dref":
-                    Clipboard.SetText(dtg_Dref.CurrentRow.Cells[_currentColumn].Value.ToString());
+                    f_Copier_Texte(dtg_Dref.CurrentRow.Cells[_currentColumn].Value);
                     break;
+            }
+        }
+
+        private void f_Copier_Texte(Object p_value)
+        {
+            string sValeur = p_value?.ToString();
+            if (!string.IsNullOrEmpty(sValeur))
+            {
+                Clipboard.SetText(sValeur);
             }
         }
 
@@ -154,8 +163,6 @@ namespace WelvoMex
 
             lstFiltreTraitement.AddRange(Filter.getFilterGrid(grf_Taches));
 
-            // On récupère les données depuis la base de données
-            data = _oApplication.Session_Management.getListeTaches(lstFiltreTraitement, (_intPageTaches - 1) * 500, (_intPageTaches) * 500);
             if (p_blnCompteur)
             {
                 _intPageTaches = 1;
@@ -164,6 +171,8 @@ namespace WelvoMex
                 // counter is reset to page 1 at the same time.
                 _intPageTotTaches = (int)(_oApplication.Session_Management.getNbTaches(lstFiltreTraitement) / 500) + 1;
             }
+            // On récupère les données depuis la base de données
+            data = _oApplication.Session_Management.getListeTaches(lstFiltreTraitement, (_intPageTaches - 1) * 500, (_intPageTaches) * 500);
             // Both totals count only the rows of the current page, not the whole run. An Action
             // holding both "CM" and "S" is counted in both totals.
             iNbCreations = data.Count(x => x.Action.Contains("CM"));
@@ -198,13 +207,13 @@ namespace WelvoMex
             
             lstFiltreTraitement.AddRange(Filter.getFilterGrid(grf_IP));
 
-            // On récupère les données depuis la base de données
-            data = _oApplication.Session_Management.getListeIps(lstFiltreTraitement, (_intPageIP - 1) * 500, (_intPageIP) * 500);
             if (p_blnCompteur)
             {
                 _intPageIP = 1;
                 _intPageTotIP = (int)(_oApplication.Session_Management.getNbIPs(lstFiltreTraitement) / 500) + 1;
             }
+            // On récupère les données depuis la base de données
+            data = _oApplication.Session_Management.getListeIps(lstFiltreTraitement, (_intPageIP - 1) * 500, (_intPageIP) * 500);
             dtg_IP.ClearSort();
             dtg_IP.DataSource = data;
         }
@@ -223,8 +232,6 @@ namespace WelvoMex
 
             lstFiltreTraitement.AddRange(Filter.getFilterGrid(grf_Dref));
 
-            // On récupère les données depuis la base de données
-            data = _oApplication.Session_Management.getListeDREFs(lstFiltreTraitement, (_intPageDREF - 1) * 500, (_intPageDREF) * 500);
             if (p_blnCompteur)
             {
                 _intPageDREF = 1;
@@ -232,6 +239,8 @@ namespace WelvoMex
                 // filters are not part of it.
                 _intPageTotDREF = (int)(_oApplication.Session_Management.getNbDREFs(new List<Filter>() { oFiltreTraitement }) / 500) + 1;
             }
+            // On récupère les données depuis la base de données
+            data = _oApplication.Session_Management.getListeDREFs(lstFiltreTraitement, (_intPageDREF - 1) * 500, (_intPageDREF) * 500);
             dtg_Dref.ClearSort();
             dtg_Dref.DataSource = data;
         }
@@ -250,8 +259,6 @@ namespace WelvoMex
 
             lstFiltreTraitement.AddRange(Filter.getFilterGrid(grf_Entites));
 
-            // On récupère les données depuis la base de données
-            data = _oApplication.Session_Management.getListeEntites(lstFiltreTraitement, (_intPageEntites - 1) * 500, (_intPageEntites) * 500);
             if (p_blnCompteur)
             {
                 _intPageEntites = 1;
@@ -259,6 +266,8 @@ namespace WelvoMex
                 // filters are not part of it.
                 _intPageTotEntites = (int)(_oApplication.Session_Management.getNbEntites(new List<Filter>() { oFiltreTraitement }) / 500) + 1;
             }
+            // On récupère les données depuis la base de données
+            data = _oApplication.Session_Management.getListeEntites(lstFiltreTraitement, (_intPageEntites - 1) * 500, (_intPageEntites) * 500);
             dtg_Entites.ClearSort();
             dtg_Entites.DataSource = data;
         }
@@ -277,8 +286,6 @@ namespace WelvoMex
 
             lstFiltreTraitement.AddRange(Filter.getFilterGrid(grf_Liens));
 
-            // On récupère les données depuis la base de données
-            data = _oApplication.Session_Management.getListeLiens(lstFiltreTraitement, (_intPageLiens - 1) * 500, (_intPageLiens) * 500);
             if (p_blnCompteur)
             {
                 _intPageLiens = 1;
@@ -286,6 +293,8 @@ namespace WelvoMex
                 // filters are not part of it.
                 _intPageTotLiens = (int)(_oApplication.Session_Management.getNbLiens(new List<Filter>() { oFiltreTraitement }) / 500) + 1;
             }
+            // On récupère les données depuis la base de données
+            data = _oApplication.Session_Management.getListeLiens(lstFiltreTraitement, (_intPageLiens - 1) * 500, (_intPageLiens) * 500);
             dtg_Liens.ClearSort();
             dtg_Liens.DataSource = data;
         }
