@@ -34,27 +34,27 @@ namespace WelvoMex
                     // The current row's value in the chosen column becomes that column's filter
                     // text. The same run is then reloaded without recomputing pagination, so the
                     // page index and page total are kept.
-                    TachesFilterBar.SetFilterText(FilterColumnIndex, TachesGrid.CurrentRow.Cells[FilterColumnIndex].Value.ToString());
+                    TachesFilterBar.SetFilterText(FilterColumnIndex, Convert.ToString(TachesGrid.CurrentRow.Cells[FilterColumnIndex].Value));
                     LoadTaches(SelectedTraitementId, false);
                     break;
                 case "tp_IPs":
-                    IpsFilterBar.SetFilterText(FilterColumnIndex, IpsGrid.CurrentRow.Cells[FilterColumnIndex].Value.ToString());
+                    IpsFilterBar.SetFilterText(FilterColumnIndex, Convert.ToString(IpsGrid.CurrentRow.Cells[FilterColumnIndex].Value));
                     LoadIps(SelectedTraitementId, false);
                     break;
                 case "tp_DREFs":
-                    DrefsFilterBar.SetFilterText(FilterColumnIndex, DrefsGrid.CurrentRow.Cells[FilterColumnIndex].Value.ToString());
+                    DrefsFilterBar.SetFilterText(FilterColumnIndex, Convert.ToString(DrefsGrid.CurrentRow.Cells[FilterColumnIndex].Value));
                     LoadDrefs(SelectedTraitementId, false);
                     break;
                 case "tp_Entites":
-                    EntitesFilterBar.SetFilterText(FilterColumnIndex, EntitesGrid.CurrentRow.Cells[FilterColumnIndex].Value.ToString());
+                    EntitesFilterBar.SetFilterText(FilterColumnIndex, Convert.ToString(EntitesGrid.CurrentRow.Cells[FilterColumnIndex].Value));
                     LoadEntites(SelectedTraitementId, false);
                     break;
                 case "tp_Liens":
-                    LiensFilterBar.SetFilterText(FilterColumnIndex, LiensGrid.CurrentRow.Cells[FilterColumnIndex].Value.ToString());
+                    LiensFilterBar.SetFilterText(FilterColumnIndex, Convert.ToString(LiensGrid.CurrentRow.Cells[FilterColumnIndex].Value));
                     LoadLiens(SelectedTraitementId, false);
                     break;
                 case "tp_LCalendriers":
-                    CalendriersFilterBar.SetFilterText(FilterColumnIndex, CalendriersGrid.CurrentRow.Cells[FilterColumnIndex].Value.ToString());
+                    CalendriersFilterBar.SetFilterText(FilterColumnIndex, Convert.ToString(CalendriersGrid.CurrentRow.Cells[FilterColumnIndex].Value));
                     LoadCalendriers(SelectedTraitementId, false);
                     break;
                 default:
@@ -72,27 +72,36 @@ namespace WelvoMex
                 case "tp_Taches":
                     // This copies the same column that ApplyRowFilter filters on,
                     // FilterColumnIndex, from the current row.
-                    Clipboard.SetText(TachesGrid.CurrentRow.Cells[FilterColumnIndex].Value.ToString());
+                    CopyCellValue(TachesGrid.CurrentRow.Cells[FilterColumnIndex].Value);
                     break;
                 case "tp_IPs":
-                    Clipboard.SetText(IpsGrid.CurrentRow.Cells[FilterColumnIndex].Value.ToString());
+                    CopyCellValue(IpsGrid.CurrentRow.Cells[FilterColumnIndex].Value);
                     break;
                 case "tp_DREFs":
-                    Clipboard.SetText(DrefsGrid.CurrentRow.Cells[FilterColumnIndex].Value.ToString());
+                    CopyCellValue(DrefsGrid.CurrentRow.Cells[FilterColumnIndex].Value);
                     break;
                 case "tp_Entites":
-                    Clipboard.SetText(EntitesGrid.CurrentRow.Cells[FilterColumnIndex].Value.ToString());
+                    CopyCellValue(EntitesGrid.CurrentRow.Cells[FilterColumnIndex].Value);
                     break;
                 case "tp_Liens":
-                    Clipboard.SetText(LiensGrid.CurrentRow.Cells[FilterColumnIndex].Value.ToString());
+                    CopyCellValue(LiensGrid.CurrentRow.Cells[FilterColumnIndex].Value);
                     break;
                 case "tp_LCalendriers":
-                    Clipboard.SetText(CalendriersGrid.CurrentRow.Cells[FilterColumnIndex].Value.ToString());
+                    CopyCellValue(CalendriersGrid.CurrentRow.Cells[FilterColumnIndex].Value);
                     break;
                 default:
                     break;
             }
 
+        }
+
+        private void CopyCellValue(object value)
+        {
+            string text = value?.ToString();
+            if (!string.IsNullOrEmpty(text))
+            {
+                Clipboard.SetText(text);
+            }
         }
 
         //*******************************************************************
@@ -197,8 +206,6 @@ namespace WelvoMex
                 list2.Add(filter2);
             }
             list2.AddRange(Filter.getFilterGrid(TachesFilterBar));
-            // Each page holds 500 rows. For page 3 the bounds passed are 1000 and 1500.
-            list = AppConnection.Session_Management.getListeTaches(list2, (TachePageIndex - 1) * 500, TachePageIndex * 500);
             if (p_Recompute_Pagination)
             {
                 TachePageIndex = 1;
@@ -206,6 +213,8 @@ namespace WelvoMex
                 // rows give 3, and 1000 rows also give 3.
                 TachePageCount = (int)(AppConnection.Session_Management.getNbTaches(list2) / 500) + 1;
             }
+            // Each page holds 500 rows. For page 3 the bounds passed are 1000 and 1500.
+            list = AppConnection.Session_Management.getListeTaches(list2, (TachePageIndex - 1) * 500, TachePageIndex * 500);
             // These counts cover only the rows of the page shown, not the whole run.
             num = list.Count((x) => x.Validite == true);
             num2 = list.Count((x) => x.Validite == false);
@@ -240,13 +249,13 @@ namespace WelvoMex
                 list2.Add(filter2);
             }
             list2.AddRange(Filter.getFilterGrid(IpsFilterBar));
-            list = AppConnection.Session_Management.getListeIps(list2, (IpPageIndex - 1) * 500, IpPageIndex * 500);
             if (p_Recompute_Pagination)
             {
                 IpPageIndex = 1;
                 // The total is counted with the filter-bar criteria included, as on the tasks tab.
                 IpPageCount = (int)(AppConnection.Session_Management.getNbIPs(list2) / 500) + 1;
             }
+            list = AppConnection.Session_Management.getListeIps(list2, (IpPageIndex - 1) * 500, IpPageIndex * 500);
             IpsGrid.ClearSort();
             this.IpsGrid.DataSource = list;
         }
@@ -264,7 +273,6 @@ namespace WelvoMex
             // The search box is not applied here. Only the session and the filter bar narrow the
             // rows, and the same holds for entities, links and calendars.
             list2.AddRange(Filter.getFilterGrid(DrefsFilterBar));
-            list = AppConnection.Session_Management.getListeDREFs(list2, (DrefPageIndex - 1) * 500, DrefPageIndex * 500);
             if (p_Recompute_Pagination)
             {
                 DrefPageIndex = 1;
@@ -272,6 +280,7 @@ namespace WelvoMex
                 // not change the number of pages.
                 DrefPageCount = (int)(AppConnection.Session_Management.getNbDREFs(new List<Filter>() { filter }) / 500) + 1;
             }
+            list = AppConnection.Session_Management.getListeDREFs(list2, (DrefPageIndex - 1) * 500, DrefPageIndex * 500);
             DrefsGrid.ClearSort();
             this.DrefsGrid.DataSource = list;
         }
@@ -287,13 +296,13 @@ namespace WelvoMex
             filter.Value = p_idSession;
             list2.Add(filter);
             list2.AddRange(Filter.getFilterGrid(EntitesFilterBar));
-            list = AppConnection.Session_Management.getListeEntites(list2, (EntitePageIndex - 1) * 500, EntitePageIndex * 500);
             if (p_Recompute_Pagination)
             {
                 EntitePageIndex = 1;
                 // As for DREFs, the page total ignores the filter bar.
                 EntitePageCount = (int)(AppConnection.Session_Management.getNbEntites(new List<Filter>() { filter }) / 500L) + 1;
             }
+            list = AppConnection.Session_Management.getListeEntites(list2, (EntitePageIndex - 1) * 500, EntitePageIndex * 500);
             EntitesGrid.ClearSort();
             this.EntitesGrid.DataSource = list;
         }
@@ -309,13 +318,13 @@ namespace WelvoMex
             filter.Value = p_idSession;
             list2.Add(filter);
             list2.AddRange(Filter.getFilterGrid(LiensFilterBar));
-            list = AppConnection.Session_Management.getListeLiens(list2, (LienPageIndex - 1) * 500, LienPageIndex * 500);
             if (p_Recompute_Pagination)
             {
                 LienPageIndex = 1;
                 // As for DREFs, the page total ignores the filter bar.
                 LienPageCount = (int)(AppConnection.Session_Management.getNbLiens(new List<Filter>() { filter }) / 500) + 1;
             }
+            list = AppConnection.Session_Management.getListeLiens(list2, (LienPageIndex - 1) * 500, LienPageIndex * 500);
             LiensGrid.ClearSort();
             this.LiensGrid.DataSource = list;
         }
@@ -331,7 +340,6 @@ namespace WelvoMex
             list2.Add(filter);
             
             list2.AddRange(Filter.getFilterGrid(CalendriersFilterBar));
-            list = AppConnection.Session_Management.getListeLCalendriers(list2, (CalendrierPageIndex -1) * 500, CalendrierPageIndex * 500);
 
             if (p_Recompute_Pagination)
             {
@@ -339,6 +347,7 @@ namespace WelvoMex
                 // As for DREFs, the page total ignores the filter bar.
                 CalendrierPageCount = (Int32)(AppConnection.Session_Management.getNbCalendriers(new List<Filter>() { filter }) / 500)+1;
             }
+            list = AppConnection.Session_Management.getListeLCalendriers(list2, (CalendrierPageIndex -1) * 500, CalendrierPageIndex * 500);
             CalendriersGrid.ClearSort();
             this.CalendriersGrid.DataSource = list;
         }
@@ -434,7 +443,7 @@ namespace WelvoMex
                             }
                             else if (item.Nom.StartsWith("Information_Process_"))
                             {
-                                int pos = item.Nom.IndexOf("_");
+                                int pos = item.Nom.LastIndexOf("_");
                                 Int32 num = Int32.Parse(item.Nom.Substring(pos + 1));
                                 if (claEnvironnement.PlanningLier.Configuration_Taches.Items[num] != null)
                                 {
@@ -462,7 +471,7 @@ namespace WelvoMex
                                     {
                                         if (nType.StartsWith("Information_Process_"))
                                         {
-                                            int pos = nType.IndexOf("_");
+                                            int pos = nType.LastIndexOf("_");
                                             Int32 num = Int32.Parse(nType.Substring(pos + 1));
                                             if (sctMarqueur.Items[num] != null)
                                             {
@@ -505,7 +514,7 @@ namespace WelvoMex
                         {
                             if (item.Nom.StartsWith("Information_Process_"))
                             {
-                                int pos = item.Nom.IndexOf("_");
+                                int pos = item.Nom.LastIndexOf("_");
                                 Int32 num = Int32.Parse(item.Nom.Substring(pos + 1));
                                 if (claEnvironnement3.PlanningLier.ColEntites[(Int16)entité.Num_Entite].Items[num] != null)
                                 {
@@ -542,7 +551,7 @@ namespace WelvoMex
                         {
                             if (item.Nom.StartsWith("Information_Process_"))
                             {
-                                int pos = item.Nom.IndexOf("_");
+                                int pos = item.Nom.LastIndexOf("_");
                                 Int32 num = Int32.Parse(item.Nom.Substring(pos + 1));
                                 if (claEnvironnement2.PlanningLier.ColInformation_Process[(Int16)iP.Num_IP].Items[num] != null)
                                 {
