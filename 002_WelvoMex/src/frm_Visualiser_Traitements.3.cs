@@ -438,9 +438,9 @@ namespace WelvoMex
 			if (this.TraitementsGrid.CurrentRow != null && this.TraitementsGrid.CurrentRow.DataBoundItem != null)
 			{
 				Traitement boundItem = (Traitement)this.TraitementsGrid.CurrentRow.DataBoundItem;
-				e.ContextMenu.Items.Add(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "txt_0003", "Ouvrir le fichier d'intégration", Array.Empty<string>()), (Image)null, new EventHandler(OpenIntegrationDirectory)).Enabled = boundItem.EstIntegrer;
+				e.ContextMenu.Items.Add(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "txt_0003", "Ouvrir le fichier d'intégration", Array.Empty<string>()), (Image)null, new EventHandler(OpenIntegrationFile)).Enabled = boundItem.EstIntegrer;
 				e.ContextMenu.Items.Add(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "txt_0006", "Ouvrir le fichier Journal", Array.Empty<string>()), (Image)null, new EventHandler(OpenJournalFile)).Enabled = boundItem.EstIntegrer;
-				e.ContextMenu.Items.Add(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "txt_0005", "Ouvrir le répertoire du fichier d'intégration", Array.Empty<string>()), (Image)null, new EventHandler(OpenIntegrationFile)).Enabled = boundItem.EstIntegrer;
+				e.ContextMenu.Items.Add(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "txt_0005", "Ouvrir le répertoire du fichier d'intégration", Array.Empty<string>()), (Image)null, new EventHandler(OpenIntegrationDirectory)).Enabled = boundItem.EstIntegrer;
 				e.ContextMenu.Items.Add("-");
 				e.ContextMenu.Items.Add(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "txt_000a", "Ouvrir le fichier des Erreurs", Array.Empty<string>()), (Image)null, new EventHandler(OpenErrorFile)).Enabled = boundItem.EnErreur;
 			}
