@@ -311,10 +311,10 @@ namespace WelvoMex
 		private void f_Filtrer_ERP(object sender, System.EventArgs e)
 		{
 			// This needs a current row in both the run grid and the task grid, and a column index
-			// other than -1. A null cell value throws here.
+			// other than -1. A null cell value gives an empty code.
 			this._traitCur = (Entity.Traitement)dtg_Traitements.CurrentRow.DataBoundItem;
 			// The value always comes from the task grid, whichever tab is showing.
-			this.txt_Code_ERP.Value = this.dtg_Taches.CurrentRow.Cells[this._currentColumn].Value.ToString();
+			this.txt_Code_ERP.Value = Convert.ToString(this.dtg_Taches.CurrentRow.Cells[this._currentColumn].Value);
 			this.f_Afficher_Donnees_Traitement();
 		}
 
@@ -327,23 +327,23 @@ namespace WelvoMex
 				case "pag_Taches":
 					// The filter text is set before reloading so the reload starts from the new
 					// filter. The same step is repeated for each tab below.
-					this.grf_Taches.SetFilterText(this._currentColumn, this.dtg_Taches.CurrentRow.Cells[this._currentColumn].Value.ToString());
+					this.grf_Taches.SetFilterText(this._currentColumn, Convert.ToString(this.dtg_Taches.CurrentRow.Cells[this._currentColumn].Value));
 					this.f_Afficher_Donnees_Taches(this._lngIdTraitementCur,false);
 					break;
 				case "pag_IP":
-					this.grf_IP.SetFilterText(this._currentColumn, this.dtg_IP.CurrentRow.Cells[this._currentColumn].Value.ToString());
+					this.grf_IP.SetFilterText(this._currentColumn, Convert.ToString(this.dtg_IP.CurrentRow.Cells[this._currentColumn].Value));
 					this.f_Afficher_Donnees_IP(this._lngIdTraitementCur,false);
 					break;
 				case "pag_Entites":
-					this.grf_Entites.SetFilterText(this._currentColumn, this.dtg_Entites.CurrentRow.Cells[this._currentColumn].Value.ToString());
+					this.grf_Entites.SetFilterText(this._currentColumn, Convert.ToString(this.dtg_Entites.CurrentRow.Cells[this._currentColumn].Value));
 					this.f_Afficher_Donnees_Entites(this._lngIdTraitementCur, false);
 					break;
 				case "pag_Liens":
-					this.grf_Liens.SetFilterText(this._currentColumn, this.dtg_Liens.CurrentRow.Cells[this._currentColumn].Value.ToString());
+					this.grf_Liens.SetFilterText(this._currentColumn, Convert.ToString(this.dtg_Liens.CurrentRow.Cells[this._currentColumn].Value));
 					this.f_Afficher_Donnees_Liens(this._lngIdTraitementCur, false);
 					break;
 				case "pag_Dref":
-					this.grf_Dref.SetFilterText(this._currentColumn, this.dtg_Dref.CurrentRow.Cells[this._currentColumn].Value.ToString());
+					this.grf_Dref.SetFilterText(this._currentColumn, Convert.ToString(this.dtg_Dref.CurrentRow.Cells[this._currentColumn].Value));
 					this.f_Afficher_Donnees_DREF(this._lngIdTraitementCur, false);
 					break;
 				default:
