@@ -154,11 +154,11 @@ namespace WelvoMex
                     {
                         case ListSortDirection.Ascending:
                             dtg_Entites.Datasource = ((List<Entity.Entite>)dtg_Entites.DataSource)
-                                            .OrderBy(x => x.Num_Entite).ToList();
+                                            .OrderBy(x => x.Libelle_Complet).ToList();
                             break;
                         case ListSortDirection.Descending:
                             dtg_Entites.Datasource = ((List<Entity.Entite>)dtg_Entites.DataSource)
-                                            .OrderByDescending(x => x.Num_Entite).ToList();
+                                            .OrderByDescending(x => x.Libelle_Complet).ToList();
                             break;
                         default:
                             break;
