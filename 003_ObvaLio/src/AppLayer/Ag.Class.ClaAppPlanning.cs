@@ -93,6 +93,8 @@ namespace ObvaLio.AppLayer
         {
 
             _WarningMsg = "";
+            bool blnConnexionOuverte = false;
+            bool blnTransactionEnCours = false;
 
             try
             {
@@ -139,6 +141,8 @@ namespace ObvaLio.AppLayer
                     return false;
                 }
 
+                blnConnexionOuverte = true;
+
                 if (claGlobalInfo.ModeTrace)
                     _oBag.Trace.AjouterInfo("ClaAppPlanning  : Création du lock ");
 
@@ -172,6 +176,7 @@ namespace ObvaLio.AppLayer
 
                     _blnPlanningForcerFermeture = true;
                     _oDataBasePlanning.Close();
+                    blnConnexionOuverte = false;
 
                     // Set Code retour Erreur de Sauvegarde.
                     _intCodeRetourSauvegarde = -2;
@@ -256,6 +261,7 @@ namespace ObvaLio.AppLayer
                         if (!_oDataBasePlanning.BeginTransaction())
                         {
                             _oDataBasePlanning.Close();
+                            blnConnexionOuverte = false;
                             f_Afficher_Message_Erreur(_oDataBasePlanning.ErrorMsg);
 
                             // Set Code retour Erreur de Sauvegarde.
@@ -265,6 +271,7 @@ namespace ObvaLio.AppLayer
 
                             return false;
                         }
+                        blnTransactionEnCours = true;
                     }
 
 
@@ -310,6 +317,7 @@ namespace ObvaLio.AppLayer
                             // The rollback must come before the repair and the retry so the second
                             // attempt starts a fresh transaction on an unchanged database.
                             _oDataBasePlanning.Rollback();
+                            blnTransactionEnCours = false;
                         }
                         f_ProcessusTraitement_Backup_Erreur();
 
@@ -343,6 +351,7 @@ namespace ObvaLio.AppLayer
                 if (intErreur != 0)
                 {
                     _oDataBasePlanning.Close();
+                    blnConnexionOuverte = false;
 
                     // Set Code retour Erreur de Sauvegarde.
                     _intCodeRetourSauvegarde = -1;
@@ -387,6 +396,7 @@ namespace ObvaLio.AppLayer
                         f_Afficher_Message_Erreur(_oDataBasePlanning.ErrorMsg);
                         _oDataBasePlanning.Rollback();
                         _oDataBasePlanning.Close();
+                        blnConnexionOuverte = false;
 
                         // Set Code retour Erreur de Sauvegarde.
                         _intCodeRetourSauvegarde = -2;
@@ -395,6 +405,7 @@ namespace ObvaLio.AppLayer
 
                         return false;
                     }
+                    blnTransactionEnCours = false;
                 }
 
                 _oBag.AjouterJournalEtTrace("Fin d'enregistrement de la base de données " + _oDataBasePlanning.FileInfo.DataBaseName);
@@ -414,6 +425,7 @@ namespace ObvaLio.AppLayer
                     _oBag.Trace.AjouterInfo("ClaAppPlanning  : Enregistrement - Fermeture de la connexion à la base");
 
                 _oDataBasePlanning.Close();
+                blnConnexionOuverte = false;
 
 
                 if (claGlobalInfo.ModeTrace)
@@ -522,8 +534,14 @@ namespace ObvaLio.AppLayer
             }
             catch (Exception ex)
             {
-                // Any unexpected exception is reported and turned into a false return; the
-                // transaction is not rolled back here.
+                // Any unexpected exception is reported and turned into a false return; an open
+                // transaction is rolled back and the connection closed first.
+                if (blnConnexionOuverte)
+                {
+                    if (blnTransactionEnCours)
+                        _oDataBasePlanning.Rollback();
+                    _oDataBasePlanning.Close();
+                }
                 _WarningMsg = ex.Message;
                 string strLogFile = _oBag.Create_Error_LogFile("Warning-log", _WarningMsg + Environment.NewLine + ex.StackTrace);
 
