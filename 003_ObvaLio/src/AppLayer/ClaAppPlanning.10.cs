@@ -366,7 +366,7 @@ public partial class ClaAppPlanning : claAppRoot
         p_tabTaches.RowTache = p_rowTache;
         p_tabTaches.Duree = p_rowTache.DUREE_TACHE_PLANIFIEE;
         p_tabTaches.DateDebutInit = p_rowTache.DATE_DEBUT_TACHE;
-        f_SupprimerSecondes(p_tabTaches.DateDebutInit);
+        f_SupprimerSecondes(ref p_tabTaches.DateDebutInit);
         p_tabTaches.DateDebut = p_tabTaches.DateDebutInit;
         p_tabTaches.DateFinInit = p_rowTache.DATE_FIN_TACHE;
         p_tabTaches.DateFin = p_rowTache.DATE_FIN_TACHE;
@@ -678,12 +678,12 @@ public partial class ClaAppPlanning : claAppRoot
                             ColModifTache.Add(claModifTache);
                         }
                     }
-                    if (p_tabTaches[p_numTache].blnDeplanifier && p_numTache < p_tabTaches.Length)
+                    if (p_tabTaches[p_numTache].blnDeplanifier && p_numTache < p_ressource.NbTaches - 1)
                     {
                         // When the task is unscheduled, the next table entry takes over its
                         // predecessor and picks up the old successor's recalculated end and
-                        // duration. The next entry must exist; the test against p_tabTaches.Length
-                        // does not ensure it.
+                        // duration. The next entry must exist; the test against NbTaches
+                        // ensures it.
                         p_tabTaches[p_numTache + 1].NumPred = p_tabTaches[p_numTache].NumPred;
                         if (p_numTache > 0)
                         {

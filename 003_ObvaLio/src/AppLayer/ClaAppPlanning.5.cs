@@ -737,7 +737,7 @@ public partial class ClaAppPlanning
                         // The start is never before the machine is free.
                         l_DateDebut = CalreVo.Kernel.DateTimeTools.GetMaxDate(l_DateDebut, dCalDispo);
 
-                        f_SupprimerSecondes(l_DateDebut);
+                        f_SupprimerSecondes(ref l_DateDebut);
 
                         l_DateDebut = Chrono.Calendrier_GetStartOfNextWorktime(l_DateDebut, c_Calendar);
                         l_DateFin = Chrono.Calendrier_CalculerDateFin(l_DateDebut, o[r].Duree, c_Calendar);

@@ -89,18 +89,18 @@ namespace ObvaLio.AppLayer
         /// c'est aussi le mode serveur.
         /// </summary>
         /// <param name="p_Date"></param>
-        private void f_SupprimerSecondes(DateTime p_Date)
+        private void f_SupprimerSecondes(ref DateTime p_Date)
         {
             // On supprime les secondes
-            if (p_Date.Second > 0)
-            {
-                int reste = 60 - p_Date.Second;
-                p_Date = p_Date.AddSeconds(reste);
-            }
             if (p_Date.Millisecond > 0)
             {
                 int reste = 1000 - p_Date.Millisecond;
                 p_Date = p_Date.AddMilliseconds(reste);
+            }
+            if (p_Date.Second > 0)
+            {
+                int reste = 60 - p_Date.Second;
+                p_Date = p_Date.AddSeconds(reste);
             }
         }
 
@@ -279,7 +279,7 @@ namespace ObvaLio.AppLayer
                                 }
                             }
                             p_tabTaches[i].ReleaseTime = d;
-                            f_SupprimerSecondes(p_tabTaches[i].ReleaseTime);
+                            f_SupprimerSecondes(ref p_tabTaches[i].ReleaseTime);
 
                             Ok = false;
                             // Only tasks ending by the planning-aid horizon can be moved back to
