@@ -196,7 +196,7 @@ namespace ObvaLio.AppLayer
                             claAppGestionTache oTacheSui = oAppTache.GetTacheSuivanteGamme(numTachePrec);
                             if (oTacheSui != null && oTacheSui.EstCharger)
                             {
-                                oTacheSui.getDateDebutTachePrecedente(oDateDebutSuiv);
+                                oDateDebutSuiv = oTacheSui.getDateDebutTachePrecedente(oDateDebutSuiv);
                                 oTacheSui.getDateFinTachePrecedente(oDateFinPrec);
                                 if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && oTacheSui.Date_Debut_Tache < oDateDebutSuiv)
                                 {
