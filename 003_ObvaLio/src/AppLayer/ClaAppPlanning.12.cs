@@ -450,7 +450,7 @@ namespace ObvaLio.AppLayer
                             if (p_tabTaches[p_NumTache].DateFin > dteFinLeveeCommencee)
                             {
                                 DateTime dteFinLeveeTerminee = DateTime.MinValue;
-                                if (f_Controle_Tache_Terminee_A_Cheval(ref p_Ressource, ref p_tabTaches, NumTacheHisto, dteFinLeveeTerminee)
+                                if (f_Controle_Tache_Terminee_A_Cheval(ref p_Ressource, ref p_tabTaches, NumTacheHisto, ref dteFinLeveeTerminee)
                                     && dteFinLeveeTerminee > DateTime.MinValue
                                     && p_tabTaches[NumTacheHisto].DateDebut != dteFinLeveeTerminee)
                                 {
@@ -539,7 +539,7 @@ namespace ObvaLio.AppLayer
         /// Returns true for the first ended task, from NumEnded on, that starts inside the given
         /// task's span or ends within it.
         /// </summary>
-        private bool f_Controle_Tache_Terminee_A_Cheval(ref TYPE_SURRESSOURCE p_Ressource, ref TYPE_SURTACHE[] p_tabTaches, int p_numTache, DateTime p_Datefin)
+        private bool f_Controle_Tache_Terminee_A_Cheval(ref TYPE_SURRESSOURCE p_Ressource, ref TYPE_SURTACHE[] p_tabTaches, int p_numTache, ref DateTime p_Datefin)
         {
             int int_bcl;
             bool f_Controle_Tache_Terminee_A_Cheval = false;
@@ -585,11 +585,15 @@ namespace ObvaLio.AppLayer
             // Modification
             if (TracheSuiv_Lck > -1)
             {
-                p_tabTaches[TracheSuiv_Lck].NumPred = p_numTacheCur;
+                p_tabTaches[TracheSuiv_Lck].NumPred = NumPred_Lck;
             }
             if (NumPred_Lck > -1)
             {
                 p_tabTaches[NumPred_Lck].TacheSuivante = TracheSuiv_Lck;
+            }
+            if (NumPred_Cur > -1)
+            {
+                p_tabTaches[NumPred_Cur].TacheSuivante = p_numTacheLck;
             }
 
             p_tabTaches[p_numTacheLck].NumPred = NumPred_Cur;
