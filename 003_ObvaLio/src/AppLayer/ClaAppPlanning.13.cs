@@ -1203,6 +1203,7 @@ namespace ObvaLio.AppLayer
             f_Parcours_Gamme(oTempNoeudt, oTempList);
             List<sNoeudReel> oTempListDEst = new List<sNoeudReel>();
             oTempNoeudt = w_liListeGamme.Find(x => x.lngIdentifiant == w_lngIdTacheDest);
+            oTempListDEst.Add(oTempNoeudt);
             f_Parcours_Gamme(oTempNoeudt, oTempListDEst);
             // A single shared node means both tasks are still in one connected routing, and the
             // gamme stays whole.
