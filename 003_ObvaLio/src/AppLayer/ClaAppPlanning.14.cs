@@ -454,11 +454,13 @@ namespace ObvaLio.AppLayer
                 _oClaLock.Supprime_Lock(false);
             }
 
+            var oDataBasePlanningOrigine = _oDataBasePlanning;
             _oDataBasePlanning = new DataLayer.claDataBasePlanning(p_oFileInfo, this._oBag);
 
             if (!_oDataBasePlanning.Open(false))
             {
                 this._oBag.AjouterJournalEtTrace(_oDataBasePlanning.ErrorMsg + " (ClaAppPlanning.EnregistrerSous)", 0);
+                _oDataBasePlanning = oDataBasePlanningOrigine;
                 return false;
             }
 
@@ -618,7 +620,7 @@ namespace ObvaLio.AppLayer
             intOrdre = dsModeAffichage.MODE_AFFICHAGE.FindByID_MODE_AFFICHAGE(p_idModeAffichage).ORDRE;
             dsModeAffichage.MODE_AFFICHAGE.FindByID_MODE_AFFICHAGE(p_idModeAffichage).ORDRE = 1;
 
-            foreach (dsModeAffichage0.MODE_AFFICHAGERow oRowModeAffichage in dsModeAffichage.MODE_AFFICHAGE.Select(dsModeAffichage.MODE_AFFICHAGE.ORDREColumn.ColumnName + " >= " + p_idModeAffichage.ToString(), dsModeAffichage.MODE_AFFICHAGE.ORDREColumn.ColumnName, DataViewRowState.CurrentRows))
+            foreach (dsModeAffichage0.MODE_AFFICHAGERow oRowModeAffichage in dsModeAffichage.MODE_AFFICHAGE.Select(dsModeAffichage.MODE_AFFICHAGE.ORDREColumn.ColumnName + " >= " + intOrdre.ToString(), dsModeAffichage.MODE_AFFICHAGE.ORDREColumn.ColumnName, DataViewRowState.CurrentRows))
             {
                 oRowModeAffichage.ORDRE = oRowModeAffichage.ORDRE - 1;
             }
