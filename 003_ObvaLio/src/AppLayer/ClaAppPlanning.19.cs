@@ -513,6 +513,7 @@ namespace ObvaLio.AppLayer
         /// </summary>
         private bool f_Datasets_Sauver(ref int p_intRetour)
         {
+            CalreVo.Data.claDataCommand dtcReactivation = null;
             try
             {
                 // à ne pas sauver en cas d'enregistrer sur une nouvelle base
@@ -566,6 +567,7 @@ namespace ObvaLio.AppLayer
                     p_intRetour = -1;
                     return false;
                 }
+                dtcReactivation = dtcCommande;
 
                 // Deletions run from code 8 down to 1 and inserts/updates from 1 up to 8. A table
                 // handled at a low code is therefore emptied last and filled first. Deleting
@@ -595,6 +597,7 @@ namespace ObvaLio.AppLayer
                 }
 
                 _oBag.Progression.ModifierProgression1(85, _oLocal.GetText(Asy.Id_Res, "_#0101", "Contrôle des contraintes d'intégrité."));
+                dtcReactivation = null;
 
                 // Les double quotes en formats variables pour compatibilité SQL Server 2012 ... 
                 dtcCommande.CommandText = "exec sp_msforeachtable @command1=\"print '?'\", @command2=\"ALTER TABLE ? WITH CHECK CHECK CONSTRAINT all\"";
@@ -622,6 +625,24 @@ namespace ObvaLio.AppLayer
                 f_Catch_Warning("DataCommand Error : " + ex.Message);
                 f_Create_Error_LogFile("DataSet_CrashError", ex.Message);
                 return false;
+            }
+            finally
+            {
+                if (dtcReactivation != null)
+                {
+                    try
+                    {
+                        dtcReactivation.CommandText = "EXEC sp_msforeachtable 'ALTER TABLE ? CHECK CONSTRAINT all'";
+                        if (!dtcReactivation.ExecuteNonQuery())
+                        {
+                            f_Catch_Warning("DataCommand Error : " + dtcReactivation.ErrorMsg);
+                        }
+                    }
+                    catch (Exception exReactivation)
+                    {
+                        f_Catch_Warning("DataCommand Error : " + exReactivation.Message);
+                    }
+                }
             }
             return true;
         }
