@@ -133,10 +133,10 @@ namespace ObvaLio.AppLayer
                 if (_blnTacheDeplanifier)
                 {
                   _IndusRetour = f_IndusTaches_NonChevauchement(r + " [*]", p_TacheRef, (p_MajAlertes == ePlanif_MajAlertes.Avec), (p_Historisation == ePlanif_Historisation.Avec), (p_ActivationManuelle == ePlanif_ActivationManuelle.Avec), (p_VerifVerrouillees == ePlanif_VerifVerrouillees.Avec));
-                  // The entry added is p_RessourceID, not the loop's resource code.
-                  if (!_tabRessourceAPlanifierVisible.Contains(p_RessourceID))
+                  // The entry added is the loop's resource code.
+                  if (!_tabRessourceAPlanifierVisible.Contains(p_RessourceID2))
                   {
-                    _tabRessourceAPlanifierVisible.Add(p_RessourceID);
+                    _tabRessourceAPlanifierVisible.Add(p_RessourceID2);
                   }
                 }
               }
@@ -263,7 +263,7 @@ namespace ObvaLio.AppLayer
       int _IndusRetour = (int)ErreursAutomate.AUCUNE_ERREUR;
 
       claJournal logTExtFile = null;
-      Dictionary<string, string> ressCompleMaj = null;
+      Dictionary<string, string> ressCompleMaj = new Dictionary<string, string>();
       bool ressCompleMajAvecSpecifique = false;
       _tabRessourceAPlanifierVisible.Clear();
       _lstTachesDeplanifieesFull = new List<long>();
@@ -606,13 +606,13 @@ namespace ObvaLio.AppLayer
       {
         int _IndusRetour;
         dsTache1.TACHERow row = null;
-        _IndusRetour = f_IndusTaches_NonChevauchement_ALL(drr.COD_RESSOURCE, row, (p_Alertes == ePlanif_MajAlertes.Avec), (p_Histo == ePlanif_Historisation.Avec), (p_ActivationManuelle == ePlanif_ActivationManuelle.Avec));
+        _IndusRetour = f_IndusTaches_NonChevauchement_ALL(drr.COD_RESSOURCE, row, (p_Alertes == ePlanif_MajAlertes.Avec), (p_Histo == ePlanif_Historisation.Avec), (p_ActivationManuelle == ePlanif_ActivationManuelle.Avec), (p_verifLock == ePlanif_VerifVerrouillees.Avec));
         if (_IndusRetour != (int)ErreursAutomate.AUCUNE_ERREUR)
         {
           return _IndusRetour;
         }
         dsTache1.TACHERow row2 = null;
-        _IndusRetour = f_IndusTaches_NonChevauchement_ALL(drr.COD_RESSOURCE + " [*]", row2, (p_Alertes == ePlanif_MajAlertes.Avec), (p_Histo == ePlanif_Historisation.Avec), (p_ActivationManuelle == ePlanif_ActivationManuelle.Avec));
+        _IndusRetour = f_IndusTaches_NonChevauchement_ALL(drr.COD_RESSOURCE + " [*]", row2, (p_Alertes == ePlanif_MajAlertes.Avec), (p_Histo == ePlanif_Historisation.Avec), (p_ActivationManuelle == ePlanif_ActivationManuelle.Avec), (p_verifLock == ePlanif_VerifVerrouillees.Avec));
         if (_IndusRetour != (int)ErreursAutomate.AUCUNE_ERREUR)
         {
           return _IndusRetour;
