@@ -8,9 +8,9 @@ namespace ObvaLio.AppLayer
     {
 
         /// <summary>
-        /// Writes factory defaults for both scheduling engines to the settings store. Every key is
-        /// overwritten, so any user tuning in these sections is lost. Nothing in the method checks
-        /// that a write succeeded.
+        /// Writes factory defaults for both scheduling engines to the settings store, only while
+        /// the first criterion weight is still zero. Nothing in the method checks that a write
+        /// succeeded.
         /// </summary>
         private void f_Datasets_Initialiser_Ordo()
         {
@@ -19,10 +19,10 @@ namespace ObvaLio.AppLayer
             // whether the reset runs at all.
             int liValeurOrdo3 = (int)SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_Ordonnancement, eSousChapitreSysRegistre_Ordonnancement.Ordonnancement_V2, eCleSysRegistre_Ordonnancement_V2.Coefficient_Critere_1);
 
-            // A zero weight ends the method before anything is written. This leaves the older
-            // engine's settings, the newer engine's settings and the weightings all untouched. Any
-            // other value, including a negative one, goes on to the full reset.
-            if (liValeurOrdo3 == 0)
+            // A non-zero weight ends the method before anything is written. This leaves the older
+            // engine's settings, the newer engine's settings and the weightings all untouched. Only
+            // a zero weight, as in a store never initialised, goes on to the full reset.
+            if (liValeurOrdo3 != 0)
             {
                 return;
             }
@@ -33,8 +33,7 @@ namespace ObvaLio.AppLayer
             SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Configuration_Ordonnancement, eSousChapitreSysRegistre_Ordonnancement.Ordonnancement_V2, eCleSysRegistre_Ordonnancement_V2.Coefficient_Critere_1, 100);
             // The weights fall from 100 for criterion 1 through 75, 50 and 30 down to 10 for
             // criterion 6. Criterion 5 takes _NBMAXELEMENT instead of a literal number. After this
-            // block the criterion 1 weight is 100, so the zero check above passes on the next
-            // call.
+            // block the criterion 1 weight is 100, so the next call returns at the check above.
             SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Configuration_Ordonnancement, eSousChapitreSysRegistre_Ordonnancement.Ordonnancement_V2, eCleSysRegistre_Ordonnancement_V2.Coefficient_Critere_2, 75);
             SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Configuration_Ordonnancement, eSousChapitreSysRegistre_Ordonnancement.Ordonnancement_V2, eCleSysRegistre_Ordonnancement_V2.Coefficient_Critere_3, 50);
             SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Configuration_Ordonnancement, eSousChapitreSysRegistre_Ordonnancement.Ordonnancement_V2, eCleSysRegistre_Ordonnancement_V2.Coefficient_Critere_4, 30);
