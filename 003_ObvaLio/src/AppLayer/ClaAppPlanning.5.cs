@@ -222,10 +222,10 @@ public partial class ClaAppPlanning
 #pragma warning restore S1121 // Assignments should not be made from within sub-expressions
                                                 if (releaseTimeLimiteSuccesseurs < o[r].ReleaseTime_Limite)
                                                 {
-                                                    if (o[s].DateDebutTacheInit.TimeOfDay.TotalMinutes < i_HeureOuverture)
+                                                    if (releaseTimeLimiteSuccesseurs.TimeOfDay.TotalMinutes < i_HeureOuverture)
                                                     {
                                                         o[r].ReleaseTime_Limite = CalreVo.Kernel.DateTimeTools
-                                                            .GetFirstDayOfWeek(o[s].DateDebutTacheInit.AddDays(-1))
+                                                            .GetFirstDayOfWeek(releaseTimeLimiteSuccesseurs.AddDays(-1))
                                                             .AddMinutes(i_HeureOuverture);
                                                         o[r].ReleaseTime_Limite =
                                                             o[r].ReleaseTime_Limite.AddSeconds(-o[r].ReleaseTime.Second);
@@ -233,7 +233,7 @@ public partial class ClaAppPlanning
                                                     else
                                                     {
                                                         o[r].ReleaseTime_Limite = CalreVo.Kernel.DateTimeTools
-                                                            .GetFirstDayOfWeek(o[s].DateDebutTacheInit)
+                                                            .GetFirstDayOfWeek(releaseTimeLimiteSuccesseurs)
                                                             .AddMinutes(i_HeureOuverture);
                                                         o[r].ReleaseTime_Limite =
                                                             o[r].ReleaseTime_Limite.AddSeconds(-o[r].ReleaseTime.Second);
@@ -266,7 +266,7 @@ public partial class ClaAppPlanning
 
                                                 if (l2 < o[r].ReleaseTime_Limite)
                                                 {
-                                                    if (o[s].DateDebutTacheInit.TimeOfDay.TotalMinutes < i_HeureOuverture)
+                                                    if (l2.TimeOfDay.TotalMinutes < i_HeureOuverture)
                                                     {
                                                         o[r].ReleaseTime_Limite = l2.Date.AddDays(-1).AddMinutes(i_HeureOuverture);
                                                     }
@@ -824,7 +824,7 @@ public partial class ClaAppPlanning
                         if (o[s].IdXgantt > 0L && o[s].NbPred == 0)
                         {
                             //[Charger tache suivante dans la file des taches à traiter au prochain cycle]
-                            if (!pl_pileTachesDispo.Contains(s))
+                            if (Array.IndexOf(pl_pileTachesDispo, s, 0, i_NbPile) < 0)
                             {
                                 pl_pileTachesDispo[i_NbPile] = s;
                                 i_NbPile++;
