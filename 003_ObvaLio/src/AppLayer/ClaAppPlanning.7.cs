@@ -309,6 +309,7 @@ namespace ObvaLio.AppLayer
 
                 var cnt = 0;
                 var cntTache = 0;
+                var blnCycleDetecte = false;
 
                 intTabControle[cntTache] = p;
                 cntTache = cntTache + 1;
@@ -332,6 +333,7 @@ namespace ObvaLio.AppLayer
                             //'Erreur cycle détecté
                             if (SysRegistre.Active_Alerte_Erreur_Cycle && !p_tabTache[p].Commencer)
                             {
+                                blnCycleDetecte = true;
                                 p_tabTache[p].RowTache.NUM_ALERTE_CYCLE = 3;
                                 bool alerteDejaPresente = false;
 
@@ -346,9 +348,8 @@ namespace ObvaLio.AppLayer
                         else
                         {
                             // Every edge that does not return to p tries to remove the alert
-                            // again. A removal can follow an add on the same walk, so the final
-                            // state depends on the order of visits.
-                            if (Supprime_AlerteTache(p_tabTache[p].RowTache, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.CYCL_Erreur_Deplacement_Impossible, 0))
+                            // again, unless a cycle has already been reported on this walk.
+                            if (!blnCycleDetecte && Supprime_AlerteTache(p_tabTache[p].RowTache, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.CYCL_Erreur_Deplacement_Impossible, 0))
                             {
                                 var oModifTache = new claModifTache(p_tabTache[p].RowTache.ID_TACHE);
                                 oModifTache.ModifAlerte = true;
@@ -378,6 +379,7 @@ namespace ObvaLio.AppLayer
                             //'Erreur cycle détecté
                             if (SysRegistre.Active_Alerte_Erreur_Cycle && !p_tabTache[p].Commencer)
                             {
+                                blnCycleDetecte = true;
                                 p_tabTache[p].RowTache.NUM_ALERTE_CYCLE = 3;
                                 bool alerteDejaPresente = false;
 
@@ -391,7 +393,7 @@ namespace ObvaLio.AppLayer
                         }//'Fin si TacheSuivante = P
                         else
                         {
-                            if (Supprime_AlerteTache(p_tabTache[p].RowTache, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.CYCL_Erreur_Deplacement_Impossible, 0))
+                            if (!blnCycleDetecte && Supprime_AlerteTache(p_tabTache[p].RowTache, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.CYCL_Erreur_Deplacement_Impossible, 0))
                             {
                                 var oModifTache = new claModifTache(p_tabTache[p].RowTache.ID_TACHE);
                                 oModifTache.ModifAlerte = true;
@@ -1109,11 +1111,10 @@ namespace ObvaLio.AppLayer
                 _blnBarre = true;
             }
 
-            // This counts every row, including deleted ones. Reading a deleted row's
-            // DATE_DEBUT_TACHE in the loop throws.
-            _intNbre = dsTache.TACHE.Rows.Count;
+            // Only current rows are counted and walked, so deleted rows are skipped.
+            _intNbre = dsTache.TACHE.GetCurrentRowsCount;
 
-            foreach (dsTache1.TACHERow _rwTache in dsTache.TACHE.Rows)
+            foreach (dsTache1.TACHERow _rwTache in (dsTache1.TACHERow[])dsTache.TACHE.Select("", "", DataViewRowState.CurrentRows))
             {
                 _blnAction = false;
 
