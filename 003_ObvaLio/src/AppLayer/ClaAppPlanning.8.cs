@@ -319,8 +319,8 @@ namespace ObvaLio.AppLayer
 		#endregion Affectation de tache
 		
 		/// <summary>
-		/// Walks the successor graph depth first. Each successor overwrites the result, so only the
-		/// last branch visited decides; a locked successor that starts before the origin's release
+		/// Walks the successor graph depth first. The earliest limit found over all branches is
+		/// kept; a locked successor that starts before the origin's release
 		/// limit ends the walk on that branch.
 		/// </summary>
 		private DateTime f_get_Date_Limite_Successeurs(short p_Type_Aide_Planification,ref TYPE_SURTACHE[] p_STache,int p_NumTacheOrg,int p_NumTacheCur)
@@ -334,11 +334,11 @@ namespace ObvaLio.AppLayer
 			nNumTacheSucc = p_STache[p_NumTacheCur].Successeur[nStep];
 				if (p_STache[nNumTacheSucc].Verrouillee && p_STache[nNumTacheSucc].DateDebutInit < p_STache[p_NumTacheOrg].ReleaseTime_Limite)
 				{
-					dtDateLimite = p_STache[nNumTacheSucc].DateDebutInit;
+					dtDateLimite = DateTimeTools.GetMinDate(dtDateLimite, p_STache[nNumTacheSucc].DateDebutInit);
 				}
 				else
 				{
-					dtDateLimite = f_get_Date_Limite_Successeurs(p_Type_Aide_Planification,ref p_STache, p_NumTacheOrg, nNumTacheSucc);
+					dtDateLimite = DateTimeTools.GetMinDate(dtDateLimite, f_get_Date_Limite_Successeurs(p_Type_Aide_Planification,ref p_STache, p_NumTacheOrg, nNumTacheSucc));
 				}
 			}
 		return dtDateLimite;
