@@ -335,9 +335,8 @@ namespace ObvaLio.AppLayer
                 }
                 else
                 {
-                    // This branch passes intK, the position in Ordo, whereas the other branches
-                    // pass w_NTache, the task index.
-                    stcRessource.DateFin = f_IndusTaches_NonChevauchement_Traitement_TNC(ref stcRessource, ref stcTache, intK);
+                    // Like the other branches, this branch passes w_NTache, the task index.
+                    stcRessource.DateFin = f_IndusTaches_NonChevauchement_Traitement_TNC(ref stcRessource, ref stcTache, w_NTache);
                 }
 
                 // A task that is its own predecessor is treated as having none.
@@ -479,7 +478,7 @@ namespace ObvaLio.AppLayer
                     {
                         w_NTache = stcRessource.Ordo[intK];
                         // Sauf la première
-                        if (!_Decalage & stcRessource.Ordo.Length < intK + 1)
+                        if (!_Decalage & stcRessource.Ordo.Length > intK + 1)
                         {
                             intOrdoSuivant = stcRessource.Ordo[intK + 1];
                             // On saute si la prochaine démarre après la fin de cette tache. ça marche aussi pour une tache verrouillée.
