@@ -936,6 +936,7 @@ namespace ObvaLio.AppLayer
 					// Cleared after each alert so that a task with no report does not reuse the
 					// previous task's linked list.
 					colTacheLiee = null;
+					bldAnnulationIntegration = false;
 				}
 			}
 
