@@ -752,7 +752,7 @@ namespace ObvaLio.AppLayer
             }
 
             // la date de modification ne peut pas être antérieure à la date de création
-            if (iErreurChargement == 0 && !blnCreationTrouvee && oDateMiseAjour < dteCreation)
+            if (iErreurChargement == 0 && blnCreationTrouvee && oDateMiseAjour < dteCreation)
             {
                 iErreurChargement = -1;
             }
