@@ -266,7 +266,8 @@ namespace ObvaLio.AppLayer
                     DateTime dteMaxCal = DateTimeTools.GetFirstDayOfWeek(dteMax);
                     dteMax = dteMaxCal.AddDays(7);
                     string strRessource = rowItem.COD_CALENDRIER;
-                    f_Chargement_Calendrier_2(strRessource, strRessource, dteMin, dteMax, w_tabJourType, w_tabSemaine, w_ListSemaineCalendrier);
+                    if (!_ColCalendrierSemaine.ContainsKey(strRessource))
+                        f_Chargement_Calendrier_2(strRessource, strRessource, dteMin, dteMax, w_tabJourType, w_tabSemaine, w_ListSemaineCalendrier);
                     iCpt++;
                 }
 
