@@ -769,7 +769,7 @@ namespace ObvaLio.AppLayer
                             w_claSemaine = f_GetSemaine(w_dteMax, p_Cod_Calendrier);
                             if (w_claSemaine == null)
                             {
-                                w_blnLoop = false;
+                                break;
                             }
                         }
                         w_colJour = w_claSemaine.get_GetJour(w_intNumJour);
@@ -1198,6 +1198,14 @@ namespace ObvaLio.AppLayer
                 {
                     break;
                 }
+            }
+
+            // A start inside non-working time has the part from the previous border up to the start
+            // subtracted, since the walk counted that whole stretch.
+            if (!Calendrier_IsWorktime(p_Date1, p_Cod_Calendrier))
+            {
+                DateTime w_dteDeb = _oPlanning.Chrono.Calendrier_GetPreviousIntervalBorder(p_Date1, p_Cod_Calendrier);
+                w_intDecalageDebut = (int)Math.Round(p_Date1.Subtract(w_dteDeb).TotalMinutes);
             }
 
             // An end inside non-working time has the part from the previous border up to the end
