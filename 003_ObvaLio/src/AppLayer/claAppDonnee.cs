@@ -1175,6 +1175,7 @@ namespace ObvaLio.AppLayer
 			if (p_oTache == null || !p_oTache.EstCharger) { return NO_COLOR; }
 
 			dsTache.TACHERow p_RowTache = p_oTache.Enregistrement;
+			if (!TestRowState(p_RowTache)) { return NO_COLOR; }
 
 			switch (w_zone.TypeDonnee ?? "")
 			{
