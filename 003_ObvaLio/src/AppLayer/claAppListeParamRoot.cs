@@ -192,6 +192,11 @@ namespace ObvaLio.AppLayer
             dv.Table = (DataTable)dt_Champs;
             dv.RowFilter = "checked=TRUE OR required=TRUE";
 
+            // On répète tant que de nouveaux champs deviennent requis (dépendances en cascade)
+            int nbAvant;
+            do
+            {
+            nbAvant = dv.Count;
             foreach (DataRowView vue in dv)
             {
                 dsListeConfig.dtListeChampRow rowParent = (dsListeConfig.dtListeChampRow)vue.Row;
@@ -207,6 +212,7 @@ namespace ObvaLio.AppLayer
                     }
                 }
             }; 
+            } while (dv.Count > nbAvant);
         }
 
 
