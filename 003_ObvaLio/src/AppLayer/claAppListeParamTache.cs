@@ -2686,11 +2686,11 @@ namespace ObvaLio.AppLayer
 			oFiltre.Engine = eFilterTextBoxEngine.DataSet;
 
 			//Reinitialiser le filtre
-			if (((CalreVo.Controls.VSTextBox)oFiltre).BoxText.ToLower() == "n_a")
+			if (p_FilterFieldValue.ToLower() == "n_a")
 			{
 				strFilter = oFiltre.ColumnName + " IS NULL";
 			}
-			else if (((CalreVo.Controls.VSTextBox)oFiltre).BoxText.ToLower().Replace(" ", "") == "<>n_a")
+			else if (p_FilterFieldValue.ToLower().Replace(" ", "") == "<>n_a")
 			{
 				strFilter = oFiltre.ColumnName + " != NULL";
 			}
@@ -2974,7 +2974,7 @@ namespace ObvaLio.AppLayer
 					break;
 				case eFilterTextBoxColumnType.Date:
 					p_Text = f_Preparer_Dates_Filtre(p_Text);
-					strFilter = f_Construire_filtrage_liste_date(p_Text, p_ColumnName);
+					strFilter = p_Text == "?" ? "?" : f_Construire_filtrage_liste_date(p_Text, p_ColumnName);
 					break;
 				default:
 					strFilter = "?";
@@ -3384,8 +3384,8 @@ namespace ObvaLio.AppLayer
 
 			if (m.Success)
 			{
-				if (!string.IsNullOrWhiteSpace(m.Groups[2].Value))
-					myDate = DateTime.Parse(m.Groups[2].Value);
+				if (!string.IsNullOrWhiteSpace(m.Groups[2].Value) && !DateTime.TryParse(m.Groups[2].Value, out myDate))
+					return "?";
 				if (!string.IsNullOrWhiteSpace(m.Groups[3].Value))
 					myDate = myDate.Add(TimeSpan.Parse(m.Groups[3].Value));
 				strResult = SqlTools.PrepareDateTime(myDate);
@@ -3597,9 +3597,9 @@ namespace ObvaLio.AppLayer
 
 
 			Match m = myRegex.Match(p_Valeur);
-			intJour = (int)Math.Round(double.Parse(m.Groups["day"].Value));
-			intHeure = (int)Math.Round(double.Parse(m.Groups["hour"].Value));
-			intMin = (int)Math.Round(double.Parse(m.Groups["min"].Value));
+			intJour = m.Groups["day"].Value.Length > 0 ? (int)Math.Round(double.Parse(m.Groups["day"].Value)) : 0;
+			intHeure = m.Groups["hour"].Value.Length > 0 ? (int)Math.Round(double.Parse(m.Groups["hour"].Value)) : 0;
+			intMin = m.Groups["min"].Value.Length > 0 ? (int)Math.Round(double.Parse(m.Groups["min"].Value)) : 0;
 
 			p_Valeur = ((intJour * 24 * 60) + intHeure * 60 + intMin).ToString();
 
@@ -3674,8 +3674,15 @@ namespace ObvaLio.AppLayer
 				case eFilterTextBoxColumnType.Date:
 				case eFilterTextBoxColumnType.DateTime:
 					// Simple date filters bypass the parser below: the operator text and the
-					// prepared date are appended to the column name as they are.
-					strFilter = p_ColumnName + " " + f_Preparer_Dates_Filtre(p_Text);
+					// prepared date are appended to the column name, with '=' when no operator
+					// was typed.
+					p_Text = f_Preparer_Dates_Filtre(p_Text);
+					if (p_Text == "?")
+						strFilter = "?";
+					else if (p_Text.Length > 0 && "<>=".IndexOf(p_Text[0]) == -1)
+						strFilter = p_ColumnName + " = " + p_Text;
+					else
+						strFilter = p_ColumnName + " " + p_Text;
 					break;
 				case eFilterTextBoxColumnType.MinTimeSpan:
 				case eFilterTextBoxColumnType.Time:
