@@ -739,8 +739,8 @@ namespace ObvaLio.AppLayer
 					// debut de la période actuelle
 					dateX=dateI;
 					// date de fin de la période actuelle
+					dateX=_oPlanning.Chrono.Calendrier_GetNextIntervalBorder(dateX,"BaseCalendar");
 					dateI=_oPlanning.Chrono.Calendrier_GetStartOfNextWorktime(dateX,"BaseCalendar");
-					dateX=_oPlanning.Chrono.Calendrier_GetStartOfNextWorktime(dateX,"BaseCalendar");
 					if (dateX<dateI)
 					{
 						p_workShopFlexible.ajouterFenetre(
