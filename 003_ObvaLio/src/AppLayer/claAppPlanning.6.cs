@@ -264,7 +264,7 @@ namespace ObvaLio.AppLayer
                                 }
                                 else if (SysRegistre.Mode_Calage_Droite)
                                 {
-                                    if (row.DATE_DEBUT_TACHE_DECLAREE < row.DATE_DEBUT_TACHE)
+                                    if (row.IsDATE_DEBUT_TACHE_DECLAREENull() || row.DATE_DEBUT_TACHE_DECLAREE < row.DATE_DEBUT_TACHE)
                                     {
                                         d = row.DATE_DEBUT_TACHE;
                                     }
