@@ -50,16 +50,16 @@ public  class claAppPlanningSauvegarde
 
 		public void Dispose()
 		{
+			if (IsThreadAlise)
+			{
+				Annuler();
+			}
+
 			_oBag = null;
 			if (_oPlanning != null)
 			{
 				_oPlanning.Dispose();
 				_oPlanning = null;
-			}
-
-			if (IsThreadAlise)
-			{
-				Annuler();
 			}
 
 			if (_thread != null)
@@ -262,6 +262,11 @@ public  class claAppPlanningSauvegarde
 					_Export.FermeFichier();
 				}
 				
+				while (_back != null && _back.IsBusy)
+				{
+					System.Threading.Thread.Sleep(200);
+				}
+
 				if(_oPlanning != null)
 				{
 					_oPlanning.Fermer(false);
