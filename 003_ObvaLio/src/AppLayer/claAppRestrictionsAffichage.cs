@@ -111,8 +111,8 @@ namespace ObvaLio.AppLayer
                 }
             }
 
-            // Only the start date is compared, and a start equal to DateMinimum is visible.
-            if (p_DateDebut < _dteMin)
+            // Only the start date is compared, and a start equal to DateMinimum or DateMaximum is visible.
+            if (p_DateDebut < _dteMin || p_DateDebut > _dteMax)
             {
                 estVisible = false;
             }
