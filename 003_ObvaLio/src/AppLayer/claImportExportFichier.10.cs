@@ -113,11 +113,11 @@ namespace ObvaLio.AppLayer
 								// value to -1, which means no quantity is pushed to the following
 								// subdivisions.
 								if (task.Terminer && qteRealisee > 0)
-									qteRealisee -= (int)task.QTE_REALISEE;
+									qteRealisee = (int)Math.Max(qteRealisee - task.QTE_REALISEE, 0);
 								else
 									qteRealisee = -1;
 								if (task.Terminer && quteNonConforme > 0)
-									quteNonConforme -= task.QTE_NON_CONFORME;
+									quteNonConforme = Math.Max(quteNonConforme - task.QTE_NON_CONFORME, 0);
 								else
 									quteNonConforme = -1;
 							}
@@ -443,6 +443,13 @@ namespace ObvaLio.AppLayer
 						}
 					}
 				}
+				else
+				{
+					if (p_Element.listObjets[intdebut] != null && p_Element.listObjets[intdebut].ToString().StartsWith("@"))
+					{
+						p_Element.listObjets[intdebut] = "@";
+					}
+				}
 				intdebut++;
 			}
 		}
@@ -591,7 +598,7 @@ namespace ObvaLio.AppLayer
 						// Unlike the creation path, a failing subdivision does not stop the loop
 						// and the result is still true.
 						f_validerModification_TacheSubdivisee(p_tache, task, p_deplacer_en_a_planifier, false, premiereSubdivision, qteRealisee, quteNonConforme);
-						// Unlike the creation path, the remainder here is clamped at zero, so 30
+						// As in the creation path, the remainder is clamped at zero, so 30
 						// imported against a completed subdivision holding 50 gives 0, not -20;
 						// the next test then sees 0 and switches to -1.
 						if (task.Terminer && qteRealisee > 0)
