@@ -721,7 +721,7 @@ namespace ObvaLio.AppLayer
                                 }
                             }
                         }
-                        else if (!string.IsNullOrWhiteSpace(p_tache.Value[n].ToString()))
+                        else if (!string.IsNullOrWhiteSpace(p_tache.Value[n]?.ToString()))
                         {
                             if (!_noError && !_noWarning)
                             {
@@ -807,7 +807,7 @@ namespace ObvaLio.AppLayer
                         blnReceptionChargee = gestMarqueur.ElementEstRecu();
 
                     // Marqueur actif
-                    if (!p_tache.Value[x].ToString().StartsWith("@") && p_tache.Value[x].ToString().Length != 0 && (int)p_tache.Value[x] >= 0 || (int)p_tache.Value[x] > 5)
+                    if (!p_tache.Value[x].ToString().StartsWith("@") && p_tache.Value[x].ToString().Length != 0 && !((int)p_tache.Value[x] < 0 || (int)p_tache.Value[x] > 5))
                     {
                         if (!gestMarqueur.EstCharger)
                             gestMarqueur = colMarqueur.GetObjetGestionMarqueur((short)(intMarqueur + 1));
@@ -834,9 +834,9 @@ namespace ObvaLio.AppLayer
                         // A planned date with no time part (midnight) gets the default reception
                         // time from the registry. A null date clears the planned date only while
                         // the element is not yet received.
-                        if ((DateTime)p_tache.Value[x + 1] != claGlobalInfo.XGANTT_DATE_NULLE)
+                        if ((p_tache.Value[x + 1] is DateTimeSpecial ? (DateTime)(DateTimeSpecial)p_tache.Value[x + 1] : (DateTime)p_tache.Value[x + 1]) != claGlobalInfo.XGANTT_DATE_NULLE)
                         {
-                            DateTime dt = (DateTime)(DateTimeSpecial)p_tache.Value[x + 1];
+                            DateTime dt = p_tache.Value[x + 1] is DateTimeSpecial ? (DateTime)(DateTimeSpecial)p_tache.Value[x + 1] : (DateTime)p_tache.Value[x + 1];
                             if (dt.TimeOfDay == TimeSpan.Zero)
                             {
                                 dt = dt.AddMinutes((double)_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Taches, eCleSysRegistre_Taches.Heure_defaut_reception_prevue));
