@@ -478,7 +478,7 @@ public partial class claImportExportFichier : claAppRoot
                             _gestionTacheModif.Reglage_Realiser_Terminer = (bool)p_tache.listObjets[20];
                             if (stc != null)
                             {
-                                stc.blnReglageTerminer = true;
+                                stc.blnReglageTerminer = (bool)p_tache.listObjets[20];
                             }
                         }
                     }
@@ -771,7 +771,7 @@ public partial class claImportExportFichier : claAppRoot
                                 _listFichiersErreur.Add(p_tache.NomFichier);
                             }
                         }
-                        else if (!string.IsNullOrWhiteSpace(p_tache.listObjets[j].ToString()) && !_noError & !_noWarning)
+                        else if (!string.IsNullOrWhiteSpace(Convert.ToString(p_tache.listObjets[j])) && !_noError & !_noWarning)
                         {
                             string messageErreur15 = strAction + " " + _oLocal.GetText(Convert.ToInt32(Asy.Id_Res), "_#0151", "La zone configurable %1 des tâches n'est pas configurée.", (j - DONNEE_PARAM_1 + 1).ToString());
                             fm_Ecrire_Warning_Journal(messageErreur15, p_tache.numLigne);
