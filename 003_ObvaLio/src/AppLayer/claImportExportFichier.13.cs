@@ -248,7 +248,7 @@ namespace ObvaLio.AppLayer
 				if (filterById) {
 					// Only CurrentRows are searched, so rows already deleted or changed in the
 					// DataSet are matched on their current state.
-					aTaches = (dsTache1.TACHERow[])(_oPlanning.dsTache.TACHE.Select(_oPlanning.dsTache.TACHE.ID_TACHEColumn.ColumnName + " LIKE " + SqlTools.PrepareString(strEndFilterId + "%", true), "", DataViewRowState.CurrentRows));
+					aTaches = (dsTache1.TACHERow[])(_oPlanning.dsTache.TACHE.Select("Convert(" + _oPlanning.dsTache.TACHE.ID_TACHEColumn.ColumnName + ", 'System.String') LIKE " + SqlTools.PrepareString(strEndFilterId + "%", true), "", DataViewRowState.CurrentRows));
 					
 				} else {
 					aTaches = (dsTache1.TACHERow[])(_oPlanning.dsTache.TACHE.Select(_oPlanning.dsTache.TACHE.ID_TACHEColumn.ColumnName + " = " + SqlTools.PrepareString(p_tache.Value[3].ToString(), true), "", DataViewRowState.CurrentRows));
