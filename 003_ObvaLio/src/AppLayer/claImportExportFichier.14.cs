@@ -63,7 +63,7 @@ namespace ObvaLio.AppLayer
 						// '12%', so internal IDs 12, 120 and 1234 are all deleted by one line.
 						// SqlTools.PrepareString quotes the pattern before it goes into the
 						// DataTable filter.
-						v_rowsTachesToDelete   = (dsTache1.TACHERow[]) _oPlanning.dsTache.TACHE.Select( _oPlanning.dsTache.TACHE.ID_TACHEColumn.ColumnName + " LIKE " + SqlTools.PrepareString(strValue + "%", true), string.Empty, DataViewRowState.CurrentRows);
+						v_rowsTachesToDelete   = (dsTache1.TACHERow[]) _oPlanning.dsTache.TACHE.Select( "Convert(" + _oPlanning.dsTache.TACHE.ID_TACHEColumn.ColumnName + ", 'System.String') LIKE " + SqlTools.PrepareString(strValue + "%", true), string.Empty, DataViewRowState.CurrentRows);
  					}
 					else
 					{
@@ -496,13 +496,13 @@ namespace ObvaLio.AppLayer
 			{
 				blnSrcExiste = claAppGestionTache.FactoryIDERP(_oPlanning, p_lien.Value[3].ToString(), out oTacheSrc);
 				f_AddHandlers(oTacheSrc);
-				// For split tasks, the first piece of the chain is used as source even when the
+				// For split tasks, the last piece of the chain is used as source even when the
 				// exact external ID already matched a task.
 				v_chaine = claAppGestionTache.RechercheTacheSubdivisees(_oPlanning, p_lien.Value[3].ToString());
 				if (v_chaine.Count > 0)
 				{
 					blnSrcExiste = true;
-					oTacheSrc = v_chaine[0];
+					oTacheSrc = v_chaine[v_chaine.Count - 1];
 				}
 			}
 			if (p_lien.Value[4].ToString().StartsWith("#"))
@@ -518,9 +518,9 @@ namespace ObvaLio.AppLayer
 				if (v_chaine.Count > 0)
 				{
 					blnDstExiste = true;
-					// The destination uses the last piece of the chain, while the source above
-					// uses the first.
-					oTacheDst = v_chaine[v_chaine.Count - 1];
+					// The destination uses the first piece of the chain, while the source above
+					// uses the last.
+					oTacheDst = v_chaine[0];
 				}
 			}
 
@@ -587,7 +587,7 @@ namespace ObvaLio.AppLayer
 						blnSrcExiste = true;
 						// This single-line variant searches the chain only when the exact lookup
 						// fails. It then takes the last piece as source and the first as
-						// destination, the opposite of the batch variant.
+						// destination, as the batch variant does.
 						oTacheSrc = v_chaine[v_chaine.Count - 1];
 					}
 				}
@@ -765,8 +765,8 @@ namespace ObvaLio.AppLayer
 						 oTacheSrc.Date_Debut_Plus_Tot_Saisie != claGlobalInfo.XGANTT_DATE_NULLE)
 						 oTacheSrc.PropagerContraintes();
 				if (oTacheDst != null)
-					if (oTacheSrc.Date_Fin_Plus_Tard_Saisie != claGlobalInfo.XGANTT_DATE_NULLE ||
-						 oTacheSrc.Date_Debut_Plus_Tot_Saisie != claGlobalInfo.XGANTT_DATE_NULLE)
+					if (oTacheDst.Date_Fin_Plus_Tard_Saisie != claGlobalInfo.XGANTT_DATE_NULLE ||
+						 oTacheDst.Date_Debut_Plus_Tot_Saisie != claGlobalInfo.XGANTT_DATE_NULLE)
 						 oTacheDst.PropagerContraintes();
 
 				if (oTacheSrc != null)
