@@ -276,8 +276,8 @@ namespace ObvaLio.AppLayer
                 l_toutesTachesSource =
                     (dsTache1.TACHERow[])
                         _oPlanning.dsTache.TACHE.Select(
-                            _oPlanning.dsTache.TACHE.ID_TACHEColumn.ColumnName
-                                + " LIKE "
+                            "Convert(" + _oPlanning.dsTache.TACHE.ID_TACHEColumn.ColumnName
+                                + ", 'System.String') LIKE "
                                 + CalreVo.Kernel.SqlTools.PrepareString(
                                     fm_Supprime_sharp(p_lien.Value[3].ToString()),
                                     true
@@ -405,8 +405,8 @@ namespace ObvaLio.AppLayer
                 l_toutesTachesSource =
                     (dsTache1.TACHERow[])
                         _oPlanning.dsTache.TACHE.Select(
-                            _oPlanning.dsTache.TACHE.ID_TACHEColumn.ColumnName
-                                + " LIKE "
+                            "Convert(" + _oPlanning.dsTache.TACHE.ID_TACHEColumn.ColumnName
+                                + ", 'System.String') LIKE "
                                 + CalreVo.Kernel.SqlTools.PrepareString(
                                     fm_Supprime_sharp(p_lien.listObjets[3].ToString()),
                                     true
@@ -709,6 +709,7 @@ namespace ObvaLio.AppLayer
                     {
                         _NbLink.Modify.ErrorCounter = _NbLink.Modify.ErrorCounter + 1;
                     }
+                    f_RemoveHandlers(l_tacheSource);
                     f_RemoveHandlers(l_tacheDestination);
 
                     return false;
@@ -741,6 +742,8 @@ namespace ObvaLio.AppLayer
                         {
                             _NbLink.Modify.ErrorCounter = _NbLink.Modify.ErrorCounter + 1;
                         }
+                        f_RemoveHandlers(l_tacheSource);
+                        f_RemoveHandlers(l_tacheDestination);
                         return false;
                     }
                     else
@@ -752,6 +755,8 @@ namespace ObvaLio.AppLayer
                                 + _oLocal.GetText(Asy.Id_Res, "_#1765", "Le lien n'existe pas");
                             fm_Ecrire_Warning_Journal(l_Str, p_lien.Key.LigneFichier, "");
                         }
+                        f_RemoveHandlers(l_tacheSource);
+                        f_RemoveHandlers(l_tacheDestination);
                         return true;
                     }
                 }
