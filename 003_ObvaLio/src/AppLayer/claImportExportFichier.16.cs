@@ -415,10 +415,10 @@ namespace ObvaLio.AppLayer
 			[Attribut_Procedure("Marqueur_Etat", eObjetSource.claAppTache, false, 4), Description("Statut du marqueur 4"), Attribut_Localisation("_#0709")]
 			STATUT_MARQUEUR_4_TACHE,
 
-			[Attribut_Procedure("Marqueur_Date_Reception_Effective", eObjetSource.claAppTache, false, 4), Description("Date de réception effective (marqueur 4)"), Attribut_Localisation("_#0880")]
+			[Attribut_Procedure("Marqueur_Date_Reception_Prevue", eObjetSource.claAppTache, false, 4), Description("Date de réception prévue (marqueur 4)"), Attribut_Localisation("_#0879")]
 			DATE_1_MARQUEUR_4_TACHE,
 
-			[Attribut_Procedure("Marqueur_Zone_Configurable", eObjetSource.claAppTache, false, 4, 1), Description("Zone configurable 1 (marqueur 4)"), Attribut_Localisation("_#0881")]
+			[Attribut_Procedure("Marqueur_Date_Reception_Effective", eObjetSource.claAppTache, false, 4), Description("Date de réception effective (marqueur 4)"), Attribut_Localisation("_#0880")]
 			DATE_2_MARQUEUR_4_TACHE,
 
 			[Attribut_Procedure("Marqueur_Zone_Configurable", eObjetSource.claAppTache, false, 4, 1), Description("Zone configurable 1 (marqueur 4)"), Attribut_Localisation("_#0881")]
