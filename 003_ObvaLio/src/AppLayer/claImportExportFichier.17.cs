@@ -97,6 +97,7 @@ namespace ObvaLio.AppLayer
                             p_Element.numLigne, p_Element.NomFichier, _noError);
                         if (!_noError) _NbCalendrier.Modify.ErrorCounter++;
 
+                        f_RemoveHandlers(oM);
                         return false;
                     }
                 }
@@ -116,6 +117,7 @@ namespace ObvaLio.AppLayer
                         {
                             fm_Ecrire_Error_Journal(_oLocal.GetText(Asy.Id_Res, "_#1782", "La semaine %1 n'existe pas", p_Element.listObjets[5].ToString()), p_Element.numLigne, p_Element.NomFichier, _noError);
                             if (!_noError) _NbCalendrier.Modify.ErrorCounter++;
+                            f_RemoveHandlers(oM);
                             return false;
                         }
                     }
@@ -127,6 +129,7 @@ namespace ObvaLio.AppLayer
                         {
                             fm_Ecrire_Error_Journal(_oLocal.GetText(Asy.Id_Res, "_#1782", "La semaine %1 n'existe pas", p_Element.listObjets[5].ToString()), p_Element.numLigne, p_Element.NomFichier, _noError);
                             if (!_noError) _NbCalendrier.Modify.ErrorCounter++;
+                            f_RemoveHandlers(oM);
                             return false;
                         }
 
@@ -151,6 +154,7 @@ namespace ObvaLio.AppLayer
                                 fm_Ecrire_Error_Journal(_oLocal.GetText(Asy.Id_Res, "_#1783", "Le calendrier annuel de la machine %1 n'est pas configuré pour l'année %2", p_Element.listObjets[3].ToString(), Annee.ToString()),
                                     p_Element.numLigne, p_Element.NomFichier, _noError);
                                 if (!_noError) _NbCalendrier.Modify.ErrorCounter++;
+                                f_RemoveHandlers(oM);
                                 return false;
                             }
                             //le calendrier  n'a pas de statut, on place le hebdo s'il est différent de celui hebdo annuel
@@ -161,6 +165,7 @@ namespace ObvaLio.AppLayer
                                     fm_Ecrire_Error_Journal(_oLocal.GetText(Asy.Id_Res, "_#1784", "La semaine %1 na pas été placée sur la machine %1 pour la semaine du %3", p_Element.listObjets[5].ToString(), p_Element.listObjets[3].ToString(), DateDebutSem.ToString()),
                                     p_Element.numLigne, p_Element.NomFichier, _noError);
                                     if (!_noError) _NbCalendrier.Modify.ErrorCounter++;
+                                    f_RemoveHandlers(oM);
                                     return false;
                                 }
                             }
@@ -191,6 +196,7 @@ namespace ObvaLio.AppLayer
                                             fm_Ecrire_Error_Journal(_oLocal.GetText(Asy.Id_Res, "_#1784", "La semaine %1 na pas été placée sur la machine %1 pour la semaine du %3", p_Element.listObjets[5].ToString(), p_Element.listObjets[3].ToString(), DateDebutSem.ToString()),
                                                 p_Element.numLigne, p_Element.NomFichier, _noError);
                                             if (!_noError) _NbCalendrier.Modify.ErrorCounter++;
+                                            f_RemoveHandlers(oM);
                                             return false;
                                         }
                                     }
@@ -204,6 +210,7 @@ namespace ObvaLio.AppLayer
                                     fm_Ecrire_Error_Journal(_oLocal.GetText(Asy.Id_Res, "_#1784", "La semaine %1 na pas été placée sur la machine %1 pour la semaine du %3", p_Element.listObjets[5].ToString(), p_Element.listObjets[3].ToString(), DateDebutSem.ToString()),
                                         p_Element.numLigne, p_Element.NomFichier, _noError);
                                     if (!_noError) _NbCalendrier.Modify.ErrorCounter++;
+                                    f_RemoveHandlers(oM);
                                     return false;
                                 }
                             }
@@ -220,6 +227,7 @@ namespace ObvaLio.AppLayer
                         {
                             fm_Ecrire_Error_Journal(_oLocal.GetText(Asy.Id_Res, "_#1785", "Le jour type %1 n'existe pas", p_Element.listObjets[5].ToString()), p_Element.numLigne, p_Element.NomFichier, _noError);
                             if (!_noError) _NbCalendrier.Modify.ErrorCounter++;
+                            f_RemoveHandlers(oM);
                             return false;
                         }
                     }
@@ -231,6 +239,7 @@ namespace ObvaLio.AppLayer
                         {
                             fm_Ecrire_Error_Journal(_oLocal.GetText(Asy.Id_Res, "_#1785", "Le jour type %1 n'existe pas", p_Element.listObjets[5].ToString()), p_Element.numLigne, p_Element.NomFichier, _noError);
                             if (!_noError) _NbCalendrier.Modify.ErrorCounter++;
+                            f_RemoveHandlers(oM);
                             return false;
                         }
                     }
@@ -245,6 +254,7 @@ namespace ObvaLio.AppLayer
                         fm_Ecrire_Error_Journal(_oLocal.GetText(Asy.Id_Res, "_#1783", "Le calendrier annuel de la machine %1 n'est pas configuré pour l'année %2", p_Element.listObjets[3].ToString(), Annee.ToString()),
                                 p_Element.numLigne, p_Element.NomFichier, _noError);
                         if (!_noError) _NbCalendrier.Modify.ErrorCounter++;
+                        f_RemoveHandlers(oM);
                         return false;
                     }
                     // statutJourJype is the day pattern now on that date and statutJourCal tells
@@ -377,9 +387,7 @@ namespace ObvaLio.AppLayer
             if (p_Commentaire.Value[4].ToString().Trim().Length > 0 && Int32.TryParse(p_Commentaire.Value[4].ToString(), out iUser))
             {
                 bTrouve = oUser.Charger(iUser);
-                // The id is read by casting the raw object, so value 4 must already hold a boxed
-                // int, not a string.
-                iID_USER = (int)p_Commentaire.Value[4];
+                iID_USER = iUser;
             }
             else if (p_Commentaire.Value[5].ToString().Trim().Length > 0)
             {
@@ -544,7 +552,7 @@ namespace ObvaLio.AppLayer
             if (p_Commentaire.Value[4].ToString().Trim().Length > 0 && Int32.TryParse(p_Commentaire.Value[4].ToString(), out iUser))
             {
                 bTrouve = oUser.Charger(iUser);
-                iID_USER = (int)p_Commentaire.Value[4];
+                iID_USER = iUser;
             }
             else if (p_Commentaire.Value[5].ToString().Trim().Length > 0)
             {
@@ -697,8 +705,6 @@ namespace ObvaLio.AppLayer
             if (p_Element.listObjets[4].ToString().Trim().Length > 0 && Int32.TryParse(p_Element.listObjets[4].ToString(), out iUser))
             {
                 bTrouve = oUser.Charger(iUser);
-                // The parsed id is used here, rather than a cast of the raw value as in the other
-                // two methods.
                 iID_USER = iUser;
             }
             else if (p_Element.listObjets[5].ToString().Trim().Length > 0)
