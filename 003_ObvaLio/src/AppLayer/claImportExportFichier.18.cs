@@ -67,12 +67,12 @@ namespace ObvaLio.AppLayer
             if (p_Element.listObjets[4].ToString().Trim().Length > 0 && int.TryParse(p_Element.listObjets[4].ToString(), out int tentativeParsID))
             {
                 userok = oInfoUser.Charger((object)tentativeParsID);
-                ID_USER = (int)p_Element.listObjets[4];
+                ID_USER = tentativeParsID;
             }
             else if (p_Element.listObjets[5].ToString().Trim().Length > 0)
             {
-                userok = oInfoUser.Charger(p_Element.listObjets[4].ToString());
-                ID_USER = (int)p_Element.listObjets[5];
+                userok = oInfoUser.Charger(p_Element.listObjets[5].ToString());
+                int.TryParse(p_Element.listObjets[5].ToString(), out ID_USER);
             }
             else
             {
@@ -831,10 +831,9 @@ namespace ObvaLio.AppLayer
                         {
                             //Action de suppression
                             _NbTask.Delete.OkCounter++;
-                            // The deletion entry uses column 3 of the line, cast to int, as the
-                            // task identifier rather than noeudCourant. Column 3 must hold an int
-                            // here.
-                            oEltModif = new claModifTache((int)p_Element.listObjets[3]);
+                            // The deletion entry uses the task identifier captured before the
+                            // save.
+                            oEltModif = new claModifTache(noeudCourant);
                             oEltModif.Action = eTypeActionModification.Suppression;
                             _oPlanning.ColModifTache.Add(oEltModif);
 
