@@ -458,11 +458,11 @@ namespace ObvaLio.AppLayer
             [Attribut_Localisation("_#0709"), Description("Statut du marqueur 4")]
             [Attribut_Procedure("Marqueur_Etat", eObjetSource.claAppTache, false, 4, -1)]
             STATUT_MARQUEUR_4_TACHE = 111,
+            [Attribut_Localisation("_#0879"), Description("Date de réception prévue (marqueur 4)")]
+            [Attribut_Procedure("Marqueur_Date_Reception_Prevue", eObjetSource.claAppTache, false, 4, -1)]
+            DATE_1_MARQUEUR_4_TACHE = 112,
             [Attribut_Localisation("_#0880"), Description("Date de réception effective (marqueur 4)")]
             [Attribut_Procedure("Marqueur_Date_Reception_Effective", eObjetSource.claAppTache, false, 4, -1)]
-            DATE_1_MARQUEUR_4_TACHE = 112,
-            [Attribut_Localisation("_#0881"), Description("Zone configurable 1 (marqueur 4)")]
-            [Attribut_Procedure("Marqueur_Zone_Configurable", eObjetSource.claAppTache, false, 4, 1)]
             DATE_2_MARQUEUR_4_TACHE = 113,
             [Attribut_Localisation("_#0881"), Description("Zone configurable 1 (marqueur 4)")]
             [Attribut_Procedure("Marqueur_Zone_Configurable", eObjetSource.claAppTache, false, 4, 1)]
