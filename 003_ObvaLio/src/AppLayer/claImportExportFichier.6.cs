@@ -386,7 +386,15 @@ namespace ObvaLio.AppLayer
             }
             else if (claAppGestionTache.FactoryIDERP(_oPlanning, p_ElementImport.listObjets[3].ToString(), out _oGestionTache) || p_ElementImport.listObjets[2].ToString().StartsWith("S"))
             {
-                f_ModifieInformationProcess(p_ElementImport, p_oGestionConfigInfoProcess, _oGestionTache);
+                if (_oGestionTache.EstCharger)
+                {
+                    f_ModifieInformationProcess(p_ElementImport, p_oGestionConfigInfoProcess, _oGestionTache);
+                }
+                else if (!_noError)
+                {
+                    string wErreur = _oLocal.GetText(Asy.Id_Res, "_#0393", "La tâche %1 n'existe pas", p_ElementImport.listObjets[3].ToString());
+                    fm_Ecrire_Error_Journal(wErreur, p_ElementImport.numLigne, p_ElementImport.NomFichier, false);
+                }
             }
             else
             {
