@@ -51,7 +51,8 @@ namespace ObvaLio.AppLayer
                         }
                         catch
                         {
-                            oLabelConfigEntity[oRow.NUM_ENTITE] = oLabelConfigEntity[oRow.NUM_ENTITE];
+                            if (oRow.NUM_ENTITE >= 0 && oRow.NUM_ENTITE <= oLabelConfigEntity.GetUpperBound(0))
+                                oLabelConfigEntity[oRow.NUM_ENTITE] = oLabelConfigEntity[oRow.NUM_ENTITE];
                         }
                     }
                 }
@@ -455,7 +456,8 @@ namespace ObvaLio.AppLayer
             for (int ind = 0; ind <= oLibelleElementTechnique.GetUpperBound(0); ind++)
                 oLibelleElementTechnique[ind] = string.Empty;
             foreach (dsConfigElementTechnique0.CONFIG_ELEMENT_TECHNIQUERow oRow in _oPlanning.dsConfigElementTechnique.CONFIG_ELEMENT_TECHNIQUE.Rows)
-                oLibelleElementTechnique[oRow.NUM_ELEMENT_TECHNIQUE] = oRow.LABEL_ELEMENT_TECHNIQUE;
+                if (oRow.RowState != DataRowState.Deleted && oRow.RowState != DataRowState.Detached && oRow.NUM_ELEMENT_TECHNIQUE >= 0 && oRow.NUM_ELEMENT_TECHNIQUE <= oLibelleElementTechnique.GetUpperBound(0))
+                    oLibelleElementTechnique[oRow.NUM_ELEMENT_TECHNIQUE] = oRow.LABEL_ELEMENT_TECHNIQUE;
 
             foreach (strListElementImport oTechnique in _listTechniqueTypes)
             {
