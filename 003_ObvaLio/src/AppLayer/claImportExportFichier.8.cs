@@ -21,7 +21,7 @@ namespace ObvaLio.AppLayer
         /// </summary>
         private bool f_validerCreationTache(System.Collections.Generic.KeyValuePair<claImportExportFichier.strGestFichier, System.Collections.Generic.List<object>> p_tache)
         {
-            claAppGestionTache gestTache;
+            claAppGestionTache gestTache = null;
             claAppGestionTacheMarqueurCollection gestTacheMarqueurCol;
             claAppGestionTacheMarqueur gestTacheMarqueur;
             int id;
@@ -211,9 +211,9 @@ namespace ObvaLio.AppLayer
                             // The planned quantity must be strictly positive. A value of zero or
                             // below is ignored and raises a warning, unless the record has NoError
                             // or NoWarning set.
-                            if ((long)p_tache.Value[9] > 0L)
+                            if (Convert.ToInt64(p_tache.Value[9]) > 0L)
                             {
-                                gestTache.Quantite_Prevue = (int)p_tache.Value[9];
+                                gestTache.Quantite_Prevue = Convert.ToInt32(p_tache.Value[9]);
                             }
                             else if (!(p_tache.Key.NoError || p_tache.Key.NoWarning))
                             {
@@ -232,9 +232,9 @@ namespace ObvaLio.AppLayer
                             // The produced quantity and the non-conforming quantity accept zero.
                             // Only negative values are ignored. Each accepted value triggers a
                             // recalculation of the quantity-based progress.
-                            if ((long)p_tache.Value[13] >= 0L)
+                            if (Convert.ToInt64(p_tache.Value[13]) >= 0L)
                             {
-                                gestTache.Quantite_Realisee = (int)p_tache.Value[13];
+                                gestTache.Quantite_Realisee = Convert.ToInt32(p_tache.Value[13]);
                                 gestTache.Calcul_Avancement_Quantite();
                             }
                             else if (!(p_tache.Key.NoError || p_tache.Key.NoWarning))
@@ -251,9 +251,9 @@ namespace ObvaLio.AppLayer
                             & p_tache.Value[14].ToString().Length != 0
                            )
                         {
-                            if ((long)p_tache.Value[14] >= 0L)
+                            if (Convert.ToInt64(p_tache.Value[14]) >= 0L)
                             {
-                                gestTache.Quantite_Non_Conforme = (int)p_tache.Value[14];
+                                gestTache.Quantite_Non_Conforme = Convert.ToInt32(p_tache.Value[14]);
                                 gestTache.Calcul_Avancement_Quantite();
                             }
                             else if (!(p_tache.Key.NoError || p_tache.Key.NoWarning))
@@ -852,19 +852,19 @@ namespace ObvaLio.AppLayer
                     #region[ check_Task_Compatibility ]
                     string strMessage = string.Empty;
                     bool blnIsErp = false;
-                    // The compatibility check reads _gestionTacheModif, not gestTache. An
+                    // The compatibility check reads gestTache. An
                     // incompatibility only adds an FONCT_Tache_Incompatible alert and does not
                     // stop the creation.
-                    if (!(_gestionTacheModif.Ressource == null || _gestionTacheModif.Ressource.Est_Tache_Compatible(this._gestionTacheModif, ref strMessage, ref blnIsErp)))
+                    if (!(gestTache.Ressource == null || gestTache.Ressource.Est_Tache_Compatible(gestTache, ref strMessage, ref blnIsErp)))
                     { // Task is not compatible with the resource
                         bool _blnCrossing = false;
-                        _gestionTacheModif.Alertes.Ajouter_Alerte(
+                        gestTache.Alertes.Ajouter_Alerte(
                             eFamille_Alerte.Erreur_Incoherence, 
                             eClasse_Alerte.Erreur, 
                             eNumero_Alerte.FONCT_Tache_Incompatible, 
                             0, 
-                            _gestionTacheModif.Date_Debut_Tache, 
-                            _gestionTacheModif.Date_Fin_Tache, 
+                            gestTache.Date_Debut_Tache, 
+                            gestTache.Date_Fin_Tache, 
                             ref _blnCrossing
                         );
                     }
@@ -908,6 +908,13 @@ namespace ObvaLio.AppLayer
             }
             catch
             {
+                if (gestTache != null)
+                    gestTache.Decharger();
+                if (!p_tache.Key.NoError)
+                {
+                    _listFichiersErreur.Add(p_tache.Key.NomFichier);
+                    _NbTask.Create.ErrorCounter += 1;
+                }
                 return false;
             }
         }
