@@ -43,6 +43,7 @@ namespace ObvaLio.AppLayer
             v_blnNoError = p_tache.listObjets[(int)eTacheFlag.NoError].ToString().EndsWith("-NOERROR");
             v_blnNoWarning = p_tache.listObjets[(int)eTacheFlag.NoError].ToString().EndsWith("-NOWARNING");
             v_objTacheTerminer = null;
+            v_objTache = null;
             v_strTraceLog = string.Empty;
             v_strTraceWarning = string.Empty;
 
@@ -917,6 +918,15 @@ p_tache.listObjets[(int)eTache.ID_ERP].ToString(),
             {
                 var v_strTmp = ex.Message;
                 fm_Ecrire_Error_Journal(_oLocal.GetText(Asy.Id_Res, "_#1802", "Erreur lors de la création d'une tâche") + Environment.NewLine + v_strTmp, p_tache.numLigne, p_tache.NomFichier, _noError);
+                if (v_objTache != null)
+                {
+                    v_objTache.Decharger();
+                }
+                if (!v_blnNoError)
+                {
+                    _listFichiersErreur.Add(p_tache.NomFichier);
+                    this._NbTask.Create.ErrorCounter++;
+                }
                 return false;
             }
         }
