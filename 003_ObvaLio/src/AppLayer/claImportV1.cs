@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Globalization;
 using System.Linq;
 using System.Windows.Forms;
 
@@ -516,14 +517,14 @@ namespace ObvaLio.AppLayer
                 else
                 {
                     // The comma is swapped for a dot before Convert.ToDecimal parses the value,
-                    // which uses the current culture.
+                    // which uses the invariant culture.
                     p_ligneImport[AVANCEMENT_TACHE] = p_ligneImport[AVANCEMENT_TACHE].Replace(",", ".");
                     try
                     {
                         // Math.Round uses banker's rounding, so "12.5" gives 12 and "13.5" gives
                         // 14. An empty or non-numeric value throws and falls into the catch, which
                         // stores "0".
-                        intVal = (int)Math.Round(Convert.ToDecimal(p_ligneImport[AVANCEMENT_TACHE]));
+                        intVal = (int)Math.Round(Convert.ToDecimal(p_ligneImport[AVANCEMENT_TACHE], CultureInfo.InvariantCulture));
                         p_ligneImport[AVANCEMENT_TACHE] = intVal.ToString();
                     }
                     catch
