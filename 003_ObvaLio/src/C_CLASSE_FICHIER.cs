@@ -196,7 +196,30 @@ namespace ObvaLio
             }
 
             if (fi.Exists)
-                fi.Delete();
+            {
+                FileInfo fiTemp = new FileInfo(Path.Combine(fi.DirectoryName, Path.GetRandomFileName()));
+                if (!Sauvegarde(fiTemp))
+                {
+                    try
+                    {
+                        File.Delete(fiTemp.FullName);
+                    }
+                    catch
+                    {
+                    }
+                    return false;
+                }
+                try
+                {
+                    File.Replace(fiTemp.FullName, fi.FullName, null);
+                }
+                catch (Exception ex)
+                {
+                    _strMessage_Erreur = ex.Message;
+                    return false;
+                }
+                return true;
+            }
 
             return Sauvegarde(fi);
         }

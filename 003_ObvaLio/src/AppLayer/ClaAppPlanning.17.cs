@@ -45,10 +45,6 @@ namespace ObvaLio.AppLayer
 				oFichier.Description = string.Empty;
 				oFichier.Date_Creation_Fichier = DateTime.Now.ToString("dd/MM/yyyy HH:mm");
 
-				// The existing local file is deleted first, so the new backup replaces it rather
-				// than being written into an old file.
-				if (File.Exists(strFileNameTemp)) System.IO.File.Delete(strFileNameTemp);
-
 				if (claGlobalInfo.ModeTrace) _oBag.Trace.AjouterInfo("ClaAppPlanning  : Export des données vers :" + strFileNameTemp);
 
 				if (!oFichier.Sauvegarde(strFileNameTemp))
@@ -185,8 +181,6 @@ namespace ObvaLio.AppLayer
 			oFichier.Version_Logicielle = System.Windows.Forms.Application.ProductVersion;
 			oFichier.Description = string.Empty;
 			oFichier.Date_Creation_Fichier = DateTime.Now.ToString("dd/MM/yyyy HH:mm");
-
-			if (File.Exists(strFileNameTemp)) System.IO.File.Delete(strFileNameTemp);
 
 			if (!oFichier.Sauvegarde(strFileNameTemp))
 			{

@@ -549,12 +549,6 @@ namespace ObvaLio.AppLayer
             claFichierDP.Version_Logicielle = Application.ProductVersion;
             claFichierDP.Description = string.Empty;
             claFichierDP.Date_Creation_Fichier = DateTime.Now.ToString("dd/MM/yyyy HH:mm");
-            // Any existing file at the target path is removed first, so a failed save leaves no
-            // file at all.
-            if (System.IO.File.Exists(text))
-            {
-                System.IO.File.Delete(text);
-            }
             if (!claFichierDP.Sauvegarde(text))
             {
                 this.fm_Ecrire_Warning_Journal(claFichierDP.Message_Erreur, -1, "");
