@@ -236,7 +236,7 @@ namespace ObvaLio
 				{
 					if (this.Enregistrement["TACHE_MEMO_USER", System.Data.DataRowVersion.Current] != this.Enregistrement["TACHE_MEMO_USER", System.Data.DataRowVersion.Proposed])
 						return true;
-					if (this.Enregistrement["FLAG_ALERTE", System.Data.DataRowVersion.Current] != this.Enregistrement["FLAG_ALERTE", System.Data.DataRowVersion.Proposed])
+					if (!object.Equals(this.Enregistrement["FLAG_ALERTE", System.Data.DataRowVersion.Current], this.Enregistrement["FLAG_ALERTE", System.Data.DataRowVersion.Proposed]))
 						return true;
 				}
 				else if (this._blnModifier)
@@ -571,7 +571,7 @@ namespace ObvaLio
             // While an edit is open, the flag's Current and Proposed values are compared. Outside
             // an edit, a set flag counts as a change.
             if (this.Enregistrement.HasVersion(System.Data.DataRowVersion.Proposed) && this.Enregistrement.HasVersion(System.Data.DataRowVersion.Current))
-                return !(this.Enregistrement["FLAG_ALERTE", System.Data.DataRowVersion.Current] == this.Enregistrement["FLAG_ALERTE", System.Data.DataRowVersion.Proposed]);
+                return !object.Equals(this.Enregistrement["FLAG_ALERTE", System.Data.DataRowVersion.Current], this.Enregistrement["FLAG_ALERTE", System.Data.DataRowVersion.Proposed]);
 
             return this.Enregistrement.FLAG_ALERTE;
         }
@@ -585,6 +585,12 @@ namespace ObvaLio
 
 			if(this._blnCharger)
 			{
+                if (this._blnNouveau)
+                {
+                    this._blnCharger = false;
+                    this._blnModifier = false;
+                    return true;
+                }
                 claAppHistorique oHisto;
                 oHisto = new claAppHistorique();
                 oHisto.Initialiser(eTypeActionModification.Suppression, eTypeElementModification.Commentaire, this._rowDetail);
@@ -846,6 +852,7 @@ namespace ObvaLio
             if (!this._colMemos.TryGetValue(p_IdUser, out oMemo))
             {
                 oMemo = new claAppGestionTacheCommentaire(this._oBag, this._oPlanning);
+                oMemo.TacheMaitre = _oClaTacheMaitre;
                 // TacheMaitre must be set, since its Identifiant selects the row to load.
                 if(oMemo.Charger(this.TacheMaitre.Identifiant, p_IdUser))
                     this._colMemos.Add(p_IdUser, oMemo);
@@ -855,6 +862,7 @@ namespace ObvaLio
                 oMemo = null;
                 this._colMemos.Remove(p_IdUser);
                 oMemo = new claAppGestionTacheCommentaire(this._oBag, this._oPlanning);
+                oMemo.TacheMaitre = _oClaTacheMaitre;
                 if (oMemo.Charger(this.TacheMaitre.Identifiant, p_IdUser))
                     this._colMemos.Add(p_IdUser, oMemo);
             }
@@ -872,6 +880,7 @@ namespace ObvaLio
 
         public void Change_Id_Tache(long p_idTache)
         {
+            this._IdTache = p_idTache;
             foreach (claAppGestionTacheCommentaire oMemo in this._colMemos.Values)
             {
                 if(oMemo.Enregistrement != null)
