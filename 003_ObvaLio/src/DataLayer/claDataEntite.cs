@@ -49,11 +49,12 @@ namespace ObvaLio.DataLayer
 				return true;
 			}
 			// Rows are copied into a new dataset in NUM_ENTITE order only when the first row is
-			// not deleted. The view shows current rows, so deleted rows are not copied.
+			// not deleted. The view shows current and deleted rows, so deleted rows are copied too.
 			if( (ds_in.Tables[0].Rows.Count>0) && (ds_in.Tables[0].Rows[0].RowState != DataRowState.Deleted) ) {
 				// sinon on trie le dataset sur NUM_ENTITE
 				dv.Table = ds_in.Tables[0];
 				dv.Sort = "NUM_ENTITE";
+				dv.RowStateFilter = DataViewRowState.CurrentRows | DataViewRowState.Deleted;
 
 				foreach(DataRowView dv_rw in dv){
 					ds.ENTITE.ImportRow(dv_rw.Row);
