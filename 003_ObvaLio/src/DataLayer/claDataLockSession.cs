@@ -605,10 +605,14 @@ namespace ObvaLio.DataLayer
         {
 
             DateTime DteResult = DateTime.Now;
+            bool blnConnectionOuverte = _blnConnectionOuverte;
             claDataBasePlanning oDataBase = null;
 
             try
             {
+
+                if (f_Ouverture_Connection() == false)
+                    return DateTime.MinValue;
 
                 oDataBase = f_InitialiserDataBasePanning();
 
@@ -623,6 +627,7 @@ namespace ObvaLio.DataLayer
             }
             finally
             {
+                _blnConnectionOuverte = blnConnectionOuverte;
                 if (oDataBase != null)
                 {
                     oDataBase.Close();
@@ -1337,8 +1342,6 @@ namespace ObvaLio.DataLayer
 
             try
             {
-
-                f_InitialiserDataBasePanning();
 
                 strSQL = "SELECT TYPE_NOTIFICATION,ID_USER,DATE_NOTIFICATION " + " FROM SYS_NOTIFICATION WHERE DATE_NOTIFICATION >= {0} AND GUID <> {1}";
 
