@@ -447,11 +447,9 @@ namespace ObvaLio
 
             if (_blnEnregistrementInverse)
             {
-                // Walks keys from Count down to 1 through the indexer, so reverse order requires
-                // the page keys to be exactly 1..Count. A gap or a key 0 raises
-                // KeyNotFoundException.
-                for (int I = _olstConfigControles.Values.Count; I >= 1; I += -1)
-                    _olstConfigControles[I].Controle_Annuler();
+                // Walks the pages in descending key order, whatever the keys are.
+                for (int I = _olstConfigControles.Values.Count - 1; I >= 0; I += -1)
+                    _olstConfigControles.Values[I].Controle_Annuler();
             }
             else
             {
@@ -509,11 +507,11 @@ namespace ObvaLio
 
             if (_blnEnregistrementInverse)
             {
-                // Follows the same 1..Count key rule as the abandon loop. The first page that
+                // Walks the pages in descending key order, whatever the keys are. The first page that
                 // fails validation stops the walk, and later pages are not checked.
-                for (int I = _olstConfigControles.Values.Count; I >= 1; I += -1)
+                for (int I = _olstConfigControles.Values.Count - 1; I >= 0; I += -1)
                 {
-                    if (_olstConfigControles[I].Controle_Valider(p_Planning) == false) return false;
+                    if (_olstConfigControles.Values[I].Controle_Valider(p_Planning) == false) return false;
                 }
 
             }
@@ -542,11 +540,11 @@ namespace ObvaLio
 
             if (_blnEnregistrementInverse)
             {
-                // Follows the same 1..Count key rule. Pages saved before a failing one stay saved,
-                // because this method does not undo them.
-                for (int I = _olstConfigControles.Values.Count; I >= 1; I += -1)
+                // Walks the pages in descending key order. Pages saved before a failing one stay
+                // saved, because this method does not undo them.
+                for (int I = _olstConfigControles.Values.Count - 1; I >= 0; I += -1)
                 {
-                    ctlConfigBase oControle = _olstConfigControles[I];
+                    ctlConfigBase oControle = _olstConfigControles.Values[I];
                     // La collection doit renvoyer une instance de type ctlConfigBase
                     if (oControle.Controle_Sauvegarder(p_Planning) == false)
                     {
