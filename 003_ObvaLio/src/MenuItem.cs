@@ -77,7 +77,10 @@ namespace ObvaLio
 		/// </summary>
 		private void MenuItem_MouseClick(object sender, MouseEventArgs e)
 		{
-			this._oMenu.ChangeActif();
+			if (this._oMenu != null)
+			{
+				this._oMenu.ChangeActif();
+			}
 			this._blnActif = true;
 		}
 
