@@ -117,17 +117,18 @@ namespace ObvaLio
 		public int Add(MenuItem p_Item)
 		{
 			int count = this._olstMenuItems.Count;
+			int intPosition = count > 0 ? Math.Max(count, this._olstMenuItems[count - 1].Indice + 1) : 0;
 			this._olstMenuItems.Add(p_Item);
 			// Stacks items vertically with a 2 px inset on each side. With HauteurElement 20, the
 			// third item (count 2) sits at y=40 with width Width-4. Later changes to the height or
 			// width do not move existing items.
-			p_Item.Bornes = new Rectangle(2, count * this._intHauteurElement, this.Width - 4, this._intHauteurElement);
+			p_Item.Bornes = new Rectangle(2, intPosition * this._intHauteurElement, this.Width - 4, this._intHauteurElement);
 			p_Item.OnClickItem += new MenuItem.ClickItem(this.ClickElement);
 			p_Item.Visible = true;
 			p_Item.BackColor = Color.Brown;
-			// Indice is the position at insertion. Remove does not renumber or shift the remaining
-			// items.
-			p_Item.Indice = count;
+			// Indice is the slot after the last item at insertion. Remove does not renumber or shift
+			// the remaining items.
+			p_Item.Indice = intPosition;
 			return count;
 		}
 
