@@ -444,6 +444,7 @@ public class claUserGlobalSettings
     public void RemoveAllDocsRecents()
     {
         List<Dictionary<string, string>> List = new();
+        _DocRecents.Clear();
         _oXmlManager.SetDataInSection(SECTION_RECENTS_DOCUMENTS, List);
         _oXmlManager.Save();
     }
@@ -451,6 +452,7 @@ public class claUserGlobalSettings
     public void RemoveAllDatabasesRecents()
     {
         List<Dictionary<string, string>> List = new();
+        _BaseRecentes.Clear();
         _oXmlManager.SetDataInSection(SECTION_RECENTS_DATABASES, List);
         _oXmlManager.Save();
     }
