@@ -165,6 +165,7 @@ namespace ObvaLio
                 Ordre = (-1);                
                 _blnInserer = p_blnInserer;
                 _intOrdreInsertion = p_intOrdreInsertion;
+                _blnEdition = true;
 
                 _blnCharger = true;
             }
@@ -385,7 +386,8 @@ namespace ObvaLio
 
             _oPlanning.Collection_Besoins_Ressources_Secondaires.Remove(this.Identifiant_Besoin.ToString() + "/" + this.Identifiant_Ressource_Secondaire.ToString());
             _rowDetail.Delete();
-            ChangeOrdre(intOldOrdre, false);
+            if (_oPlanning.dsRessourceSecondaire.Besoin_Ressource_Secondaire.Select("ORDRE = " + intOldOrdre.ToString()).Length == 0)
+                ChangeOrdre(intOldOrdre, false);
             _rowDetail = null;
 
             return true;
@@ -629,7 +631,9 @@ namespace ObvaLio
         {
             if (_oPlanning.dsRessourceSecondaire.Besoin_Ressource_Secondaire.Rows.Count == 0) return 0;
 
-            return (int)_oPlanning.dsRessourceSecondaire.Besoin_Ressource_Secondaire.Compute("MAX(ORDRE)", "");
+            object oMax = _oPlanning.dsRessourceSecondaire.Besoin_Ressource_Secondaire.Compute("MAX(ORDRE)", "");
+            if (oMax is DBNull) return 0;
+            return (int)oMax;
         }
         #endregion
 
