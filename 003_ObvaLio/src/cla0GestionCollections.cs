@@ -99,7 +99,7 @@ namespace ObvaLio
 			foreach (DataRow Row in p_dtBase.Rows)
 			{
 				m = R.Match((string)Row["database_name"]);
-				if (m.Groups.Count > 1)
+				if (m.Success)
 				{
 					B = new claBaseSQLSERVER((string)Row["database_name"]);
 					B.Numero_Base = int.Parse(m.Groups[1].Value.ToString());
