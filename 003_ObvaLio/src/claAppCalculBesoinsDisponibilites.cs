@@ -468,6 +468,7 @@ namespace ObvaLio
             {
 
                 Console.WriteLine(ex.StackTrace);
+                return false;
             }
 
 
@@ -658,6 +659,7 @@ namespace ObvaLio
                             }
                             else
                             {
+                                w_dblCourante = w_dblCourante - Convert.ToDouble(w_recCourante["Qte"]);
                                 w_lstRows.RemoveAt(0);
                             }
                         }
@@ -866,6 +868,11 @@ namespace ObvaLio
                                         w_lstBesoins.Add(w_BesoinMachine, w_besoins);
                                         f_Charger_Disponibilites(p_dteDebut, p_dteFin, p_Interval, w_besoins.Identifiant);
                                     }
+                                }
+
+                                if (!w_lstBesoins.ContainsKey(w_BesoinMachine))
+                                {
+                                    continue;
                                 }
 
                                 DateTime w_dteNext = _oPlanning.Chrono.Calendrier_GetNextIntervalBorder(w_tache.Date_Debut_Tache, w_tache.GetCodeCalendrier());
@@ -1143,10 +1150,10 @@ namespace ObvaLio
                                 w_dr["De"] = w_dteInterval_Debut.TimeOfDay.TotalMinutes;
                                 w_dr["A"] = (w_dteInterval_Debut.TimeOfDay.TotalMinutes < w_dteInterval_Fin.TimeOfDay.TotalMinutes ? w_dteInterval_Fin.TimeOfDay.TotalMinutes : 60 * 24);
 
-                                // The label comes from the first threshold, tested morning,
-                                // afternoon and night in that order, that lies below the slot's
+                                // The label comes from the first threshold, tested night,
+                                // afternoon and morning in that order, that lies below the slot's
                                 // end in minutes. The final else applies when none does.
-                                if (_oPlanning.SysRegistre.Heure_Debut_Faction_Ressource_Secondaire_Matin.TotalMinutes < (int)w_dr["A"])
+                                if (_oPlanning.SysRegistre.Heure_Debut_Faction_Ressource_Secondaire_Nuit.TotalMinutes < (int)w_dr["A"])
                                 {
                                     w_dr["Num_Faction"] = (int)eFaction.Nuit;
                                     w_dr["Faction"] = _oBag.Local.GetText(Asy.Id_Res, "_#1127", "Nuit");
@@ -1154,15 +1161,15 @@ namespace ObvaLio
                                 }
                                 else if (_oPlanning.SysRegistre.Heure_Debut_Faction_Ressource_Secondaire_Apres_Midi.TotalMinutes < (int)w_dr["A"])
                                 {
-                                    w_dr["Num_Faction"] = (int)eFaction.Matin;
-                                    w_dr["Faction"] = _oBag.Local.GetText(Asy.Id_Res, "_#1128", "Matin");
-                                    w_dr["Coul_Faction"] = _oPlanning.SysRegistre.Couleur_Faction_Ressource_Secondaire_Matin.ToArgb();
-                                }
-                                else if (_oPlanning.SysRegistre.Heure_Debut_Faction_Ressource_Secondaire_Nuit.TotalMinutes < (int)w_dr["A"])
-                                {
                                     w_dr["Num_Faction"] = (int)eFaction.Apres_Midi;
                                     w_dr["Faction"] = _oBag.Local.GetText(Asy.Id_Res, "_#1894", "Après-Midi");
                                     w_dr["Coul_Faction"] = _oPlanning.SysRegistre.Couleur_Faction_Ressource_Secondaire_Apres_Midi.ToArgb();
+                                }
+                                else if (_oPlanning.SysRegistre.Heure_Debut_Faction_Ressource_Secondaire_Matin.TotalMinutes < (int)w_dr["A"])
+                                {
+                                    w_dr["Num_Faction"] = (int)eFaction.Matin;
+                                    w_dr["Faction"] = _oBag.Local.GetText(Asy.Id_Res, "_#1128", "Matin");
+                                    w_dr["Coul_Faction"] = _oPlanning.SysRegistre.Couleur_Faction_Ressource_Secondaire_Matin.ToArgb();
                                 }
                                 else
                                 {
@@ -1586,7 +1593,7 @@ namespace ObvaLio
         private void f_Ajoute_Affectation_RS_Besoin(Int32 p_idRessource, Int32 p_idBesoin, DateTime p_dteDebut, DateTime p_dteFin, Double p_decAffectee, Double p_decDisponible, Double p_decSolde)
         {
             DataRow w_recTotal;
-            DataRow[] w_lstRows = _oDtTotauxRessources.Select("[ID_RS] = " + p_idRessource + " AND [Date] = " + SqlTools.PrepareDate(p_dteDebut.Date) + " AND [DE] = " + p_dteDebut.TimeOfDay.TotalMinutes + " AND [A] = " + p_dteFin.TimeOfDay.TotalMinutes);
+            DataRow[] w_lstRows = _oDtTotauxRessources.Select("[ID_RS] = " + p_idRessource + " AND [Date] = " + SqlTools.PrepareDate(p_dteDebut.Date) + " AND [DE] = " + p_dteDebut.TimeOfDay.TotalMinutes + " AND [A] = " + (p_dteFin.TimeOfDay.TotalMinutes == 0 ? 24 * 60 : p_dteFin.TimeOfDay.TotalMinutes));
 
 
 

@@ -157,7 +157,11 @@ namespace ObvaLio
             _oBag.Progression.ModifierProgression1(10, _oBag.Local.GetText(Asy.Id_Res, "#0000", "Chargement des besoins"));
 
             // The selection is passed by ref, so the calculator may replace the caller's list.
-            _claCalcul.Lancer_Calcul(p_dteDateDeb, p_dteDateFin, p_eInterval, ref p_lstSelectionBesoins);
+            if (!_claCalcul.Lancer_Calcul(p_dteDateDeb, p_dteDateFin, p_eInterval, ref p_lstSelectionBesoins))
+            {
+                _oBag.Progression.Stop();
+                return false;
+            }
 
             // The tables are read only after Lancer_Calcul has run. They are the calculator's own
             // table references.
