@@ -226,13 +226,17 @@ namespace ObvaLio
                 {
                     foreach (claAppIntervalCalendrier itlCont in klCh.IntervalContenus)
                     {
-                        if (iDernierTemps != itlCont.Debut)
+                        if (itlCont.Fin <= iDernierTemps)
+                        {
+                            continue;
+                        }
+                        if (iDernierTemps < itlCont.Debut)
                         {
                             intervaleTemp = new claAppIntervalCalendrier(bDernierTravail, iDernierTemps, itlCont.Debut, bSupprPause);
                             _lstInvervalesCalcules.Add(y, intervaleTemp);
                             y++;
                         }
-                        intervaleTemp = new claAppIntervalCalendrier(itlCont.Travailler, itlCont.Debut, itlCont.Fin, itlCont.EstPause);
+                        intervaleTemp = new claAppIntervalCalendrier(itlCont.Travailler, Math.Max(iDernierTemps, itlCont.Debut), itlCont.Fin, itlCont.EstPause);
                         _lstInvervalesCalcules.Add(y, intervaleTemp);
                         iDernierTemps = itlCont.Fin;
                         y++;
