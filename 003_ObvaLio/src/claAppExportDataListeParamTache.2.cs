@@ -174,6 +174,11 @@ namespace ObvaLio
 							// Excel was started by the export processing; close this specific instance
 							unAppliExcel.quit();
 						}
+						else
+						{
+							unAppliExcel.visible = true;
+							unAppliExcel.ScreenUpdating = true;
+						}
 					}
 				}
 				catch
