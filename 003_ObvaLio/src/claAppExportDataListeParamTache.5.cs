@@ -81,8 +81,8 @@ namespace ObvaLio
                 // verrouille l'affichage pendant le remplissage
                 ((dynamic)objDocument).LockControllers();
 
-                // Type 0 fills the sheet and leaves it open for the user. Type 1 only saves the
-                // document. Any other value fills nothing, saves nothing and closes the document.
+                // Type 0 fills the sheet and leaves it open for the user. Type 1 fills the sheet and
+                // saves the document. Any other value fills nothing, saves nothing and closes the document.
                 switch (p_TypeExport)
                 {
                     case 0:
@@ -97,6 +97,11 @@ namespace ObvaLio
                         break;
                     // c'est moins bien que le excel : pas de freeze panes et largeur de colonnes pb
                     case 1: // fichier
+                        if (!f_OpenOffice_Sheet(objServiceManager, objDocument, objSheets))
+                        {
+                            bLError = true; // pour apppeller la libération
+                            return true; // on renvoi true car le fichier sortie est déjà fermé
+                        }
                         bLRetour = true; // pour fermer le doc OP à la fin
                         break;
                     default:
