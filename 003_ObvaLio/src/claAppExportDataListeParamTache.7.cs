@@ -334,12 +334,13 @@ namespace ObvaLio
 						}
 						else if (v_Column.id_Style == (int)eStyleExport.ePourcentage)
 						{
-							if (int.TryParse(v_Value.ToString(), out iDuree))
+							double dPourcent;
+							if (double.TryParse(v_Value.ToString(), out dPourcent))
 							{
-								// Percentages are whole numbers, so 45 becomes 0.45 and the
-								// percent format shows 45%. Non-integer text leaves the cell
-								// untouched.
-								ooCurrentCell.GetType().InvokeMember("Value", BindingFlags.SetProperty, null, ooCurrentCell, new object[] { iDuree / 100d });
+								// Percentages are out of 100, so 45 becomes 0.45 and the
+								// percent format shows 45%. Text that is not a number leaves
+								// the cell untouched.
+								ooCurrentCell.GetType().InvokeMember("Value", BindingFlags.SetProperty, null, ooCurrentCell, new object[] { dPourcent / 100d });
 							}
 						}
 						else if (v_Column.id_Style == (int)eStyleExport.eTexte)
