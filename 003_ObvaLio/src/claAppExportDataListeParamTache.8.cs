@@ -412,11 +412,13 @@ namespace ObvaLio
             string strTitle = "VSDATAGRID - Export Fichier CSV";
             if (!f_Fire_StepEvent(5, _ExportStartStepMessage))
             {
+                p_oCSV.Close();
                 return true;
             }
 
             if (!f_Definir_Tables_Travail())
             {
+                p_oCSV.Close();
                 return false;
             }
 
@@ -433,7 +435,7 @@ namespace ObvaLio
                     return true;
                 }
 
-                // The writer is closed only on the full success path.
+                // The writer is closed here on the full success path, and in finally otherwise.
                 p_oCSV.Close();
                 blnReturn = true;
             }
@@ -444,6 +446,16 @@ namespace ObvaLio
             }
             finally
             {
+                if (!blnReturn)
+                {
+                    try
+                    {
+                        p_oCSV.Close();
+                    }
+                    catch (Exception)
+                    {
+                    }
+                }
                 System.Windows.Forms.Cursor.Current = System.Windows.Forms.Cursors.Default;
             }
             return blnReturn;
@@ -596,9 +608,13 @@ namespace ObvaLio
 
                         else if (oColFormats.id_Style == 3) // Boolean = CELLULE A COCHER dans une table
                         {
-                            // This cast expects the value to already be a bool. Any other type
-                            // throws, and the outer handler then reports the export as failed.
-                            Data_Value = (bool)Data_Value;
+                            // This cast expects the value to already be a bool, or an empty string
+                            // for a null value. Any other type throws, and the outer handler then
+                            // reports the export as failed.
+                            if (!"".Equals(Data_Value))
+                            {
+                                Data_Value = (bool)Data_Value;
+                            }
                         }
                         p_oCSV.AddValue(Data_Value);
                     }
