@@ -353,8 +353,12 @@ namespace ObvaLio
             }
             else if (p_TextColumn.id_Style == (int)eTypeFormatColonne.Booleen)
             {
-                // This cast needs the stored value to be a boxed bool.
-                oResult = (bool)oResult;
+                // This cast needs the stored value to be a boxed bool, or an empty string for a
+                // null value.
+                if (!"".Equals(oResult))
+                {
+                    oResult = (bool)oResult;
+                }
             }
             // The cell value is added to the trace only for reporting; a failing ToString must not
             // stop the export.
