@@ -308,7 +308,12 @@ namespace ObvaLio
 		public bool SupprimerCourant()
 		{
 			if (_blnCharger == false)
+			{
 				f_Message_Objet_Non_Charger();
+				return false;
+			}
+			if (Enregistrement == null)
+				return false;
 
 			// Pending values are discarded before the row is marked deleted.
 			Enregistrement.CancelEdit();
