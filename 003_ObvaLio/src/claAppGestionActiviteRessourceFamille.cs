@@ -212,6 +212,8 @@ namespace ObvaLio
 
         public override bool Supprimer()
         {
+            if (Enregistrement == null)
+                return false;
             try
             {
                 if (Controle_Supprimer())
