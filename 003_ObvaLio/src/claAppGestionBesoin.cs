@@ -429,10 +429,10 @@ namespace ObvaLio
             string strFiltre = string.Empty;
             AddFiltreEgale(_oPlanning.dsRessourceSecondaire.BESOIN.LIB_BESOINColumn, ref strFiltre, p_Libelle, false);
             AddFiltreDifferent(_oPlanning.dsRessourceSecondaire.BESOIN.ID_BESOINColumn, ref strFiltre, p_intIDBesoin, false);
-            // ModifiedOriginal matches modified rows by their original values, so a label another
-            // need has just renamed away from still counts as taken. Deleted rows are not matched.
+            // ModifiedCurrent matches modified rows by their current values, so a label another
+            // need has just been renamed to counts as taken. Deleted rows are not matched.
             // The row being edited is left out by the id filter.
-            DataRow[] Lignes = _oPlanning.dsRessourceSecondaire.BESOIN.Select(strFiltre, "", DataViewRowState.Unchanged | DataViewRowState.Added | DataViewRowState.ModifiedOriginal);
+            DataRow[] Lignes = _oPlanning.dsRessourceSecondaire.BESOIN.Select(strFiltre, "", DataViewRowState.Unchanged | DataViewRowState.Added | DataViewRowState.ModifiedCurrent);
             if (Lignes.Length > 0)
             {
                 _strMessage = _oBag.Local.GetText(Asy.Id_Res, "_#0600", "Le libellé '%1' n'est pas unique.", p_Libelle);
@@ -447,7 +447,7 @@ namespace ObvaLio
             string strFiltre = string.Empty;
             AddFiltreEgale(_oPlanning.dsRessourceSecondaire.BESOIN.LIB_BESOINColumn, ref strFiltre, p_Libelle, false);
             AddFiltreDifferent(_oPlanning.dsRessourceSecondaire.BESOIN.ID_BESOINColumn, ref strFiltre, p_Code, false);
-            // Unlike the int overload, CurrentRows matches modified rows by their current values.
+            // As in the int overload, CurrentRows matches modified rows by their current values.
             DataRow[] Lignes = _oPlanning.dsRessourceSecondaire.BESOIN.Select(strFiltre, "", DataViewRowState.CurrentRows);
             if (Lignes.Length > 0)
             {
