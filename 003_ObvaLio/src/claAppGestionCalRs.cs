@@ -521,7 +521,8 @@ namespace ObvaLio
         /// <summary>
         /// Orders periods by start and end together. It returns 0 only when both dates match. It
         /// returns 1 when x starts and ends after y, or when x starts before y and ends after it.
-        /// Every other case returns -1, including a null argument. Example: x 1 to 10 against y 3
+        /// It also returns 1 when x ends after y with the same start, or ends with y and starts
+        /// after it; a null argument sorts first. Every other case returns -1. Example: x 1 to 10 against y 3
         /// to 5 gives 1, swapped gives -1, and x 1 to 5 against y 1 to 10 gives -1.
         /// </summary>
         public int Compare(claAppGestionCalRs x, claAppGestionCalRs y)
@@ -531,7 +532,7 @@ namespace ObvaLio
             //  1 If x is greater than y
             if (x == null || y == null)
             {
-                return -1;
+                return (x == null ? 0 : 1) - (y == null ? 0 : 1);
             }
             if (x.DATE_DEBUT == y.DATE_DEBUT && x.DATE_FIN == y.DATE_FIN)
             {
@@ -557,10 +558,10 @@ namespace ObvaLio
                 }
                 else
                 {
-                    return -1;
+                    return 1;
                 }
             }
-            return -1;
+            return x.DATE_DEBUT == y.DATE_DEBUT && x.DATE_FIN > y.DATE_FIN ? 1 : -1;
         }
         #endregion
 
@@ -615,7 +616,7 @@ namespace ObvaLio
         /// <returns>Code condensé</returns>
         public int GetHashCode(claAppGestionCalRs obj)
         {
-            return (DATE_FIN.Ticks + DATE_DEBUT.Ticks + QTE_DISPONIBLE).GetHashCode();
+            return (obj.DATE_FIN.Ticks + obj.DATE_DEBUT.Ticks).GetHashCode();
         }
     }
 }
