@@ -280,10 +280,10 @@ namespace ObvaLio
             System.Globalization.GregorianCalendar cal = new System.Globalization.GregorianCalendar();
             p_Week = (short)cal.GetWeekOfYear(p_Date, System.Globalization.CalendarWeekRule.FirstFourDayWeek, _JourDebut);
             p_Year = (short)p_Date.Year;
-            // GregorianCalendar.GetWeekOfYear can return 53 both for early January days of the
-            // previous year's last week and for late December days that already belong to week 1
-            // of the next year. This branch sorts the two cases apart.
-            if (p_Week == 53)
+            // GregorianCalendar.GetWeekOfYear can return 52 or 53 for early January days of the
+            // previous year's last week, and 53 for late December days that already belong to
+            // week 1 of the next year. This branch sorts the two cases apart.
+            if (p_Week >= 52)
             {
                 if (p_Date.Month == 1)
                 {
@@ -802,6 +802,10 @@ namespace ObvaLio
                                 }
                                 if (p_Options.blnSemaineHebdo)
                                 {
+                                    if (!Semaines.Find(_dteSemaine))
+                                    {
+                                        if (!Semaines.Ajouter(CodeCalendrier, _dteSemaine)) return false;
+                                    }
                                     Semaines.CodeSemaineHebdomadaire = _claSemaineSource.CodeSemaineHebdomadaire;
                                 }
                                 _i1 = -1;
@@ -983,14 +987,14 @@ namespace ObvaLio
                 // On affecte un jour-type spécifique à la journée.
                 if (!_claGestionJourClone.Ajouter(string.Empty, Semaines.Enregistrement.COD_SEMAINE_EXCEPTIONNELLE, _intJour, eJourType.Semaine)) return false;
                 // Clonage du jour type
-                if (!_claJourType.Charger(Enregistrement["J" + _intJour.ToString() + "_COD_JOUR_TYPE"])) return false;
+                if (!_claJourType.Charger(_strCodeJourType)) return false;
                 if (!_claGestionJourClone.Copie(ref _claJourType, false, true)) return false;
                 int _i1 = -1;
                 _claGestionJourClone.Valider(ref _i1);
                 _claGestionJourClone.Enregistrer();
                 // On affecte le jour-type à la semaine exceptionnelle.
                 Semaines.Enregistrement["J" + _intJour.ToString() + "_COD_JOUR_TYPE"] = _claGestionJourClone.CODE_JOUR_TYPE;
-                Semaines.Definit_Jour(_intJour, false, _strCodeJourType);
+                Semaines.Definit_Jour(_intJour, false, _claGestionJourClone.CODE_JOUR_TYPE);
             }
             return true;
         }
@@ -1359,8 +1363,9 @@ namespace ObvaLio
             // validated and saved with it.
             if (_strCodeDupliquer.Trim().Length > 0)
             {
-                f_Copie_Annees(_strCodeDupliquer);
-                f_Copie_Semaines(_strCodeDupliquer);
+                if (!f_Copie_Annees(_strCodeDupliquer)) return false;
+                if (!f_Copie_Semaines(_strCodeDupliquer)) return false;
+                _strCodeDupliquer = string.Empty;
             }
             _i1 = -1;
             if (_oClaCalendriersAnnees.Valider(ref _i1))
@@ -1495,6 +1500,8 @@ namespace ObvaLio
                         p_ListDates.Add(_StrCalendrier, _OListeDates);
                     }
 
+                    _IYear = Convert.ToInt32(_DRow[_oplanning.dsCalendrier.CALENDRIER_ANNEE.ANNEEColumn.ColumnName]);
+                    _DStartAnnee = CalreVo.Kernel.DateTimeTools.GetFirstDayOfFirstWeek((short)_IYear);
                     do
                     {
                         for (int i = 0; i <= 6; i++)
