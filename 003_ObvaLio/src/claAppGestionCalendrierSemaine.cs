@@ -947,7 +947,7 @@ namespace ObvaLio
 				}
 				_blnValide = false;
 				_blnNouveau = false;
-				if (this._blnLectureSeule || this.Enregistrement.HasVersion(DataRowVersion.Proposed))
+				if (this._blnLectureSeule || this.Enregistrement == null || this.Enregistrement.HasVersion(DataRowVersion.Proposed))
 					_blnEdition = false;
 				else
 				{
