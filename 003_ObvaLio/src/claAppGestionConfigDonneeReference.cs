@@ -212,6 +212,7 @@ namespace ObvaLio
 			_blnCharger = false;
 			_blnValide = false;
 			_blnEdition = false;
+			_blnNouveau = false;
 			return true;
 		}
 
@@ -373,11 +374,12 @@ namespace ObvaLio
 				return false;
 
 			// on verifie que le numero de donnée est pas utilisé
-			if (f_Controle_Unicite_Numero_Donnee(p_Numero))
+			if (!f_Controle_Unicite_Numero_Donnee(p_Numero))
 			{
 				return false;
 			}
 
+			Enregistrement.NUM_DONNEE_REF = p_Numero;
 			return true;
 		}
 
@@ -477,6 +479,7 @@ namespace ObvaLio
 			_blnNouveau = false;
 			_blnModifier = false;
 			_blnEdition = false;
+			_blnSupprimer = false;
 
 			_rowDetail.Delete();
 			_rowDetail = null;
