@@ -761,7 +761,7 @@ namespace ObvaLio
                     }
                     catch
                     {
-                        blnChargerCouleurAuto = true;
+                        blnChargerCouleurAuto = false;
                     }
                 }
 
@@ -1078,7 +1078,7 @@ namespace ObvaLio
 
 
 
-                f_getCouleurAuto_Registre();
+                f_setCouleurAuto_Registre(_blnCouleurAuto);
                 Enregistrement.BeginEdit();
             }
             catch
