@@ -488,10 +488,10 @@ namespace ObvaLio
 
         private bool IsProcessIdValid(int processId, ref int w_intRetour)
         {
-            // Number checks run for new records and for a number that differs from the one in the
-            // row. The valid range is 1 to 999, so 0 and 1000 both fail with code 1. Uniqueness is
+            // Number checks run for new records and for a number that differs from the one
+            // originally loaded. The valid range is 1 to 999, so 0 and 1000 both fail with code 1. Uniqueness is
             // not checked when the number is the one originally loaded.
-            if (_blnNouveau || Numero != processId)
+            if (_blnNouveau || _Num_Info_Process_Origine != processId)
             {
                 if (processId <= 0 || processId > 999)
                 {
