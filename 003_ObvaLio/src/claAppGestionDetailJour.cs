@@ -153,6 +153,7 @@ namespace ObvaLio
                     _blnNouveau = false;
                 }
                 Enregistrement.BeginEdit();
+                _blnEdition = true;
                 _blnCharger = true;
             }
             catch
@@ -376,21 +377,25 @@ namespace ObvaLio
                     if (DP_HEURE_DEBUT_PAUSE_1 >= DP_HEURE_FIN_PAUSE_1)
                     {
                         p_intCodeRetour = 6;
+                        return (false);
                     }
                 if (Enregistrement.FLAG_PAUSE_2_ACTIVE == true)
                     if (DP_HEURE_DEBUT_PAUSE_2 >= DP_HEURE_FIN_PAUSE_2)
                     {
                         p_intCodeRetour = 7;
+                        return (false);
                     }
                 if (Enregistrement.FLAG_PAUSE_3_ACTIVE == true)
                     if (DP_HEURE_DEBUT_PAUSE_3 >= DP_HEURE_FIN_PAUSE_3)
                     {
                         p_intCodeRetour = 8;
+                        return (false);
                     }
                 if (Enregistrement.FLAG_PAUSE_4_ACTIVE == true)
                     if (DP_HEURE_DEBUT_PAUSE_4 >= DP_HEURE_FIN_PAUSE_4)
                     {
                         p_intCodeRetour = 9;
+                        return (false);
                     }
             }
             _blnValide = true;
