@@ -222,11 +222,8 @@ namespace ObvaLio
         bool f_Dispo_Debute(claAppGestionCalRs p_CalRS, DateTime p_DateDebut, DateTime p_DateFin, double p_decDisponibilite, List<PlagesRSDisponibilite> p_lstDefaut)
         {
 
-            // The work runs once per default range. With an empty p_lstDefaut the period keeps its
-            // start and nothing is created; with several, the same creation is repeated. Example
-            // with one default range: 10–31 at 2 and new 10–20 at 5 give 10–20 at 5 and 20–31 at
-            // 2.
-            foreach (PlagesRSDisponibilite oDefauts in p_lstDefaut)
+            // The work runs once, whatever the default ranges. Example: 10–31 at 2 and new 10–20
+            // at 5 give 10–20 at 5 and 20–31 at 2.
             {
                 p_CalRS.DATE_DEBUT = p_DateFin;
                 if (!f_Ajoute_Disponibilite(p_DateDebut, p_DateFin, p_decDisponibilite))
@@ -331,7 +328,8 @@ namespace ObvaLio
                             blnAdded = true;
                             oCalCh.DATE_DEBUT = p_DateFin;
                         }
-                        else if (oCalCh.DATE_DEBUT >= p_DateDebut &&
+                        else if (blnAdded &&
+                                    oCalCh.DATE_DEBUT >= p_DateDebut &&
                                     oCalCh.DATE_DEBUT < p_DateFin &&
                                     oCalCh.DATE_FIN <= p_DateFin)
                         {
