@@ -266,11 +266,13 @@ namespace ObvaLio
                 _intNumDonneeRef = p_intNumDonneeRef;
 
                 _rowDetail.BeginEdit();
+                _blnEdition = true;
                 _blnCharger = true;
             }
             catch
             {
                 f_Message_Objet_Non_Creer();
+                return false;
             }
 
             // _blnNouveau makes Controle_Unicite check the code and makes Enregistrer add the row
@@ -769,6 +771,7 @@ namespace ObvaLio
             _blnNouveau = false;
             _blnModifier = false;
             _blnEdition = false;
+            _blnSupprimer = false;
 
             //Mets l'enregistrement hors réference
             _rowDetail.Delete();
