@@ -184,6 +184,7 @@ namespace ObvaLio
 
             _intNumElement = p_intNumElement;
             _rowDetail.BeginEdit();     // Mode édition activé
+            _blnEdition = true;
             _blnCharger = true;
          }
          catch
@@ -399,6 +400,7 @@ namespace ObvaLio
          {
             _strMessage = _oBag.Local.GetText(Asy.Id_Res, "_#0306", "Erreur lors de la duplication");
             f_Message_Court(MessageBoxButtons.OK, MessageBoxIcon.Error);
+            _blnNouveau = false;
             return false;
          }
 
