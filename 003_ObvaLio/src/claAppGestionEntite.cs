@@ -529,7 +529,7 @@ namespace ObvaLio
         {
             string strNomChampEntiteLiee;
 
-            strNomChampEntiteLiee = _oPlanning.dsEntite.ENTITE.COD_ENTITE_LIEE_1Column.ColumnName.Replace_Format_LastInt(p_NumEntite.ToString());
+            strNomChampEntiteLiee = _oPlanning.dsEntite.ENTITE.COD_ENTITE_LIEE_1Column.ColumnName.Replace_Format_LastInt(_intNumEntite.ToString());
             // The code goes through PrepareString before it is placed in the Select expression.
             return _oPlanning.dsEntite.ENTITE.Select(_oPlanning.dsEntite.ENTITE.NUM_ENTITEColumn.ColumnName + " = " + p_NumEntite + " AND " + strNomChampEntiteLiee + " = " + SqlTools.PrepareString(Code));
         }
@@ -1108,7 +1108,7 @@ namespace ObvaLio
                     {
                         claAppGestionEntite claEntite = new claAppGestionEntite(p_obag, p_oPlanning);
                         claEntite.Lecture_Seule = true;
-                        claEntite.Charger(strCodeEntiteTache);
+                        claEntite.Charger(p_intNumEntite, strCodeEntiteTache);
                         listEntite.Add(claEntite);
                         strFiltre = strCodeEntiteTache;
                     }
@@ -1122,7 +1122,7 @@ namespace ObvaLio
                 {
                     claAppGestionEntite claEntite = new claAppGestionEntite(p_obag, p_oPlanning);
                     claEntite.Lecture_Seule = true;
-                    claEntite.Charger(drEntite.COD_ENTITE);
+                    claEntite.Charger(p_intNumEntite, drEntite.COD_ENTITE);
                     listEntite.Add(claEntite);
                 }
             }
