@@ -111,9 +111,13 @@ namespace ObvaLio
             else
             {
                 // Ends the pending edit on the row of the instance already held, so its proposed
-                // values become current.
+                // values become current, then reopens the edit when the instance is editable.
                 if (p_claFamille.EstCharger == true)
+                {
                     p_claFamille.Enregistrement.EndEdit();
+                    if (p_claFamille._blnEdition)
+                        p_claFamille.Enregistrement.BeginEdit();
+                }
                 return true;
             }
         }
