@@ -1142,6 +1142,11 @@ namespace ObvaLio
                     }
                 }
             }
+            catch (Exception ex)
+            {
+                Enregistrement.RESULTAT_DERNIERE_EXE = 0;
+                Enregistrement.MESSAGE_DERNIERE_EXE = (ex is TargetInvocationException && ex.InnerException != null) ? ex.InnerException.Message : ex.Message;
+            }
 
             // on sauvegarde les resultats
             int intErr = -1;
