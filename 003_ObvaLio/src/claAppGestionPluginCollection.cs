@@ -204,6 +204,14 @@ namespace ObvaLio
 				}
 			}
 
+			// The watchdog stopped by Decharger starts again with the plugins.
+			if (_tskNettoyage == null)
+			{
+				_tokSource = new System.Threading.CancellationTokenSource();
+				_clsToken = _tokSource.Token;
+				_tskNettoyage = new System.Threading.Tasks.Task(f_Tache_Nettoyage, _clsToken);
+				_tskNettoyage.Start();
+			}
 
 			return true;
 		}
@@ -314,22 +322,22 @@ namespace ObvaLio
 		/// <summary>
 		/// Watchdog: once a second, any plugin still EnCours past Date_Debut_Traitement plus
 		/// Delai_Maximum_Execution seconds is stopped. Example: started at 10:00:00 with a 30 s
-		/// limit, it is stopped on the first pass after 10:00:30. It returns at once if the list is
-		/// empty when it starts.
+		/// limit, it is stopped on the first pass after 10:00:30. It returns at once if cancellation
+		/// is already requested when it starts.
 		/// </summary>
 		private void f_Tache_Nettoyage()
 		{
 			try
 			{
-				if (_lstPlugins.Count == 0)
+				if (_clsToken.IsCancellationRequested)
 				{
 					return;
 				}
 
 				do
 				{
-					System.Threading.Thread.Sleep(1000);
-					foreach (claAppGestionPlugin plug in _lstPlugins)
+					_clsToken.WaitHandle.WaitOne(1000);
+					foreach (claAppGestionPlugin plug in _lstPlugins.ToArray())
 					{
 						if (plug.StatutTraitement == eStatutTraitementPlugin.EnCours)
 						{
