@@ -1336,6 +1336,7 @@ namespace ObvaLio
                 // The pending table is cleared before the base class cancels the row.
                 _tab_Ajouter_Element_Technique.Clear();
             }
+            Initialise_Tableaux();
             //on remet les informations process en place
             _oColInformationProcess.Annuler();
 
@@ -1557,8 +1558,9 @@ namespace ObvaLio
                         }
                         else
                         {
-                            // Refusing puts the pending entry back to visible.
+                            // Refusing puts the pending entry and the row back to visible.
                             _tab_Ajouter_Element_Technique[p_intNumElementTechnique] = true;
+                            l_oRowRelation.FLAG_ELEMENT_TECHNIQUE_VISIBLE = true;
                             return false;
                         }
                     }
@@ -1607,7 +1609,7 @@ namespace ObvaLio
                     if (f_Message(MessageBoxButtons.YesNo, 0, MessageBoxDefaultButton.Button2, MessageBoxIcon.Warning) == DialogResult.Yes)
                     { blnSupRegalge = true; _blnModifier = true; }
                     else
-                    { _tab_Ajouter_Element_Technique[p_intNumElementTechnique] = false; return false; }
+                    { _tab_Ajouter_Element_Technique[p_intNumElementTechnique] = true; if (l_oRowRelation != null) l_oRowRelation.FLAG_ELEMENT_TECHNIQUE_VISIBLE = true; return false; }
                 }
                 else
                 { _blnModifier = true; blnSupRegalge = true; }
@@ -1649,7 +1651,7 @@ namespace ObvaLio
                     if (f_Message(MessageBoxButtons.YesNo, 0, MessageBoxDefaultButton.Button2, MessageBoxIcon.Warning) == DialogResult.Yes)
                     { blnSupCadence = true; _blnModifier = true; }
                     else
-                    { _tab_Ajouter_Element_Technique[p_intNumElementTechnique] = false; return false; }
+                    { _tab_Ajouter_Element_Technique[p_intNumElementTechnique] = true; if (l_oRowRelation != null) l_oRowRelation.FLAG_ELEMENT_TECHNIQUE_VISIBLE = true; return false; }
                 }
                 else
                 { _blnModifier = true; blnSupCadence = true; }
@@ -1713,8 +1715,7 @@ namespace ObvaLio
         public bool Ressource_Dans_Tache()
         {
             claAppGestionTache l_ClassTache = new claAppGestionTache(_oBag, _oPlanning);
-            l_ClassTache.Ressource_Dans_Tache(Enregistrement.COD_RESSOURCE);
-            return true;
+            return l_ClassTache.Ressource_Dans_Tache(Enregistrement.COD_RESSOURCE);
         }
 
         /// <summary>
@@ -1770,6 +1771,15 @@ namespace ObvaLio
                                     break;
                                 }
                             }
+                        }
+                        if (EstNouveau && blnTrouve == false && _tab_Ajouter_Element_Technique.ContainsKey(l_oRow.NUM_ELEMENT_TECHNIQUE))
+                        {
+                            if (_tab_Ajouter_Element_Technique[l_oRow.NUM_ELEMENT_TECHNIQUE])
+                            {
+                                l_Rows.Add(l_oRow);
+                                l_intCount = l_intCount + 1;
+                            }
+                            blnTrouve = true;
                         }
                         // An element with no matching relation row and no pending entry counts as
                         // active by default.
