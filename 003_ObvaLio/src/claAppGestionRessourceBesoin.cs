@@ -86,9 +86,13 @@ namespace ObvaLio
             {
                 if (p_claResBesoin.EstCharger)
                 {
-                    // Commits the pending values of the cached row and leaves edit mode. The edit
-                    // is not reopened here.
+                    // Commits the pending values of the cached row, then reopens the edit when the
+                    // instance is editable.
                     p_claResBesoin.Enregistrement.EndEdit();
+                    if (p_claResBesoin._blnEdition)
+                    {
+                        p_claResBesoin.Enregistrement.BeginEdit();
+                    }
                 }
                 return true;
             }
@@ -424,6 +428,7 @@ namespace ObvaLio
             if (_oRessourceMaitre != null && _oRessourceMaitre.EstCharger)
             {
                 Code_Ressource = _oRessourceMaitre.Code_Ressource;
+                _oclaRessource = _oRessourceMaitre;
             }
             Identifiant_Besoin = p_intBesoin;
             return true;
@@ -459,13 +464,25 @@ namespace ObvaLio
 
                 }
                 // actualise les taches concernés si quantité à changé
-                if (_blnQuantiteModifier | _blnSupprimer)
+                if (_blnQuantiteModifier && !_blnSupprimer)
                 {
                     f_Actualise_Taches();
                 }
                 if ((this._blnSupprimer))
                 {
-                    return f_SupprimerEnregistrement();
+                    if (_oclaRessource == null)
+                    {
+                        if (!claAppGestionRessource.Factory(_oPlanning, this.Code_Ressource, out _oclaRessource))
+                        {
+                            _oclaRessource = null;
+                        }
+                    }
+                    bool blnRetour = f_SupprimerEnregistrement();
+                    if (_oclaRessource != null)
+                    {
+                        _oclaRessource.Actualise_Besoins_Taches();
+                    }
+                    return blnRetour;
                 }
 
                   Enregistrement.EndEdit();
