@@ -110,7 +110,7 @@ namespace ObvaLio
             }
             _blnCharger = true;
             _blnModifier = false;
-            return false;
+            return true;
         }
 
         public override bool Decharger()
@@ -173,9 +173,9 @@ namespace ObvaLio
             }
 
             foreach (var w_intTmp in w_oListASupprimer)
-                Remove(w_intTmp);
+                _oDicRessourceBesoin.Remove(w_intTmp);
 
-            return false;
+            return true;
         }
         public override bool Ajouter(String p_Code)
         {
