@@ -481,8 +481,8 @@ namespace ObvaLio
 				return true;
 			}
 
-			// Rows that are Detached or Deleted skip the checks below.
-			if (_rowDetail.RowState == DataRowState.Detached || _rowDetail.RowState == DataRowState.Deleted)
+			// Rows that are Deleted skip the checks below.
+			if (_rowDetail.RowState == DataRowState.Deleted)
 			{
 				_blnValide = true;
 				return true;

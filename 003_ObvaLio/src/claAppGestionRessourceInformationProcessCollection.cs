@@ -141,6 +141,7 @@ namespace ObvaLio
 				return false;
 			}
 
+			Objet.RessourceMaitre = _oClaRessourceMaitre;
 			_colInfos.Add(p_NumInformation, Objet);
 			return true;
 		}
