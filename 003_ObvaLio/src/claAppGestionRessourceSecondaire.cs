@@ -524,6 +524,7 @@ namespace ObvaLio
             // Availability is cancelled only when the base cancel succeeds.
             if (base.Annuler())
             {
+                _blnSupprimer = false;
                 _oDisponibilite.Annuler();
                 return true;
             }
