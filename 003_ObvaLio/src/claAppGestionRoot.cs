@@ -211,12 +211,11 @@ namespace ObvaLio
         }
 
         /// <summary>
-        /// The virtual Decharger(bool) runs here with force on the finalizer thread, so any
-        /// override of it also runs on that thread.
+        /// The row and its table belong to the UI thread, so nothing is unloaded here; callers
+        /// unload with Decharger.
         /// </summary>
         ~claAppGestionRoot()
         {
-            Decharger(true);
         }
 
         /// <summary>
@@ -328,7 +327,7 @@ namespace ObvaLio
                 {
                     if (!Enregistrement.Table.Columns[i].ReadOnly)
                     {
-                        Enregistrement.ItemArray[i] = _ItemArray[i];
+                        Enregistrement[i] = _ItemArray[i];
                     }
                 }
 
