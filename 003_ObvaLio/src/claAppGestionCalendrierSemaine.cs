@@ -705,11 +705,7 @@ namespace ObvaLio
 						return (false);
 
 					int intCodeRetour = -1;
-					if (oGestionJourDest.Valider(ref intCodeRetour))
-					{
-						oGestionJourDest.Enregistrer();
-					}
-					else
+					if (!oGestionJourDest.Valider(ref intCodeRetour) || !oGestionJourDest.Enregistrer())
 					{
 						oGestionJourSource.Decharger();
 						oGestionJourDest.Annuler();

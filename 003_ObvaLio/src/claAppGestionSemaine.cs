@@ -420,10 +420,9 @@ namespace ObvaLio
                             return false;
                         }
                         int l_CodeMessageRetour = -1;
-                        // The validation result is not checked here; Enregistrer on the day is
-                        // what refuses an invalid one.
-                        l_JourSource.Valider(ref l_CodeMessageRetour);
-                        l_JourSource.Enregistrer();
+                        // The duplication fails when the new day does not validate or save.
+                        if (!l_JourSource.Valider(ref l_CodeMessageRetour) || !l_JourSource.Enregistrer())
+                            return false;
                         // Repoints the day slot to the new copy, so this week never shares a
                         // one-off day row with the week it was duplicated from.
                         this.Enregistrement["J" + I.ToString() + "_COD_JOUR_TYPE"] = l_JourSource.Enregistrement.COD_JOUR_TYPE;
@@ -1104,7 +1103,7 @@ namespace ObvaLio
                             }
                             string l_CodeExistant = string.Empty;
                             bool l_JourTypeExistant = false;
-                            if (Est_Jour_Definit(iterJour, ref l_CodeExistant, ref l_JourTypeExistant))
+                            if (Est_Jour_Definit(iterJour, ref l_CodeExistant, ref l_JourTypeExistant) && !l_JourTypeExistant && l_JourExceptionCourant.Charger(l_CodeExistant))
                             {
 
                                 l_JourExceptionCourant.Copie(ref l_JourSource, false, true);
@@ -1120,9 +1119,8 @@ namespace ObvaLio
                                 {
                                     l_JourExceptionCourant.Copie(ref l_JourSource, false, true);
                                     int l_code = -1;
-                                    if (l_JourExceptionCourant.Valider(ref l_code))
+                                    if (l_JourExceptionCourant.Valider(ref l_code) && l_JourExceptionCourant.Enregistrer())
                                     {
-                                        l_JourExceptionCourant.Enregistrer();
                                         Definit_Jour(iterJour, false, l_JourExceptionCourant.CODE_JOUR_TYPE);
                                     }
                                 }
@@ -1137,9 +1135,8 @@ namespace ObvaLio
                             {
                                 l_JourExceptionCourant.Copie(ref l_JourSource, false, true);
                                 int l_code = -1;
-                                if (l_JourExceptionCourant.Valider(ref l_code))
+                                if (l_JourExceptionCourant.Valider(ref l_code) && l_JourExceptionCourant.Enregistrer())
                                 {
-                                    l_JourExceptionCourant.Enregistrer();
                                     Definit_Jour(iterJour, false, l_JourExceptionCourant.CODE_JOUR_TYPE);
                                 }
                             }
