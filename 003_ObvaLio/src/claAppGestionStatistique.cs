@@ -52,7 +52,6 @@ namespace ObvaLio
             if (_dteDateFin == DateTime.MinValue || _dteDateFin.Year == 1900)
             {
                 this._dteDateFin = DateTime.Today.AddDays(30);
-                this._dteDateFin = DateTime.Today.AddDays(1);
             }
             // A slot interval is replaced by the hourly interval before the calculation runs.
             if (_eInterval == eTypeInterval.Creneau)
