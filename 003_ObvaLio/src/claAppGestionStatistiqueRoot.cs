@@ -111,8 +111,8 @@ namespace ObvaLio
             // every call to LancerCalcul reuses it.
             _claCalcul = new claAppCalculBesoinsDisponibilites(_oBag, _oPlanning);
 
-            // Only f_Crenaux fills this, and nothing here clears it, so slots from earlier runs
-            // stay in it on later calls.
+            // Only f_Crenaux fills this, and it empties it first on each call, so only slots from
+            // the latest run stay in it.
             _colDateCreneau = new Dictionary<DateTime, List<int>>();
 
             // Stays null until f_ChargerBesoinsDesRessources builds it.
@@ -193,6 +193,8 @@ namespace ObvaLio
             // An empty filter returns every row. Sorting by Date then De makes each new date's
             // list start in ascending order.
             var w_RowsPlageinter = _claCalcul.Creneaux.Select("", "Date, De");
+
+            _colDateCreneau.Clear();
 
             foreach (DataRow w_drPlageinter in w_RowsPlageinter)
             {
@@ -305,6 +307,7 @@ namespace ObvaLio
                         {
 
                             g.Decharger();
+                            _curDispo = null;
                             //on charge notre claAppGestionRessourceSecondaire avec le nouvel id 
                             if (g.Charger(w_intCurId))
                             {
