@@ -80,7 +80,7 @@ namespace ObvaLio
             if (oNoeudDestination.Sortant.Count > 0 && oNoeudDestination.Sortant[0].lngIdentifiant == oNoeudSource.lngIdentifiant)
             {
                 _lstChemin[p_shtCheminDestination] = oNoeudDestination.Sortant[0];
-                return (oNoeudDestination.lngIdentifiant);
+                return (oNoeudSource.lngIdentifiant);
             }
             // No meeting yet: each cursor moves to its first successor, and a cursor with no
             // successor stays where it is.
@@ -245,7 +245,7 @@ namespace ObvaLio
                 // Only predecessors already listed in p_lstDejaTraiter are considered.
                 if (aNoeudReel.lngIdentifiant != this.Identifiant && p_lstDejaTraiter.Contains(aNoeudReel.lngIdentifiant))
                 {
-                    if (aNoeudReel.Durees.ContainsKey(aNoeudReel.lngIdentifiant))
+                    if (oNoeudReelCourant.Durees.ContainsKey(aNoeudReel.lngIdentifiant))
                     {
                         int intDureeReseau = oNoeudReelCourant.Durees[aNoeudReel.lngIdentifiant];
                         //L'axe est orienté, les durées sont négative si l'arc est entrant
