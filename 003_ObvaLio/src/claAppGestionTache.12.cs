@@ -235,19 +235,6 @@ namespace ObvaLio
                             max = dteTemp;
                             p_blnTacheVerrouillee = booTacheVerrouillee;
                         }
-
-                        // In the outermost call, the running minimum is moved back by the
-                        // successor's planned duration through the calendar. Nested calls skip
-                        // this, so the shift is not repeated at every depth.
-                        if (p_blnFirst)
-                        {
-                            // Sentinels are never passed to the calendar. This keeps "no bound"
-                            // recognisable and avoids date arithmetic at the limits of DateTime.
-                            if (max > System.DateTime.MinValue && max < System.DateTime.MaxValue)
-                            {
-                                max = _oPlanning.Chrono.Calendrier_CalculerDateDebut(max, q.Tache.Duree_Total_Planifie, GetCodeCalendrier());
-                            }
-                        }
                     }
 
                     culcule = DateTimeTools.GetMinDate(max, culcule);
