@@ -166,11 +166,10 @@ public partial class claAppGestionTache : claAppGestionRoot, IDisposable
         foreach (var row in rows)
         {
             regMatch = reg.Match(((dsTache.TACHERow)row).ID_TACHE_ERP);
-            if (regMatch.Success)
+            if (regMatch.Success && int.TryParse(regMatch.Groups[1].Value, out var l_numero))
             {
-                // Groups[0] is the whole match including '#', so stripping '#' leaves the digits.
-                // For example, "#12" becomes 12.
-                numeroMax = Math.Max(int.Parse(regMatch.Groups[0].Value.Replace("#", "")), numeroMax);
+                // Groups[1] holds the digits after '#'. For example, "#12" becomes 12.
+                numeroMax = Math.Max(l_numero, numeroMax);
             }
         }
 
@@ -186,7 +185,7 @@ public partial class claAppGestionTache : claAppGestionRoot, IDisposable
         {
             // Sub-division number of this task, taken from the digits after its first '#'. It is 0
             // when the reference has no '#'.
-            numero = int.Parse(regMatch.Groups[0].Value.Replace("#", ""));
+            int.TryParse(regMatch.Groups[1].Value, out numero);
         }
 
         return numero;
@@ -286,12 +285,13 @@ public partial class claAppGestionTache : claAppGestionRoot, IDisposable
 
             // The link duration to the successor is added on the successor's calendar, when the
             // link has one.
+            var l_DateSuivant = l_DateCalcul;
             if (l_noeudOrg.Durees.ContainsKey(l_noeudSuivant.lngIdentifiant))
             {
-                l_DateCalcul = _oPlanning.Chrono.Calendrier_AddDuration(l_DateCalcul, l_noeudOrg.Durees[l_noeudSuivant.lngIdentifiant], l_noeudSuivant.Tache.GetCodeCalendrier());
+                l_DateSuivant = _oPlanning.Chrono.Calendrier_AddDuration(l_DateCalcul, l_noeudOrg.Durees[l_noeudSuivant.lngIdentifiant], l_noeudSuivant.Tache.GetCodeCalendrier());
             }
 
-            f_Controle_Tache_Verrouillees_Gamme_Commencee(l_noeudSuivant, l_DateCalcul);
+            f_Controle_Tache_Verrouillees_Gamme_Commencee(l_noeudSuivant, l_DateSuivant);
         }
     }
 
@@ -525,7 +525,7 @@ public partial class claAppGestionTache : claAppGestionRoot, IDisposable
         }
         else
         {
-            blnNull = _dteFinPlusTardSucesseurs.Value;
+            blnNull = _dteFinPlusTardReelle;
         }
 
         // With no entered date, the successor date is used when it is a real date. With no
@@ -582,7 +582,7 @@ public partial class claAppGestionTache : claAppGestionRoot, IDisposable
                 {
                     Enregistrement.DATE_FIN_PLUS_TARD_CALCULEE = _dteFinPlusTardReelle.Value;
                 }
-                else if (Enregistrement.DATE_FIN_AU_PLUS_TARD_REELLE != _dteFinPlusTardReelle)
+                else if (Enregistrement.DATE_FIN_PLUS_TARD_CALCULEE != _dteFinPlusTardReelle)
                 {
                     Enregistrement.DATE_FIN_PLUS_TARD_CALCULEE = _dteFinPlusTardReelle.Value;
                 }
