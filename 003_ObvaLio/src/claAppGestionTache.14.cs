@@ -390,13 +390,14 @@ namespace ObvaLio
 
             foreach (sNoeudReel noeudEntrant in noeudCurrent.Entrant)
             {
+                DateTime dtTmpLien = dtTmpCurrent;
 
                 // Ajouter la durée propre au lien
                 if (noeudCurrent.Durees.ContainsKey(noeudEntrant.lngIdentifiant))
                 {
                     // The link's own duration is taken off as well, counted on the predecessor's
                     // calendar.
-                    dtTmpCurrent = this._oPlanning.Chrono.Calendrier_AddDuration(dtTmpCurrent, -noeudCurrent.Durees[noeudEntrant.lngIdentifiant], noeudEntrant.Tache.GetCodeCalendrier());
+                    dtTmpLien = this._oPlanning.Chrono.Calendrier_AddDuration(dtTmpCurrent, -noeudCurrent.Durees[noeudEntrant.lngIdentifiant], noeudEntrant.Tache.GetCodeCalendrier());
                 }
 
                 if (noeudEntrant.Tache.Commencer || noeudEntrant.Tache.Verrouiller)
@@ -404,7 +405,7 @@ namespace ObvaLio
                     // A started or locked predecessor that ends after this latest end would have
                     // to move, so the lock is refused. Example: latest end 10:00, started
                     // predecessor ending 10:30.
-                    if (noeudEntrant.Tache.Date_Fin_Tache > dtTmpCurrent)
+                    if (noeudEntrant.Tache.Date_Fin_Tache > dtTmpLien)
                     {
                         EstVerrouillee = true;
                         break;
@@ -412,7 +413,7 @@ namespace ObvaLio
                 }
                 // The search goes on up the chain from the date reached here; it stops at nodes
                 // without Entrant, and the first conflict found deeper returns true at once.
-                if (f_Controle_Tache_Commencee_Gamme_Sur_Verrouillage_Montant(noeudEntrant, dtTmpCurrent))
+                if (f_Controle_Tache_Commencee_Gamme_Sur_Verrouillage_Montant(noeudEntrant, dtTmpLien))
                 {
                     return true;
                 }
@@ -481,24 +482,25 @@ namespace ObvaLio
             {
                 oTacheTmp = new claAppGestionTache(this._oBag, this._oPlanning);
                 oTacheTmp.Lecture_Seule = true;
-                dtTmpCurrent = this._oPlanning.Chrono.Calendrier_AddDuration(dtTmpOrg, p_noeudOrg.Tache.Duree_Total_Planifie, oTacheTmp.GetCodeCalendrier());
+                dtTmpCurrent = this._oPlanning.Chrono.Calendrier_AddDuration(dtTmpOrg, p_noeudOrg.Tache.Duree_Total_Planifie, p_noeudOrg.Tache.GetCodeCalendrier());
 
             }
 
             foreach (sNoeudReel noeudSortant in noeudCurrent.Sortant)
             {
+                DateTime dtTmpLien = dtTmpCurrent;
                 // Ajouter la durée propre au lien
                 if (noeudCurrent.Durees.ContainsKey(noeudSortant.lngIdentifiant))
                 {
                     // The link's own duration is added, counted on the successor's calendar.
-                    dtTmpCurrent = this._oPlanning.Chrono.Calendrier_AddDuration(dtTmpCurrent, noeudCurrent.Durees[noeudSortant.lngIdentifiant], noeudSortant.Tache.GetCodeCalendrier());
+                    dtTmpLien = this._oPlanning.Chrono.Calendrier_AddDuration(dtTmpCurrent, noeudCurrent.Durees[noeudSortant.lngIdentifiant], noeudSortant.Tache.GetCodeCalendrier());
                 }
 
                 if (noeudSortant.Tache.Commencer || noeudSortant.Tache.Verrouiller)
                 {
                     // A started or locked successor that starts before this earliest start would
                     // overlap the chain, so the lock is refused.
-                    if (noeudSortant.Tache.Date_Debut_Tache < dtTmpCurrent)
+                    if (noeudSortant.Tache.Date_Debut_Tache < dtTmpLien)
                     {
                         EstVerrouillee = true;
                         break;
@@ -506,7 +508,7 @@ namespace ObvaLio
                 }
 
                 // Same descent through the successors, from the date reached here.
-                if (f_Controle_Tache_Commencee_Gamme_Sur_Verrouillage_Descendant(noeudSortant, dtTmpCurrent))
+                if (f_Controle_Tache_Commencee_Gamme_Sur_Verrouillage_Descendant(noeudSortant, dtTmpLien))
                 {
                     return true;
                 }
