@@ -216,9 +216,9 @@ namespace ObvaLio
                     this.Decharger();
 
                     if (_oclaGestionActivite != null) _oclaGestionActivite.Decharger();
-                    if (_oclaGestionRessource != null) _oclaGestionActivite.Decharger();
-                    if (_oclaGestionGroupeRessource != null) _oclaGestionActivite.Decharger();
-                    if (_oColGestionMarqueurs != null) _oclaGestionActivite.Decharger();
+                    if (_oclaGestionRessource != null) _oclaGestionRessource.Decharger();
+                    if (_oclaGestionGroupeRessource != null) _oclaGestionGroupeRessource.Decharger();
+                    if (_oColGestionMarqueurs != null) _oColGestionMarqueurs.Decharger();
 
                     foreach (claAppGestionTacheElementTechnique oTachElement in _oclaGestionElementTechnique.Values)
                     {
@@ -439,7 +439,7 @@ namespace ObvaLio
                     break;
                 case eTypeSourceActiviteRessource.Entite:
                     claAppGestionEntite oclaEntiteInformationOutillage2 = null;
-                    if (claAppGestionEntite.Factory(_oPlanning, tSource_1.NumSource, this.get_Code_Entite(tSource_2.NumSource), out oclaEntiteInformationOutillage2, false))
+                    if (claAppGestionEntite.Factory(_oPlanning, tSource_2.NumSource, this.get_Code_Entite(tSource_2.NumSource), out oclaEntiteInformationOutillage2, false))
                     {
                         strCode_ElementTechnique_2 = oclaEntiteInformationOutillage2.get_Parametre(tSource_2.NumZoneParam).ToString();
                         blnElementTechnique2 = true;
@@ -578,9 +578,10 @@ namespace ObvaLio
                     break;
                 case eTypeSourceActiviteRessource.Entite:
                     claAppGestionEntite oclaEntiteInformationOutillage2 = null;
-                    if (claAppGestionEntite.Factory(_oPlanning, tSource_1.NumSource, this.get_Code_Entite(tSource_2.NumSource), out oclaEntiteInformationOutillage2, false))
+                    if (claAppGestionEntite.Factory(_oPlanning, tSource_2.NumSource, this.get_Code_Entite(tSource_2.NumSource), out oclaEntiteInformationOutillage2, false))
                     {
                         strCode_ElementTechnique_2 = oclaEntiteInformationOutillage2.get_Parametre(tSource_2.NumZoneParam).ToString();
+                        blnElementTechnique2 = true;
                     }
                     else
                     {
@@ -592,7 +593,7 @@ namespace ObvaLio
                     if (oclaInformationProcess != null && oclaInformationProcess.EstCharger == true)
                     {
                         strCode_ElementTechnique_2 = (string)oclaInformationProcess.get_Donnee_Param(tSource_2.NumZoneParam);
-
+                        blnElementTechnique2 = true;
                     }
                     else
                     {
@@ -600,10 +601,12 @@ namespace ObvaLio
                     }
                     break;
                 case eTypeSourceActiviteRessource.Ressource:
-                    strCode_ElementTechnique_2 = (string)this.Ressource.get_Donnee_Param(tSource_1.NumZoneParam);
+                    strCode_ElementTechnique_2 = (string)this.Ressource.get_Donnee_Param(tSource_2.NumZoneParam);
+                    blnElementTechnique2 = true;
                     break;
                 case eTypeSourceActiviteRessource.Tache:
-                    strCode_ElementTechnique_2 = this.get_Valeur_Parametrable(tSource_1.NumZoneParam);
+                    strCode_ElementTechnique_2 = this.get_Valeur_Parametrable(tSource_2.NumZoneParam);
+                    blnElementTechnique2 = true;
                     break;
             }
 
