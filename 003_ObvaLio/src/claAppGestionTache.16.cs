@@ -530,7 +530,8 @@ namespace ObvaLio
                                 l_oclaGestionBesoins.Quantite_Besoin = (double)l_oclaRessourceBesoinsCommun.Quantite_Par_Defaut;
                                 if (l_oclaRessourceBesoinsCommun.Identifiant_Formule > -1)
                                 {
-                                    l_oclaGestionBesoins.Quantite_Besoin = (double)(decimal)Lance_Calcul_Besoin(l_oclaRessourceBesoinsCommun.Identifiant_Formule, l_oclaRessourceBesoinsCommun.Identifiant_Besoin, l_oclaRessourceBesoinsCommun.Quantite_Par_Defaut);
+                                    object l_objQuantite = Lance_Calcul_Besoin(l_oclaRessourceBesoinsCommun.Identifiant_Formule, l_oclaRessourceBesoinsCommun.Identifiant_Besoin, l_oclaRessourceBesoinsCommun.Quantite_Par_Defaut);
+                                    if (l_objQuantite != null) { l_oclaGestionBesoins.Quantite_Besoin = (double)(decimal)l_objQuantite; }
                                 }
                                 _lstBesoins.Add(l_oclaGestionBesoins);
                             }
