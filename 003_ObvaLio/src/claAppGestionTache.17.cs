@@ -848,10 +848,16 @@ namespace ObvaLio
                             if (w_blnPropogerContrainteTotEnCours)
                                 return;
                             w_blnPropogerContrainteTotEnCours = true;
-                            PropagerContrainte_DateDebutAuPlusTot(ref listePropagationDate, oNoeudReel, GammeReel,
-                                                                  Date_Debut_Plus_Tot, p_blnForcer);
-                            PropagerContrainte_DateDebutAuPlusTotGamme();
-                            w_blnPropogerContrainteTotEnCours = false;
+                            try
+                            {
+                                PropagerContrainte_DateDebutAuPlusTot(ref listePropagationDate, oNoeudReel, GammeReel,
+                                                                      Date_Debut_Plus_Tot, p_blnForcer);
+                                PropagerContrainte_DateDebutAuPlusTotGamme();
+                            }
+                            finally
+                            {
+                                w_blnPropogerContrainteTotEnCours = false;
+                            }
                         }
 
                         if (p_blnForcer || estmodifieTard || Date_Fin_Au_Plus_Tard_Saisie_Modifiee)
@@ -861,11 +867,17 @@ namespace ObvaLio
                             if (w_blnPropogerContrainteTardEnCours)
                                 return;
                             w_blnPropogerContrainteTardEnCours = true;
-                            _ = GammeReel;
-                            PropagerContrainte_DateFinAuPlusTard(ref listePropagationDateTard, oNoeudReel, GammeReel,
-                                                                 Date_Fin_Plus_Tard, p_blnForcer);
-                            PropagerContrainte_DateFinAuPlusTardGamme();
-                            w_blnPropogerContrainteTardEnCours = false;
+                            try
+                            {
+                                _ = GammeReel;
+                                PropagerContrainte_DateFinAuPlusTard(ref listePropagationDateTard, oNoeudReel, GammeReel,
+                                                                     Date_Fin_Plus_Tard, p_blnForcer);
+                                PropagerContrainte_DateFinAuPlusTardGamme();
+                            }
+                            finally
+                            {
+                                w_blnPropogerContrainteTardEnCours = false;
+                            }
                         }
                         // Alerts are recomputed only when the routing node was found and both
                         // guards let the passes run.
