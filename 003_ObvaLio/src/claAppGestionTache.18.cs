@@ -345,7 +345,7 @@ namespace ObvaLio
             foreach (sNoeudReel oNoeudSortant in p_Noeud.Sortant)
             {
                 // Self-loops are skipped.
-                if (oNoeudSortant.lngIdentifiant != Identifiant)
+                if (oNoeudSortant.lngIdentifiant != Identifiant && oNoeudSortant.Tache != null)
                 {
                     // A history entry is opened before the successor can change. When the history
                     // does not take the entry, the entry is disposed.
@@ -408,7 +408,7 @@ namespace ObvaLio
                             if (oNoeud.Durees[cache.Identifiant] >= 0)
                             {
                                 //conversion pour eviter le passage en périodes non travaillés
-                                dateTmp = cache.Date_Debut_Plus_Tot.AddMinutes((long)oNoeud.Durees[cache.Identifiant] + (long)cache.Duree_Total_Planifie);
+                                dateTmp = _oPlanning.Chrono.Calendrier_AddDuration(cache.Date_Debut_Plus_Tot, cache.Duree_Total_Planifie, cache.GetCodeCalendrier()).AddMinutes((long)oNoeud.Durees[cache.Identifiant]);
                             }
                             else
                             {
@@ -626,6 +626,8 @@ namespace ObvaLio
             //propager la modif sur les tâches predecesseurs
             foreach (sNoeudReel oNoeudEntrant in p_Noeud.Entrant)
             {
+                if (oNoeudEntrant.Tache == null)
+                    continue;
                 claAppHistorique oHistorique = new claAppHistorique();
                 oHistorique.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, oNoeudEntrant.Tache.Enregistrement);
                 if (!_oPlanning.Historique.Ajouter_Element(oHistorique))
