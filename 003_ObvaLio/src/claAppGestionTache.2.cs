@@ -1141,6 +1141,7 @@ namespace ObvaLio
                                 Enregistrement.DUREE_TACHE_REALISEE = value;
                                 Calcul_Temps_Reglage_Actualise();
                                 Calcul_Date_Fin_Tache_Declaree();
+                                setModified = true;
                             }
                             // Si la durée réalisée est inférieure à la durée du réglage modifiée, on changer la durée de réglage et on en déduit la durée passage pour arriver à la durée totale
                             else if (value < Enregistrement.DUREE_TACHE_REALISEE)
