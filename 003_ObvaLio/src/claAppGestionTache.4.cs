@@ -601,14 +601,19 @@ namespace ObvaLio
                                     oAlerte.Alerte_Acquittee = false;
                                 }
                             }
-                            oHistorique.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, _oTacheAlertes.Dernier_Ajouter.Enregistrement);
-                        }
-                        // The history entry belongs to the planning history once accepted. If the
-                        // history refuses it, it is disposed here.
-                        if (!_oPlanning.Historique.Ajouter_Element(oHistorique))
-                        {
                             oHistorique.Dispose();
                             oHistorique = null;
+                        }
+                        else
+                        {
+                            oHistorique.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, _oTacheAlertes.Dernier_Ajouter.Enregistrement);
+                            // The history entry belongs to the planning history once accepted. If the
+                            // history refuses it, it is disposed here.
+                            if (!_oPlanning.Historique.Ajouter_Element(oHistorique))
+                            {
+                                oHistorique.Dispose();
+                                oHistorique = null;
+                            }
                         }                        
                     }
                 }
@@ -830,6 +835,8 @@ namespace ObvaLio
             catch
             {
                 f_Message_Objet_Non_Creer();
+                _blnCharger = false;
+                return (false);
             }
             _blnNouveau = true;
             f_SauvegardeData();
