@@ -287,6 +287,7 @@ internal static class Program {
 								}
 								else {
 									foreach (string iEnvironPos in environList2Load) {
+										configList2Load.Clear();
 										// Three forms per entry: a range "2-4", a list "1,3,5" or
 										// a single number. Bounds and numbers that do not parse
 										// become 0.
@@ -363,8 +364,8 @@ internal static class Program {
 												goto Execution;
 											}
 										}
-										// Processing runs once per list entry, with every number
-										// queued so far for this argument.
+										// Processing runs once per list entry, with the numbers of
+										// that entry only.
 										claTraitement objTrait = new claTraitement(environn);
 										objTrait.Mode_Interactif = false;
 										objTrait.Lancer_Traitement(configList2Load);
