@@ -687,17 +687,20 @@ namespace WelvoMex
                 
                 oSrc = this._Env.Sources(p_shtNumSource);
                 
-                foreach (AppConnect.Sources.Colonne oCol in oData.Colonnes_Source)
+                if (oData.Source_Origine == p_shtNumSource)
                 {
-                    if (oSrc.Contient_Colonne(oCol) == false)
+                    foreach (AppConnect.Sources.Colonne oCol in oData.Colonnes_Source)
                     {
-                        blnColSourceEnErreur = false; break;
+                        if (oSrc.Contient_Colonne(oCol) == false)
+                        {
+                            blnColSourceEnErreur = false; break;
+                        }
                     }
                 }
 
-                if (blnColSourceEnErreur)
+                if (oData.Source_Destination == p_shtNumSource)
                 {
-                    foreach (AppConnect.Sources.Colonne oCol in oData.Colonnes_Source)
+                    foreach (AppConnect.Sources.Colonne oCol in oData.Colonnes_Destination)
                     {
                         if (oSrc.Contient_Colonne(oCol) == false)
                         {
@@ -706,7 +709,7 @@ namespace WelvoMex
                     }
                 }
 
-                if (!blnColSourceEnErreur && !blnColDstEnErreur)
+                if (!blnColSourceEnErreur || !blnColDstEnErreur)
                 {
                     oLstRetAEffacer.Add(oData);
 

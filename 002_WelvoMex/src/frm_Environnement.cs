@@ -604,17 +604,20 @@ namespace WelvoMex
 				mappageReste = true;
 				mappageDest = true;
 				laSource = Env.Sources(p_iIDSource);
-				foreach (Colonne st in uneRelation.Colonnes_Source)
-				{
-					if (!laSource.Contient_Colonne(st))
-					{
-						mappageReste = false;
-						break;
-					}
-				}
-				if (mappageReste)
+				if (uneRelation.Source_Origine == p_iIDSource)
 				{
 					foreach (Colonne st in uneRelation.Colonnes_Source)
+					{
+						if (!laSource.Contient_Colonne(st))
+						{
+							mappageReste = false;
+							break;
+						}
+					}
+				}
+				if (uneRelation.Source_Destination == p_iIDSource)
+				{
+					foreach (Colonne st in uneRelation.Colonnes_Destination)
 					{
 						if (!laSource.Contient_Colonne(st))
 						{
@@ -623,7 +626,7 @@ namespace WelvoMex
 						}
 					}
 				}
-				if (!mappageReste && !mappageDest)
+				if (!mappageReste || !mappageDest)
 				{
 					listeRelIdCible.Add(uneRelation);
 					MessageBox.Show(this, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "La relation => {0}  n'est plus valide\r\n\r\nEditez la ou supprimez là", "La relation => {0}  n'est plus valide\r\n\r\nEditez la ou supprimez là", uneRelation.Libelle), AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Modification sur la source", "변경 원본"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);

@@ -820,6 +820,10 @@ namespace WelvoMex
                     _AppConnect.Session_Management.Supprimer_Historique_Environnement(m_Numero);
                     _AppConnect.Sauvegarde_Environnements();
                 }
+                else
+                {
+                    _AppConnect.letLockEnvironnement(m_Numero);
+                }
                 // Button states are recomputed in both outcomes. The test is only that a storage
                 // path is set, not that the folder exists.
                 DesactiverEnvironnement(!String.IsNullOrWhiteSpace(_AppConnect.Repertoire_Stockage));
@@ -1354,13 +1358,12 @@ namespace WelvoMex
         }
 
         /// <summary>
-        /// The result only colours the box and may rewrite its text. e is not touched, so focus can
-        /// still leave and Validated follows.
+        /// A folder that is refused keeps the focus in the box, so Validated does not follow.
         /// </summary>
         private void btnChargerRepertoire_ValidatingValue(object sender, CalreVo.Controls.VSCancelEventArgs e)
         {
             // Le repertoire dynamiquement
-            ValiderElement(ref tboRepertoireStockage);
+            e.Cancel = !ValiderElement(ref tboRepertoireStockage);
         }
 
         private void btnCalculSources_Click(object sender, EventArgs e)

@@ -453,7 +453,7 @@ namespace WelvoMex
             // is reloaded, so the reload sees the new search value. FilterColumnIndex selects the
             // cell and must be a valid column index of TachesGrid when this runs. The constructor
             // sets it to -1.
-            SearchTextBox.Value = ((DataGridView)TachesGrid).CurrentRow.Cells[FilterColumnIndex].Value.ToString();
+            SearchTextBox.Value = Convert.ToString(((DataGridView)TachesGrid).CurrentRow.Cells[FilterColumnIndex].Value);
 
             // This reloads the job list, not only the details of the selected job.
             LoadTraitements();
