@@ -299,5 +299,19 @@ namespace Tests
                 finally { XCloseDisplay(d); }
             }
         }
+
+        [Fact]
+        public void The_Error_Screen_Closes_On_Fermer()
+        {
+            Application();
+            WelvoMex.frm_Visualiser_Erreur erreur = new WelvoMex.frm_Visualiser_Erreur();
+            erreur.Formulaire_Configurer("Fichier introuvable", "Visualisation d'une erreur de traitement");
+            Show(erreur, () =>
+            {
+                Find<Button>(erreur, "btn_Fermer").PerformClick();
+                System.Windows.Forms.Application.DoEvents();
+                Assert.False(erreur.Visible);
+            });
+        }
     }
 }
