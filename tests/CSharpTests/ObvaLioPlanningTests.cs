@@ -148,5 +148,24 @@ namespace Tests
                 Directory.Delete(strDossier, true);
             }
         }
+
+        [Fact]
+        public void Nouveau_Planning_Porte_Les_Reglages_Par_Defaut_De_L_Ordonnanceur()
+        {
+            claBag oBag = new claBag();
+            try
+            {
+                ClaAppPlanning oPlanning = new ClaAppPlanning(oBag, false);
+                oPlanning.Nouveau(eTypePlanning.Industrie);
+
+                Assert.Equal(100, (int)oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_Ordonnancement, eSousChapitreSysRegistre_Ordonnancement.Ordonnancement_V2, eCleSysRegistre_Ordonnancement_V2.Coefficient_Critere_1));
+                Assert.Equal(75, (int)oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_Ordonnancement, eSousChapitreSysRegistre_Ordonnancement.Ordonnancement_V2, eCleSysRegistre_Ordonnancement_V2.Coefficient_Critere_2));
+                Assert.Equal(4, (int)oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_Ordonnancement, eSousChapitreSysRegistre_Ordonnancement.Ordonnancement_V2, eCleSysRegistre_Ordonnancement_V2.Ordre_Priorite_Critere_1));
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+            }
+        }
     }
 }
