@@ -1,6 +1,9 @@
 using System;
 using System.Collections.Generic;
+using System.Data;
+using System.Windows.Forms;
 using ObvaLio;
+using ObvaLio.AppLayer;
 using Xunit;
 
 namespace Tests
@@ -80,6 +83,47 @@ namespace Tests
             Assert.Null(oCompilateur.ExecuteMethode("Marge", ref args));
             Assert.True(oCompilateur.LastExecutionInError);
             Assert.NotEqual(string.Empty, oCompilateur.LastExecutionErrorMessage);
+        }
+
+        [Fact]
+        public void Calendriers_Deux_Ressources_Sur_Le_Meme_Calendrier_Se_Chargent()
+        {
+            using (Form oForm = new Form()) { oForm.CreateControl(); }
+            claBag oBag = new claBag();
+            try
+            {
+                ClaAppPlanning oPlanning = new ClaAppPlanning(oBag, false);
+                oPlanning.Nouveau(eTypePlanning.Industrie);
+                claAppGestionCalendrier oCalendrier = new claAppGestionCalendrier(oBag, oPlanning);
+                string strCalendrier = oCalendrier.getNextCodeCalendrier();
+                Assert.True(oCalendrier.Ajouter(strCalendrier));
+                Assert.True(oCalendrier.AjouteAnnee((short)DateTime.Today.Year));
+                oCalendrier.Annees.Enregistrement.COD_SEMAINE_TYPE_ANNUELLE = "ST_STD";
+                Assert.True(oCalendrier.AjouteSemaine(CalreVo.Kernel.DateTimeTools.GetFirstDayOfWeek(DateTime.Today)));
+                Assert.True(oCalendrier.Enregistrer());
+                DataRow oSection = ObvaLioJobsTests.f_Ligne(oPlanning.dsGroupeRessource.Tables["GROUPE_RESSOURCE"]);
+                oSection["COD_GROUPE_RESSOURCE"] = "SEC1";
+                oSection["LIB_GROUPE_RESSOURCE"] = "Section 1";
+                oPlanning.dsGroupeRessource.Tables["GROUPE_RESSOURCE"].Rows.Add(oSection);
+                foreach (string strRessource in new[] { "PRESSE1", "PRESSE2" })
+                {
+                    DataRow oRessource = ObvaLioJobsTests.f_Ligne(oPlanning.dsRessource.Tables["RESSOURCE"]);
+                    oRessource["COD_RESSOURCE"] = strRessource;
+                    oRessource["LIB_RESSOURCE"] = strRessource;
+                    oRessource["COD_GROUPE_RESSOURCE"] = "SEC1";
+                    oRessource["COD_CALENDRIER"] = strCalendrier;
+                    oPlanning.dsRessource.Tables["RESSOURCE"].Rows.Add(oRessource);
+                }
+
+                oPlanning.Calendriers.Initialise();
+
+                Assert.True(oPlanning.Calendriers.ColCalendriers.ContainsKey(strCalendrier));
+                Assert.NotEmpty(oPlanning.Calendriers.ListeSemaineCalendrier[strCalendrier]);
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+            }
         }
     }
 }
