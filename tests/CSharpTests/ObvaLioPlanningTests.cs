@@ -167,5 +167,26 @@ namespace Tests
                 oBag.Progression.Stop();
             }
         }
+
+        [Fact]
+        public void Semaine_52_De_Janvier_Rendue_Avec_L_Annee_Precedente()
+        {
+            claBag oBag = new claBag();
+            try
+            {
+                ClaAppPlanning oPlanning = new ClaAppPlanning(oBag, false);
+                oPlanning.Nouveau(eTypePlanning.Industrie);
+                claAppGestionCalendrier oCalendrier = new claAppGestionCalendrier(oBag, oPlanning);
+
+                // Saturday 1 January 2022 lies in week 52 of 2021.
+                oCalendrier.GetWeekOfYear(new DateTime(2022, 1, 1), out short intSemaine, out short intAnnee);
+                Assert.Equal((short)52, intSemaine);
+                Assert.Equal((short)2021, intAnnee);
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+            }
+        }
     }
 }
