@@ -188,5 +188,32 @@ namespace Tests
                 oBag.Progression.Stop();
             }
         }
+
+        [Fact]
+        public void Import_Fin_Au_Plus_Tard_Sans_Heure_Calcule_A_L_Heure_Par_Defaut()
+        {
+            claBag oBag = new claBag();
+            string strDossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ObvaLioImport_" + Guid.NewGuid().ToString("N"))).FullName;
+            try
+            {
+                // A latest end given without its time takes the planning's default end hour.
+                ClaAppPlanning oPlanning = f_Planning_Import(oBag, strDossier,
+                    f_Ligne_Tache(202, (3, "OF1-10"), (4, "Découpe"), (5, "PRESSE1"), (9, "100"), (21, "2:30"), (25, "20/03/2024")));
+                claImportExportFichier oImport = new claImportExportFichier(oBag, oPlanning);
+
+                oImport.lanceImport(false);
+
+                DataRow oTache = oPlanning.dsTache.Tables["TACHE"].Select("ID_TACHE_ERP = 'OF1-10'").Single();
+                DateTime dteFinPlusTard = (DateTime)oTache["DATE_FIN_PLUS_TARD_SAISIE"];
+                Assert.Equal(new DateTime(2024, 3, 20), dteFinPlusTard.Date);
+                Assert.NotEqual(TimeSpan.Zero, dteFinPlusTard.TimeOfDay);
+                Assert.Equal(oTache["DATE_FIN_AU_PLUS_TARD_REELLE"], oTache["DATE_FIN_PLUS_TARD_CALCULEE"]);
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+                Directory.Delete(strDossier, true);
+            }
+        }
     }
 }
