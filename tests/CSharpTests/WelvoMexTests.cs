@@ -258,6 +258,21 @@ namespace Tests
             Assert.Equal(source.Numero, config.getSourceLieePrincipale().Numero);
         }
 
+        [Fact]
+        public void The_Source_Screen_Lets_Go_Of_Its_Source_When_Closed()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Fermeture");
+            AppConnect.Sources.claSource csv = env.Liste_Sources.Nouvelle_Source(typeof(AppConnect.Sources.Source_CSV));
+
+            WelvoMex.frm_Source screen = new WelvoMex.frm_Source();
+            screen.Formulaire_Configurer(WelvoMex.eTypeSaisie.Modification, csv);
+            Show(screen);
+
+            // A screen still listening would show its own message box on each later error of the source.
+            Assert.Null(typeof(AppConnect.Sources.claSource).GetField("Error", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(csv));
+        }
+
         /// <summary>Sends WM_DELETE_WINDOW to the top-level windows of the display (the child's splash, readme and message boxes).</summary>
         private static class X11
         {
