@@ -273,6 +273,28 @@ namespace Tests
             Assert.Null(typeof(AppConnect.Sources.claSource).GetField("Error", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(csv));
         }
 
+        [Fact]
+        public void The_Configuration_Screen_Opens_On_Its_Principal_Source()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Principale");
+            AppConnect.Sources.claSource first = env.Liste_Sources.Nouvelle_Source(typeof(AppConnect.Sources.Source_CSV));
+            AppConnect.Sources.claSource second = env.Liste_Sources.Nouvelle_Source(typeof(AppConnect.Sources.Source_CSV));
+            claConfiguration config = env.Ajoute_Configuration();
+            config.Lier_Source(first);
+            config.Lier_Source(second);
+            // As frm_Configuration.f_Changer_Source_Principale does when the user picks another one.
+            config.getSourceLieePrincipale().Principale = false;
+            config.getSourceLiee(second.Numero).Principale = true;
+
+            WelvoMex.frm_Configuration screen = new WelvoMex.frm_Configuration(config);
+            Show(screen, () =>
+            {
+                CalreVo.Controls.VSComboBox sources = Find<CalreVo.Controls.VSComboBox>(screen, "cbo_Sources");
+                Assert.Equal(second.Numero, (short)((WelvoMex.cboItem)sources.SelectedItem).Valeur);
+            });
+        }
+
         /// <summary>Sends WM_DELETE_WINDOW to the top-level windows of the display (the child's splash, readme and message boxes).</summary>
         private static class X11
         {
