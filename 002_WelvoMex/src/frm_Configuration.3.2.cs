@@ -799,6 +799,8 @@ namespace WelvoMex
 
                 if (_Configuration.Type != eTypeConfiguration.Actualisation)
                     tab_Principal.TabPages.Remove(pag_Liens);
+                else if (!tab_Principal.TabPages.Contains(pag_Liens))
+                    tab_Principal.TabPages.Add(pag_Liens);
             }
 
             // The dictionary tree is rebuilt after the new type is stored, so it is built for that

@@ -339,17 +339,6 @@ namespace WelvoMex
             {
                 return;
             }
-            // The column is taken out of the relation itself right away, not at Valider. Closing
-            // with Annuler afterwards keeps the removal.
-            switch (p_ListeSource)
-            {
-                case 1:
-                    mRelation.Colonnes_Source.Remove(v_Colonne);
-                    break;
-                case 2:
-                    mRelation.Colonnes_Destination.Remove(v_Colonne);
-                    break;
-            }
             nListBox.Items.Remove(nListBox.SelectedItem);
             nListBox.SelectedItem = null;
         }

@@ -577,6 +577,7 @@ namespace WelvoMex
 					Env.Application.Session_Management.SupprimerAction(unHistorique);
 					RetourOk = false;
 				}
+				unFormulaire.Dispose();
 				Env.Application.Session_Management.Sauvegarde(false);
 			}
 			catch (Exception exp)
