@@ -215,5 +215,63 @@ namespace Tests
                 Directory.Delete(strDossier, true);
             }
         }
+
+        /// <summary>
+        /// Entities of levels 1 to 3, each level linked to the ones above: an entity of level 3
+        /// points to B1 (level 2) and to A1 (level 1), and B1 points to A1.
+        /// </summary>
+        private static ClaAppPlanning f_Planning_Entites(claBag p_oBag)
+        {
+            ClaAppPlanning oPlanning = new ClaAppPlanning(p_oBag, false);
+            oPlanning.Nouveau(eTypePlanning.Industrie);
+            DataTable dtConfig = oPlanning.dsConfigEntite.Tables["CONFIG_ENTITE"];
+            DataTable dtEntite = oPlanning.dsEntite.Tables["ENTITE"];
+            for (int intNum = 1; intNum <= 3; intNum++)
+            {
+                if (dtConfig.Rows.Find((short)intNum) == null)
+                {
+                    DataRow oConfig = ObvaLioJobsTests.f_Ligne(dtConfig);
+                    oConfig["NUM_ENTITE"] = intNum;
+                    dtConfig.Rows.Add(oConfig);
+                }
+                DataRow oRowConfig = dtConfig.Rows.Find((short)intNum);
+                oRowConfig["LABEL_ENTITE"] = "Niveau " + intNum;
+                for (int i = 1; i < intNum; i++) oRowConfig["FLAG_LIAISON_ENTITE_" + i] = true;
+            }
+            foreach (var oEntite in new[] { (1, "A1", "", ""), (1, "A2", "", ""), (2, "B1", "A1", ""), (3, "C1", "A1", "B1") })
+            {
+                DataRow oRow = ObvaLioJobsTests.f_Ligne(dtEntite);
+                oRow["NUM_ENTITE"] = oEntite.Item1;
+                oRow["COD_ENTITE"] = oEntite.Item2;
+                oRow["LIB_ENTITE"] = "Entité " + oEntite.Item2;
+                oRow["COD_ENTITE_LIEE_1"] = oEntite.Item3;
+                oRow["COD_ENTITE_LIEE_2"] = oEntite.Item4;
+                dtEntite.Rows.Add(oRow);
+            }
+            return oPlanning;
+        }
+
+        [Fact]
+        public void Entite_Liaison_Modifiee_Passe_A_Ses_Filles()
+        {
+            claBag oBag = new claBag();
+            try
+            {
+                ClaAppPlanning oPlanning = f_Planning_Entites(oBag);
+                claAppGestionEntite oEntite;
+                Assert.True(claAppGestionEntite.Factory(oPlanning, 2, "B1", out oEntite, false));
+                Assert.True(oEntite.set_Liaison(1, "A2"));
+                int intRetour = -1;
+                Assert.True(oEntite.Valider(ref intRetour));
+                Assert.True(oEntite.Enregistrer());
+
+                // C1 hangs under B1, so it follows B1 to A2.
+                Assert.Equal("A2", oPlanning.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(3, "C1").get_COD_ENTITE_LIEE(1));
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+            }
+        }
     }
 }
