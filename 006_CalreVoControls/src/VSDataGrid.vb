@@ -2804,8 +2804,10 @@ Inherits DataGrid
     Dim myVSCTL_Titre As String = "VSDataGrid CSV"
 
     If Not RaiseProcessingStep(5, m_ExportStartStepMessage) Then
+      p_CSVStreamWriter.Close()
       Return True
     ElseIf Not InitDataTable() Then
+      p_CSVStreamWriter.Close()
       Return False
     Else
       Cursor.Current = Cursors.WaitCursor
@@ -2819,12 +2821,18 @@ Inherits DataGrid
           Return True
         End If
 
-        ' Close runs only after every row is written and the last step was not cancelled.
+        ' Close runs here after every row is written, and in Finally otherwise.
         p_CSVStreamWriter.Close()
         itsOk = True
       Catch ex As System.Exception
         MsgBox("Erreur " & ex.Message, MsgBoxStyle.Critical, myVSCTL_Titre)
       Finally
+        If Not itsOk Then
+          Try
+            p_CSVStreamWriter.Close()
+          Catch
+          End Try
+        End If
         Cursor.Current = Cursors.Default
       End Try
 

@@ -506,6 +506,7 @@ Partial Public Class VSDataGridView
 
         ' Same convention as the sheet export: a cancel returns True.
         If Not bShowProgressBar(5, sExcelTitle) Then
+            p_CSV.Close()
             Return True
         End If
 
@@ -530,6 +531,13 @@ Partial Public Class VSDataGridView
             MsgBox(" Error on Export CSV. " & ex.Message, MsgBoxStyle.Critical, sDisplayTitle)
 
         Finally
+
+            If Not bExportOK Then
+                Try
+                    p_CSV.Close()
+                Catch
+                End Try
+            End If
 
             Cursor.Current = Cursors.Default
 
