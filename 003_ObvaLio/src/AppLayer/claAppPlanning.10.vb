@@ -213,7 +213,7 @@ Namespace ObvaLio.AppLayer
 
         ''' <summary>
         ''' Acknowledges every active alert of tasks starting at or before p_Date, the opposite date
-        ''' test from the refresh. All rows are iterated, and it stops with False at the first
+        ''' test from the refresh. Only current rows are iterated, and it stops with False at the first
         ''' collection that fails to validate.
         ''' </summary>
         Public Function Acquitter_Toutes_Alertes(ByVal p_Date As Date) As Boolean
@@ -234,8 +234,8 @@ Namespace ObvaLio.AppLayer
             'Mise à jour des alertes pour toutes les tâches
             'Ajout des alertes
             l_intNumeroEnreg = 0
-            l_intNumeroEnreg = dsTache.TACHE.Rows.Count
-            For Each l_rowTache In dsTache.TACHE.Rows
+            l_intNumeroEnreg = dsTache.TACHE.GetCurrentRowsCount
+            For Each l_rowTache In dsTache.TACHE.Select("", "", DataViewRowState.CurrentRows)
                 l_booChangement = False
                 If p_Date >= l_rowTache.DATE_DEBUT_TACHE Then
                     l_oColAlertes = claAppGestionTacheAlertesCollection.Factory(_oBag, Me, l_rowTache.ID_TACHE)
@@ -262,7 +262,7 @@ Namespace ObvaLio.AppLayer
 
                     l_oModif = New claModifTache(l_rowTache.ID_TACHE)
                     ' Only tasks passing the date test advance the counter, while the total is
-                    ' every row, so the bar stops below 100 when later tasks exist.
+                    ' every current row, so the bar stops below 100 when later tasks exist.
                     l_intCompteur += 1
                     If l_booProgression Then
                         _oBag.Progression.ModifierProgression2(CShort(l_intCompteur / l_intNumeroEnreg * 100), _oBag.Local.GetText(My.Resources.Resources.ID_RES, "_#1279", "Actualisation des alertes"))
@@ -540,9 +540,9 @@ FIN:
             For l_intI As Integer = 0 To p_STache(p_NumTacheCur).NbSuccesseurs - 1
                 l_intNumSucc = p_STache(p_NumTacheCur).Successeur(l_intI)
                 If p_STache(l_intNumSucc).Verrouillee = True AndAlso p_STache(l_intNumSucc).DateDebutInit < p_STache(p_NumTacheOrg).ReleaseTime_Limite Then
-                    l_dateLimite = p_STache(l_intNumSucc).DateDebutInit
+                    l_dateLimite = GetMinDate(l_dateLimite, p_STache(l_intNumSucc).DateDebutInit)
                 Else
-                    l_dateLimite = f_get_Date_Limite_Successeurs(p_Type_Aide_Planification, p_STache, p_NumTacheOrg, l_intNumSucc)
+                    l_dateLimite = GetMinDate(l_dateLimite, f_get_Date_Limite_Successeurs(p_Type_Aide_Planification, p_STache, p_NumTacheOrg, l_intNumSucc))
                 End If
             Next
             Return l_dateLimite

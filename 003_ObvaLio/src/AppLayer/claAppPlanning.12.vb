@@ -363,7 +363,7 @@ Namespace ObvaLio.AppLayer
                     Else
                         l_Ressource.DateFin = f_IndusTaches_NonChevauchement_Traitement_TNC(l_Ressource,
                                                                                                 l_SurTaches,
-                                                                                                l_TacheCourante)
+                                                                                                l_NumTache)
                     End If
 
                     ' Il ne faut pas que numpred puisse pointer sur une même tache
@@ -521,7 +521,7 @@ Namespace ObvaLio.AppLayer
                         For l_TacheCourante = 0 To l_Ressource.NbTaches - 1
                             l_NumTache = l_Ressource.Ordo(l_TacheCourante)
 
-                            If Not _Decalage AndAlso l_Ressource.Ordo.Length < (l_TacheCourante + 1) Then
+                            If Not _Decalage AndAlso l_Ressource.Ordo.Length > (l_TacheCourante + 1) Then
                                 Dim l_TacheSuivante As Integer = l_Ressource.Ordo(l_TacheCourante + 1)
                                 If CDate(l_SurTaches(l_TacheSuivante).DateDebut) >= CDate(l_SurTaches(l_NumTache).DateFin) Then
 

@@ -178,7 +178,7 @@ Partial Public Class claAppPlanning : Inherits claAppRoot
                     ' That entry also takes the neighbour's end and duration and is flagged for
                     ' alerts. The first entry (index 0) keeps its own NumPred.
                     If p_tabTaches(p_numTache).blnDeplanifier Then
-                        If p_numTache < p_tabTaches.Length - 1 Then
+                        If p_numTache < p_ressource.NbTaches - 1 Then
                             p_tabTaches(p_numTache + 1).NumPred = p_tabTaches(p_numTache).NumPred
                             If p_numTache > 0 Then p_tabTaches(p_numTache).NumPred = 0
                             p_tabTaches(p_numTache + 1).DateFin = oTachePRED.Date_Fin_Tache
@@ -380,7 +380,7 @@ Partial Public Class claAppPlanning : Inherits claAppRoot
                                 Dim oTachePrecedente = oTache.GetTacheSuivanteGamme(duree)
                                 If Not oTachePrecedente Is Nothing AndAlso oTachePrecedente.EstCharger Then
                                     Dim dteStartSuivant, dteEndSuivant As Date
-                                    oTachePrecedente.getDateDebutTachePrecedente(dteStartSuivant)
+                                    dteStartSuivant = oTachePrecedente.getDateDebutTachePrecedente(dteStartSuivant)
                                     oTachePrecedente.getDateFinTachePrecedente(dteEndSuivant)
                                     ' That task gets an error when it starts before the start of
                                     ' its own preceding task.

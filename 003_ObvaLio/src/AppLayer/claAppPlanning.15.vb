@@ -667,14 +667,17 @@ Namespace ObvaLio.AppLayer
             NumOrdoCurBefore = p_tabTaches(p_numTacheCur).NumPred
             NumOrdoCurNext = p_tabTaches(p_numTacheCur).TacheSuivante
 
-            ' The task that followed Lck now follows Cur, and Lck's old predecessor is linked
-            ' straight to Lck's old successor. After that, Lck takes Cur's old predecessor and
-            ' points forward to Cur.
+            ' Lck's old predecessor and old successor are linked straight to each other, and Cur's
+            ' old predecessor now points forward to Lck. After that, Lck takes Cur's old
+            ' predecessor and points forward to Cur.
             If NumOrdoLckNext > -1 Then
-                p_tabTaches(NumOrdoLckNext).NumPred = p_numTacheCur
+                p_tabTaches(NumOrdoLckNext).NumPred = NumOrdoLckBefore
             End If
             If NumOrdoLckBefore > -1 Then
                 p_tabTaches(NumOrdoLckBefore).TacheSuivante = NumOrdoLckNext
+            End If
+            If NumOrdoCurBefore > -1 Then
+                p_tabTaches(NumOrdoCurBefore).TacheSuivante = p_numTacheLck
             End If
             p_tabTaches(p_numTacheLck).NumPred = NumOrdoCurBefore
             p_tabTaches(p_numTacheLck).TacheSuivante = p_numTacheCur

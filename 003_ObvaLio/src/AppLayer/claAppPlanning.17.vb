@@ -514,6 +514,7 @@ Namespace ObvaLio.AppLayer
       Me.f_Parcours_Gamme(_noeud, _lstGammeDest)
       ' Rechercher différence gamme src et gamme destination sur les sorties
       _noeud = _gamme.Find(Function(p) p.Tache.Identifiant = t)
+      _lstGammeSrc.Add(_noeud)
       Me.f_Parcours_Gamme(_noeud, _lstGammeSrc)
 
       ' Vérifier que les listes de noeud sont indépendantes

@@ -212,6 +212,7 @@ Partial Public Class claAppPlanning
         Dim l_oFileInfo As claFileInfo
         Dim l_nbTentative As Integer
         Dim l_blnOk As Boolean
+        Dim l_oDataBasePlanningOrigine As ObvaLio.DataLayer.claDataBasePlanning = _oDataBasePlanning
 
         ' The lock is removed only when the current plan is not a real file and its name starts
         ' with "directplanning", in any case.
@@ -223,6 +224,7 @@ Partial Public Class claAppPlanning
         _oDataBasePlanning = New ObvaLio.DataLayer.claDataBasePlanning(p_oFileInfo, _oBag)
         If Not _oDataBasePlanning.Open(False) Then
             _oBag.AjouterJournalEtTrace(_oDataBasePlanning.ErrorMsg & " (claAppPlanning.EnregistrerSous)", eTypeLog.ApplicationError)
+            _oDataBasePlanning = l_oDataBasePlanningOrigine
             Return False
         End If
 
@@ -502,10 +504,8 @@ Partial Public Class claAppPlanning
 
         Dim l_oldOrdre As Integer = Me.dsModeAffichage.MODE_AFFICHAGE.FindByID_MODE_AFFICHAGE(p_idModeAffichage).ORDRE
         Me.dsModeAffichage.MODE_AFFICHAGE.FindByID_MODE_AFFICHAGE(p_idModeAffichage).ORDRE = 1
-        ' The filter compares ORDRE with the mode's ID, not its old position. Example with modes 1
-        ' to 4 where ORDRE equals ID, choosing 3: mode 3 gets 1, mode 4 goes from 4 to 3, then
-        ' mode 1 gets 4. The final order is 3, 2, 4, 1.
-        l_aModeAffichage = Me.dsModeAffichage.MODE_AFFICHAGE.Select(CStr(Me.dsModeAffichage.MODE_AFFICHAGE.ORDREColumn.ColumnName & " >= " & p_idModeAffichage), Me.dsModeAffichage.MODE_AFFICHAGE.ORDREColumn.ColumnName, DataViewRowState.CurrentRows)
+        ' The modes from the chosen mode's old position on move up one place.
+        l_aModeAffichage = Me.dsModeAffichage.MODE_AFFICHAGE.Select(CStr(Me.dsModeAffichage.MODE_AFFICHAGE.ORDREColumn.ColumnName & " >= " & l_oldOrdre), Me.dsModeAffichage.MODE_AFFICHAGE.ORDREColumn.ColumnName, DataViewRowState.CurrentRows)
 
         For Each l_ModeAffichageRow As dsModeAffichage.MODE_AFFICHAGERow In l_aModeAffichage
             l_ModeAffichageRow.ORDRE -= 1

@@ -126,6 +126,7 @@ Partial Public Class claAppPlanning
         Dim oState As DataRowState
         Dim i_Etape As Integer
         Dim oDatacommand As CalreVo.Data.claDataCommand
+        Dim oDatacommandReactivation As CalreVo.Data.claDataCommand = Nothing
 
         Try
             ' In copy mode nothing is written, and p_intRetour keeps the caller's value.
@@ -168,6 +169,7 @@ Partial Public Class claAppPlanning
                 p_intRetour = -1
                 Return False
             End If
+            oDatacommandReactivation = oDatacommand
 
             oState = DataRowState.Deleted
 
@@ -203,6 +205,7 @@ Partial Public Class claAppPlanning
                 End If
             Next
             _oBag.Progression.ModifierProgression1(85, _oLocal.GetText(My.Resources.ID_RES, "_#0101", "Contrôle des contraintes d'intégrité."))
+            oDatacommandReactivation = Nothing
             ' WITH CHECK both re-enables the constraints and validates the rows already stored, so
             ' any row left inconsistent by the two passes makes this fail and returns -4.
             oDatacommand.CommandText = "exec sp_msforeachtable @command1=" + """" + "print '?'" + """" + ", @command2=" + """" + "ALTER TABLE ? WITH CHECK CHECK CONSTRAINT all" + """"
@@ -228,6 +231,18 @@ Partial Public Class claAppPlanning
             f_Create_Error_LogFile("DataSet_CrashError", ex.Message)
             Return False
 
+        Finally
+            ' A save stopped between the two ALTER TABLE commands switches the constraints back on.
+            If oDatacommandReactivation IsNot Nothing Then
+                Try
+                    oDatacommandReactivation.CommandText = "EXEC sp_msforeachtable 'ALTER TABLE ? CHECK CONSTRAINT all'"
+                    If oDatacommandReactivation.ExecuteNonQuery = False Then
+                        f_Catch_Warning("DataCommand Error : " & oDatacommandReactivation.ErrorMsg)
+                    End If
+                Catch exReactivation As Exception
+                    f_Catch_Warning("DataCommand Error : " & exReactivation.Message)
+                End Try
+            End If
         End Try
 
         Return True

@@ -417,6 +417,7 @@ Partial Public Class claAppPlanning
             ' Reset so the tasks shifted for one alert are not validated or saved again with the
             ' next alert.
             oGTacheAutres = Nothing
+            blnAnnuler = False
         Next
 
         Return True
@@ -526,6 +527,7 @@ Partial Public Class claAppPlanning
                         'Planif des ressource de la gamme
 
                         For Each RessourceID As String In lstRessource
+                            Dim CodeRessource As String = RessourceID
                             If p_TacheRef.FLAG_TACHE_A_PLANIFIER Then
                                 RessourceID += " [*]"
                             End If
@@ -533,8 +535,8 @@ Partial Public Class claAppPlanning
 
                             If _blnTacheDeplanifier Then
                                 iResult = f_IndusTaches_NonChevauchement(RessourceID & " [*]", p_TacheRef, p_MajAlertes, p_Historisation, p_ActivationManuelle, p_VerifVerrouillees)
-                                If Not _tabRessourceAPlanifierVisible.Contains(p_RessourceID) Then
-                                    _tabRessourceAPlanifierVisible.Add(p_RessourceID)
+                                If Not _tabRessourceAPlanifierVisible.Contains(CodeRessource) Then
+                                    _tabRessourceAPlanifierVisible.Add(CodeRessource)
                                 End If
                             End If
                         Next

@@ -409,7 +409,7 @@ Partial Public Class claAppPlanning
                                                            Nothing, _
                                                            CBool(p_Alertes), _
                                                            CBool(p_Histo), _
-                                                           CBool(p_ActivationManuelle), False)
+                                                           CBool(p_ActivationManuelle), CBool(p_verifLock))
 
 
             If intErreur <> 0 Then
@@ -420,7 +420,7 @@ Partial Public Class claAppPlanning
                                                          Nothing, _
                                                          CBool(p_Alertes), _
                                                          CBool(p_Histo), _
-                                                         CBool(p_ActivationManuelle), False)
+                                                         CBool(p_ActivationManuelle), CBool(p_verifLock))
 
             If intErreur <> 0 Then
                 Return intErreur

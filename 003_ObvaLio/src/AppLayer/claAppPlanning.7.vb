@@ -242,11 +242,11 @@ Partial Public Class claAppPlanning
                                                             date_limite_succ = f_get_Date_Limite_Successeurs(type_calcul, Taches, i, i)
 
                                                             If date_limite_succ < Taches(i).ReleaseTime_Limite Then
-                                                                If Taches(x).DateDebutTacheInit.TimeOfDay.TotalMinutes < H0 Then
-                                                                    Taches(i).ReleaseTime_Limite = DateTimeTools.GetFirstDayOfWeek(Taches(x).DateDebutTacheInit.AddDays(-1)).AddMinutes(H0)
+                                                                If date_limite_succ.TimeOfDay.TotalMinutes < H0 Then
+                                                                    Taches(i).ReleaseTime_Limite = DateTimeTools.GetFirstDayOfWeek(date_limite_succ.AddDays(-1)).AddMinutes(H0)
                                                                     Taches(i).ReleaseTime_Limite = Taches(i).ReleaseTime_Limite.AddSeconds(-Taches(i).ReleaseTime.Second)
                                                                 Else
-                                                                    Taches(i).ReleaseTime_Limite = DateTimeTools.GetFirstDayOfWeek(Taches(x).DateDebutTacheInit).AddMinutes(H0)
+                                                                    Taches(i).ReleaseTime_Limite = DateTimeTools.GetFirstDayOfWeek(date_limite_succ).AddMinutes(H0)
                                                                     Taches(i).ReleaseTime_Limite = Taches(i).ReleaseTime_Limite.AddSeconds(-Taches(i).ReleaseTime.Second)
                                                                 End If
 
@@ -273,7 +273,7 @@ Partial Public Class claAppPlanning
                                                             date_limite_succ = f_get_Date_Limite_Successeurs(type_calcul, Taches, i, i)
 
                                                             If date_limite_succ < Taches(i).ReleaseTime_Limite Then
-                                                                If Taches(x).DateDebutTacheInit.TimeOfDay.TotalMinutes < H0 Then
+                                                                If date_limite_succ.TimeOfDay.TotalMinutes < H0 Then
                                                                     Taches(i).ReleaseTime_Limite = date_limite_succ.Date
                                                                     Taches(i).ReleaseTime_Limite = Taches(i).ReleaseTime_Limite.AddDays(-1)
                                                                     Taches(i).ReleaseTime_Limite = Taches(i).ReleaseTime_Limite.AddMinutes(H0)
@@ -846,15 +846,15 @@ Partial Public Class claAppPlanning
                                 If Taches(i).Position < Ressources(Taches(i).Ressource).NbTaches - 1 Then
                                     ' The next task in the resource order becomes
                                     ' machine-available. It is queued now if it has no pending
-                                    ' predecessors. The Contains check stops it being queued a
-                                    ' second time, since the successor loop above may already have
-                                    ' queued it.
+                                    ' predecessors. The check over the nt queued entries stops it
+                                    ' being queued a second time, since the successor loop above
+                                    ' may already have queued it.
                                     x = Ressources(Taches(i).Ressource).Ordo(Taches(i).Position + 1)
                                     ''Assigner tâche suivante à l'ordo
                                     Taches(x).DispoMachine = True
 
                                     If Taches(x).IdXgantt > 0 AndAlso Taches(x).NbPred = 0 Then
-                                        If DateDispo.Contains(x) = False Then
+                                        If Array.IndexOf(DateDispo, x, 0, nt) < 0 Then
                                             DateDispo(nt) = x
                                             nt = nt + 1
                                         End If

@@ -272,7 +272,7 @@ Partial Public Class claAppPlanning
                                     date_DebutCalcule = row_Tache.DATE_DEBUT_TACHE_DECLAREE
                                 End If
                             ElseIf Me.SysRegistre.Mode_Calage_Droite Then
-                                If row_Tache.DATE_DEBUT_TACHE_DECLAREE < row_Tache.DATE_DEBUT_TACHE Then
+                                If row_Tache.IsDATE_DEBUT_TACHE_DECLAREENull OrElse row_Tache.DATE_DEBUT_TACHE_DECLAREE < row_Tache.DATE_DEBUT_TACHE Then
                                     date_DebutCalcule = row_Tache.DATE_DEBUT_TACHE
                                 Else
                                     date_DebutCalcule = row_Tache.DATE_DEBUT_TACHE_DECLAREE
