@@ -273,5 +273,31 @@ namespace Tests
                 oBag.Progression.Stop();
             }
         }
+
+        [Fact]
+        public void Import_Fichier_Supprime_Par_Prefixe_D_Identifiant_Interne()
+        {
+            claBag oBag = new claBag();
+            string strDossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ObvaLioImport_" + Guid.NewGuid().ToString("N"))).FullName;
+            try
+            {
+                ClaAppPlanning oPlanning = f_Planning_Import(oBag, strDossier,
+                    f_Ligne_Tache(202, (3, "OF1-10"), (4, "Découpe"), (5, "PRESSE1"), (9, "100")));
+                new claImportExportFichier(oBag, oPlanning).lanceImport(false);
+                long intIdTache = (long)oPlanning.dsTache.Tables["TACHE"].Select("ID_TACHE_ERP = 'OF1-10'").Single()["ID_TACHE"];
+
+                // "#<id>*": every task whose internal identifier starts with these digits.
+                File.WriteAllText(Path.Combine(strDossier, "import_conf1.csv"), f_Ligne_Tache(202, (2, "S"), (3, "#" + intIdTache + "*")) + Environment.NewLine);
+                new claImportExportFichier(oBag, oPlanning).lanceImport(false);
+
+                Assert.Empty(oPlanning.dsTache.Tables["TACHE"].Select("ID_TACHE_ERP = 'OF1-10'"));
+                Assert.DoesNotContain("n'est pas correct", File.ReadAllText(Path.Combine(strDossier, "journal.log")));
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+                Directory.Delete(strDossier, true);
+            }
+        }
     }
 }
