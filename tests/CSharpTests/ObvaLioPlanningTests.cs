@@ -299,5 +299,33 @@ namespace Tests
                 Directory.Delete(strDossier, true);
             }
         }
+
+        [Fact]
+        public void Import_Fichier_Modifie_Le_Commentaire_Par_Identifiant_Ou_Login()
+        {
+            claBag oBag = new claBag();
+            string strDossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ObvaLioImport_" + Guid.NewGuid().ToString("N"))).FullName;
+            try
+            {
+                ClaAppPlanning oPlanning = f_Planning_Import(oBag, strDossier,
+                    f_Ligne_Tache(202, (3, "OF1-10"), (4, "Découpe"), (5, "PRESSE1"), (9, "100")));
+                claAppGestionUtilisateur oUser = new claAppGestionUtilisateur(oBag, oPlanning);
+                Assert.True(oUser.Charger("Admin"));
+                // A memo line: task, user id (column 4) or login (column 5), comment.
+                File.AppendAllText(Path.Combine(strDossier, "import_conf1.csv"),
+                    "MEMO;4;C;OF1-10;;Admin;Premier;;;" + Environment.NewLine
+                    + "MEMO;4;M;OF1-10;" + oUser.Enregistrement.ID_USER + ";;Second;;;" + Environment.NewLine
+                    + "MEMO;4;M;OF1-10;;Admin;Troisième;;;" + Environment.NewLine);
+
+                new claImportExportFichier(oBag, oPlanning).lanceImport(false);
+
+                Assert.Equal("Troisième", oPlanning.dsTache.Tables["TACHE_MEMO"].Rows.Cast<DataRow>().Single()["TACHE_MEMO_USER"]);
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+                Directory.Delete(strDossier, true);
+            }
+        }
     }
 }
