@@ -264,7 +264,7 @@ namespace ObvaLio
                     int _intCodeErreur = -1;
                     if (_oTachetTechniqueRessource != null && _oTachetTechniqueRessource.EstCharger && _oTachetTechniqueRessource.Valider(ref _intCodeErreur))
                     {
-                        if (this._oclaGestionRessource.Enregistrement.RowState != DataRowState.Detached || this._oclaGestionRessource.Enregistrement.RowState != DataRowState.Deleted && this._oclaGestionRessource.Test_Element_Technique_Actif(_oTachetTechniqueRessource.Enregistrement.NUM_ELEMENT_TECHNIQUE))
+                        if (this._oclaGestionRessource.Enregistrement.RowState != DataRowState.Detached && this._oclaGestionRessource.Enregistrement.RowState != DataRowState.Deleted && this._oclaGestionRessource.Test_Element_Technique_Actif(_oTachetTechniqueRessource.Enregistrement.NUM_ELEMENT_TECHNIQUE))
                         {
                             claAppHistorique _oHistorique = new claAppHistorique();
                             if (_oTachetTechniqueRessource.EstNouveau)
@@ -622,6 +622,7 @@ namespace ObvaLio
             catch (Exception ex)
             {
                 this._strMessage = ex.Message;
+                return false;
             }
 
 
