@@ -629,7 +629,7 @@ namespace ObvaLio
                         if (w_dateInit > w_dateDebutReportVoulue)
                         {
                             w_Tâche = GetTachePrecedente();
-                            if (w_Tâche is not null && w_Tâche.EstCharger && w_Tâche.Date_Fin_Tache > _oPlanning.Chrono.Calendrier_AddDuration(w_dateDebutReportVoulue, 1L, this.GetCodeCalendrier()) && !p_lstDejaTraiter.Contains(w_Tâche.Identifiant))
+                            if (w_Tâche is not null && w_Tâche.EstCharger && w_Tâche.Date_Fin_Tache > _oPlanning.Chrono.Calendrier_AddDuration(w_dateDebutReportVoulue, 1L, this.GetCodeCalendrier()) && (p_lstDejaTraiter is null || !p_lstDejaTraiter.Contains(w_Tâche.Identifiant)))
                             {
                                 w_dateDebutReportVoulue = w_Tâche.Date_Fin_Tache;
                             }
@@ -804,7 +804,7 @@ namespace ObvaLio
         public long Tache_Existe_A_Date(DateTime p_dteRecherche)
         {
             long w_temporary = -1L;
-            var lstTracked = from l in _oPlanning.dsTache.TACHE.AsEnumerable().OrderByDescending(i => i.DATE_DEBUT_TACHE)
+            var lstTracked = from l in _oPlanning.dsTache.TACHE.AsEnumerable().Where(r => r.RowState != System.Data.DataRowState.Deleted).OrderByDescending(i => i.DATE_DEBUT_TACHE)
                              where l.ID_TACHE != this.Identifiant
                              where l.FLAG_TACHE_A_PLANIFIER == this.A_Planifier && (l.COD_RESSOURCE ?? "") == (this.Code_Ressource ?? "")
                              where l.DATE_FIN_TACHE >= p_dteRecherche
