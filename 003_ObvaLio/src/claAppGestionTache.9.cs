@@ -454,7 +454,7 @@ namespace ObvaLio{
             // Stays -1 when this task is not in GammeReel or has no predecessor other than itself.
             if (intPosTacheActuelle != -1) {
                 foreach (sNoeudReel noeudGammeReel in GammeReel[intPosTacheActuelle].Entrant) {
-                    if (noeudGammeReel.lngIdentifiant != this.Identifiant)
+                    if (intRetour < 0 && noeudGammeReel.lngIdentifiant != this.Identifiant)
                         intRetour = f_TacheEstdansGammePrecedente(noeudGammeReel, this.Identifiant, p_lngTachePrec);
                 }
             }
@@ -604,7 +604,7 @@ namespace ObvaLio{
             }
             if (w_shtCheminDestination.Entrant.Count > 0 && w_shtCheminDestination.Entrant[0].lngIdentifiant == w_shtCheminSource.lngIdentifiant) {
                 _lstChemin[p_shtCheminDestination] = w_shtCheminDestination.Entrant[0];
-                return w_shtCheminDestination.lngIdentifiant;
+                return w_shtCheminSource.lngIdentifiant;
             }
             // No match: both heads move one step back along their first predecessor. A head with
             // no predecessor stays where it is.
@@ -1063,7 +1063,7 @@ namespace ObvaLio{
             // Stays -1 when this task is not in GammeReel or has no successor other than itself.
             if (intPosTacheActuelle != -1) {
                 foreach (sNoeudReel noeudGammeReel in GammeReel[intPosTacheActuelle].Sortant) {
-                    if (noeudGammeReel.lngIdentifiant != this.Identifiant)
+                    if (intRetour < 0 && noeudGammeReel.lngIdentifiant != this.Identifiant)
                         intRetour = f_TacheEstdansGammeSuivante(noeudGammeReel, this.Identifiant, p_lngTacheSuiv);
                 }
             }
