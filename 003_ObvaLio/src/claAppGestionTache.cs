@@ -1408,7 +1408,7 @@ namespace ObvaLio
         {
             // Null and empty count as equal. A changed code is passed on in upper case.
             if ((Enregistrement.get_COD_ENTITE(p_NumEntite) ?? "") != (value ?? ""))
-                ChangeEntite(p_NumEntite, value.ToUpper());
+                ChangeEntite(p_NumEntite, (value ?? "").ToUpper());
         }
 
         #endregion
