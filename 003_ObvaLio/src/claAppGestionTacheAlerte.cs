@@ -860,7 +860,7 @@ namespace ObvaLio
                         Enregistrement.DATE_MISE_A_JOUR = DateTime.Now;
                         _rowDetail.EndEdit();
                         // generer les evenements TACHE
-                        if (!_oPlanning.Historique.Ajouter_Element(_oHistorique))
+                        if ((_blnNouveau == false) && !_oPlanning.Historique.Ajouter_Element(_oHistorique))
                             if (_oHistorique != null)
                             {
                                 _oHistorique.Dispose();
@@ -995,6 +995,7 @@ namespace ObvaLio
                 }
 
                 // ---> Check si l'alerte est compatible
+                _blnValide = false;
                 switch (Famille_Alerte)
                 {
                     case eFamille_Alerte.Erreur_Lies_Process:
