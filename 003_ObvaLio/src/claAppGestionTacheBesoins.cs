@@ -506,12 +506,12 @@ namespace ObvaLio
                 }
                 catch
                 {
-                    // Any exception leaves the instance unloaded and still returns true.
+                    // Any exception leaves the instance unloaded and returns false.
                     this._rowDetail = null;
                     this._blnNouveau = false;
                     this._blnModifier = false;
                     this._blnCharger = false;
-                    return true;
+                    return false;
                 }
             }
             base.f_SauvegardeData();
