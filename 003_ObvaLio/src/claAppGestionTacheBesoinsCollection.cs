@@ -393,6 +393,7 @@ namespace ObvaLio
             if (this.ContainsKey(p_intNumBesoin))
             {
                 this[p_intNumBesoin].Decharger();
+                this.Remove(p_intNumBesoin);
                 // _dicBesoinsValeur must already exist here, because Remove on a null map throws.
                 this._dicBesoinsValeur.Remove(p_intNumBesoin);
             }
