@@ -186,6 +186,8 @@ namespace ObvaLio
                     // receives the copied parameters.
                     this.Ajouter(oldInformation.Numero_Info_Process);
                     claAppGestionTacheInformationProcess info = get_Information(oldInformation.Numero_Info_Process);
+                    if (info == null)
+                        continue;
 
                     w_oHisto.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.InformationProcess, info.Enregistrement);
 
@@ -197,6 +199,7 @@ namespace ObvaLio
                             info.set_Donnee_Param(j, oldInformation.get_Donnee_Param(j));
                     }
 
+                    info.Modification_Donnee_Param -= new ObvaLio.claAppGestionTacheInformationProcess.Modification_Donnee_ParamEventHandler(f_Modification_Param);
                     info.Modification_Donnee_Param += new ObvaLio.claAppGestionTacheInformationProcess.Modification_Donnee_ParamEventHandler(f_Modification_Param);
 
                     _oPlanning.Historique.Ajouter_Element(w_oHisto);
