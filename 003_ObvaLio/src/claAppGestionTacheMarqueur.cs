@@ -264,7 +264,7 @@ public class claAppGestionTacheMarqueur : claAppGestionRoot, IDisposable
         set
         {
             // Writes only when the value changes.
-            if (Enregistrement.NUM_ETAT != value)
+            if (EstCharger && !_blnLectureSeule && Enregistrement.NUM_ETAT != value)
             {
                 Enregistrement.NUM_ETAT = value;
             }
@@ -278,7 +278,7 @@ public class claAppGestionTacheMarqueur : claAppGestionRoot, IDisposable
             string strReturn = string.Empty;
             if (EstCharger)
             {
-                if (!Enregistrement.IsNull(Enregistrement.NUM_ETATColumn))
+                if (!Enregistrement.IsNull("MEMO_MARQUEUR"))
                     strReturn = Enregistrement.MEMO_MARQUEUR;
             }
 
@@ -288,7 +288,7 @@ public class claAppGestionTacheMarqueur : claAppGestionRoot, IDisposable
         set
         {
             // Null and empty compare equal, so replacing null by an empty string is not a change.
-            if ((Enregistrement.MEMO_MARQUEUR ?? "") != (value ?? ""))
+            if (EstCharger && !_blnLectureSeule && (Enregistrement.MEMO_MARQUEUR ?? "") != (value ?? ""))
             {
                 Enregistrement.MEMO_MARQUEUR = value;
             }
@@ -593,9 +593,9 @@ public class claAppGestionTacheMarqueur : claAppGestionRoot, IDisposable
             _oConfigMarqueur.Decharger();
         }
 
-        // The history baseline is dropped; a later Charger creates no new one, so _histo is null
-        // after unloading.
-        _histo = null;
+        // The history baseline is dropped and replaced by an empty one, which a later Charger
+        // initialises.
+        _histo = new claAppHistorique();
         _rowDetail = null;
         _blnCharger = false;
         _blnValide = false;
