@@ -217,7 +217,7 @@ namespace ObvaLio
                 {
                     Regex buff2 = new Regex("<Value>(.+?)</Value>");
 
-                    buff1 = buff2.Matches(p_strXml);
+                    buff1 = buff2.Matches(buff1[0].Groups[1].Value);
                     int i = 0;
                     List<object> buff3 = new List<object>();
                     if (buff1.Count > 0)
@@ -242,8 +242,8 @@ namespace ObvaLio
                                     // the core library and of the calling assembly, such as
                                     // System.Int64, System.Int16 or System.String. For any other
                                     // type it returns null and the conversion throws. Numbers are
-                                    // parsed with invariant number formatting.
-                                    buff3.Add(Convert.ChangeType(buff6, Type.GetType(buff5[0]), CultureInfo.InvariantCulture.NumberFormat));
+                                    // parsed with the current culture, as To_XML writes them.
+                                    buff3.Add(Convert.ChangeType(buff6, Type.GetType(buff5[0]), CultureInfo.CurrentCulture));
                                 }
                                 i++;
                             }
@@ -266,7 +266,7 @@ namespace ObvaLio
                     {
                         Regex buff2 = new Regex("<Value>(.+?)</Value>");
 
-                        buff1 = buff2.Matches(p_strXml);
+                        buff1 = buff2.Matches(buff1[0].Groups[1].Value);
                         int i = 0;
                         List<object> buff3 = new List<object>();
                         if (buff1.Count > 0)
@@ -281,7 +281,7 @@ namespace ObvaLio
                                 }
                                 else
                                 {
-                                    buff3.Add(Convert.ChangeType(buff6, Type.GetType(buff5[0]), CultureInfo.InvariantCulture.NumberFormat));
+                                    buff3.Add(Convert.ChangeType(buff6, Type.GetType(buff5[0]), CultureInfo.CurrentCulture));
                                 }
                                 i++;
                             }
@@ -655,7 +655,7 @@ namespace ObvaLio
                         {
                             buff_Row = p_Planning.dsLien.LIEN.NewLIENRow();
                             buff_Row.ItemArray = Array;
-                            if (_rowItem.RowState == DataRowState.Detached)
+                            if (_rowItem == null || _rowItem.RowState == DataRowState.Detached)
                             {
                                 _rowItem = p_Planning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(buff_Row.ID_TACHE_SOURCE, buff_Row.ID_TACHE_DESTINATION, buff_Row.TYPE_LIEN);
                                 if (_rowItem != null)
@@ -2352,8 +2352,8 @@ namespace ObvaLio
                         {
                             case eTypeElementModification.ElementTechnique:
                                 {
-                                    if (buffIH.Item["ID_TACHE".ToLowerInvariant(), buff_IhVersion] == this._rowItem["ID_TACHE".ToLowerInvariant(), buff_ItemVersion]
-                                        && buffIH.Item["NUM_ELEMENT_TECHNIQUE".ToLowerInvariant(), buff_IhVersion] == this._rowItem["NUM_ELEMENT_TECHNIQUE".ToLowerInvariant(), buff_ItemVersion])
+                                    if (object.Equals(buffIH.Item["ID_TACHE".ToLowerInvariant(), buff_IhVersion], this._rowItem["ID_TACHE".ToLowerInvariant(), buff_ItemVersion])
+                                        && object.Equals(buffIH.Item["NUM_ELEMENT_TECHNIQUE".ToLowerInvariant(), buff_IhVersion], this._rowItem["NUM_ELEMENT_TECHNIQUE".ToLowerInvariant(), buff_ItemVersion]))
                                     {
                                         return (1);
                                     }
@@ -2361,8 +2361,8 @@ namespace ObvaLio
                                 break;
                             case eTypeElementModification.Lien:
                                 {
-                                    if (buffIH.Item["ID_TACHE_SOURCE".ToLowerInvariant(), buff_IhVersion] == this._rowItem["ID_TACHE_SOURCE".ToLowerInvariant(), buff_ItemVersion]
-                                        && buffIH.Item["ID_TACHE_DESTINATION".ToLowerInvariant(), buff_IhVersion] == this._rowItem["ID_TACHE_DESTINATION".ToLowerInvariant(), buff_ItemVersion])
+                                    if (object.Equals(buffIH.Item["ID_TACHE_SOURCE".ToLowerInvariant(), buff_IhVersion], this._rowItem["ID_TACHE_SOURCE".ToLowerInvariant(), buff_ItemVersion])
+                                        && object.Equals(buffIH.Item["ID_TACHE_DESTINATION".ToLowerInvariant(), buff_IhVersion], this._rowItem["ID_TACHE_DESTINATION".ToLowerInvariant(), buff_ItemVersion]))
                                     {
                                         return (1);
                                     }
@@ -2370,8 +2370,8 @@ namespace ObvaLio
                                 break;
                             case eTypeElementModification.Marqueur:
                                 {
-                                    if (buffIH.Item["ID_TACHE".ToLowerInvariant(), buff_IhVersion] == this._rowItem["ID_TACHE".ToLowerInvariant(), buff_ItemVersion]
-                                        && (int)buffIH.Item["NUM_MARQUEUR".ToLowerInvariant(), buff_IhVersion] == (int)this._rowItem["NUM_MARQUEUR".ToLowerInvariant(), buff_ItemVersion])
+                                    if (object.Equals(buffIH.Item["ID_TACHE".ToLowerInvariant(), buff_IhVersion], this._rowItem["ID_TACHE".ToLowerInvariant(), buff_ItemVersion])
+                                        && object.Equals(buffIH.Item["NUM_MARQUEUR".ToLowerInvariant(), buff_IhVersion], this._rowItem["NUM_MARQUEUR".ToLowerInvariant(), buff_ItemVersion]))
                                     {
                                         return (1);
                                     }
@@ -2379,7 +2379,7 @@ namespace ObvaLio
                                 break;
                             case eTypeElementModification.Tache:
                                 {
-                                    if (buffIH.Item["ID_TACHE".ToLowerInvariant(), buff_IhVersion] == this._rowItem["ID_TACHE".ToLowerInvariant(), buff_ItemVersion])
+                                    if (object.Equals(buffIH.Item["ID_TACHE".ToLowerInvariant(), buff_IhVersion], this._rowItem["ID_TACHE".ToLowerInvariant(), buff_ItemVersion]))
                                     {
                                         return (1);
                                     }
@@ -2387,8 +2387,8 @@ namespace ObvaLio
                                 break;
                             case eTypeElementModification.Alertes:
                                 {
-                                    if (buffIH.Item["ID_TACHE".ToLowerInvariant(), buff_IhVersion] == this._rowItem["ID_TACHE".ToLowerInvariant(), buff_ItemVersion]
-                                        && buffIH.Item["ID_NUM_ALERTE".ToLowerInvariant(), buff_IhVersion] == this._rowItem["ID_NUM_ALERTE".ToLowerInvariant(), buff_ItemVersion])
+                                    if (object.Equals(buffIH.Item["ID_TACHE".ToLowerInvariant(), buff_IhVersion], this._rowItem["ID_TACHE".ToLowerInvariant(), buff_ItemVersion])
+                                        && object.Equals(buffIH.Item["ID_NUM_ALERTE".ToLowerInvariant(), buff_IhVersion], this._rowItem["ID_NUM_ALERTE".ToLowerInvariant(), buff_ItemVersion]))
                                     {
                                         return (1);
                                     }
@@ -2396,8 +2396,8 @@ namespace ObvaLio
                                 break;
                             case eTypeElementModification.Commentaire:
                                 {
-                                    if (buffIH.Item["ID_TACHE".ToLowerInvariant(), buff_IhVersion] == this._rowItem["ID_TACHE".ToLowerInvariant(), buff_ItemVersion]
-                                        && buffIH.Item["ID_USER".ToLowerInvariant(), buff_IhVersion] == this._rowItem["ID_USER".ToLowerInvariant(), buff_ItemVersion])
+                                    if (object.Equals(buffIH.Item["ID_TACHE".ToLowerInvariant(), buff_IhVersion], this._rowItem["ID_TACHE".ToLowerInvariant(), buff_ItemVersion])
+                                        && object.Equals(buffIH.Item["ID_USER".ToLowerInvariant(), buff_IhVersion], this._rowItem["ID_USER".ToLowerInvariant(), buff_ItemVersion]))
                                     {
                                         return (1);
                                     }
