@@ -167,6 +167,8 @@ namespace ObvaLio
                 // [8,10] sorts after [8,12].
                 if (x.Debut == y.Debut && x.Fin < y.Fin)
                     return 1;
+                else if (x.Debut == y.Debut && x.Fin > y.Fin)
+                    return -1;
                 return 0;
             }
         }
