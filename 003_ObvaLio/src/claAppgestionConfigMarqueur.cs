@@ -375,8 +375,10 @@ public class claAppgestionConfigMarqueur : claAppGestionRoot, IDisposable
                         // Each affected task is loaded through Factory, loses this marker and is
                         // saved.
                         if (claAppGestionTache.Factory(_oPlanning, rowTM.ID_TACHE, out oGestTask, true))
+                        {
                             oGestTask.ColGestionMarqueurs.Desactiver_Marqueur(Enregistrement.NUM_MARQUEUR);
-                        oGestTask.Enregistrer();
+                            oGestTask.Enregistrer();
+                        }
                         _blnActualisePlanning = true;
                     }
                 }
