@@ -152,6 +152,8 @@ namespace ObvaLio
             // are inclusive, so a need matching the period exactly is accepted.
             if (DebutPeriode <= p_DebutPeriode && FinPeriode >= p_FinPeriode)
             {
+                if (lstBesoinsAssocies.Count == 0)
+                    TotalMax = Math.Max(TotalMax, Besoin);
                 // ajoute une quantité si il y a déjà un besoin pour la période
                 foreach (claBesoinPeriode besoin in lstBesoinsAssocies)
                 {
@@ -169,6 +171,7 @@ namespace ObvaLio
                         TotalMax = Math.Max(TotalMax, Besoin);
                     }
                 }
+                lstBesoinsAssocies.Add(new claBesoinPeriode(p_DebutPeriode, p_FinPeriode, Besoin));
             }
         }
 
