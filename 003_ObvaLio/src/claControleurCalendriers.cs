@@ -1512,7 +1512,7 @@ public class claControleurCalendriers
 			}
 
 			oLunSem = oLunSem.AddDays(7);
-		} while (oLunSem <= oLunSemAnneeSuivante);
+		} while (oLunSem < oLunSemAnneeSuivante);
 
 		oClaCal.Annees.Supprimer();
 		return true;
@@ -1674,7 +1674,7 @@ public class claControleurCalendriers
 				} while (dteLunSem < dteLunSemAnneeSuivante);
 
 				f_Ajoute_Calendrier_Modification(p_strCodeCal);
-				f_Ajoute_Date_Modification(ref oClaCal, dteLunSem, -2);
+				f_Ajoute_Date_Modification(ref oClaCal, DateTimeTools.GetFirstDayOfFirstWeek(p_intAnnee), -2);
 				return;
 			}
 		}
@@ -2292,7 +2292,7 @@ public class claControleurCalendriers
 			p_dteDateSemaineSource, p_intJourSource, ref strCodeJourSource,
 			ref strBlnExcep, ref strTypeJourSource);
 		string strBlnExcepDest = "";
-		get_Jour_Calendrier(p_strCalDest, get_YearOfDate(p_dteDateSemaineSource),
+		get_Jour_Calendrier(p_strCalDest, get_YearOfDate(p_dteDateSemaineeDest),
 			p_dteDateSemaineeDest, p_intJourDest, ref strCodeJourDest,
 			ref strBlnExcepDest, ref strTypeJourDest);
 		oCalDest.Semaines.Find(p_dteDateSemaineeDest);
@@ -2420,8 +2420,10 @@ public class claControleurCalendriers
 		{
 			f_Ajoute_Date_Modification(ref oClaDest, DateTimeTools.GetFirstDayOfFirstWeek(p_intAnnee), -2);
 			oClaDest.Annuler();
-			oClaDest.Decharger();
+			if (Calendrier_Unique)
+				oClaDest.Decharger();
 			oClaSource.Decharger();
+			return false;
 		}
 
 		int intValid = -1;
@@ -2429,6 +2431,9 @@ public class claControleurCalendriers
 		{
 			oClaDest.Annuler();
 			oClaSource.Decharger();
+			if (Calendrier_Unique)
+				oClaDest.Decharger();
+			return false;
 		}
 
 		oClaDest.Enregistrer();
