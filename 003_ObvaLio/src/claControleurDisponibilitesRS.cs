@@ -189,6 +189,7 @@ namespace ObvaLio
             }
             catch
             {
+                return false;
             }
             return true;
         }
@@ -614,10 +615,15 @@ namespace ObvaLio
                 }
                 else if (l_lstDispo.Count > 1)
                 {
+                    l_curDispo = 0;
+                    Double l_minDispo = Double.MaxValue;
+                    Double l_maxDispo = Double.MinValue;
 
                     foreach (claAppGestionCalRs l_rec_disponibilite_temp in l_lstDispo)
                     {
                         l_rec_disponibilite = l_rec_disponibilite_temp;
+                        l_minDispo = Math.Min(l_minDispo, l_rec_disponibilite.QTE_DISPONIBLE);
+                        l_maxDispo = Math.Max(l_maxDispo, l_rec_disponibilite.QTE_DISPONIBLE);
 
                         // When several records overlap the slot, the cell keeps the lowest
                         // quantity among them. The -1 column default is read as Double.MaxValue,
@@ -629,8 +635,8 @@ namespace ObvaLio
                         // record, and equal quantities leave both columns at their default of 0.
                         if (l_curDispo != 0 && l_rec_disponibilite.QTE_DISPONIBLE != l_curDispo)
                         {
-                            p_recCourant[l_dteDebutCurrentDate.Date.Ticks.ToString() + "-Min"] = Math.Min(l_rec_disponibilite.QTE_DISPONIBLE, l_curDispo);
-                            p_recCourant[l_dteDebutCurrentDate.Date.Ticks.ToString() + "-Max"] = Math.Max(l_rec_disponibilite.QTE_DISPONIBLE, l_curDispo);
+                            p_recCourant[l_dteDebutCurrentDate.Date.Ticks.ToString() + "-Min"] = l_minDispo;
+                            p_recCourant[l_dteDebutCurrentDate.Date.Ticks.ToString() + "-Max"] = l_maxDispo;
                         }
                         l_curDispo = l_rec_disponibilite.QTE_DISPONIBLE;
                         p_recCourant[l_dteDebutCurrentDate.Date.Ticks.ToString() + "-Def"] = p_decQteDispoDefaut;
