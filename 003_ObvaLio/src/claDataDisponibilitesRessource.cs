@@ -35,7 +35,7 @@ namespace ObvaLio
             {
                 // A brush set explicitly takes precedence. Setting it back to null returns to the
                 // colour computed from Affectes.
-                return _backgroundAffectes ?? (!(this.Affectes > -1) ? Brushes.Transparent : _blueBrush);
+                return _backgroundAffectes ?? (!(this.Affectes > 0) ? Brushes.Transparent : _blueBrush);
             }
             set
             {
