@@ -138,6 +138,7 @@ namespace ObvaLio
             if ((_lstIdRessourceAjoutees.Contains(p_idRess)) == false)
             {
                 SoldeRessources += p_decSolde;
+                _lstIdRessourceAjoutees.Add(p_idRess);
             }
             else
             {
