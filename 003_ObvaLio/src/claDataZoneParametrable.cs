@@ -148,7 +148,7 @@ namespace ObvaLio
                             if (p_Valeur is null || decimal.TryParse(p_Valeur.ToString(), _oNumberStyles, _oCultureInfo, out oValeur) == false)
                             {
                                 if (p_NoDbNull == false)
-                                    return 0d;
+                                    return 0m;
                                 else
                                     return DBNull.Value;
                             }
