@@ -158,7 +158,14 @@ namespace ObvaLio
         {
           // init_charge must run first. It opens both CSV writers, allocates the field arrays and
           // node tables, and sets the export start and end dates used below.
-          init_charge(p_oPlanning);
+          if (!init_charge(p_oPlanning))
+          {
+            if (v_FileNumber_daily != null)
+              v_FileNumber_daily.Close();
+            if (v_FileNumber_weekly != null)
+              v_FileNumber_weekly.Close();
+            return false;
+          }
           if (!f_ExporteCharge(p_oPlanning))
             return false;
         }
@@ -404,11 +411,12 @@ namespace ObvaLio
               claLigneImportExport w_oInfoFichier = w_Export.ListePrincipale[w_numIndiceTableau];
 
               // Link lines carry the source task ID in column 2, the destination ID in column 3,
-              // the link type in column 7 and the update date in column 4. If any of the three
-              // keys fails to parse, the line is removed.
+              // the link duration in column 7 and the update date in column 4. No column holds the
+              // link type, so the link is found by its two tasks, as RechercheLigneTableau does. If
+              // any of the three columns fails to parse, the line is removed.
               if (Int32.TryParse(w_oInfoFichier.get_Item(2), out w_numIDTacheSource) && Int32.TryParse(w_oInfoFichier.get_Item(3), out w_numIDTacheDest) && short.TryParse(w_oInfoFichier.get_Item(7), out w_numTypeLien))
               {
-                dsLien0.LIENRow w_drLien = p_oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCEID_TACHE_DESTINATIONTYPE_LIEN(w_numIDTacheSource, w_numIDTacheDest, 1);
+                dsLien0.LIENRow w_drLien = p_oPlanning.dsLien.LIEN.FindByID_TACHE_SOURCE(w_numIDTacheSource).FirstOrDefault(r => r.ID_TACHE_DESTINATION == w_numIDTacheDest);
 
                 if (w_drLien == null)
                 {
@@ -422,7 +430,7 @@ namespace ObvaLio
                   {
                     if(w_drLien.IsDATE_MISE_A_JOURNull() || w_dteMAJLien != w_drLien.DATE_MISE_A_JOUR)
                     {
-                      if (claAppGestionLien.Factory(p_oPlanning, w_numIDTacheSource, w_numIDTacheDest, w_numTypeLien, out w_oLien))
+                      if (claAppGestionLien.Factory(p_oPlanning, w_numIDTacheSource, w_numIDTacheDest, w_drLien.TYPE_LIEN, out w_oLien))
                       {
                         w_oRoot = w_oLien;
                         w_Export.ModifieLigneTableau(w_numIndiceTableau, ref w_oRoot);
