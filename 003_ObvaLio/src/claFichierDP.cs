@@ -152,7 +152,7 @@ namespace ObvaLio
                         {
                             // In the old layout, the calendar set is split into four tables. Its
                             // day types go into JOUR_TYPE_OLD rather than JOUR_TYPE.
-                            if (oNoeud.Name == "dsCalendrier")
+                            if (oNoeud.Name == "dsCalendrier" && oProp.GetValue(_oPlanning, null) is DataSet dsCal && dsCal.Tables.Contains("JOUR_TYPE_OLD"))
                             {
                                 ((DataSet)oProp.GetValue(_oPlanning, null)).Tables["JOUR_TYPE_OLD"].Merge(dsTemp.Tables["JOUR_TYPE"]);
                                 ((DataSet)oProp.GetValue(_oPlanning, null)).Tables["SEMAINE_TYPE"].Merge(dsTemp.Tables["SEMAINE_TYPE"]);
@@ -302,9 +302,8 @@ namespace ObvaLio
                     if (!blnexclus)
                     {
                         XmlElement oElem = (XmlElement)_NoeudEntete.AppendChild(_xlmDocument.CreateElement(oProp.Name));
-                        // A property whose value is null throws here, and the save stops with the
-                        // header error.
-                        oElem.InnerText = oval.ToString();
+                        // A property whose value is null is written as an empty element.
+                        oElem.InnerText = oval?.ToString() ?? string.Empty;
                     }
                 }
 
@@ -510,6 +509,7 @@ namespace ObvaLio
         protected override bool f_Sauvegarde_Fichier()
         {
             dsSysUser dsSysUser = null;
+            bool blnSauve = true;
             f_Raise_Event_Etape((int)enuEtapesEcriture.etCreation_Entete);
             // A template is saved without the per-user registry. The set is copied, its registry
             // table is emptied for the write, and the copy is put back after saving.
@@ -521,11 +521,19 @@ namespace ObvaLio
 
             if (!f_Sauvegarde_Entete_Fichier())
             {
+                if (dsSysUser != null)
+                {
+                    _oPlanning.dsSysUser = dsSysUser;
+                }
                 return false;
             }
             f_Raise_Event_Etape((int)enuEtapesEcriture.etCreation_Contenu);
             if (!f_Sauvegarde_DataSets())
             {
+                if (dsSysUser != null)
+                {
+                    _oPlanning.dsSysUser = dsSysUser;
+                }
                 return false;
             }
             f_Raise_Event_Etape((int)enuEtapesEcriture.etSauvgarde_Fichier);
@@ -536,6 +544,7 @@ namespace ObvaLio
             catch
             {
                 _strMessage_Erreur = "Internal error : unable to save the informations.";
+                blnSauve = false;
             }
             if ((_strTypeFichier ?? "") == (eTypeFichierDP.Modele.ToString() ?? ""))
             {
@@ -543,7 +552,7 @@ namespace ObvaLio
                 // save.
                 _oPlanning.dsSysUser = dsSysUser;
             }
-            return true;
+            return blnSauve;
         }
         #endregion
         #region "Utilitaires"
