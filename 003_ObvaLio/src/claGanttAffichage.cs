@@ -509,7 +509,7 @@ namespace ObvaLio
         public Int64 TypeParam
         {
             get { return this._lngTypeParam; }
-            set { this._lngTypeParam = (Int32)this.Encode(); }
+            set { this.f_Initialiser_TypeParam(value); }
         }
         public eNumTypeZone TypeZone
         {
@@ -581,13 +581,13 @@ namespace ObvaLio
                 Int64 intHex = (Int32)p_Type;
                 intHex = intHex - (CONST_TYPE_CONTEXTE * l_Type);
 
-                this._eContexteFunction = (AppLayer.eContexteExecution)Math.Round(intHex / 1e+07);
-                intHex = (Int64)Math.Round(intHex - ((Int32)this._eContexteFunction / 1e+07));
+                this._eContexteFunction = (AppLayer.eContexteExecution)(intHex / CONST_TYPE_FONCTION);
+                intHex = intHex - ((Int32)this._eContexteFunction * (Int64)CONST_TYPE_FONCTION);
 
-                this._intTypeRetour = (int)Math.Round(intHex / 1e+06);
+                this._intTypeRetour = (int)(intHex / CONST_TYPE_RETOUR);
                 intHex = intHex - (this._intTypeRetour * CONST_TYPE_RETOUR);
 
-                this._intNumFonctionCoul = (Int32)Math.Round(intHex / 1000.0);
+                this._intNumFonctionCoul = (Int32)(intHex / CONST_DECALAGE_FONCTION_SEC);
                 intHex = intHex - (this._intNumFonctionCoul * CONST_DECALAGE_FONCTION_SEC);
 
                 this._intNumFonction = (Int32)intHex;
