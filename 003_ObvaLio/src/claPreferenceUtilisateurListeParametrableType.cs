@@ -4,9 +4,9 @@ namespace ObvaLio
 {
     public class claPreferenceUtilisateurListeParametrableType
     {
-        private int _intIdentifiant;
-        private string _strPlanning;
-        private string _strRepertoire;
+        private int _intIdentifiant = -1;
+        private string _strPlanning = string.Empty;
+        private string _strRepertoire = string.Empty;
 
 
         public string Planning
