@@ -385,9 +385,10 @@ namespace ObvaLio
 			{
 				for (int i = 0, loopTo = _ListePrincipale.Count - 1; i <= loopTo; i++)
 				{
-					// Column 3 holds the task id and is compared as a number. Any cell in that
-					// column that is not numeric makes Int64.Parse throw.
-					if (Int64.Parse(_ListePrincipale[i].get_Item(3)) == p_idTache) return i;
+					// Column 3 holds the task id and is compared as a number. A row whose cell in
+					// that column is not numeric is skipped.
+					long w_lngIdLigne;
+					if (Int64.TryParse(_ListePrincipale[i].get_Item(3), out w_lngIdLigne) && w_lngIdLigne == p_idTache) return i;
 				}
 			}
 
@@ -467,7 +468,7 @@ namespace ObvaLio
 					}
 					else if (gt == typeof(claAppGestionTacheInformationProcess))
 					{
-						if (this.Peut_Exporter_Commentaires == true)
+						if (this.Peut_Exporter_Information_Process == true)
 						{
 							// A process information row is identified by its task id in column 2
 							// and its info number in column 3.
