@@ -28,6 +28,10 @@ namespace ObvaLio
         {
         }
 
+        protected colModifTache(SerializationInfo info, StreamingContext context) : base(info, context)
+        {
+        }
+
 
         public colModifTache(int p_Capacity) : base(p_Capacity)
         {
