@@ -731,7 +731,7 @@ public class ctlZoneParametrable : System.Windows.Forms.UserControl
         // disables the right button. A type therefore cannot be configured for an unnamed zone.
         if (string.IsNullOrWhiteSpace((string?)txt_ZoneParametrable.Value))
         {
-            _TypeParam_Courant = _TypeParam_Initial;
+            _TypeParam_Courant = new((long)_TypeParam_Initial.TypeParam);
             txt_ZoneParametrable.RbtnEnabled = false;
             txt_TypeZone.Visible = false;
         }
@@ -770,10 +770,9 @@ public class ctlZoneParametrable : System.Windows.Forms.UserControl
         if (frm.ShowDialog(ParentForm) == System.Windows.Forms.DialogResult.OK)
         {
             _TypeParam_Courant = new(_lngCleCourante);
-            _lngCleCourante = (int)frm.Type_Zone;
-
             if (f_Controle_Transformation((int)frm.Type_Zone))
             {
+                _lngCleCourante = (int)frm.Type_Zone;
                 _TypeParam_Courant = new(_lngCleCourante);
             }
             else
