@@ -184,7 +184,7 @@ namespace ObvaLio
 		[Attribut_Data_Select(typeof(dsTache1), "CONFIG_ENTITE", "LABEL_ENTITE", "COD_ENTITE", "TACHE", null)]
 		[Attribut_GestionConfig(typeof(claAppGestionConfigEntite))]
 		[Attribut_NumeroDataSelect(8)]
-		[Attribut_Source("COD_ENTITE")]
+		[Attribut_Source("get_COD_ENTITE")]
 		[Attribut_Recherche("COD_ENTITE_8 = '%1'")]
 		[Attribut_ListeSelection(true)]
 		[Attribut_Special(eTypeSpecial.Donnee_Reference_Entite)]
