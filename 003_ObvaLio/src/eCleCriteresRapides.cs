@@ -230,7 +230,7 @@ namespace ObvaLio
             Attribut_GestionConfig(typeof(claAppGestionConfigEntite)),
             Attribut_NumeroDataSelect(8),
             Attribut_Recherche("COD_ENTITE_8 = '%1'"),
-            Attribut_Source("COD_ENTITE"),
+            Attribut_Source("get_COD_ENTITE"),
             Attribut_Special(eTypeSpecial.Donnee_Reference_Entite),
             Attribut_Data_Couleur(typeof(dsEntite0),
                                   "ENTITE",
