@@ -435,6 +435,7 @@ namespace ObvaLio
 				f_Positionne_Donnees_Formulaire();
 				Formulaire_Agencer();
 				_SaisieEnregistree = false;
+				f_RemoveHandlers();
 				f_Addhandlers();
 			}
 			else
