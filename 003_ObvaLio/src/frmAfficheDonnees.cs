@@ -44,7 +44,7 @@ public partial class frmAfficheDonnees : Form
         set
         {
             _blnRowUnique = value;
-            f_Definit_Datarow();
+            if (_oDataset != null) f_Definit_Datarow();
         }
     }
 
@@ -231,10 +231,11 @@ public partial class frmAfficheDonnees : Form
         var tmpDataRow = ((DataRowView) grd_Table.Rows[e.RowIndex].DataBoundItem).Row;
         var strSource = string.Empty;
         var strComp = string.Empty;
-        // Every primary key column of the shown table must exist in the record, or the lookup
-        // throws.
+        // When a primary key column of the shown table is missing from the record, nothing is
+        // highlighted.
         foreach (DataColumn column in _oDataTable.PrimaryKey)
         {
+            if (!_oDataRow.Table.Columns.Contains(column.ColumnName)) return;
             strSource += tmpDataRow[column.ColumnName].ToString();
             strComp += _oDataRow[column.ColumnName].ToString();
         }
