@@ -335,6 +335,8 @@ namespace ObvaLio
             _CodeDonnee = null;
             _TableLibelles = eTableLibelles.UniteOeuvre;
             _IdModif = -1;
+            _Btn_OK_clic = false;
+            _Btn_Escape_clic = false;
             _SaisieEnregistree = false;
 
             // Affichage des boutons en mode création
@@ -498,10 +500,12 @@ namespace ObvaLio
         protected override void OnShown(EventArgs e)
         {
             f_positionne_boutons();
+            base.OnShown(e);
         }
 
         protected override void OnKeyDown(KeyEventArgs e)
         {
+            base.OnKeyDown(e);
             // Fermeture du formulaire avec la touche Escape
             if (e.KeyCode == Keys.Escape)
             {
