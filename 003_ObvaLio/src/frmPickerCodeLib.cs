@@ -915,8 +915,8 @@ namespace ObvaLio
                 strToRetrieve = _Code_Choisi;
             }
 
-            // Append mode adds each pick with a ";" separator unless the box already starts with
-            // it or holds ";" followed by it. For example, a box of "A;B" with picks B and C
+            // Append mode adds each pick with a ";" separator unless the box already holds it as
+            // a whole ";"-separated entry. For example, a box of "A;B" with picks B and C
             // becomes "A;B;C". An empty box falls through to the replace branch below.
             if (_Ajouter && !string.IsNullOrEmpty(_TextBox.BoxText))
             {
@@ -931,9 +931,9 @@ namespace ObvaLio
                     for (int i = 0; i <= loopTo; i++)
                     {
                         strTest = strToRetrieve[i].Trim();
-                        if (!_TextBox.BoxText.StartsWith(strTest))
+                        if (!(_TextBox.BoxText + ";").StartsWith(strTest + ";"))
                         {
-                            if (!_TextBox.BoxText.Contains(";" + strTest))
+                            if (!(_TextBox.BoxText + ";").Contains(";" + strTest + ";"))
                             {
                                 {
                                     ref var withBlock = ref _TextBox;
