@@ -20,7 +20,7 @@ namespace ObvaLio
             Num_Donnee = 0;
         }
         //----------------------------------------
-        public String ToString()
+        public override String ToString()
         {
             // The order must match Parse. For example, type 2, source 5, zone "Z1", sub-zone 0 and
             // data 3 give "2;5;Z1;0;3".
@@ -66,30 +66,28 @@ namespace ObvaLio
         //------------------------------------------------
         public int CompareTo(sElementSource other)
         {
-            // Returns 0 only for the same type, zone, sub-zone and source number, and -1
-            // otherwise. Num_Donnee is not compared.
+            // Returns 0 only for the same type, zone, sub-zone and source number, and otherwise
+            // orders by those fields. Num_Donnee is not compared.
             if ((object)other == null)
             {
-                return -1;
+                return 1;
             }
-            if (other.eTypeSource != eTypeSource)
+            int cmp = ((int)eTypeSource).CompareTo((int)other.eTypeSource);
+            if (cmp != 0)
             {
-                return -1;
+                return cmp;
             }
-            if ((other.Nom_Zone ?? "") != (Nom_Zone ?? ""))
+            cmp = string.CompareOrdinal(Nom_Zone ?? "", other.Nom_Zone ?? "");
+            if (cmp != 0)
             {
-                return -1;
+                return cmp;
             }
-            if (other.Num_Zone_ZP != Num_Zone_ZP)
+            cmp = Num_Zone_ZP.CompareTo(other.Num_Zone_ZP);
+            if (cmp != 0)
             {
-                return -1;
+                return cmp;
             }
-            if (other.NumSource != NumSource)
-            {
-                return -1;
-            }
-
-            return 0;
+            return NumSource.CompareTo(other.NumSource);
         }
         //------------------------------------------------
         public bool Equals(sElementSource other)
@@ -116,12 +114,19 @@ namespace ObvaLio
         //------------------------------------------------
         public override bool Equals(object obj)
         {
-            return base.Equals(obj);
+            return Equals(obj as sElementSource);
         }
         //------------------------------------------------
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            unchecked
+            {
+                int hash = (int)eTypeSource;
+                hash = hash * 31 + (Nom_Zone ?? "").GetHashCode();
+                hash = hash * 31 + Num_Zone_ZP;
+                hash = hash * 31 + NumSource;
+                return hash;
+            }
         }
         //------------------------------------------------
         public static bool operator == (sElementSource P, sElementSource Q)
