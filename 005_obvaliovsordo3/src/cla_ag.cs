@@ -717,9 +717,12 @@ namespace obvalio.vsordo3 {
                     
                     chromes[0].distCrowding = Double.PositiveInfinity;
                     chromes[p_nbChromes - 1].distCrowding = Double.PositiveInfinity;
-                    // If all values of a goal are equal, the division is 0/0 and yields NaN.
-                    for (i = 1; i < p_nbChromes - 1; i++) {
-                        chromes[i].distCrowding += (chromes[i + 1].fitness[j] - chromes[i - 1].fitness[j]) / (chromes[p_nbChromes - 1].fitness[j] - chromes[0].fitness[j]);
+                    // A goal with no finite, non-zero spread adds nothing to the inner points.
+                    double etendue = chromes[p_nbChromes - 1].fitness[j] - chromes[0].fitness[j];
+                    if (etendue > 0 && !Double.IsInfinity(etendue)) {
+                        for (i = 1; i < p_nbChromes - 1; i++) {
+                            chromes[i].distCrowding += (chromes[i + 1].fitness[j] - chromes[i - 1].fitness[j]) / etendue;
+                        }
                     }
                 }
             }
@@ -1087,9 +1090,9 @@ namespace obvalio.vsordo3 {
                         
                         // si plus aucune solution ne la domine
                         if (nbSolDominantes[chrom2.idPop] == 0) {
-                            // The loop index i has already advanced by one here, so i + 1 gives
-                            // rank 2 for the second front.
-                            chrom2.rangFront = i + 1;
+                            // The loop index i is the 0-based index of the current front, so i + 2
+                            // gives rank 2 for the second front.
+                            chrom2.rangFront = i + 2;
                             frontTemporaire[nbSolFront2++] = chrom2;
                         }
                     }
