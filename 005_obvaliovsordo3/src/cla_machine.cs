@@ -501,7 +501,7 @@ namespace obvalio.vsordo3
 				{
 					tmp++;
 				}
-				if (tmp == this.operations.Length)
+				if (tmp == this.nbOperations)
 				{
 					throw new cla_ordoException(cla_ordoException.ERR_OPERATION_INCONNUE);										
 				}
