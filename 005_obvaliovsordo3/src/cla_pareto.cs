@@ -106,6 +106,8 @@ namespace obvalio.vsordo3
 							liste[j].RemoveAt(i);
 						}
 						criteres.RemoveAt(i);
+						if (this.isForcer(i)) this.solutionForcee = -1;
+						else if (this.solutionForcee > i) this.solutionForcee--;
 						nbCriteres--;
 						i--;
 					}
