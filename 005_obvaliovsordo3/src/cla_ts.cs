@@ -1228,7 +1228,7 @@ namespace obvalio.vsordo3
                   }
 
                   // Insertion après l'opération suivante
-                  if (pos <= 1 && pos < nbOpsMachine - 2)
+                  if (pos < nbOpsMachine - 2)
                   {
                      avant = machineCourante.operations[ pos + 1 ].numeroJob;
                      apres = machineCourante.operations[ pos + 2 ].numeroJob;
@@ -1546,9 +1546,9 @@ namespace obvalio.vsordo3
                }
             }
 
-            // Equality tests: both counters rise by one or two per pass, so a limit stepped over
-            // by the double increment of the retry is not caught here.
-            if (nbIter == nbIterMax || nbIterSansAmelioration == nbIterSansAmeliorationMax)
+            // Threshold tests: both counters rise by one or two per pass, so a limit stepped over
+            // by the double increment of the retry is still caught here.
+            if (nbIter >= nbIterMax || nbIterSansAmelioration >= nbIterSansAmeliorationMax)
             {
                continuer = false;
             }
