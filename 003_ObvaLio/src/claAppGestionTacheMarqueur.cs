@@ -288,7 +288,7 @@ public class claAppGestionTacheMarqueur : claAppGestionRoot, IDisposable
         set
         {
             // Null and empty compare equal, so replacing null by an empty string is not a change.
-            if (EstCharger && !_blnLectureSeule && (Enregistrement.MEMO_MARQUEUR ?? "") != (value ?? ""))
+            if (EstCharger && !_blnLectureSeule && MEMO_MARQUEUR != (value ?? ""))
             {
                 Enregistrement.MEMO_MARQUEUR = value;
             }
@@ -956,7 +956,7 @@ public class claAppGestionTacheMarqueur : claAppGestionRoot, IDisposable
 
         Result.Num_Etat = Enregistrement.NUM_ETAT;
         Result.Actif = Enregistrement.FLAG_ACTIF;
-        Result.Note = Enregistrement.MEMO_MARQUEUR;
+        Result.Note = MEMO_MARQUEUR;
 
         // Only an active type 3 marker gets receipt text.
         switch (_oConfigMarqueur.Enregistrement.TYPE_MARQUEUR)
@@ -1190,7 +1190,7 @@ public class claAppGestionTacheMarqueur : claAppGestionRoot, IDisposable
         p_Row_Cible.DONNEE_PARAM_8 = Enregistrement.DONNEE_PARAM_8;
         p_Row_Cible.DONNEE_PARAM_9 = Enregistrement.DONNEE_PARAM_9;
         p_Row_Cible.DONNEE_PARAM_10 = Enregistrement.DONNEE_PARAM_10;
-        p_Row_Cible.MEMO_MARQUEUR = Enregistrement.MEMO_MARQUEUR;
+        p_Row_Cible["MEMO_MARQUEUR"] = Enregistrement["MEMO_MARQUEUR"];
         p_Row_Cible.NUM_ALERTE_MARQUEUR = Enregistrement.NUM_ALERTE_MARQUEUR;
         p_Row_Cible.RECEPTION_ELEMENT = Enregistrement.RECEPTION_ELEMENT;
         if (Enregistrement.IsDATE_RECEPTION_PREVUENull())
