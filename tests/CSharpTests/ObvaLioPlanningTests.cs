@@ -327,5 +327,33 @@ namespace Tests
                 Directory.Delete(strDossier, true);
             }
         }
+
+        [Fact]
+        public void Marqueur_Sans_Memo_Se_Lit_Puis_Se_Recharge()
+        {
+            claBag oBag = new claBag();
+            try
+            {
+                ClaAppPlanning oPlanning = new ClaAppPlanning(oBag, false);
+                oPlanning.Nouveau(eTypePlanning.Industrie);
+                oPlanning.dsConfigMarqueur.CONFIG_MARQUEUR.AddCONFIG_MARQUEURRow(oPlanning.dsConfigMarqueur.CONFIG_MARQUEUR.InitNewRow(1));
+                // A stored marker of task 7 in state 2 whose memo was never written.
+                dsTache1.TACHE_MARQUEURRow oRow = oPlanning.dsTache.TACHE_MARQUEUR.InitNewRow(7, 1);
+                oRow.NUM_ETAT = 2;
+                oRow["MEMO_MARQUEUR"] = DBNull.Value;
+                oPlanning.dsTache.TACHE_MARQUEUR.AddTACHE_MARQUEURRow(oRow);
+                claAppGestionTacheMarqueur oMarqueur = new claAppGestionTacheMarqueur(oBag, oPlanning);
+
+                Assert.True(oMarqueur.Charger(7, 1));
+                Assert.Equal(string.Empty, oMarqueur.MEMO_MARQUEUR);
+                Assert.True(oMarqueur.Decharger());
+                Assert.True(oMarqueur.Charger(7, 1));
+                Assert.True(oMarqueur.EstCharger);
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+            }
+        }
     }
 }
