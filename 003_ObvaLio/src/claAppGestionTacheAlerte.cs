@@ -883,13 +883,12 @@ namespace ObvaLio
                 }
                 catch
                 {
-                    // Any exception during the commit unloads the object and returns true, which
-                    // is the same result as a successful save.
+                    // Any exception during the commit unloads the object and returns false.
                     _rowDetail = null;
                     _blnNouveau = false;
                     _blnModifier = false;
                     _blnCharger = false;
-                    return true;
+                    return false;
                 }
                 // After the commit, a new snapshot is taken and a new edit is opened. A later
                 // CancelEdit from Annuler or Decharger then goes back to this save and no further.
