@@ -355,5 +355,37 @@ namespace Tests
                 oBag.Progression.Stop();
             }
         }
+
+        [Fact]
+        public void Tache_A_Date_Apres_Suppression_D_Une_Autre_Tache_De_La_Machine()
+        {
+            claBag oBag = new claBag();
+            string strDossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ObvaLioImport_" + Guid.NewGuid().ToString("N"))).FullName;
+            try
+            {
+                ClaAppPlanning oPlanning = f_Planning_Import(oBag, strDossier,
+                    f_Ligne_Tache(202, (3, "OF1-10"), (4, "Découpe"), (5, "PRESSE1"), (9, "100"), (21, "2:30")) + Environment.NewLine
+                    + f_Ligne_Tache(202, (3, "OF2-10"), (4, "Pliage"), (5, "PRESSE1"), (9, "100"), (21, "2:30")));
+                new claImportExportFichier(oBag, oPlanning).lanceImport(false);
+                // A planning as read back: the rows are unchanged until the next edit.
+                oPlanning.dsTache.AcceptChanges();
+                claAppGestionTache oTache1, oTache2;
+                Assert.True(claAppGestionTache.FactoryIDERP(oPlanning, "OF1-10", out oTache1));
+                Assert.True(claAppGestionTache.FactoryIDERP(oPlanning, "OF2-10", out oTache2));
+
+                Assert.True(oTache2.Supprimer());
+                int intRetour = -1;
+                Assert.True(oTache2.Valider(ref intRetour));
+                Assert.True(oTache2.EnregistrerFull(true, true));
+
+                // The deleted task's row stays in the table until the planning is saved.
+                Assert.Equal(-1L, oTache1.Tache_Existe_A_Date(oTache1.Date_Debut_Tache));
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+                Directory.Delete(strDossier, true);
+            }
+        }
     }
 }
