@@ -190,6 +190,46 @@ namespace Tests
         }
 
         [Fact]
+        public void Calendrier_Efface_Annee_Garde_La_Premiere_Semaine_De_L_Annee_Suivante()
+        {
+            claBag oBag = new claBag();
+            try
+            {
+                ClaAppPlanning oPlanning = new ClaAppPlanning(oBag, false);
+                oPlanning.Nouveau(eTypePlanning.Industrie);
+                claAppGestionCalendrier oCalendrier = new claAppGestionCalendrier(oBag, oPlanning);
+                string strCalendrier = oCalendrier.getNextCodeCalendrier();
+                Assert.True(oCalendrier.Ajouter(strCalendrier));
+                DateTime dteSemaine2025 = CalreVo.Kernel.DateTimeTools.GetFirstDayOfFirstWeek((short)2025);
+                foreach (DateTime dteSemaine in new[] { new DateTime(2024, 3, 4), dteSemaine2025 })
+                {
+                    Assert.True(oCalendrier.AjouteAnnee(dteSemaine));
+                    oCalendrier.Annees.Enregistrement.COD_SEMAINE_TYPE_ANNUELLE = "ST_STD";
+                    // A miss leaves no current week, as Ajouter needs.
+                    Assert.False(oCalendrier.Semaines.Find(dteSemaine));
+                    Assert.True(oCalendrier.AjouteSemaine(dteSemaine));
+                    Assert.True(oCalendrier.Enregistrer());
+                }
+
+                claControleurCalendriers oControleur = new claControleurCalendriers(oBag, oPlanning);
+                oControleur.Calendrier_Unique = true;
+                oControleur.Code_Calendrier_Unique = strCalendrier;
+                oControleur.Initialiser();
+                Assert.True(oControleur.Efface_Semaine_Annuelle(strCalendrier, (short)2024));
+
+                // The weeks of 2024 are gone; the first week of 2025 stays.
+                DateTime[] oSemaines = oPlanning.dsCalendrier.Tables["CALENDRIER_SEMAINE"].Rows.Cast<DataRow>()
+                    .Where(r => r.RowState != DataRowState.Deleted && (string)r["COD_CALENDRIER"] == strCalendrier)
+                    .Select(r => (DateTime)r["DATE_DEBUT_SEMAINE"]).ToArray();
+                Assert.Equal(new[] { dteSemaine2025 }, oSemaines);
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+            }
+        }
+
+        [Fact]
         public void Import_Fin_Au_Plus_Tard_Sans_Heure_Calcule_A_L_Heure_Par_Defaut()
         {
             claBag oBag = new claBag();
