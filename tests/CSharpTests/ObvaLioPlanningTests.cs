@@ -230,6 +230,28 @@ namespace Tests
         }
 
         [Fact]
+        public void Historique_Tache_Ajoutee_Puis_Supprimee_Dans_Le_Meme_Groupe_Ne_Laisse_Rien_A_Defaire()
+        {
+            dsTache oDsTache = new dsTache();
+            DataRow oTache = ObvaLioJobsTests.f_Ligne(oDsTache.Tables["TACHE"]);
+            oTache["ID_TACHE"] = 42L;
+            oDsTache.Tables["TACHE"].Rows.Add(oTache);
+
+            claAppGestionHistorique oHistorique = new claAppGestionHistorique();
+            Assert.True(oHistorique.Ajouter_Groupe("Tâche"));
+            claAppHistorique oAjout = new claAppHistorique();
+            oAjout.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Tache, oTache);
+            Assert.True(oHistorique.Ajouter_Element(oAjout));
+            claAppHistorique oSuppression = new claAppHistorique();
+            oSuppression.Initialiser(eTypeActionModification.Suppression, eTypeElementModification.Tache, oTache);
+            Assert.True(oHistorique.Ajouter_Element(oSuppression));
+
+            // The deletion cancels the addition of the same task, so the group holds nothing.
+            Assert.False(oHistorique.Valider_Groupe());
+            Assert.False(oHistorique.Defaire_Possible);
+        }
+
+        [Fact]
         public void Import_Fin_Au_Plus_Tard_Sans_Heure_Calcule_A_L_Heure_Par_Defaut()
         {
             claBag oBag = new claBag();
