@@ -1253,8 +1253,8 @@ namespace obvalio.vsordo3
                               {
                                  decaler = true;
 
-                                 avant = machineCourante.operations[ savReInsertIt + 2 ].numeroJob;
-                                 apres = machineCourante.operations[ savReInsertIt + 1 ].numeroJob;
+                                 avant = machineCourante.operations[ savReInsertIt + 1 ].numeroJob;
+                                 apres = machineCourante.operations[ savReInsertIt + 2 ].numeroJob;
                               }
                            }
                         } while (decaler);
