@@ -129,5 +129,54 @@ namespace Tests
                 atelier.ajouterOperation(1, new[] { 5 }, new[] { "M3" }, "M3", 0, false, 0, false, 0, ElementsVides()));
             Assert.Equal(cla_ordoException.ERR_MACHINE_INCONNUE, ex.code);
         }
+
+        [Fact]
+        public void Ordonnancer_DeplacementApresDeuxTachesVerrouillees_GardeLesDatesVerrouillees()
+        {
+            // One machine, built in the order 1 2 3 4 5 6 7: 4 and 5 are locked at [10,12] and
+            // [12,14]; 3 (due at 9, so critical for Lmax) at position 2 is moved past both.
+            // id, duration, release, locked end (0 = free)
+            int[][] taches = { new[] { 1, 3, 0, 0 }, new[] { 2, 3, 0, 0 }, new[] { 3, 4, 6, 0 },
+                new[] { 4, 2, 10, 12 }, new[] { 5, 2, 12, 14 }, new[] { 6, 2, 7, 0 }, new[] { 7, 2, 7, 0 } };
+            cla_interface param = Parametres();
+            cla_workshopFlexible atelier = new cla_workshopFlexible();
+            atelier.interf = param;
+            atelier.ajouterMachine("M1");
+            foreach (int[] t in taches)
+            {
+                atelier.ajouterOperation(t[0], new[] { t[1] }, new[] { "M1" }, "M1",
+                    t[2], t[0] == 3, t[0] == 3 ? 9 : 0, t[3] != 0, t[3], ElementsVides());
+                atelier.ajouterSequence(t[0], "M1", t[0]);
+            }
+
+            atelier.finirChargement();
+            atelier.interf = param;
+            atelier.initialiserNouveauLancement();
+            Assert.True(atelier.lancerTS(0, true));
+            param.ts_termine = true;
+            atelier.finaliserOrdonnancement();
+
+            Assert.True(atelier.getNbPareto() > 0);
+            Assert.True(atelier.setParetoCourant(0));
+            foreach (int[] t in taches)
+            {
+                int debut = atelier.getDebutOperation(t[0]);
+                int fin = atelier.getFinOperation(t[0]);
+                Assert.Equal(t[1], fin - debut);
+                Assert.True(debut >= t[2]);
+                if (t[3] != 0)
+                {
+                    Assert.Equal(t[3], fin);
+                }
+                foreach (int[] u in taches)
+                {
+                    if (t[0] < u[0])
+                    {
+                        Assert.True(fin <= atelier.getDebutOperation(u[0]) || atelier.getFinOperation(u[0]) <= debut,
+                            $"{t[0]} et {u[0]} se chevauchent");
+                    }
+                }
+            }
+        }
     }
 }
