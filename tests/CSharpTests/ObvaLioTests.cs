@@ -86,6 +86,16 @@ namespace Tests
         }
 
         [Fact]
+        public void ZoneParametrable_DonneeProgrammable_Rend_Le_Defaut_De_Son_Type_Retour()
+        {
+            // 2,000,000,000 + context * 1e7 + return type * 1e6 + colour function * 1000 + function.
+            // Entity context (1), Int64 return type (4), function 12.
+            Assert.Equal(0, claDataZoneParametrable.GetData((eNumTypeZone)2014000012, ""));
+            // Task context (0), date return type (6), colour function 3, function 12.
+            Assert.Equal(DateTime.MinValue, claDataZoneParametrable.GetData((eNumTypeZone)2006003012, ""));
+        }
+
+        [Fact]
         public void Calendriers_Deux_Ressources_Sur_Le_Meme_Calendrier_Se_Chargent()
         {
             using (Form oForm = new Form()) { oForm.CreateControl(); }
