@@ -355,6 +355,8 @@ namespace ObvaLio
             _CodeDonnee = p_CodeDonnee;
             _TableLibelles = eTableLibelles.UniteOeuvre;
             _IdModif = -1;
+            _Btn_OK_clic = false;
+            _Btn_Escape_clic = false;
             _SaisieEnregistree = false;
             // Affichage des boutons en mode création
             btn_Suivant.Visible = _ModeSaisie == eModeSaisie.Creation;
@@ -373,6 +375,8 @@ namespace ObvaLio
             _CodeDonnee = null;
             _TableLibelles = eTableLibelles.UniteOeuvre;
             _IdModif = p_Identifiant;
+            _Btn_OK_clic = false;
+            _Btn_Escape_clic = false;
             _SaisieEnregistree = false;
 
             // Affichage des boutons en mode création
@@ -391,6 +395,8 @@ namespace ObvaLio
             _CodeDonnee = null;
             _TableLibelles = p_TableLibelles;
             _IdModif = p_Id;
+            _Btn_OK_clic = false;
+            _Btn_Escape_clic = false;
             _SaisieEnregistree = false;
 
             // Affichage des boutons en mode création
