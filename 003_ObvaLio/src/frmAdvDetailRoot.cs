@@ -343,6 +343,8 @@ namespace ObvaLio
 			// This always returns true. The mode must be set before the form is shown, because the
 			// title, labels and closing logic read it.
 			_IdModif = -1;
+			_Btn_OK_clic = false;
+			_Btn_Escape_clic = false;
 			_SaisieEnregistree = false;
 
 			//On affiche le bouton Suivant que si on est en mode création
