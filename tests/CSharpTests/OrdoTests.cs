@@ -36,6 +36,17 @@ namespace Tests
             return param;
         }
 
+        /// <summary>Ends the load and runs one tabu search, as claAppOrdonnancement.ordonnancer does.</summary>
+        private static void Lancer(cla_workshopFlexible atelier, cla_interface param)
+        {
+            atelier.finirChargement();
+            atelier.interf = param;
+            atelier.initialiserNouveauLancement();
+            Assert.True(atelier.lancerTS(0, true));
+            param.ts_termine = true;
+            atelier.finaliserOrdonnancement();
+        }
+
         [Fact]
         public void Ordonnancer_TroisJobsTroisMachines_RespectePrecedencesEtCapacite()
         {
@@ -72,12 +83,7 @@ namespace Tests
                 }
             }
 
-            atelier.finirChargement();
-            atelier.interf = param;
-            atelier.initialiserNouveauLancement();
-            Assert.True(atelier.lancerTS(0, true));
-            param.ts_termine = true;
-            atelier.finaliserOrdonnancement();
+            Lancer(atelier, param);
 
             Assert.True(param.ordoTermine);
             Assert.True(atelier.getNbPareto() > 0);
@@ -149,12 +155,7 @@ namespace Tests
                 atelier.ajouterSequence(t[0], "M1", t[0]);
             }
 
-            atelier.finirChargement();
-            atelier.interf = param;
-            atelier.initialiserNouveauLancement();
-            Assert.True(atelier.lancerTS(0, true));
-            param.ts_termine = true;
-            atelier.finaliserOrdonnancement();
+            Lancer(atelier, param);
 
             Assert.True(atelier.getNbPareto() > 0);
             Assert.True(atelier.setParetoCourant(0));
