@@ -169,7 +169,7 @@ Partial Public Class VSDataGridView
       bgu = True
       bis = False
       biu = New Collections.Generic.List(Of String)
-      ' Read by the OpenOffice export (VSDataGridView.5.vb).
+      ' Read by the OpenOffice export (VSDataGridView.FeuilleOpenOffice.vb).
       _ReportParameterText = ""
       _ProgressBar_ProgressValue_FromRecordCount = _ProgressBar_ProgressValue & " " & gs_RecordNumberMin & " - " & gs_RecordNumberMax
       biv = False
