@@ -143,7 +143,7 @@ Partial Public Class VSDataGridView
         ' This is half of f_GetExportMaxCol, rounded up: 7 gives 4. That column of row 1 gets the
         ' bold centred style. A value of zero or less returns False, which bExportOpenXML handles
         ' as a cancel.
-        ColCount = CInt(Math.Ceiling((bmk() / 2)))
+        ColCount = CInt(Math.Ceiling((GetExportColumnsCount() / 2)))
         If ColCount <= 0 Then Return False
 
         With sh.Cell(1, ColCount)
@@ -228,7 +228,7 @@ Partial Public Class VSDataGridView
         'écriture entête de colonne
         ColCount = 0
         For iCol As Integer = 0 To Me.Columns.Count - 1
-            Dim oVsCol As VSDataGridViewColumn = bmm(iCol)
+            Dim oVsCol As VSDataGridViewColumn = GetExportColumn(iCol)
             If Not oVsCol Is Nothing Then
                 ColCount += 1
                 sh.Cell(idxExcel, ColCount).Value = Me.Columns(iCol).HeaderText
@@ -264,7 +264,7 @@ Partial Public Class VSDataGridView
 
         ColCount = 0
         For iCol As Integer = 0 To Me.Columns.Count - 1
-            Dim oVsCol As VSDataGridViewColumn = bmm(iCol)
+            Dim oVsCol As VSDataGridViewColumn = GetExportColumn(iCol)
             If Not oVsCol Is Nothing Then
                 ColCount += 1
 
@@ -299,7 +299,7 @@ Partial Public Class VSDataGridView
 
             ColCount = 0
             For iCol As Integer = 0 To Me.Columns.Count - 1
-                Dim oVsCol As VSDataGridViewColumn = bmm(iCol)
+                Dim oVsCol As VSDataGridViewColumn = GetExportColumn(iCol)
                 If Not oVsCol Is Nothing Then
                     ColCount += 1
                     ' This call is outside the per-cell Try. If CInt cannot convert an IntTimeSpan
@@ -337,7 +337,7 @@ Partial Public Class VSDataGridView
         If bShowSumBar AndAlso Not mSumbar Is Nothing Then
             For iCol As Integer = 0 To Me.Columns.Count - 1
                 'si rows = 0 alors on doit quand même exporter le total
-                Dim oVsCol As VSDataGridViewColumn = bmm(iCol)
+                Dim oVsCol As VSDataGridViewColumn = GetExportColumn(iCol)
 
                 If Not oVsCol Is Nothing Then
                     ColCount += 1
@@ -366,7 +366,7 @@ Partial Public Class VSDataGridView
 
         ColCount = 0
         For iCol As Integer = 0 To Me.Columns.Count - 1
-            Dim oVsCol As VSDataGridViewColumn = bmm(iCol)
+            Dim oVsCol As VSDataGridViewColumn = GetExportColumn(iCol)
             If Not oVsCol Is Nothing Then
 
                 sModuleAction = "ColWidth" & iCol
@@ -583,7 +583,7 @@ Partial Public Class VSDataGridView
 
             'écriture entête de colonne
             For iCol As Integer = 0 To Me.Columns.Count - 1
-                oColumn = bmm(iCol)
+                oColumn = GetExportColumn(iCol)
                 If Not oColumn Is Nothing Then
                     Try
                         p_CSV.AddValue(Me.Columns(iCol).HeaderText)
@@ -612,7 +612,7 @@ Partial Public Class VSDataGridView
             p_CSV.NewLine()
 
             For iCol As Integer = 0 To Me.Columns.Count - 1
-                oColumn = bmm(iCol)
+                oColumn = GetExportColumn(iCol)
 
                 If Not oColumn Is Nothing Then
                     Dim val As Object = Me(RowNum)(iCol).Value

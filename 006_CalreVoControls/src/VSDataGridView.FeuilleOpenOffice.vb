@@ -127,7 +127,7 @@ Partial Public Class VSDataGridView
 
         ' Centres the title over the data. Example: 5 columns → Ceiling(2.5) = 3 → zero-based
         ' column 2.
-        iDataColumn = CInt(Math.Ceiling(bmk() / 2))
+        iDataColumn = CInt(Math.Ceiling(GetExportColumnsCount() / 2))
         Cell = _Sheet.Cell(iDataColumn - 1, 0)
 
         Cell.NumberFormat = iTextFormat
@@ -145,7 +145,7 @@ Partial Public Class VSDataGridView
         End If
 
         If Not _ReportParameterText.Equals("") Then
-            iDataColumn = CInt(Math.Ceiling(bmk() / 2))
+            iDataColumn = CInt(Math.Ceiling(GetExportColumnsCount() / 2))
             Cell = _Sheet.Cell(iDataColumn - 1, 2)
             Cell.Value = _ReportParameterText
             Cell.FontWeight = 150
@@ -182,7 +182,7 @@ Partial Public Class VSDataGridView
         ' same column.
         iDataColumn = -1
         For iColumn = 0 To Me.Columns.Count - 1
-            Col = Me.bmm(iColumn)
+            Col = Me.GetExportColumn(iColumn)
             If Col Is Nothing Then
                 Continue For
             End If
@@ -210,7 +210,7 @@ Partial Public Class VSDataGridView
 
         For iColumn = 0 To Me.Columns.Count - 1
 
-            Col = Me.bmm(iColumn)
+            Col = Me.GetExportColumn(iColumn)
             If Col Is Nothing Then
                 Continue For
             End If
@@ -282,7 +282,7 @@ Partial Public Class VSDataGridView
 
             For iColumn = 0 To Me.Columns.Count - 1
 
-                Col = Me.bmm(iColumn)
+                Col = Me.GetExportColumn(iColumn)
                 If Col Is Nothing Then
                     Continue For
                 End If
@@ -350,7 +350,7 @@ Partial Public Class VSDataGridView
         If bShowSumBar AndAlso oSumBar IsNot Nothing Then
             iDataColumn = 0
             For iColumn = 0 To Me.Columns.Count - 1
-                Col = Me.bmm(iColumn)
+                Col = Me.GetExportColumn(iColumn)
                 If Col Is Nothing Then
                     Continue For
                 End If
@@ -391,7 +391,7 @@ Partial Public Class VSDataGridView
         iDataColumn = -1
 
         For iColumn = 0 To Me.Columns.Count - 1
-            Col = Me.bmm(iColumn)
+            Col = Me.GetExportColumn(iColumn)
             If Col Is Nothing Then
                 Continue For
             End If

@@ -391,7 +391,7 @@ Partial Public Class VSDataGridView
     ''' <param name="pFileName">Nom de fichier qui reçois les données</param>
     ''' <returns>True si l'export a réussi, sinon False.</returns>
     ''' <remarks></remarks>
-    Private Function blu(ByVal pMode As Byte, ByVal pFileName As String) As Boolean
+    Private Function bExportExcel(ByVal pMode As Byte, ByVal pFileName As String) As Boolean
         Dim Rtn As Boolean
         Dim oExcel, W, cxF As Object
         Dim messageTitle As String = ag.cge(17652)
@@ -403,7 +403,7 @@ Partial Public Class VSDataGridView
         ' returns False.
         If Columns.Count > 256 Then
             MsgBox(ag.cge(17422), MsgBoxStyle.Critical, messageTitle)
-            blu = False
+            bExportExcel = False
             Exit Function
         End If
         Cursor.Current = Cursors.WaitCursor
@@ -419,7 +419,7 @@ Partial Public Class VSDataGridView
                 oExcel = Nothing
                 Cursor.Current = Cursors.Default
                 MsgBox(ag.cge(17482), MsgBoxStyle.Critical, messageTitle)
-                blu = False
+                bExportExcel = False
                 Exit Function
             End Try
         End Try
@@ -482,7 +482,7 @@ Partial Public Class VSDataGridView
             Cursor.Current = Cursors.Default
         End Try
         ' Stays False when any step in the main block threw.
-        blu = Rtn
+        bExportExcel = Rtn
     End Function
 
 End Class

@@ -7,13 +7,13 @@ Partial Public Class VSDataGridView
     Inherits DataGridView
 
     ''' <summary>
-    ''' Counts the columns that bmm keeps: width above 0 and ExportVisible. Visible is not
+    ''' Counts the columns that GetExportColumn keeps: width above 0 and ExportVisible. Visible is not
     ''' tested, so a hidden column with a width still counts.
     ''' </summary>
-    Friend Function bmk() As Integer
+    Friend Function GetExportColumnsCount() As Integer
         Dim num = 0
         For i = 0 To Columns.Count - 1
-            If bmm(i) IsNot Nothing Then
+            If GetExportColumn(i) IsNot Nothing Then
                 num += 1
             End If
         Next
@@ -38,8 +38,8 @@ Partial Public Class VSDataGridView
     ''' Keeps a column only when it has a width above 0 and ExportVisible is set; every other
     ''' case returns Nothing.
     ''' </summary>
-    Private Function bmm(p_index As Integer) As VSDataGridViewColumn
-        Dim col = bmn(p_index)
+    Private Function GetExportColumn(p_index As Integer) As VSDataGridViewColumn
+        Dim col = GetNonZeroWidthColumn(p_index)
         If col IsNot Nothing AndAlso col.ExportVisible Then
             Return col
         End If
@@ -51,7 +51,7 @@ Partial Public Class VSDataGridView
     ''' columns drop out of every count and export built on this. The shadowed Columns property
     ''' casts, so a column that is not a VSDataGridViewColumn throws InvalidCastException.
     ''' </summary>
-    Private Function bmn(p_index As Integer) As VSDataGridViewColumn
+    Private Function GetNonZeroWidthColumn(p_index As Integer) As VSDataGridViewColumn
         Dim col As VSDataGridViewColumn = Nothing
         If Me.Columns(p_index).Width > 0 Then
             col = Me.Columns(p_index)
@@ -340,14 +340,14 @@ Partial Public Class VSDataGridView
 
 
     Public Sub ExportExcel()
-        Me.blu(0, "")
+        Me.bExportExcel(0, "")
     End Sub
 
     ''' <summary>
-    ''' Only this entry point returns blu's result; ExportExcel discards it.
+    ''' Only this entry point returns bExportExcel's result; ExportExcel discards it.
     ''' </summary>
     Public Function ExportExcelData(p_Fichier As String) As Boolean
-        Return Me.blu(1, p_Fichier)
+        Return Me.bExportExcel(1, p_Fichier)
     End Function
 
 
