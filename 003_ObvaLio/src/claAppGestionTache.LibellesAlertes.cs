@@ -487,8 +487,7 @@ namespace ObvaLio
         // Recupere le libelle de l'alerte de deplacement pour la tache
         public string Libelle_Alerte_Deplacement()
         {
-            string p_Libelle_Alerte_Deplacement = string.Empty;
-            return p_Libelle_Alerte_Deplacement;
+            return string.Empty;
         }
 
         // Recupere le libelle de l'alerte pour incoherence avec les taches precedentes (chevauchement + etat)
