@@ -1071,7 +1071,7 @@ namespace ObvaLio
                 // Added once only: a node with this id already in the list is left as it is.
                 sNoeudReel l_oNoeud = new sNoeudReel();
                 l_oNoeud.lngIdentifiant = this.Identifiant;
-                l_oNoeud.Tache = (claAppGestionTache)this;
+                l_oNoeud.Tache = this;
                 _oListeGammeReelle.Add(l_oNoeud);
             }
         }

@@ -111,7 +111,7 @@ namespace AppConnect.Classes
                     return (false);
                 }
 
-                _oSessionTraitement.ID_Configuration = (Int32)p_config.Numero;
+                _oSessionTraitement.ID_Configuration = p_config.Numero;
                 _blnAvertissement = false;
 
                 _colHistoTraitement.Clear();

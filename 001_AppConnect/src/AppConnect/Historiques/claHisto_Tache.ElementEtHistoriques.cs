@@ -10,7 +10,7 @@ namespace AppConnect.Historiques
         #region Constructeurs & Destructeurs
         public  claHistoriqueElement_Tache() { ;}
         public  claHistoriqueElement_Tache(claHisto_Tache p_Historique)
-            : base((claHistorique)p_Historique)
+            : base(p_Historique)
         { ;}
         #endregion
 
@@ -113,13 +113,13 @@ namespace AppConnect.Historiques
         public bool Ajouter_Historiques()
         {
             // Ajout des historiques
-            _colHistorique.Add(eTypeHistorique.Tache, (claHistorique)new claHisto_Tache());
-            _colHistorique.Add(eTypeHistorique.Information_Process, (claHistorique)new claHisto_IP());
-            _colHistorique.Add(eTypeHistorique.Entite, (claHistorique)new claHisto_Entites());
-            _colHistorique.Add(eTypeHistorique.Donnee_Reference, (claHistorique)new claHisto_DREF());
-            _colHistorique.Add(eTypeHistorique.Lien, (claHistorique)new claHisto_Liens());
-            _colHistorique.Add(eTypeHistorique.Gamme, (claHistorique)new claHisto_Gammes());
-            _colHistorique.Add(eTypeHistorique.Calendrier, (claHistorique)new claHisto_Calendriers());
+            _colHistorique.Add(eTypeHistorique.Tache, new claHisto_Tache());
+            _colHistorique.Add(eTypeHistorique.Information_Process, new claHisto_IP());
+            _colHistorique.Add(eTypeHistorique.Entite, new claHisto_Entites());
+            _colHistorique.Add(eTypeHistorique.Donnee_Reference, new claHisto_DREF());
+            _colHistorique.Add(eTypeHistorique.Lien, new claHisto_Liens());
+            _colHistorique.Add(eTypeHistorique.Gamme, new claHisto_Gammes());
+            _colHistorique.Add(eTypeHistorique.Calendrier, new claHisto_Calendriers());
 
             // Generation des tables
             foreach (claHistorique o_Histo in _colHistorique.Values)
