@@ -420,7 +420,7 @@ namespace ObvaLio.AppLayer
                 {
                     try
                     {
-                        var id_tache_dest = (long)row.ID_TACHE_DESTINATION;
+                        var id_tache_dest = row.ID_TACHE_DESTINATION;
                         bool found = false;
                         for (int k = 0; k <= p_NbTaches - 1; k++)
                         {
@@ -434,7 +434,7 @@ namespace ObvaLio.AppLayer
 
                         if (found)
                         {
-                            var id_tache_source = (long)row.ID_TACHE_SOURCE;
+                            var id_tache_source = row.ID_TACHE_SOURCE;
                             found = false;
                             for (int k = 0; k <= p_NbTaches - 1; k++)
                             {

@@ -1052,7 +1052,7 @@ namespace ObvaLio.AppLayer
                         }
 
                         //'Opération
-                        if ((short)oTache.Mode == 3)
+                        if (oTache.Mode == 3)
                         {
                             var _blnIdPresent = false;
 

@@ -210,7 +210,7 @@ namespace ObvaLio.AppLayer
                             SysRegistre.Set_Valeur_Registre(
                                 eChapitreSysRegistre.Configuration_General,
                                 eSousChapitreSysRegistre_General.Import,
-                                eCleSysRegistre_Import.Activer_Import_Auto, (Boolean)true);
+                                eCleSysRegistre_Import.Activer_Import_Auto, true);
                         }
 
                         if (((int)SysRegistre.Get_Valeur_Registre(
