@@ -1052,7 +1052,7 @@ namespace ObvaLio.AppLayer
                         }
 
                         //'Opération
-                        if (oTache.Mode == 3)
+                        if (oTache.Mode == (short)eMode_Tache.Qte_Heure_Arrondis)
                         {
                             var _blnIdPresent = false;
 
