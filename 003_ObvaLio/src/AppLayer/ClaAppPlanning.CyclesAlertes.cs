@@ -223,7 +223,7 @@ namespace ObvaLio.AppLayer
                         // Started successors are neither shifted nor reported.
                         if (!p_tabTache[j].Commencer)
                         {
-                            int Refoolish = 0;
+                            int dureeLien = 0;
                             DateTime ReleaseTime;
 
                             if (p_tabTache[p].DureeLienS[r] >= 0)
@@ -254,7 +254,7 @@ namespace ObvaLio.AppLayer
                             if (!p_tabTache[j].Verrouillee) p_tabTache[j].DateDebut = DateTimeTools.GetMaxDate(p_tabTache[j].DateDebut, ReleaseTime);
 
                             //' #2013 - Le 16/03/2010 - Si la tache est verrouillée on ne modifie pas la date de debut
-                            if (!p_tabTache[j].Verrouillee) p_tabTache[j].DateDebut = DateTimeTools.GetMaxDate(p_tabTache[j].DateDebut, p_tabTache[p].DateFin).AddMinutes(Refoolish);
+                            if (!p_tabTache[j].Verrouillee) p_tabTache[j].DateDebut = DateTimeTools.GetMaxDate(p_tabTache[j].DateDebut, p_tabTache[p].DateFin).AddMinutes(dureeLien);
 
                             //'Teste les contraintes des taches vérifiées
                             if (p_tabTache[j].TestDeadLine && (p_tabTache[p].DateFin > p_tabTache[j].ReleaseTime))

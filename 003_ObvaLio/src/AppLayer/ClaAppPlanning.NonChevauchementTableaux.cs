@@ -280,81 +280,81 @@ public partial class ClaAppPlanning : claAppRoot
     {
         // Index into p_tabTaches of the last task added, or -1 while none has been added yet; each
         // task added records it as NumPred.
-        int num = -1;
+        int numDerniereTache = -1;
         // Set until the first row inside the window is met, so the row just before the window is
         // added at most once when transitions are active.
-        bool flag = true;
+        bool blnAjouterLignePrecedente = true;
         // Set until the first row inside the window is met, so the preceding task is looked up
         // only once per call.
-        bool flag2 = true;
-        dsTache1.TACHERow tACHERow = null;
-        long num2 = 0L;
+        bool blnChercherTachePrecedente = true;
+        dsTache1.TACHERow rowPrecedente = null;
+        long idTachePrecedente = 0L;
         claAppGestionTache claAppGestionTache = null;
         dsTache1.TACHERow[] array = p_tabRowTaches;
-        foreach (dsTache1.TACHERow tACHERow2 in array)
+        foreach (dsTache1.TACHERow rowTache in array)
         {
             // Takes a row that starts or ends at or after the reference date, or that follows a
             // row ending after it. Rows before the window are skipped but still become the
             // previous row at the end of the loop.
-            if (tACHERow2.DATE_DEBUT_TACHE >= p_TacheRefDateDebut || tACHERow2.DATE_FIN_TACHE >= p_TacheRefDateDebut || (tACHERow != null && tACHERow.DATE_FIN_TACHE > p_TacheRefDateDebut))
+            if (rowTache.DATE_DEBUT_TACHE >= p_TacheRefDateDebut || rowTache.DATE_FIN_TACHE >= p_TacheRefDateDebut || (rowPrecedente != null && rowPrecedente.DATE_FIN_TACHE > p_TacheRefDateDebut))
             {
-                if (flag2)
+                if (blnChercherTachePrecedente)
                 {
-                    if (ObvaLio.claAppGestionTache.Factory(this, tACHERow2.ID_TACHE, out claAppGestionTache, false))
+                    if (ObvaLio.claAppGestionTache.Factory(this, rowTache.ID_TACHE, out claAppGestionTache, false))
                     {
                         claAppGestionTache tachePrecedente = claAppGestionTache.GetTachePrecedente();
                         if (tachePrecedente != null && tachePrecedente.EstCharger)
                         {
                             dsTache1.TACHERow enregistrement = tachePrecedente.Enregistrement;
                             // The preceding task goes into the next free slot, which is slot 0 on
-                            // an empty resource, so that setting num to 0 makes it the predecessor
-                            // of the first row in the window.
+                            // an empty resource, so that setting numDerniereTache to 0 makes it the
+                            // predecessor of the first row in the window.
                             f_InitTache(ref p_Ressource, ref p_tabTaches[p_Ressource.NbTaches], enregistrement);
                             p_Ressource.Ordo[p_Ressource.NbTaches] = p_Ressource.NbTaches;
                             p_Ressource.NbTaches++;
-                            num = 0;
-                            if (tACHERow != null)
+                            numDerniereTache = 0;
+                            if (rowPrecedente != null)
                             {
                                 // The reference date only moves earlier, never later, so the
                                 // returned date covers every task put into the table.
-                                p_TacheRefDateDebut = DateTimeTools.GetMinDate(p_TacheRefDateDebut, tACHERow.DATE_DEBUT_TACHE);
+                                p_TacheRefDateDebut = DateTimeTools.GetMinDate(p_TacheRefDateDebut, rowPrecedente.DATE_DEBUT_TACHE);
                             }
                             // Remembered so the previous row is not added a second time below when
                             // it is that same preceding task.
-                            num2 = tachePrecedente.Identifiant;
+                            idTachePrecedente = tachePrecedente.Identifiant;
                         }
                     }
-                    flag2 = false;
+                    blnChercherTachePrecedente = false;
                 }
-                if (flag && p_Ressource.TransActif)
+                if (blnAjouterLignePrecedente && p_Ressource.TransActif)
                 {
                     // With transitions active, the row just before the window is also added so
                     // that its end can take part in the recalculation. It is skipped when it is
                     // the first row or the task already added above.
-                    if (tACHERow != null && tACHERow != tACHERow2 && num2 != tACHERow.ID_TACHE)
+                    if (rowPrecedente != null && rowPrecedente != rowTache && idTachePrecedente != rowPrecedente.ID_TACHE)
                     {
-                        f_InitTache(ref p_Ressource, ref p_tabTaches[p_Ressource.NbTaches], tACHERow);
+                        f_InitTache(ref p_Ressource, ref p_tabTaches[p_Ressource.NbTaches], rowPrecedente);
                         p_Ressource.Ordo[p_Ressource.NbTaches] = p_Ressource.NbTaches;
                         p_Ressource.NbTaches++;
-                        num = 0;
-                        p_TacheRefDateDebut = DateTimeTools.GetMinDate(p_TacheRefDateDebut, tACHERow.DATE_DEBUT_TACHE);
+                        numDerniereTache = 0;
+                        p_TacheRefDateDebut = DateTimeTools.GetMinDate(p_TacheRefDateDebut, rowPrecedente.DATE_DEBUT_TACHE);
                     }
-                    flag = false;
+                    blnAjouterLignePrecedente = false;
                 }
-                f_InitTache(ref p_Ressource, ref p_tabTaches[p_Ressource.NbTaches], tACHERow2);
+                f_InitTache(ref p_Ressource, ref p_tabTaches[p_Ressource.NbTaches], rowTache);
                 // The predecessor is the slot filled just before this one, so each task in the
                 // table points to the previous task on the resource.
-                p_tabTaches[p_Ressource.NbTaches].NumPred = num;
-                if (num >= 0)
+                p_tabTaches[p_Ressource.NbTaches].NumPred = numDerniereTache;
+                if (numDerniereTache >= 0)
                 {
-                    p_tabTaches[num].TacheSuivante = p_Ressource.NbTaches;
+                    p_tabTaches[numDerniereTache].TacheSuivante = p_Ressource.NbTaches;
                 }
-                p_TacheRefDateDebut = DateTimeTools.GetMinDate(p_TacheRefDateDebut, tACHERow2.DATE_DEBUT_TACHE);
+                p_TacheRefDateDebut = DateTimeTools.GetMinDate(p_TacheRefDateDebut, rowTache.DATE_DEBUT_TACHE);
                 p_Ressource.Ordo[p_Ressource.NbTaches] = p_Ressource.NbTaches;
-                num = p_Ressource.NbTaches;
+                numDerniereTache = p_Ressource.NbTaches;
                 p_Ressource.NbTaches++;
             }
-            tACHERow = tACHERow2;
+            rowPrecedente = rowTache;
         }
         // Returns the earliest start among the tasks added, or the original reference date if it
         // is earlier.
@@ -633,8 +633,8 @@ public partial class ClaAppPlanning : claAppRoot
             {
                 if (p_tabTaches[p_numTache].TacheSuivante > -1)
                 {
-                    long iD_TACHE = p_tabTaches[p_tabTaches[p_numTache].TacheSuivante].IdXgantt;
-                    if (!ObvaLio.claAppGestionTache.Factory(this, iD_TACHE, out claAppGestionTache3, true))
+                    long idTacheSuivante = p_tabTaches[p_tabTaches[p_numTache].TacheSuivante].IdXgantt;
+                    if (!ObvaLio.claAppGestionTache.Factory(this, idTacheSuivante, out claAppGestionTache3, true))
                     {
                     }
                 }
