@@ -143,7 +143,7 @@ Partial Public Class claConvDoc
             slElementTechnique = p_tabData(NODE_ELEMENT_TECHNIQUE_1_ID).TrimEnd
             f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
             If slElementTechnique.Trim.Length > 0 Then
-                oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(CInt(1)) '1er élément technique
+                oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(1) '1er élément technique
                 If oTetElm.RowState = DataRowState.Detached Then
                     'la ligne élément tecniquen'a pas été créé
                     If f_Test_Element_Technique_Existe(1, slElementTechnique.ToUpper) Then
@@ -161,7 +161,7 @@ Partial Public Class claConvDoc
             slElementTechnique = p_tabData(NODE_ELEMENT_TECHNIQUE_2_ID).TrimEnd
             f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
             If slElementTechnique.Trim.Length > 0 Then
-                oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(CInt(2))
+                oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(2)
                 If oTetElm.RowState = DataRowState.Detached Then
                     'la ligne élément tecniquen'a pas été créé
                     If f_Test_Element_Technique_Existe(2, slElementTechnique.ToUpper) Then
@@ -177,7 +177,7 @@ Partial Public Class claConvDoc
             slElementTechnique = p_tabData(NODE_ELEMENT_TECHNIQUE_3_ID).TrimEnd
             f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
             If slElementTechnique.Trim.Length > 0 Then
-                oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(CInt(3))
+                oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(3)
                 If oTetElm.RowState = DataRowState.Detached Then
                     'la ligne élément tecniquen'a pas été créé
                     If f_Test_Element_Technique_Existe(3, slElementTechnique.ToUpper) Then
@@ -193,7 +193,7 @@ Partial Public Class claConvDoc
             slElementTechnique = p_tabData(NODE_ELEMENT_TECHNIQUE_4_ID).TrimEnd
             f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
             If slElementTechnique.Trim.Length > 0 Then
-                oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(CInt(4))
+                oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(4)
                 If oTetElm.RowState = DataRowState.Detached Then
                     'la ligne élément tecniquen'a pas été créé
                     If f_Test_Element_Technique_Existe(4, slElementTechnique.ToUpper) Then
@@ -209,7 +209,7 @@ Partial Public Class claConvDoc
             slElementTechnique = p_tabData(NODE_ELEMENT_TECHNIQUE_5_ID).TrimEnd
             f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
             If slElementTechnique.Trim.Length > 0 Then
-                oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(CInt(5))
+                oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(5)
                 If oTetElm.RowState = DataRowState.Detached Then
                     'la ligne élément tecniquen'a pas été créé
                     If f_Test_Element_Technique_Existe(5, slElementTechnique.ToUpper) Then
