@@ -486,8 +486,7 @@ Partial Public Class claConvDoc
     ''' </summary>
     Private Function f_Liste_Controle(ByVal p_liste_controle As String) As String
         If Not p_liste_controle.Length = 10 Then
-            p_liste_controle = "NNNNNNNNNN"
-            Return p_liste_controle
+            Return "NNNNNNNNNN"
         Else
             Return p_liste_controle
         End If
