@@ -73,7 +73,7 @@ Partial Public Class claConvDoc
 
         ' Si le libellé abrégé d'entité existe déjà 
         ' on concatène avec l'Id de l'entité
-        f_couperChaine(s_Lib_Entite, NODE_MARQ_3_LISTE_CTRL)
+        f_couperChaine(s_Lib_Entite, 100)
         ' s_Lib_Entite is cut before the lookup so it matches the form stored in rows. It is cut
         ' again below because appending the code can lengthen it. The extended label is not
         ' checked again.
@@ -81,10 +81,10 @@ Partial Public Class claConvDoc
             s_Lib_Entite = s_Lib_Entite & s_Cod_Entite
         End If
 
-        f_couperChaine(ValRead, NODE_MARQ_3_LISTE_CTRL)
-        f_couperChaine(s_Cod_Entite, NODE_MARQ_3_LISTE_CTRL)
-        f_couperChaine(s_Lib_Entite, NODE_MARQ_3_LISTE_CTRL)
-        f_couperChaine(s_paramLibre, NODE_MARQ_3_LISTE_CTRL)
+        f_couperChaine(ValRead, 100)
+        f_couperChaine(s_Cod_Entite, 100)
+        f_couperChaine(s_Lib_Entite, 100)
+        f_couperChaine(s_paramLibre, 100)
 
         o_NewRowCofigEnt.LABEL_ENTITE = ValRead
         o_NewRowCofigEnt.LABEL_COD_ENTITE = s_Cod_Entite
@@ -204,12 +204,12 @@ Partial Public Class claConvDoc
             ' configured. With _NbConfigEntite = 4, resource 2 becomes entity 5 and resource 5
             ' becomes entity 8.
             o_NewRowCofigEnt = _oPlanning.dsConfigEntite.CONFIG_ENTITE.InitNewRow(p_NumRessource - 1 + _NbConfigEntite)
-            f_couperChaine(s_Cod_Groupe_Ressource, NODE_MARQ_3_LISTE_CTRL)
-            f_couperChaine(s_Cod_Ressource, NODE_MARQ_3_LISTE_CTRL)
-            f_couperChaine(s_paramLibre, NODE_MARQ_3_LISTE_CTRL)
-            f_couperChaine(s_Lib_Groupe_Ressource, NODE_MARQ_3_LISTE_CTRL)
-            f_couperChaine(s_Lib_Ressource, NODE_MARQ_3_LISTE_CTRL)
-            f_couperChaine(ValRead, NODE_MARQ_3_LISTE_CTRL)
+            f_couperChaine(s_Cod_Groupe_Ressource, 100)
+            f_couperChaine(s_Cod_Ressource, 100)
+            f_couperChaine(s_paramLibre, 100)
+            f_couperChaine(s_Lib_Groupe_Ressource, 100)
+            f_couperChaine(s_Lib_Ressource, 100)
+            f_couperChaine(ValRead, 100)
             o_NewRowCofigEnt.LABEL_COD_ENTITE = s_Cod_Ressource
             o_NewRowCofigEnt.LABEL_LIB_ENTITE = s_Lib_Ressource
             o_NewRowCofigEnt.LABEL_ENTITE = ValRead
@@ -361,7 +361,7 @@ Partial Public Class claConvDoc
         For i As Integer = 1 To 10
             Input(_FileNumber, s_Controle)
             If Len(s_Controle) > 0 Then
-                f_couperChaine(s_Controle, NODE_MARQ_3_LISTE_CTRL)
+                f_couperChaine(s_Controle, 100)
                 o_NewRow.set_TYPE_PARAM(i, eNumTypeZone.CheckBox)
                 o_NewRow.set_LABEL_PARAM(i, s_Controle)
             End If
@@ -370,7 +370,7 @@ Partial Public Class claConvDoc
             Throw New claException(_oLocal.GetText(My.Resources.ID_RES, "_#1086", "Lecture incorrecte des libellés utilisateur"), "f_ajouterConfigMarqueur")
         End If
 
-        f_couperChaine(s_Libelle, NODE_MARQ_3_LISTE_CTRL)
+        f_couperChaine(s_Libelle, 100)
         o_NewRow.LABEL_MARQUEUR = s_Libelle
         o_NewRow.FLAG_ACTIF = Len(s_Libelle) > 0
         o_NewRow.COULEUR_SIMPLE = f_Convertir_Couleur(s_Couleur)
@@ -406,21 +406,20 @@ Partial Public Class claConvDoc
                     _oPlanning.SysRegistre.Alerte_Trop_Tot = CBool(IIf(BoolRead = 1, True, False))
                     If BoolRead = 1 Then
                         _oPlanning.SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Alertes, eCleSysRegistre_Alertes.Couleur_Alerte_Trop_Tot, f_Convertir_Couleur(p_s_Couleur))
-                        ' The delay read from the file is multiplied by
-                        ' NODE_TACHE_FIN_PLUS_TARD_SAISIE, so 2 becomes 120.
-                        _oPlanning.SysRegistre.Delta_Alerte_Trop_Tot = p_i_Jour_Avant_Fin * NODE_TACHE_FIN_PLUS_TARD_SAISIE ' heures
+                        ' The delay read from the file is multiplied by 60, so 2 becomes 120.
+                        _oPlanning.SysRegistre.Delta_Alerte_Trop_Tot = p_i_Jour_Avant_Fin * 60 ' heures
                     End If
                 Case 402
                     _oPlanning.SysRegistre.Alerte_Risque_Trop_Tard = CBool(IIf(BoolRead = 1, True, False))
                     If BoolRead = 1 Then
                         _oPlanning.SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Alertes, eCleSysRegistre_Alertes.Couleur_Alerte_Risque_Trop_Tard, f_Convertir_Couleur(p_s_Couleur))
-                        _oPlanning.SysRegistre.Delta_Alerte_Risque_Trop_Tard = p_i_Jour_Avant_Fin * NODE_TACHE_FIN_PLUS_TARD_SAISIE ' heures
+                        _oPlanning.SysRegistre.Delta_Alerte_Risque_Trop_Tard = p_i_Jour_Avant_Fin * 60 ' heures
                     End If
                 Case 403
                     _oPlanning.SysRegistre.Alerte_Trop_Tard = CBool(IIf(BoolRead = 1, True, False))
                     If BoolRead = 1 Then
                         _oPlanning.SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Alertes, eCleSysRegistre_Alertes.Couleur_Alerte_Trop_Tard, f_Convertir_Couleur(p_s_Couleur))
-                        _oPlanning.SysRegistre.Delta_Alerte_Trop_Tard = p_i_Jour_Avant_Fin * NODE_TACHE_FIN_PLUS_TARD_SAISIE  ' heures
+                        _oPlanning.SysRegistre.Delta_Alerte_Trop_Tard = p_i_Jour_Avant_Fin * 60  ' heures
                     End If
             End Select
         Next i
@@ -443,10 +442,10 @@ Partial Public Class claConvDoc
 
         'Correction du bug de couleur différente
         o_t_CouleurAuto = CType(_oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Attribution_Couleur, eCleSysRegistre_AttibutionCouleur.Couleur_Auto_Element_Technique), Boolean())
-        ' Upper bound NODE_GRP_RESSOURCE_1_ID - 1 gives 20 entries. Existing values are kept,
+        ' Upper bound 19 gives 20 entries. Existing values are kept,
         ' added entries are False and entries past index 19 are dropped. The array is written back
         ' even when no element is flagged.
-        ReDim Preserve o_t_CouleurAuto(NODE_GRP_RESSOURCE_1_ID - 1)
+        ReDim Preserve o_t_CouleurAuto(19)
         _oPlanning.SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Attribution_Couleur, eCleSysRegistre_AttibutionCouleur.Couleur_Auto_Element_Technique, o_t_CouleurAuto)
 
 

@@ -213,11 +213,11 @@ Partial Public Class claConvDoc
     Private Function f_Convertir_Date(ByVal p_strDate As String, ByRef p_dteRetour As Date) As Boolean
         ' Equals Date.MinValue, so the output is defined even when the function returns False.
         p_dteRetour = #12:00:00 AM#
-        If p_strDate.Trim.Length = NODE_ENTITE_2_ZONE_LIBRE Then
+        If p_strDate.Trim.Length = 10 Then
             'Dates au format JJ/MM/AAAA
             p_dteRetour = New Date(p_strDate.Substring(6, 4), p_strDate.Substring(3, 2), p_strDate.Substring(0, 2))
-        ElseIf p_strDate.Trim.Length = NODE_ENTITE_4_ZONE_LIBRE Then
-            p_dteRetour = New Date(p_strDate.Substring(6, 4), p_strDate.Substring(3, 2), p_strDate.Substring(0, 2), p_strDate.Substring(NODE_ENTITE_3_ID, 2), p_strDate.Substring(NODE_ENTITE_4_ID, 2), 0)
+        ElseIf p_strDate.Trim.Length = 16 Then
+            p_dteRetour = New Date(p_strDate.Substring(6, 4), p_strDate.Substring(3, 2), p_strDate.Substring(0, 2), p_strDate.Substring(11, 2), p_strDate.Substring(14, 2), 0)
         Else
             Return False
         End If

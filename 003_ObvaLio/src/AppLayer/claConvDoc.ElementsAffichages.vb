@@ -68,11 +68,11 @@ Partial Public Class claConvDoc
                 w_code0 = w_code.TrimEnd
                 w_libellé = w_libellé.TrimEnd
 
-                ' A True result means the code went past NODE_MAP_LIGNE_ALERTE characters. The
+                ' A True result means the code went past 50 characters. The
                 ' message then quotes the original uncut code.
-                If f_couperChaine(w_code0, NODE_MAP_LIGNE_ALERTE) Then
+                If f_couperChaine(w_code0, 50) Then
 
-                    w_msg = _oLocal.GetText(My.Resources.Resources.ID_RES, "_#0507", "Le code '%1' de l'élément technique %2 dépasse la taille limite de %3 caractères.", New String() {w_code, CStr(p_NumElement), CStr(NODE_MAP_LIGNE_ALERTE)})
+                    w_msg = _oLocal.GetText(My.Resources.Resources.ID_RES, "_#0507", "Le code '%1' de l'élément technique %2 dépasse la taille limite de %3 caractères.", New String() {w_code, CStr(p_NumElement), CStr(50)})
 
                     'verifier dans la table des elements techniques s'il existe un code identique 
                     If _oPlanning.dsElementTechnique.ELEMENT_TECHNIQUE.ExistsCode(p_NumElement, w_code0.ToUpper) Then
@@ -228,7 +228,7 @@ Partial Public Class claConvDoc
         Dim w_msg As String = _oLocal.GetText(My.Resources.Resources.ID_RES, "_#0488", "Opération effectuée à ")
         Dim chainon0 As String
 
-        _oBag.Progression.ModifierProgression1(NODE_MARQ_2_DATE_2, _oLocal.GetText(My.Resources.Resources.ID_RES, "_#0515", "Conversion des liens"))
+        _oBag.Progression.ModifierProgression1(80, _oLocal.GetText(My.Resources.Resources.ID_RES, "_#0515", "Conversion des liens"))
         _oBag.Progression.ModifierProgression2(0, w_msg)
 
         'Valider Entette
@@ -529,9 +529,9 @@ Partial Public Class claConvDoc
         row.NUM_ECHELLE_TEMPS = w_echelle_tps + 1
 
         ' Contrôle de longueur 
-        f_couperChaine(w_nom_affichage, NODE_MARQ_3_LISTE_CTRL)
+        f_couperChaine(w_nom_affichage, 100)
 
-        ' The display name is the one that was cut to NODE_MARQ_3_LISTE_CTRL characters just
+        ' The display name is the one that was cut to 100 characters just
         ' above.
         row.LIB_MODE_AFFICHAGE = w_nom_affichage
 
@@ -597,7 +597,7 @@ Partial Public Class claConvDoc
 
         End If
 
-        row.COEFF_ECHELLE_1 = NODE_RESSOURCE_1_ID
+        row.COEFF_ECHELLE_1 = 22
         ' Each coefficient from scale 3 to 5 is half of the one before it: 5280, 2640, 1320. Scale
         ' 2 is 660.
         row.COEFF_ECHELLE_2 = 660

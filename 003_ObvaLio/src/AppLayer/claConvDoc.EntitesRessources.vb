@@ -40,7 +40,7 @@ Namespace ObvaLio.AppLayer
             If Len(vLABEL_COD_LIB_TECHNIQUE) <= 0 Then
                 vLABEL_COD_LIB_TECHNIQUE = _oLocal.GetText(My.Resources.ID_RES, "_#1089", "Libellé %1", p_NumElement.ToString())
 
-                f_couperChaine(vLABEL_COD_LIB_TECHNIQUE, NODE_MARQ_3_LISTE_CTRL)
+                f_couperChaine(vLABEL_COD_LIB_TECHNIQUE, 100)
 
                 If _oPlanning.dsConfigElementTechnique.CONFIG_ELEMENT_TECHNIQUE.Select(_oPlanning.dsConfigElementTechnique.CONFIG_ELEMENT_TECHNIQUE.LABEL_LIB_ELEMENT_TECHNIQUEColumn.ColumnName & " = " & SqlTools.PrepareString(vLABEL_COD_LIB_TECHNIQUE, True)).Length > 0 Then
                     vLABEL_COD_LIB_TECHNIQUE &= vLABEL_ELEMENT_TECHNIQUE
@@ -50,9 +50,9 @@ Namespace ObvaLio.AppLayer
             Dim newRow As dsConfigElementTechnique0.CONFIG_ELEMENT_TECHNIQUERow
             newRow = _oPlanning.dsConfigElementTechnique.CONFIG_ELEMENT_TECHNIQUE.InitNewRow(p_NumElement)
 
-            f_couperChaine(vLABEL_COD_ELEMENT_TECHNIQUE, NODE_MARQ_3_LISTE_CTRL)
-            f_couperChaine(vLABEL_ELEMENT_TECHNIQUE, NODE_MARQ_3_LISTE_CTRL)
-            f_couperChaine(vLABEL_COD_LIB_TECHNIQUE, NODE_MARQ_3_LISTE_CTRL)
+            f_couperChaine(vLABEL_COD_ELEMENT_TECHNIQUE, 100)
+            f_couperChaine(vLABEL_ELEMENT_TECHNIQUE, 100)
+            f_couperChaine(vLABEL_COD_LIB_TECHNIQUE, 100)
 
             With newRow
                 .LABEL_COD_ELEMENT_TECHNIQUE = vLABEL_COD_ELEMENT_TECHNIQUE
@@ -114,9 +114,9 @@ Namespace ObvaLio.AppLayer
                     vLIAENT3 = vLIAENT3.ToUpper.TrimEnd()
                     vLIAENT4 = vLIAENT4.ToUpper.TrimEnd()
 
-                    If f_couperChaine(vCODENT, NODE_MAP_LIGNE_ALERTE) = True Then
+                    If f_couperChaine(vCODENT, 50) = True Then
                         weMsg = _oLocal.GetText(My.Resources.ID_RES, "_#0493", "Le code '%1' de l'entité %2 dépasse la taille limite de %3 caractères.",
-                                                Enreg_Ent2, w_num_ent, NODE_MAP_LIGNE_ALERTE)
+                                                Enreg_Ent2, w_num_ent, 50)
                         If _oPlanning.dsEntite.ENTITE.ExistsCode(w_num_ent, vCODENT) = True Then
                             msgError = _oLocal.GetText(My.Resources.ID_RES, "_#0494", "Le code ne peut pas être tronqué car il existe déjà dans la base.")
                             msgError = msgError & System.Environment.NewLine & _oLocal.GetText(My.Resources.ID_RES, "_#0495", "Veuillez contacter ALTAMIRA SYSTEMES pour convertir ce fichier.")
@@ -139,10 +139,10 @@ Namespace ObvaLio.AppLayer
                         End If
                     End If
                     f_couperChaine(vDONENT, 200)
-                    f_couperChaine(vLIAENT1, NODE_MAP_LIGNE_ALERTE)
-                    f_couperChaine(vLIAENT2, NODE_MAP_LIGNE_ALERTE)
-                    f_couperChaine(vLIAENT3, NODE_MAP_LIGNE_ALERTE)
-                    f_couperChaine(vLIAENT4, NODE_MAP_LIGNE_ALERTE)
+                    f_couperChaine(vLIAENT1, 50)
+                    f_couperChaine(vLIAENT2, 50)
+                    f_couperChaine(vLIAENT3, 50)
+                    f_couperChaine(vLIAENT4, 50)
 
                     If vLIAENT1 <> "" Then
                         If (vConfigEntite.FLAG_LIAISON_ENTITE_1 = True AndAlso _oPlanning.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(1, vLIAENT1) Is Nothing) OrElse
@@ -265,9 +265,9 @@ Namespace ObvaLio.AppLayer
                     Input(_FileNumber, vCOD_CALENDRIER)
                     vCODRESS = Enreg_Ress2.TrimEnd()     '19/12/2006: suppression d'un String.Empty en trop
                     vLIBRESS = vLIBRESS.TrimEnd()     '19/12/2006: suppression d'un String.Empty en trop
-                    If f_couperChaine(vCODRESS, NODE_MAP_LIGNE_ALERTE) = True Then
+                    If f_couperChaine(vCODRESS, 50) = True Then
                         weMsg = _oLocal.GetText(My.Resources.ID_RES, "_#0500", "Le code '%1' de la ressource %2 dépasse la taille limite de %3 caractères.",
-                                                Enreg_Ress2, p_NumRessource, NODE_MAP_LIGNE_ALERTE)
+                                                Enreg_Ress2, p_NumRessource, 50)
                         If _oPlanning.dsRessource.RESSOURCE.ExistsCode(p_NumRessource, vCODRESS.ToUpper) = True Then
                             msgError = _oLocal.GetText(My.Resources.ID_RES, "_#0494", "Le code ne peut pas être tronqué car il existe déjà dans la base.")
                             msgError = msgError & System.Environment.NewLine & _oLocal.GetText(My.Resources.ID_RES, "_#0495", "Veuillez contacter ALTAMIRA SYSTEMES pour convertir ce fichier.")
@@ -290,7 +290,7 @@ Namespace ObvaLio.AppLayer
                         End If
 
                     End If
-                    f_couperChaine(vCOD_GR_RESSOURCE, NODE_MAP_LIGNE_ALERTE)
+                    f_couperChaine(vCOD_GR_RESSOURCE, 50)
                     If _oPlanning.dsRessource.RESSOURCE.ExistsCode(p_NumRessource, vCODRESS.ToUpper) = True Then
                         weMsg = _oLocal.GetText(My.Resources.ID_RES, "_#0502", "Le code '%1' de la ressource %2 existe déjà dans la base, le doublon est ignoré.",
                                                 Enreg_Ress2, p_NumRessource)
@@ -320,9 +320,9 @@ Namespace ObvaLio.AppLayer
                     Input(_FileNumber, vCOD_CALENDRIER)
                     vCODRESS = Enreg_Ress2.TrimEnd()
                     vLIBRESS = vLIBRESS.TrimEnd()
-                    If f_couperChaine(vCODRESS, NODE_MAP_LIGNE_ALERTE) = True Then
+                    If f_couperChaine(vCODRESS, 50) = True Then
                         weMsg = _oLocal.GetText(My.Resources.ID_RES, "_#0500", "Le code '%1' de la ressource %2 dépasse la taille limite de %3 caractères.",
-                                                Enreg_Ress2, p_NumRessource, NODE_MAP_LIGNE_ALERTE)
+                                                Enreg_Ress2, p_NumRessource, 50)
                         If _oPlanning.dsRessource.RESSOURCE.ExistsCode(p_NumRessource, vCODRESS.ToUpper) = True Then
                             msgError = _oLocal.GetText(My.Resources.ID_RES, "_#0494", "Le code ne peut pas être tronqué car il existe déjà dans la base.")
                             msgError = msgError & System.Environment.NewLine & _oLocal.GetText(My.Resources.ID_RES, "_#0495", "Veuillez contacter ALTAMIRA SYSTEMES pour convertir ce fichier.")
@@ -343,7 +343,7 @@ Namespace ObvaLio.AppLayer
                             _oPlanning.dsEntite.ENTITE.DuplicateCode(p_NumRessource, w_code1, vLIBRESS)
                         End If
                     End If
-                    f_couperChaine(vCOD_GR_RESSOURCE, NODE_MAP_LIGNE_ALERTE)
+                    f_couperChaine(vCOD_GR_RESSOURCE, 50)
 
                     If _oPlanning.dsEntite.ENTITE.ExistsCode(_NbConfigEntite + p_NumRessource - 1, vCODRESS.ToUpper) = True Then
                         weMsg = _oLocal.GetText(My.Resources.ID_RES, "_#0502", "Le code '%1' de la ressource %2 existe déjà dans la base, le doublon est ignoré.",
@@ -393,9 +393,9 @@ Namespace ObvaLio.AppLayer
                 vCOD_GROUPE_RESSOURCE = vCODGROUPE1.TrimEnd()
                 vLIBGROUPE1 = vLIBGROUPE1.TrimEnd()
                 If p_NumRessource = 1 Then
-                    If f_couperChaine(vCOD_GROUPE_RESSOURCE, NODE_MAP_LIGNE_ALERTE) = True Then
+                    If f_couperChaine(vCOD_GROUPE_RESSOURCE, 50) = True Then
                         weMsg = _oLocal.GetText(My.Resources.ID_RES, "_#0503", "Le code '%1' du groupe de ressource %2 dépasse la taille limite de %3 caractères.",
-                                                vCODGROUPE1, p_NumRessource, NODE_MAP_LIGNE_ALERTE)
+                                                vCODGROUPE1, p_NumRessource, 50)
                         If _oPlanning.dsGroupeRessource.GROUPE_RESSOURCE.ExistsCode(vCOD_GROUPE_RESSOURCE.ToUpper) = True Then
                             msgError = _oLocal.GetText(My.Resources.ID_RES, "_#0494", "Le code ne peut pas être tronqué car il existe déjà dans la base.")
                             msgError = msgError & System.Environment.NewLine & _oLocal.GetText(My.Resources.ID_RES, "_#0495", "Veuillez contacter ALTAMIRA SYSTEMES pour convertir ce fichier.")

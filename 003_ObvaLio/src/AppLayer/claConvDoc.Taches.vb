@@ -34,7 +34,7 @@ Partial Public Class claConvDoc
 
         arr_ID = New ArrayList
         strMessage = _oLocal.GetText(My.Resources.ID_RES, "_#0488", "Opération effectuée à ")
-        Call _oBag.Progression.ModifierProgression1(NODE_MAP_LIGNE_ALERTE, _oLocal.GetText(My.Resources.ID_RES, "_#0489", "Conversion des tâches"))
+        Call _oBag.Progression.ModifierProgression1(50, _oLocal.GetText(My.Resources.ID_RES, "_#0489", "Conversion des tâches"))
         Call _oBag.Progression.ModifierProgression2(0, strMessage)
         ' The counter is incremented before each read, so after a failure it identifies the record
         ' being read.
@@ -141,7 +141,7 @@ Partial Public Class claConvDoc
             ligneTache.ID_TACHE = liTacheID
             'Rajout des 5 données techniques
             slElementTechnique = p_tabData(NODE_ELEMENT_TECHNIQUE_1_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             If slElementTechnique.Trim.Length > 0 Then
                 oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(1) '1er élément technique
                 If oTetElm.RowState = DataRowState.Detached Then
@@ -159,7 +159,7 @@ Partial Public Class claConvDoc
                 End If
             End If
             slElementTechnique = p_tabData(NODE_ELEMENT_TECHNIQUE_2_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             If slElementTechnique.Trim.Length > 0 Then
                 oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(2)
                 If oTetElm.RowState = DataRowState.Detached Then
@@ -175,7 +175,7 @@ Partial Public Class claConvDoc
                 End If
             End If
             slElementTechnique = p_tabData(NODE_ELEMENT_TECHNIQUE_3_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             If slElementTechnique.Trim.Length > 0 Then
                 oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(3)
                 If oTetElm.RowState = DataRowState.Detached Then
@@ -191,7 +191,7 @@ Partial Public Class claConvDoc
                 End If
             End If
             slElementTechnique = p_tabData(NODE_ELEMENT_TECHNIQUE_4_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             If slElementTechnique.Trim.Length > 0 Then
                 oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(4)
                 If oTetElm.RowState = DataRowState.Detached Then
@@ -207,7 +207,7 @@ Partial Public Class claConvDoc
                 End If
             End If
             slElementTechnique = p_tabData(NODE_ELEMENT_TECHNIQUE_5_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             If slElementTechnique.Trim.Length > 0 Then
                 oTetElm = ligneTache.TACHE_ELEMENT_TECHNIQUE(5)
                 If oTetElm.RowState = DataRowState.Detached Then
@@ -224,42 +224,42 @@ Partial Public Class claConvDoc
             End If
             'FIN Rajout des 5 données techniques
             slElementTechnique = p_tabData(5).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             ligneTache.COD_ENTITE_1 = slElementTechnique.ToUpper
             slElementTechnique = p_tabData(8).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             ligneTache.COD_ENTITE_2 = slElementTechnique.ToUpper
             slElementTechnique = p_tabData(NODE_ENTITE_3_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             ligneTache.COD_ENTITE_3 = slElementTechnique.ToUpper
             slElementTechnique = p_tabData(NODE_ENTITE_4_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             ligneTache.COD_ENTITE_4 = slElementTechnique.ToUpper
             slElementTechnique = p_tabData(NODE_ENTITE_5_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             ligneTache.COD_ENTITE_5 = slElementTechnique.ToUpper
             slElementTechnique = p_tabData(NODE_GRP_RESSOURCE_1_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             ligneTache.COD_GROUPE_RESSOURCE = slElementTechnique.ToUpper
             slElementTechnique = p_tabData(NODE_RESSOURCE_1_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             ligneTache.COD_RESSOURCE = slElementTechnique.ToUpper
 
             slElementTechnique = p_tabData(NODE_RESSOURCE_2_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             ' Resources 2 to 5 go into the entity columns that follow the configured entities.
             ' With _NbConfigEntite = 3 they land in COD_ENTITE_4 to COD_ENTITE_7. So
             ' f_ReadFile_ConfigEntite_v1 must run before the nodes are read, and each resulting
             ' column name must exist in TACHE, or Item throws.
             ligneTache.Item("COD_ENTITE_" & CStr(_NbConfigEntite + 1)) = slElementTechnique.ToUpper
             slElementTechnique = p_tabData(NODE_RESSOURCE_3_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             ligneTache.Item("COD_ENTITE_" & CStr(_NbConfigEntite + 2)) = slElementTechnique.ToUpper
             slElementTechnique = p_tabData(NODE_RESSOURCE_4_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             ligneTache.Item("COD_ENTITE_" & CStr(_NbConfigEntite + 3)) = slElementTechnique.ToUpper
             slElementTechnique = p_tabData(NODE_RESSOURCE_5_ID).TrimEnd
-            f_couperChaine(slElementTechnique, NODE_MAP_LIGNE_ALERTE)
+            f_couperChaine(slElementTechnique, 50)
             ligneTache.Item("COD_ENTITE_" & CStr(_NbConfigEntite + 4)) = slElementTechnique.ToUpper
             'date fin au plus tard
             dtFin = DateTime.MinValue
