@@ -629,10 +629,10 @@ Partial Public Class claConvDoc
 
         Select Case p_id
             ' Old fields 5 to 7 belong to entity level 1.
-            Case 5 To 7
+            Case NODE_ENTITE_1_ID To NODE_ENTITE_1_ZONE_LIBRE
                 ' 14.0 Utilisation de qu'une seule fonction de création de code 
                 w_entite = claZoneDonnee.BuildUniqueKey("COD", "ENTITE", 1, 0)
-            Case 8 To NODE_ENTITE_2_ZONE_LIBRE
+            Case NODE_ENTITE_2_ID To NODE_ENTITE_2_ZONE_LIBRE
                 ' 14.0 Utilisation de qu'une seule fonction de création de code 
                 w_entite = claZoneDonnee.BuildUniqueKey("COD", "ENTITE", 2, 0)
             Case NODE_ENTITE_3_ID To NODE_ENTITE_3_ZONE_LIBRE
