@@ -67,13 +67,13 @@ Partial Public Class claConvDoc
             'Attention au changement de format de date "local" GMT local
             'si version < 6 : utilisation des dates réelles au lieu des dates à plat 
             If _Version < 6 Then
-                tabData(NODE_DUREE_TACHE) = tabData(4)
-                tabData(NODE_DEBUT_TACHE) = tabData(2)
+                tabData(NODE_DUREE_TACHE) = tabData(NODE_DUREE_NODE)
+                tabData(NODE_DEBUT_TACHE) = tabData(NODE_DEBUT_NODE)
             Else
                 'Si on est en mode de transition, les champs dates réelles sont déjà en ancien format
                 If Not _Mode_Transition Then
-                    tabData(4) = tabData(NODE_DUREE_TACHE)
-                    tabData(2) = tabData(NODE_DEBUT_TACHE)
+                    tabData(NODE_DUREE_NODE) = tabData(NODE_DUREE_TACHE)
+                    tabData(NODE_DEBUT_NODE) = tabData(NODE_DEBUT_TACHE)
                 End If
             End If
             ' Progress is normalized to 0..100 before the task is built, so the Int16 conversion
@@ -90,7 +90,7 @@ Partial Public Class claConvDoc
                 tabData(NODE_TACHE_CODE_ALERTE) = "0"
             End If
             'Rajout sur les ids d'erp
-            strDate = tabData(0)
+            strDate = tabData(NODE_TACHE_ID)
             ' Duplicate ids are detected on the raw text of field 0. The file position is saved
             ' before the throw, so it points at the offending record.
             If arr_ID.Contains(strDate) Then
@@ -136,7 +136,7 @@ Partial Public Class claConvDoc
         Dim oTetElm As dsTache1.TACHE_ELEMENT_TECHNIQUERow
 
         Try
-            liTacheID = CType(p_tabData(0), Integer)
+            liTacheID = CType(p_tabData(NODE_TACHE_ID), Integer)
             ligneTache = p_ds.TACHE.InitNewRow(liTacheID)
             ligneTache.ID_TACHE = liTacheID
             'Rajout des 5 données techniques
@@ -223,10 +223,10 @@ Partial Public Class claConvDoc
                 End If
             End If
             'FIN Rajout des 5 données techniques
-            slElementTechnique = p_tabData(5).TrimEnd
+            slElementTechnique = p_tabData(NODE_ENTITE_1_ID).TrimEnd
             f_couperChaine(slElementTechnique, 50)
             ligneTache.COD_ENTITE_1 = slElementTechnique.ToUpper
-            slElementTechnique = p_tabData(8).TrimEnd
+            slElementTechnique = p_tabData(NODE_ENTITE_2_ID).TrimEnd
             f_couperChaine(slElementTechnique, 50)
             ligneTache.COD_ENTITE_2 = slElementTechnique.ToUpper
             slElementTechnique = p_tabData(NODE_ENTITE_3_ID).TrimEnd
@@ -299,10 +299,10 @@ Partial Public Class claConvDoc
             End If
             ' This runs after the NODE_DEBUT_TACHE assignment, so a parsable field 2 always wins.
             ' The two only differ in transition mode.
-            If f_Convertir_Date(p_tabData(2), vDate) Then
+            If f_Convertir_Date(p_tabData(NODE_DEBUT_NODE), vDate) Then
                 ligneTache.DATE_DEBUT_TACHE = vDate
             End If
-            If f_Convertir_Date(p_tabData(3), vDate) Then
+            If f_Convertir_Date(p_tabData(NODE_FIN_NODE), vDate) Then
                 ligneTache.DATE_FIN_TACHE = vDate
             End If
             ' An empty or non-numeric duration makes this conversion throw.
@@ -321,7 +321,7 @@ Partial Public Class claConvDoc
             End Select
             'Rajout pour prise en compte de l'ID ERP
             ligneTache.ID_TACHE_ERP = p_tabData(NODE_TACHE_ID_ERP)
-            ligneTache.LIB_TACHE = p_tabData(1)
+            ligneTache.LIB_TACHE = p_tabData(NODE_TACHE_NOM)
             ' The free text is passed through f_couperChaine before it is copied into
             ' DONNEE_PARAM_1. A long text only logs a warning, and the task is kept.
             If f_couperChaine(p_tabData(NODE_ZONE_LIBRE_1), 200) Then
@@ -447,13 +447,13 @@ Partial Public Class claConvDoc
         'variables locales
         Dim ligneLien As dsLien0.LIENRow
 
-        ligneLien = p_ds.LIEN.InitNewRow(CType(p_tabData(0), Integer),
-                                         CType(p_tabData(1), Integer),
+        ligneLien = p_ds.LIEN.InitNewRow(CType(p_tabData(LINK_PREDECESSOR), Integer),
+                                         CType(p_tabData(LINK_SUCCESSOR), Integer),
                                          eTypeLien.Direct)
-        If p_tabData(3) = "" Then
+        If p_tabData(LINK_DUREE) = "" Then
             ligneLien.DUREE_LIEN = 0
         Else
-            ligneLien.DUREE_LIEN = CType(p_tabData(3), Integer)
+            ligneLien.DUREE_LIEN = CType(p_tabData(LINK_DUREE), Integer)
         End If
         'ajouter la ligne dans la dataview courante
         p_ds.LIEN.Rows.Add(ligneLien)
