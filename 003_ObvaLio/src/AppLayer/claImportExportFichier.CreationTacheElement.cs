@@ -550,11 +550,11 @@ p_tache.listObjets[(int)eTache.ID_ERP].ToString(),
                     {
                         // Zones that are not active in the configuration are reported and skipped.
                         // Failed assignments are reported with the last message when one exists.
-                        if (p_tache.listObjets[(int)i] != null && p_tache.listObjets[(int)i].ToString().Length != 0 & !p_tache.listObjets[(int)i].ToString().StartsWith(Asy.FLAG_IGNORE_IMPORT))
+                        if (p_tache.listObjets[i] != null && p_tache.listObjets[i].ToString().Length != 0 & !p_tache.listObjets[i].ToString().StartsWith(Asy.FLAG_IGNORE_IMPORT))
                         {
                             if (v_objTache.Parametre_Actif((i - DONNEE_PARAM_1) + 1))
                             {
-                                if (!v_objTache.set_Parametre((i - DONNEE_PARAM_1) + 1, p_tache.listObjets[(int)i]) && !_noError & !_noWarning)
+                                if (!v_objTache.set_Parametre((i - DONNEE_PARAM_1) + 1, p_tache.listObjets[i]) && !_noError & !_noWarning)
                                 {
                                     if (string.IsNullOrEmpty(v_objTache.Dernier_Message))
                                     {
@@ -595,13 +595,13 @@ p_tache.listObjets[(int)eTache.ID_ERP].ToString(),
                     {
                         for (i = ELEMENT_TECH_1_TACHE; (i <= ELEMENT_TECH_20_TACHE); i++)
                         {
-                            if ((p_tache.listObjets[i] != null) && p_tache.listObjets[(int)i].ToString().Length != 0 & !p_tache.listObjets[i].ToString().StartsWith(Asy.FLAG_IGNORE_IMPORT))
+                            if ((p_tache.listObjets[i] != null) && p_tache.listObjets[i].ToString().Length != 0 & !p_tache.listObjets[i].ToString().StartsWith(Asy.FLAG_IGNORE_IMPORT))
                             {
-                                if (!v_objTache.set_ElementTechnique(i - ELEMENT_TECH_1_TACHE + 1, p_tache.listObjets[(int)i].ToString()))
+                                if (!v_objTache.set_ElementTechnique(i - ELEMENT_TECH_1_TACHE + 1, p_tache.listObjets[i].ToString()))
                                 {
                                     if (!_noError)
                                     {
-                                        v_strError = v_strTraceLog + _oLocal.GetText(Asy.Id_Res, "_#0152", "Impossible de définir le code << %1 >> pour l'élément technique %2. Le code n'existe pas.", new string[] { p_tache.listObjets[(int)i].ToString(),
+                                        v_strError = v_strTraceLog + _oLocal.GetText(Asy.Id_Res, "_#0152", "Impossible de définir le code << %1 >> pour l'élément technique %2. Le code n'existe pas.", new string[] { p_tache.listObjets[i].ToString(),
                                     ((i - ELEMENT_TECH_1_TACHE) + 1).ToString() });
                                         fm_Ecrire_Error_Journal(v_strError, p_tache.numLigne, p_tache.NomFichier, _noError);
                                         v_blnValid = false;
@@ -627,7 +627,7 @@ p_tache.listObjets[(int)eTache.ID_ERP].ToString(),
                     for (i = NUM_ETAT_1_TACHE; i <= 201; i = i + 13)
                     {
 
-                        if ((p_tache.listObjets[i] != null) && p_tache.listObjets[(int)i].ToString().Length != 0 & !p_tache.listObjets[i].ToString().StartsWith(Asy.FLAG_IGNORE_IMPORT))
+                        if ((p_tache.listObjets[i] != null) && p_tache.listObjets[i].ToString().Length != 0 & !p_tache.listObjets[i].ToString().StartsWith(Asy.FLAG_IGNORE_IMPORT))
                         {
                             // This gives the zero-based marker index of the block. For example, i
                             // = NUM_ETAT_1_TACHE + 26 gives index 2, which is marker number 3

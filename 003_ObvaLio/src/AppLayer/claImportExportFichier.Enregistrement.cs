@@ -260,7 +260,7 @@ namespace ObvaLio.AppLayer
         /// </summary>
         private bool f_valider_CreaModif_Sup_DispoRessourcesSec(strListElementImport p_Element, bool p_blnSuppression = false)
         {
-            int w_rs_code = (int)-1;
+            int w_rs_code = -1;
             claControleurDisponibilitesRS oClaCtrlDispoRS;
             DateTime w_dteDebut = DateTime.MinValue;
             DateTime w_dteFin = DateTime.MinValue;

@@ -674,8 +674,7 @@ namespace ObvaLio.AppLayer
             // No range checks are made here; an impossible date such as 31/02 makes this
             // constructor throw ArgumentOutOfRangeException to the caller, instead of setting
             // p_strErreur.
-            DateTime result = new DateTime(year, month, day, hour, minute, 0);
-            return result;
+            return new DateTime(year, month, day, hour, minute, 0);
         }
         /// <summary>
         /// Like fm_Convert_Date_Import, but it never throws: date and time validity are reported

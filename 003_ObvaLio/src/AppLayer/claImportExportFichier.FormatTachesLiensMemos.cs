@@ -377,8 +377,7 @@ namespace ObvaLio.AppLayer
 				// warning. The line is then returned with no list, so none of it is imported.
 				primChampRef = ex.Message;
 				fm_Ecrire_Warning_Journal(primChampRef, p_LignesFichier.Key.LigneFichier, p_LignesFichier.Key.NomFichier);
-				returnListeObjet = new strListElementImport();
-				return returnListeObjet;
+				return new strListElementImport();
 			}
 
 			return returnListeObjet;

@@ -210,13 +210,11 @@ namespace ObvaLio.AppLayer
 		/// </summary>
 		private static string fm_Supprime_sharp(string p_id)
 		{
-			string fm_Supprime_sharp = "";
 			if ((p_id == "#"))
 			{
-				return fm_Supprime_sharp;
+				return "";
 			}
-			fm_Supprime_sharp = p_id.Substring(1);
-			return fm_Supprime_sharp;
+			return p_id.Substring(1);
 		}
 
 		private bool f_validerSuppression_Tache(KeyValuePair<strGestFichier, List<object>> p_tache)
