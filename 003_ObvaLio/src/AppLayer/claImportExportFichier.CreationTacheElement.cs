@@ -624,7 +624,7 @@ p_tache.listObjets[(int)eTache.ID_ERP].ToString(),
                     // Each marker takes a block of 13 consecutive columns. The state is at i, the
                     // planned reception date at i + 1, the actual reception date at i + 2, and the
                     // ten configurable zones at i + 3 to i + 12.
-                    for (i = NUM_ETAT_1_TACHE; i <= 201; i = i + 13)
+                    for (i = NUM_ETAT_1_TACHE; i <= MAX_INDICE_TASK; i = i + 13)
                     {
 
                         if ((p_tache.listObjets[i] != null) && p_tache.listObjets[i].ToString().Length != 0 & !p_tache.listObjets[i].ToString().StartsWith(Asy.FLAG_IGNORE_IMPORT))

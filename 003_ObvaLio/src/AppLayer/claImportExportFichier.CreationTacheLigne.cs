@@ -641,7 +641,7 @@ namespace ObvaLio.AppLayer
                     // date at +2, then ten parameters at +3 to +12. The loop runs while i is at
                     // most 201. The marker number is the group index plus 1, so NUM_ETAT_1_TACHE +
                     // 26 is marker 3.
-                    for (int i = NUM_ETAT_1_TACHE; i <= 201; i += 13)
+                    for (int i = NUM_ETAT_1_TACHE; i <= MAX_INDICE_TASK; i += 13)
                     {
                         if (p_tache.Value[i] != null && p_tache.Value[i].ToString().Length != 0 & !p_tache.Value[i].ToString().StartsWith("@"))
                         {

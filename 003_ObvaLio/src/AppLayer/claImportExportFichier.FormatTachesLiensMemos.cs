@@ -260,7 +260,7 @@ namespace ObvaLio.AppLayer
 				// Blocks are read in steps of 13 and reading stops once the block start passes
 				// 201. Every column up to 201 + 12 must exist in the line, or the outer catch
 				// discards the whole line.
-				for (var numEtat1BorneInfMarqueur = NUM_ETAT_1_TACHE; numEtat1BorneInfMarqueur <= 201; numEtat1BorneInfMarqueur += 13)
+				for (var numEtat1BorneInfMarqueur = NUM_ETAT_1_TACHE; numEtat1BorneInfMarqueur <= MAX_INDICE_TASK; numEtat1BorneInfMarqueur += 13)
 				{
 					// Each marker takes a block of 13 columns starting at
 					// numEtat1BorneInfMarqueur. Its 1-based index comes from the block offset: the

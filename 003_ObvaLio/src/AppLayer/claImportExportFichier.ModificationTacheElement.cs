@@ -836,7 +836,7 @@ public partial class claImportExportFichier : claAppRoot
             // starting at NUM_ETAT_1_TACHE + 26 is marker index 2, which is passed to the
             // collection as marker number 3. The loop stops at column 201 whatever value
             // NUM_ETAT_1_TACHE has.
-            for (int intColonne = NUM_ETAT_1_TACHE; intColonne <= 201; intColonne += 13)
+            for (int intColonne = NUM_ETAT_1_TACHE; intColonne <= MAX_INDICE_TASK; intColonne += 13)
             {
                 int intIndexMarqueur = (int)Math.Round((intColonne - NUM_ETAT_1_TACHE) / 13d);
                 if (!colGestionMarqueurs.MarqueurActif((short)(intIndexMarqueur + 1)))

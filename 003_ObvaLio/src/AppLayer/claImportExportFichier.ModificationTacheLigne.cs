@@ -793,7 +793,7 @@ namespace ObvaLio.AppLayer
             // Each marker takes 13 consecutive columns: state, planned reception, actual
             // reception, then ten parameters. Example: the third block starts at NUM_ETAT_1_TACHE
             // + 26 and gives marker number 3.
-            for (int x = NUM_ETAT_1_TACHE; x <= 201; x += 13)
+            for (int x = NUM_ETAT_1_TACHE; x <= MAX_INDICE_TASK; x += 13)
             {
                 intMarqueur = (int)Math.Round((x - NUM_ETAT_1_TACHE) / 13d);
                 if (colMarqueur.MarqueurActif((short)(intMarqueur + 1)))

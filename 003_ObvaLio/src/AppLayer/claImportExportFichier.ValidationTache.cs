@@ -154,7 +154,7 @@ namespace ObvaLio.AppLayer
 			{
 				case 1:
 					intdebut = 4;
-					intFin = 201;
+					intFin = MAX_INDICE_TASK;
 					lstTypeZone = lstTypeZoneTACHE;
 					break;
 				case 2:
@@ -329,7 +329,7 @@ namespace ObvaLio.AppLayer
 			{
 				case 1:
 					intdebut = 4;
-					intFin = 201;
+					intFin = MAX_INDICE_TASK;
 					lstTypeZone = lstTypeZoneTACHE;
 					break;
 				case 2:
