@@ -312,7 +312,7 @@ p_tache.listObjets[(int)eTache.ID_ERP].ToString(),
                     }
 
                     // import de l'avancement réalisé
-                    if (_oPlanning.Type_Planning != eTypePlanning.Service_Service && p_tache.listObjets[(int)eTache.tbTache_ETAT_AVANC].ToString().Length != 0 & !p_tache.listObjets[(int)eTache.tbTache_ETAT_AVANC].ToString().StartsWith(Asy.FLAG_IGNORE_IMPORT) && (int)p_tache.listObjets[(int)eTache.tbTache_ETAT_AVANC] >= 0 && (int)p_tache.listObjets[(int)eTache.tbTache_ETAT_AVANC] <= DATE_RECEPTION_EFFECTIVE_3_TACHE)
+                    if (_oPlanning.Type_Planning != eTypePlanning.Service_Service && p_tache.listObjets[(int)eTache.tbTache_ETAT_AVANC].ToString().Length != 0 & !p_tache.listObjets[(int)eTache.tbTache_ETAT_AVANC].ToString().StartsWith(Asy.FLAG_IGNORE_IMPORT) && (int)p_tache.listObjets[(int)eTache.tbTache_ETAT_AVANC] >= 0 && (int)p_tache.listObjets[(int)eTache.tbTache_ETAT_AVANC] <= 100)
                     {
                         try
                         {

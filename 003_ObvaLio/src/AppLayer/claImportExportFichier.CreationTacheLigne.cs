@@ -327,13 +327,13 @@ namespace ObvaLio.AppLayer
                     if (_oPlanning.Type_Planning != eTypePlanning.Service_Service)
                     {
                         // The progress state is applied only when it lies between 0 and
-                        // DATE_RECEPTION_EFFECTIVE_3_TACHE inclusive. Any value outside that range
+                        // 100 inclusive. Any value outside that range
                         // is ignored without a warning. An exception raised by the setter is
                         // logged as a warning, not as an error.
                         if (p_tache.Value[15].ToString().Length != 0
                         & !p_tache.Value[15].ToString().StartsWith("@")
                         && (int)p_tache.Value[15] >= 0
-                        && (int)p_tache.Value[15] <= DATE_RECEPTION_EFFECTIVE_3_TACHE
+                        && (int)p_tache.Value[15] <= 100
                        )
                         {
                             try

@@ -638,9 +638,9 @@ namespace ObvaLio.AppLayer
                 if (!string.IsNullOrWhiteSpace(match.Groups["annees"].Value))
                 {
                     year = int.Parse(match.Groups["annees"].Value);
-                    // Years below the threshold are taken as two-digit years, so a year of 24
-                    // becomes 2024 when the threshold is above 24.
-                    if (year < DATE_RECEPTION_EFFECTIVE_3_TACHE)
+                    // Years below 100 are taken as two-digit years, so a year of 24 becomes
+                    // 2024.
+                    if (year < 100)
                     {
                         year += 2000;
                     }
@@ -737,7 +737,7 @@ namespace ObvaLio.AppLayer
                     if (!string.IsNullOrWhiteSpace(match.Groups["annees"].Value))
                     {
                         year = int.Parse(match.Groups["annees"].Value);
-                        if (year < DATE_RECEPTION_EFFECTIVE_3_TACHE)
+                        if (year < 100)
                         {
                             year += 2000;
                         }
