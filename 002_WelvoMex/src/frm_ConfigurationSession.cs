@@ -10,7 +10,6 @@ using CalreVo.Data;
 using CalreVo.Kernel;
 using CalreVo.Tools;
 
-using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex {
 	/// <summary>
@@ -56,12 +55,12 @@ namespace WelvoMex {
 			}
 		}
 		private void ApplyTexts() {
-			this.ModifyButton.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(61728), ResourceStringDecoder.LookupString(61758), Array.Empty<string>());
-			this.ConfigureButton.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(61719), ResourceStringDecoder.LookupString(61797), Array.Empty<string>());
-			this.DeleteDatabaseButton.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(61765), ResourceStringDecoder.LookupString(62092), Array.Empty<string>());
-			this.InfoLabel.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(62177), ResourceStringDecoder.LookupString(62182), Array.Empty<string>());
-			this.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(62339), ResourceStringDecoder.LookupString(62360), Array.Empty<string>());
-			this.CloseButton.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(62438), ResourceStringDecoder.LookupString(62463), Array.Empty<string>());
+			this.ModifyButton.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(61728), ResourceStringDecoder.LookupString(61758), Array.Empty<string>());
+			this.ConfigureButton.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(61719), ResourceStringDecoder.LookupString(61797), Array.Empty<string>());
+			this.DeleteDatabaseButton.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(61765), ResourceStringDecoder.LookupString(62092), Array.Empty<string>());
+			this.InfoLabel.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(62177), ResourceStringDecoder.LookupString(62182), Array.Empty<string>());
+			this.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(62339), ResourceStringDecoder.LookupString(62360), Array.Empty<string>());
+			this.CloseButton.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(62438), ResourceStringDecoder.LookupString(62463), Array.Empty<string>());
 		}
 		private void ModifyButton_Click(object sender, EventArgs e) {
 			this.SelectServer();
@@ -89,12 +88,12 @@ namespace WelvoMex {
 					// change.
 					bool noServer = string.IsNullOrWhiteSpace(claAppConnect.Instance().Serveur_SQL);
 					if (noServer) {
-						claAppConnect.Instance().AjouterJournalApplication(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(62452), ResourceStringDecoder.LookupString(62413), new string[]
+						claAppConnect.Instance().AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(62452), ResourceStringDecoder.LookupString(62413), new string[]
 						{
 							selection.ServeurSQL
 						}), false);
 					} else {
-						claAppConnect.Instance().AjouterJournalApplication(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(62212), ResourceStringDecoder.LookupString(62237), new string[]
+						claAppConnect.Instance().AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(62212), ResourceStringDecoder.LookupString(62237), new string[]
 						{
 							selection.ServeurSQL
 						}), false);
@@ -107,7 +106,7 @@ namespace WelvoMex {
 					// saved by the two assignments that follow.
 					bool purgeSettingsChanged = selection.Epuration_Auto_Active && (claAppConnect.Instance().Epuration_Auto_Active != selection.Epuration_Auto_Active || claAppConnect.Instance().NbJourSessions != selection.Nombre_Jours_Session);
 					if (purgeSettingsChanged) {
-						claAppConnect.Instance().AjouterJournalApplication(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(63451), ResourceStringDecoder.LookupString(63440), new string[]
+						claAppConnect.Instance().AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(63451), ResourceStringDecoder.LookupString(63440), new string[]
 						{
 							selection.ServeurSQL
 						}), false);
@@ -128,19 +127,19 @@ namespace WelvoMex {
 		/// Asks for confirmation first. If the deletion fails, the server setting is kept.
 		/// </summary>
 		private void DeleteDatabaseButton_Click(object sender, EventArgs e) {
-			bool declined = MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(60133), ResourceStringDecoder.LookupString(60097), Array.Empty<string>()), ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(59912), ResourceStringDecoder.LookupString(59905), Array.Empty<string>()), MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.No;
+			bool declined = MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(60133), ResourceStringDecoder.LookupString(60097), Array.Empty<string>()), claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(59912), ResourceStringDecoder.LookupString(59905), Array.Empty<string>()), MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.No;
 			if (declined) {
 			} else {
 				bool deleteFailed = !claAppConnect.Instance().Session_Management.Supprimer_Base();
 				if (deleteFailed) {
-					MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(59932), ResourceStringDecoder.LookupString(59925), Array.Empty<string>()), ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(60299), ResourceStringDecoder.LookupString(60288), Array.Empty<string>()), MessageBoxButtons.OK, MessageBoxIcon.Hand);
-					claAppConnect.Instance().AjouterJournalApplication(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(60314), ResourceStringDecoder.LookupString(60307), Array.Empty<string>()), false);
+					MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(59932), ResourceStringDecoder.LookupString(59925), Array.Empty<string>()), claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(60299), ResourceStringDecoder.LookupString(60288), Array.Empty<string>()), MessageBoxButtons.OK, MessageBoxIcon.Hand);
+					claAppConnect.Instance().AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(60314), ResourceStringDecoder.LookupString(60307), Array.Empty<string>()), false);
 				} else {
 					// Cleared before Recharge_Session_Management so the reload sees no server.
 					claAppConnect.Instance().Serveur_SQL = string.Empty;
 					claAppConnect.Instance().Recharge_Session_Management();
-					MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(60217), ResourceStringDecoder.LookupString(60222), Array.Empty<string>()), ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(60584), ResourceStringDecoder.LookupString(60577), Array.Empty<string>()), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
-					claAppConnect.Instance().AjouterJournalApplication(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(61407), ResourceStringDecoder.LookupString(58061), Array.Empty<string>()), false);
+					MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(60217), ResourceStringDecoder.LookupString(60222), Array.Empty<string>()), claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(60584), ResourceStringDecoder.LookupString(60577), Array.Empty<string>()), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+					claAppConnect.Instance().AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(61407), ResourceStringDecoder.LookupString(58061), Array.Empty<string>()), false);
 				}
 				// Runs after either outcome. After a successful delete this brings Configure back
 				// and hides Delete.

@@ -57,7 +57,7 @@ namespace WelvoMex {
 			this.ButtonCancel.Text = this.bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58587), ResourceStringDecoder.LookupString(58576), Array.Empty<string>());
 			this.ButtonOk.Text = this.bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58401), ResourceStringDecoder.LookupString(58431), Array.Empty<string>());
 			this.Text = this.bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58416), ResourceStringDecoder.LookupString(58382), Array.Empty<string>());
-			this.VerboseCheckBox.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58468), ResourceStringDecoder.LookupString(58482), Array.Empty<string>());
+			this.VerboseCheckBox.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58468), ResourceStringDecoder.LookupString(58482), Array.Empty<string>());
 		}
 		private void ButtonCancel_Click(object sender, EventArgs e) {
 			// Setting DialogResult ends ShowDialog. Hide does not dispose the form, so the caller

@@ -10,7 +10,6 @@ using CalreVo.Tools;
 
 using AppConnect;
 using ObvaLio;
-using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex {
 	/// <summary>
@@ -29,11 +28,11 @@ namespace WelvoMex {
 			this.ApplyTexts();
 		}
 		private void ApplyTexts() {
-			this.InfoLabel.Text = ((ApplicationBag)this.appConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(63871), ResourceStringDecoder.LookupString(63862), Array.Empty<string>());
-			this.ExportButton.Text = ((ApplicationBag)this.appConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(64184), ResourceStringDecoder.LookupString(64177), Array.Empty<string>());
-			this.RestoreButton.Text = ((ApplicationBag)this.appConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(64146), ResourceStringDecoder.LookupString(64235), Array.Empty<string>());
-			this.CloseButton.Text = ((ApplicationBag)this.appConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(64200), ResourceStringDecoder.LookupString(64193), Array.Empty<string>());
-			this.Text = ((ApplicationBag)this.appConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(64223), ResourceStringDecoder.LookupString(65204), Array.Empty<string>());
+			this.InfoLabel.Text = this.appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(63871), ResourceStringDecoder.LookupString(63862), Array.Empty<string>());
+			this.ExportButton.Text = this.appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(64184), ResourceStringDecoder.LookupString(64177), Array.Empty<string>());
+			this.RestoreButton.Text = this.appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(64146), ResourceStringDecoder.LookupString(64235), Array.Empty<string>());
+			this.CloseButton.Text = this.appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(64200), ResourceStringDecoder.LookupString(64193), Array.Empty<string>());
+			this.Text = this.appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(64223), ResourceStringDecoder.LookupString(65204), Array.Empty<string>());
 		}
 		/// <summary>
 		/// Exporte runs on the UI thread, so the wait cursor and suspended layout stay in place
@@ -43,7 +42,7 @@ namespace WelvoMex {
 			this.SuspendLayout();
 			this.Cursor = Cursors.WaitCursor;
 			AppConnect.Support.claSupport support = new AppConnect.Support.claSupport(this.appConnect);
-			((ApplicationBag)this.appConnect.Bag).Progression.Formulaire_Principal = this;
+			this.appConnect.Bag.Progression.Formulaire_Principal = this;
 			support.Exporte(true, true);
 			// Starting a folder path opens it in the shell, showing the user where the package was
 			// written.
@@ -63,7 +62,7 @@ namespace WelvoMex {
 				this.SuspendLayout();
 				this.Cursor = Cursors.WaitCursor;
 				FolderBrowserDialog folderDialog = new FolderBrowserDialog();
-				folderDialog.Description = ((ApplicationBag)this.appConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(65258), ResourceStringDecoder.LookupString(65251), Array.Empty<string>());
+				folderDialog.Description = this.appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(65258), ResourceStringDecoder.LookupString(65251), Array.Empty<string>());
 				folderDialog.ShowNewFolderButton = true;
 				folderDialog.SelectedPath = this.appConnect.Repertoire_Stockage;
 				bool cancelled = folderDialog.ShowDialog() == DialogResult.Cancel;
