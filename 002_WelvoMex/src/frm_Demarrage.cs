@@ -25,7 +25,7 @@ namespace WelvoMex {
 		private void frm_Demarrage_Load(object sender, EventArgs e) {
 			// Shows Major.Minor.MajorRevision, and the build goes in its own label. MajorRevision
 			// is the high 16 bits of Revision, so version 4.2.7.65541 displays as "4.2.1".
-			VersionLabel.Text = new Version(Assembly.GetExecutingAssembly().GetName().Version.Major, Assembly.GetExecutingAssembly().GetName().Version.Minor, (int)Assembly.GetExecutingAssembly().GetName().Version.MajorRevision).ToString();
+			VersionLabel.Text = new Version(Assembly.GetExecutingAssembly().GetName().Version.Major, Assembly.GetExecutingAssembly().GetName().Version.Minor, Assembly.GetExecutingAssembly().GetName().Version.MajorRevision).ToString();
 			BuildLabel.Text = Assembly.GetExecutingAssembly().GetName().Version.Build.ToString();
 		}
 		protected override void Dispose(bool disposing) {

@@ -25,10 +25,10 @@ namespace WelvoMex
                 // already pending, and any other result is reported as a handled request. The
                 // environment id is widened from the form's short field to the long the call
                 // takes.
-                if ( _oApplication.Regeneration.Ajoute_Suppression_Tache((long)_shtEnvironnement, t.COD_Tache) == null )
-                    MessageBox.Show(this,((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0491", "La demande n'a pas été traitée car une demande similaire est déjà en cours.%/Veuillez vérifier dans l'écran de visualisation des demandes spéciales."),((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0084","Attention"),MessageBoxButtons.OK,MessageBoxIcon.Warning);
+                if ( _oApplication.Regeneration.Ajoute_Suppression_Tache(_shtEnvironnement, t.COD_Tache) == null )
+                    MessageBox.Show(this,claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0491", "La demande n'a pas été traitée car une demande similaire est déjà en cours.%/Veuillez vérifier dans l'écran de visualisation des demandes spéciales."),claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0084","Attention"),MessageBoxButtons.OK,MessageBoxIcon.Warning);
                 else
-                    MessageBox.Show(this,((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0406", "Demande Traitée"),((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0446","Demande spéciale"),MessageBoxButtons.OK,MessageBoxIcon.Information);
+                    MessageBox.Show(this,claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0406", "Demande Traitée"),claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0446","Demande spéciale"),MessageBoxButtons.OK,MessageBoxIcon.Information);
             }
         }
         #endregion
@@ -86,7 +86,7 @@ namespace WelvoMex
                 // A false return means the folder could not be opened and is reported to the user.
                 // No exception is expected from this path.
                 if (ClaIntegration.Ouvre_Repertoire(ClaEnvironnement,t.Date_Integration) == false)
-                    MessageBox.Show(this,((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0408", "Le répertoire n'existe plus ou est inaccessible"),((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0084","Attention"),MessageBoxButtons.OK,MessageBoxIcon.Warning);
+                    MessageBox.Show(this,claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0408", "Le répertoire n'existe plus ou est inaccessible"),claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0084","Attention"),MessageBoxButtons.OK,MessageBoxIcon.Warning);
             }
         }
 
@@ -99,7 +99,7 @@ namespace WelvoMex
                 claEnvironnement ClaEnvironnement = _oApplication.Environnements[(short)t.Session_Environnement.ID_Environnement];
 
                 if (ClaIntegration.Ouvre_Fichier_Journal(ClaEnvironnement, t.Date_Integration) == false)
-                    MessageBox.Show(this, ((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0409", "Le fichier journal n'existe plus ou est inaccessible"), ((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0084", "Attention"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0409", "Le fichier journal n'existe plus ou est inaccessible"), claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0084", "Attention"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
         }
 
@@ -114,7 +114,7 @@ namespace WelvoMex
                 // The error flag is passed along with the file name, so the same run may resolve
                 // to a different file when it failed.
                 if (ClaIntegration.Ouvre_Fichier_Integration(ClaEnvironnement, t.Date_Integration, t.Traitement_Fichier, t.EnErreur) == false)
-                    MessageBox.Show(this, ((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0410", "Le fichier n'existe plus ou est inaccessible"), ((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0084", "Attention"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0410", "Le fichier n'existe plus ou est inaccessible"), claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0084", "Attention"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
         }
 
@@ -127,7 +127,7 @@ namespace WelvoMex
                 // The error file is found from the run id alone, unlike the integration files,
                 // which need the environment and integration date.
                 if (_oApplication.Ouvrir_FichierErreurTraitement(t.ID_Traitement) == false)
-                    MessageBox.Show(this,((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0410", "Le fichier n'existe plus ou est inaccessible"),((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0084","Attention"),MessageBoxButtons.OK,MessageBoxIcon.Warning);
+                    MessageBox.Show(this,claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0410", "Le fichier n'existe plus ou est inaccessible"),claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0084","Attention"),MessageBoxButtons.OK,MessageBoxIcon.Warning);
             }
         }
         #endregion
@@ -221,20 +221,20 @@ namespace WelvoMex
 
             if ( this.dtg_Taches.CurrentRow != null )
             {
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0209","Filtrer sur cette valeur"),null,new EventHandler(f_Filtrer_Valeur));
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0471","Copier cette valeur"),null,new EventHandler(f_Copier_Valeur));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0209","Filtrer sur cette valeur"),null,new EventHandler(f_Filtrer_Valeur));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0471","Copier cette valeur"),null,new EventHandler(f_Copier_Valeur));
                 e.ContextMenu.Items.Add("-");
                 // The ERP filter entry is offered only when the menu opens on column index 1.
                 if (_currentColumn == 1)
                 {
-                    e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0209","Filtrer sur cet Identifiant ERP"),null,new EventHandler(f_Filtrer_ERP));
+                    e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0209","Filtrer sur cet Identifiant ERP"),null,new EventHandler(f_Filtrer_ERP));
                     e.ContextMenu.Items.Add("-");
                 }
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0210","Demande de régénération de dossier"),null,new EventHandler(f_Ajoute_Regeneration_Dossier));
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0211","Demande de régénération de la tâche"),null,new EventHandler(f_Ajoute_Regeneration_Tache));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0210","Demande de régénération de dossier"),null,new EventHandler(f_Ajoute_Regeneration_Dossier));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0211","Demande de régénération de la tâche"),null,new EventHandler(f_Ajoute_Regeneration_Tache));
                 e.ContextMenu.Items.Add("-");
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0212","Demande de suppression de dossier"),null,new EventHandler(f_Ajoute_Suppression_Dossier));
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0213","Demande de suppression de la tâche"),null,new EventHandler(f_Ajoute_Suppression_Tache));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0212","Demande de suppression de dossier"),null,new EventHandler(f_Ajoute_Suppression_Dossier));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0213","Demande de suppression de la tâche"),null,new EventHandler(f_Ajoute_Suppression_Tache));
             }
         }
 
@@ -245,8 +245,8 @@ namespace WelvoMex
 
             if ( this.dtg_Entites.CurrentRow != null )
             {
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0209","Filtrer sur cette valeur"),null,new EventHandler(f_Filtrer_Valeur));
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0471","Copier cette valeur"),null,new EventHandler(f_Copier_Valeur));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0209","Filtrer sur cette valeur"),null,new EventHandler(f_Filtrer_Valeur));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0471","Copier cette valeur"),null,new EventHandler(f_Copier_Valeur));
             }
 
         }
@@ -258,8 +258,8 @@ namespace WelvoMex
 
             if ( this.dtg_Dref.CurrentRow != null )
             {
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0209","Filtrer sur cette valeur"),null,new EventHandler(f_Filtrer_Valeur));
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0471","Copier cette valeur"),null,new EventHandler(f_Copier_Valeur));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0209","Filtrer sur cette valeur"),null,new EventHandler(f_Filtrer_Valeur));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0471","Copier cette valeur"),null,new EventHandler(f_Copier_Valeur));
             }
         }
 
@@ -270,8 +270,8 @@ namespace WelvoMex
 
             if ( this.dtg_Liens.CurrentRow != null )
             {
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0209","Filtrer sur cette valeur"),null,new EventHandler(f_Filtrer_Valeur));
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0471","Copier cette valeur"),null,new EventHandler(f_Copier_Valeur));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0209","Filtrer sur cette valeur"),null,new EventHandler(f_Filtrer_Valeur));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0471","Copier cette valeur"),null,new EventHandler(f_Copier_Valeur));
             }
         }
 
@@ -285,10 +285,10 @@ namespace WelvoMex
 
             if ( this.dtg_IP.CurrentRow != null )
             {
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0209","Filtrer sur cette valeur"),null,new EventHandler(f_Filtrer_Valeur));
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0471","Copier cette valeur"),null,new EventHandler(f_Copier_Valeur));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0209","Filtrer sur cette valeur"),null,new EventHandler(f_Filtrer_Valeur));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0471","Copier cette valeur"),null,new EventHandler(f_Copier_Valeur));
                 e.ContextMenu.Items.Add("-");
-                e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0210","Demande de régénération de dossier"),null,new EventHandler(f_Ajoute_Regeneration_Dossier));
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0210","Demande de régénération de dossier"),null,new EventHandler(f_Ajoute_Regeneration_Dossier));
             }
         }
         #endregion
@@ -365,16 +365,16 @@ namespace WelvoMex
             {
                 Entity.Traitement t = (Entity.Traitement)this.dtg_Traitements.CurrentRow.DataBoundItem;
 
-                ToolStripItem opt = e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0214","Ouvrir le répertoire d'intégration"),null,new EventHandler(f_Ouvrir_Repertoire_Integration));
+                ToolStripItem opt = e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0214","Ouvrir le répertoire d'intégration"),null,new EventHandler(f_Ouvrir_Repertoire_Integration));
                 // The three integration entries stay visible but are enabled only for an
                 // integrated run. The error file entry depends only on EnErreur.
                 opt.Enabled = t.EstIntegrer;
-                opt = e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0215","Ouvrir le journal d'import"),null,new EventHandler(f_Ouvrir_Journal_Integration));
+                opt = e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0215","Ouvrir le journal d'import"),null,new EventHandler(f_Ouvrir_Journal_Integration));
                 opt.Enabled = t.EstIntegrer;
-                opt = e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0216","Ouvrir le fichier d'import"),null,new EventHandler(f_Ouvrir_Fichier_Integration));
+                opt = e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0216","Ouvrir le fichier d'import"),null,new EventHandler(f_Ouvrir_Fichier_Integration));
                 opt.Enabled = t.EstIntegrer; 
                 e.ContextMenu.Items.Add("-");
-                opt = e.ContextMenu.Items.Add(((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0217","Ouvrir le fichier d'erreur du traitement"),null,new EventHandler(f_Ouvrir_Fichier_Erreur_Traitement));
+                opt = e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0217","Ouvrir le fichier d'erreur du traitement"),null,new EventHandler(f_Ouvrir_Fichier_Erreur_Traitement));
                 opt.Enabled = t.EnErreur;
             }
         }
