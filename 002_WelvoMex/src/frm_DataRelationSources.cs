@@ -8,7 +8,6 @@ using AppConnect;
 using AppConnect.Classes;
 using AppConnect.Sources;
 using ObvaLio;
-using ApplicationBag = ObvaLio.claBag;
 using Colonne = AppConnect.Sources.Colonne;
 
 namespace WelvoMex
@@ -144,8 +143,8 @@ namespace WelvoMex
             {
                 if (String.IsNullOrWhiteSpace(this.txt_Libelle.BoxText) == true)
                 {
-                    MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "frm_DataRelationSources_69", "Le libellé est obligatoire."),
-                                          ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Msg_DirectPlanning", "Direct Planning"),
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "frm_DataRelationSources_69", "Le libellé est obligatoire."),
+                                          claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Msg_DirectPlanning", "Direct Planning"),
                                           MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     break;
                 }
@@ -155,23 +154,23 @@ namespace WelvoMex
                 {
                     if (mEnv.Relation_Existe(this.txt_Libelle.BoxText.Trim()) == true)
                     {
-                        MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "frm_DataRelationSources_70", "Une relation portant ce libellé existe déjà."),
-                                              ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Msg_DirectPlanning", "Direct Planning"),
+                        MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "frm_DataRelationSources_70", "Une relation portant ce libellé existe déjà."),
+                                              claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Msg_DirectPlanning", "Direct Planning"),
                                               MessageBoxButtons.OK, MessageBoxIcon.Warning);
                         break;
                     }
                 }
                 if (lsb_Source_A.Items.Count == 0 || lsb_Source_B.Items.Count == 0)
                 {
-                    MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "frm_DataRelationSources_71", "Veuillez sélectionner au moins une colonne dans chaque source."),
-                                          ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Msg_DirectPlanning", "Direct Planning"),
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "frm_DataRelationSources_71", "Veuillez sélectionner au moins une colonne dans chaque source."),
+                                          claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Msg_DirectPlanning", "Direct Planning"),
                                           MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     break;
                 }
                 if (lsb_Source_A.Items.Count != lsb_Source_B.Items.Count)
                 {
-                    MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "frm_DataRelationSources_72", "Le nombre de colonnes sélectionnées doit être identique dans les deux sources."),
-                                          ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Msg_DirectPlanning", "Direct Planning"),
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "frm_DataRelationSources_72", "Le nombre de colonnes sélectionnées doit être identique dans les deux sources."),
+                                          claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Msg_DirectPlanning", "Direct Planning"),
                                           MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     break;
                 }
@@ -188,8 +187,8 @@ namespace WelvoMex
 
                     if (v_Colonne1.Data_Type != v_Colonne2.Data_Type)
                     {
-                        if (MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "frm_DataRelationSources_123", "Les types de données de la ligne {0} sont différents. Continuer ?", i.ToString()),
-                                            ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Msg_DirectPlanning", "Direct Planning"),
+                        if (MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "frm_DataRelationSources_123", "Les types de données de la ligne {0} sont différents. Continuer ?", i.ToString()),
+                                            claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Msg_DirectPlanning", "Direct Planning"),
                                             MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.No)
                         {
                             // Answering No rejects the form at once. Answering Yes moves on to the

@@ -1,7 +1,6 @@
 using System;
 using System.Windows.Forms;
 using ObvaLio;
-using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {
@@ -36,10 +35,10 @@ namespace WelvoMex
 
         private void Set_Language()
         {
-            this.Text = ((ApplicationBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7315), ResourceStringDecoder.LookupString(7393));
-            txt_Date.LabelText = ((ApplicationBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7375), ResourceStringDecoder.LookupString(7518));
-            btn_Annuler.Text = ((ApplicationBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7871), ResourceStringDecoder.LookupString(7860));
-            btn_Valider.Text = ((ApplicationBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7820), ResourceStringDecoder.LookupString(7813));
+            this.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7315), ResourceStringDecoder.LookupString(7393));
+            txt_Date.LabelText = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7375), ResourceStringDecoder.LookupString(7518));
+            btn_Annuler.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7871), ResourceStringDecoder.LookupString(7860));
+            btn_Valider.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7820), ResourceStringDecoder.LookupString(7813));
         }
 
 

@@ -10,7 +10,6 @@ using CalreVo.Controls;
 using Calrevo.Controls;
 using WelvoMex;
 using System.Reflection;
-using ApplicationBag = ObvaLio.claBag;
 using Colonne = AppConnect.Sources.Colonne;
 
 namespace WelvoMex
@@ -155,48 +154,48 @@ namespace WelvoMex
             // The title is built in two parts, a mode prefix followed by a suffix for the method
             // type. Formulaire_Localiser's title is overwritten here.
             if (p_blnAjout)
-                this.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_MODE_AJOUT", "Ajout ");
+                this.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_MODE_AJOUT", "Ajout ");
             else
-                this.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_MODE_MODIFICATION", "Modification ");
+                this.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_MODE_MODIFICATION", "Modification ");
 
             switch (pTypeMethode)
             {
                 case eTypeMethodeCalcul.etmValeur:
-                    this.Text += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_VALEUR", " d'une méthode de calcul de type valeur");
+                    this.Text += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_VALEUR", " d'une méthode de calcul de type valeur");
                     optFormule.Checked = true;
                     optColonne.Enabled = false;
                     break;
 
                 case eTypeMethodeCalcul.etmSubstitution:
-                    this.Text += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_SUBSTITUTION", " d'une méthode de calcul de type daptation");
+                    this.Text += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_SUBSTITUTION", " d'une méthode de calcul de type daptation");
                     break;
 
                 case eTypeMethodeCalcul.etmActivation:
-                    this.Text += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_ACTIVATION", " d'une méthode de calcul de type activation");
+                    this.Text += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_ACTIVATION", " d'une méthode de calcul de type activation");
                     optFormule.Checked = true;
                     optColonne.Enabled = false;
                     break;
 
                 case eTypeMethodeCalcul.etmFormat:
-                    this.Text += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_FORMAT", " d'une méthode de calcul de type format");
+                    this.Text += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_FORMAT", " d'une méthode de calcul de type format");
                     optFormule.Checked = true;
                     optColonne.Enabled = false;
                     break;
 
                 case eTypeMethodeCalcul.etmColor:
-                    this.Text += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_COLOR", " d'une méthode de calcul de type couleur");
+                    this.Text += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_COLOR", " d'une méthode de calcul de type couleur");
                     optFormule.Checked = true;
                     optColonne.Enabled = false;
                     break;
 
                 case eTypeMethodeCalcul.etmCalculSpecifiqueV6:
-                    this.Text += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_CALCULSPECIFIQUEV6", " d'une méthode de calcul de type télécalcul spécifique V6");
+                    this.Text += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_CALCULSPECIFIQUEV6", " d'une méthode de calcul de type télécalcul spécifique V6");
                     optFormule.Checked = true;
                     optColonne.Enabled = false;
                     break;
 
                 default:
-                    this.Text += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_METHODEDECALCUL", " d'une méthode de calcul");
+                    this.Text += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TITRE_TM_METHODEDECALCUL", " d'une méthode de calcul");
                     break;
             }
 
@@ -248,7 +247,7 @@ namespace WelvoMex
             if (pAjout)
             {
                 pColonne = new Colonne();
-                pColonne.Libelle = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_NVLLE_COLONNE_LIBELLE", "Nouvelle colonne calculée");
+                pColonne.Libelle = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_NVLLE_COLONNE_LIBELLE", "Nouvelle colonne calculée");
                 pColonne.Colonne_Type = this.Type_Colonne;
             }
 
@@ -274,32 +273,32 @@ namespace WelvoMex
                         case eTypeMethodeCalcul.etmValeur:
                             break;
                         case eTypeMethodeCalcul.etmFormat:
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_FORMATER_CHAINE", "Formater la chaine");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_FORMATER_CHAINE", "Formater la chaine");
                             this.pMethode.Code += System.Environment.NewLine;
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_COMMENTAIRE", "\t");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_COMMENTAIRE", "\t");
                             this.pMethode.Code += System.Environment.NewLine;
                             break;
                         case eTypeMethodeCalcul.etmActivation:
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_RETOURNER", "Retourner");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_RETOURNER", "Retourner");
                             this.pMethode.Code += System.Environment.NewLine;
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_COMMENTAIRE", "\t");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_COMMENTAIRE", "\t");
                             this.pMethode.Code += System.Environment.NewLine;
                             break;
                         case eTypeMethodeCalcul.etmSubstitution:
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_GESTION_SUBSTITUTION", "Gérer la substitution");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_GESTION_SUBSTITUTION", "Gérer la substitution");
                             this.pMethode.Code += System.Environment.NewLine;
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_RETOURNER", "Retourner");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_RETOURNER", "Retourner");
                             this.pMethode.Code += System.Environment.NewLine;
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_COMMENTAIRE", "\t");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_COMMENTAIRE", "\t");
                             this.pMethode.Code += System.Environment.NewLine;
                             break;
                         case eTypeMethodeCalcul.etmColor:
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_GESTION_COULEUR_ZONE", "Gérer la couleur des zones");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_GESTION_COULEUR_ZONE", "Gérer la couleur des zones");
                             this.pMethode.Code += System.Environment.NewLine;
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_COULEUR_DESCRIPTION", "");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_COULEUR_DESCRIPTION", "");
                             this.pMethode.Code += System.Environment.NewLine;
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_EXEMPLE_TITRE", "");
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_EXEMPLE_DEBUT", "");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_EXEMPLE_TITRE", "");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_EXEMPLE_DEBUT", "");
                             this.pMethode.Code += System.Environment.NewLine;
                             // The apostrophe makes each example line a VB comment, so the template
                             // still compiles.
@@ -316,18 +315,18 @@ namespace WelvoMex
                             this.pMethode.Code += "'Exemple ligne 11" + System.Environment.NewLine;
                             this.pMethode.Code += "'Exemple ligne 12" + System.Environment.NewLine;
                             this.pMethode.Code += System.Environment.NewLine;
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_COULEUR_FIN", "");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_COULEUR_FIN", "");
                             this.pMethode.Code += System.Environment.NewLine;
                             this.pMethode.Code += System.Environment.NewLine;
                             break;
                         case eTypeMethodeCalcul.etmCalculSpecifiqueV6:
                             // The default text starts with an apostrophe so the banner line is a
                             // VB comment.
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TELCALCUL", '\'' + "----------- Début du télécalcul spécifique -----------");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_TELCALCUL", '\'' + "----------- Début du télécalcul spécifique -----------");
                             this.pMethode.Code += System.Environment.NewLine;
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_EXEMPLE_TITRE", "");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_EXEMPLE_TITRE", "");
                             this.pMethode.Code += System.Environment.NewLine;
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_EXEMPLE_DEBUT", "");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_EXEMPLE_DEBUT", "");
                             this.pMethode.Code += System.Environment.NewLine;
                             this.pMethode.Code += "'Exemple ligne 1" + System.Environment.NewLine;
                             this.pMethode.Code += "'Exemple ligne 2" + System.Environment.NewLine;
@@ -342,11 +341,11 @@ namespace WelvoMex
                             this.pMethode.Code += "'Exemple ligne 11" + System.Environment.NewLine;
                             this.pMethode.Code += "'Exemple ligne 12" + System.Environment.NewLine;
                             this.pMethode.Code += System.Environment.NewLine;
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_TELECALCUL_RETOUR", "");
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_TELECALCUL_RETOUR_VALEUR", "");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_TELECALCUL_RETOUR", "");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_TELECALCUL_RETOUR_VALEUR", "");
                             this.pMethode.Code += System.Environment.NewLine;
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_TELECALCUL_FIN", "");
-                            this.pMethode.Code += ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_TELECALCUL_FIN_VALEUR", "");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_TELECALCUL_FIN", "");
+                            this.pMethode.Code += claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_MODELE_TELECALCUL_FIN_VALEUR", "");
                             this.pMethode.Code += System.Environment.NewLine;
                             this.pMethode.Code += System.Environment.NewLine;
                             break;
@@ -380,15 +379,15 @@ namespace WelvoMex
 
         public void Formulaire_Localiser()
         {
-            this.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ASSISTANT", " Assistant de saisie");
-            this.txtnom.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_COLONNE_NOM", "Nom de la colonne utilisateur");
-            this.cmdvalider.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_BOUTON_VALIDER", "&Valider");
-            this.cmdTester.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_BOUTON_TESTER", "Tester");
-            this.cmdannuler.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_BOUTON_ANNULER", "&Annuler");
-            this.label1.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_COMBO_TITRE", "Type de retour de la méthode");
-            this.optFormule.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_OPTION_FORMULE", "Mode formule, la méthode ne s'applique qu'à la cellule sur laquelle elle travaille");
-            this.optColonne.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_OPTION_COLONNE", "Mode colonne, la méthode s'applique à toute la colonne, les données non autorisées ( en conflit) sont contrôlées à notre valeur par défaut");
-            this.cboTypeRetour.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_COMBO_TYPERETOUR", "Type");
+            this.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ASSISTANT", " Assistant de saisie");
+            this.txtnom.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_COLONNE_NOM", "Nom de la colonne utilisateur");
+            this.cmdvalider.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_BOUTON_VALIDER", "&Valider");
+            this.cmdTester.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_BOUTON_TESTER", "Tester");
+            this.cmdannuler.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_BOUTON_ANNULER", "&Annuler");
+            this.label1.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_COMBO_TITRE", "Type de retour de la méthode");
+            this.optFormule.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_OPTION_FORMULE", "Mode formule, la méthode ne s'applique qu'à la cellule sur laquelle elle travaille");
+            this.optColonne.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_OPTION_COLONNE", "Mode colonne, la méthode s'applique à toute la colonne, les données non autorisées ( en conflit) sont contrôlées à notre valeur par défaut");
+            this.cboTypeRetour.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_COMBO_TYPERETOUR", "Type");
         }
 
         /// <summary>
@@ -421,7 +420,7 @@ namespace WelvoMex
             // duplicate check.
             if (this.pSourceObjet != null && pSourceObjet.Colonnes_Calculees_Existe(pColonne) && pAjout)
             {
-                MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ERR_VALIDATION_MODIFCOLONNE", "La colonne indiquée existe déjà dans cette source\nMerci de la renommer avant de continuer"), ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ERR_VALIDATION_NOMEXISTANT", "Nom existant"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
+                MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ERR_VALIDATION_MODIFCOLONNE", "La colonne indiquée existe déjà dans cette source\nMerci de la renommer avant de continuer"), claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ERR_VALIDATION_NOMEXISTANT", "Nom existant"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
                 return false;
 
             }
@@ -487,17 +486,17 @@ namespace WelvoMex
             // have run, or SelectedItem is null and the cast throws.
             if (!CompilateurDPC.Tester_Code(this.pTypeMethode, strFormule, GetTypeFromTypeCode(this.cboTypeRetour.Visible ? (System.TypeCode)((cboItem)(this.cboTypeRetour.SelectedItem)).Valeur : System.TypeCode.Boolean), ref arrErrors))
             {
-                string strMsg = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ERREUR_VALIDATION", "Votre code n'a pas pu être validé, veuillez comprendre les erreurs de compilation suivantes:") + Environment.NewLine;
+                string strMsg = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ERREUR_VALIDATION", "Votre code n'a pas pu être validé, veuillez comprendre les erreurs de compilation suivantes:") + Environment.NewLine;
                 foreach (String s in arrErrors)
                 { strMsg += s + Environment.NewLine; }
-                MessageBox.Show(this, strMsg, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ERREUR_VALIDATION_TITRE", "Erreur de validation"), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(this, strMsg, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ERREUR_VALIDATION_TITRE", "Erreur de validation"), MessageBoxButtons.OK, MessageBoxIcon.Error);
                 intRetour = false;
             }
             else
             {
                 if (!p_blnSilencieux)
                 {
-                    MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_REUSSITE_TEST", "Bravo vous avez écrit un code valide !"), ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ERREUR_VALIDATION_TITRE", "Erreur de validation"), MessageBoxButtons.OK, MessageBoxIcon.Information);
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_REUSSITE_TEST", "Bravo vous avez écrit un code valide !"), claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ERREUR_VALIDATION_TITRE", "Erreur de validation"), MessageBoxButtons.OK, MessageBoxIcon.Information);
                 }
                 intRetour = true;
             }
@@ -523,7 +522,7 @@ namespace WelvoMex
             {
                 if (System.Text.RegularExpressions.Regex.Match(p_strCode, string.Format(strPattern, s), System.Text.RegularExpressions.RegexOptions.IgnoreCase).Length > 0)
                 {
-                    colErreur.Add(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ERREUR_VALIDATION_CODE_INCORRET", "L'utilisation de la constante {0} n'est pas conforme, elle va être remplacée par valeur spécifique transmise par les programmes en cas d'appel depuis la SV", s));
+                    colErreur.Add(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "WELVOMEX.FRM_FORMULE_ERREUR_VALIDATION_CODE_INCORRET", "L'utilisation de la constante {0} n'est pas conforme, elle va être remplacée par valeur spécifique transmise par les programmes en cas d'appel depuis la SV", s));
                 }
 
             }

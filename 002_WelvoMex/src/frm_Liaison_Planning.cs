@@ -177,15 +177,15 @@ namespace WelvoMex
         private void pInitialiserMessages()
         {
             //Titre
-            this.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58211), ResourceStringDecoder.LookupString(58224));
+            this.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58211), ResourceStringDecoder.LookupString(58224));
             //Libellés
-            cbxBasesdedonnees.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58179), ResourceStringDecoder.LookupString(58194));
-            rdbServeurDistant.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58543), ResourceStringDecoder.LookupString(58510));
-            rdbActuelneLocal.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58603), ResourceStringDecoder.LookupString(58592));
+            cbxBasesdedonnees.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58179), ResourceStringDecoder.LookupString(58194));
+            rdbServeurDistant.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58543), ResourceStringDecoder.LookupString(58510));
+            rdbActuelneLocal.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58603), ResourceStringDecoder.LookupString(58592));
             //Boutons
-            btnAnnuler.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58613), ResourceStringDecoder.LookupString(58921));
-            btnTester.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58913), ResourceStringDecoder.LookupString(58918));
-            btnOk.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58943), ResourceStringDecoder.LookupString(58932));
+            btnAnnuler.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58613), ResourceStringDecoder.LookupString(58921));
+            btnTester.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58913), ResourceStringDecoder.LookupString(58918));
+            btnOk.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(58943), ResourceStringDecoder.LookupString(58932));
         }
 
         private void pRechargerListeServeur()
@@ -313,7 +313,7 @@ namespace WelvoMex
                     //le serveur saisi libre n'existe pas
                     if (cbxServeur.SelectedValue == null || Uri.CheckHostName((string)cbxServeur.SelectedValue) == UriHostNameType.Unknown)
                     {
-                        MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6174), ResourceStringDecoder.LookupString(6252)), this.Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                        MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6174), ResourceStringDecoder.LookupString(6252)), this.Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
 
                         this.Cursor = Cursors.Default;
                         return;
@@ -355,7 +355,7 @@ namespace WelvoMex
             // and the reload stops.
             if (dataBase.Test_Serveur() == false)
             {
-                MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6589), ResourceStringDecoder.LookupString(6578)) + Environment.NewLine + dataBase.ErrorMsg, this.Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6589), ResourceStringDecoder.LookupString(6578)) + Environment.NewLine + dataBase.ErrorMsg, this.Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
 
                 this.Cursor = Cursors.Default;
 
@@ -372,7 +372,7 @@ namespace WelvoMex
             //il n'y a aucune base sur le serveur
             if (bases.ListeBases.Count == 0)
             {
-                MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6919), ResourceStringDecoder.LookupString(6940)), this.Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6919), ResourceStringDecoder.LookupString(6940)), this.Text, MessageBoxButtons.OK, MessageBoxIcon.Error);
 
                 this.Cursor = Cursors.Default;
                 cbxBasesdedonnees.ReadOnly = true;
@@ -430,16 +430,16 @@ namespace WelvoMex
                 // The progress display is stopped only outside batch mode, and before the message
                 // box.
                 if (!claGlobalInfo.ModeBatch)
-                    (((ApplicationBag)this._Environnement.Application.Bag)).Progression.Stop();
+                    (this._Environnement.Application.Bag).Progression.Stop();
 
-                MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7924), ResourceStringDecoder.LookupString(7885)), ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7726), ResourceStringDecoder.LookupString(7719)), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7924), ResourceStringDecoder.LookupString(7885)), claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7726), ResourceStringDecoder.LookupString(7719)), MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
             else
             {
                 if (!claGlobalInfo.ModeBatch)
-                    (((ApplicationBag)this._Environnement.Application.Bag)).Progression.Stop();
+                    (this._Environnement.Application.Bag).Progression.Stop();
 
-                MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7695), ResourceStringDecoder.LookupString(7709)), ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4799), ResourceStringDecoder.LookupString(4788)), MessageBoxButtons.OK, MessageBoxIcon.Information);
+                MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7695), ResourceStringDecoder.LookupString(7709)), claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4799), ResourceStringDecoder.LookupString(4788)), MessageBoxButtons.OK, MessageBoxIcon.Information);
             }
 
             return true;

@@ -3,7 +3,6 @@ using System.Windows.Forms;
 using ObvaLio;
 using AppConnect.Bases;
 using AppConnect;
-using ApplicationBag = ObvaLio.claBag;
 
 
 namespace WelvoMex
@@ -82,13 +81,13 @@ namespace WelvoMex
 
         private void Set_Language()
         {
-            lbl_Serveur.Text = ((ApplicationBag)oAppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6383), ResourceStringDecoder.LookupString(6397));
-            rdb_local.Text = ((ApplicationBag)oAppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6152), ResourceStringDecoder.LookupString(6145));
-            rdb_EnReseau.Text = ((ApplicationBag)oAppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6167), ResourceStringDecoder.LookupString(6550));
-            txt_Nom_Base.LabelText = ((ApplicationBag)oAppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6652), ResourceStringDecoder.LookupString(6645));
-            this.Text = ((ApplicationBag)oAppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6608), ResourceStringDecoder.LookupString(6441));
-            txt_Jours.LabelText = ((ApplicationBag)oAppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6458), ResourceStringDecoder.LookupString(6451));
-            chk_Active.LabelText = ((ApplicationBag)oAppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6458), ResourceStringDecoder.LookupString(6499));
+            lbl_Serveur.Text = oAppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6383), ResourceStringDecoder.LookupString(6397));
+            rdb_local.Text = oAppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6152), ResourceStringDecoder.LookupString(6145));
+            rdb_EnReseau.Text = oAppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6167), ResourceStringDecoder.LookupString(6550));
+            txt_Nom_Base.LabelText = oAppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6652), ResourceStringDecoder.LookupString(6645));
+            this.Text = oAppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6608), ResourceStringDecoder.LookupString(6441));
+            txt_Jours.LabelText = oAppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6458), ResourceStringDecoder.LookupString(6451));
+            chk_Active.LabelText = oAppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6458), ResourceStringDecoder.LookupString(6499));
         }
 
 
@@ -135,11 +134,11 @@ namespace WelvoMex
             // same flag.
             if (!claGlobalInfo.ModeBatch)
             {
-                ((ApplicationBag)oAppConnect.Bag).Progression.Start();
+                oAppConnect.Bag.Progression.Start();
 
-                ((ApplicationBag)oAppConnect.Bag).Progression.Titre = ((ApplicationBag)oAppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6828),
+                oAppConnect.Bag.Progression.Titre = oAppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(6828),
                                                         ResourceStringDecoder.LookupString(6815));
-                ((ApplicationBag)oAppConnect.Bag).Progression.ModifierProgression1(0, ((ApplicationBag)oAppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7075),
+                oAppConnect.Bag.Progression.ModifierProgression1(0, oAppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7075),
                                                                     ResourceStringDecoder.LookupString(7093)));
             }
 
@@ -156,7 +155,7 @@ namespace WelvoMex
             }
 
             if (!claGlobalInfo.ModeBatch)
-                ((ApplicationBag)oAppConnect.Bag).Progression.Stop();
+                oAppConnect.Bag.Progression.Stop();
 
             // Brings the dialog back in front after the progress window closes.
             this.BringToFront();
@@ -202,7 +201,7 @@ namespace WelvoMex
             // The cut-off is today at midnight minus the days, so 10 days on 25 March gives 15
             // March. The label is refreshed only when txt_Jours loses focus, not when
             // Nombre_Jours_Session is set.
-            lbl_date.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7729), ResourceStringDecoder.LookupString(7755), DateTime.Now.Date.AddDays(-(int)txt_Jours.Value).ToString());
+            lbl_date.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(7729), ResourceStringDecoder.LookupString(7755), DateTime.Now.Date.AddDays(-(int)txt_Jours.Value).ToString());
         }
 
     }

@@ -7,7 +7,6 @@ using CalreVo.Controls;
 using AppConnect.Generique;
 using ObvaLio;
 using WelvoMex.Entity;
-using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {
@@ -447,8 +446,8 @@ namespace WelvoMex
 
             if (frm_epuration.ShowDialog(this) == DialogResult.OK)
             {                
-                string titre = ((ApplicationBag)this._Application.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(2873), ResourceStringDecoder.LookupString(2871));
-                string message = ((ApplicationBag)this._Application.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(2817), ResourceStringDecoder.LookupString(2847));
+                string titre = this._Application.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(2873), ResourceStringDecoder.LookupString(2871));
+                string message = this._Application.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(2817), ResourceStringDecoder.LookupString(2847));
 
                 if(MessageBox.Show(this,message, titre, MessageBoxButtons.YesNo, MessageBoxIcon.Warning) == DialogResult.Yes)
                 {
@@ -457,17 +456,17 @@ namespace WelvoMex
                     this.Cursor = Cursors.WaitCursor;
                     // In batch mode the progress display is skipped entirely. Start and Stop calls
                     // must stay guarded the same way.
-                    if (!claGlobalInfo.ModeBatch) ((ApplicationBag)this._Application.Bag).Progression.ModifierProgression1(0, ((ApplicationBag)this._Application.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(2903), ResourceStringDecoder.LookupString(3244)));
-                    if (!claGlobalInfo.ModeBatch) ((ApplicationBag)this._Application.Bag).Progression.Start();
+                    if (!claGlobalInfo.ModeBatch) this._Application.Bag.Progression.ModifierProgression1(0, this._Application.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(2903), ResourceStringDecoder.LookupString(3244)));
+                    if (!claGlobalInfo.ModeBatch) this._Application.Bag.Progression.Start();
 
                    // Supprimer_Session receives the limit date chosen in the purge window. A false
                    // result is handled as a failed deletion.
                    if(! this._Application.Session_Management.Supprimer_Session(frm_epuration.Date_Limite))
                     {
-                        if (!claGlobalInfo.ModeBatch) ((ApplicationBag)this._Application.Bag).Progression.Stop();
+                        if (!claGlobalInfo.ModeBatch) this._Application.Bag.Progression.Stop();
 
-                        titre = ((ApplicationBag)this._Application.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(3323), ResourceStringDecoder.LookupString(3294));
-                        message = ((ApplicationBag)this._Application.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(3126), ResourceStringDecoder.LookupString(3094));
+                        titre = this._Application.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(3323), ResourceStringDecoder.LookupString(3294));
+                        message = this._Application.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(3126), ResourceStringDecoder.LookupString(3094));
                         MessageBox.Show(this, message, titre, MessageBoxButtons.OK, MessageBoxIcon.Error);
 
                         // The list is reloaded without filters even on failure, because part of
@@ -488,7 +487,7 @@ namespace WelvoMex
                         this.Trier_Les_Sessions(ResourceStringDecoder.LookupString(3466), ListSortDirection.Descending);
                     }
 
-                    if (!claGlobalInfo.ModeBatch) ((ApplicationBag)this._Application.Bag).Progression.Stop();
+                    if (!claGlobalInfo.ModeBatch) this._Application.Bag.Progression.Stop();
                     // Reached on both outcomes, so the cursor is always restored once the user has
                     // confirmed.
                     this.Cursor = Cursors.Default;

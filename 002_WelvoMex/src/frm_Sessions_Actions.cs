@@ -8,7 +8,6 @@ using System.Drawing;
 using System.Linq;
 using System.Windows.Forms;
 using CalreVo.Controls;
-using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {
@@ -94,10 +93,10 @@ namespace WelvoMex
         private void Form_TextDefine()
         {
             //en tete du formulaire
-            this.Text = ((ApplicationBag)oAppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, "form", "Title_Permissions");
+            this.Text = oAppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "form", "Title_Permissions");
             // The session key is passed as the argument for the placeholder in the header text.
-            label1.Text = ((ApplicationBag)oAppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, "form", "DG_Header1", new string[] { cle.ToString() });
-            btnFermer.Text = ((ApplicationBag)oAppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, "General", "Lib_Fermer");
+            label1.Text = oAppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "form", "DG_Header1", new string[] { cle.ToString() });
+            btnFermer.Text = oAppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "General", "Lib_Fermer");
         }
         #endregion Methodes sur le formulaire
 
@@ -109,7 +108,7 @@ namespace WelvoMex
         {
             VSDataGridViewColumn vsCol;
 
-            vsCol = this.grdActions.AddColumn(((ApplicationBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Visual2005", "CBX_Name"), "dateAction",
+            vsCol = this.grdActions.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Visual2005", "CBX_Name"), "dateAction",
                 eTextBoxColumnType.DateTime, 100, true);
             vsCol.Autosize = true;
             vsCol.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
@@ -123,13 +122,13 @@ namespace WelvoMex
             vsCol.Format = "dd/MM/yyyy HH:mm";
 
 
-            vsCol = this.grdActions.AddColumn(((ApplicationBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Visual2005", "BTN_Form"), "Form",
+            vsCol = this.grdActions.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Visual2005", "BTN_Form"), "Form",
                 eTextBoxColumnType.Text, 100, true);
             vsCol.Autosize = true;
             vsCol.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
             vsCol.SortMode = DataGridViewColumnSortMode.NotSortable;
 
-            vsCol = this.grdActions.AddColumn(((ApplicationBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "form", "Title_wait"), "IsBusy",
+            vsCol = this.grdActions.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "form", "Title_wait"), "IsBusy",
                 eTextBoxColumnType.Text, 100, true);
             vsCol.Autosize = true;
             vsCol.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
@@ -189,7 +188,7 @@ namespace WelvoMex
             // The menu is cleared each time, so "view" is the only entry offered.
             e.ContextMenu.Items.Clear();
             //Ajouter menu afficher
-            e.ContextMenu.Items.Add(((ApplicationBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "General", "Lib_Visualiser"),
+            e.ContextMenu.Items.Add(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "General", "Lib_Visualiser"),
                 null, this.grd_MnuAfficher);
         }
 

@@ -13,7 +13,6 @@ using WelvoMex;
 using WelvoMex.Classes;
 using System.Data;
 using CalreVo.Controls;
-using ApplicationBag = ObvaLio.claBag;
 using Colonne = AppConnect.Sources.Colonne;
 
 namespace WelvoMex
@@ -139,25 +138,25 @@ namespace WelvoMex
         }
         private void Formulaire_Traduire()
         {
-            this.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(3663), ResourceStringDecoder.LookupString(3868));
+            this.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(3663), ResourceStringDecoder.LookupString(3868));
 
-            vtb_ColRetourValide.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(434), ResourceStringDecoder.LookupString(395));
-            vtb_ColRetourAnnule.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(415), ResourceStringDecoder.LookupString(404));
-            vtb_ColIgnorerError.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(486), ResourceStringDecoder.LookupString(511));
-            vtb_ColJetErreur.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(463), ResourceStringDecoder.LookupString(471));
-            vtb_configSource.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(282), ResourceStringDecoder.LookupString(275));
-            vtb_nomEnvironnement.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(381), ResourceStringDecoder.LookupString(370));
-            vtb_Source.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(348), ResourceStringDecoder.LookupString(341));
-            vtb_meth_Apres.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(674), ResourceStringDecoder.LookupString(699));
-            vtb_meth_Avant.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(643), ResourceStringDecoder.LookupString(664));
+            vtb_ColRetourValide.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(434), ResourceStringDecoder.LookupString(395));
+            vtb_ColRetourAnnule.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(415), ResourceStringDecoder.LookupString(404));
+            vtb_ColIgnorerError.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(486), ResourceStringDecoder.LookupString(511));
+            vtb_ColJetErreur.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(463), ResourceStringDecoder.LookupString(471));
+            vtb_configSource.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(282), ResourceStringDecoder.LookupString(275));
+            vtb_nomEnvironnement.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(381), ResourceStringDecoder.LookupString(370));
+            vtb_Source.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(348), ResourceStringDecoder.LookupString(341));
+            vtb_meth_Apres.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(674), ResourceStringDecoder.LookupString(699));
+            vtb_meth_Avant.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(643), ResourceStringDecoder.LookupString(664));
 
-            btn_colonne.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(737), ResourceStringDecoder.LookupString(742));
-            btn_ajouter.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1021), ResourceStringDecoder.LookupString(1010));
-            btn_supprimer.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(976), ResourceStringDecoder.LookupString(809));
-            btn_modifier.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(822), ResourceStringDecoder.LookupString(772));
-            btn_Ok.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(866), ResourceStringDecoder.LookupString(891));
+            btn_colonne.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(737), ResourceStringDecoder.LookupString(742));
+            btn_ajouter.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1021), ResourceStringDecoder.LookupString(1010));
+            btn_supprimer.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(976), ResourceStringDecoder.LookupString(809));
+            btn_modifier.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(822), ResourceStringDecoder.LookupString(772));
+            btn_Ok.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(866), ResourceStringDecoder.LookupString(891));
 
-            vgb_Colonnes.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(892), ResourceStringDecoder.LookupString(885));
+            vgb_Colonnes.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(892), ResourceStringDecoder.LookupString(885));
         }
         /// <summary>
         /// The left button of the configuration box is enabled only for a source whose
@@ -213,7 +212,7 @@ namespace WelvoMex
         }
         private void M_Source_Error(object sender, EventArgs e)
         {
-            MessageBox.Show(m_Source.LastError, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(839), ResourceStringDecoder.LookupString(860)), MessageBoxButtons.OK, MessageBoxIcon.Error);
+            MessageBox.Show(m_Source.LastError, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(839), ResourceStringDecoder.LookupString(860)), MessageBoxButtons.OK, MessageBoxIcon.Error);
         }
         /// <summary>
         /// The tree is rebuilt from scratch. Source columns go at the top level and computed
@@ -243,7 +242,7 @@ namespace WelvoMex
             // The group node's Tag stays null. Formulaire_Verifier and the Editer_*_Click handlers
             // rely on that to treat it as "no column". Arbre_Noeud_Calcule finds this node by its
             // text, so its lookup must give the same text as this one.
-            _Calculees = new TreeNode(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(854), ResourceStringDecoder.LookupString(1210)));
+            _Calculees = new TreeNode(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(854), ResourceStringDecoder.LookupString(1210)));
             vsTreeView1.Nodes.Add(_Calculees);
             foreach (Colonne _met in m_Source.Colonnes_Calculees)
             {
@@ -349,7 +348,7 @@ namespace WelvoMex
                 this.ResumeLayout();
                 this.Cursor = Cursors.Default;
 
-                Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1177), ResourceStringDecoder.LookupString(1175), _obj.Libelle));
+                Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1177), ResourceStringDecoder.LookupString(1175), _obj.Libelle));
 
             }
             _Fmethode.Dispose();
@@ -360,7 +359,7 @@ namespace WelvoMex
             TreeNode _nd = null;
             foreach (TreeNode _anode in vsTreeView1.Nodes)
             {
-                if (_anode.Text == ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1224), ResourceStringDecoder.LookupString(1222)))
+                if (_anode.Text == claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1224), ResourceStringDecoder.LookupString(1222)))
                 {
                     _nd = _anode;
                     break;
@@ -418,7 +417,7 @@ namespace WelvoMex
 
                 Formulaire_Verifier();
                 Formulaire_Recalculer();
-                Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1501), ResourceStringDecoder.LookupString(1323), _obj.Libelle));
+                Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1501), ResourceStringDecoder.LookupString(1323), _obj.Libelle));
 
             }
 
@@ -446,7 +445,7 @@ namespace WelvoMex
 
             Formulaire_Recalculer();
 
-            Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1285), ResourceStringDecoder.LookupString(1306), _obj.Libelle));
+            Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1285), ResourceStringDecoder.LookupString(1306), _obj.Libelle));
         }
         /// <summary>
         /// _a is 1 for the method run before reading and 2 for the one run after.
@@ -510,11 +509,11 @@ namespace WelvoMex
                         m_Source.MethodeAvantLectureDonnees.ID = m_Source.getEnvironnement().Compilateur.get_MethodeID_ByLibelle(_nommethode);
                         if (Nouvelle)
                         {
-                            Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1612), ResourceStringDecoder.LookupString(1838)));
+                            Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1612), ResourceStringDecoder.LookupString(1838)));
                         }
                         else
                         {
-                            Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1813), ResourceStringDecoder.LookupString(1864)));
+                            Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(1813), ResourceStringDecoder.LookupString(1864)));
                         }
 
                         break;
@@ -534,11 +533,11 @@ namespace WelvoMex
 
                         if (Nouvelle)
                         {
-                            Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(14561), ResourceStringDecoder.LookupString(14552)));
+                            Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(14561), ResourceStringDecoder.LookupString(14552)));
                         }
                         else
                         {
-                            Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(14627), ResourceStringDecoder.LookupString(14648)));
+                            Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(14627), ResourceStringDecoder.LookupString(14648)));
                         }
                         break;
                 }
@@ -554,8 +553,8 @@ namespace WelvoMex
         /// </summary>
         private void Formulaire_Supprimer_Methode(bool _a)
         {
-            if (MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15035), ResourceStringDecoder.LookupString(15024)),
-                ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15096), ResourceStringDecoder.LookupString(15055)), MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
+            if (MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15035), ResourceStringDecoder.LookupString(15024)),
+                claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15096), ResourceStringDecoder.LookupString(15055)), MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
             {
                 switch (_a)
                 {
@@ -563,13 +562,13 @@ namespace WelvoMex
                         m_Source.MethodeAvantLectureDonnees = null;
                         vtb_meth_Avant.Text = string.Empty;
                         vtb_meth_Avant.Rbtn2Visible = false;
-                        Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15065), ResourceStringDecoder.LookupString(15070)));
+                        Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15065), ResourceStringDecoder.LookupString(15070)));
                         break;
                     default:
                         m_Source.MethodeApresLectureDonnees = null;
                         vtb_meth_Apres.Text = string.Empty;
                         vtb_meth_Apres.Rbtn2Visible = false;
-                        Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(14862), ResourceStringDecoder.LookupString(14869)));
+                        Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(14862), ResourceStringDecoder.LookupString(14869)));
                         break;
                 }
 
@@ -586,7 +585,7 @@ namespace WelvoMex
         {
             Form_Configuration_Source _frm = m_Source.getFormulaire();
             _frm.Configurer();
-            _frm.Change_Language(((ApplicationBag)claAppConnect.Instance().Bag).Local.Language);
+            _frm.Change_Language(claAppConnect.Instance().Bag.Local.Language);
             _frm.Charger(m_Source.Configuration);
 
             if (_frm.ShowDialog(this) == DialogResult.OK)
@@ -601,7 +600,7 @@ namespace WelvoMex
                 vtb_configSource.Text = m_Source.Configuration_ToString();
                 Formulaire_DesactiverTraitement(false);
 
-                Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15575), ResourceStringDecoder.LookupString(15411)));
+                Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15575), ResourceStringDecoder.LookupString(15411)));
             }
             Formulaire_Configurer();
         }
@@ -709,16 +708,16 @@ namespace WelvoMex
                         vtb_ordre.Text = (_obj.Order + 1).ToString() + ResourceStringDecoder.LookupString(15457) + m_Source.Converti_OrdreToString(_obj.Order + 1) + ResourceStringDecoder.LookupString(15482);
                         TypeCode _t =Type.GetTypeCode(_obj.Data_Type);
                         _t = claTypeDonnees.getTypeStandard(_t);
-                        vtb_DataType.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15486), ResourceStringDecoder.LookupString(15479)) + claTypeDonnees.getLibelleStandard(_t);
+                        vtb_DataType.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15486), ResourceStringDecoder.LookupString(15479)) + claTypeDonnees.getLibelleStandard(_t);
                         // With no chosen code, the type name falls back to the standard type of
                         // Data_Type.
                         if (_obj.Data_Type_Code == TypeCode.Empty)
                         {
-                            vtb_nomtype.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15428), ResourceStringDecoder.LookupString(15453)) + claTypeDonnees.getLibelleStandard(_t);
+                            vtb_nomtype.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15428), ResourceStringDecoder.LookupString(15453)) + claTypeDonnees.getLibelleStandard(_t);
                         }
                         else
                         {
-                            vtb_nomtype.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15428), ResourceStringDecoder.LookupString(15453)) + claTypeDonnees.getLibelleStandard(_obj.Data_Type_Code);
+                            vtb_nomtype.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15428), ResourceStringDecoder.LookupString(15453)) + claTypeDonnees.getLibelleStandard(_obj.Data_Type_Code);
                         }
 
                     }
@@ -729,8 +728,8 @@ namespace WelvoMex
                         btn_supprimer.Enabled = true;
                         vtb_nomColonne.Text = _obj.Libelle;
                         vtb_ordre.Visible = false;
-                        vtb_DataType.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15782), ResourceStringDecoder.LookupString(15745));
-                        vtb_nomtype.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15428), ResourceStringDecoder.LookupString(15453)) + claTypeDonnees.getLibelleStandard(_obj.Data_Type_Code);
+                        vtb_DataType.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15782), ResourceStringDecoder.LookupString(15745));
+                        vtb_nomtype.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15428), ResourceStringDecoder.LookupString(15453)) + claTypeDonnees.getLibelleStandard(_obj.Data_Type_Code);
                     }
                 }
             }
@@ -755,7 +754,7 @@ namespace WelvoMex
                 if (_fcolonne.ShowDialog(this) == DialogResult.OK)
                 {
                     Formulaire_Verifier();
-                    Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15640), ResourceStringDecoder.LookupString(15638), _obj.Libelle));
+                    Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15640), ResourceStringDecoder.LookupString(15638), _obj.Libelle));
                 }
                 _fcolonne.Dispose();
             }
@@ -773,8 +772,8 @@ namespace WelvoMex
         {
             if (string.IsNullOrWhiteSpace(vtb_nomEnvironnement.Text))
             {
-                MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(16058), ResourceStringDecoder.LookupString(16008)),
-                    ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(16125), ResourceStringDecoder.LookupString(16114)), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(16058), ResourceStringDecoder.LookupString(16008)),
+                    claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(16125), ResourceStringDecoder.LookupString(16114)), MessageBoxButtons.OK, MessageBoxIcon.Error);
             }
             else
             {
@@ -782,8 +781,8 @@ namespace WelvoMex
                 // check.
                 if (!m_Source.getEnvironnement().Liste_Sources.Test_Nom(vtb_nomEnvironnement.Text, m_Source.Numero))
                 {
-                    MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(16075), ResourceStringDecoder.LookupString(16064)),
-                        ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(16125), ResourceStringDecoder.LookupString(16114)), MessageBoxButtons.OK, MessageBoxIcon.Error);
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(16075), ResourceStringDecoder.LookupString(16064)),
+                        claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(16125), ResourceStringDecoder.LookupString(16114)), MessageBoxButtons.OK, MessageBoxIcon.Error);
                 }
                 else
                 {
@@ -853,7 +852,7 @@ namespace WelvoMex
                     {
                         m_Source.Colonne_Arret = (Colonne)vsTreeView1.SelectedNode.Tag;
                         vtb_ColIgnorerError.Text = m_Source.Colonne_Arret.Libelle;
-                        Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15908), ResourceStringDecoder.LookupString(15872)));
+                        Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15908), ResourceStringDecoder.LookupString(15872)));
                     }
                 }
             }
@@ -868,7 +867,7 @@ namespace WelvoMex
                     {
                         m_Source.Colonne_A_Ignorer = (Colonne)vsTreeView1.SelectedNode.Tag;
                         vtb_ColRetourValide.Text = m_Source.Colonne_A_Ignorer.Libelle;
-                        Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15984), ResourceStringDecoder.LookupString(15950)));
+                        Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(15984), ResourceStringDecoder.LookupString(15950)));
                     }
                 }
             }
@@ -883,7 +882,7 @@ namespace WelvoMex
                     {
                         m_Source.Colonne_Cloturer = (Colonne)vsTreeView1.SelectedNode.Tag;
                         vtb_ColJetErreur.Text = m_Source.Colonne_Cloturer.Libelle;
-                        Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(16263), ResourceStringDecoder.LookupString(16284)));
+                        Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(16263), ResourceStringDecoder.LookupString(16284)));
                     }
                 }
             }
@@ -898,7 +897,7 @@ namespace WelvoMex
                     {
                         m_Source.Colonne_Annuler = (Colonne)vsTreeView1.SelectedNode.Tag;
                         vtb_ColRetourAnnule.Text = m_Source.Colonne_Annuler.Libelle;
-                        Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(12475), ResourceStringDecoder.LookupString(12425)));
+                        Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(12475), ResourceStringDecoder.LookupString(12425)));
                     }
                 }
             }
@@ -907,19 +906,19 @@ namespace WelvoMex
         {
             m_Source.Colonne_Arret = null;
             vtb_ColIgnorerError.Text = string.Empty;
-            Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(12512), ResourceStringDecoder.LookupString(12834)));
+            Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(12512), ResourceStringDecoder.LookupString(12834)));
         }
         private void btn_colValideSupprimer_Click(object sender, EventArgs e)
         {
             m_Source.Colonne_A_Ignorer = null;
             vtb_ColRetourValide.Text = string.Empty;
-            Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(12806), ResourceStringDecoder.LookupString(12820)));
+            Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(12806), ResourceStringDecoder.LookupString(12820)));
         }
         private void btn_colErreurSupprimer_Click(object sender, EventArgs e)
         {
             m_Source.Colonne_Cloturer = null;
             vtb_ColJetErreur.Text = string.Empty;
-            Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(12865), ResourceStringDecoder.LookupString(12895)));
+            Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(12865), ResourceStringDecoder.LookupString(12895)));
         }
         private void vsTreeView1_NodeMouseDoubleClick(object sender, TreeNodeMouseClickEventArgs e)
         {
@@ -977,7 +976,7 @@ namespace WelvoMex
         {
             m_Source.Colonne_Annuler = null;
             vtb_ColRetourAnnule.Text = string.Empty;
-            Log(((ApplicationBag)Connect.Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(13193), ResourceStringDecoder.LookupString(13198)));
+            Log(Connect.Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(13193), ResourceStringDecoder.LookupString(13198)));
 
         }
 

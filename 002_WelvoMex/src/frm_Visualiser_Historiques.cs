@@ -10,7 +10,6 @@ using System.ComponentModel;
 using System.Linq;
 using System.Windows.Forms;
 using CalreVo.Controls;
-using ApplicationBag = ObvaLio.claBag;
 
 namespace WelvoMex
 {
@@ -130,16 +129,16 @@ namespace WelvoMex
 
         private void TraductionEcran()
         {
-            this.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            this.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                 nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                 nameof(Resources.Form_Title));
-            cboEnvironnements.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            cboEnvironnements.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                 nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                 nameof(Resources.cboEnvironnements_LabelText));
-            cboTypeHistorique.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            cboTypeHistorique.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                 nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                 nameof(Resources.cboTypeHistorique_LabelText));
-            btnFermer.Text = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            btnFermer.Text = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                 nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                 nameof(Resources.btnFermer_Text));
         }
@@ -269,7 +268,7 @@ namespace WelvoMex
                             // The displayed text comes from GetText, using the source, the
                             // localisation code and the description taken from the attributes.
                             var cboItem = new WelvoMex.cboItem(
-                                ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(
+                                claAppConnect.Instance().Bag.Local.GetText(
                                     Convert.ToInt32(attributesSource[0].SourceLocalisation),
                                     attributesLocalisation[0].CodeLocalisation, attributes[0].Description), intValue);
                             cboTypeHistorique.Items.Add(cboItem);
@@ -341,25 +340,25 @@ namespace WelvoMex
             HistoColonnes_Initialise();
             // Column 0 is the one that Formulaire_Configurer and the Shown handler fill with the
             // treatment id, so every type's layout must keep that column first.
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(3847), ResourceStringDecoder.LookupString(3967)),
                 ResourceStringDecoder.LookupString(3913), (eTextBoxColumnType)2, 50, true, null);
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(3911), ResourceStringDecoder.LookupString(3932)),
                 ResourceStringDecoder.LookupString(3923), (eTextBoxColumnType)5, 100, true, null);
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(185), ResourceStringDecoder.LookupString(190)),
                 ResourceStringDecoder.LookupString(190), eTextBoxColumnType.Text, 40, true, null);
-            VSDataGridViewColumn column = dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            VSDataGridViewColumn column = dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(183), ResourceStringDecoder.LookupString(452)),
                 ResourceStringDecoder.LookupString(477), eTextBoxColumnType.Text, 120, true, null);
             // This column fills the width left by the fixed columns.
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(312), ResourceStringDecoder.LookupString(305)),
                 ResourceStringDecoder.LookupString(305), eTextBoxColumnType.Text, 100, true, null);
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(312), ResourceStringDecoder.LookupString(267)),
                 ResourceStringDecoder.LookupString(1166), (eTextBoxColumnType)2, 60, true, null);
         }
@@ -372,19 +371,19 @@ namespace WelvoMex
             // As for tasks, column 0 takes the treatment id filter and the last column fills the
             // remaining width.
             HistoColonnes_Initialise();
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1518), ResourceStringDecoder.LookupString(1532)),
                 ResourceStringDecoder.LookupString(1487), (eTextBoxColumnType)2, 50, true, null);
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1759), ResourceStringDecoder.LookupString(1581)),
                 ResourceStringDecoder.LookupString(1568), (eTextBoxColumnType)5, 100, true, null);
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1590), ResourceStringDecoder.LookupString(1551)),
                 ResourceStringDecoder.LookupString(1551), eTextBoxColumnType.Text, 40, true, null);
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1605), ResourceStringDecoder.LookupString(1626)),
                 ResourceStringDecoder.LookupString(1618), (eTextBoxColumnType)2, 140, true, null);
-            VSDataGridViewColumn column = dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            VSDataGridViewColumn column = dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1954), ResourceStringDecoder.LookupString(1979)),
                 ResourceStringDecoder.LookupString(1982), eTextBoxColumnType.Text, 120, true, null);
             column.Autosize = true;
@@ -399,19 +398,19 @@ namespace WelvoMex
             // As for tasks, column 0 takes the treatment id filter and the last column fills the
             // remaining width.
             HistoColonnes_Initialise();
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1931), ResourceStringDecoder.LookupString(1920)),
                 ResourceStringDecoder.LookupString(1946), (eTextBoxColumnType)2, 50, true, null);
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(2024), ResourceStringDecoder.LookupString(2017)),
                 ResourceStringDecoder.LookupString(2020), (eTextBoxColumnType)5, 100, true, null);
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(14757), ResourceStringDecoder.LookupString(14771)),
                 ResourceStringDecoder.LookupString(14771), eTextBoxColumnType.Text, 40, true, null);
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(14728), ResourceStringDecoder.LookupString(14726)),
                 ResourceStringDecoder.LookupString(14831), (eTextBoxColumnType)2, 140, true, null);
-            VSDataGridViewColumn column = dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            VSDataGridViewColumn column = dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(14847), ResourceStringDecoder.LookupString(14836)),
                 ResourceStringDecoder.LookupString(14795), eTextBoxColumnType.Text, 120, true, null);
             column.Autosize = true;
@@ -426,21 +425,21 @@ namespace WelvoMex
             // As for tasks, column 0 takes the treatment id filter; here the fill column sits
             // before the last fixed column.
             HistoColonnes_Initialise();
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13002), ResourceStringDecoder.LookupString(13018)),
                 ResourceStringDecoder.LookupString(13012), (eTextBoxColumnType)2, 50, true, null);
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(12870), ResourceStringDecoder.LookupString(13305)),
                 ResourceStringDecoder.LookupString(13308), (eTextBoxColumnType)5, 100, true, null);
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13250), ResourceStringDecoder.LookupString(13275)),
                 ResourceStringDecoder.LookupString(13275), eTextBoxColumnType.Text, 40, true, null);
-            VSDataGridViewColumn column = dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            VSDataGridViewColumn column = dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13264), ResourceStringDecoder.LookupString(13090)),
                 ResourceStringDecoder.LookupString(13134), eTextBoxColumnType.Text, 120, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13144), ResourceStringDecoder.LookupString(13137)),
                 ResourceStringDecoder.LookupString(13481), (eTextBoxColumnType)2, 40, true, null);
         }
@@ -452,27 +451,27 @@ namespace WelvoMex
         {
             // As for tasks, column 0 takes the treatment id filter.
             HistoColonnes_Initialise();
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13493), ResourceStringDecoder.LookupString(13442)),
                 ResourceStringDecoder.LookupString(13468), (eTextBoxColumnType)2, 50, true, null);
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13546), ResourceStringDecoder.LookupString(13539)),
                 ResourceStringDecoder.LookupString(13542), (eTextBoxColumnType)5, 80, true, null);
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13516), ResourceStringDecoder.LookupString(13509)),
                 ResourceStringDecoder.LookupString(13509), eTextBoxColumnType.Text, 40, true, null);
-            VSDataGridViewColumn column = dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            VSDataGridViewColumn column = dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13530), ResourceStringDecoder.LookupString(13348)),
                 ResourceStringDecoder.LookupString(13362), eTextBoxColumnType.Text, 120, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
             // Links have two fill columns, and they share the remaining width.
-            column = dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            column = dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13317), ResourceStringDecoder.LookupString(13408)),
                 ResourceStringDecoder.LookupString(13378), eTextBoxColumnType.Text, 120, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
-            dgwHistorique.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13395), ResourceStringDecoder.LookupString(13702)),
                 ResourceStringDecoder.LookupString(13727), (eTextBoxColumnType)2, 60, true, null);
         }
@@ -508,31 +507,31 @@ namespace WelvoMex
             {
                 case eTypeHistorique.Tache:
                     LoadHistoriqueTache(lstFilter);
-                    txtNbreLignes.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    txtNbreLignes.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                         nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                         nameof(Resources.txtNbreLignes_Tache_LabelText));
                     break;
                 case eTypeHistorique.Entite:
                     LoadHistoriqueEntite(lstFilter);
-                    txtNbreLignes.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    txtNbreLignes.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                         nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                         nameof(Resources.txtNbreLignes_Entites_LabelText));
                     break;
                 case eTypeHistorique.Donnee_Reference:
                     LoadHistoriqueDemandeIntervention(lstFilter);
-                    txtNbreLignes.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    txtNbreLignes.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                         nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                         nameof(Resources.txtNbreLignes_DREF_LabelText));
                     break;
                 case eTypeHistorique.Information_Process:
                     LoadHistoriqueIP(lstFilter);
-                    txtNbreLignes.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    txtNbreLignes.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                         nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                         nameof(Resources.txtNbreLignes_IP_LabelText));
                     break;
                 case eTypeHistorique.Lien:
                     LoadHistoriqueLien(lstFilter);
-                    txtNbreLignes.LabelText = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    txtNbreLignes.LabelText = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                         nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                         nameof(Resources.txtNbreLignes_Lien_LabelText));
                     break;
@@ -676,20 +675,20 @@ namespace WelvoMex
             this.dgwModifications.Columns.Clear();
             // The property names Nom, Modif, Avant and Apres bind these columns to
             // ModificationItemDisplay. Renaming either side breaks the binding silently.
-            this.dgwModifications.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            this.dgwModifications.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                     nameof(Resources.grdChamp_HeaderText)),
                 "Nom",
                 eTextBoxColumnType.Text, 200);
-            this.dgwModifications.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            this.dgwModifications.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                     nameof(Resources.grdModif_HeaderText)),
                 "Modif", eTextBoxColumnType.Text, 100);
-            this.dgwModifications.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            this.dgwModifications.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                     nameof(Resources.grdAvant_HeaderText)),
                 "Avant", eTextBoxColumnType.Text, 100);
-            this.dgwModifications.AddColumn(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+            this.dgwModifications.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                     nameof(Resources.grdApres_HeaderText)),
                 "Apres", eTextBoxColumnType.Text, 100);
@@ -855,7 +854,7 @@ namespace WelvoMex
                                         // The label is the entity's Libelle followed by the
                                         // localized JSon_Entite text, formatted with the entity
                                         // number.
-                                        clsItem.Nom = clsEntite.Libelle + ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                                        clsItem.Nom = clsEntite.Libelle + claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                                             nameof(Resources.JSon_Entite), intPosEntite.ToString());
                                     }
@@ -907,7 +906,7 @@ namespace WelvoMex
                                                 int intPos = Convert.ToInt32(strDatas.Substring(intPosIndex + 1));
                                                 if (clsMarqueur.Items[intPos] != null)
                                                 {
-                                                    clsItem.Nom = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                                                    clsItem.Nom = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                                                         nameof(WelvoMex.Properties.Resources
                                                             .frm_Visualiser_Historiques),
                                                         nameof(Resources.JSon_Marqueur)) + clsMarqueur.Libelle +
@@ -923,19 +922,19 @@ namespace WelvoMex
                                                 // Any other sub-field keeps its raw name.
                                                 if (strDatas == Properties.Resources.MARQ_EDITION_MANUELLE)
                                                 {
-                                                    clsItem.Nom = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                                                    clsItem.Nom = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                                                         nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                                                         nameof(Resources.JSon_Editionmanuelle)) + clsMarqueur.Libelle;
                                                 }
                                                 else if (strDatas == Properties.Resources.MARQ_CONFIRMATION_MANUELLE)
                                                 {
-                                                    clsItem.Nom = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                                                    clsItem.Nom = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                                                         nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                                                         nameof(Resources.JSon_Confirmationmanuelle)) + clsMarqueur.Libelle;
                                                 }
                                                 else if (strDatas == Properties.Resources.MARQ_CONFIRMATION_AUTO)
                                                 {
-                                                    clsItem.Nom = ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                                                    clsItem.Nom = claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                                                         nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                                                         nameof(Resources.JSon_Confirmationauto)) + clsMarqueur.Libelle;
                                                 }
@@ -1070,7 +1069,7 @@ namespace WelvoMex
             //Est-ce que la ligne choisie n'est pas nulle
             if (dgwHistorique.CurrentRow != null)
             {
-                e.ContextMenu.Items.Add(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                         nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                         nameof(Resources.cmsFiltrer_Text)),
                     null, dgwHistorique_ContextMenu_Filtrer);
@@ -1079,20 +1078,20 @@ namespace WelvoMex
                 if (typeHisto == eTypeHistorique.Tache)
                 {
                     e.ContextMenu.Items.Add("-");
-                    e.ContextMenu.Items.Add(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.cmsRegene_OF_Text)),
                         null, dgwHistorique_ContextMenu_RegenererOF);
-                    e.ContextMenu.Items.Add(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.cmsRegeneration_Text)),
                         null, dgwHistorique_ContextMenu_RegenererTache);
                     e.ContextMenu.Items.Add("-");
-                    e.ContextMenu.Items.Add(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.cmsRegeneOnlyOF_Text)),
                         null, dgwHistorique_ContextMenu_RegenererOF_Only);
-                    e.ContextMenu.Items.Add(((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    e.ContextMenu.Items.Add(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.cmsRegeneOnlyTache_Text)),
                         null, dgwHistorique_ContextMenu_RegenererTache_Only);
@@ -1137,20 +1136,20 @@ namespace WelvoMex
                 Entity.Demande clsDemande = claAppConnect.Instance().Regeneration.Ajoute_Generation_OF(intEnv, clsTache.Code_OF);
                 if (clsDemande != null)
                 {
-                    MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeOFPlace_Text)),
-                        ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                        claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeOFPlace_Title)),
                         MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
                 }
                 else
                 {
-                    MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeOFPlaceErreur_Text)),
-                        ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                        claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeOFPlaceErreur_Title)),
                         MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
@@ -1178,18 +1177,18 @@ namespace WelvoMex
                 Entity.Demande clsDemande = claAppConnect.Instance().Regeneration.Ajoute_Generation_Tache(intEnv, clsTache.COD_Tache);
                 if (clsDemande != null)
                 {
-                    MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
-                            nameof(Resources.msgDemandeTachePlace_Text)), ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                            nameof(Resources.msgDemandeTachePlace_Text)), claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeTachePlace_Title)), MessageBoxButtons.OK,
                         MessageBoxIcon.Asterisk);
                 }
                 else
                 {
-                    MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
-                            nameof(Resources.msgDemandeTachePlaceErreur_Text)), ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                            nameof(Resources.msgDemandeTachePlaceErreur_Text)), claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeTachePlaceErreur_Title)), MessageBoxButtons.OK,
                         MessageBoxIcon.Exclamation);
@@ -1217,20 +1216,20 @@ namespace WelvoMex
                 Entity.Demande clsDemande = claAppConnect.Instance().Regeneration.Ajoute_Generation_OF(intEnv, clsTache.Code_OF);
                 if (clsDemande != null)
                 {
-                    MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeGlobOFPlace_Text)),
-                        ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                        claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeGlobOFPlace_Title)), MessageBoxButtons.OK,
                         MessageBoxIcon.Asterisk);
                 }
                 else
                 {
-                    MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeGlobOFPlaceErreur_Text)),
-                        ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                        claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeGlobOFPlaceErreur_Title)), MessageBoxButtons.OK,
                         MessageBoxIcon.Exclamation);
@@ -1258,20 +1257,20 @@ namespace WelvoMex
                 Entity.Demande clsDemande = claAppConnect.Instance().Regeneration.Ajoute_Generation_Tache(intEnv, clsTache.COD_Tache);
                 if (clsDemande != null)
                 {
-                    MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeGlobTachePlace_Text)),
-                        ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                        claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeGlobTachePlace_Title)), MessageBoxButtons.OK,
                         MessageBoxIcon.Asterisk);
                 }
                 else
                 {
-                    MessageBox.Show(this, ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                    MessageBox.Show(this, claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeGlobTachePlaceErreur_Text)),
-                        ((ApplicationBag)claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory,
+                        claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                             nameof(WelvoMex.Properties.Resources.frm_Visualiser_Historiques),
                             nameof(Resources.msgDemandeGlobTachePlaceErreur_Title)), MessageBoxButtons.OK,
                         MessageBoxIcon.Exclamation);
