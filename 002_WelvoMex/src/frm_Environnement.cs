@@ -1758,7 +1758,7 @@ namespace WelvoMex
 			this.cbo_Relation.ImageItemVisible = true;
 			this.cbo_Relation.ImageList = this.img_Liste;
 			this.cbo_Relation.Item0ForeColor = System.Drawing.Color.Blue;
-			this.cbo_Relation.ItemImageMethodSelection = (CalreVo.Controls.eItemImageMethodSelection)1;
+			this.cbo_Relation.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.DirectStore;
 			this.cbo_Relation.LabelFont = new System.Drawing.Font(ResourceStringDecoder.LookupString(63484), 8.25F);
 			this.cbo_Relation.LabelText = ResourceStringDecoder.LookupString(59676);
 			this.cbo_Relation.Location = new System.Drawing.Point(12, 172);
@@ -1778,7 +1778,7 @@ namespace WelvoMex
 			this.cbo_Source.ImageItemVisible = true;
 			this.cbo_Source.ImageList = this.img_Liste;
 			this.cbo_Source.Item0ForeColor = System.Drawing.Color.Blue;
-			this.cbo_Source.ItemImageMethodSelection = (CalreVo.Controls.eItemImageMethodSelection)1;
+			this.cbo_Source.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.DirectStore;
 			this.cbo_Source.LabelFont = new System.Drawing.Font(ResourceStringDecoder.LookupString(63484), 8.25F);
 			this.cbo_Source.LabelText = ResourceStringDecoder.LookupString(59748);
 			this.cbo_Source.LbtnButtonVisible = true;
@@ -1818,7 +1818,7 @@ namespace WelvoMex
 			this.cbo_ConfigurationEnCours.ImageItemVisible = true;
 			this.cbo_ConfigurationEnCours.ImageList = this.img_Liste;
 			this.cbo_ConfigurationEnCours.Item0ForeColor = System.Drawing.Color.Blue;
-			this.cbo_ConfigurationEnCours.ItemImageMethodSelection = (CalreVo.Controls.eItemImageMethodSelection)1;
+			this.cbo_ConfigurationEnCours.ItemImageMethodSelection = CalreVo.Controls.eItemImageMethodSelection.DirectStore;
 			this.cbo_ConfigurationEnCours.LabelFont = new System.Drawing.Font(ResourceStringDecoder.LookupString(63484), 8.25F);
 			this.cbo_ConfigurationEnCours.LabelText = ResourceStringDecoder.LookupString(60707);
 			this.cbo_ConfigurationEnCours.Location = new System.Drawing.Point(12, 215);

@@ -342,10 +342,10 @@ namespace WelvoMex
             // treatment id, so every type's layout must keep that column first.
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(3847), ResourceStringDecoder.LookupString(3967)),
-                ResourceStringDecoder.LookupString(3913), (eTextBoxColumnType)2, 50, true, null);
+                ResourceStringDecoder.LookupString(3913), eTextBoxColumnType.Integer, 50, true, null);
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(3911), ResourceStringDecoder.LookupString(3932)),
-                ResourceStringDecoder.LookupString(3923), (eTextBoxColumnType)5, 100, true, null);
+                ResourceStringDecoder.LookupString(3923), eTextBoxColumnType.DateTime, 100, true, null);
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(185), ResourceStringDecoder.LookupString(190)),
                 ResourceStringDecoder.LookupString(190), eTextBoxColumnType.Text, 40, true, null);
@@ -360,7 +360,7 @@ namespace WelvoMex
                 ResourceStringDecoder.LookupString(305), eTextBoxColumnType.Text, 100, true, null);
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(312), ResourceStringDecoder.LookupString(267)),
-                ResourceStringDecoder.LookupString(1166), (eTextBoxColumnType)2, 60, true, null);
+                ResourceStringDecoder.LookupString(1166), eTextBoxColumnType.Integer, 60, true, null);
         }
 
         /// <summary>
@@ -373,16 +373,16 @@ namespace WelvoMex
             HistoColonnes_Initialise();
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1518), ResourceStringDecoder.LookupString(1532)),
-                ResourceStringDecoder.LookupString(1487), (eTextBoxColumnType)2, 50, true, null);
+                ResourceStringDecoder.LookupString(1487), eTextBoxColumnType.Integer, 50, true, null);
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1759), ResourceStringDecoder.LookupString(1581)),
-                ResourceStringDecoder.LookupString(1568), (eTextBoxColumnType)5, 100, true, null);
+                ResourceStringDecoder.LookupString(1568), eTextBoxColumnType.DateTime, 100, true, null);
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1590), ResourceStringDecoder.LookupString(1551)),
                 ResourceStringDecoder.LookupString(1551), eTextBoxColumnType.Text, 40, true, null);
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1605), ResourceStringDecoder.LookupString(1626)),
-                ResourceStringDecoder.LookupString(1618), (eTextBoxColumnType)2, 140, true, null);
+                ResourceStringDecoder.LookupString(1618), eTextBoxColumnType.Integer, 140, true, null);
             VSDataGridViewColumn column = dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1954), ResourceStringDecoder.LookupString(1979)),
                 ResourceStringDecoder.LookupString(1982), eTextBoxColumnType.Text, 120, true, null);
@@ -400,16 +400,16 @@ namespace WelvoMex
             HistoColonnes_Initialise();
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(1931), ResourceStringDecoder.LookupString(1920)),
-                ResourceStringDecoder.LookupString(1946), (eTextBoxColumnType)2, 50, true, null);
+                ResourceStringDecoder.LookupString(1946), eTextBoxColumnType.Integer, 50, true, null);
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(2024), ResourceStringDecoder.LookupString(2017)),
-                ResourceStringDecoder.LookupString(2020), (eTextBoxColumnType)5, 100, true, null);
+                ResourceStringDecoder.LookupString(2020), eTextBoxColumnType.DateTime, 100, true, null);
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(14757), ResourceStringDecoder.LookupString(14771)),
                 ResourceStringDecoder.LookupString(14771), eTextBoxColumnType.Text, 40, true, null);
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(14728), ResourceStringDecoder.LookupString(14726)),
-                ResourceStringDecoder.LookupString(14831), (eTextBoxColumnType)2, 140, true, null);
+                ResourceStringDecoder.LookupString(14831), eTextBoxColumnType.Integer, 140, true, null);
             VSDataGridViewColumn column = dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(14847), ResourceStringDecoder.LookupString(14836)),
                 ResourceStringDecoder.LookupString(14795), eTextBoxColumnType.Text, 120, true, null);
@@ -427,10 +427,10 @@ namespace WelvoMex
             HistoColonnes_Initialise();
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13002), ResourceStringDecoder.LookupString(13018)),
-                ResourceStringDecoder.LookupString(13012), (eTextBoxColumnType)2, 50, true, null);
+                ResourceStringDecoder.LookupString(13012), eTextBoxColumnType.Integer, 50, true, null);
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(12870), ResourceStringDecoder.LookupString(13305)),
-                ResourceStringDecoder.LookupString(13308), (eTextBoxColumnType)5, 100, true, null);
+                ResourceStringDecoder.LookupString(13308), eTextBoxColumnType.DateTime, 100, true, null);
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13250), ResourceStringDecoder.LookupString(13275)),
                 ResourceStringDecoder.LookupString(13275), eTextBoxColumnType.Text, 40, true, null);
@@ -441,7 +441,7 @@ namespace WelvoMex
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13144), ResourceStringDecoder.LookupString(13137)),
-                ResourceStringDecoder.LookupString(13481), (eTextBoxColumnType)2, 40, true, null);
+                ResourceStringDecoder.LookupString(13481), eTextBoxColumnType.Integer, 40, true, null);
         }
 
         /// <summary>
@@ -453,10 +453,10 @@ namespace WelvoMex
             HistoColonnes_Initialise();
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13493), ResourceStringDecoder.LookupString(13442)),
-                ResourceStringDecoder.LookupString(13468), (eTextBoxColumnType)2, 50, true, null);
+                ResourceStringDecoder.LookupString(13468), eTextBoxColumnType.Integer, 50, true, null);
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13546), ResourceStringDecoder.LookupString(13539)),
-                ResourceStringDecoder.LookupString(13542), (eTextBoxColumnType)5, 80, true, null);
+                ResourceStringDecoder.LookupString(13542), eTextBoxColumnType.DateTime, 80, true, null);
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13516), ResourceStringDecoder.LookupString(13509)),
                 ResourceStringDecoder.LookupString(13509), eTextBoxColumnType.Text, 40, true, null);
@@ -473,7 +473,7 @@ namespace WelvoMex
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
             dgwHistorique.AddColumn(claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory,
                     ResourceStringDecoder.LookupString(13395), ResourceStringDecoder.LookupString(13702)),
-                ResourceStringDecoder.LookupString(13727), (eTextBoxColumnType)2, 60, true, null);
+                ResourceStringDecoder.LookupString(13727), eTextBoxColumnType.Integer, 60, true, null);
         }
 
         /// <summary>
