@@ -79,7 +79,7 @@ namespace ObvaLio
 
 		public override bool Charger(object p_strCodeUniteOeuvre)
 		{
-			return Charger((string)p_strCodeUniteOeuvre.ToString());
+			return Charger(p_strCodeUniteOeuvre.ToString());
 		}
 
 		public bool Charger(string p_strCodeUniteOeuvre)

@@ -246,7 +246,7 @@ namespace ObvaLio.AppLayer
                 eEnum = (eCleSysRegistre_Taches)(6 + w_nNumParam - 1);
 
                 // ToString turns whatever the registry returns into text before the blank test.
-                if (!string.IsNullOrWhiteSpace((string)this.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, eEnum).ToString()))
+                if (!string.IsNullOrWhiteSpace(this.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Ressource, eEnum).ToString()))
                 {
                     eCleSysRegistre_Ressource eEnumColor;
                     eEnumColor = (eCleSysRegistre_Ressource)(16 + w_nNumParam - 1);
