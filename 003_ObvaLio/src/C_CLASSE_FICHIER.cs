@@ -343,8 +343,7 @@ namespace ObvaLio
         protected string GetChaineFinale()
         {
             System.IO.Stream stream = _stmFinal;
-            string t = f_GetChaine(ref stream);
-            return t;
+            return f_GetChaine(ref stream);
         }
 
 

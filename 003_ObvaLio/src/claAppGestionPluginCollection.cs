@@ -556,8 +556,7 @@ namespace ObvaLio
 
 		public bool Contains(claAppGestionPlugin item)
 		{
-			bool containsRet = _lstPlugins.Contains(item);
-			return containsRet;
+			return _lstPlugins.Contains(item);
 		}
 
 		public void CopyTo(claAppGestionPlugin[] array, int arrayIndex)

@@ -70,8 +70,7 @@ namespace ObvaLio
                     }
                     else
                     {
-                        System.Windows.Media.SolidColorBrush brush2 = new System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromRgb(0, 176, 240));
-                        return brush2;
+                        return new System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromRgb(0, 176, 240));
                     }
                 }
 
@@ -107,8 +106,7 @@ namespace ObvaLio
                     }
                     else
                     {
-                        System.Windows.Media.SolidColorBrush brush2 = new System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromRgb(146, 208, 80));
-                        return brush2;
+                        return new System.Windows.Media.SolidColorBrush(System.Windows.Media.Color.FromRgb(146, 208, 80));
                     }
                 }
 

@@ -519,8 +519,7 @@ namespace ObvaLio.AppLayer
 					case "METHODES_CALCUL":
 						// Calculation methods return at once, so their result never goes through
 						// PARAM/DREF formatting.
-						string l_strRetour = f_GetLibelle_MethodeCalcul(w_zone, p_oTache);
-						return l_strRetour;
+						return f_GetLibelle_MethodeCalcul(w_zone, p_oTache);
 					default:
 						l_strDonnee = row[w_zone.ColonneTache].ToString();
 						break;
@@ -906,8 +905,7 @@ namespace ObvaLio.AppLayer
 						}
 						break;
 					case "METHODES_CALCUL":
-						string l_strRetour = f_GetLibelle_MethodeCalcul(w_zone, p_RowTache.ID_TACHE);
-						return l_strRetour;
+						return f_GetLibelle_MethodeCalcul(w_zone, p_RowTache.ID_TACHE);
 					default:
 						w_strResult = p_RowTache[w_zone.ColonneTache].ToString();
 						break;

@@ -554,8 +554,7 @@ namespace AppConnect.Historiques
         /// <remarks></remarks>
         protected DataRow f_getNewDataRow()
         {
-            DataRow hfx = this._DataTable.NewRow();
-            return hfx;
+            return this._DataTable.NewRow();
         }
 
         public virtual IHistorique_Element Rechercher(IHistorique_Element p_Element)

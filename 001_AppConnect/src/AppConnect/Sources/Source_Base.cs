@@ -136,9 +136,7 @@ namespace AppConnect.Sources
 			}
 			else
 			{
-                bool est_valide = ConfigurationBase.EstValide();
-
-                return est_valide;
+                return ConfigurationBase.EstValide();
 
 			}
 		}
