@@ -214,12 +214,12 @@ namespace obvalio.vsordo3
                {
         int num = -1;
                        int nbOperations = this.operations.Length;
-                       // array is both the FIFO queue and the topological order. num2 is the read
-                       // position and num3 the write position, and the backward pass walks the
+                       // ordre is both the FIFO queue and the topological order. lecture is the read
+                       // position and ecriture the write position, and the backward pass walks the
                        // same array in reverse.
-                       int[] array = new int[nbOperations];
-                       int num2 = 0;
-                       int num3 = 0;
+                       int[] ordre = new int[nbOperations];
+                       int lecture = 0;
+                       int ecriture = 0;
                        int[] nbPreds = new int[nbOperations];
                        for (int i = 0; i < nbOperations; i++)
                        {
@@ -228,8 +228,8 @@ namespace obvalio.vsordo3
                                bool flag = nbPreds[i] == 0;
                                if (flag)
                                {
-                                      array[num3] = i;
-                                      num3++;
+                                      ordre[ecriture] = i;
+                                      ecriture++;
                                }
                                cla_operation.lissageMin = cla_operation.priorite;
                                cla_operation.lissageMax = int.MaxValue;
@@ -244,10 +244,10 @@ namespace obvalio.vsordo3
                                // index indiceMachineAffectee.
                                cla_operation.codeOperation = cla_operation.durees[cla_operation.indiceMachineAffectee];
                        }
-                       int num4 = 0;
-                       while (num2 < num3)
+                       int nbTraitees = 0;
+                       while (lecture < ecriture)
                        {
-              cla_operation cla_operation2 = this.operations[array[num2]];
+              cla_operation cla_operation2 = this.operations[ordre[lecture]];
                                cla_operation2.debutPlusTot = cla_operation2.lissageMin;
                                cla_operation2.fin = cla_operation2.debutPlusTot + cla_operation2.codeOperation;
                                for (int i = 0; i < cla_operation2.getNbSuccesseur(); i++)
@@ -263,25 +263,25 @@ namespace obvalio.vsordo3
                                       bool flag2 = nbPreds[num5] == 0;
                                       if (flag2)
                                       {
-                                             array[num3] = num5;
-                                             num3++;
+                                             ordre[ecriture] = num5;
+                                             ecriture++;
                                       }
                                }
-                               num4++;
-                               num2++;
+                               nbTraitees++;
+                               lecture++;
                        }
                        // If fewer operations were processed than exist, some never reached zero
                        // pending predecessors, which means the precedence graph has a cycle (-8).
-                       bool flag3 = num4 != nbOperations;
+                       bool flag3 = nbTraitees != nbOperations;
                        if (flag3)
                        {
                               throw new cla_ordoException(-8);
                        }
                        // Reverse topological order guarantees that every successor is handled
                        // before its predecessors, so the propagated limits are final when read.
-                       while ((num3 -= 1) >= 0)
+                       while ((ecriture -= 1) >= 0)
                        {
-              cla_operation cla_operation4 = this.operations[array[num3]];
+              cla_operation cla_operation4 = this.operations[ordre[ecriture]];
               cla_machine cla_machine = cla_operation4.machineAffectee;
                                if (cla_operation4.finFixe)
                                {
@@ -348,9 +348,9 @@ namespace obvalio.vsordo3
                internal int calculerDatesAuPlusTard()
                {
         int nbOperations = this.operations.Length;
-                       int[] array = new int[nbOperations];
-                       int num = 0;
-                       int num2 = 0;
+                       int[] ordre = new int[nbOperations];
+                       int lecture = 0;
+                       int ecriture = 0;
                        int[] nbSuccs = new int[nbOperations];
                        for (int i = 0; i < nbOperations; i++)
                        {
@@ -359,13 +359,13 @@ namespace obvalio.vsordo3
                                bool flag = nbSuccs[i] == 0 && cla_operation.bloquee;
                                if (flag)
                                {
-                                      array[num2] = i;
-                                      num2++;
+                                      ordre[ecriture] = i;
+                                      ecriture++;
                                }
                        }
-                       while (num < num2)
+                       while (lecture < ecriture)
                        {
-              cla_operation cla_operation2 = this.operations[array[num]];
+              cla_operation cla_operation2 = this.operations[ordre[lecture]];
                 // The machine is looked up through indicesMachines at the current choice index, not through machineAffectee;
                 // for a consistent operation the two agree.
                 int num4 = cla_operation2.indicesMachines[cla_operation2.indiceMachineAffectee];
@@ -378,11 +378,11 @@ namespace obvalio.vsordo3
                                       bool flag2 = nbSuccs[num5] == 0;
                                       if (flag2)
                                       {
-                                             array[num2] = num5;
-                                             num2++;
+                                             ordre[ecriture] = num5;
+                                             ecriture++;
                                       }
                                }
-                               num++;
+                               lecture++;
                        }
                        return 0;
                }
@@ -414,9 +414,9 @@ namespace obvalio.vsordo3
                                }
                        }
                        int nbOperations = this.operations.Length;
-                       int[] array = new int[nbOperations];
-                       int num = 0;
-                       int num2 = 0;
+                       int[] ordre = new int[nbOperations];
+                       int lecture = 0;
+                       int ecriture = 0;
                        int[] nbPreds = new int[nbOperations];
                        for (int i = 0; i < nbOperations; i++)
                        {
@@ -433,8 +433,8 @@ namespace obvalio.vsordo3
                                bool flag2 = nbPreds[i] == 0;
                                if (flag2)
                                {
-                                      array[num2] = i;
-                                      num2++;
+                                      ordre[ecriture] = i;
+                                      ecriture++;
                                }
               cla_machine machine = cla_operation.machineAffectee;
                                bool flag3 = cla_operation.opTransfertAval != null;
@@ -460,9 +460,9 @@ namespace obvalio.vsordo3
                                cla_operation.job.retard = 0;
                        }
                        int num4 = 0;
-                       while (num < num2)
+                       while (lecture < ecriture)
                        {
-              cla_operation cla_operation2 = this.operations[array[num]];
+              cla_operation cla_operation2 = this.operations[ordre[lecture]];
               cla_machine cla_machine2 = cla_operation2.machineAffectee;
                                // lissageMin is changed through finAuPlusTard before it is used, so the start always
                                // goes through the machine's calendar mapping.
@@ -527,8 +527,8 @@ namespace obvalio.vsordo3
                                       bool flag9 = nbPreds[num5] == 0;
                                       if (flag9)
                                       {
-                                             array[num2] = num5;
-                                             num2++;
+                                             ordre[ecriture] = num5;
+                                             ecriture++;
                                       }
                                }
                                // The machine successor's start is pushed past this end, adjusted
@@ -551,8 +551,8 @@ namespace obvalio.vsordo3
                                       bool flag12 = nbPreds[numSucc] == 0;
                                       if (flag12)
                                       {
-                                             array[num2] = numSucc;
-                                             num2++;
+                                             ordre[ecriture] = numSucc;
+                                             ecriture++;
                                       }
                                }
                                // Makespan is the largest end time. Lateness is end minus due date
@@ -579,7 +579,7 @@ namespace obvalio.vsordo3
                                       }
                                }
                                num4++;
-                               num++;
+                               lecture++;
                        }
                        // If not all operations were released, the precedence and machine arcs
                        // together form a cycle.
@@ -594,9 +594,9 @@ namespace obvalio.vsordo3
                               // Goes through the processing order in reverse, so every successor's
                               // debut is final before it is used. A tail is the successor's tail,
                               // plus its time from lissageMin to fin, plus the arc lag.
-                              while ((num2 -= 1) >= 0)
+                              while ((ecriture -= 1) >= 0)
                               {
-                cla_operation cla_operation5 = this.operations[array[num2]];
+                cla_operation cla_operation5 = this.operations[ordre[ecriture]];
                                       int getNbPredecesseur = cla_operation5.getNbPredecesseur();
                                       for (int i = 0; i < getNbPredecesseur; i++)
                                       {
