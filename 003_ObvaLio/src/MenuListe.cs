@@ -181,7 +181,7 @@ namespace ObvaLio
 			location.X = Cursor.Position.X;
 			location.Y = Cursor.Position.Y;
 			location = this.PointToClient(location);
-			bool flag2 = false;
+			bool blnRafraichir = false;
 			IEnumerator<MenuItem> enumerator = this._olstMenuItems.GetEnumerator();
 			while (enumerator.MoveNext())
 			{
@@ -191,17 +191,17 @@ namespace ObvaLio
 					if (!current.Actif)
 					{
 						current.Actif = true;
-						flag2 = true;
+						blnRafraichir = true;
 						this._oItemActif = current;
 					}
 				}
 				else if (current.Actif)
 				{
-					flag2 = true;
+					blnRafraichir = true;
 					current.Actif = false;
 				}
 			}
-			if (flag2)
+			if (blnRafraichir)
 			{
 				this.Refresh();
 			}
