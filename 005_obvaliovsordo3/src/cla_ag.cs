@@ -149,13 +149,13 @@ namespace obvalio.vsordo3 {
                 operation = fjssp.operations[i];
                 // Next(0, 1) always returns 0, so the random draw is applied only when it does not
                 // lengthen the operation. Otherwise the previous assignment is kept.
-                if (operation.codeOperation >= operation.durees[choixMachine[i]]
+                if (operation.dureeAffectee >= operation.durees[choixMachine[i]]
                     || monRandom.Next(0, 1) == 1) {
                     numMachine = choixMachine[i];
                     
                     operation.indiceMachineAffectee = choixMachine[i];
                     operation.machineAffectee = operation.machines[operation.indiceMachineAffectee];
-                    operation.codeOperation = operation.durees[operation.indiceMachineAffectee];
+                    operation.dureeAffectee = operation.durees[operation.indiceMachineAffectee];
                 } else {
                     numMachine = operation.indiceMachineAffectee;
                 }
@@ -164,7 +164,7 @@ namespace obvalio.vsordo3 {
                 
                 // Load is accumulated from the duration before calculerDatesAuPlusTard runs,
                 // so it uses the per-machine time chosen just above.
-                machine.type += operation.codeOperation;
+                machine.type += operation.dureeAffectee;
                 operation.marque = -1;
                 
                 // Fixed operations are queued on their machine with a start derived backwards from
@@ -175,7 +175,7 @@ namespace obvalio.vsordo3 {
                     finFixees[k][nbFixees[k]] = operation.dateFixee;
                     // For example, a fixed end at 100 with duration 30 gives a start of 70 only if
                     // the machine is open throughout. Closed periods push the start earlier.
-                    debutFixees[k][nbFixees[k]] = machine.debutAuPlusTard(operation.dateFixee, operation.codeOperation);
+                    debutFixees[k][nbFixees[k]] = machine.debutAuPlusTard(operation.dateFixee, operation.dureeAffectee);
                     operFixees[k][nbFixees[k]] = i;
                     
                     nbFixees[k]++;
@@ -261,7 +261,7 @@ namespace obvalio.vsordo3 {
                     operation.lissageMin = System.Math.Max(operation.lissageMin, dateDispoMachine[operation.indicesMachines[operation.indiceMachineAffectee]]);
                     
                     date1 = machine.finAuPlusTard(operation.lissageMin);
-                    dateFin = machine.finAuPlusTot(date1, operation.codeOperation);
+                    dateFin = machine.finAuPlusTot(date1, operation.dureeAffectee);
                     
                     if (prioriteOper[listeC[i]] == 0 && operation.marque == -1 && dateFin < finMin) {
                         finMin = dateFin;
@@ -295,7 +295,7 @@ namespace obvalio.vsordo3 {
                         // considered. This keeps the choice close to a non-delay schedule.
                         if (prioriteOper[i] == 0 || operation.finFixe) {
                             if (date1 <= finMin) {
-                                dateFin = machine.finAuPlusTot(date1, operation.codeOperation);
+                                dateFin = machine.finAuPlusTot(date1, operation.dureeAffectee);
                                 if (posListeC[i] == -1) {
                                     listeC[nbListeC] = operation.numeroJob;
                                     posListeC[i] = nbListeC;
@@ -355,7 +355,7 @@ namespace obvalio.vsordo3 {
                     dateReglage = machine.finAuPlusTard(0);
                     date1 = machine.finAuPlusTot(dateReglage, transiMin);
                 }
-                dateFin = machine.finAuPlusTot(date1, operation.codeOperation);
+                dateFin = machine.finAuPlusTot(date1, operation.dureeAffectee);
                 
                 // placement des opérations fixées qui doivent passer avant
                 continuer = true;
@@ -369,7 +369,7 @@ namespace obvalio.vsordo3 {
                     
                     operFixee = fjssp.operations[numOperFixee];
                     transiMin = machine.coutReglage(operation.valeursComposants, operFixee.valeursComposants);
-                    int finAvecFixee = machine.finAuPlusTot(dateFin, operFixee.codeOperation + transiMin);
+                    int finAvecFixee = machine.finAuPlusTot(dateFin, operFixee.dureeAffectee + transiMin);
                     
                     // The candidate is itself the next fixed operation, so it simply moves the
                     // pointer and gets placed normally below.
@@ -462,7 +462,7 @@ namespace obvalio.vsordo3 {
                         
                         date1 = machine.finAuPlusTard(operation.lissageMin);
                         dateReglage = machine.debutAuPlusTard(date1, transiMin);
-                        dateFin = machine.finAuPlusTot(date1, operation.codeOperation);
+                        dateFin = machine.finAuPlusTot(date1, operation.dureeAffectee);
                         
                         // A fixed operation placed here counts toward the total, just like the
                         // candidate.
@@ -583,7 +583,7 @@ namespace obvalio.vsordo3 {
                     
                     operation.machineAffectee = operation.machines[i2l];
                     operation.indiceMachineAffectee = i2l;
-                    operation.codeOperation = operation.durees[i2l];
+                    operation.dureeAffectee = operation.durees[i2l];
                     
                     if (k < chrom.chrom[i].Length - 1) {
                         operation.opTransfertAmont = fjssp.operations[chrom.chrom[i][k + 1]];

@@ -242,14 +242,14 @@ namespace obvalio.vsordo3
                                cla_operation.dateLivraison = cla_operation.dateFixee;
                                // The duration is taken for the operation's current machine choice,
                                // index indiceMachineAffectee.
-                               cla_operation.codeOperation = cla_operation.durees[cla_operation.indiceMachineAffectee];
+                               cla_operation.dureeAffectee = cla_operation.durees[cla_operation.indiceMachineAffectee];
                        }
                        int nbTraitees = 0;
                        while (lecture < ecriture)
                        {
               cla_operation cla_operation2 = this.operations[ordre[lecture]];
                                cla_operation2.debutPlusTot = cla_operation2.lissageMin;
-                               cla_operation2.fin = cla_operation2.debutPlusTot + cla_operation2.codeOperation;
+                               cla_operation2.fin = cla_operation2.debutPlusTot + cla_operation2.dureeAffectee;
                                for (int i = 0; i < cla_operation2.getNbSuccesseur(); i++)
                                {
                                  int num5 = cla_operation2.sdSuccesseurs[i];
@@ -287,7 +287,7 @@ namespace obvalio.vsordo3
                                {
                   // If the earliest finish on this machine already goes past the deadline dateLivraison, no
                   // schedule can meet it, so the exception carries the operation code.
-                  double num7 = cla_machine.finAuPlusTot(cla_operation4.lissageMin, cla_operation4.codeOperation);
+                  double num7 = cla_machine.finAuPlusTot(cla_operation4.lissageMin, cla_operation4.dureeAffectee);
                                       bool flag4 = num7 > cla_operation4.dateLivraison;
                                       if (flag4)
                                       {
@@ -299,7 +299,7 @@ namespace obvalio.vsordo3
                                       // num is set here only when finFixe is true, and it is read below
                                       // only under the same condition, so the starting value -1 is
                                       // never used.
-                                      num = cla_machine.debutAuPlusTard(cla_operation4.dateLivraison, cla_operation4.codeOperation);
+                                      num = cla_machine.debutAuPlusTard(cla_operation4.dateLivraison, cla_operation4.dureeAffectee);
                                }
                                for (int i = 0; i < cla_operation4.getNbPredecesseur(); i++)
                                {
@@ -323,7 +323,7 @@ namespace obvalio.vsordo3
                                       {
                         // Due date passed back to the predecessor: this operation's due date minus
                         // its duration and the edge lag. For example, 50 - (8 + 2) = 40.
-                        int num10 = cla_operation4.finPlusTot - (cla_operation4.codeOperation + num8);
+                        int num10 = cla_operation4.finPlusTot - (cla_operation4.dureeAffectee + num8);
                                              bool flag6 = !cla_operation5.debutFixe || (cla_operation5.debutFixe && num10 < cla_operation5.finPlusTot);
                                              if (flag6)
                                              {
@@ -334,7 +334,7 @@ namespace obvalio.vsordo3
                                       // Tail length: the longest duration-plus-lag path from the
                                       // predecessor to the end of the graph, without its own
                                       // duration.
-                                      cla_operation5.debut = System.Math.Max(cla_operation5.debut, cla_operation4.debut + cla_operation4.codeOperation + num8);
+                                      cla_operation5.debut = System.Math.Max(cla_operation5.debut, cla_operation4.debut + cla_operation4.dureeAffectee + num8);
                                }
                        }
                        return 0;
@@ -370,7 +370,7 @@ namespace obvalio.vsordo3
                 // for a consistent operation the two agree.
                 int num4 = cla_operation2.indicesMachines[cla_operation2.indiceMachineAffectee];
               cla_machine cla_machine = this.machines[num4];
-                               cla_operation2.lissageMax = cla_machine.debutAuPlusTard(cla_operation2.dateLivraison, cla_operation2.codeOperation);
+                               cla_operation2.lissageMax = cla_machine.debutAuPlusTard(cla_operation2.dateLivraison, cla_operation2.dureeAffectee);
                                for (int i = 0; i < cla_operation2.getNbPredecesseur(); i++)
                                {
                   int num5 = cla_operation2.sdPredecesseurs[i];
@@ -478,7 +478,7 @@ namespace obvalio.vsordo3
                                }
                                cla_operation2.avance = cla_machine2.debutAuPlusTard(cla_operation2.lissageMin, cla_operation2.retard);
                                cla_operation2.debutPlusTot = cla_operation2.lissageMin;
-                               cla_operation2.fin = cla_machine2.finAuPlusTot(cla_operation2.debutPlusTot, cla_operation2.codeOperation);
+                               cla_operation2.fin = cla_machine2.finAuPlusTot(cla_operation2.debutPlusTot, cla_operation2.dureeAffectee);
                                // Stops at the first operation that ends after its deadline. The
                                // criteria and bounds from the previous run then stay unchanged.
                                bool flag5 = cla_operation2.bloquee && cla_operation2.fin > cla_operation2.dateFixee;
@@ -683,7 +683,7 @@ namespace obvalio.vsordo3
               cla_operation.finPlusTot = cla_operation.duree;
               cla_operation.finFixe = cla_operation.bloquee;
               cla_operation.dateLivraison = cla_operation.dateFixee;
-              cla_operation.fin = cla_machine2.finAuPlusTot(cla_operation.debutPlusTot, cla_operation.codeOperation);
+              cla_operation.fin = cla_machine2.finAuPlusTot(cla_operation.debutPlusTot, cla_operation.dureeAffectee);
               cla_operation.job.retard = 0;
                        }
                        int num6 = 1;
@@ -749,7 +749,7 @@ namespace obvalio.vsordo3
                                              cla_operation2.retard = cla_machine3.coutReglage(cla_machine3.valeursMsd, cla_operation2.valeursComposants);
                       cla_operation2.avance = cla_machine3.debutAuPlusTard(cla_operation2.lissageMin, cla_operation2.retard);
                                              cla_operation2.debutPlusTot = cla_operation2.lissageMin;
-                                             cla_operation2.fin = cla_machine3.finAuPlusTot(cla_operation2.debutPlusTot, cla_operation2.codeOperation);
+                                             cla_operation2.fin = cla_machine3.finAuPlusTot(cla_operation2.debutPlusTot, cla_operation2.dureeAffectee);
                                              // When finFixe is false, dateLivraison is never tested.
                                              bool flag8 = cla_operation2.finFixe && cla_operation2.fin > cla_operation2.dateLivraison;
                                              if (flag8)
@@ -1086,7 +1086,7 @@ namespace obvalio.vsordo3
                        }
                        cla_operation.indiceMachineAffectee = i;
                        cla_operation.machineAffectee = cla_operation.machines[cla_operation.indiceMachineAffectee];
-                       cla_operation.codeOperation = cla_operation.durees[i];
+                       cla_operation.dureeAffectee = cla_operation.durees[i];
                        bool flag6 = p_OpeProc != -1;
                        if (flag6)
                        {
@@ -1165,7 +1165,7 @@ namespace obvalio.vsordo3
                        }
                        cla_operation.indiceMachineAffectee = i;
                        cla_operation.machineAffectee = cla_operation.machines[cla_operation.indiceMachineAffectee];
-                       cla_operation.codeOperation = cla_operation.durees[i];
+                       cla_operation.dureeAffectee = cla_operation.durees[i];
                        cla_machine.insererOperation(cla_operation, p_nouvPos);
                        return true;
                }

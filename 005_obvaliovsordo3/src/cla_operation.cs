@@ -29,7 +29,7 @@ namespace obvalio.vsordo3
 		internal int[] typesPredecesseurs;
 		internal string[] composants;
 		internal int[] valeursComposants;
-		internal int codeOperation;
+		internal int dureeAffectee;
 		internal int codeCommande;
 		internal cla_operation opTransfertAmont;
 		internal int indiceTransfertAmont;
@@ -71,7 +71,7 @@ namespace obvalio.vsordo3
 			this.predecesseurs=null;			
 
 			// code code_operation + code_commande
-			this.codeOperation=-1;
+			this.dureeAffectee=-1;
 			this.codeCommande=-1;
 
 			// transfer
@@ -140,7 +140,7 @@ namespace obvalio.vsordo3
 			
 			co.poids = this.poids;
 			co.durees = this.durees;			
-			co.codeOperation = this.codeOperation;
+			co.dureeAffectee = this.dureeAffectee;
 			
 			co.predecesseurs = new cla_operation[this.getNbPredecesseur()]; //clone prec						
 			

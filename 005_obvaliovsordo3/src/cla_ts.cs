@@ -202,13 +202,13 @@ namespace obvalio.vsordo3
          for (i = 0; i < nbOpsTriees; i++)
          {
             operation = gf.operations[ opsTriees[ i ] ];
-            // The machine index comes from groupe, and indiceMachineAffectee/machineAffectee/codeOperation are all derived from it. Every later
-            // read of indicesMachines[indiceMachineAffectee], machineAffectee or codeOperation depends on this assignment.
+            // The machine index comes from groupe, and indiceMachineAffectee/machineAffectee/dureeAffectee are all derived from it. Every later
+            // read of indicesMachines[indiceMachineAffectee], machineAffectee or dureeAffectee depends on this assignment.
             choixMachine = operation.groupe;
             operation.indiceMachineAffectee = choixMachine; // code machine = indice
 
             operation.machineAffectee = operation.machines[ operation.indiceMachineAffectee ];
-            operation.codeOperation = operation.durees[ operation.indiceMachineAffectee ]; // Durée de l'opération sur la machine choisie
+            operation.dureeAffectee = operation.durees[ operation.indiceMachineAffectee ]; // Durée de l'opération sur la machine choisie
 
             machine = operation.machineAffectee;
             machine.type += operation.durees[ choixMachine ];
@@ -223,7 +223,7 @@ namespace obvalio.vsordo3
                dateFinPrio[ mac ][ nbPrio[ mac ] ] = operation.dateFixee;
                // dateLimitePrio is the latest start that still ends at dateFixee on this machine.
                // Priority operations are later placed in increasing order of this date.
-               dateLimitePrio[ mac ][ nbPrio[ mac ] ] = machine.debutAuPlusTard( operation.dateFixee, operation.codeOperation );
+               dateLimitePrio[ mac ][ nbPrio[ mac ] ] = machine.debutAuPlusTard( operation.dateFixee, operation.dureeAffectee );
                indicePrio[ mac ][ nbPrio[ mac ] ] = opsTriees[ i ];
                nbPrio[ mac ]++;
             }
@@ -316,7 +316,7 @@ namespace obvalio.vsordo3
                operation.lissageMin = System.Math.Max( operation.lissageMin, dateDispo[ operation.indicesMachines[ operation.indiceMachineAffectee ] ] );
 
                dateDebut = machine.finAuPlusTard( operation.lissageMin );
-               dateFin = machine.finAuPlusTot( dateDebut, operation.codeOperation );
+               dateFin = machine.finAuPlusTot( dateDebut, operation.dureeAffectee );
 
                // Only operations whose predecessors are all scheduled and which are still unplaced
                // can decide the machine. If none qualifies, macChoisie stays 0 and finMin stays
@@ -349,7 +349,7 @@ namespace obvalio.vsordo3
                   // priorite.
                   if (nbPredRestants[ i ] != 0 && operation.finFixe)
                   {
-                     dateDebut = machine.debutAuPlusTard( operation.dateLivraison, operation.codeOperation );
+                     dateDebut = machine.debutAuPlusTard( operation.dateLivraison, operation.dureeAffectee );
                   }
 
                   // Opération prioritaire
@@ -365,7 +365,7 @@ namespace obvalio.vsordo3
                   {
                      if (dateDebut <= finMin)
                      {
-                        dateFin = machine.finAuPlusTot( dateDebut, operation.codeOperation );
+                        dateFin = machine.finAuPlusTot( dateDebut, operation.dureeAffectee );
 
                         if (posDeclenchable[ i ] == -1)
                         {
@@ -452,7 +452,7 @@ namespace obvalio.vsordo3
                dateDebutReglage = machine.finAuPlusTard( 0 );
                dateDebut = machine.finAuPlusTot( dateDebutReglage, dureeReglage );
             }
-            dateFin = machine.finAuPlusTot( dateDebut, operation.codeOperation );
+            dateFin = machine.finAuPlusTot( dateDebut, operation.dureeAffectee );
 
             // Planification préalable des opérations prioritaires qui seraient retardées
             decaler = true;
@@ -468,7 +468,7 @@ namespace obvalio.vsordo3
                indPrio = indicePrio[ mac ][ curseur ];
                opPrio = gf.operations[ indPrio ];
                dureeReglage = machine.coutReglage( operation.valeursComposants, opPrio.valeursComposants ); // date_prep
-               int finPrio = machine.finAuPlusTot( dateFin, opPrio.codeOperation + dureeReglage );
+               int finPrio = machine.finAuPlusTot( dateFin, opPrio.dureeAffectee + dureeReglage );
 
                // The chosen operation is itself the next priority one. The cursor just moves past
                // it, and it is added by the normal path below.
@@ -561,7 +561,7 @@ namespace obvalio.vsordo3
                   // placed ahead of it changes both setup and availability.
                   dateDebut = machine.finAuPlusTard( operation.lissageMin );
                   dateDebutReglage = machine.debutAuPlusTard( dateDebut, dureeReglage );
-                  dateFin = machine.finAuPlusTot( dateDebut, operation.codeOperation );
+                  dateFin = machine.finAuPlusTot( dateDebut, operation.dureeAffectee );
 
                   // The forced priority placement counts toward nbPlanifiees, so the do-while
                   // stops once every operation is placed by either path.
@@ -752,7 +752,7 @@ namespace obvalio.vsordo3
                return false;
             }
             cla_operation opVoisine = operation.successeurs[ k ];
-            if (opAvant.marqueTemp >= opVoisine.marqueTemp + opVoisine.codeOperation)
+            if (opAvant.marqueTemp >= opVoisine.marqueTemp + opVoisine.dureeAffectee)
             {
                return false;
             }
@@ -766,7 +766,7 @@ namespace obvalio.vsordo3
                return false;
             }
             cla_operation opVoisine = operation.predecesseurs[ k ];
-            if (opApres.marqueTemp + opApres.codeOperation <= opVoisine.marqueTemp)
+            if (opApres.marqueTemp + opApres.dureeAffectee <= opVoisine.marqueTemp)
             {
                return false;
             }
@@ -914,7 +914,7 @@ namespace obvalio.vsordo3
          int dateFinOp;
 
          combo_op = p_machine.operations[ nbOps - 1 ];
-         dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.codeOperation );
+         dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.dureeAffectee );
          if (dateFinOp <= p_date)
          {
             return nbOps;
@@ -938,7 +938,7 @@ namespace obvalio.vsordo3
                vdbOpSuiv = System.Int32.MaxValue;
             }
 
-            dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.codeOperation );
+            dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.dureeAffectee );
 
             if (dateFinOp <= p_date && vdbOpSuiv >= p_date)
             {
@@ -1025,7 +1025,7 @@ namespace obvalio.vsordo3
          else
          {
             combo_op = p_machine.operations[ nbOps - 1 ];
-            dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.codeOperation );
+            dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.dureeAffectee );
             if (dateFinOp <= p_dateDebut)
             {
                return nbOps;
@@ -1049,7 +1049,7 @@ namespace obvalio.vsordo3
                vdbOpSuiv = System.Int32.MaxValue;
             }
 
-            dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.codeOperation );
+            dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.dureeAffectee );
             if (dateFinOp <= p_dateDebut && vdbOpSuiv >= p_dateDebut)
             {
                position = milieu;
@@ -1101,9 +1101,9 @@ namespace obvalio.vsordo3
          while (chercher)
          {
             combo_op = p_machine.operations[ milieu ];
-            dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.codeOperation );
+            dateFinOp = p_machine.finAuPlusTot( combo_op.marqueTemp, combo_op.dureeAffectee );
             dateCourante = p_machine.coutReglage( combo_op.valeursComposants, p_operation.valeursComposants );
-            dateFinInsertion = p_machine.finAuPlusTot( dateFinOp, p_operation.codeOperation );
+            dateFinInsertion = p_machine.finAuPlusTot( dateFinOp, p_operation.dureeAffectee );
             if (dateCourante == 0 && dateFinInsertion < p_dateFin)
             {
                position = milieu;
@@ -1197,7 +1197,7 @@ namespace obvalio.vsordo3
                            opTmp = gf.operations[ apres ];
                            if (savReInsertIt > 1 && opRI.bloquee && opTmp.bloquee)
                            {
-                              if (machineCourante.finAuPlusTot( opRI.dateFixee, operation.codeOperation ) > opTmp.priorite)
+                              if (machineCourante.finAuPlusTot( opRI.dateFixee, operation.dureeAffectee ) > opTmp.priorite)
                               {
                                  decaler = true;
 
@@ -1249,7 +1249,7 @@ namespace obvalio.vsordo3
                            opTmp = gf.operations[ apres ];
                            if (savReInsertIt < nbOpsMachine - 2 && opRI.bloquee && opTmp.bloquee)
                            {
-                              if (machineCourante.finAuPlusTot( opRI.dateFixee, operation.codeOperation ) > opTmp.priorite)
+                              if (machineCourante.finAuPlusTot( opRI.dateFixee, operation.dureeAffectee ) > opTmp.priorite)
                               {
                                  decaler = true;
 

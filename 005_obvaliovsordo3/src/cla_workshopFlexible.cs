@@ -131,7 +131,7 @@ namespace obvalio.vsordo3
             cla_operation cllo = new cla_operation();
             cllo.numeroGamme = (int)p_idOperation;
             cllo.durees = p_durees;
-            cllo.codeOperation = -1;
+            cllo.dureeAffectee = -1;
             cllo.poids = 0;
 
             // indicesMachines holds, for each eligible machine, its index in machines.
@@ -150,7 +150,7 @@ namespace obvalio.vsordo3
                 // assigned to it.
                 this.machines[int_j].capacite++;
                 cllo.poids += p_durees[int_i];
-                cllo.codeOperation = System.Math.Max(cllo.codeOperation, p_durees[int_i]);
+                cllo.dureeAffectee = System.Math.Max(cllo.dureeAffectee, p_durees[int_i]);
             }
             // The default machine must be one of the eligible names, otherwise -1 is thrown. It is
             // also the initial assignment.
@@ -160,7 +160,7 @@ namespace obvalio.vsordo3
             cllo.groupe = int_j;
             cllo.indiceMachineAffectee = int_j;
             cllo.machineAffectee = cllo.machines[int_j];
-            cllo.codeOperation = p_durees[int_j];
+            cllo.dureeAffectee = p_durees[int_j];
             // Average duration: durations 10 and 15 give 12.5.
             cllo.poids /= p_durees.Length;
             cllo.priorite = p_dateDebut;
@@ -834,7 +834,7 @@ namespace obvalio.vsordo3
                         // duration.
                         cllo.machineAffectee = cllo.machines[int_l];
                         cllo.indiceMachineAffectee = int_l;
-                        cllo.codeOperation = cllo.durees[int_l];
+                        cllo.dureeAffectee = cllo.durees[int_l];
                         if (int_i < clm.sequenceInitiale.Length - 1)
                         {
                             cllo.opTransfertAmont = clm.sequenceInitiale[int_i + 1];
@@ -1015,12 +1015,12 @@ namespace obvalio.vsordo3
             int int_i = this.rechercheIndiceFromIDOperation(p_indiceXGantt);
             cla_operation cllo = this.operations[int_i];
             // Occupation adds the setup time to the duration.
-            return cllo.codeOperation + cllo.retard;
+            return cllo.dureeAffectee + cllo.retard;
         }
         public int getDuree(int p_indiceXGantt)
         {
             int int_i = this.rechercheIndiceFromIDOperation(p_indiceXGantt);
-            return this.operations[int_i].codeOperation;
+            return this.operations[int_i].dureeAffectee;
         }
         public string getNomMachineAssignee(int p_indiceXGantt)
         {
@@ -1106,7 +1106,7 @@ namespace obvalio.vsordo3
                 // determination debut et fin
                 cllo_op1.lissageMin = clm.finAuPlusTard(cllo_op1.lissageMin);
                 cllo_op1.debutPlusTot = cllo_op1.lissageMin;
-                cllo_op1.fin = clm.finAuPlusTot(cllo_op1.debutPlusTot, cllo_op1.codeOperation);
+                cllo_op1.fin = clm.finAuPlusTot(cllo_op1.debutPlusTot, cllo_op1.dureeAffectee);
 
                 for (int_i = 0; int_i < cllo_op1.getNbSuccesseur(); int_i++)
                 {
@@ -1139,7 +1139,7 @@ namespace obvalio.vsordo3
                     // The next operation on the same machine cannot start before this start plus
                     // the duration; for example, start 10 and duration 5 give 15. Its debutPlusTot is
                     // updated along with lissageMin.
-                    cllo_op2.lissageMin = System.Math.Max(cllo_op2.lissageMin, cllo_op1.lissageMin + cllo_op1.codeOperation);
+                    cllo_op2.lissageMin = System.Math.Max(cllo_op2.lissageMin, cllo_op1.lissageMin + cllo_op1.dureeAffectee);
                     cllo_op2.debutPlusTot = cllo_op2.lissageMin;
 
                     Arr_nbOpPrecTraitees[int_indiceOpLiee]--;
@@ -1173,11 +1173,11 @@ namespace obvalio.vsordo3
                     cllo_op1.dateLivraison = clm.debutDansTrous(cllo_op1.dateLivraison);
                     // The deadline is first adjusted by the machine calendar. An end past it
                     // aborts the evaluation with -7.
-                    if (clm.finAuPlusTot(cllo_op1.lissageMin, cllo_op1.codeOperation) > cllo_op1.dateLivraison)
+                    if (clm.finAuPlusTot(cllo_op1.lissageMin, cllo_op1.dureeAffectee) > cllo_op1.dateLivraison)
 						throw new cla_ordoException(-7);
                     // This is the latest start that still meets the deadline, and predecessors
                     // derive their own deadlines from it.
-                    int_tmpMaxMVT = clm.debutAuPlusTard(cllo_op1.dateLivraison, cllo_op1.codeOperation);
+                    int_tmpMaxMVT = clm.debutAuPlusTard(cllo_op1.dateLivraison, cllo_op1.dureeAffectee);
                 }
 
                 for (int_i = 0; int_i < cllo_op1.getNbPredecesseur(); int_i++)
@@ -1210,7 +1210,7 @@ namespace obvalio.vsordo3
                         // The wanted end moves back by this duration plus the gap; for example,
                         // wanted end 100, duration 20 and gap 5 give 75 for the predecessor. The
                         // smaller value wins.
-                        int int_tmpMinBBE = cllo_op1.finPlusTot - (cllo_op1.codeOperation + int_ecart);
+                        int int_tmpMinBBE = cllo_op1.finPlusTot - (cllo_op1.dureeAffectee + int_ecart);
                         if (!cllo_op2.debutFixe || (cllo_op2.debutFixe && int_tmpMinBBE < cllo_op2.finPlusTot))
                         {
                             cllo_op2.finPlusTot = int_tmpMinBBE;
@@ -1220,7 +1220,7 @@ namespace obvalio.vsordo3
                     // debut ends up as the longest chain of durations and gaps after the
                     // operation. For example, a successor with chain 8, duration 10 and gap 2
                     // gives 20.
-                    cllo_op2.debut = System.Math.Max(cllo_op2.debut, cllo_op1.debut + cllo_op1.codeOperation + int_ecart);
+                    cllo_op2.debut = System.Math.Max(cllo_op2.debut, cllo_op1.debut + cllo_op1.dureeAffectee + int_ecart);
                 }
             }
             return 0;
@@ -1270,7 +1270,7 @@ namespace obvalio.vsordo3
 
                 cllo_op1.debutPlusTot = cllo_op1.lissageMin;
                 // Plain arithmetic end, with no calendar.
-                cllo_op1.fin = cllo_op1.debutPlusTot + cllo_op1.codeOperation;
+                cllo_op1.fin = cllo_op1.debutPlusTot + cllo_op1.dureeAffectee;
                 for (int_i = 0; int_i < cllo_op1.getNbSuccesseur(); int_i++)
                 {
                     int int_indiceOpLiee = cllo_op1.sdSuccesseurs[int_i];
@@ -1300,12 +1300,12 @@ namespace obvalio.vsordo3
                 cllo_op1 = this.operations[Arr_opTraitees[int_maillonMax]];
                 if (cllo_op1.finFixe)
                 {
-                    if (cllo_op1.lissageMin + cllo_op1.codeOperation > cllo_op1.dateLivraison)
+                    if (cllo_op1.lissageMin + cllo_op1.dureeAffectee > cllo_op1.dateLivraison)
 						throw new cla_ordoException(-7);
 
                     // The latest start is the deadline minus the duration, for example 60 - 15 =
                     // 45.
-                    int_tmpMaxMVT = cllo_op1.dateLivraison - cllo_op1.codeOperation;
+                    int_tmpMaxMVT = cllo_op1.dateLivraison - cllo_op1.dureeAffectee;
                 }
 
                 for (int_i = 0; int_i < cllo_op1.getNbPredecesseur(); int_i++)
@@ -1324,14 +1324,14 @@ namespace obvalio.vsordo3
                     }
                     if (cllo_op1.debutFixe)
                     {
-                        int int_tmpMinBBE = cllo_op1.finPlusTot - (cllo_op1.codeOperation + int_ecart);
+                        int int_tmpMinBBE = cllo_op1.finPlusTot - (cllo_op1.dureeAffectee + int_ecart);
                         if (!cllo_op2.debutFixe || (cllo_op2.debutFixe && (int_tmpMinBBE < cllo_op2.finPlusTot)))
                         {
                             cllo_op2.finPlusTot = int_tmpMinBBE;
                             cllo_op2.debutFixe = true;
                         }
                     }
-                    cllo_op2.debut = System.Math.Max(cllo_op2.debut, cllo_op1.debut + cllo_op1.codeOperation + int_ecart);
+                    cllo_op2.debut = System.Math.Max(cllo_op2.debut, cllo_op1.debut + cllo_op1.dureeAffectee + int_ecart);
                 }
             }
             return 0;
