@@ -183,9 +183,9 @@ namespace obvalio.vsordo3 {
                 
                 operation.lissageMin = System.Math.Max(operation.priorite, dateDispoMachine[operation.indicesMachines[numMachine]]);
                 
-                operation.indiceTransfertAmont = -1;
+                operation.indiceOpPrecedente = -1;
                 operation.opTransfertAval = null;
-                operation.codeCommande = -1;
+                operation.indiceOpSuivante = -1;
                 operation.opTransfertAmont = null;
             }
             
@@ -236,9 +236,9 @@ namespace obvalio.vsordo3 {
                     // avance is reset to 0 after being used only as a temporary for the
                     // start computation.
                     operation.avance = 0;
-                    operation.indiceTransfertAmont = -1;
+                    operation.indiceOpPrecedente = -1;
                     operation.opTransfertAval = null;
-                    operation.codeCommande = -1;
+                    operation.indiceOpSuivante = -1;
                     operation.opTransfertAmont = null;
                 }
             }
@@ -391,10 +391,10 @@ namespace obvalio.vsordo3 {
                             tmpOper = machine.operations[machine.nbOperations - 2];
                             numPrec = tmpOper.numeroJob;
                             
-                            tmpOper.codeCommande = numOperFixee;
+                            tmpOper.indiceOpSuivante = numOperFixee;
                             tmpOper.opTransfertAmont = operFixee;
                             
-                            operFixee.indiceTransfertAmont = numPrec;
+                            operFixee.indiceOpPrecedente = numPrec;
                             operFixee.opTransfertAval = tmpOper;
                         }
                         
@@ -481,10 +481,10 @@ namespace obvalio.vsordo3 {
                     tmpOper = machine.operations[machine.nbOperations - 2];
                     numPrec = tmpOper.numeroJob;
                     
-                    tmpOper.codeCommande = numOperationCand;
+                    tmpOper.indiceOpSuivante = numOperationCand;
                     tmpOper.opTransfertAmont = operation;
                     
-                    operation.indiceTransfertAmont = numPrec;
+                    operation.indiceOpPrecedente = numPrec;
                     operation.opTransfertAval = tmpOper;
                 }
                 
@@ -567,7 +567,7 @@ namespace obvalio.vsordo3 {
                     
                     machine.ajouterOperation(operation);
                     
-                    operation.indiceTransfertAmont = numPred;
+                    operation.indiceOpPrecedente = numPred;
                     operation.opTransfertAval = predecesseur;
                     
                     int i2l = 0;
@@ -587,10 +587,10 @@ namespace obvalio.vsordo3 {
                     
                     if (k < chrom.chrom[i].Length - 1) {
                         operation.opTransfertAmont = fjssp.operations[chrom.chrom[i][k + 1]];
-                        operation.codeCommande = chrom.chrom[i][k + 1];
+                        operation.indiceOpSuivante = chrom.chrom[i][k + 1];
                     } else {
                         operation.opTransfertAmont = null;
-                        operation.codeCommande = -1;
+                        operation.indiceOpSuivante = -1;
                     }
                     
                     numPred = numOper;
@@ -1154,9 +1154,9 @@ namespace obvalio.vsordo3 {
                 i = monRandom.Next(fjssp.operations.Length);
                 cla_operation operation = fjssp.operations[i];
                 
-                exOperationPred = operation.indiceTransfertAmont;
+                exOperationPred = operation.indiceOpPrecedente;
                 
-                operationSuccesseur = operation.codeCommande;
+                operationSuccesseur = operation.indiceOpSuivante;
                 
                 // Operations alone on their machine are never picked to move.
                 if (exOperationPred != -1 || operationSuccesseur != -1) {

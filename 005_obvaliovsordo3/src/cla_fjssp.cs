@@ -109,24 +109,24 @@ namespace obvalio.vsordo3
                                cla_machine.operations[j] = copie.operations[i];
                        }
                        // Runs only after every operation has been copied, because the index fields
-                       // (indiceTransfertAmont, codeCommande, sdPredecesseurs, sdSuccesseurs) are turned back into references to copy objects, never
+                       // (indiceOpPrecedente, indiceOpSuivante, sdPredecesseurs, sdSuccesseurs) are turned back into references to copy objects, never
                        // to originals.
                        for (int i = 0; i < this.operations.Length; i++)
                        {
                               cla_operation ope = copie.operations[i];
-                              bool flag = ope.indiceTransfertAmont != -1;
+                              bool flag = ope.indiceOpPrecedente != -1;
                               if (flag)
                               {
-                                      ope.opTransfertAval = copie.operations[ope.indiceTransfertAmont];
+                                      ope.opTransfertAval = copie.operations[ope.indiceOpPrecedente];
                               }
                               else
                               {
                                       ope.opTransfertAval = null;
                               }
-                              bool flag2 = ope.codeCommande != -1;
+                              bool flag2 = ope.indiceOpSuivante != -1;
                               if (flag2)
                               {
-                                      ope.opTransfertAmont = copie.operations[ope.codeCommande];
+                                      ope.opTransfertAmont = copie.operations[ope.indiceOpSuivante];
                               }
                               else
                               {
@@ -425,7 +425,7 @@ namespace obvalio.vsordo3
                                // The previous operation on the same machine counts as one more
                                // predecessor, so an operation is released only after its machine
                                // predecessor is done.
-                               bool flag = cla_operation.indiceTransfertAmont != -1;
+                               bool flag = cla_operation.indiceOpPrecedente != -1;
                                if (flag)
                                {
                                       nbPreds[i]++;
@@ -534,10 +534,10 @@ namespace obvalio.vsordo3
                                // The machine successor's start is pushed past this end, adjusted
                                // by finAuPlusTard and by the coutReglage term between the two states. It also loses
                                // the extra pending count added above.
-                               bool flag10 = cla_operation2.codeCommande != -1;
+                               bool flag10 = cla_operation2.indiceOpSuivante != -1;
                                if (flag10)
                                {
-                                      int numSucc = cla_operation2.codeCommande;
+                                      int numSucc = cla_operation2.indiceOpSuivante;
                   cla_operation cla_operation4 = cla_operation2.opTransfertAmont;
                                       cla_operation4.retard = cla_machine2.coutReglage(cla_operation2.valeursComposants, cla_operation4.valeursComposants);
                                       cla_operation4.avance = cla_machine2.finAuPlusTard(cla_operation2.fin);
@@ -909,10 +909,10 @@ namespace obvalio.vsordo3
                               array[num] = cla_operation.sdSuccesseurs[i];
                               num++;
                        }
-                       bool flag = cla_operation.codeCommande != -1;
+                       bool flag = cla_operation.indiceOpSuivante != -1;
                        if (flag)
                        {
-                              array[num] = cla_operation.codeCommande;
+                              array[num] = cla_operation.indiceOpSuivante;
                               num++;
                        }
                        while (num > 0)
@@ -937,12 +937,12 @@ namespace obvalio.vsordo3
                                              array2[cla_operation2.sdSuccesseurs[i]] = true;
                                       }
                               }
-                              bool flag4 = cla_operation2.codeCommande != -1 && !array2[cla_operation2.codeCommande];
+                              bool flag4 = cla_operation2.indiceOpSuivante != -1 && !array2[cla_operation2.indiceOpSuivante];
                               if (flag4)
                               {
-                                      array[num] = cla_operation2.codeCommande;
+                                      array[num] = cla_operation2.indiceOpSuivante;
                                       num++;
-                                      array2[cla_operation2.codeCommande] = true;
+                                      array2[cla_operation2.indiceOpSuivante] = true;
                               }
                        }
                        return false;
@@ -990,8 +990,8 @@ namespace obvalio.vsordo3
                                {
                                       i,
                                       cla_operation.numeroGamme,
-                                      cla_operation.indiceTransfertAmont,
-                                      cla_operation.codeCommande
+                                      cla_operation.indiceOpPrecedente,
+                                      cla_operation.indiceOpSuivante
                                });
                                streamWriter.Write(";{0};{1}", cla_operation.lissageMin, cla_operation.fin);
                                streamWriter.WriteLine("");
@@ -1032,31 +1032,31 @@ namespace obvalio.vsordo3
                        {
               cla_operation cla_operation4 = cla_operation.opTransfertAval;
                               cla_operation4.opTransfertAmont = cla_operation.opTransfertAmont;
-                              cla_operation4.codeCommande = cla_operation.codeCommande;
+                              cla_operation4.indiceOpSuivante = cla_operation.indiceOpSuivante;
                        }
                        bool flag2 = cla_operation.opTransfertAmont != null;
                        if (flag2)
                        {
               cla_operation cla_operation5 = cla_operation.opTransfertAmont;
                               cla_operation5.opTransfertAval = cla_operation.opTransfertAval;
-                              cla_operation5.indiceTransfertAmont = cla_operation.indiceTransfertAmont;
+                              cla_operation5.indiceOpPrecedente = cla_operation.indiceOpPrecedente;
                        }
               cla_machine cla_machine = cla_operation.machineAffectee;
                        cla_machine.retirerOperation(cla_operation);
-                       cla_operation.codeCommande = p_OpeSucc;
+                       cla_operation.indiceOpSuivante = p_OpeSucc;
                        cla_operation.opTransfertAmont = cla_operation3;
-                       cla_operation.indiceTransfertAmont = p_OpeProc;
+                       cla_operation.indiceOpPrecedente = p_OpeProc;
                        cla_operation.opTransfertAval = cla_operation2;
                        bool flag3 = p_OpeProc != -1;
                        if (flag3)
                        {
-                              cla_operation2.codeCommande = p_ope;
+                              cla_operation2.indiceOpSuivante = p_ope;
                               cla_operation2.opTransfertAmont = cla_operation;
                        }
                        bool flag4 = p_OpeSucc != -1;
                        if (flag4)
                        {
-                              cla_operation3.indiceTransfertAmont = p_ope;
+                              cla_operation3.indiceOpPrecedente = p_ope;
                               cla_operation3.opTransfertAval = cla_operation;
                        }
                        int num;
@@ -1111,14 +1111,14 @@ namespace obvalio.vsordo3
                        {
               cla_operation cla_operation2 = cla_operation.opTransfertAval;
                                cla_operation2.opTransfertAmont = cla_operation.opTransfertAmont;
-                               cla_operation2.codeCommande = cla_operation.codeCommande;
+                               cla_operation2.indiceOpSuivante = cla_operation.indiceOpSuivante;
                        }
                        bool flag2 = cla_operation.opTransfertAmont != null;
                        if (flag2)
                        {
               cla_operation cla_operation3 = cla_operation.opTransfertAmont;
                                cla_operation3.opTransfertAval = cla_operation.opTransfertAval;
-                               cla_operation3.indiceTransfertAmont = cla_operation.indiceTransfertAmont;
+                               cla_operation3.indiceOpPrecedente = cla_operation.indiceOpPrecedente;
                        }
               cla_machine cla_machine = cla_operation.machineAffectee;
                        cla_machine.retirerOperation(cla_operation);
@@ -1130,25 +1130,25 @@ namespace obvalio.vsordo3
                        {
                               p_nouvPos = cla_machine.nbOperations;
                               cla_operation.opTransfertAmont = null;
-                              cla_operation.codeCommande = -1;
+                              cla_operation.indiceOpSuivante = -1;
                        }
                        else
                        {
               cla_operation cla_operation4 = cla_machine.operations[p_nouvPos];
                               cla_operation.opTransfertAmont = cla_operation4;
-                              cla_operation.codeCommande = cla_operation4.numeroJob;
+                              cla_operation.indiceOpSuivante = cla_operation4.numeroJob;
                        }
                        bool flag4 = p_nouvPos == 0;
                        if (flag4)
                        {
                               cla_operation.opTransfertAval = null;
-                              cla_operation.indiceTransfertAmont = -1;
+                              cla_operation.indiceOpPrecedente = -1;
                        }
                        else
                        {
               cla_operation cla_operation5 = cla_machine.operations[p_nouvPos - 1];
                               cla_operation.opTransfertAval = cla_operation5;
-                              cla_operation.indiceTransfertAmont = cla_operation5.numeroJob;
+                              cla_operation.indiceOpPrecedente = cla_operation5.numeroJob;
                        }
                        int i;
                        for (i = 0; i < cla_operation.machines.Length; i++)

@@ -30,9 +30,9 @@ namespace obvalio.vsordo3
 		internal string[] composants;
 		internal int[] valeursComposants;
 		internal int dureeAffectee;
-		internal int codeCommande;
+		internal int indiceOpSuivante;
 		internal cla_operation opTransfertAmont;
-		internal int indiceTransfertAmont;
+		internal int indiceOpPrecedente;
 		internal cla_operation opTransfertAval;
 		internal int indiceMachineAffectee;
 		internal cla_machine machineAffectee;
@@ -70,13 +70,13 @@ namespace obvalio.vsordo3
 			this.sdPredecesseurs=null;
 			this.predecesseurs=null;			
 
-			// code code_operation + code_commande
+			// dureeAffectee + indiceOpSuivante
 			this.dureeAffectee=-1;
-			this.codeCommande=-1;
+			this.indiceOpSuivante=-1;
 
 			// transfer
 			this.opTransfertAmont = null;
-			this.indiceTransfertAmont = -1;
+			this.indiceOpPrecedente = -1;
 			this.opTransfertAval = null;
 			this.indiceMachineAffectee = -1;
 			this.machineAffectee = null;
@@ -120,8 +120,8 @@ namespace obvalio.vsordo3
 			co.indicesMachines = this.indicesMachines;
 			co.codesMachines = this.codesMachines;
 			co.indiceMachineAffectee = this.indiceMachineAffectee;
-			co.indiceTransfertAmont = this.indiceTransfertAmont;
-			co.codeCommande = this.codeCommande;
+			co.indiceOpPrecedente = this.indiceOpPrecedente;
+			co.indiceOpSuivante = this.indiceOpSuivante;
 			co.numero = this.numero;
 			co.numeroJob = this.numeroJob;
 			co.sdPredecesseurs = this.sdPredecesseurs;

@@ -231,9 +231,9 @@ namespace obvalio.vsordo3
             // Start dates begin at Int32.MaxValue and the neighbour links at -1/null, so stale
             // links from an earlier schedule cannot survive.
             operation.lissageMin = System.Int32.MaxValue;
-            operation.indiceTransfertAmont = -1;
+            operation.indiceOpPrecedente = -1;
             operation.opTransfertAval = null;
-            operation.codeCommande = -1;
+            operation.indiceOpSuivante = -1;
             operation.opTransfertAmont = null;
          }
 
@@ -289,9 +289,9 @@ namespace obvalio.vsordo3
                operation.lissageMin = System.Math.Max( operation.priorite, dateDebut );
                operation.avance = 0;
 
-               operation.indiceTransfertAmont = -1;
+               operation.indiceOpPrecedente = -1;
                operation.opTransfertAval = null;
-               operation.codeCommande = -1;
+               operation.indiceOpSuivante = -1;
                operation.opTransfertAmont = null;
             }
          }
@@ -502,14 +502,14 @@ namespace obvalio.vsordo3
                   dateDispo[ mac ] = opPrio.dateFixee;
 
                   // The element before the last one on the machine becomes the predecessor in the
-                  // two-way indiceTransfertAmont/opTransfertAval, codeCommande/opTransfertAmont links.
+                  // two-way indiceOpPrecedente/opTransfertAval, indiceOpSuivante/opTransfertAmont links.
                   if (machine.nbOperations > 1)
                   {
                      opVoisine = machine.operations[ machine.nbOperations - 2 ];
                      opPrecedente = opVoisine.numeroJob;
-                     opVoisine.codeCommande = indPrio;
+                     opVoisine.indiceOpSuivante = indPrio;
                      opVoisine.opTransfertAmont = opPrio;
-                     opPrio.indiceTransfertAmont = opPrecedente;
+                     opPrio.indiceOpPrecedente = opPrecedente;
                      opPrio.opTransfertAval = opVoisine;
                   }
 
@@ -589,9 +589,9 @@ namespace obvalio.vsordo3
                opVoisine = machine.operations[ machine.nbOperations - 2 ];
                opPrecedente = opVoisine.numeroJob;
 
-               opVoisine.codeCommande = opRetenue;
+               opVoisine.indiceOpSuivante = opRetenue;
                opVoisine.opTransfertAmont = operation;
-               operation.indiceTransfertAmont = opPrecedente;
+               operation.indiceOpPrecedente = opPrecedente;
                operation.opTransfertAval = opVoisine;
             }
 
@@ -818,8 +818,8 @@ namespace obvalio.vsordo3
             indOp = (int)candidats[ ind ];
             operation = gf.operations[ indOp ];
 
-            precedente = operation.indiceTransfertAmont;
-            suivante = operation.codeCommande;
+            precedente = operation.indiceOpPrecedente;
+            suivante = operation.indiceOpSuivante;
             for (indMachine = 0; indMachine < operation.machines.Length; indMachine++)
             {
                machine = operation.machines[ indMachine ];
@@ -1167,8 +1167,8 @@ namespace obvalio.vsordo3
                // Opération candidate au déplacement
                indOp = machineCourante.operations[ pos ].numeroJob;
                operation = gf.operations[ indOp ];
-               precedente = operation.indiceTransfertAmont;
-               suivante = operation.codeCommande;
+               precedente = operation.indiceOpPrecedente;
+               suivante = operation.indiceOpSuivante;
 
                if (p_grandVoisinage || gf.estCritique( indOp ))
                {

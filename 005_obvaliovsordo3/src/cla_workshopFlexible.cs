@@ -825,7 +825,7 @@ namespace obvalio.vsordo3
                         // Each operation is chained to the previous and next ones on the machine,
                         // and ComputeSchedule treats these as extra precedence. The first
                         // operation gets -1 and null for the previous one, the last for the next.
-                        cllo.indiceTransfertAmont = int_ord2op;
+                        cllo.indiceOpPrecedente = int_ord2op;
                         cllo.opTransfertAval = ord2op;
                         for (int_l = 0; int_l < cllo.machines.Length && cllo.machines[int_l] != clm; int_l++) ;
                         if (int_l == cllo.machines.Length)
@@ -838,12 +838,12 @@ namespace obvalio.vsordo3
                         if (int_i < clm.sequenceInitiale.Length - 1)
                         {
                             cllo.opTransfertAmont = clm.sequenceInitiale[int_i + 1];
-                            cllo.codeCommande = clm.sequenceInitiale[int_i + 1].numeroJob;
+                            cllo.indiceOpSuivante = clm.sequenceInitiale[int_i + 1].numeroJob;
                         }
                         else
                         {
                             cllo.opTransfertAmont = null;
-                            cllo.codeCommande = -1;
+                            cllo.indiceOpSuivante = -1;
                         }
                         ord2op = cllo;
                         int_ord2op = int_kOp;
@@ -1080,7 +1080,7 @@ namespace obvalio.vsordo3
                 Arr_nbOpPrecTraitees[int_i] = cllo_op1.getNbPredecesseur();
                 // The previous operation on the same machine counts as one more predecessor, so an
                 // operation waits for both its precedence links and its machine sequence.
-                if (cllo_op1.indiceTransfertAmont != -1)
+                if (cllo_op1.indiceOpPrecedente != -1)
                     Arr_nbOpPrecTraitees[int_i]++;
                 if (Arr_nbOpPrecTraitees[int_i] == 0)
                 {
@@ -1132,9 +1132,9 @@ namespace obvalio.vsordo3
                         int_maillonMax++;
                     }
                 }
-                if (cllo_op1.codeCommande != -1)
+                if (cllo_op1.indiceOpSuivante != -1)
                 {
-                    int int_indiceOpLiee = cllo_op1.codeCommande;
+                    int int_indiceOpLiee = cllo_op1.indiceOpSuivante;
                     cllo_op2 = cllo_op1.opTransfertAmont;
                     // The next operation on the same machine cannot start before this start plus
                     // the duration; for example, start 10 and duration 5 give 15. Its debutPlusTot is
@@ -1535,13 +1535,13 @@ namespace obvalio.vsordo3
                             cllo.machineAffectee = clm2;
                             cllo.indiceMachineAffectee = cllo.groupe;
                             cllo.opTransfertAval = ordo2op_;
-                            cllo.indiceTransfertAmont = ordo2op_num;
+                            cllo.indiceOpPrecedente = ordo2op_num;
                             cllo.opTransfertAmont = null;
-                            cllo.codeCommande = -1;
+                            cllo.indiceOpSuivante = -1;
                             if (ordo2op_ != null)
                             {
                                 ordo2op_.opTransfertAmont = cllo;
-                                ordo2op_.codeCommande = int_o;
+                                ordo2op_.indiceOpSuivante = int_o;
                             }
                             clm2.ajouterOperation(this.clfjssp.operations[int_o]);
                             ordo2op_ = cllo;
