@@ -122,7 +122,7 @@ namespace obvalio.vsordo3 {
             for (i = 0; i < nbMach; i++) {
                 dateDispoMachine[i] = fjssp.machines[i].etat;
                 etatMachine[i] = fjssp.machines[i].opLiees;
-                fjssp.machines[i].type = 0;
+                fjssp.machines[i].charge = 0;
                 debutFixees[i] = new int[fjssp.operations.Length];
                 finFixees[i] = new int[fjssp.operations.Length];
                 operFixees[i] = new int[fjssp.operations.Length];
@@ -164,7 +164,7 @@ namespace obvalio.vsordo3 {
                 
                 // Load is accumulated from the duration before calculerDatesAuPlusTard runs,
                 // so it uses the per-machine time chosen just above.
-                machine.type += operation.dureeAffectee;
+                machine.charge += operation.dureeAffectee;
                 operation.marque = -1;
                 
                 // Fixed operations are queued on their machine with a start derived backwards from

@@ -19,7 +19,7 @@ namespace obvalio.vsordo3
 		internal int numOpLiee;
 		internal cla_operation[] operations;
 		internal int[] valeursMsd;
-		internal int type;
+		internal int charge;
 		internal int nbOperations;
 
 		/// <summary>
@@ -48,7 +48,7 @@ namespace obvalio.vsordo3
 		{
 			cla_machine co;
 			co = new cla_machine();			
-			co.type = this.type;
+			co.charge = this.charge;
 			co.etat = this.etat;									
 			co.numOpLiee = this.numOpLiee; // numero d'operation liee			
 			co.fenetres = this.fenetres; // pointeur sur les fenetres

@@ -142,7 +142,7 @@ namespace obvalio.vsordo3
             dateDispo[ i ] = gf.machines[ i ].etat;
             dernierEtat[ i ] = gf.machines[ i ].opLiees;
 
-            gf.machines[ i ].type = 0; // reset du travail
+            gf.machines[ i ].charge = 0; // reset du travail
             dateLimitePrio[ i ] = new int[ gf.operations.Length ];
             dateFinPrio[ i ] = new int[ gf.operations.Length ];
             indicePrio[ i ] = new int[ gf.operations.Length ];
@@ -211,7 +211,7 @@ namespace obvalio.vsordo3
             operation.dureeAffectee = operation.durees[ operation.indiceMachineAffectee ]; // Durée de l'opération sur la machine choisie
 
             machine = operation.machineAffectee;
-            machine.type += operation.durees[ choixMachine ];
+            machine.charge += operation.durees[ choixMachine ];
 
             // marque == -1 marks the operation as not yet placed in a planning. The main loop uses
             // this as its "still to schedule" test.
