@@ -26,25 +26,25 @@ namespace obvalio.vsordo3
                /// </summary>
                public cla_fjssp(int p_nbCriteres, cla_interface p_interf)
                {
-                       int num;
+                       int indice;
                        this.valeursCriteres = new double[p_nbCriteres];
                        this.interf = p_interf;
                        // The static bound arrays are created only by the first instance, so their
                        // length is fixed by that first p_nbCriteres value.
-                       bool flag = cla_fjssp.bornesSup == null;
-                       if (flag)
+                       bool premiereInstance = cla_fjssp.bornesSup == null;
+                       if (premiereInstance)
                        {
                               cla_fjssp.bornesSup = new double[p_nbCriteres];
                               cla_fjssp.bornesInf = new double[p_nbCriteres];
                        }
                        // Every construction, including the one inside clone, resets the shared
                        // bounds to the empty state, so bounds gathered earlier are lost.
-                       num = 0;
-                       while (num < p_nbCriteres)
+                       indice = 0;
+                       while (indice < p_nbCriteres)
                        {
-                              cla_fjssp.bornesSup[num] = double.NegativeInfinity;
-                              cla_fjssp.bornesInf[num] = double.PositiveInfinity;
-                              num++;
+                              cla_fjssp.bornesSup[indice] = double.NegativeInfinity;
+                              cla_fjssp.bornesInf[indice] = double.PositiveInfinity;
+                              indice++;
                        }
                }
                /// <summary>
@@ -53,11 +53,11 @@ namespace obvalio.vsordo3
                /// </summary>
                public static void resetBornes()
                {
-                  int num;
-                  for (num = 0; num < cla_fjssp.bornesSup.Length; num++)
+                  int indice;
+                  for (indice = 0; indice < cla_fjssp.bornesSup.Length; indice++)
                   {
-                         cla_fjssp.bornesSup[num] = double.NegativeInfinity;
-                         cla_fjssp.bornesInf[num] = double.PositiveInfinity;
+                         cla_fjssp.bornesSup[indice] = double.NegativeInfinity;
+                         cla_fjssp.bornesInf[indice] = double.PositiveInfinity;
                   }
                }
                /// <summary>
@@ -86,14 +86,14 @@ namespace obvalio.vsordo3
                        // cloned machine, so machine order is kept.
                        for (int i = 0; i < this.operations.Length; i++)
                        {
-              cla_operation cla_operation = this.operations[i];
-              copie.operations[i] = cla_operation.clone(copie);
-              cla_machine cla_machine = copie.operations[i].machineAffectee;
-              cla_machine cla_machine2 = cla_operation.machineAffectee;
+              cla_operation opOrigine = this.operations[i];
+              copie.operations[i] = opOrigine.clone(copie);
+              cla_machine machineCopie = copie.operations[i].machineAffectee;
+              cla_machine machineOrigine = opOrigine.machineAffectee;
               int j;
-              for (j = 0; j < cla_machine2.operations.Length; j++)
+              for (j = 0; j < machineOrigine.operations.Length; j++)
               {
-                if (cla_machine2.operations[j] == cla_operation)
+                if (machineOrigine.operations[j] == opOrigine)
                 {
                   break;
                 }
@@ -101,12 +101,12 @@ namespace obvalio.vsordo3
                                // An operation missing from its own machine's operations means the schedule
                                // is inconsistent, so clone throws -2 instead of leaving an empty
                                // slot.
-                               bool flag = j == cla_machine2.operations.Length;
-                               if (flag)
+                               bool absente = j == machineOrigine.operations.Length;
+                               if (absente)
                                {
                                       throw new cla_ordoException(-2);
                                }
-                               cla_machine.operations[j] = copie.operations[i];
+                               machineCopie.operations[j] = copie.operations[i];
                        }
                        // Runs only after every operation has been copied, because the index fields
                        // (indiceOpPrecedente, indiceOpSuivante, sdPredecesseurs, sdSuccesseurs) are turned back into references to copy objects, never
@@ -114,8 +114,8 @@ namespace obvalio.vsordo3
                        for (int i = 0; i < this.operations.Length; i++)
                        {
                               cla_operation ope = copie.operations[i];
-                              bool flag = ope.indiceOpPrecedente != -1;
-                              if (flag)
+                              bool aPrecedente = ope.indiceOpPrecedente != -1;
+                              if (aPrecedente)
                               {
                                       ope.opTransfertAval = copie.operations[ope.indiceOpPrecedente];
                               }
@@ -123,8 +123,8 @@ namespace obvalio.vsordo3
                               {
                                       ope.opTransfertAval = null;
                               }
-                              bool flag2 = ope.indiceOpSuivante != -1;
-                              if (flag2)
+                              bool aSuivante = ope.indiceOpSuivante != -1;
+                              if (aSuivante)
                               {
                                       ope.opTransfertAmont = copie.operations[ope.indiceOpSuivante];
                               }
@@ -146,8 +146,8 @@ namespace obvalio.vsordo3
                        // its copied job.
                        for (int i = 0; i < this.jobs.Length; i++)
                        {
-              cla_job cla_job = this.jobs[i];
-                               copie.jobs[i] = cla_job.clone();
+              cla_job jobOrigine = this.jobs[i];
+                               copie.jobs[i] = jobOrigine.clone();
               cla_job jobCopie = copie.jobs[i];
                                for (int j = 0; j < jobCopie.idsOperations.Length; j++)
                                {
@@ -182,28 +182,28 @@ namespace obvalio.vsordo3
                /// </summary>
                public int getETi()
                {
-                 int num = 0;
+                 int retardTotal = 0;
                        for (int i = 0; i < this.jobs.Length; i++)
                        {
-                              num += this.jobs[i].retard;
+                              retardTotal += this.jobs[i].retard;
                        }
-                       return num;
+                       return retardTotal;
                }
                /// <summary>
                /// Number of late jobs: counts the jobs whose retard is greater than zero.
                /// </summary>
                public int getEUi()
                {
-                 int num = 0;
+                 int nbEnRetard = 0;
                        for (int i = 0; i < this.jobs.Length; i++)
                        {
-                              bool flag = this.jobs[i].retard > 0;
-                              if (flag)
+                              bool enRetard = this.jobs[i].retard > 0;
+                              if (enRetard)
                               {
-                                      num++;
+                                      nbEnRetard++;
                               }
                        }
-                       return num;
+                       return nbEnRetard;
                }
                /// <summary>
                /// Forward pass over the precedence graph only (Kahn's topological order), which
@@ -212,7 +212,7 @@ namespace obvalio.vsordo3
                /// </summary>
                internal int calculerFenetres()
                {
-        int num = -1;
+        int debutLimite = -1;
                        int nbOperations = this.operations.Length;
                        // ordre is both the FIFO queue and the topological order. lecture is the read
                        // position and ecriture the write position, and the backward pass walks the
@@ -225,8 +225,8 @@ namespace obvalio.vsordo3
                        {
               cla_operation cla_operation = this.operations[i];
                                nbPreds[i] = cla_operation.getNbPredecesseur();
-                               bool flag = nbPreds[i] == 0;
-                               if (flag)
+                               bool sansPred = nbPreds[i] == 0;
+                               if (sansPred)
                                {
                                       ordre[ecriture] = i;
                                       ecriture++;
@@ -247,23 +247,23 @@ namespace obvalio.vsordo3
                        int nbTraitees = 0;
                        while (lecture < ecriture)
                        {
-              cla_operation cla_operation2 = this.operations[ordre[lecture]];
-                               cla_operation2.debutPlusTot = cla_operation2.lissageMin;
-                               cla_operation2.fin = cla_operation2.debutPlusTot + cla_operation2.dureeAffectee;
-                               for (int i = 0; i < cla_operation2.getNbSuccesseur(); i++)
+              cla_operation opCourante = this.operations[ordre[lecture]];
+                               opCourante.debutPlusTot = opCourante.lissageMin;
+                               opCourante.fin = opCourante.debutPlusTot + opCourante.dureeAffectee;
+                               for (int i = 0; i < opCourante.getNbSuccesseur(); i++)
                                {
-                                 int num5 = cla_operation2.sdSuccesseurs[i];
-                cla_operation cla_operation3 = cla_operation2.successeurs[i];
-                int num6 = cla_operation2.typesSuccesseurs[i];
+                                 int indiceSucc = opCourante.sdSuccesseurs[i];
+                cla_operation opSucc = opCourante.successeurs[i];
+                int decalage = opCourante.typesSuccesseurs[i];
                                       // A successor cannot start before this operation's end plus
                                       // the edge lag typesSuccesseurs. For example, end 12 with lag 3 raises the
                                       // successor's lissageMin to at least 15.
-                                      cla_operation3.lissageMin = System.Math.Max(cla_operation3.lissageMin, cla_operation2.fin + num6);
-                                      nbPreds[num5]--;
-                                      bool flag2 = nbPreds[num5] == 0;
-                                      if (flag2)
+                                      opSucc.lissageMin = System.Math.Max(opSucc.lissageMin, opCourante.fin + decalage);
+                                      nbPreds[indiceSucc]--;
+                                      bool succPret = nbPreds[indiceSucc] == 0;
+                                      if (succPret)
                                       {
-                                             ordre[ecriture] = num5;
+                                             ordre[ecriture] = indiceSucc;
                                              ecriture++;
                                       }
                                }
@@ -272,8 +272,8 @@ namespace obvalio.vsordo3
                        }
                        // If fewer operations were processed than exist, some never reached zero
                        // pending predecessors, which means the precedence graph has a cycle (-8).
-                       bool flag3 = nbTraitees != nbOperations;
-                       if (flag3)
+                       bool cycle = nbTraitees != nbOperations;
+                       if (cycle)
                        {
                               throw new cla_ordoException(-8);
                        }
@@ -281,60 +281,60 @@ namespace obvalio.vsordo3
                        // before its predecessors, so the propagated limits are final when read.
                        while ((ecriture -= 1) >= 0)
                        {
-              cla_operation cla_operation4 = this.operations[ordre[ecriture]];
-              cla_machine cla_machine = cla_operation4.machineAffectee;
-                               if (cla_operation4.finFixe)
+              cla_operation opCourante = this.operations[ordre[ecriture]];
+              cla_machine machine = opCourante.machineAffectee;
+                               if (opCourante.finFixe)
                                {
                   // If the earliest finish on this machine already goes past the deadline dateLivraison, no
                   // schedule can meet it, so the exception carries the operation code.
-                  double num7 = cla_machine.finAuPlusTot(cla_operation4.lissageMin, cla_operation4.dureeAffectee);
-                                      bool flag4 = num7 > cla_operation4.dateLivraison;
-                                      if (flag4)
+                  double finMin = machine.finAuPlusTot(opCourante.lissageMin, opCourante.dureeAffectee);
+                                      bool limiteDepassee = finMin > opCourante.dateLivraison;
+                                      if (limiteDepassee)
                                       {
                                              throw new cla_ordoException(-7)
                                              {
-                                                    code_ope = cla_operation4.numeroGamme
+                                                    code_ope = opCourante.numeroGamme
                                              };
                                       }
-                                      // num is set here only when finFixe is true, and it is read below
+                                      // debutLimite is set here only when finFixe is true, and it is read below
                                       // only under the same condition, so the starting value -1 is
                                       // never used.
-                                      num = cla_machine.debutAuPlusTard(cla_operation4.dateLivraison, cla_operation4.dureeAffectee);
+                                      debutLimite = machine.debutAuPlusTard(opCourante.dateLivraison, opCourante.dureeAffectee);
                                }
-                               for (int i = 0; i < cla_operation4.getNbPredecesseur(); i++)
+                               for (int i = 0; i < opCourante.getNbPredecesseur(); i++)
                                {
-                  cla_operation cla_operation5 = cla_operation4.predecesseurs[i];
-                  cla_machine cla_machine2 = cla_operation5.machineAffectee;
-                  int num8 = cla_operation4.typesPredecesseurs[i];
-                                      if (cla_operation4.finFixe)
+                  cla_operation opPred = opCourante.predecesseurs[i];
+                  cla_machine machinePred = opPred.machineAffectee;
+                  int decalage = opCourante.typesPredecesseurs[i];
+                                      if (opCourante.finFixe)
                                       {
-                        int num9 = cla_machine2.finAuPlusTot(num, -num8);
+                        int limitePred = machinePred.finAuPlusTot(debutLimite, -decalage);
                                              // The tightest deadline wins. A predecessor without a
                                              // deadline takes this one, and one with a deadline
                                              // keeps the smaller of the two.
-                                             bool flag5 = !cla_operation5.finFixe || (cla_operation5.finFixe && num9 < cla_operation5.dateLivraison);
-                                             if (flag5)
+                                             bool limitePlusSerree = !opPred.finFixe || (opPred.finFixe && limitePred < opPred.dateLivraison);
+                                             if (limitePlusSerree)
                                              {
-                                                    cla_operation5.dateLivraison = num9;
-                                                    cla_operation5.finFixe = true;
+                                                    opPred.dateLivraison = limitePred;
+                                                    opPred.finFixe = true;
                                              }
                                       }
-                                      if (cla_operation4.debutFixe)
+                                      if (opCourante.debutFixe)
                                       {
                         // Due date passed back to the predecessor: this operation's due date minus
                         // its duration and the edge lag. For example, 50 - (8 + 2) = 40.
-                        int num10 = cla_operation4.finPlusTot - (cla_operation4.dureeAffectee + num8);
-                                             bool flag6 = !cla_operation5.debutFixe || (cla_operation5.debutFixe && num10 < cla_operation5.finPlusTot);
-                                             if (flag6)
+                        int echeancePred = opCourante.finPlusTot - (opCourante.dureeAffectee + decalage);
+                                             bool echeancePlusSerree = !opPred.debutFixe || (opPred.debutFixe && echeancePred < opPred.finPlusTot);
+                                             if (echeancePlusSerree)
                                              {
-                                                    cla_operation5.finPlusTot = num10;
-                                                    cla_operation5.debutFixe = true;
+                                                    opPred.finPlusTot = echeancePred;
+                                                    opPred.debutFixe = true;
                                              }
                                       }
                                       // Tail length: the longest duration-plus-lag path from the
                                       // predecessor to the end of the graph, without its own
                                       // duration.
-                                      cla_operation5.debut = System.Math.Max(cla_operation5.debut, cla_operation4.debut + cla_operation4.dureeAffectee + num8);
+                                      opPred.debut = System.Math.Max(opPred.debut, opCourante.debut + opCourante.dureeAffectee + decalage);
                                }
                        }
                        return 0;
@@ -356,8 +356,8 @@ namespace obvalio.vsordo3
                        {
               cla_operation cla_operation = this.operations[i];
                                nbSuccs[i] = cla_operation.getNbSuccesseur();
-                               bool flag = nbSuccs[i] == 0 && cla_operation.bloquee;
-                               if (flag)
+                               bool puitsBloque = nbSuccs[i] == 0 && cla_operation.bloquee;
+                               if (puitsBloque)
                                {
                                       ordre[ecriture] = i;
                                       ecriture++;
@@ -365,20 +365,20 @@ namespace obvalio.vsordo3
                        }
                        while (lecture < ecriture)
                        {
-              cla_operation cla_operation2 = this.operations[ordre[lecture]];
+              cla_operation opCourante = this.operations[ordre[lecture]];
                 // The machine is looked up through indicesMachines at the current choice index, not through machineAffectee;
                 // for a consistent operation the two agree.
-                int num4 = cla_operation2.indicesMachines[cla_operation2.indiceMachineAffectee];
-              cla_machine cla_machine = this.machines[num4];
-                               cla_operation2.lissageMax = cla_machine.debutAuPlusTard(cla_operation2.dateLivraison, cla_operation2.dureeAffectee);
-                               for (int i = 0; i < cla_operation2.getNbPredecesseur(); i++)
+                int indiceMachine = opCourante.indicesMachines[opCourante.indiceMachineAffectee];
+              cla_machine machine = this.machines[indiceMachine];
+                               opCourante.lissageMax = machine.debutAuPlusTard(opCourante.dateLivraison, opCourante.dureeAffectee);
+                               for (int i = 0; i < opCourante.getNbPredecesseur(); i++)
                                {
-                  int num5 = cla_operation2.sdPredecesseurs[i];
-                                      nbSuccs[num5]--;
-                                      bool flag2 = nbSuccs[num5] == 0;
-                                      if (flag2)
+                  int indicePred = opCourante.sdPredecesseurs[i];
+                                      nbSuccs[indicePred]--;
+                                      bool predPret = nbSuccs[indicePred] == 0;
+                                      if (predPret)
                                       {
-                                             ordre[ecriture] = num5;
+                                             ordre[ecriture] = indicePred;
                                              ecriture++;
                                       }
                                }
@@ -425,20 +425,20 @@ namespace obvalio.vsordo3
                                // The previous operation on the same machine counts as one more
                                // predecessor, so an operation is released only after its machine
                                // predecessor is done.
-                               bool flag = cla_operation.indiceOpPrecedente != -1;
-                               if (flag)
+                               bool aIndicePrecedente = cla_operation.indiceOpPrecedente != -1;
+                               if (aIndicePrecedente)
                                {
                                       nbPreds[i]++;
                                }
-                               bool flag2 = nbPreds[i] == 0;
-                               if (flag2)
+                               bool pret = nbPreds[i] == 0;
+                               if (pret)
                                {
                                       ordre[ecriture] = i;
                                       ecriture++;
                                }
               cla_machine machine = cla_operation.machineAffectee;
-                               bool flag3 = cla_operation.opTransfertAval != null;
-                               if (flag3)
+                               bool aOpPrecedente = cla_operation.opTransfertAval != null;
+                               if (aOpPrecedente)
                                {
                   // The initial earliest start also takes the machine's state term (coutReglage) into
                   // account, but only for operations that have a machine predecessor.
@@ -449,8 +449,8 @@ namespace obvalio.vsordo3
                                       cla_operation.retard = 0;
                                }
                                cla_operation.avance = machine.finAuPlusTard(machine.numOpLiee);
-                  int num3 = machine.finAuPlusTot(cla_operation.avance, cla_operation.retard);
-                               cla_operation.lissageMin = System.Math.Max(cla_operation.priorite, num3);
+                  int dispoMachine = machine.finAuPlusTot(cla_operation.avance, cla_operation.retard);
+                               cla_operation.lissageMin = System.Math.Max(cla_operation.priorite, dispoMachine);
                                cla_operation.avance = 0;
                                cla_operation.debut = 0;
                                cla_operation.fin = 0;
@@ -459,30 +459,30 @@ namespace obvalio.vsordo3
                                cla_operation.finPlusTot = cla_operation.duree;
                                cla_operation.job.retard = 0;
                        }
-                       int num4 = 0;
+                       int nbTraitees = 0;
                        while (lecture < ecriture)
                        {
-              cla_operation cla_operation2 = this.operations[ordre[lecture]];
-              cla_machine cla_machine2 = cla_operation2.machineAffectee;
+              cla_operation opCourante = this.operations[ordre[lecture]];
+              cla_machine machineCourante = opCourante.machineAffectee;
                                // lissageMin is changed through finAuPlusTard before it is used, so the start always
                                // goes through the machine's calendar mapping.
-                               cla_operation2.lissageMin = cla_machine2.finAuPlusTard(cla_operation2.lissageMin);
-                               bool flag4 = cla_operation2.opTransfertAval != null;
-                               if (flag4)
+                               opCourante.lissageMin = machineCourante.finAuPlusTard(opCourante.lissageMin);
+                               bool aOpPrecedente = opCourante.opTransfertAval != null;
+                               if (aOpPrecedente)
                                {
-                    cla_operation2.retard = cla_machine2.coutReglage(cla_machine2.valeursMsd, cla_operation2.valeursComposants);
+                    opCourante.retard = machineCourante.coutReglage(machineCourante.valeursMsd, opCourante.valeursComposants);
                                }
                                else
                                {
-                                      cla_operation2.retard = 0;
+                                      opCourante.retard = 0;
                                }
-                               cla_operation2.avance = cla_machine2.debutAuPlusTard(cla_operation2.lissageMin, cla_operation2.retard);
-                               cla_operation2.debutPlusTot = cla_operation2.lissageMin;
-                               cla_operation2.fin = cla_machine2.finAuPlusTot(cla_operation2.debutPlusTot, cla_operation2.dureeAffectee);
+                               opCourante.avance = machineCourante.debutAuPlusTard(opCourante.lissageMin, opCourante.retard);
+                               opCourante.debutPlusTot = opCourante.lissageMin;
+                               opCourante.fin = machineCourante.finAuPlusTot(opCourante.debutPlusTot, opCourante.dureeAffectee);
                                // Stops at the first operation that ends after its deadline. The
                                // criteria and bounds from the previous run then stay unchanged.
-                               bool flag5 = cla_operation2.bloquee && cla_operation2.fin > cla_operation2.dateFixee;
-                               if (flag5)
+                               bool limiteDepassee = opCourante.bloquee && opCourante.fin > opCourante.dateFixee;
+                               if (limiteDepassee)
                                {
                                       return -7;
                                }
@@ -491,65 +491,65 @@ namespace obvalio.vsordo3
                                // correct state.
                                for (int i = 0; i < 20; i++)
                                {
-                                      cla_machine2.valeursMsd[i] = cla_operation2.valeursComposants[i];
+                                      machineCourante.valeursMsd[i] = opCourante.valeursComposants[i];
                                }
-                               int nbSuccesseur = cla_operation2.getNbSuccesseur();
+                               int nbSuccesseur = opCourante.getNbSuccesseur();
                                for (int i = 0; i < nbSuccesseur; i++)
                                {
-                  int num5 = cla_operation2.sdSuccesseurs[i];
-                  cla_operation cla_operation3 = cla_operation2.successeurs[i];
-                  int num6 = cla_operation2.typesSuccesseurs[i];
+                  int indiceSucc = opCourante.sdSuccesseurs[i];
+                  cla_operation opSucc = opCourante.successeurs[i];
+                  int decalage = opCourante.typesSuccesseurs[i];
                                       // A non-negative lag counts from this operation's end. A
                                       // negative lag goes through the machine's debutAuPlusTard with the lag
                                       // made positive, then through the successor machine's debutDansTrous,
                                       // before being compared.
-                                      bool flag6 = num6 >= 0;
-                                      if (flag6)
+                                      bool decalagePositif = decalage >= 0;
+                                      if (decalagePositif)
                                       {
-                    int num7 = cla_operation2.fin + num6;
-                                             bool flag7 = cla_operation3.lissageMin < num7;
-                                             if (flag7)
+                    int debutSucc = opCourante.fin + decalage;
+                                             bool debutRepousse = opSucc.lissageMin < debutSucc;
+                                             if (debutRepousse)
                                              {
-                                                    cla_operation3.lissageMin = num7;
+                                                    opSucc.lissageMin = debutSucc;
                                              }
                                       }
                                       else
                                       {
-                      int num7 = cla_machine2.debutAuPlusTard(cla_operation2.fin, -num6);
-                                             num7 = cla_operation3.machineAffectee.debutDansTrous(num7);
-                                             bool flag8 = cla_operation3.lissageMin < num7;
-                                             if (flag8)
+                      int debutSucc = machineCourante.debutAuPlusTard(opCourante.fin, -decalage);
+                                             debutSucc = opSucc.machineAffectee.debutDansTrous(debutSucc);
+                                             bool debutRepousse = opSucc.lissageMin < debutSucc;
+                                             if (debutRepousse)
                                              {
-                                                    cla_operation3.lissageMin = num7;
+                                                    opSucc.lissageMin = debutSucc;
                                              }
                                       }
-                                      nbPreds[num5]--;
-                                      bool flag9 = nbPreds[num5] == 0;
-                                      if (flag9)
+                                      nbPreds[indiceSucc]--;
+                                      bool succPret = nbPreds[indiceSucc] == 0;
+                                      if (succPret)
                                       {
-                                             ordre[ecriture] = num5;
+                                             ordre[ecriture] = indiceSucc;
                                              ecriture++;
                                       }
                                }
                                // The machine successor's start is pushed past this end, adjusted
                                // by finAuPlusTard and by the coutReglage term between the two states. It also loses
                                // the extra pending count added above.
-                               bool flag10 = cla_operation2.indiceOpSuivante != -1;
-                               if (flag10)
+                               bool aSuivante = opCourante.indiceOpSuivante != -1;
+                               if (aSuivante)
                                {
-                                      int numSucc = cla_operation2.indiceOpSuivante;
-                  cla_operation cla_operation4 = cla_operation2.opTransfertAmont;
-                                      cla_operation4.retard = cla_machine2.coutReglage(cla_operation2.valeursComposants, cla_operation4.valeursComposants);
-                                      cla_operation4.avance = cla_machine2.finAuPlusTard(cla_operation2.fin);
-                    int num8 = cla_machine2.finAuPlusTot(cla_operation4.avance, cla_operation4.retard);
-                                      bool flag11 = cla_operation4.lissageMin < num8;
-                                      if (flag11)
+                                      int numSucc = opCourante.indiceOpSuivante;
+                  cla_operation opSuivante = opCourante.opTransfertAmont;
+                                      opSuivante.retard = machineCourante.coutReglage(opCourante.valeursComposants, opSuivante.valeursComposants);
+                                      opSuivante.avance = machineCourante.finAuPlusTard(opCourante.fin);
+                    int debutSuivante = machineCourante.finAuPlusTot(opSuivante.avance, opSuivante.retard);
+                                      bool debutRepousse = opSuivante.lissageMin < debutSuivante;
+                                      if (debutRepousse)
                                       {
-                                             cla_operation4.lissageMin = num8;
+                                             opSuivante.lissageMin = debutSuivante;
                                       }
                                       nbPreds[numSucc]--;
-                                      bool flag12 = nbPreds[numSucc] == 0;
-                                      if (flag12)
+                                      bool suivantePrete = nbPreds[numSucc] == 0;
+                                      if (suivantePrete)
                                       {
                                              ordre[ecriture] = numSucc;
                                              ecriture++;
@@ -558,66 +558,66 @@ namespace obvalio.vsordo3
                                // Makespan is the largest end time. Lateness is end minus due date
                                // and counts only for operations with a due date; a job's retard is
                                // the largest lateness among its operations.
-                               bool flag13 = this.cmax < cla_operation2.fin;
-                               if (flag13)
+                               bool depasseCmax = this.cmax < opCourante.fin;
+                               if (depasseCmax)
                                {
-                                      this.cmax = cla_operation2.fin;
+                                      this.cmax = opCourante.fin;
                                }
-                               bool fg = cla_operation2.debutFixe;
-                               if (fg)
+                               bool aEcheance = opCourante.debutFixe;
+                               if (aEcheance)
                                {
-                    int num7 = cla_operation2.fin - cla_operation2.finPlusTot;
-                                      bool flag14 = this.lmax < num7;
-                                      if (flag14)
+                    int retardOp = opCourante.fin - opCourante.finPlusTot;
+                                      bool depasseLmax = this.lmax < retardOp;
+                                      if (depasseLmax)
                                       {
-                                             this.lmax = num7;
+                                             this.lmax = retardOp;
                                       }
-                                      bool flag15 = cla_operation2.job.retard < num7;
-                                      if (flag15)
+                                      bool depasseRetardJob = opCourante.job.retard < retardOp;
+                                      if (depasseRetardJob)
                                       {
-                                             cla_operation2.job.retard = num7;
+                                             opCourante.job.retard = retardOp;
                                       }
                                }
-                               num4++;
+                               nbTraitees++;
                                lecture++;
                        }
                        // If not all operations were released, the precedence and machine arcs
                        // together form a cycle.
-                       bool flag16 = num4 != nbOperations;
-                       if (flag16)
+                       bool cycle = nbTraitees != nbOperations;
+                       if (cycle)
                        {
                               return -8;
                        }
-                       bool flag17 = p_calculQj;
-                       if (flag17)
+                       bool calculQj = p_calculQj;
+                       if (calculQj)
                        {
                               // Goes through the processing order in reverse, so every successor's
                               // debut is final before it is used. A tail is the successor's tail,
                               // plus its time from lissageMin to fin, plus the arc lag.
                               while ((ecriture -= 1) >= 0)
                               {
-                cla_operation cla_operation5 = this.operations[ordre[ecriture]];
-                                      int getNbPredecesseur = cla_operation5.getNbPredecesseur();
-                                      for (int i = 0; i < getNbPredecesseur; i++)
+                cla_operation opCourante = this.operations[ordre[ecriture]];
+                                      int nbPredecesseur = opCourante.getNbPredecesseur();
+                                      for (int i = 0; i < nbPredecesseur; i++)
                                       {
-                        cla_operation cla_operation6 = cla_operation5.predecesseurs[i];
-                    int num9 = cla_operation5.debut + (cla_operation5.fin - cla_operation5.lissageMin) + cla_operation5.typesPredecesseurs[i];
-                                             bool flag18 = cla_operation6.debut < num9;
-                                             if (flag18)
+                        cla_operation opPred = opCourante.predecesseurs[i];
+                    int queue = opCourante.debut + (opCourante.fin - opCourante.lissageMin) + opCourante.typesPredecesseurs[i];
+                                             bool queueAllongee = opPred.debut < queue;
+                                             if (queueAllongee)
                                              {
-                                                    cla_operation6.debut = num9;
+                                                    opPred.debut = queue;
                                              }
                                       }
-                                      bool flag19 = cla_operation5.opTransfertAval != null;
-                                      if (flag19)
+                                      bool aOpPrecedente = opCourante.opTransfertAval != null;
+                                      if (aOpPrecedente)
                                       {
-                    cla_operation cla_operation7 = cla_operation5.opTransfertAval;
+                    cla_operation opPrecedente = opCourante.opTransfertAval;
                     // On the machine arc the tail counts from avance, not from lissageMin.
-                    int num9 = cla_operation5.debut + (cla_operation5.fin - cla_operation5.avance);
-                                             bool flag20 = cla_operation7.debut < num9;
-                                             if (flag20)
+                    int queue = opCourante.debut + (opCourante.fin - opCourante.avance);
+                                             bool queueAllongee = opPrecedente.debut < queue;
+                                             if (queueAllongee)
                                              {
-                                                    cla_operation7.debut = num9;
+                                                    opPrecedente.debut = queue;
                                              }
                                       }
                                }
@@ -630,8 +630,8 @@ namespace obvalio.vsordo3
                        this.valeursCriteres[3] = 0.0;
                        for (int i = 0; i < this.jobs.Length; i++)
                        {
-                              bool flag21 = this.jobs[i].retard > 0;
-                              if (flag21)
+                              bool enRetard = this.jobs[i].retard > 0;
+                              if (enRetard)
                               {
                                       this.valeursCriteres[2] += this.jobs[i].retard;
                                       this.valeursCriteres[3] += 1.0;
@@ -653,8 +653,8 @@ namespace obvalio.vsordo3
                /// </summary>
                public int bellman()
                {
-                       int num2 = -2147483648;
-                       int num3 = -2147483648;
+                       int cmaxCourant = -2147483648;
+                       int lmaxCourant = -2147483648;
                        for (int i = 0; i < this.machines.Length; i++)
                        {
               cla_machine cla_machine = this.machines[i];
@@ -664,17 +664,17 @@ namespace obvalio.vsordo3
                                       cla_machine.valeursMsd[j] = cla_machine.opLiees[j];
                                }
                        }
-                       int num4 = this.operations.Length;
-                       for (int i = 0; i < num4; i++)
+                       int nbOperations = this.operations.Length;
+                       for (int i = 0; i < nbOperations; i++)
                        {
               cla_operation cla_operation = this.operations[i];
-              cla_machine cla_machine2 = cla_operation.machineAffectee;
+              cla_machine machine = cla_operation.machineAffectee;
               // Unlike calculerResultat, this always applies the coutReglage term to the machine's starting
               // state, whether or not there is a machine predecessor.
-              cla_operation.retard = cla_machine2.coutReglage(cla_machine2.valeursMsd, cla_operation.valeursComposants);
-              cla_operation.avance = cla_machine2.finAuPlusTard(cla_machine2.numOpLiee);
-              int num5 = cla_machine2.finAuPlusTot(cla_operation.avance, cla_operation.retard);
-              cla_operation.lissageMin = System.Math.Max(cla_operation.priorite, num5);
+              cla_operation.retard = machine.coutReglage(machine.valeursMsd, cla_operation.valeursComposants);
+              cla_operation.avance = machine.finAuPlusTard(machine.numOpLiee);
+              int dispoMachine = machine.finAuPlusTot(cla_operation.avance, cla_operation.retard);
+              cla_operation.lissageMin = System.Math.Max(cla_operation.priorite, dispoMachine);
               cla_operation.avance = 0;
               cla_operation.debut = 0;
               cla_operation.fin = 0;
@@ -683,121 +683,121 @@ namespace obvalio.vsordo3
               cla_operation.finPlusTot = cla_operation.duree;
               cla_operation.finFixe = cla_operation.bloquee;
               cla_operation.dateLivraison = cla_operation.dateFixee;
-              cla_operation.fin = cla_machine2.finAuPlusTot(cla_operation.debutPlusTot, cla_operation.dureeAffectee);
+              cla_operation.fin = machine.finAuPlusTot(cla_operation.debutPlusTot, cla_operation.dureeAffectee);
               cla_operation.job.retard = 0;
                        }
-                       int num6 = 1;
-                       bool flag = false;
-                       // num6 counts sweeps. With n operations, n-1 sweeps are enough for any
+                       int nbPassages = 1;
+                       bool stable = false;
+                       // nbPassages counts sweeps. With n operations, n-1 sweeps are enough for any
                        // acyclic graph, so reaching n is treated as a cycle.
-                       while (!flag && num6 != num4)
+                       while (!stable && nbPassages != nbOperations)
                        {
-                              num6++;
-                              flag = true;
-                              for (int i = 0; i < num4; i++)
+                              nbPassages++;
+                              stable = true;
+                              for (int i = 0; i < nbOperations; i++)
                               {
-                cla_operation cla_operation2 = this.operations[i];
-                cla_machine cla_machine3 = cla_operation2.machineAffectee;
-                int num7 = cla_operation2.lissageMin;
-                                      int num8 = cla_operation2.getNbPredecesseur();
-                                      for (int j = 0; j < num8; j++)
+                cla_operation opCourante = this.operations[i];
+                cla_machine machineCourante = opCourante.machineAffectee;
+                int debutMin = opCourante.lissageMin;
+                                      int nbPredecesseur = opCourante.getNbPredecesseur();
+                                      for (int j = 0; j < nbPredecesseur; j++)
                                       {
-                        cla_operation cla_operation3 = cla_operation2.predecesseurs[j];
-                    int num9 = cla_operation2.typesPredecesseurs[j];
-                                             bool flag2 = num9 >= 0;
-                                             if (flag2)
+                        cla_operation opPred = opCourante.predecesseurs[j];
+                    int decalage = opCourante.typesPredecesseurs[j];
+                                             bool decalagePositif = decalage >= 0;
+                                             if (decalagePositif)
                                              {
-                                                    int num10 = cla_operation3.fin + num9;
-                                                    bool flag3 = num7 < num10;
-                                                    if (flag3)
+                                                    int debutCandidat = opPred.fin + decalage;
+                                                    bool debutRepousse = debutMin < debutCandidat;
+                                                    if (debutRepousse)
                                                     {
-                                                           num7 = num10;
+                                                           debutMin = debutCandidat;
                                                     }
                                              }
                                              else
                                              {
-                          int num10 = cla_machine3.debutAuPlusTard(cla_operation3.fin, -num9);
-                                                    num10 = cla_machine3.debutDansTrous(num10);
-                                                    bool flag4 = num7 < num10;
-                                                    if (flag4)
+                          int debutCandidat = machineCourante.debutAuPlusTard(opPred.fin, -decalage);
+                                                    debutCandidat = machineCourante.debutDansTrous(debutCandidat);
+                                                    bool debutRepousse = debutMin < debutCandidat;
+                                                    if (debutRepousse)
                                                     {
-                                                           num7 = num10;
+                                                           debutMin = debutCandidat;
                                                     }
                                              }
                                       }
-                                      cla_operation2.retard = 0;
-                                      bool flag5 = cla_operation2.opTransfertAval != null;
-                                      if (flag5)
+                                      opCourante.retard = 0;
+                                      bool aOpPrecedente = opCourante.opTransfertAval != null;
+                                      if (aOpPrecedente)
                                       {
-                                             cla_operation ey = cla_operation2.opTransfertAval;
-                        cla_operation2.retard = cla_machine3.coutReglage(ey.valeursComposants, cla_operation2.valeursComposants);
+                                             cla_operation opPrecedente = opCourante.opTransfertAval;
+                        opCourante.retard = machineCourante.coutReglage(opPrecedente.valeursComposants, opCourante.valeursComposants);
                         // The machine predecessor's end, adjusted by the state term between the
                         // two operations, limits this start.
-                        int num10 = cla_machine3.finAuPlusTot(ey.fin, cla_operation2.retard);
-                                             bool flag6 = num7 < num10;
-                                             if (flag6)
+                        int debutCandidat = machineCourante.finAuPlusTot(opPrecedente.fin, opCourante.retard);
+                                             bool debutRepousse = debutMin < debutCandidat;
+                                             if (debutRepousse)
                                              {
-                                                    num7 = num10;
+                                                    debutMin = debutCandidat;
                                              }
                                       }
-                                      bool flag7 = cla_operation2.lissageMin < num7;
-                                      if (flag7)
+                                      bool debutModifie = opCourante.lissageMin < debutMin;
+                                      if (debutModifie)
                                       {
                       // A start is only ever raised, never lowered, so the iteration converges.
                       // Each raise marks the sweep as changed.
-                      cla_operation2.lissageMin = cla_machine3.finAuPlusTard(num7);
-                                             cla_operation2.retard = cla_machine3.coutReglage(cla_machine3.valeursMsd, cla_operation2.valeursComposants);
-                      cla_operation2.avance = cla_machine3.debutAuPlusTard(cla_operation2.lissageMin, cla_operation2.retard);
-                                             cla_operation2.debutPlusTot = cla_operation2.lissageMin;
-                                             cla_operation2.fin = cla_machine3.finAuPlusTot(cla_operation2.debutPlusTot, cla_operation2.dureeAffectee);
+                      opCourante.lissageMin = machineCourante.finAuPlusTard(debutMin);
+                                             opCourante.retard = machineCourante.coutReglage(machineCourante.valeursMsd, opCourante.valeursComposants);
+                      opCourante.avance = machineCourante.debutAuPlusTard(opCourante.lissageMin, opCourante.retard);
+                                             opCourante.debutPlusTot = opCourante.lissageMin;
+                                             opCourante.fin = machineCourante.finAuPlusTot(opCourante.debutPlusTot, opCourante.dureeAffectee);
                                              // When finFixe is false, dateLivraison is never tested.
-                                             bool flag8 = cla_operation2.finFixe && cla_operation2.fin > cla_operation2.dateLivraison;
-                                             if (flag8)
+                                             bool limiteDepassee = opCourante.finFixe && opCourante.fin > opCourante.dateLivraison;
+                                             if (limiteDepassee)
                                              {
                                                     return -7;
                                              }
-                                             flag = false;
+                                             stable = false;
                                       }
                                       // Makespan and lateness are gathered during every sweep.
                                       // Values only grow, so the last sweep's values are the final
                                       // ones.
-                                      bool flag9 = num2 < cla_operation2.fin;
-                                      if (flag9)
+                                      bool depasseCmax = cmaxCourant < opCourante.fin;
+                                      if (depasseCmax)
                                       {
-                                             num2 = cla_operation2.fin;
+                                             cmaxCourant = opCourante.fin;
                                       }
-                                      bool fg = cla_operation2.debutFixe;
-                                      if (fg)
+                                      bool aEcheance = opCourante.debutFixe;
+                                      if (aEcheance)
                                       {
-                        int num10 = cla_operation2.fin - cla_operation2.finPlusTot;
-                                             bool flag10 = num3 < num10;
-                                             if (flag10)
+                        int retardOp = opCourante.fin - opCourante.finPlusTot;
+                                             bool depasseLmax = lmaxCourant < retardOp;
+                                             if (depasseLmax)
                                              {
-                                                    num3 = num10;
+                                                    lmaxCourant = retardOp;
                                              }
-                                             bool flag11 = cla_operation2.job.retard < num10;
-                                             if (flag11)
+                                             bool depasseRetardJob = opCourante.job.retard < retardOp;
+                                             if (depasseRetardJob)
                                              {
-                                                    cla_operation2.job.retard = num10;
+                                                    opCourante.job.retard = retardOp;
                                              }
                                       }
                                }
                        }
-                       // If the graph has exactly one operation, num6 starts equal to num4, so the
+                       // If the graph has exactly one operation, nbPassages starts equal to nbOperations, so the
                        // loop never runs and the method returns -8.
-                       bool flag12 = num6 == num4;
-                       if (flag12)
+                       bool cycle = nbPassages == nbOperations;
+                       if (cycle)
                        {
                               return -8;
                        }
-                       this.valeursCriteres[0] = (double)num2;
-                       this.valeursCriteres[1] = (double)num3;
+                       this.valeursCriteres[0] = (double)cmaxCourant;
+                       this.valeursCriteres[1] = (double)lmaxCourant;
                        this.valeursCriteres[2] = 0.0;
                        this.valeursCriteres[3] = 0.0;
                        for (int i = 0; i < this.jobs.Length; i++)
                        {
-                              bool flag13 = this.jobs[i].retard > 0;
-                              if (flag13)
+                              bool enRetard = this.jobs[i].retard > 0;
+                              if (enRetard)
                               {
                                       this.valeursCriteres[2] += this.jobs[i].retard;
                                       this.valeursCriteres[3] += 1.0;
@@ -842,10 +842,10 @@ namespace obvalio.vsordo3
                        }
                        else
                        {
-            double num2 = cla_operation.fin - cla_operation.finPlusTot;
-            double num = (double)this.lmax;
-                              bool flag2 = num2 >= 0.0 && num2 > num * 0.8;
-                              if (flag2)
+            double retardOp = cla_operation.fin - cla_operation.finPlusTot;
+            double valeurLmax = (double)this.lmax;
+                              bool critique = retardOp >= 0.0 && retardOp > valeurLmax * 0.8;
+                              if (critique)
                               {
                                       result = true;
                               }
@@ -893,12 +893,12 @@ namespace obvalio.vsordo3
                /// </summary>
                public bool estDansCycle(int p_numOpe)
                {
-        int num = 0;
-                       int[] array = new int[this.operations.Length];
-                       bool[] array2 = new bool[this.operations.Length];
+        int nbEmpiles = 0;
+                       int[] pile = new int[this.operations.Length];
+                       bool[] visitees = new bool[this.operations.Length];
                        for (int i = 0; i < this.operations.Length; i++)
                        {
-                              array2[i] = false;
+                              visitees[i] = false;
                        }
               cla_operation cla_operation = this.operations[p_numOpe];
                        for (int i = 0; i < cla_operation.getNbSuccesseur(); i++)
@@ -906,43 +906,43 @@ namespace obvalio.vsordo3
                               // The first successors are not marked as visited, so one of them may
                               // be pushed onto the stack a second time; the stack is sized to the
                               // operation count.
-                              array[num] = cla_operation.sdSuccesseurs[i];
-                              num++;
+                              pile[nbEmpiles] = cla_operation.sdSuccesseurs[i];
+                              nbEmpiles++;
                        }
-                       bool flag = cla_operation.indiceOpSuivante != -1;
-                       if (flag)
+                       bool aSuivante = cla_operation.indiceOpSuivante != -1;
+                       if (aSuivante)
                        {
-                              array[num] = cla_operation.indiceOpSuivante;
-                              num++;
+                              pile[nbEmpiles] = cla_operation.indiceOpSuivante;
+                              nbEmpiles++;
                        }
-                       while (num > 0)
+                       while (nbEmpiles > 0)
                        {
-                              num--;
-                int p_ope = array[num];
-                              bool flag2 = p_ope == p_numOpe;
+                              nbEmpiles--;
+                int numOpe = pile[nbEmpiles];
+                              bool retrouvee = numOpe == p_numOpe;
                               bool result;
-                              if (flag2)
+                              if (retrouvee)
                               {
                                       result = true;
                                       return result;
                               }
-                cla_operation cla_operation2 = this.operations[p_ope];
-                              for (int i = 0; i < cla_operation2.getNbSuccesseur(); i++)
+                cla_operation opCourante = this.operations[numOpe];
+                              for (int i = 0; i < opCourante.getNbSuccesseur(); i++)
                               {
-                                      bool flag3 = !array2[cla_operation2.sdSuccesseurs[i]];
-                                      if (flag3)
+                                      bool nonVisitee = !visitees[opCourante.sdSuccesseurs[i]];
+                                      if (nonVisitee)
                                       {
-                                             array[num] = cla_operation2.sdSuccesseurs[i];
-                                             num++;
-                                             array2[cla_operation2.sdSuccesseurs[i]] = true;
+                                             pile[nbEmpiles] = opCourante.sdSuccesseurs[i];
+                                             nbEmpiles++;
+                                             visitees[opCourante.sdSuccesseurs[i]] = true;
                                       }
                               }
-                              bool flag4 = cla_operation2.indiceOpSuivante != -1 && !array2[cla_operation2.indiceOpSuivante];
-                              if (flag4)
+                              bool suivanteAEmpiler = opCourante.indiceOpSuivante != -1 && !visitees[opCourante.indiceOpSuivante];
+                              if (suivanteAEmpiler)
                               {
-                                      array[num] = cla_operation2.indiceOpSuivante;
-                                      num++;
-                                      array2[cla_operation2.indiceOpSuivante] = true;
+                                      pile[nbEmpiles] = opCourante.indiceOpSuivante;
+                                      nbEmpiles++;
+                                      visitees[opCourante.indiceOpSuivante] = true;
                               }
                        }
                        return false;
@@ -1007,90 +1007,90 @@ namespace obvalio.vsordo3
                internal bool insererEntre(int p_ope, int p_OpeProc, int p_OpeSucc)
                {
         cla_operation cla_operation = this.operations[p_ope];
-        cla_operation cla_operation2;
+        cla_operation opPrecedente;
                        if (p_OpeProc != -1)
                        {
-                              cla_operation2 = this.operations[p_OpeProc];
+                              opPrecedente = this.operations[p_OpeProc];
                        }
                        else
                        {
-                              cla_operation2 = null;
+                              opPrecedente = null;
                        }
-        cla_operation cla_operation3;
+        cla_operation opSuivante;
                        if (p_OpeSucc != -1)
                        {
-                              cla_operation3 = this.operations[p_OpeSucc];
+                              opSuivante = this.operations[p_OpeSucc];
                        }
                        else
                        {
-                              cla_operation3 = null;
+                              opSuivante = null;
                        }
                        // The old neighbours are linked to each other first, so the machine chain
                        // closes around the gap before the operation is removed from its machine.
-                       bool flag = cla_operation.opTransfertAval != null;
-                       if (flag)
+                       bool aPrecedente = cla_operation.opTransfertAval != null;
+                       if (aPrecedente)
                        {
-              cla_operation cla_operation4 = cla_operation.opTransfertAval;
-                              cla_operation4.opTransfertAmont = cla_operation.opTransfertAmont;
-                              cla_operation4.indiceOpSuivante = cla_operation.indiceOpSuivante;
+              cla_operation anciennePrecedente = cla_operation.opTransfertAval;
+                              anciennePrecedente.opTransfertAmont = cla_operation.opTransfertAmont;
+                              anciennePrecedente.indiceOpSuivante = cla_operation.indiceOpSuivante;
                        }
-                       bool flag2 = cla_operation.opTransfertAmont != null;
-                       if (flag2)
+                       bool aSuivante = cla_operation.opTransfertAmont != null;
+                       if (aSuivante)
                        {
-              cla_operation cla_operation5 = cla_operation.opTransfertAmont;
-                              cla_operation5.opTransfertAval = cla_operation.opTransfertAval;
-                              cla_operation5.indiceOpPrecedente = cla_operation.indiceOpPrecedente;
+              cla_operation ancienneSuivante = cla_operation.opTransfertAmont;
+                              ancienneSuivante.opTransfertAval = cla_operation.opTransfertAval;
+                              ancienneSuivante.indiceOpPrecedente = cla_operation.indiceOpPrecedente;
                        }
               cla_machine cla_machine = cla_operation.machineAffectee;
                        cla_machine.retirerOperation(cla_operation);
                        cla_operation.indiceOpSuivante = p_OpeSucc;
-                       cla_operation.opTransfertAmont = cla_operation3;
+                       cla_operation.opTransfertAmont = opSuivante;
                        cla_operation.indiceOpPrecedente = p_OpeProc;
-                       cla_operation.opTransfertAval = cla_operation2;
-                       bool flag3 = p_OpeProc != -1;
-                       if (flag3)
+                       cla_operation.opTransfertAval = opPrecedente;
+                       bool precedenteDonnee = p_OpeProc != -1;
+                       if (precedenteDonnee)
                        {
-                              cla_operation2.indiceOpSuivante = p_ope;
-                              cla_operation2.opTransfertAmont = cla_operation;
+                              opPrecedente.indiceOpSuivante = p_ope;
+                              opPrecedente.opTransfertAmont = cla_operation;
                        }
-                       bool flag4 = p_OpeSucc != -1;
-                       if (flag4)
+                       bool suivanteDonnee = p_OpeSucc != -1;
+                       if (suivanteDonnee)
                        {
-                              cla_operation3.indiceOpPrecedente = p_ope;
-                              cla_operation3.opTransfertAval = cla_operation;
+                              opSuivante.indiceOpPrecedente = p_ope;
+                              opSuivante.opTransfertAval = cla_operation;
                        }
-                       int num;
+                       int indiceMachine;
                        if (p_OpeProc == -1)
                        {
-                              num = cla_operation3.indicesMachines[cla_operation3.indiceMachineAffectee];
+                              indiceMachine = opSuivante.indicesMachines[opSuivante.indiceMachineAffectee];
                        }
                        else
                        {
-                              num = cla_operation2.indicesMachines[cla_operation2.indiceMachineAffectee];
+                              indiceMachine = opPrecedente.indicesMachines[opPrecedente.indiceMachineAffectee];
                        }
-                       cla_machine = this.machines[num];
+                       cla_machine = this.machines[indiceMachine];
                        int i;
                        // The target machine must be one of the operation's eligible machines.
                        // Otherwise it throws -1 after the links have already been changed.
                        for (i = 0; i < cla_operation.machines.Length; i++)
                        {
-                              if (num == cla_operation.indicesMachines[i])
+                              if (indiceMachine == cla_operation.indicesMachines[i])
                               {
                                       break;
                               }
                        }
-                       bool flag5 = i == cla_operation.machines.Length;
-                       if (flag5)
+                       bool machineInterdite = i == cla_operation.machines.Length;
+                       if (machineInterdite)
                        {
                               throw new cla_ordoException(-1);
                        }
                        cla_operation.indiceMachineAffectee = i;
                        cla_operation.machineAffectee = cla_operation.machines[cla_operation.indiceMachineAffectee];
                        cla_operation.dureeAffectee = cla_operation.durees[i];
-                       bool flag6 = p_OpeProc != -1;
-                       if (flag6)
+                       bool precedenteConnue = p_OpeProc != -1;
+                       if (precedenteConnue)
                        {
-                              cla_machine.insererAvant(cla_operation, cla_operation2);
+                              cla_machine.insererAvant(cla_operation, opPrecedente);
                        }
                        else
                        {
@@ -1106,27 +1106,27 @@ namespace obvalio.vsordo3
                internal bool deplacer(int p_ope, int p_nouvMach, int p_nouvPos)
                {
         cla_operation cla_operation = this.operations[p_ope];
-                       bool flag = cla_operation.opTransfertAval != null;
-                       if (flag)
+                       bool aPrecedente = cla_operation.opTransfertAval != null;
+                       if (aPrecedente)
                        {
-              cla_operation cla_operation2 = cla_operation.opTransfertAval;
-                               cla_operation2.opTransfertAmont = cla_operation.opTransfertAmont;
-                               cla_operation2.indiceOpSuivante = cla_operation.indiceOpSuivante;
+              cla_operation anciennePrecedente = cla_operation.opTransfertAval;
+                               anciennePrecedente.opTransfertAmont = cla_operation.opTransfertAmont;
+                               anciennePrecedente.indiceOpSuivante = cla_operation.indiceOpSuivante;
                        }
-                       bool flag2 = cla_operation.opTransfertAmont != null;
-                       if (flag2)
+                       bool aSuivante = cla_operation.opTransfertAmont != null;
+                       if (aSuivante)
                        {
-              cla_operation cla_operation3 = cla_operation.opTransfertAmont;
-                               cla_operation3.opTransfertAval = cla_operation.opTransfertAval;
-                               cla_operation3.indiceOpPrecedente = cla_operation.indiceOpPrecedente;
+              cla_operation ancienneSuivante = cla_operation.opTransfertAmont;
+                               ancienneSuivante.opTransfertAval = cla_operation.opTransfertAval;
+                               ancienneSuivante.indiceOpPrecedente = cla_operation.indiceOpPrecedente;
                        }
               cla_machine cla_machine = cla_operation.machineAffectee;
                        cla_machine.retirerOperation(cla_operation);
                        cla_machine = this.machines[p_nouvMach];
                        // The new neighbours are read after the removal, so when moving within the
                        // same machine the positions count without this operation.
-                       bool flag3 = p_nouvPos >= cla_machine.nbOperations;
-                       if (flag3)
+                       bool enFin = p_nouvPos >= cla_machine.nbOperations;
+                       if (enFin)
                        {
                               p_nouvPos = cla_machine.nbOperations;
                               cla_operation.opTransfertAmont = null;
@@ -1134,21 +1134,21 @@ namespace obvalio.vsordo3
                        }
                        else
                        {
-              cla_operation cla_operation4 = cla_machine.operations[p_nouvPos];
-                              cla_operation.opTransfertAmont = cla_operation4;
-                              cla_operation.indiceOpSuivante = cla_operation4.numeroJob;
+              cla_operation opSuivante = cla_machine.operations[p_nouvPos];
+                              cla_operation.opTransfertAmont = opSuivante;
+                              cla_operation.indiceOpSuivante = opSuivante.numeroJob;
                        }
-                       bool flag4 = p_nouvPos == 0;
-                       if (flag4)
+                       bool enTete = p_nouvPos == 0;
+                       if (enTete)
                        {
                               cla_operation.opTransfertAval = null;
                               cla_operation.indiceOpPrecedente = -1;
                        }
                        else
                        {
-              cla_operation cla_operation5 = cla_machine.operations[p_nouvPos - 1];
-                              cla_operation.opTransfertAval = cla_operation5;
-                              cla_operation.indiceOpPrecedente = cla_operation5.numeroJob;
+              cla_operation opPrecedente = cla_machine.operations[p_nouvPos - 1];
+                              cla_operation.opTransfertAval = opPrecedente;
+                              cla_operation.indiceOpPrecedente = opPrecedente.numeroJob;
                        }
                        int i;
                        for (i = 0; i < cla_operation.machines.Length; i++)
@@ -1158,8 +1158,8 @@ namespace obvalio.vsordo3
                                       break;
                               }
                        }
-                       bool flag5 = i == cla_operation.machines.Length;
-                       if (flag5)
+                       bool machineInterdite = i == cla_operation.machines.Length;
+                       if (machineInterdite)
                        {
                               throw new cla_ordoException(-1);
                        }
