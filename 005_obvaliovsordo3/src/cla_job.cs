@@ -33,8 +33,8 @@ namespace obvalio.vsordo3
     /// </summary>
     internal int ajouterOperation(cla_operation p_ope)
     {
-      bool flag = this.operations == null;
-      if (flag)
+      bool sansOperation = this.operations == null;
+      if (sansOperation)
       {
         this.operations = new cla_operation[1];
         this.idsOperations = new int[1];
@@ -45,16 +45,16 @@ namespace obvalio.vsordo3
       else
       {
         int i;
-        cla_operation[] array = new cla_operation[this.operations.Length + 1];
-        int[] array2 = new int[this.operations.Length + 1];
+        cla_operation[] tmpOperations = new cla_operation[this.operations.Length + 1];
+        int[] tmpIds = new int[this.operations.Length + 1];
         for (i = 0; i < this.operations.Length; i++)
         {
-          array[i] = this.operations[i];
-          array2[i] = this.idsOperations[i];
+          tmpOperations[i] = this.operations[i];
+          tmpIds[i] = this.idsOperations[i];
         }
-        this.operations = array;
+        this.operations = tmpOperations;
         this.operations[this.operations.Length - 1] = p_ope;
-        this.idsOperations = array2;
+        this.idsOperations = tmpIds;
         this.idsOperations[this.idsOperations.Length - 1] = p_ope.numero;
         p_ope.job = this;
       }
