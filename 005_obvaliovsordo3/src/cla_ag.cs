@@ -802,7 +802,7 @@ namespace obvalio.vsordo3 {
             
             bool[] B;
             
-            int numMachine, numMachine2;
+            int opParent1, opParent2;
             
             int compt = 0;
             
@@ -861,7 +861,7 @@ namespace obvalio.vsordo3 {
             
             B = new bool[fjssp.operations.Length];
             
-            int[] cpt2 = new int[n];
+            int[] curseurFils = new int[n];
             // Each retry after a cycle (-8) keeps one more gene from parent 1, until no cycle
             // remains or no gene is left to fix.
             do {
@@ -871,17 +871,16 @@ namespace obvalio.vsordo3 {
                     
                     Fils.chrom[i] = new int[m];
 
-                    int lmn;
-                    for (lmn = 0; lmn < m; lmn++) {
-                        numMachine = chrom1.chrom[i][lmn];
-                        if (bits[i][lmn] == true) {
-                            // B marks operations already in the child, indexed by operation number
-                            // even though the variable is named after machines.
-                            B[numMachine] = true;
-                            Fils.chrom[i][lmn] = numMachine;
+                    int pos;
+                    for (pos = 0; pos < m; pos++) {
+                        opParent1 = chrom1.chrom[i][pos];
+                        if (bits[i][pos] == true) {
+                            // B marks operations already in the child, indexed by operation number.
+                            B[opParent1] = true;
+                            Fils.chrom[i][pos] = opParent1;
                         } else {
-                            B[numMachine] = false;
-                            Fils.chrom[i][lmn] = -1;
+                            B[opParent1] = false;
+                            Fils.chrom[i][pos] = -1;
                         }
                     }
                 }
@@ -898,34 +897,34 @@ namespace obvalio.vsordo3 {
                 // Random permutation by rejection sampling: draws until a free slot is hit, so the
                 // expected cost grows with n.
                 while (i < n) {
-                    int szee = monRandom.Next(n);
-                    if (mOrder[szee] == -1) {
-                        mOrder[szee] = i;
+                    int tirage = monRandom.Next(n);
+                    if (mOrder[tirage] == -1) {
+                        mOrder[tirage] = i;
                         i++;
                     }
                     
                 }
 
                 for (k = 0; k < n; k++) {
-                    int imn = mOrder[k];
-                    cpt2[imn] = 0;
-                    for (i = 0; i < chrom2.chrom[imn].Length; i++) {
-                        numMachine2 = chrom2.chrom[imn][i];
-                        if (B[numMachine2] == false) {
-                            while (cpt2[imn] < Fils.chrom[imn].Length && Fils.chrom[imn][cpt2[imn]] != -1) {
-                                cpt2[imn]++;
+                    int indMachine = mOrder[k];
+                    curseurFils[indMachine] = 0;
+                    for (i = 0; i < chrom2.chrom[indMachine].Length; i++) {
+                        opParent2 = chrom2.chrom[indMachine][i];
+                        if (B[opParent2] == false) {
+                            while (curseurFils[indMachine] < Fils.chrom[indMachine].Length && Fils.chrom[indMachine][curseurFils[indMachine]] != -1) {
+                                curseurFils[indMachine]++;
                             }
                             // An operation that parent 2 holds on a different machine makes the
                             // row grow by one slot.
-                            if (cpt2[imn] == Fils.chrom[imn].Length) {
-                                int[] tempo = new int[Fils.chrom[imn].Length + 1];
-                                for (int z = 0; z < Fils.chrom[imn].Length; z++) {
-                                    tempo[z] = Fils.chrom[imn][z];
+                            if (curseurFils[indMachine] == Fils.chrom[indMachine].Length) {
+                                int[] tempo = new int[Fils.chrom[indMachine].Length + 1];
+                                for (int z = 0; z < Fils.chrom[indMachine].Length; z++) {
+                                    tempo[z] = Fils.chrom[indMachine][z];
                                 }
-                                Fils.chrom[imn] = tempo;
+                                Fils.chrom[indMachine] = tempo;
                             }
                             
-                            Fils.chrom[imn][cpt2[imn]] = numMachine2;
+                            Fils.chrom[indMachine][curseurFils[indMachine]] = opParent2;
                         }
                     }
                 }
@@ -942,19 +941,19 @@ namespace obvalio.vsordo3 {
                     
                     if (cpt != Fils.chrom[i].Length) {
                         // recopie
-                        int zzzz;
-                        int[] szefi;
+                        int nbRecopies;
+                        int[] ligneCompacte;
                         
-                        szefi = new int[cpt];
-                        zzzz = 0;
+                        ligneCompacte = new int[cpt];
+                        nbRecopies = 0;
                         
                         for (k = 0; k < Fils.chrom[i].Length; k++) {
                             if (Fils.chrom[i][k] != -1) {
-                                szefi[zzzz] = Fils.chrom[i][k];
-                                zzzz++;
+                                ligneCompacte[nbRecopies] = Fils.chrom[i][k];
+                                nbRecopies++;
                             }
                         }
-                        Fils.chrom[i] = szefi;
+                        Fils.chrom[i] = ligneCompacte;
                     }
                 }
 
