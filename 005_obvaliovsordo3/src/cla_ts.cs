@@ -11,12 +11,12 @@ namespace obvalio.vsordo3
       /// <summary>
       /// Problème d'ordonnancement formulé avec objectifs combinés
       /// </summary>
-      internal cla_fjssp gf; // courant
+      internal cla_fjssp solutionCourante; // courant
 
       /// <summary>
       /// Meilleure solution trouvée jusqu'à présent
       /// </summary>
-      internal cla_fjssp gg; //best
+      internal cla_fjssp meilleureSolution; //best
 
       /// <summary>
       /// Valeur de la meilleure de la fonction objectif combinée jusqu'à présent
@@ -24,7 +24,7 @@ namespace obvalio.vsordo3
       private double valMeilleure;
 
       /// <summary> Paramètres des poids de la fonction objectif combinée </summary>
-      internal double[] gi;
+      internal double[] poidsCriteres;
       
       /// <summary>
       /// Liste Taboue des atributs des mouvements s'étant déroulés lors des itérations précédentes
@@ -63,9 +63,9 @@ namespace obvalio.vsordo3
       /// <param name="p_fjssp">Problème FJSSP transmis à la recherche tabou</param>
       public cla_ts (cla_interface p_interf, cla_fjssp p_fjssp)
       {
-         // gf is worked on in place: solutionInitiale and every trial move change its operations
+         // solutionCourante is worked on in place: solutionInitiale and every trial move change its operations
          // and machines, so the caller's cla_fjssp is changed too.
-         gf = p_fjssp;
+         solutionCourante = p_fjssp;
          interf = p_interf;
          valMeilleure = System.Double.PositiveInfinity;
 
@@ -110,20 +110,20 @@ namespace obvalio.vsordo3
          int[] dateDispo;
          int[][] dernierEtat;
          int meilleurDebut, nbOpsTriees;
-         int[] opsTriees = new int[ gf.operations.Length ];
-         posDeclenchable = new int[ gf.operations.Length ];
+         int[] opsTriees = new int[ solutionCourante.operations.Length ];
+         posDeclenchable = new int[ solutionCourante.operations.Length ];
          int tmp;
          int[][] dateLimitePrio, dateFinPrio, indicePrio;
          int[] nbPrio, curseurPrio;
          int curseur;
          bool decaler;
          int dureeReglage, dateFin, dateDebut, dateDebutReglage;
-         int[] nbPredRestants = new int[ gf.operations.Length ];
+         int[] nbPredRestants = new int[ solutionCourante.operations.Length ];
          cla_operation operation, opVoisine, opPrio;
          cla_machine machine;
 
-         nbMachines = gf.machines.Length;
-         declenchables = new int[ gf.operations.Length ];
+         nbMachines = solutionCourante.machines.Length;
+         declenchables = new int[ solutionCourante.operations.Length ];
          nbDeclenchables = 0;
          dateDispo = new int[ nbMachines ];
          dernierEtat = new int[ nbMachines ][];
@@ -139,32 +139,32 @@ namespace obvalio.vsordo3
             // The working copies dateDispo and dernierEtat start from each machine's own values.
             // They are advanced here without touching the machine until an operation is really
             // added.
-            dateDispo[ i ] = gf.machines[ i ].etat;
-            dernierEtat[ i ] = gf.machines[ i ].opLiees;
+            dateDispo[ i ] = solutionCourante.machines[ i ].etat;
+            dernierEtat[ i ] = solutionCourante.machines[ i ].opLiees;
 
-            gf.machines[ i ].charge = 0; // reset du travail
-            dateLimitePrio[ i ] = new int[ gf.operations.Length ];
-            dateFinPrio[ i ] = new int[ gf.operations.Length ];
-            indicePrio[ i ] = new int[ gf.operations.Length ];
+            solutionCourante.machines[ i ].charge = 0; // reset du travail
+            dateLimitePrio[ i ] = new int[ solutionCourante.operations.Length ];
+            dateFinPrio[ i ] = new int[ solutionCourante.operations.Length ];
+            indicePrio[ i ] = new int[ solutionCourante.operations.Length ];
             nbPrio[ i ] = 0;
             curseurPrio[ i ] = 0;
-            gf.machines[ i ].nbOperations = 0; // reset planning
+            solutionCourante.machines[ i ].nbOperations = 0; // reset planning
 
             // Copies exactly 20 entries, so opLiees and valeursMsd on every machine must hold at least 20
             // elements.
             for (j = 0; j < 20; j++)
             {
-               gf.machines[ i ].valeursMsd[ j ] = gf.machines[ i ].opLiees[ j ]; // reset planning pour classe machine : à ne pas supprimer
+               solutionCourante.machines[ i ].valeursMsd[ j ] = solutionCourante.machines[ i ].opLiees[ j ]; // reset planning pour classe machine : à ne pas supprimer
             }
          }
 
          // Construction de la liste d'opérations
          nbOpsTriees = 0;
-         for (i = 0; i < gf.operations.Length; i++)
+         for (i = 0; i < solutionCourante.operations.Length; i++)
          {
             // Operations with an empty machines list are left out of opsTriees and never get a machine
             // here.
-            if (gf.operations[ i ].machines.Length != 0)
+            if (solutionCourante.operations[ i ].machines.Length != 0)
             {
                opsTriees[ nbOpsTriees ] = i;
                nbOpsTriees++;
@@ -178,10 +178,10 @@ namespace obvalio.vsordo3
          // Tri des opérations : nombre de machines possibles, puis ordre décroissant de "poids"
          for (i = 0; i < nbOpsTriees; i++)
          {
-            operation = gf.operations[ opsTriees[ i ] ];
+            operation = solutionCourante.operations[ opsTriees[ i ] ];
             for (j = i + 1; j < nbOpsTriees; j++)
             {
-               opVoisine = gf.operations[ opsTriees[ j ] ];
+               opVoisine = solutionCourante.operations[ opsTriees[ j ] ];
                if ((operation.machines.Length > opVoisine.machines.Length) ||
                    (operation.machines.Length == opVoisine.machines.Length &&
                     operation.poids < opVoisine.poids))
@@ -192,8 +192,8 @@ namespace obvalio.vsordo3
 
                   // After a swap, both references are reread so the next comparisons use the
                   // operation now held in slot i, not the one that moved away.
-                  operation = gf.operations[ opsTriees[ i ] ];
-                  opVoisine = gf.operations[ opsTriees[ j ] ];
+                  operation = solutionCourante.operations[ opsTriees[ i ] ];
+                  opVoisine = solutionCourante.operations[ opsTriees[ j ] ];
                }
             }
          }
@@ -201,7 +201,7 @@ namespace obvalio.vsordo3
          // Affectation des opérations à leur machine
          for (i = 0; i < nbOpsTriees; i++)
          {
-            operation = gf.operations[ opsTriees[ i ] ];
+            operation = solutionCourante.operations[ opsTriees[ i ] ];
             // The machine index comes from groupe, and indiceMachineAffectee/machineAffectee/dureeAffectee are all derived from it. Every later
             // read of indicesMachines[indiceMachineAffectee], machineAffectee or dureeAffectee depends on this assignment.
             choixMachine = operation.groupe;
@@ -265,9 +265,9 @@ namespace obvalio.vsordo3
          }
 
          // Sélection des opérations déclenchables
-         for (i = 0; i < gf.operations.Length; i++)
+         for (i = 0; i < solutionCourante.operations.Length; i++)
          {
-            operation = gf.operations[ i ];
+            operation = solutionCourante.operations[ i ];
             nbPredRestants[ i ] = operation.getNbPredecesseur(); // nombre de prédécesseurs restant à planifier
             // Operations with no predecessor, and priority operations whatever their predecessors,
             // are ready from the start.
@@ -309,7 +309,7 @@ namespace obvalio.vsordo3
             // Recherche de la machine sur laquelle une opération déclenchable se termine au plus tôt
             for (i = 0; i < nbDeclenchables; i++)
             {
-               operation = gf.operations[ declenchables[ i ] ];
+               operation = solutionCourante.operations[ declenchables[ i ] ];
                machine = operation.machineAffectee; // classe machine
                // lissageMin only ever moves forward here. A machine becoming available later pushes the
                // candidate start, but an earlier availability never pulls it back.
@@ -333,10 +333,10 @@ namespace obvalio.vsordo3
             meilleurDebut = System.Int32.MaxValue;
             opChoisie = -1;
             mac = macChoisie;
-            machine = gf.machines[ macChoisie ];
-            for (i = 0; i < gf.operations.Length; i++)
+            machine = solutionCourante.machines[ macChoisie ];
+            for (i = 0; i < solutionCourante.operations.Length; i++)
             {
-               operation = gf.operations[ i ];
+               operation = solutionCourante.operations[ i ];
 
                // opérations non ordonnancées de la machine choisie
                if (operation.marque == -1 && operation.indicesMachines[ operation.indiceMachineAffectee ] == macChoisie)
@@ -426,9 +426,9 @@ namespace obvalio.vsordo3
             opRetenue = opChoisie; // l'operation à choisir
 
             // Ajout de l'opération dans le planning de la machine
-            operation = gf.operations[ opRetenue ];
+            operation = solutionCourante.operations[ opRetenue ];
             mac = macChoisie;
-            machine = gf.machines[ mac ];
+            machine = solutionCourante.machines[ mac ];
 
             // Durée de réglage
             if (machine.nbOperations > 0) //cas où la machine a déjà du travail planifié
@@ -466,7 +466,7 @@ namespace obvalio.vsordo3
 
                curseur = curseurPrio[ mac ];
                indPrio = indicePrio[ mac ][ curseur ];
-               opPrio = gf.operations[ indPrio ];
+               opPrio = solutionCourante.operations[ indPrio ];
                dureeReglage = machine.coutReglage( operation.valeursComposants, opPrio.valeursComposants ); // date_prep
                int finPrio = machine.finAuPlusTot( dateFin, opPrio.dureeAffectee + dureeReglage );
 
@@ -516,7 +516,7 @@ namespace obvalio.vsordo3
                   // Mise à jour date début
                   for (i = 0; i < nbDeclenchables; i++)
                   {
-                     opVoisine = gf.operations[ declenchables[ i ] ];
+                     opVoisine = solutionCourante.operations[ declenchables[ i ] ];
                      if (opVoisine.marque == -1 && opVoisine.indicesMachines[ opVoisine.indiceMachineAffectee ] == mac)
                      {
                         dureeReglage = machine.coutReglage( opPrio.valeursComposants, opVoisine.valeursComposants );
@@ -598,7 +598,7 @@ namespace obvalio.vsordo3
             // Mise à jour dates debut
             for (i = 0; i < nbDeclenchables; i++)
             {
-               opVoisine = gf.operations[ declenchables[ i ] ];
+               opVoisine = solutionCourante.operations[ declenchables[ i ] ];
                if (opVoisine.marque == -1 && opVoisine.indicesMachines[ opVoisine.indiceMachineAffectee ] == mac)
                {
                   dureeReglage = machine.coutReglage( operation.valeursComposants, opVoisine.valeursComposants );
@@ -652,10 +652,10 @@ namespace obvalio.vsordo3
             }
 
             nbPlanifiees++;
-         } while (nbPlanifiees < gf.operations.Length);
+         } while (nbPlanifiees < solutionCourante.operations.Length);
 
          // Calcul des valeurs des objectifs
-         return gf.calculerResultat( true );
+         return solutionCourante.calculerResultat( true );
       }
 
       #endregion
@@ -666,8 +666,8 @@ namespace obvalio.vsordo3
       /// Weighted sum of the objectives valeursCriteres. When every objective range bornesSup - bornesInf exceeds 0.001, each
       /// term is divided by its range. For example, weight 0.5, value 110, range 120 - 100 give 0.5
       /// * 110 / 20 = 2.75. If any range is 0.001 or less, raw weights are used for all terms, so a
-      /// near-zero range never becomes a divisor. During diversification poidsDiv replaces gi. The
-      /// fin sum is added with weight gi[0].
+      /// near-zero range never becomes a divisor. During diversification poidsDiv replaces poidsCriteres. The
+      /// fin sum is added with weight poidsCriteres[0].
       /// </summary>
       private double evaluer (cla_fjssp p_solution)
       {
@@ -678,7 +678,7 @@ namespace obvalio.vsordo3
          int vint = System.Int32.MinValue;
          val_float = 0;
          vbool = true;
-         for (ind = 0; ind < gi.Length & vbool; ind++)
+         for (ind = 0; ind < poidsCriteres.Length & vbool; ind++)
          {
             if ((cla_fjssp.bornesSup[ ind ] - cla_fjssp.bornesInf[ ind ]) < 0.001)
             {
@@ -703,22 +703,22 @@ namespace obvalio.vsordo3
             val += vint;
          }
 
-         for (ind = 0; ind < gi.Length; ind++)
+         for (ind = 0; ind < poidsCriteres.Length; ind++)
          {
             if (!vbool)
             {
-               val_float += gi[ ind ] * p_solution.valeursCriteres[ ind ];
+               val_float += poidsCriteres[ ind ] * p_solution.valeursCriteres[ ind ];
             }
             else if (!diversification)
             {
-               val_float += gi[ ind ] * p_solution.valeursCriteres[ ind ] / (cla_fjssp.bornesSup[ ind ] - cla_fjssp.bornesInf[ ind ]);
+               val_float += poidsCriteres[ ind ] * p_solution.valeursCriteres[ ind ] / (cla_fjssp.bornesSup[ ind ] - cla_fjssp.bornesInf[ ind ]);
             }
             else
             {
                val_float += poidsDiv[ ind ] * p_solution.valeursCriteres[ ind ] / (cla_fjssp.bornesSup[ ind ] - cla_fjssp.bornesInf[ ind ]);
             }
          }
-         val_float += val * gi[ 0 ];
+         val_float += val * poidsCriteres[ 0 ];
 
          return val_float;
       }
@@ -740,9 +740,9 @@ namespace obvalio.vsordo3
          }
          int k;
          int nbSucc, nbPred;
-         cla_operation operation = gf.operations[ p_op ];
-         cla_operation opAvant = gf.operations[ p_avant ];
-         cla_operation opApres = gf.operations[ p_apres ];
+         cla_operation operation = solutionCourante.operations[ p_op ];
+         cla_operation opAvant = solutionCourante.operations[ p_avant ];
+         cla_operation opApres = solutionCourante.operations[ p_apres ];
 
          nbSucc = operation.getNbSuccesseur();
          for (k = 0; k < nbSucc; k++)
@@ -798,25 +798,25 @@ namespace obvalio.vsordo3
          System.Collections.ArrayList candidats = new System.Collections.ArrayList();
 
          meilleureVal = System.Double.PositiveInfinity;
-         evaluer( gf );
+         evaluer( solutionCourante );
 
-         for (ind = 0; ind < gf.operations.Length; ind++)
+         for (ind = 0; ind < solutionCourante.operations.Length; ind++)
          {
-            // Until a best solution exists (gg null), or when asked to, all operations are
-            // candidates. Otherwise only those gf.estCritique reports.
-            if (p_tousCandidats || gg == null || gf.estCritique( ind ))
+            // Until a best solution exists (meilleureSolution null), or when asked to, all operations are
+            // candidates. Otherwise only those solutionCourante.estCritique reports.
+            if (p_tousCandidats || meilleureSolution == null || solutionCourante.estCritique( ind ))
             {
                candidats.Add( ind );
             }
             // marqueTemp is copied from lissageMin once, before any trial move. Every check then compares against
             // the same starting dates, even though trials recompute the schedule.
-            gf.operations[ ind ].marqueTemp = gf.operations[ ind ].lissageMin;
+            solutionCourante.operations[ ind ].marqueTemp = solutionCourante.operations[ ind ].lissageMin;
          }
 
          for (ind = 0; ind < candidats.Count; ind++)
          {
             indOp = (int)candidats[ ind ];
-            operation = gf.operations[ indOp ];
+            operation = solutionCourante.operations[ indOp ];
 
             precedente = operation.indiceOpPrecedente;
             suivante = operation.indiceOpSuivante;
@@ -832,10 +832,10 @@ namespace obvalio.vsordo3
                   if (indOp != avant && indOp != apres)
                         if(!listeTaboue.estTabou( indOp, avant, apres ) && verifierMouvement( indOp, avant, apres ))
                         {
-                           gf.insererEntre( indOp, avant, apres ); // Ordo provisoire
-                           if (gf.calculerResultat( false ) == 0)
+                           solutionCourante.insererEntre( indOp, avant, apres ); // Ordo provisoire
+                           if (solutionCourante.calculerResultat( false ) == 0)
                            {
-                              val = evaluer( gf );
+                              val = evaluer( solutionCourante );
 
                               // A move counts as better only when it lowers the value by more than
                               // 1E-05, so ties and rounding noise never replace the current
@@ -850,7 +850,7 @@ namespace obvalio.vsordo3
                            }
                            // The operation is put back between its original neighbours, so the
                            // next trial starts from the unchanged current solution.
-                           gf.insererEntre( indOp, precedente, suivante ); // On remet dans la solution courante
+                           solutionCourante.insererEntre( indOp, precedente, suivante ); // On remet dans la solution courante
                         }
                }
             }
@@ -858,27 +858,27 @@ namespace obvalio.vsordo3
 
          if (bestX != -1)
          {
-            gf.insererEntre( bestX, bestU, bestV );
-            gf.calculerResultat( true );
+            solutionCourante.insererEntre( bestX, bestU, bestV );
+            solutionCourante.calculerResultat( true );
 
             // The applied move becomes tabu, which forbids repeating it and, through estTabou,
             // reversing it.
             listeTaboue.ajouter( bestX, bestU, bestV );
 
             diversification = false;
-            val = evaluer( gf );
+            val = evaluer( solutionCourante );
             if (val - valMeilleure < -1E-05)
             {
                valMeilleure = val;
-               gg = gf.clone();
+               meilleureSolution = solutionCourante.clone();
                nbIterSansAmelioration = 0;
 
-               meilleuresSolutions[ 0 ] = gg;
+               meilleuresSolutions[ 0 ] = meilleureSolution;
                valeursMeilleuresSolutions[ 0 ] = valMeilleure;
             }
             else if (meilleuresSolutions[ 1 ] == null || val - valeursMeilleuresSolutions[ 1 ] < -1E-05)
             {
-               meilleuresSolutions[ 1 ] = gf.clone();
+               meilleuresSolutions[ 1 ] = solutionCourante.clone();
                valeursMeilleuresSolutions[ 1 ] = val;
             }
 
@@ -1143,15 +1143,15 @@ namespace obvalio.vsordo3
          int bestU = -1;
          int bestV = -1;
          meilleureVal = System.Double.PositiveInfinity;
-         evaluer( gf );
+         evaluer( solutionCourante );
 
          // On redéfinit marqueTemp pour chaque operation
-         for (pos = 0; pos < gf.operations.Length; pos++)
+         for (pos = 0; pos < solutionCourante.operations.Length; pos++)
          {
-            gf.operations[ pos ].marqueTemp = gf.operations[ pos ].lissageMin;
+            solutionCourante.operations[ pos ].marqueTemp = solutionCourante.operations[ pos ].lissageMin;
          }
 
-         for (indMachine = 0; indMachine < gf.machines.Length; indMachine++)
+         for (indMachine = 0; indMachine < solutionCourante.machines.Length; indMachine++)
          {
 
             int nbOpsMachine;
@@ -1159,18 +1159,18 @@ namespace obvalio.vsordo3
             int nbOpsAutre;
             cla_operation operation;
 
-            cla_machine machineCourante = gf.machines[ indMachine ];
+            cla_machine machineCourante = solutionCourante.machines[ indMachine ];
             nbOpsMachine = machineCourante.getNbOperations();
 
             for (pos = 0; pos < nbOpsMachine; pos++)
             {
                // Opération candidate au déplacement
                indOp = machineCourante.operations[ pos ].numeroJob;
-               operation = gf.operations[ indOp ];
+               operation = solutionCourante.operations[ indOp ];
                precedente = operation.indiceOpPrecedente;
                suivante = operation.indiceOpSuivante;
 
-               if (p_grandVoisinage || gf.estCritique( indOp ))
+               if (p_grandVoisinage || solutionCourante.estCritique( indOp ))
                {
                   // Insertion avant l'opération précédente
                   if (pos > 1)
@@ -1193,8 +1193,8 @@ namespace obvalio.vsordo3
                            savReInsertIt--;
                            decaler = false;
 
-                           opRI = gf.operations[ avant ];
-                           opTmp = gf.operations[ apres ];
+                           opRI = solutionCourante.operations[ avant ];
+                           opTmp = solutionCourante.operations[ apres ];
                            if (savReInsertIt > 1 && opRI.bloquee && opTmp.bloquee)
                            {
                               if (machineCourante.finAuPlusTot( opRI.dateFixee, operation.dureeAffectee ) > opTmp.priorite)
@@ -1210,10 +1210,10 @@ namespace obvalio.vsordo3
 
                      if (!listeTaboue.estTabou( indOp, avant, apres ) && verifierMouvement( indOp, avant, apres ))
                      {
-                        gf.insererEntre( indOp, avant, apres );
-                        if (gf.calculerResultat( false ) == 0)
+                        solutionCourante.insererEntre( indOp, avant, apres );
+                        if (solutionCourante.calculerResultat( false ) == 0)
                         {
-                           val = evaluer( gf );
+                           val = evaluer( solutionCourante );
 
                            if (val - meilleureVal < -1E-05)
                            {
@@ -1223,7 +1223,7 @@ namespace obvalio.vsordo3
                               bestV = apres;
                            }
                         }
-                        gf.insererEntre( indOp, precedente, suivante );
+                        solutionCourante.insererEntre( indOp, precedente, suivante );
                      }
                   }
 
@@ -1245,8 +1245,8 @@ namespace obvalio.vsordo3
                            savReInsertIt++;
                            decaler = false;
 
-                           opRI = gf.operations[ avant ];
-                           opTmp = gf.operations[ apres ];
+                           opRI = solutionCourante.operations[ avant ];
+                           opTmp = solutionCourante.operations[ apres ];
                            if (savReInsertIt < nbOpsMachine - 2 && opRI.bloquee && opTmp.bloquee)
                            {
                               if (machineCourante.finAuPlusTot( opRI.dateFixee, operation.dureeAffectee ) > opTmp.priorite)
@@ -1262,10 +1262,10 @@ namespace obvalio.vsordo3
 
                      if (!listeTaboue.estTabou( indOp, avant, apres ) && verifierMouvement( indOp, avant, apres ))
                      {
-                        gf.insererEntre( indOp, avant, apres );
-                        if (gf.calculerResultat( false ) == 0)
+                        solutionCourante.insererEntre( indOp, avant, apres );
+                        if (solutionCourante.calculerResultat( false ) == 0)
                         {
-                           val = evaluer( gf );
+                           val = evaluer( solutionCourante );
 
                            if (val - meilleureVal < -1E-05)
                            {
@@ -1275,7 +1275,7 @@ namespace obvalio.vsordo3
                               bestV = apres;
                            }
                         }
-                        gf.insererEntre( indOp, precedente, suivante );
+                        solutionCourante.insererEntre( indOp, precedente, suivante );
                      }
 
                   }
@@ -1317,11 +1317,11 @@ namespace obvalio.vsordo3
 
                         if (!listeTaboue.estTabou( indOp, avant, apres ) && verifierMouvement( indOp, avant, apres ))
                         {
-                           gf.insererEntre( indOp, avant, apres );
+                           solutionCourante.insererEntre( indOp, avant, apres );
 
-                           if (gf.calculerResultat( false ) == 0)
+                           if (solutionCourante.calculerResultat( false ) == 0)
                            {
-                              val = evaluer( gf );
+                              val = evaluer( solutionCourante );
 
                               if (val - meilleureVal < -1E-05)
                               {
@@ -1331,7 +1331,7 @@ namespace obvalio.vsordo3
                                  bestV = apres;
                               }
                            }
-                           gf.insererEntre( indOp, precedente, suivante );
+                           solutionCourante.insererEntre( indOp, precedente, suivante );
                         }
                      }
                   }
@@ -1342,10 +1342,10 @@ namespace obvalio.vsordo3
 
          if (bestX != -1)
          {
-            gf.insererEntre( bestX, bestU, bestV );
+            solutionCourante.insererEntre( bestX, bestU, bestV );
             // A negative result for the chosen move throws -9, even though its trial run had
             // returned 0.
-            if (gf.calculerResultat( true ) < 0)
+            if (solutionCourante.calculerResultat( true ) < 0)
             {
                throw new cla_ordoException( -9 );
             }
@@ -1353,22 +1353,22 @@ namespace obvalio.vsordo3
             listeTaboue.ajouter( bestX, bestU, bestV );
 
             diversification = false;
-            val = evaluer( gf );
-            // The best value is re-evaluated from gg because the weighting in evaluer may have
+            val = evaluer( solutionCourante );
+            // The best value is re-evaluated from meilleureSolution because the weighting in evaluer may have
             // changed since valMeilleure was stored.
-            valMeilleure = evaluer( gg );
+            valMeilleure = evaluer( meilleureSolution );
             if (val - valMeilleure < -1E-05)
             {
                valMeilleure = val;
-               gg = gf.clone();
+               meilleureSolution = solutionCourante.clone();
                nbIterSansAmelioration = 0;
 
-               meilleuresSolutions[ 0 ] = gg;
+               meilleuresSolutions[ 0 ] = meilleureSolution;
                valeursMeilleuresSolutions[ 0 ] = valMeilleure;
             }
             else if (meilleuresSolutions[ 1 ] == null || val - valeursMeilleuresSolutions[ 1 ] < -1E-05)
             {
-               meilleuresSolutions[ 1 ] = gf.clone();
+               meilleuresSolutions[ 1 ] = solutionCourante.clone();
                valeursMeilleuresSolutions[ 1 ] = val;
             }
 
@@ -1393,9 +1393,9 @@ namespace obvalio.vsordo3
       internal int gy (int p_indicePoids, bool p_nouvelleSolution)
       {
 
-         // A clone, so changes to gi never alter the interface's weight arrays.
-         gi = (double[])interf.ts_alphas[ p_indicePoids ].Clone();
-         poidsDiv = new double[ gi.Length ];
+         // A clone, so changes to poidsCriteres never alter the interface's weight arrays.
+         poidsCriteres = (double[])interf.ts_alphas[ p_indicePoids ].Clone();
+         poidsDiv = new double[ poidsCriteres.Length ];
 
          // Bounds are reset before any evaluation so that the bornesSup/bornesInf ranges used by evaluer come
          // from this run only.
@@ -1408,7 +1408,7 @@ namespace obvalio.vsordo3
          }
          else
          {
-            initialisation = gf.calculerResultat( true );
+            initialisation = solutionCourante.calculerResultat( true );
 
             // In resume mode, a current solution that fails to evaluate is replaced by a freshly
             // built one instead of aborting.
@@ -1420,8 +1420,8 @@ namespace obvalio.vsordo3
 
          if (initialisation == 0)
          {
-            valMeilleure = evaluer( gf );
-            gg = gf.clone();
+            valMeilleure = evaluer( solutionCourante );
+            meilleureSolution = solutionCourante.clone();
          }
          else
          {
@@ -1439,23 +1439,23 @@ namespace obvalio.vsordo3
             double vb;
             int i;
             double vd = 0;
-            for (i = 0; i < gf.operations.Length; i++)
+            for (i = 0; i < solutionCourante.operations.Length; i++)
             {
                // Integer division: an operation with fewer alternatives than there are machines
                // adds 0. For example, 10 operations with 4 alternatives on 4 machines give vd = 10
                // and vb = ln(10 + e - 1) ≈ 2.46. With capacite summing to 40 over 4 machines, the size
                // is 50 + 2.46 × 10 ≈ 74.6, truncated to 74.
-               vd += gf.operations[ i ].machines.Length / gf.machines.Length;
+               vd += solutionCourante.operations[ i ].machines.Length / solutionCourante.machines.Length;
             }
             vb = System.Math.Log( vd + System.Math.E - 1 );
 
             vd = 0;
-            for (i = 0; i < gf.machines.Length; i++)
+            for (i = 0; i < solutionCourante.machines.Length; i++)
             {
-               vd += gf.machines[ i ].capacite;
+               vd += solutionCourante.machines[ i ].capacite;
             }
 
-            vb = 50 + vb * vd / gf.machines.Length;
+            vb = 50 + vb * vd / solutionCourante.machines.Length;
             listeTaboue = new ListeTabou( ( int)vb );
          }
 
@@ -1476,8 +1476,8 @@ namespace obvalio.vsordo3
 
          interf.ts_commencee = true;
 
-         valMeilleure = evaluer( gf );
-         gg = gf.clone();
+         valMeilleure = evaluer( solutionCourante );
+         meilleureSolution = solutionCourante.clone();
 
          continuer = true;
          nbIter = 0;
@@ -1511,10 +1511,10 @@ namespace obvalio.vsordo3
             // never reads a half-updated set.
             if (!interf.miseAjourGraphique)
             {
-               interf.ts_CmaxSolutionCourante = gf.valeursCriteres[ 0 ];
-               interf.ts_LmaxSolutionCourante = gf.valeursCriteres[ 1 ];
-               interf.ts_ETiSolutionCourante = gf.valeursCriteres[ 2 ];
-               interf.ts_EUiSolutionCourante = gf.valeursCriteres[ 3 ];
+               interf.ts_CmaxSolutionCourante = solutionCourante.valeursCriteres[ 0 ];
+               interf.ts_LmaxSolutionCourante = solutionCourante.valeursCriteres[ 1 ];
+               interf.ts_ETiSolutionCourante = solutionCourante.valeursCriteres[ 2 ];
+               interf.ts_EUiSolutionCourante = solutionCourante.valeursCriteres[ 3 ];
 
                // Les valeurs courantes sont mises à disposition de l'interface graphique
                interf.miseAjourGraphique = true;
@@ -1528,7 +1528,7 @@ namespace obvalio.vsordo3
             // the best again at exactly 90, and stops at 100.
             if (meilleuresSolutions[ 0 ] != null && nbIterSansAmeliorationMax - nbIterSansAmelioration == (nbIterSansAmeliorationMax / 5))
             {
-               gf = meilleuresSolutions[ 0 ].clone();
+               solutionCourante = meilleuresSolutions[ 0 ].clone();
             }
 
             if ((nbIterSansAmeliorationMax - nbIterSansAmelioration) <= (nbIterSansAmeliorationMax / 10))
@@ -1542,7 +1542,7 @@ namespace obvalio.vsordo3
 
                if (meilleuresSolutions[ 0 ] != null && nbIterSansAmeliorationMax - nbIterSansAmelioration == (nbIterSansAmeliorationMax / 10))
                {
-                  gf = meilleuresSolutions[ 0 ].clone();
+                  solutionCourante = meilleuresSolutions[ 0 ].clone();
                }
             }
 

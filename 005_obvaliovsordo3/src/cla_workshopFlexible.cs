@@ -1364,11 +1364,11 @@ namespace obvalio.vsordo3
                     if (this.clts.gy(p_indiceAlpha, p_premierAppel) >= 0)
                     {
                         this.clts.gz();
-                        if (this.clts.gg != null)
+                        if (this.clts.meilleureSolution != null)
                         {
-                            al_sousPb.Add(this.clts.gg);
+                            al_sousPb.Add(this.clts.meilleureSolution);
                             if (p_premierAppel)
-                                this.listeFjsspSolutionInitiale[int_j] = this.clts.gg.clone();
+                                this.listeFjsspSolutionInitiale[int_j] = this.clts.meilleureSolution.clone();
                         }
                         else
                             return false;
