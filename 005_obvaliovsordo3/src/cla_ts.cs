@@ -673,16 +673,16 @@ namespace obvalio.vsordo3
       {
          int ind;
          double val_float;
-         bool vbool;
+         bool normaliser;
          double val = 0;
-         int vint = System.Int32.MinValue;
+         int finMax = System.Int32.MinValue;
          val_float = 0;
-         vbool = true;
-         for (ind = 0; ind < poidsCriteres.Length & vbool; ind++)
+         normaliser = true;
+         for (ind = 0; ind < poidsCriteres.Length & normaliser; ind++)
          {
             if ((cla_fjssp.bornesSup[ ind ] - cla_fjssp.bornesInf[ ind ]) < 0.001)
             {
-               vbool = false;
+               normaliser = false;
             }
          }
 
@@ -692,20 +692,20 @@ namespace obvalio.vsordo3
             {
                if (p_solution.machines[ ind ].operations[ i ] != null)
                {
-                  // vint is not reset between machines: each machine adds the largest fin met so
+                  // finMax is not reset between machines: each machine adds the largest fin met so
                   // far, across this machine and the ones before it.
-                  if (vint < p_solution.machines[ ind ].operations[ i ].fin)
+                  if (finMax < p_solution.machines[ ind ].operations[ i ].fin)
                   {
-                     vint = p_solution.machines[ ind ].operations[ i ].fin;
+                     finMax = p_solution.machines[ ind ].operations[ i ].fin;
                   }
                }
             }
-            val += vint;
+            val += finMax;
          }
 
          for (ind = 0; ind < poidsCriteres.Length; ind++)
          {
-            if (!vbool)
+            if (!normaliser)
             {
                val_float += poidsCriteres[ ind ] * p_solution.valeursCriteres[ ind ];
             }
