@@ -51,8 +51,8 @@ Partial Public Class VSDataGridView
     ''' </summary>
     Private Function RowCountByPage() As Integer
         Dim l_Height As Integer
-        If bfr IsNot Nothing Then
-            l_Height = bfr.MarginBounds.Height
+        If _PrintPageArgs IsNot Nothing Then
+            l_Height = _PrintPageArgs.MarginBounds.Height
         Else
             l_Height = Me.ClientSize.Height - Me.ColumnHeadersHeight
         End If

@@ -29,7 +29,7 @@ Partial Public Class VSDataGridView
         ' NumberFormatLocal reads formats in the local convention, so the separators come from the
         ' current culture. With "," this gives "#,###,##0".
         Dim GroupSeparatorString As String = "#" & GroupSeparator & "###" & GroupSeparator & "##0"
-        ' bgw maps a display position to an index in Columns. Every column loop
+        ' _DisplayIndexTable maps a display position to an index in Columns. Every column loop
         ' below walks through it, so sheet columns follow the on-screen order.
         GetDisplayIndexTable()
         Dim VisibleColumnsCount As Integer = GetVisibleColumnsCount()
@@ -70,14 +70,14 @@ Partial Public Class VSDataGridView
 
         ' Each filter line goes one row above the current heading row, then the heading row moves
         ' down, so the lines stack.
-        For Each linefilter As String In biu
+        For Each linefilter As String In _TitleLines
             cel = Ws_Target.Cells(row - 1, 2)
             cel.Value = linefilter
             cel.Title.ShadeToForeground = False
             row += 1
 
         Next
-        If biu.Count > 0 Then
+        If _TitleLines.Count > 0 Then
             row += 1
         End If
 
@@ -104,7 +104,7 @@ Partial Public Class VSDataGridView
 
         'Export de l'entéte 1
         For i_col As Integer = 0 To Me.Columns.Count - 1
-            Dim NewCol = Me.Columns(bgw(i_col))
+            Dim NewCol = Me.Columns(_DisplayIndexTable(i_col))
             If NewCol.ExportVisible AndAlso Me.RowTemplate.HeaderCell.Columns.ContainsValue(NewCol) = False Then
                 LastColumn += 1
 
@@ -171,10 +171,10 @@ Partial Public Class VSDataGridView
 
             'exporte des case suivant le header en ligne
             For i_col As Integer = 0 To Me.Columns.Count - 1
-                Dim NewCol = Me.Columns(bgw(i_col))
+                Dim NewCol = Me.Columns(_DisplayIndexTable(i_col))
                 If NewCol.ExportVisible AndAlso Me.RowTemplate.HeaderCell.Columns.ContainsValue(NewCol) = False Then
                     LastColumn += 1
-                    Dim value = Me.Item(i_row)(bgw(i_col)).Value
+                    Dim value = Me.Item(i_row)(_DisplayIndexTable(i_col)).Value
                     Dim valData = TransformData(value, NewCol)
                     ' A numeric zero leaves the cell empty unless ExportZeroValueVisible is set.
                     If bIsNumeric(valData) Then
@@ -205,7 +205,7 @@ Partial Public Class VSDataGridView
                 'exporte des case suivant le header en ligne
                 For i_col As Integer = 0 To Me.Columns.Count - 1
                     Dim value As Object = Nothing
-                    Dim NewCol = Me.Columns(bgw(i_col))
+                    Dim NewCol = Me.Columns(_DisplayIndexTable(i_col))
                     If NewCol.ExportVisible Then
                         LastColumn += 1
                         If NewCol.SumVisible AndAlso (Me.RowTemplate.HeaderCell.Columns.ContainsValue(NewCol) = False) Then
@@ -261,7 +261,7 @@ Partial Public Class VSDataGridView
         LastColumn = 0
 
         For i_col As Integer = 0 To Me.Columns.Count - 1
-            Dim NewCol = Me.Columns(bgw(i_col))
+            Dim NewCol = Me.Columns(_DisplayIndexTable(i_col))
             If NewCol.ExportVisible Then
                 LastColumn += 1
             Else

@@ -744,11 +744,11 @@ Partial Public Class VSDataGridView
     End Sub
 
     ''' <summary>
-    ''' bfo is reset to -1 each time the control gains focus.
+    ''' _FindStringColumn is reset to -1 each time the control gains focus.
     ''' </summary>
     Protected Overrides Sub OnEnter(ByVal e As System.EventArgs)
         MyBase.OnEnter(e)
-        bfo = -1
+        _FindStringColumn = -1
     End Sub
 
 #End Region

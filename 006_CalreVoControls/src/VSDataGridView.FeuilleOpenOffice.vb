@@ -157,7 +157,7 @@ Partial Public Class VSDataGridView
             iHeaderRowCount = iHeaderRowCount + 1
         End If
 
-        For Each sHeaderLine As String In biu
+        For Each sHeaderLine As String In _TitleLines
             ' Each header line goes in the third column, on the next free row.
             Cell = _Sheet.Cell(2, iHeaderRowCount - 1)
             Cell.Value = sHeaderLine
@@ -167,7 +167,7 @@ Partial Public Class VSDataGridView
         Next
 
         ' Leaves one empty row between the header lines and the column headers.
-        If biu.Count > 0 Then
+        If _TitleLines.Count > 0 Then
             iHeaderRowCount = iHeaderRowCount + 1
         End If
 

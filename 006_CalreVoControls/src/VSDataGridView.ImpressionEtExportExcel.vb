@@ -4,55 +4,55 @@ Imports System.IO
 Partial Public Class VSDataGridView
     Inherits DataGridView
 
-    Private biu As List(Of String)
+    Private _TitleLines As List(Of String)
 
     ' ------------------------------------------------ nouvelle methode d'impression--------------------- 
     Private Sub blp(ByVal pNumPage As Boolean)
 
         ' Draws the title, an optional subtitle, an optional page number, the group band and
-        ' the column headers, then the separator line. On return bfu sits below the headers.
+        ' the column headers, then the separator line. On return _PrintY sits below the headers.
         Dim Hrect, nscol As Rectangle
         Hrect = New Rectangle
         nscol = New Rectangle
         Dim maString As String
         Dim sf As New StringFormat
-        Hrect.X = bfs
-        Hrect.Y = bfu
-        Hrect.Width = bfy.Width
-        Hrect.Height = bgv.GetHeight(bfr.Graphics)
+        Hrect.X = _PrintLeft
+        Hrect.Y = _PrintY
+        Hrect.Width = _PrintArea.Width
+        Hrect.Height = _TitleFont.GetHeight(_PrintPageArgs.Graphics)
         sf.Alignment = StringAlignment.Center
         sf.LineAlignment = StringAlignment.Center
         sf.Trimming = StringTrimming.EllipsisCharacter
         sf.FormatFlags = StringFormatFlags.NoWrap
         'Titre et SousTitre
-        bfr.Graphics.DrawString(bgr, bgv, Brushes.Black, Hrect, sf)
-        ' bgs must not be Nothing, since Trim is called on it.
-        If bgs.Trim.Length > 0 Then
-            bfu += bgv.GetHeight(bfr.Graphics)
-            Hrect.X = bfs
-            Hrect.Y = bfu
-            Hrect.Width = bfy.Width
-            Hrect.Height = bgv.GetHeight(bfr.Graphics)
-            bfr.Graphics.DrawString(bgs, bgv, Brushes.Black, Hrect, sf)
+        _PrintPageArgs.Graphics.DrawString(_Title, _TitleFont, Brushes.Black, Hrect, sf)
+        ' _SubTitle must not be Nothing, since Trim is called on it.
+        If _SubTitle.Trim.Length > 0 Then
+            _PrintY += _TitleFont.GetHeight(_PrintPageArgs.Graphics)
+            Hrect.X = _PrintLeft
+            Hrect.Y = _PrintY
+            Hrect.Width = _PrintArea.Width
+            Hrect.Height = _TitleFont.GetHeight(_PrintPageArgs.Graphics)
+            _PrintPageArgs.Graphics.DrawString(_SubTitle, _TitleFont, Brushes.Black, Hrect, sf)
         End If
 
         If pNumPage Then
-            bfw += 1   ' Incremente le numero de page 
-            maString = ag.cge(19037) + bfw.ToString
+            _PrintPageNumber += 1   ' Incremente le numero de page 
+            maString = ag.cge(19037) + _PrintPageNumber.ToString
             sf.Alignment = StringAlignment.Far
             ' Right-aligned in the same rectangle as the last title line, so it shares that
             ' line with the title or subtitle.
-            bfr.Graphics.DrawString(maString, Font, Brushes.Black, Hrect, sf)
+            _PrintPageArgs.Graphics.DrawString(maString, Font, Brushes.Black, Hrect, sf)
             ' With a page number the cursor skips three line heights. Without one it skips one
             ' line height plus 3.
-            bfu += (Hrect.Height * 3)
+            _PrintY += (Hrect.Height * 3)
         Else
-            bfu += Hrect.Height + 3
+            _PrintY += Hrect.Height + 3
         End If
 
         'tete de page
-        Hrect.X = bfs
-        Hrect.Y = bfu
+        Hrect.X = _PrintLeft
+        Hrect.Y = _PrintY
         Hrect.Width = 0
         Hrect.Height = ColumnHeadersHeight
         sf.Alignment = StringAlignment.Center
@@ -76,31 +76,31 @@ Partial Public Class VSDataGridView
             cpt += 1
             Hrect.X += Hrect.Width
             x = False
-            If Hrect.X > bfy.Right Then Exit For
+            If Hrect.X > _PrintArea.Right Then Exit For
             Hrect.Width = hc.Width
-            ' A column crossing bfy.Right is cut to fit and marked. The loop then stops, so
+            ' A column crossing _PrintArea.Right is cut to fit and marked. The loop then stops, so
             ' the columns after it are not printed on this page.
-            If Hrect.X + Hrect.Width > bfy.Right Then
-                Hrect.Width = bfy.Right - Hrect.X
+            If Hrect.X + Hrect.Width > _PrintArea.Right Then
+                Hrect.Width = _PrintArea.Right - Hrect.X
                 x = True
             End If
-            bfr.Graphics.DrawString(hc.Name, hc.HeaderCell.InheritedStyle.Font, Brushes.Black, Hrect, sf)
+            _PrintPageArgs.Graphics.DrawString(hc.Name, hc.HeaderCell.InheritedStyle.Font, Brushes.Black, Hrect, sf)
             If x Then Exit For
         Next
 
         Dim sCol As VSDataGridViewColumn
         For i As Integer = 0 To Me.Columns.Count - 1
-            sCol = CType(Me.Columns(bgw(i)), VSDataGridViewColumn)
+            sCol = CType(Me.Columns(_DisplayIndexTable(i)), VSDataGridViewColumn)
             If sCol.Visible = True Then
                 Hrect.X += Hrect.Width
                 x = False
-                If Hrect.X > bfy.Right Then Exit For
+                If Hrect.X > _PrintArea.Right Then Exit For
                 Hrect.Width = sCol.Width
-                If Hrect.X + Hrect.Width > bfy.Right Then
-                    Hrect.Width = bfy.Right - Hrect.X
+                If Hrect.X + Hrect.Width > _PrintArea.Right Then
+                    Hrect.Width = _PrintArea.Right - Hrect.X
                     x = True
                 End If
-                bfr.Graphics.DrawString(sCol.HeaderText, sCol.HeaderCell.InheritedStyle.Font, Brushes.Black, Hrect, sf)
+                _PrintPageArgs.Graphics.DrawString(sCol.HeaderText, sCol.HeaderCell.InheritedStyle.Font, Brushes.Black, Hrect, sf)
                 If sCol.GetHeaderCell.Groupe IsNot Nothing Then
                     nscol = Hrect
                     nscol.Y -= 20
@@ -115,28 +115,28 @@ Partial Public Class VSDataGridView
                                 intBegin += 1
                             End If
                         Next
-                        bfr.Graphics.DrawString(g.Libelle, sCol.HeaderCell.InheritedStyle.Font, Brushes.Black, nscol, sf)
+                        _PrintPageArgs.Graphics.DrawString(g.Libelle, sCol.HeaderCell.InheritedStyle.Font, Brushes.Black, nscol, sf)
                     End If
                 End If
                 If x Then Exit For
             End If
         Next
-        bfu += Hrect.Height
+        _PrintY += Hrect.Height
 
         Hrect.X += Hrect.Width
-        If Hrect.X > bfy.Right Then Hrect.X = bfy.Right
+        If Hrect.X > _PrintArea.Right Then Hrect.X = _PrintArea.Right
         ' Kept so that blq's separator spans exactly the printed header width.
-        bft = Hrect.X
+        _PrintHeaderRight = Hrect.X
 
         blq()
 
     End Sub
     ''' <summary>
-    ''' Draws a rule from bfs to bft at the cursor, then leaves a 3-unit gap.
+    ''' Draws a rule from _PrintLeft to _PrintHeaderRight at the cursor, then leaves a 3-unit gap.
     ''' </summary>
     Private Sub blq()
-        bfr.Graphics.DrawLine(Pens.Black, bfs, bfu, bft, bfu)
-        bfu += 3
+        _PrintPageArgs.Graphics.DrawLine(Pens.Black, _PrintLeft, _PrintY, _PrintHeaderRight, _PrintY)
+        _PrintY += 3
     End Sub
     Private Sub blr(ByVal pRow As DataGridViewRow, ByVal pIndex As Integer)
 
@@ -151,43 +151,43 @@ Partial Public Class VSDataGridView
         sf.LineAlignment = StringAlignment.Center
         sf.Trimming = StringTrimming.EllipsisCharacter
         sf.FormatFlags = StringFormatFlags.NoWrap
-        Hrect.X = bfs
-        Hrect.Y = bfu
+        Hrect.X = _PrintLeft
+        Hrect.Y = _PrintY
         Hrect.Width = 0
         Hrect.Height = pRow.Height
         For Each hc As VSDataGridViewColumn In RowTemplate.HeaderCell.Columns.Values
             Hrect.X += Hrect.Width
             x = False
-            If Hrect.X > bfy.Right Then Exit For
+            If Hrect.X > _PrintArea.Right Then Exit For
             Hrect.Width = hc.Width
-            If Hrect.X + Hrect.Width > bfy.Right Then
-                Hrect.Width = bfy.Right - Hrect.X
+            If Hrect.X + Hrect.Width > _PrintArea.Right Then
+                Hrect.Width = _PrintArea.Right - Hrect.X
                 x = True
             End If
             ' Raw Value is printed here, whereas the grid columns below print FormattedValue.
             cellStyle = pRow.Cells(hc.Index).InheritedStyle
-            bfr.Graphics.DrawString(CStr(pRow.Cells(hc.Index).Value), cellStyle.Font, Brushes.Black, Hrect, sf)
+            _PrintPageArgs.Graphics.DrawString(CStr(pRow.Cells(hc.Index).Value), cellStyle.Font, Brushes.Black, Hrect, sf)
             If x Then Exit For
         Next
 
         Dim oCol As DataGridViewColumn
         ' Parcour des colonnes d'affichage
         For i As Integer = 0 To Me.Columns.Count - 1
-            oCol = CType(Me.Columns(bgw(i)), DataGridViewColumn)
+            oCol = CType(Me.Columns(_DisplayIndexTable(i)), DataGridViewColumn)
             If oCol.Visible = True Then
-                cellStyle = pRow.Cells(bgw(i)).InheritedStyle
-                CellVal = pRow.Cells(bgw(i)).FormattedValue
+                cellStyle = pRow.Cells(_DisplayIndexTable(i)).InheritedStyle
+                CellVal = pRow.Cells(_DisplayIndexTable(i)).FormattedValue
                 Hrect.X += Hrect.Width
                 x = False
-                If Hrect.X > bfy.Right Then Exit For
+                If Hrect.X > _PrintArea.Right Then Exit For
                 Hrect.Width = oCol.Width
-                If Hrect.X + Hrect.Width > bfy.Right Then
-                    Hrect.Width = bfy.Right - Hrect.X
+                If Hrect.X + Hrect.Width > _PrintArea.Right Then
+                    Hrect.Width = _PrintArea.Right - Hrect.X
                     x = True
                 End If
 
                 If TypeOf oCol Is VSDataGridViewColumn Then
-                    bfr.Graphics.DrawString(CellVal, cellStyle.Font, Brushes.Black, Hrect, sf)
+                    _PrintPageArgs.Graphics.DrawString(CellVal, cellStyle.Font, Brushes.Black, Hrect, sf)
                     ' Val parses only a leading number with a period as decimal separator. For
                     ' example, "12.5 kg" adds 12.5, "12,50" adds 12, and non-numeric text adds
                     ' 0.
@@ -201,7 +201,7 @@ Partial Public Class VSDataGridView
                     End If
 
                 ElseIf TypeOf oCol Is DataGridViewTextBoxColumn OrElse TypeOf oCol Is DataGridViewLinkColumn Then
-                    bfr.Graphics.DrawString(CStr(CellVal), cellStyle.Font, Brushes.Black, Hrect, sf)
+                    _PrintPageArgs.Graphics.DrawString(CStr(CellVal), cellStyle.Font, Brushes.Black, Hrect, sf)
 
                 ElseIf TypeOf oCol Is DataGridViewButtonColumn Then
 
@@ -213,7 +213,7 @@ Partial Public Class VSDataGridView
 
                     Dim oBmp As New Bitmap(oCtl.Width, oCtl.Height)
                     oCtl.DrawToBitmap(oBmp, New Rectangle(0, 0, oBmp.Width, oBmp.Height))
-                    bfr.Graphics.DrawImage(oBmp, New Point(Hrect.X, Hrect.Y))
+                    _PrintPageArgs.Graphics.DrawImage(oBmp, New Point(Hrect.X, Hrect.Y))
 
                 ElseIf TypeOf oCol Is DataGridViewCheckBoxColumn Then
                     Dim oCtl As New CheckBox
@@ -225,7 +225,7 @@ Partial Public Class VSDataGridView
                     Dim gfx As Graphics = Graphics.FromImage(oBmp)
                     gfx.FillRectangle(Brushes.White, New Rectangle(0, 0, oBmp.Width, oBmp.Height))
                     oCtl.DrawToBitmap(oBmp, New Rectangle((oBmp.Width - oCtl.Width) / 2.0, (oBmp.Height - oCtl.Height) / 2.0, oCtl.Width, oCtl.Height))
-                    bfr.Graphics.DrawImage(oBmp, New Point(Hrect.X, Hrect.Y))
+                    _PrintPageArgs.Graphics.DrawImage(oBmp, New Point(Hrect.X, Hrect.Y))
                     gfx.Dispose()
 
                 ElseIf TypeOf oCol Is DataGridViewComboBoxColumn Then
@@ -233,23 +233,23 @@ Partial Public Class VSDataGridView
                     oCtl.Size = New Size(Hrect.Width, Hrect.Height)
                     Dim oBmp As New Bitmap(oCtl.Width, oCtl.Height)
                     oCtl.DrawToBitmap(oBmp, New Rectangle(0, 0, oBmp.Width, oBmp.Height))
-                    bfr.Graphics.DrawImage(oBmp, New Point(Hrect.X, Hrect.Y))
+                    _PrintPageArgs.Graphics.DrawImage(oBmp, New Point(Hrect.X, Hrect.Y))
                     ' Text is drawn over the combo image. It is narrowed by 16 to stay clear
                     ' of the drop-down arrow.
-                    bfr.Graphics.DrawString(CellVal.ToString(), cellStyle.Font, Brushes.Black, New RectangleF(Hrect.X + 1, Hrect.Y, Hrect.Width - 16, Hrect.Height), sf)
+                    _PrintPageArgs.Graphics.DrawString(CellVal.ToString(), cellStyle.Font, Brushes.Black, New RectangleF(Hrect.X + 1, Hrect.Y, Hrect.Width - 16, Hrect.Height), sf)
 
                 ElseIf TypeOf oCol Is DataGridViewImageColumn AndAlso CellVal IsNot Nothing AndAlso TypeOf CellVal Is Image Then
                     Dim sz As Size = CType(CellVal, Image).Size
                     ' The image is drawn at its natural size and not scaled. A 16x16 image in
                     ' an 80x24 cell lands at offset (32, 4).
-                    bfr.Graphics.DrawImage(CellVal, New Rectangle(Hrect.X + CInt((Hrect.Width - sz.Width) / 2.0), Hrect.Y + CInt((Hrect.Height - sz.Height) / 2.0), CType(CellVal, Image).Width, CType(CellVal, Image).Height))
+                    _PrintPageArgs.Graphics.DrawImage(CellVal, New Rectangle(Hrect.X + CInt((Hrect.Width - sz.Width) / 2.0), Hrect.Y + CInt((Hrect.Height - sz.Height) / 2.0), CType(CellVal, Image).Width, CType(CellVal, Image).Height))
                 End If
 
                 If x Then Exit For
             End If
         Next
         ' The cursor advances by the row's on-screen height.
-        bfu += pRow.Height
+        _PrintY += pRow.Height
     End Sub
 
     ''' <summary>
@@ -264,19 +264,19 @@ Partial Public Class VSDataGridView
         blq()
         ' bge must not be Nothing. When it is non-empty, bgh must not be Nothing either.
         If bge.Length > 0 Then
-            R.X = bfs
-            R.Y = bfu
-            R.Width = bfr.MarginBounds.Width
-            R.Height = Me.Font.GetHeight(bfr.Graphics)
+            R.X = _PrintLeft
+            R.Y = _PrintY
+            R.Width = _PrintPageArgs.MarginBounds.Width
+            R.Height = Me.Font.GetHeight(_PrintPageArgs.Graphics)
             sf.Alignment = StringAlignment.Near
             sf.LineAlignment = StringAlignment.Near
             sf.Trimming = StringTrimming.EllipsisCharacter
             sf.FormatFlags = StringFormatFlags.NoWrap
-            bfr.Graphics.DrawString(bge + ag.cge(19399) + bgh.ToString(), Me.Font, sBrush, R, sf)
+            _PrintPageArgs.Graphics.DrawString(bge + ag.cge(19399) + bgh.ToString(), Me.Font, sBrush, R, sf)
             iMax = R.Height
         End If
-        R.X = bfs
-        R.Y = bfu
+        R.X = _PrintLeft
+        R.Y = _PrintY
         R.Width = 0
         R.Height = 0
         For Each hc As VSDataGridViewColumn In RowTemplate.HeaderCell.Columns.Values
@@ -285,18 +285,18 @@ Partial Public Class VSDataGridView
 
         Dim sCol As DataGridViewColumn
         For i As Integer = 0 To Me.Columns.Count - 1
-            sCol = CType(Me.Columns(bgw(i)), DataGridViewColumn)
+            sCol = CType(Me.Columns(_DisplayIndexTable(i)), DataGridViewColumn)
             If sCol.Visible = True Then
                 R.X += R.Width
-                If R.X > bfy.Right Then Exit For
+                If R.X > _PrintArea.Right Then Exit For
                 R.Width = sCol.Width
-                If R.X + R.Width > bfy.Right Then
-                    R.Width = bfy.Right - R.X
+                If R.X + R.Width > _PrintArea.Right Then
+                    R.Width = _PrintArea.Right - R.X
                 End If
 
                 If TypeOf sCol Is VSDataGridViewColumn Then
                     If CType(sCol, VSDataGridViewColumn).SumVisible Then
-                        bfr.Graphics.DrawString(CStr(bga(i)), Me.Font, sBrush, R, sf)
+                        _PrintPageArgs.Graphics.DrawString(CStr(bga(i)), Me.Font, sBrush, R, sf)
                         ' Reset after printing, so the next running total starts from zero.
                         ' bfz is not reset here.
                         bga(i) = 0
@@ -305,13 +305,13 @@ Partial Public Class VSDataGridView
                 End If
             End If
         Next
-        bfu += iMax
+        _PrintY += iMax
         sBrush.Dispose()
     End Sub
 
     ''' <summary>
     ''' Prints the grand total line from bfz. Unlike bls, it clips against the page margins
-    ''' rather than bfy.
+    ''' rather than _PrintArea.
     ''' </summary>
     Private Sub blt()
         Dim sf As New StringFormat
@@ -320,19 +320,19 @@ Partial Public Class VSDataGridView
         Dim iMax As Integer = 0
         blq()
         If bgd.Length > 0 Then
-            R.X = bfs
-            R.Y = bfu
-            R.Width = bfr.MarginBounds.Width
-            R.Height = Me.Font.GetHeight(bfr.Graphics)
+            R.X = _PrintLeft
+            R.Y = _PrintY
+            R.Width = _PrintPageArgs.MarginBounds.Width
+            R.Height = Me.Font.GetHeight(_PrintPageArgs.Graphics)
             sf.Alignment = StringAlignment.Near
             sf.LineAlignment = StringAlignment.Near
             sf.Trimming = StringTrimming.EllipsisCharacter
             sf.FormatFlags = StringFormatFlags.NoWrap
-            bfr.Graphics.DrawString(bgd, Me.Font, sBrush, R, sf)
+            _PrintPageArgs.Graphics.DrawString(bgd, Me.Font, sBrush, R, sf)
             iMax = R.Height
         End If
-        R.X = bfs
-        R.Y = bfu
+        R.X = _PrintLeft
+        R.Y = _PrintY
         R.Width = 0
         R.Height = 0
         For Each hc As VSDataGridViewColumn In RowTemplate.HeaderCell.Columns.Values
@@ -341,24 +341,24 @@ Partial Public Class VSDataGridView
 
         Dim sCol As DataGridViewColumn
         For i As Integer = 0 To Me.Columns.Count - 1
-            sCol = CType(Me.Columns(bgw(i)), DataGridViewColumn)
+            sCol = CType(Me.Columns(_DisplayIndexTable(i)), DataGridViewColumn)
             If sCol.Visible = True Then
                 R.X += R.Width
-                If R.X > bfr.MarginBounds.Right Then Exit For
+                If R.X > _PrintPageArgs.MarginBounds.Right Then Exit For
                 R.Width = sCol.Width
-                If R.X + R.Width > bfr.MarginBounds.Right Then
-                    R.Width = bfr.MarginBounds.Right - R.X
+                If R.X + R.Width > _PrintPageArgs.MarginBounds.Right Then
+                    R.Width = _PrintPageArgs.MarginBounds.Right - R.X
                 End If
 
                 If TypeOf sCol Is VSDataGridViewColumn Then
                     If CType(sCol, VSDataGridViewColumn).SumVisible Then
-                        bfr.Graphics.DrawString(CStr(bfz(i)), Font, Brushes.Black, R, sf)
+                        _PrintPageArgs.Graphics.DrawString(CStr(bfz(i)), Font, Brushes.Black, R, sf)
                     End If
                     If R.Height > iMax Then iMax = R.Height
                 End If
             End If
         Next
-        bfu += iMax
+        _PrintY += iMax
         sBrush.Dispose()
     End Sub
 
@@ -371,9 +371,9 @@ Partial Public Class VSDataGridView
     ''' <remarks></remarks>
     Public Sub AddTitleLine(ByVal pstrTitle As String, Optional p_Clear As Boolean = False)
         If p_Clear Then
-            biu.Clear()
+            _TitleLines.Clear()
         End If
-        biu.Add(pstrTitle)
+        _TitleLines.Add(pstrTitle)
     End Sub
 
     ''' <summary>
@@ -381,7 +381,7 @@ Partial Public Class VSDataGridView
     ''' </summary>
     ''' <remarks>La methode <see cref="VSDataGridView.AddTitleLine">AddTitleLine</see> ajoute une ligne au titre de l'export</remarks>
     Public Sub ClearTitleLine()
-        biu.Clear()
+        _TitleLines.Clear()
     End Sub
 
     ''' <summary>

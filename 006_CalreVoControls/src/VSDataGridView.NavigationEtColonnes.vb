@@ -296,10 +296,10 @@ Partial Public Class VSDataGridView
         For i As Integer = 0 To Me.Columns.Count - 1
             ' Builds the inverse map, from display position to column index. Columns 0, 1, 2
             ' with DisplayIndex 2, 0, 1 give {1, 2, 0}. With no columns the array is empty.
-            ' The result is also kept in bgw.
+            ' The result is also kept in _DisplayIndexTable.
             t_tabTemp(CInt(Me.Columns(i).DisplayIndex)) = i
         Next i
-        Me.bgw = t_tabTemp
+        Me._DisplayIndexTable = t_tabTemp
         Return t_tabTemp
     End Function
 

@@ -17,18 +17,18 @@ Partial Public Class VSDataGridView
 #End Region
 #End Region
 #Region " Declaration de variables "
-  Private bfo As Integer
+  Private _FindStringColumn As Integer
 #Region " Variable for print "
-  Private bfp As Integer
-  Private bfq As Char
-  Private bfr As System.Drawing.Printing.PrintPageEventArgs
-  Private bfs As Integer = 0
-  Private bft As Integer = 0
-  Private bfu As Integer = 0
-  Private bfv As Integer = 0
-  Private bfw As Integer = 0
-  Private bfx As Boolean = False
-  Private bfy As System.Drawing.Rectangle
+  Private _FindStringRow As Integer
+  Private _FindStringChar As Char
+  Private _PrintPageArgs As System.Drawing.Printing.PrintPageEventArgs
+  Private _PrintLeft As Integer = 0
+  Private _PrintHeaderRight As Integer = 0
+  Private _PrintY As Integer = 0
+  Private _PrintNextRow As Integer = 0
+  Private _PrintPageNumber As Integer = 0
+  Private _PagePrinting As Boolean = False
+  Private _PrintArea As System.Drawing.Rectangle
 
 #End Region
 #Region " Break "
@@ -52,12 +52,12 @@ Partial Public Class VSDataGridView
   Private bgo As Boolean = True
   Private bgp As Integer = -1
   Private bgq As Integer = -1
-  Private bgr As String = ""
-  Private bgs As String = ""
-  Private bgt As String = ""
-  Private bgu As Boolean
-  Private bgv As Font
-  Private bgw As Integer()
+  Private _Title As String = ""
+  Private _SubTitle As String = ""
+  Private _Date_Rapport As String = ""
+  Private _PrintRowHeaders As Boolean
+  Private _TitleFont As Font
+  Private _DisplayIndexTable As Integer()
   Private bgx As VSDataGridViewFilterBar
   Private bgy As Integer
   Private bgz As Drawing.Point
@@ -166,9 +166,9 @@ Partial Public Class VSDataGridView
       bix = False
       biy = False
       biz = False
-      bgu = True
+      _PrintRowHeaders = True
       bis = False
-      biu = New Collections.Generic.List(Of String)
+      _TitleLines = New Collections.Generic.List(Of String)
       ' Read by the OpenOffice export (VSDataGridView.FeuilleOpenOffice.vb).
       _ReportParameterText = ""
       _ProgressBar_ProgressValue_FromRecordCount = _ProgressBar_ProgressValue & " " & gs_RecordNumberMin & " - " & gs_RecordNumberMax
@@ -261,7 +261,7 @@ Partial Public Class VSDataGridView
     DoubleBuffered = True
     bhn = False
     bho = False
-    bgv = Me.Font
+    _TitleFont = Me.Font
     bli(-1)
 
     RowTemplate = New VSDataGridViewRow()
@@ -412,38 +412,38 @@ Partial Public Class VSDataGridView
   <Description("Imprime les entêtes de lignes"), Category("Impression"), DefaultValue("True")> _
       Public Property PrintRowHeaders() As Boolean
     Get
-      Return bgu
+      Return _PrintRowHeaders
     End Get
     Set(ByVal Value As Boolean)
-      bgu = Value
+      _PrintRowHeaders = Value
     End Set
   End Property
 
   <Description("Titre du rapport."), Category("Impression"), DefaultValue("")> _
       Public Property Title() As String
     Get
-      Return bgr
+      Return _Title
     End Get
     Set(ByVal Value As String)
-      bgr = Value
+      _Title = Value
     End Set
   End Property
   <Description("Date du rapport."), Category("Impression"), DefaultValue("")> _
         Public Property Date_Rapport() As String
     Get
-      Return bgt
+      Return _Date_Rapport
     End Get
     Set(ByVal Value As String)
-      bgt = Value
+      _Date_Rapport = Value
     End Set
   End Property
   <Description("Titre du rapport."), Category("Impression"), DefaultValue("")> _
       Public Property SubTitle() As String
     Get
-      Return bgs
+      Return _SubTitle
     End Get
     Set(ByVal Value As String)
-      bgs = Value
+      _SubTitle = Value
     End Set
   End Property
 
@@ -469,10 +469,10 @@ Partial Public Class VSDataGridView
   <Description("Fonte du titre."), Category("Impression"), DefaultValue("")> _
            Public Property TitleFont() As Font
     Get
-      Return bgv
+      Return _TitleFont
     End Get
     Set(ByVal Value As Font)
-      bgv = Value
+      _TitleFont = Value
     End Set
   End Property
   <Description("Imprime les totaux."), Category("Impression"), DefaultValue("")> _
@@ -893,7 +893,7 @@ Partial Public Class VSDataGridView
 
       ' Row-header columns count only when row headers are printed, and hidden grid columns are
       ' left out.
-      If bgu Then
+      If _PrintRowHeaders Then
 
         Dim col As VSDataGridViewColumn
         For Each col In Me.RowTemplate.HeaderCell.Columns.Values
@@ -934,34 +934,34 @@ Partial Public Class VSDataGridView
   ''' typed character is reset either way.
   ''' </summary>
   Private Sub bli(ByVal Value As Int32)
-    If Value <> bfo Then
-      bfp = -1
-      bfo = Value
+    If Value <> _FindStringColumn Then
+      _FindStringRow = -1
+      _FindStringColumn = Value
     End If
-    bfq = " "c
+    _FindStringChar = " "c
   End Sub
   ''' <summary>
-  ''' Finds the next row whose value in column bfo starts with the typed character. Letters are
+  ''' Finds the next row whose value in column _FindStringColumn starts with the typed character. Letters are
   ''' lowered, so the match ignores case. A column of -1 turns the search off.
   ''' </summary>
   Private Sub blj(ByVal Value As Char)
-    If bfo <> -1 Then
+    If _FindStringColumn <> -1 Then
       If Char.IsLetter(Value) Then
         Value = Char.ToLower(Value)
       End If
       ' A different character restarts the search from the top. Typing the same character again
       ' moves on to the next match.
-      If Value <> bfq Then
-        bfp = -1
-        bfq = Value
+      If Value <> _FindStringChar Then
+        _FindStringRow = -1
+        _FindStringChar = Value
       End If
       Dim intMatch As Int32 = -1
       ' First scans forward from just after the last match.
-      If bfp < RowCount - 1 Then
-        For i As Int32 = bfp + 1 To RowCount - 1
+      If _FindStringRow < RowCount - 1 Then
+        For i As Int32 = _FindStringRow + 1 To RowCount - 1
 
-          If Not IsDBNull(Item(bfo, i).Value) Then
-            If Item(bfo, i).Value.ToString.ToLower.StartsWith(bfq) Then
+          If Not IsDBNull(Item(_FindStringColumn, i).Value) Then
+            If Item(_FindStringColumn, i).Value.ToString.ToLower.StartsWith(_FindStringChar) Then
               intMatch = i
               Exit For
             End If
@@ -970,10 +970,10 @@ Partial Public Class VSDataGridView
       End If
       ' Then wraps around to the rows before the last match. If the only match is the row already
       ' found, nothing changes.
-      If intMatch = -1 AndAlso bfp > 0 Then
-        For i As Int32 = 0 To bfp - 1
-          If Not IsDBNull(Item(bfo, i).Value) Then
-            If Item(bfo, i).Value.ToString.ToLower.StartsWith(bfq) Then
+      If intMatch = -1 AndAlso _FindStringRow > 0 Then
+        For i As Int32 = 0 To _FindStringRow - 1
+          If Not IsDBNull(Item(_FindStringColumn, i).Value) Then
+            If Item(_FindStringColumn, i).Value.ToString.ToLower.StartsWith(_FindStringChar) Then
               intMatch = i
               Exit For
             End If
@@ -982,7 +982,7 @@ Partial Public Class VSDataGridView
       End If
       ' Selects the match without clearing other selected rows. DBNull cells never match.
       If intMatch > -1 Then
-        bfp = intMatch
+        _FindStringRow = intMatch
         Rows(intMatch).Selected = True
       End If
     End If
@@ -1113,28 +1113,28 @@ Partial Public Class VSDataGridView
 
 #Region "Print"
   ''' <summary>
-  ''' Prints one page and is called again for each further page. bfv holds the first row of the
+  ''' Prints one page and is called again for each further page. _PrintNextRow holds the first row of the
   ''' coming page and is 0 only at the start of a report, so state carried in fields links one call
   ''' to the next.
   ''' </summary>
   Private Sub blo(ByVal Value As System.Drawing.Printing.PrintPageEventArgs, ByVal m_mouse As Point, ByVal ri As Int32, ByVal first As Boolean, ByVal Zoom_seuil As Single)
 
-    bfr = Value
+    _PrintPageArgs = Value
 
 
-    bfs = m_mouse.X
-    bfu = m_mouse.Y
-    ' bfx stays True while a page is being laid out and is cleared at the end of this method.
-    bfx = True
+    _PrintLeft = m_mouse.X
+    _PrintY = m_mouse.Y
+    ' _PagePrinting stays True while a page is being laid out and is cleared at the end of this method.
+    _PagePrinting = True
     bgj = False
 
     ' The layout area is the margin box divided by the zoom factor. For example, margins of 800 x
     ' 1000 with Zoom_seuil 1.25 give a 640 x 800 area.
-    bfy = New Rectangle(
-                       bfr.MarginBounds.X,
-                       bfr.MarginBounds.Y,
-                       CInt(bfr.MarginBounds.Width / Zoom_seuil),
-                       CInt(bfr.MarginBounds.Height / Zoom_seuil))
+    _PrintArea = New Rectangle(
+                       _PrintPageArgs.MarginBounds.X,
+                       _PrintPageArgs.MarginBounds.Y,
+                       CInt(_PrintPageArgs.MarginBounds.Width / Zoom_seuil),
+                       CInt(_PrintPageArgs.MarginBounds.Height / Zoom_seuil))
 
 
     GetDisplayIndexTable()
@@ -1149,7 +1149,7 @@ Partial Public Class VSDataGridView
 
     ' Accumulators get one slot per column and are zeroed only on the first page, so totals build
     ' up across every page of the report.
-    If bfv = 0 Then
+    If _PrintNextRow = 0 Then
       ReDim bfz(Me.Columns.Count - 1)
       ReDim bga(Me.Columns.Count - 1)
       Dim i As Int32
@@ -1173,8 +1173,8 @@ Partial Public Class VSDataGridView
     Dim i2 As Int32
     Dim y As Object
 
-    ' Each page resumes at bfv, the row after the last one printed on the previous page.
-    For i2 = bfv To RowCount - 1
+    ' Each page resumes at _PrintNextRow, the row after the last one printed on the previous page.
+    For i2 = _PrintNextRow To RowCount - 1
       blr(Rows(i2), i2)
       If CellBorderStyle <> DataGridViewCellBorderStyle.None Then
         blq()
@@ -1198,15 +1198,15 @@ Partial Public Class VSDataGridView
             bgh = bgg
             bgg = y
             Value.HasMorePages = True
-            bfv = i2 + 1
+            _PrintNextRow = i2 + 1
             Exit For
           End If
         End If
-        ' bfu is the running vertical position. Once it passes the bottom of the scaled area, the
+        ' _PrintY is the running vertical position. Once it passes the bottom of the scaled area, the
         ' rest goes to a new page.
-        If bfu > bfy.Bottom Then
+        If _PrintY > _PrintArea.Bottom Then
           Value.HasMorePages = True
-          bfv = i2 + 1
+          _PrintNextRow = i2 + 1
           Exit For
         End If
       End If
@@ -1231,11 +1231,11 @@ Partial Public Class VSDataGridView
       If bgb Then
         blt()
       End If
-      bfv = 0
-      bfw = 0
+      _PrintNextRow = 0
+      _PrintPageNumber = 0
 
     End If
-    bfx = False
+    _PagePrinting = False
 
   End Sub
 #End Region
