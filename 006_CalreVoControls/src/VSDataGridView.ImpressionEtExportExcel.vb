@@ -192,11 +192,11 @@ Partial Public Class VSDataGridView
                     ' example, "12.5 kg" adds 12.5, "12,50" adds 12, and non-numeric text adds
                     ' 0.
                     If CType(oCol, VSDataGridViewColumn).SumVisible And Not IsDBNull(CellVal) Then
-                        If bgb Then
-                            bfz(i) += Val(CellVal)
+                        If _ReportSumPrinted Then
+                            _ReportSums(i) += Val(CellVal)
                         End If
-                        If bgc Then
-                            bga(i) += Val(CellVal)
+                        If _BreakSumPrinted Then
+                            _BreakSums(i) += Val(CellVal)
                         End If
                     End If
 
@@ -253,7 +253,7 @@ Partial Public Class VSDataGridView
     End Sub
 
     ''' <summary>
-    ''' Prints the running total line: the label bge with bgh, then the bga sum under each
+    ''' Prints the running total line: the label _BreakSumText with _PreviousBreakValue, then the _BreakSums sum under each
     ''' summed column.
     ''' </summary>
     Private Sub bls()
@@ -262,8 +262,8 @@ Partial Public Class VSDataGridView
         Dim R As New Rectangle
         Dim iMax As Integer = 0
         blq()
-        ' bge must not be Nothing. When it is non-empty, bgh must not be Nothing either.
-        If bge.Length > 0 Then
+        ' _BreakSumText must not be Nothing. When it is non-empty, _PreviousBreakValue must not be Nothing either.
+        If _BreakSumText.Length > 0 Then
             R.X = _PrintLeft
             R.Y = _PrintY
             R.Width = _PrintPageArgs.MarginBounds.Width
@@ -272,7 +272,7 @@ Partial Public Class VSDataGridView
             sf.LineAlignment = StringAlignment.Near
             sf.Trimming = StringTrimming.EllipsisCharacter
             sf.FormatFlags = StringFormatFlags.NoWrap
-            _PrintPageArgs.Graphics.DrawString(bge + ag.cge(19399) + bgh.ToString(), Me.Font, sBrush, R, sf)
+            _PrintPageArgs.Graphics.DrawString(_BreakSumText + ag.cge(19399) + _PreviousBreakValue.ToString(), Me.Font, sBrush, R, sf)
             iMax = R.Height
         End If
         R.X = _PrintLeft
@@ -296,10 +296,10 @@ Partial Public Class VSDataGridView
 
                 If TypeOf sCol Is VSDataGridViewColumn Then
                     If CType(sCol, VSDataGridViewColumn).SumVisible Then
-                        _PrintPageArgs.Graphics.DrawString(CStr(bga(i)), Me.Font, sBrush, R, sf)
+                        _PrintPageArgs.Graphics.DrawString(CStr(_BreakSums(i)), Me.Font, sBrush, R, sf)
                         ' Reset after printing, so the next running total starts from zero.
-                        ' bfz is not reset here.
-                        bga(i) = 0
+                        ' _ReportSums is not reset here.
+                        _BreakSums(i) = 0
                     End If
                     If R.Height > iMax Then iMax = R.Height
                 End If
@@ -310,7 +310,7 @@ Partial Public Class VSDataGridView
     End Sub
 
     ''' <summary>
-    ''' Prints the grand total line from bfz. Unlike bls, it clips against the page margins
+    ''' Prints the grand total line from _ReportSums. Unlike bls, it clips against the page margins
     ''' rather than _PrintArea.
     ''' </summary>
     Private Sub blt()
@@ -319,7 +319,7 @@ Partial Public Class VSDataGridView
         Dim R As New Rectangle
         Dim iMax As Integer = 0
         blq()
-        If bgd.Length > 0 Then
+        If _ReportSumText.Length > 0 Then
             R.X = _PrintLeft
             R.Y = _PrintY
             R.Width = _PrintPageArgs.MarginBounds.Width
@@ -328,7 +328,7 @@ Partial Public Class VSDataGridView
             sf.LineAlignment = StringAlignment.Near
             sf.Trimming = StringTrimming.EllipsisCharacter
             sf.FormatFlags = StringFormatFlags.NoWrap
-            _PrintPageArgs.Graphics.DrawString(bgd, Me.Font, sBrush, R, sf)
+            _PrintPageArgs.Graphics.DrawString(_ReportSumText, Me.Font, sBrush, R, sf)
             iMax = R.Height
         End If
         R.X = _PrintLeft
@@ -352,7 +352,7 @@ Partial Public Class VSDataGridView
 
                 If TypeOf sCol Is VSDataGridViewColumn Then
                     If CType(sCol, VSDataGridViewColumn).SumVisible Then
-                        _PrintPageArgs.Graphics.DrawString(CStr(bfz(i)), Font, Brushes.Black, R, sf)
+                        _PrintPageArgs.Graphics.DrawString(CStr(_ReportSums(i)), Font, Brushes.Black, R, sf)
                     End If
                     If R.Height > iMax Then iMax = R.Height
                 End If

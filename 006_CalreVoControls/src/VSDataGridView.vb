@@ -32,19 +32,19 @@ Partial Public Class VSDataGridView
 
 #End Region
 #Region " Break "
-  Private bga As Double()
-  Private bgb As Boolean = False
-  Private bgc As Boolean = False
-  Private bgd As String = ""
-  Private bge As String = ""
-  Private bgf As String = ""
-  Private bgg As Object
-  Private bgh As Object
-  Private bgi As Boolean = False
-  Private bgj As Boolean = False
+  Private _BreakSums As Double()
+  Private _ReportSumPrinted As Boolean = False
+  Private _BreakSumPrinted As Boolean = False
+  Private _ReportSumText As String = ""
+  Private _BreakSumText As String = ""
+  Private _BreakMappingName As String = ""
+  Private _BreakValue As Object
+  Private _PreviousBreakValue As Object
+  Private _BreakActive As Boolean = False
+  Private _PageEndedOnBreak As Boolean = False
 
 #End Region
-  Private bfz As Double()
+  Private _ReportSums As Double()
   Private bgk As String = ""
   Private bgl As String = ""
   Private bgm As String = ""
@@ -478,50 +478,50 @@ Partial Public Class VSDataGridView
   <Description("Imprime les totaux."), Category("Impression"), DefaultValue("")> _
         Public Property ReportSumPrinted() As Boolean
     Get
-      Return bgb
+      Return _ReportSumPrinted
     End Get
     Set(ByVal Value As Boolean)
-      bgb = Value
+      _ReportSumPrinted = Value
     End Set
   End Property
 
   <Description("Imprime les sous-totaux par rupture."), Category("Impression"), DefaultValue("")> _
       Public Property BreakSumPrinted() As Boolean
     Get
-      Return bgc
+      Return _BreakSumPrinted
     End Get
     Set(ByVal Value As Boolean)
-      bgc = Value
+      _BreakSumPrinted = Value
     End Set
   End Property
 
   <Description("MappingName de la colonne de rupture."), Category("Impression"), DefaultValue("")> _
       Public Property BreakMappingName() As String
     Get
-      Return bgf
+      Return _BreakMappingName
     End Get
     Set(ByVal Value As String)
-      bgf = Value
+      _BreakMappingName = Value
     End Set
   End Property
 
   <Description("Libellé des sous-totaux de rupture."), Category("Impression"), DefaultValue("")> _
       Public Property BreakSumText() As String
     Get
-      Return bge
+      Return _BreakSumText
     End Get
     Set(ByVal Value As String)
-      bge = Value
+      _BreakSumText = Value
     End Set
   End Property
 
   <Description("Libellé du total général."), Category("Impression"), DefaultValue("")> _
       Public Property ReportSumText() As String
     Get
-      Return bgd
+      Return _ReportSumText
     End Get
     Set(ByVal Value As String)
-      bgd = Value
+      _ReportSumText = Value
     End Set
   End Property
 
@@ -1126,7 +1126,7 @@ Partial Public Class VSDataGridView
     _PrintY = m_mouse.Y
     ' _PagePrinting stays True while a page is being laid out and is cleared at the end of this method.
     _PagePrinting = True
-    bgj = False
+    _PageEndedOnBreak = False
 
     ' The layout area is the margin box divided by the zoom factor. For example, margins of 800 x
     ' 1000 with Zoom_seuil 1.25 give a 640 x 800 area.
@@ -1141,30 +1141,30 @@ Partial Public Class VSDataGridView
 
 
     ' Break handling is on only when a break mapping name has been set.
-    bgi = bgf.Length > 0
-    If bgi AndAlso Columns(bgf) IsNot GetType(DataGridViewTextBoxColumn) AndAlso Columns(bgf) IsNot GetType(VSDataGridViewColumn) Then
-      bgi = False
+    _BreakActive = _BreakMappingName.Length > 0
+    If _BreakActive AndAlso Columns(_BreakMappingName) IsNot GetType(DataGridViewTextBoxColumn) AndAlso Columns(_BreakMappingName) IsNot GetType(VSDataGridViewColumn) Then
+      _BreakActive = False
     End If
 
 
     ' Accumulators get one slot per column and are zeroed only on the first page, so totals build
     ' up across every page of the report.
     If _PrintNextRow = 0 Then
-      ReDim bfz(Me.Columns.Count - 1)
-      ReDim bga(Me.Columns.Count - 1)
+      ReDim _ReportSums(Me.Columns.Count - 1)
+      ReDim _BreakSums(Me.Columns.Count - 1)
       Dim i As Int32
-      For i = 0 To bfz.GetUpperBound(0)
-        bfz(i) = 0
-        bga(i) = 0
+      For i = 0 To _ReportSums.GetUpperBound(0)
+        _ReportSums(i) = 0
+        _BreakSums(i) = 0
       Next i
       ' Seeds the current break value from row 0. With no rows, or with breaks off, an empty
       ' string is used instead.
-      If bgi AndAlso RowCount > 0 Then
-        bgg = Rows(0)(CInt(bgf)).Value
+      If _BreakActive AndAlso RowCount > 0 Then
+        _BreakValue = Rows(0)(CInt(_BreakMappingName)).Value
       Else
-        bgg = ""
+        _BreakValue = ""
       End If
-      bgh = ""
+      _PreviousBreakValue = ""
     End If
 
 
@@ -1189,14 +1189,14 @@ Partial Public Class VSDataGridView
       ' The last row never forces a new page or a break, so the report ends on the page that holds
       ' it.
       If i2 < RowCount - 1 Then
-        If bgi Then
-          y = Rows(i2)(CInt(bgf)).Value
-          ' A change in the break value after this row ends the page. The old value moves to bgh
+        If _BreakActive Then
+          y = Rows(i2)(CInt(_BreakMappingName)).Value
+          ' A change in the break value after this row ends the page. The old value moves to _PreviousBreakValue
           ' and the next page starts at the following row.
-          If Not bln(bgg, y) Then
-            bgj = True
-            bgh = bgg
-            bgg = y
+          If Not bln(_BreakValue, y) Then
+            _PageEndedOnBreak = True
+            _PreviousBreakValue = _BreakValue
+            _BreakValue = y
             Value.HasMorePages = True
             _PrintNextRow = i2 + 1
             Exit For
@@ -1215,7 +1215,7 @@ Partial Public Class VSDataGridView
 
 
     ' Subtotals are printed when the page ended on a break, not when it ended on page height.
-    If bgj AndAlso bgc Then
+    If _PageEndedOnBreak AndAlso _BreakSumPrinted Then
       bls()
 
     End If
@@ -1225,10 +1225,10 @@ Partial Public Class VSDataGridView
     ' counters reset so the next print starts again at row 0.
     If Not Value.HasMorePages Then
 
-      If bgc Then
+      If _BreakSumPrinted Then
         bls()
       End If
-      If bgb Then
+      If _ReportSumPrinted Then
         blt()
       End If
       _PrintNextRow = 0
