@@ -725,9 +725,9 @@ Partial Public Class VSDataGridView
                     ' sorted.
                     Me.Columns(p_Column.Name).GetHeaderCell.SortGlyphDirection = CType(IIf(p_Direction = ListSortDirection.Ascending, Windows.Forms.SortOrder.Ascending, Windows.Forms.SortOrder.Descending), System.Windows.Forms.SortOrder)
                     ' A pending copy is taken again once rows have moved, then cleared.
-                    If bhj.Copie_En_Cours() Then
+                    If _CopieEnCours.Copie_En_Cours() Then
                         CopierProgramme()
-                        bhj.Clear()
+                        _CopieEnCours.Clear()
                     End If
                     Me.OnSorted(EventArgs.Empty)
                 End If

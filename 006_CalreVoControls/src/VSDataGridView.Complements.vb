@@ -115,14 +115,14 @@ Partial Public Class VSDataGridView
         l_Cellule.Row = p_RowIndex
         l_Cellule.Column = p_ColumnIndex
         m_SelectedCellCount += 1
-        bie.Add(m_SelectedCellCount, l_Cellule)
+        _SelectedCells.Add(m_SelectedCellCount, l_Cellule)
         Me(p_RowIndex)(p_ColumnIndex).Selected = True
         mblnNouvSelection = True
     End Sub
 
     ''' <summary>Repaints the selected cells.</summary>
     Private Sub ImageCellule()
-        For Each l_Cellule As sDataGridViewCellCoordinate In bie.Values
+        For Each l_Cellule As sDataGridViewCellCoordinate In _SelectedCells.Values
             If l_Cellule.Row < Me.Rows.Count AndAlso l_Cellule.Column < Me.Columns.Count Then
                 Me.InvalidateCell(l_Cellule.Column, l_Cellule.Row)
             End If

@@ -351,7 +351,7 @@ Partial Public Class VSDataGridView
                     ' mbLastKeyUp tracks only Up, so Down, Left, Right and any other key all
                     ' count as "not up".
                     If mbKeyUpDownCursorCallOnSelectionChanged AndAlso ((mbLastKeyUp AndAlso e.KeyCode = Keys.Down) OrElse (Not mbLastKeyUp AndAlso e.KeyCode = Keys.Up)) Then
-                        If bic IsNot Nothing AndAlso bic.ContainsValue(moLastUserSelection.Reference.Row) Then
+                        If _SelectedRows IsNot Nothing AndAlso _SelectedRows.ContainsValue(moLastUserSelection.Reference.Row) Then
                             RowSelectionRemove(moLastUserSelection.Reference.Row)
                         Else
                             mbCallOnSelectionChanged = True
@@ -373,7 +373,7 @@ Partial Public Class VSDataGridView
             ElseIf SelectionMode = DataGridViewSelectionMode.FullColumnSelect OrElse CurrentSelectionType = eDataGridViewTypeSelection.Colonne Then
                 If e.Shift Then
                     If mbKeyUpDownCursorCallOnSelectionChanged AndAlso ((mbLastKeyUp AndAlso e.KeyCode = Keys.Down) OrElse (Not mbLastKeyUp AndAlso e.KeyCode = Keys.Up)) Then
-                        If bid IsNot Nothing AndAlso bid.ContainsValue(moLastUserSelection.Reference.Column) Then
+                        If _SelectedColumns IsNot Nothing AndAlso _SelectedColumns.ContainsValue(moLastUserSelection.Reference.Column) Then
                             ColumnSelectionRemove(moLastUserSelection.Reference.Column)
                         Else
                             mbCallOnSelectionChanged = True

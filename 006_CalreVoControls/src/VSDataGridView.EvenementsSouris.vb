@@ -67,7 +67,7 @@ Partial Public Class VSDataGridView
                 Else
 
 
-                    bgz = e.Location
+                    _CurrentClickPosition = e.Location
                     bih = True
 
                     ' The menu is emptied on every press, so items from a previous right-click
@@ -78,11 +78,11 @@ Partial Public Class VSDataGridView
                     ' On regarde si on est sur une cellule
                     destHitTestInfo = HitTest(e.X, e.Y)
                     ' This applies only to a plain click on a real cell; a header hit has -1 in
-                    ' one index. With bip set, a right-click on an unselected item replaces the
+                    ' one index. With _AutomaticSelectionOnRightClick set, a right-click on an unselected item replaces the
                     ' selection before the menu is built.
                     If Not My.Computer.Keyboard.ShiftKeyDown AndAlso Not My.Computer.Keyboard.CtrlKeyDown AndAlso destHitTestInfo.RowIndex <> -1 AndAlso destHitTestInfo.ColumnIndex <> -1 Then
-                        If CurrentSelectionType = eDataGridViewTypeSelection.Aucun OrElse (Me(destHitTestInfo.RowIndex)(destHitTestInfo.ColumnIndex).Selected = False AndAlso bip) Then
-                            If bip AndAlso (e.Button And MouseButtons.Right) <> 0 Then
+                        If CurrentSelectionType = eDataGridViewTypeSelection.Aucun OrElse (Me(destHitTestInfo.RowIndex)(destHitTestInfo.ColumnIndex).Selected = False AndAlso _AutomaticSelectionOnRightClick) Then
+                            If _AutomaticSelectionOnRightClick AndAlso (e.Button And MouseButtons.Right) <> 0 Then
                                 Select Case Me.SelectionMode
                                     Case DataGridViewSelectionMode.FullRowSelect
                                         If destHitTestInfo.Type <> DataGridViewHitTestType.ColumnHeader Then
@@ -286,21 +286,21 @@ Partial Public Class VSDataGridView
                     If (e.Button And MouseButtons.Right) <> 0 Then
                         If destHitTestInfo.Type = DataGridViewHitTestType.Cell Then
                             If Me(destHitTestInfo.RowIndex)(destHitTestInfo.ColumnIndex).Selected = False Then
-                                If bip Then
+                                If _AutomaticSelectionOnRightClick Then
                                     Me.CellSelectionChange(destHitTestInfo.RowIndex, destHitTestInfo.ColumnIndex)
                                     muselectionMode = True
                                 End If
                             End If
                             contextMenuEventArgs = New VSDataGridViewContextMenuEventArg(bhz, destHitTestInfo.Type, destHitTestInfo.ColumnIndex, destHitTestInfo.RowIndex, Me(destHitTestInfo.RowIndex)(destHitTestInfo.ColumnIndex).Value)
-                            If Me.bhp Then
-                                ' The first group appears only when bhp is set. Tag 3 is added
-                                ' only when bhj holds entries.
+                            If Me._AllowGridManageCopyPasteCut Then
+                                ' The first group appears only when _AllowGridManageCopyPasteCut is set. Tag 3 is added
+                                ' only when _CopieEnCours holds entries.
                                 bhz.Items.Add(ag.cge(28440), Nothing, AddressOf SelectionMenu).Tag = 1
-                                If Me.bho = True Then
+                                If Me._ActivateEnhancedCopyMode = True Then
                                     bhz.Items.Add(ag.cge(28527), Nothing, AddressOf SelectionMenu).Tag = 15
                                 End If
                                 bhz.Items.Add(ag.cge(28481), Nothing, AddressOf SelectionMenu).Tag = 2
-                                If bhj.Count > 0 Then
+                                If _CopieEnCours.Count > 0 Then
                                     bhz.Items.Add(ag.cge(28486), Nothing, AddressOf SelectionMenu).Tag = 3
                                 End If
                             End If
@@ -317,16 +317,16 @@ Partial Public Class VSDataGridView
 
                             ' The Undo and Redo group is left out entirely when neither action is
                             ' possible.
-                            If bhl.UndoPossible() OrElse bhl.RedoPossible() Then
+                            If _UndoRedo.UndoPossible() OrElse _UndoRedo.RedoPossible() Then
                                 bmj()
-                                If bhl.UndoPossible() Then
+                                If _UndoRedo.UndoPossible() Then
                                     bhz.Items.Add(ag.cge(26815), Nothing, AddressOf SelectionMenu).Tag = 13
                                 End If
-                                If bhl.RedoPossible() Then
+                                If _UndoRedo.RedoPossible() Then
                                     bhz.Items.Add(ag.cge(26807), Nothing, AddressOf SelectionMenu).Tag = 14
                                 End If
                             End If
-                            If Me.bhn = True Then
+                            If Me._AllowUserToChangeEditionMode = True Then
                                 bmj()
                                 ' Tag 16 or Tag 17 is chosen according to EditMode, so the handler
                                 ' can tell which one was offered.
@@ -337,14 +337,14 @@ Partial Public Class VSDataGridView
                                 End If
                             End If
 
-                            ' bjc keeps the clicked coordinate, for placing the menu and for the
+                            ' _LastRightClickCoordinates keeps the clicked coordinate, for placing the menu and for the
                             ' item handlers.
-                            bjc = New sDataGridViewCellCoordinate()
-                            bjc.Row = destHitTestInfo.RowIndex
-                            bjc.Column = destHitTestInfo.ColumnIndex
+                            _LastRightClickCoordinates = New sDataGridViewCellCoordinate()
+                            _LastRightClickCoordinates.Row = destHitTestInfo.RowIndex
+                            _LastRightClickCoordinates.Column = destHitTestInfo.ColumnIndex
                         ElseIf destHitTestInfo.Type = DataGridViewHitTestType.RowHeader Then
                             If Me(destHitTestInfo.RowIndex).Selected = False Then
-                                If bip Then
+                                If _AutomaticSelectionOnRightClick Then
                                     bih = False
                                     Me.RowSelectionChange(destHitTestInfo.RowIndex)
                                     muselectionMode = True
@@ -363,20 +363,20 @@ Partial Public Class VSDataGridView
                                 bhz.Items.Add(ag.cge(26785), Nothing, AddressOf SelectionMenu).Tag = 7
 
                             End If
-                            bjc = New sDataGridViewCellCoordinate()
-                            bjc.Row = destHitTestInfo.RowIndex
-                            bjc.Column = destHitTestInfo.ColumnIndex
+                            _LastRightClickCoordinates = New sDataGridViewCellCoordinate()
+                            _LastRightClickCoordinates.Row = destHitTestInfo.RowIndex
+                            _LastRightClickCoordinates.Column = destHitTestInfo.ColumnIndex
                         ElseIf destHitTestInfo.Type = DataGridViewHitTestType.ColumnHeader Then
                             If Me.Columns(destHitTestInfo.ColumnIndex).Selected = False Then
-                                If bip Then
+                                If _AutomaticSelectionOnRightClick Then
                                     bih = False
                                     Me.ColumnSelectionChange(destHitTestInfo.ColumnIndex)
                                     muselectionMode = True
                                 End If
                             End If
-                            ' Without bhq, no arguments are created for a column header, so
+                            ' Without _AllowGridManageHeaderRightClick, no arguments are created for a column header, so
                             ' neither ContextMenuShow nor the menu appears.
-                            If bhq Then
+                            If _AllowGridManageHeaderRightClick Then
                                 contextMenuEventArgs = New VSDataGridViewContextMenuEventArg(bhz, destHitTestInfo.Type, destHitTestInfo.ColumnIndex, -1, Nothing)
                                 bhz.Items.Add(ag.cge(26834), Nothing, AddressOf SelectionMenu).Tag = 8
                                 bhz.Items.Add(ag.cge(26656), Nothing, AddressOf SelectionMenu).Tag = 9
@@ -393,15 +393,15 @@ Partial Public Class VSDataGridView
 
                                 End If
 
-                                bjc = New sDataGridViewCellCoordinate()
-                                bjc.Row = destHitTestInfo.RowIndex
-                                bjc.Column = destHitTestInfo.ColumnIndex
+                                _LastRightClickCoordinates = New sDataGridViewCellCoordinate()
+                                _LastRightClickCoordinates.Row = destHitTestInfo.RowIndex
+                                _LastRightClickCoordinates.Column = destHitTestInfo.ColumnIndex
                             Else
                                 If destHitTestInfo.Type = DataGridViewHitTestType.None Then ' On est sur le champ noir
                                     contextMenuEventArgs = New VSDataGridViewContextMenuEventArg(bhz, destHitTestInfo.Type, -1, -1, Nothing)
-                                    bjc = New sDataGridViewCellCoordinate()
-                                    bjc.Row = destHitTestInfo.RowIndex
-                                    bjc.Column = destHitTestInfo.ColumnIndex
+                                    _LastRightClickCoordinates = New sDataGridViewCellCoordinate()
+                                    _LastRightClickCoordinates.Row = destHitTestInfo.RowIndex
+                                    _LastRightClickCoordinates.Column = destHitTestInfo.ColumnIndex
                                 End If
                             End If
                         End If
@@ -411,10 +411,10 @@ Partial Public Class VSDataGridView
                             RaiseEvent ContextMenuShow(Me, contextMenuEventArgs)
                             Try
                                 ' The bounds allow -1, so header hits still get a rectangle.
-                                If bjc.Column >= 0 - 1 AndAlso bjc.Column < Columns.Count AndAlso
-                           bjc.Row >= 0 - 1 AndAlso bjc.Row < Rows.Count Then
+                                If _LastRightClickCoordinates.Column >= 0 - 1 AndAlso _LastRightClickCoordinates.Column < Columns.Count AndAlso
+                           _LastRightClickCoordinates.Row >= 0 - 1 AndAlso _LastRightClickCoordinates.Row < Rows.Count Then
 
-                                    Dim cellRectangle As Rectangle = GetCellDisplayRectangle(bjc.Column, bjc.Row, False) ' L'inverse ne marche pas je ne sais pas pourquoi
+                                    Dim cellRectangle As Rectangle = GetCellDisplayRectangle(_LastRightClickCoordinates.Column, _LastRightClickCoordinates.Row, False) ' L'inverse ne marche pas je ne sais pas pourquoi
                                     Try
                                         ' The menu opens at the mouse X, just below the clicked
                                         ' cell's bottom edge. A failing display is swallowed so
@@ -532,9 +532,9 @@ Partial Public Class VSDataGridView
                         Dim ligneCours As New List(Of Integer)
                         If destHitTestInfo.Type = DataGridViewHitTestType.RowHeader OrElse
                                     SelectionMode = DataGridViewSelectionMode.FullRowSelect Then
-                            ' The dragged row list follows the value order of bic, and is only
+                            ' The dragged row list follows the value order of _SelectedRows, and is only
                             ' filled for a row header or FullRowSelect.
-                            For Each selectedRow As Integer In bic.Values
+                            For Each selectedRow As Integer In _SelectedRows.Values
                                 ligneCours.Add(selectedRow)
                             Next
                         End If

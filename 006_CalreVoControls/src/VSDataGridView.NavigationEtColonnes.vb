@@ -190,7 +190,7 @@ Partial Public Class VSDataGridView
         If Me.SelectionMode = DataGridViewSelectionMode.FullRowSelect Then
             ' ContainsValue scans every entry, so each call costs time in proportion to the
             ' number of selected rows.
-            Return Me.bic.ContainsValue(p_intRowNum)
+            Return Me._SelectedRows.ContainsValue(p_intRowNum)
         Else
             Return False
         End If
@@ -205,7 +205,7 @@ Partial Public Class VSDataGridView
             Dim p_Ind As New sDataGridViewCellCoordinate
             p_Ind.Column = p_intColNum
             p_Ind.Row = p_intRowNum
-            Return Me.bie.ContainsValue(p_Ind)
+            Return Me._SelectedCells.ContainsValue(p_Ind)
         Else
             Return False
         End If
@@ -216,10 +216,10 @@ Partial Public Class VSDataGridView
     ''' </summary>
     Public Function isColumnSelected(p_intColNum As Integer) As Boolean
         If Me.SelectionMode = DataGridViewSelectionMode.FullColumnSelect Then
-            ' Shares bic with isRowSelected. It holds column numbers in FullColumnSelect and
+            ' Shares _SelectedRows with isRowSelected. It holds column numbers in FullColumnSelect and
             ' row numbers in FullRowSelect, so its values only make sense under the current
             ' SelectionMode.
-            Return Me.bic.ContainsValue(p_intColNum)
+            Return Me._SelectedRows.ContainsValue(p_intColNum)
         Else
             Return False
         End If

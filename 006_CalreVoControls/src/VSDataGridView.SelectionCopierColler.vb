@@ -147,12 +147,12 @@ Partial Public Class VSDataGridView
         Dim l_ListeCeluleADeselect As New List(Of sDataGridViewCellCoordinate)
         ' While dragging without Ctrl or Shift, cells outside the rectangle from the anchor to the
         ' pointer are dropped, so shrinking the drag shrinks the selection. They are gathered
-        ' first and removed afterwards because removing from bie while
+        ' first and removed afterwards because removing from _SelectedCells while
         ' enumerating its Values would throw.
         If p_blnGlisser AndAlso Not My.Computer.Keyboard.CtrlKeyDown AndAlso Not My.Computer.Keyboard.ShiftKeyDown Then
             If l_ColumnIndexAncre < p_ColumnIndex Then
                 If l_RowIndexAncre < p_RowIndex Then
-                    For Each pCellule As sDataGridViewCellCoordinate In bie.Values
+                    For Each pCellule As sDataGridViewCellCoordinate In _SelectedCells.Values
                         If pCellule.Column < l_ColumnIndexAncre OrElse pCellule.Column > p_ColumnIndex Then
                             l_ListeCeluleADeselect.Add(pCellule)
                         Else
@@ -163,7 +163,7 @@ Partial Public Class VSDataGridView
                     Next
 
                 Else
-                    For Each pCellule As sDataGridViewCellCoordinate In bie.Values
+                    For Each pCellule As sDataGridViewCellCoordinate In _SelectedCells.Values
                         If pCellule.Column < l_ColumnIndexAncre OrElse pCellule.Column > p_ColumnIndex Then
                             l_ListeCeluleADeselect.Add(pCellule)
                         Else
@@ -175,7 +175,7 @@ Partial Public Class VSDataGridView
                 End If
             Else
                 If l_RowIndexAncre < p_RowIndex Then
-                    For Each pCellule As sDataGridViewCellCoordinate In bie.Values
+                    For Each pCellule As sDataGridViewCellCoordinate In _SelectedCells.Values
                         If pCellule.Column < p_ColumnIndex OrElse pCellule.Column > l_ColumnIndexAncre Then
                             l_ListeCeluleADeselect.Add(pCellule)
                         Else
@@ -185,7 +185,7 @@ Partial Public Class VSDataGridView
                         End If
                     Next
                 Else
-                    For Each pCellule As sDataGridViewCellCoordinate In bie.Values
+                    For Each pCellule As sDataGridViewCellCoordinate In _SelectedCells.Values
                         If pCellule.Column < p_ColumnIndex OrElse pCellule.Column > l_ColumnIndexAncre Then
                             l_ListeCeluleADeselect.Add(pCellule)
                         Else
@@ -251,11 +251,11 @@ Partial Public Class VSDataGridView
         l_CellIndex.Row = p_RowIndex
         l_CellIndex.Column = p_ColumnIndex
 
-        If bie.ContainsValue(l_CellIndex) Then
+        If _SelectedCells.ContainsValue(l_CellIndex) Then
             SelectionChangeCell(p_RowIndex, p_ColumnIndex, False)
             ' The list is keyed by insertion counter, so the cell is found by value and removed
             ' through the key at that position.
-            bie.Remove(bie.Keys(bie.IndexOfValue(l_CellIndex)))
+            _SelectedCells.Remove(_SelectedCells.Keys(_SelectedCells.IndexOfValue(l_CellIndex)))
             m_SelectionChanged = True
         End If
 
@@ -292,8 +292,8 @@ Partial Public Class VSDataGridView
             ' keep the order in which cells were first selected. A coordinate already present is
             ' not added twice.
             m_SelectedCellCount += 1
-            If Not (bie.ContainsValue(l_CellAdd)) Then
-                bie.Add(m_SelectedCellCount, l_CellAdd)
+            If Not (_SelectedCells.ContainsValue(l_CellAdd)) Then
+                _SelectedCells.Add(m_SelectedCellCount, l_CellAdd)
             End If
 
         End With
@@ -340,7 +340,7 @@ Partial Public Class VSDataGridView
             m_Selecting = True
             l_EventActive = True
         End If
-        For Each p_CellIndex As sDataGridViewCellCoordinate In bie.Values
+        For Each p_CellIndex As sDataGridViewCellCoordinate In _SelectedCells.Values
             LigneCelluleExiste(p_CellIndex.Row).Cells(p_CellIndex.Column).Selected = True
         Next
         If l_EventActive Then
@@ -431,12 +431,12 @@ Partial Public Class VSDataGridView
 
         ' A copy is taken because the list is cleared below and is still needed to tell which rows
         ' were selected.
-        Dim listeLigneSelect As New SortedList(Of Integer, Integer)(bic)
+        Dim listeLigneSelect As New SortedList(Of Integer, Integer)(_SelectedRows)
 
-        For Each pRowIndex As Integer In bic.Values
+        For Each pRowIndex As Integer In _SelectedRows.Values
             GereSelectionLigne(pRowIndex, False)
         Next
-        bic.Clear()
+        _SelectedRows.Clear()
         Dim l_Row As VSDataGridViewRow
         For Each l_Row In Me.Rows
             If Not (listeLigneSelect.ContainsValue(l_Row.Index)) Then
@@ -448,12 +448,12 @@ Partial Public Class VSDataGridView
     Private Sub DeselectionneColonne()
         ' Suppresses one event per column; a single SelectionChanged is raised at the end.
         m_SuppressingSelectionChanged = True
-        Dim listeColonneSelected As New SortedList(Of Integer, Integer)(bid)
+        Dim listeColonneSelected As New SortedList(Of Integer, Integer)(_SelectedColumns)
 
-        For Each pColIndex As Integer In bid.Values
+        For Each pColIndex As Integer In _SelectedColumns.Values
             GereSelectionColonne(pColIndex, False)
         Next
-        bid.Clear()
+        _SelectedColumns.Clear()
 
 
         Dim l_Col As VSDataGridViewColumn
@@ -471,13 +471,13 @@ Partial Public Class VSDataGridView
         ' Suppresses one event per row; a single SelectionChanged is raised at the end.
         m_SuppressingSelectionChanged = True
 
-        For Each pRowIndex As Integer In bic.Values
+        For Each pRowIndex As Integer In _SelectedRows.Values
             ' Rows removed since they were selected are skipped.
             If (Me.Rows.Count > pRowIndex) Then
                 GereSelectionLigne(pRowIndex, False)
             End If
         Next
-        bic.Clear()
+        _SelectedRows.Clear()
         m_SuppressingSelectionChanged = False
         OnSelectionChanged(New System.EventArgs)
     End Sub
@@ -485,10 +485,10 @@ Partial Public Class VSDataGridView
     Private Sub EffaceSelectionColonne()
         m_SuppressingSelectionChanged = True
 
-        For Each pColIndex As Integer In bid.Values
+        For Each pColIndex As Integer In _SelectedColumns.Values
             GereSelectionColonne(pColIndex, False)
         Next
-        bid.Clear()
+        _SelectedColumns.Clear()
         m_SuppressingSelectionChanged = False
         OnSelectionChanged(New System.EventArgs)
     End Sub
@@ -497,12 +497,12 @@ Partial Public Class VSDataGridView
 
         m_SuppressingSelectionChanged = True
 
-        For Each pCellIndex As sDataGridViewCellCoordinate In bie.Values
+        For Each pCellIndex As sDataGridViewCellCoordinate In _SelectedCells.Values
             If (Me.Rows.Count > pCellIndex.Row) Then
                 Me(pCellIndex.Row)(pCellIndex.Column).Selected = False
             End If
         Next
-        bie.Clear()
+        _SelectedCells.Clear()
         m_SuppressingSelectionChanged = False
         OnSelectionChanged(New System.EventArgs)
     End Sub
@@ -618,19 +618,19 @@ Partial Public Class VSDataGridView
             Return False
         Else
             m_UndoRedo = True
-            bhl.Add()
+            _UndoRedo.Add()
 
             ' A single copied value is written into every selected cell. The column must not be
             ' read-only, and its ValueType must be exactly the runtime type of the value, with no
             ' conversion.
-            If bhj.Count = 1 Then
-                p_objValue = bhj(0).Value
+            If _CopieEnCours.Count = 1 Then
+                p_objValue = _CopieEnCours(0).Value
                 For Each pc_cell In SelectedCells
 
                     If Not (DirectCast(pc_cell.OwningColumn, DataGridViewColumn).ReadOnly) AndAlso pc_cell.OwningColumn.ValueType Is p_objValue.GetType Then
                         ' The cell is recorded in the undo step before its value is replaced, so
                         ' the old value can be restored.
-                        bhl.CurrentModification.AddModification(pc_cell)
+                        _UndoRedo.CurrentModification.AddModification(pc_cell)
                         pc_cell.Value = p_objValue
                         l_StructPaste = New sDataGridViewPaste
                         l_StructPaste.Row = pc_cell.RowIndex
@@ -640,7 +640,7 @@ Partial Public Class VSDataGridView
                     End If
                 Next pc_cell
             Else
-                For Each pCellCopy As VsDataGridViewCopyElement In bhj
+                For Each pCellCopy As VsDataGridViewCopyElement In _CopieEnCours
                     ' Each copied element lands at the target plus its offset. For example, target
                     ' row 4 column 2 with Decalage_Reference_Y 3 and Decalage_Reference_X 1 lands
                     ' on row 7 column 3. Positions outside the grid are skipped.
@@ -665,7 +665,7 @@ Partial Public Class VSDataGridView
                     ' Here the type test compares the runtime type of the target's current value
                     ' with the copied value, not the column's ValueType.
                     If Not (Me.Columns(pc_cell.ColumnIndex).ReadOnly) AndAlso (pc_cell.Value.GetType Is pCellCopy.Value.GetType) Then
-                        bhl.CurrentModification.AddModification(pc_cell)
+                        _UndoRedo.CurrentModification.AddModification(pc_cell)
                         pc_cell.Value = pCellCopy.Value
                         l_StructPaste = New sDataGridViewPaste
                         l_StructPaste.Row = pc_cell.RowIndex
@@ -679,7 +679,7 @@ Partial Public Class VSDataGridView
 
             ' All cells of one paste form a single undo step, committed once after the loop.
             ' CollerTerminer receives only the cells actually written.
-            bhl.CurrentModification.Valider()
+            _UndoRedo.CurrentModification.Valider()
             RaiseEvent CollerTerminer(Me, l_paste)
             m_UndoRedo = False
             Return True
@@ -711,7 +711,7 @@ Partial Public Class VSDataGridView
 
                 Next
             Case eDataGridViewTypeSelection.Colonne
-                For Each l_ColIndex As Integer In bid.Values
+                For Each l_ColIndex As Integer In _SelectedColumns.Values
                     If l_ColIndex <= l_ColMin Then
                         If Me.Columns(l_ColIndex).Visible Then
                             ' The column minimum holds a DisplayIndex here, not a column Index,
@@ -726,7 +726,7 @@ Partial Public Class VSDataGridView
                 Next
             Case eDataGridViewTypeSelection.Ligne
 
-                For Each l_RowIndex As Integer In bic.Values
+                For Each l_RowIndex As Integer In _SelectedRows.Values
                     If l_RowIndex <= l_RowMin Then
                         If Me(l_RowIndex).Visible Then
                             l_RowMin = l_RowIndex
@@ -747,13 +747,13 @@ Partial Public Class VSDataGridView
     End Function
 
     Private Function ClearCopy() As Boolean
-        For Each pcopier As VsDataGridViewCopyElement In bhj
+        For Each pcopier As VsDataGridViewCopyElement In _CopieEnCours
             pcopier.Cell.Copied = False
         Next
         ' Row and column copies also carry a flag on the row or column itself. Each flag is
         ' cleared and its row or column repainted so the copy marker disappears. A cell copy only
         ' needs the cell flags above.
-        Select Case bhj.CopyType
+        Select Case _CopieEnCours.CopyType
             Case eDataGridViewTypeSelection.Ligne
                 For Each l_Row As VSDataGridViewRow In Me.Rows
                     l_Row.Copied = False
@@ -767,7 +767,7 @@ Partial Public Class VSDataGridView
                 Next
         End Select
 
-        bhj.Clear()
+        _CopieEnCours.Clear()
     End Function
 
     Private Function AddNewCellToCopy(ByRef c As VsDataGridViewCell, blnWithHeader As Boolean) As Boolean
@@ -775,8 +775,8 @@ Partial Public Class VSDataGridView
 
         ClearCopy()
 
-        bhj.Point_Origine(c)
-        bhj.CopyType = Me.CurrentSelectionType
+        _CopieEnCours.Point_Origine(c)
+        _CopieEnCours.CopyType = Me.CurrentSelectionType
         For Each pc_Cell In Me.SelectedCells
             ' Stops at the first cell the copy collection refuses; cells added before it stay
             ' marked.
@@ -804,7 +804,7 @@ Partial Public Class VSDataGridView
 
     Private Function AddToCopy(ByRef c As VsDataGridViewCell, p_TypeSelect As eDataGridViewTypeSelection) As Boolean
         ' The cell is marked as copied only when the collection accepted it.
-        If bhj.Add(c) Then
+        If _CopieEnCours.Add(c) Then
             c.Copied = True
             c.Type_Copy = p_TypeSelect
             Return True
@@ -848,13 +848,13 @@ Partial Public Class VSDataGridView
     Public Function Annuler() As Boolean
         ' m_UndoRedo is set only while the undo runs, as in Coller.
         m_UndoRedo = True
-        bhl.Undo()
+        _UndoRedo.Undo()
         m_UndoRedo = False
     End Function
 
     Public Function Refaire() As Boolean
         m_UndoRedo = True
-        bhl.Redo()
+        _UndoRedo.Redo()
         m_UndoRedo = False
     End Function
 
@@ -875,16 +875,16 @@ Partial Public Class VSDataGridView
 
         ' Opens a new undo step and records the cell before it changes. Valide_Modification
         ' commits it.
-        bhl.Add()
-        bhl.CurrentModification.AddModification(p_cell)
+        _UndoRedo.Add()
+        _UndoRedo.CurrentModification.AddModification(p_cell)
 
 
     End Sub
 
     Public Sub Valide_Modification()
         ' Without an open step there is nothing to commit.
-        If Not (bhl.CurrentModification Is Nothing) Then
-            bhl.CurrentModification.Valider()
+        If Not (_UndoRedo.CurrentModification Is Nothing) Then
+            _UndoRedo.CurrentModification.Valider()
         End If
 
     End Sub

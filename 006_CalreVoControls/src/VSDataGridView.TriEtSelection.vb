@@ -291,7 +291,7 @@ Partial Public Class VSDataGridView
 
         ' HitTest gives -1 indexes outside the cell area, so the items that act on a cell need the
         ' menu to be opened over a cell.
-        Dim l_HitResult As HitTestInfo = HitTest(bgz.X, bgz.Y)
+        Dim l_HitResult As HitTestInfo = HitTest(_CurrentClickPosition.X, _CurrentClickPosition.Y)
         If sender.GetType Is GetType(System.Windows.Forms.ToolStripMenuItem) Then
             Select Case CInt(CType(sender, System.Windows.Forms.ToolStripMenuItem).Tag)
                 Case 11 'Aide
@@ -361,17 +361,17 @@ Partial Public Class VSDataGridView
             If mblnInAssociation = False Then
                 'Evite la boucle infinie d'associations de datagridview
                 mblnInAssociation = True
-                If bhm.Contains(p_DataGridView) = False Then
+                If _GrillesAssociees.Contains(p_DataGridView) = False Then
                     ' Gives p_DataGridView this grid and this grid's existing partners before it
                     ' is added to the list below.
                     p_DataGridView.Associer(Me)
-                    For Each l_dataGrid As VSDataGridView In bhm
+                    For Each l_dataGrid As VSDataGridView In _GrillesAssociees
                         l_dataGrid.Associer(p_DataGridView)
                     Next
                     AddHandler p_DataGridView.AssociationSelectionChanged, AddressOf DeselectionneTout
                     AddHandler p_DataGridView.AssociationCopyChanged, AddressOf RecupereCopieEnCours
                     ''Ajouter le datagridview
-                    bhm.Add(p_DataGridView)
+                    _GrillesAssociees.Add(p_DataGridView)
                 End If
                 mblnInAssociation = False
             End If
@@ -426,8 +426,8 @@ Partial Public Class VSDataGridView
 
         ' Already the sole selected row: release the lock without raising SelectionChanged.
         If mTypeSelectionEncours = eDataGridViewTypeSelection.Ligne _
-            AndAlso bic.Count = 1 _
-            AndAlso bic.ContainsValue(p_RowIndex) Then
+            AndAlso _SelectedRows.Count = 1 _
+            AndAlso _SelectedRows.ContainsValue(p_RowIndex) Then
             If l_blnNotificationEvent Then
                 Me.mblnLockSelection = False
             End If
@@ -471,7 +471,7 @@ Partial Public Class VSDataGridView
 
         If mTypeSelectionEncours <> eDataGridViewTypeSelection.Ligne Then
             DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
-        ElseIf bic.ContainsValue(p_RowIndex) Then
+        ElseIf _SelectedRows.ContainsValue(p_RowIndex) Then
             If l_blnNotificationEvent Then
                 Me.mblnLockSelection = False
             End If
@@ -545,7 +545,7 @@ Partial Public Class VSDataGridView
         End If
     End Sub
     ''' <summary>
-    ''' Nothing here rejects a row already in bic; callers that care check ContainsValue first.
+    ''' Nothing here rejects a row already in _SelectedRows; callers that care check ContainsValue first.
     ''' </summary>
     Private Sub AjouteSelectionLigne(ByVal p_intRowIndex As Integer)
         If p_intRowIndex < 0 Then
@@ -554,7 +554,7 @@ Partial Public Class VSDataGridView
             Exit Sub
         End If
         mlngCptSelectionRow += 1
-        bic.Add(mlngCptSelectionRow, p_intRowIndex)
+        _SelectedRows.Add(mlngCptSelectionRow, p_intRowIndex)
         GereSelectionLigne(p_intRowIndex, True)
     End Sub
 
@@ -592,12 +592,12 @@ Partial Public Class VSDataGridView
         ElseIf p_RowIndex >= Me.Rows.Count Then
             Exit Sub
         End If
-        If bic.ContainsValue(p_RowIndex) = False Then
+        If _SelectedRows.ContainsValue(p_RowIndex) = False Then
             Exit Sub
         End If
         GereSelectionLigne(p_RowIndex, False)
         ' Only the first entry holding this row is removed.
-        bic.RemoveAt(bic.IndexOfValue(p_RowIndex))
+        _SelectedRows.RemoveAt(_SelectedRows.IndexOfValue(p_RowIndex))
         ''Flag pour exécuter l'événement SelectionChanged
         OnSelectionChanged(EventArgs.Empty)
         mblnNouvSelection = True
@@ -628,8 +628,8 @@ Partial Public Class VSDataGridView
         End If
         ' Already the sole selected column: release the lock without raising SelectionChanged.
         If mTypeSelectionEncours = eDataGridViewTypeSelection.Colonne _
-            AndAlso bid.Count = 1 _
-            AndAlso bid.ContainsValue(p_ColumnIndex) Then
+            AndAlso _SelectedColumns.Count = 1 _
+            AndAlso _SelectedColumns.ContainsValue(p_ColumnIndex) Then
             If l_blnNotificationEvent Then
 
                 Me.mblnLockSelection = False
@@ -667,7 +667,7 @@ Partial Public Class VSDataGridView
         ' with no event.
         If mTypeSelectionEncours <> eDataGridViewTypeSelection.Colonne Then
             DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
-        ElseIf bid.ContainsValue(p_ColumnIndex) Then
+        ElseIf _SelectedColumns.ContainsValue(p_ColumnIndex) Then
             If l_blnNotificationEvent Then
                 Me.mblnLockSelection = False
             End If
@@ -748,13 +748,13 @@ Partial Public Class VSDataGridView
         ElseIf p_ColumnIndex >= Me.Columns.Count Then
             Exit Sub
         End If
-        If bid.ContainsValue(p_ColumnIndex) Then
+        If _SelectedColumns.ContainsValue(p_ColumnIndex) Then
 
         Else
             Exit Sub
         End If
         GereSelectionColonne(p_ColumnIndex, False)
-        bid.RemoveAt(bid.IndexOfValue(p_ColumnIndex))
+        _SelectedColumns.RemoveAt(_SelectedColumns.IndexOfValue(p_ColumnIndex))
 
         ''Flag pour exécuter l'événement SelectionChanged
         mblnNouvSelection = True
@@ -767,7 +767,7 @@ Partial Public Class VSDataGridView
             Exit Sub
         End If
         mlngCptSelectionColumn += 1
-        bid.Add(mlngCptSelectionColumn, p_intColumnIndex)
+        _SelectedColumns.Add(mlngCptSelectionColumn, p_intColumnIndex)
         GereSelectionColonne(p_intColumnIndex, True)
     End Sub
 
@@ -833,8 +833,8 @@ Partial Public Class VSDataGridView
         Me.CurrentCell = Me(p_RowIndex)(p_ColumnIndex)
 
         ' Same sole cell: only the anchor is refreshed and no event is raised.
-        If mTypeSelectionEncours = eDataGridViewTypeSelection.Cellule AndAlso bie.Count = 1 Then
-            For Each l_objCellule As sDataGridViewCellCoordinate In bie.Values
+        If mTypeSelectionEncours = eDataGridViewTypeSelection.Cellule AndAlso _SelectedCells.Count = 1 Then
+            For Each l_objCellule As sDataGridViewCellCoordinate In _SelectedCells.Values
                 If l_objCellule.Column = p_ColumnIndex AndAlso l_objCellule.Row = p_RowIndex Then
                     mSelectionEnObjetCelluleTemp.Type = eDataGridViewTypeSelection.Cellule
                     mSelectionEnObjetCelluleTemp.Reference.Column = p_ColumnIndex
@@ -892,7 +892,7 @@ Partial Public Class VSDataGridView
         If mTypeSelectionEncours <> eDataGridViewTypeSelection.Cellule Then
             DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
         Else
-            For Each l_objCellule As sDataGridViewCellCoordinate In bie.Values
+            For Each l_objCellule As sDataGridViewCellCoordinate In _SelectedCells.Values
                 If l_objCellule.Column = p_ColumnIndex AndAlso l_objCellule.Row = p_RowIndex Then
                     Exit Sub
                 End If

@@ -60,7 +60,7 @@ Partial Public Class VSDataGridView
   Private _DisplayIndexTable As Integer()
   Private bgx As VSDataGridViewFilterBar
   Private bgy As Integer
-  Private bgz As Drawing.Point
+  Private _CurrentClickPosition As Drawing.Point
   Private bha As VSDatagridViewHeaderGroupCollection
   Private bhb As Rectangle = Rectangle.Empty
   Private bhc As Size = SystemInformation.DragSize
@@ -69,15 +69,15 @@ Partial Public Class VSDataGridView
   Private bhf As Integer = -1
   Private bhg As Boolean
   Private bhh As VSDatagridViewHeaderGroupCollection
-  Private bhj As VsDataGridViewCopyCollection
-  Private WithEvents bhl As vsDataGridViewUndoRedoCollection
-  Private bhm As Collections.Generic.List(Of VSDataGridView)
-  Private bhn As Boolean
-  Private bho As Boolean
-  Private bhp As Boolean
-  Private bhq As Boolean
-  Private bhr As Boolean
-  Private bhs As Boolean
+  Private _CopieEnCours As VsDataGridViewCopyCollection
+  Private WithEvents _UndoRedo As vsDataGridViewUndoRedoCollection
+  Private _GrillesAssociees As Collections.Generic.List(Of VSDataGridView)
+  Private _AllowUserToChangeEditionMode As Boolean
+  Private _ActivateEnhancedCopyMode As Boolean
+  Private _AllowGridManageCopyPasteCut As Boolean
+  Private _AllowGridManageHeaderRightClick As Boolean
+  Private _ActivateColumnSelectionOnClick As Boolean
+  Private _PasteInProgress As Boolean
   Private bht As String
   Private bhu As String
   Private bhv As CalreVo.Controls.VSDataGridViewFilterBar
@@ -86,11 +86,11 @@ Partial Public Class VSDataGridView
   Private WithEvents bhz As New ContextMenuStrip
   Private bia As VSDatagridViewHeaderGroup
   Private bib As Integer
-  ' Selected row indices (bic), column indices (bid) and cell coordinates (bie). Keys come from
+  ' Selected row indices (_SelectedRows), column indices (_SelectedColumns) and cell coordinates (_SelectedCells). Keys come from
   ' ever-increasing counters, so iteration follows the order of selection.
-  Private bic As SortedList(Of Int32, int32)
-  Private bid As SortedList(Of Int32, int32)
-  Private bie As SortedList(Of Int32, sDataGridViewCellCoordinate)
+  Private _SelectedRows As SortedList(Of Int32, int32)
+  Private _SelectedColumns As SortedList(Of Int32, int32)
+  Private _SelectedCells As SortedList(Of Int32, sDataGridViewCellCoordinate)
   Private WithEvents bil As VSDataGridViewColumnCollection
   Private WithEvents big As VSDataGridViewColumn
   Private bih As Boolean
@@ -99,8 +99,8 @@ Partial Public Class VSDataGridView
   Private bim As Integer
   Private bin As Integer
   Private bio As Integer
-  Private bip As Boolean
-  Private biq, bir As Boolean
+  Private _AutomaticSelectionOnRightClick As Boolean
+  Private _DisplayCopyOriginCell, bir As Boolean
   Dim bis As Boolean
   Private bit As MouseButtons
   Private bix As Boolean
@@ -108,14 +108,14 @@ Partial Public Class VSDataGridView
   Private biz As Boolean
   Private bja As Boolean
   Private bjb As Short
-  Private bjc As sDataGridViewCellCoordinate
+  Private _LastRightClickCoordinates As sDataGridViewCellCoordinate
   Private bjd As Boolean
   Private bje As Boolean
   Private bjf As Color
   Private bjg As Short
   Private bjh As Color
   Private bji As Color
-  Private bjj As Boolean
+  Private _AllowMultiSelectionByMouseMove As Boolean
   Private bjk As Boolean
   Private bkl As Boolean
   Private bkm As Integer = -1
@@ -144,25 +144,25 @@ Partial Public Class VSDataGridView
       ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.EnableResizing
       ColumnHeadersHeight = 30
       bhh = New VSDatagridViewHeaderGroupCollection(Me)
-      bhl = New vsDataGridViewUndoRedoCollection(Me)
-      bhj = New VsDataGridViewCopyCollection(Me)
-      bhs = False
+      _UndoRedo = New vsDataGridViewUndoRedoCollection(Me)
+      _CopieEnCours = New VsDataGridViewCopyCollection(Me)
+      _PasteInProgress = False
       AddHandler HorizontalScrollBar.Scroll, AddressOf VsDataGridView_Scroll
-      bhm = New Collections.Generic.List(Of VSDataGridView)
+      _GrillesAssociees = New Collections.Generic.List(Of VSDataGridView)
       bht = String.Empty
       bhu = String.Empty
       bhx = String.Empty
-      bic = New SortedList(Of Int32, Int32)
-      bid = New SortedList(Of Int32, Int32)
-      bie = New SortedList(Of Int32, sDataGridViewCellCoordinate)
+      _SelectedRows = New SortedList(Of Int32, Int32)
+      _SelectedColumns = New SortedList(Of Int32, Int32)
+      _SelectedCells = New SortedList(Of Int32, sDataGridViewCellCoordinate)
       bil = New VSDataGridViewColumnCollection(Me)
       bil.Columns = MyBase.Columns
       bim = 0
       bin = 0
       bio = 0
-      biq = False
-      bhp = False
-      bhq = True
+      _DisplayCopyOriginCell = False
+      _AllowGridManageCopyPasteCut = False
+      _AllowGridManageHeaderRightClick = True
       bix = False
       biy = False
       biz = False
@@ -187,8 +187,8 @@ Partial Public Class VSDataGridView
       boh()
       bjh = Color.FromArgb(255, 0, 255, 0)
       bji = Color.FromArgb(255, 255, 0, 0)
-      bjj = True
-      ' Setting False leaves bjj as set just above. Setting True here would clear it.
+      _AllowMultiSelectionByMouseMove = True
+      ' Setting False leaves _AllowMultiSelectionByMouseMove as set just above. Setting True here would clear it.
       AllowDrop = False
       bij = False
       Me.DoubleBuffered = True
@@ -215,17 +215,17 @@ Partial Public Class VSDataGridView
 
     bhh.Clear()
     bhh = Nothing
-    bhj = Nothing
+    _CopieEnCours = Nothing
     ' Every row, and the row template, must be a VSDataGridViewRow. DirectCast throws on any other
     ' row type.
     DirectCast(Me.RowTemplate, VSDataGridViewRow).Dispose()
     Me.RowTemplate = Nothing
     Dim objGrid As VSDataGridView
-    For Each objGrid In bhm
+    For Each objGrid In _GrillesAssociees
       RemoveHandler objGrid.AssociationSelectionChanged, AddressOf DeselectionneTout
       RemoveHandler objGrid.AssociationCopyChanged, AddressOf RecupereCopieEnCours
     Next
-    bhm.Clear()
+    _GrillesAssociees.Clear()
     Dim objTemp As Object
 
     For Each objTemp In Me.Rows
@@ -259,14 +259,14 @@ Partial Public Class VSDataGridView
     AllowUserToDeleteRows = False
     EditMode = DataGridViewEditMode.EditProgrammatically
     DoubleBuffered = True
-    bhn = False
-    bho = False
+    _AllowUserToChangeEditionMode = False
+    _ActivateEnhancedCopyMode = False
     _TitleFont = Me.Font
     bli(-1)
 
     RowTemplate = New VSDataGridViewRow()
     TopLeftHeaderCell = New VSDataGridViewTopLeftHeaderCell()
-    bhr = False
+    _ActivateColumnSelectionOnClick = False
   End Sub
 
 
@@ -287,11 +287,11 @@ Partial Public Class VSDataGridView
   ''' </summary>
   <DefaultValue(True), Description("Active la multi sélection par la souris, mais désactive le drag/drop"), Category("Functionality")> Public Property AllowMultiSelectionByMouseMove() As Boolean
     Get
-      Return bjj
+      Return _AllowMultiSelectionByMouseMove
 
     End Get
     Set(ByVal Value As Boolean)
-      bjj = Value
+      _AllowMultiSelectionByMouseMove = Value
       If Value Then
         Me.AllowDrop = False
       End If
@@ -385,7 +385,7 @@ Partial Public Class VSDataGridView
     Set(ByVal Value As Boolean)
       MyBase.AllowDrop = Value
       If Value Then
-        bjj = False
+        _AllowMultiSelectionByMouseMove = False
       End If
     End Set
   End Property
@@ -528,12 +528,12 @@ Partial Public Class VSDataGridView
 #End Region
   Public ReadOnly Property CurrentClickPosition As Point
     Get
-      Return bgz
+      Return _CurrentClickPosition
     End Get
   End Property
   Public ReadOnly Property LastRightClickCoordinates As sDataGridViewCellCoordinate
     Get
-      Return bjc
+      Return _LastRightClickCoordinates
     End Get
   End Property
   Public ReadOnly Property Groupes As VSDatagridViewHeaderGroupCollection
@@ -579,32 +579,32 @@ Partial Public Class VSDataGridView
 
   Public Property AllowUserToChangeEditionMode As Boolean
     Get
-      Return bhn
+      Return _AllowUserToChangeEditionMode
     End Get
     Set(ByVal Value As Boolean)
-      bhn = Value
+      _AllowUserToChangeEditionMode = Value
     End Set
   End Property
   Public Property ActivateEnhancedCopyMode As Boolean
     Get
-      Return bho
+      Return _ActivateEnhancedCopyMode
     End Get
     Set(ByVal Value As Boolean)
-      bho = Value
+      _ActivateEnhancedCopyMode = Value
     End Set
   End Property
 
   Public Property ActivateColumnSelectionOnClick As Boolean
     Get
-      Return bhr
+      Return _ActivateColumnSelectionOnClick
     End Get
     Set(ByVal Value As Boolean)
-      bhr = Value
+      _ActivateColumnSelectionOnClick = Value
     End Set
   End Property
   Public ReadOnly Property PasteInProgress As Boolean
     Get
-      Return bhs
+      Return _PasteInProgress
     End Get
   End Property
 
@@ -771,7 +771,7 @@ Partial Public Class VSDataGridView
 
   Public ReadOnly Property GetCopieEnCours As VsDataGridViewCopyCollection
     Get
-      Return bhj
+      Return _CopieEnCours
     End Get
   End Property
 
@@ -820,20 +820,20 @@ Partial Public Class VSDataGridView
   ''' </summary>
   Public ReadOnly Property CurrentSelectionRows() As SortedList(Of Int32, int32)
     Get
-      Return bic
+      Return _SelectedRows
     End Get
   End Property
 
 
   Public ReadOnly Property CurrentSelectionColumns() As SortedList(Of Int32, int32)
     Get
-      Return bid
+      Return _SelectedColumns
     End Get
   End Property
 
   Public ReadOnly Property CurrentSelectionCells() As SortedList(Of Int32, sDataGridViewCellCoordinate)
     Get
-      Return bie
+      Return _SelectedCells
     End Get
   End Property
   Public ReadOnly Property IsSelectionAvailable() As Boolean
@@ -851,38 +851,38 @@ Partial Public Class VSDataGridView
 
   Public Property AutomaticSelectionOnRightClick() As Boolean
     Get
-      Return bip
+      Return _AutomaticSelectionOnRightClick
     End Get
     Set(ByVal Value As Boolean)
-      bip = Value
+      _AutomaticSelectionOnRightClick = Value
     End Set
   End Property
   Public Property DisplayCopyOriginCell() As Boolean
     Get
-      Return biq
+      Return _DisplayCopyOriginCell
 
     End Get
     Set(ByVal Value As Boolean)
-      biq = Value
+      _DisplayCopyOriginCell = Value
     End Set
   End Property
 
 
   Public Property AllowGridManageCopyPasteCut() As Boolean
     Get
-      Return bhp
+      Return _AllowGridManageCopyPasteCut
     End Get
     Set(ByVal Value As Boolean)
-      bhp = Value
+      _AllowGridManageCopyPasteCut = Value
     End Set
   End Property
 
   Public Property AllowGridManageHeaderRightClick() As Boolean
     Get
-      Return bhq
+      Return _AllowGridManageHeaderRightClick
     End Get
     Set(ByVal Value As Boolean)
-      bhq = Value
+      _AllowGridManageHeaderRightClick = Value
     End Set
   End Property
 
