@@ -81,8 +81,8 @@ Partial Public Class VSDataGridView
 
     ''' <summary>Ends a column move: the drag cursor goes and the move state is reset.</summary>
     Private Sub FinMovingColumn()
-        If bkr = 1 Then
-            bkr = -1
+        If _MovingColumnState = 1 Then
+            _MovingColumnState = -1
             Me.Cursor = Cursors.Default
         End If
     End Sub

@@ -15,10 +15,10 @@ Partial Public Class VSDataGridView
     ' Faire un menu contextuel :
 
     ' Utilisé pour éliminer un problème de redimensionnement des colonnes.
-    Private bkk As Point
+    Private _ResizePoint As Point
 
-    Private bkn As Cursor
-    Private bkr As Integer
+    Private _DragColumnCursor As Cursor
+    Private _MovingColumnState As Integer
 
 #End Region
 
@@ -26,7 +26,7 @@ Partial Public Class VSDataGridView
 
     ''' <summary>
     ''' This handles selection for cells, row and column headers and the blank area. It builds the
-    ''' right-click menu and records resize and drag sources. bik is True while the non-edit branch
+    ''' right-click menu and records resize and drag sources. _InMouseDown is True while the non-edit branch
     ''' runs and is cleared on every exit from it.
     ''' </summary>
     Protected Overrides Sub OnMouseDown(ByVal e As MouseEventArgs)
@@ -36,7 +36,7 @@ Partial Public Class VSDataGridView
         ' OnMouseDown is then skipped at the end, so it does not replace that selection.
         Dim muselectionMode As Boolean = False
 
-        bik = True
+        _InMouseDown = True
 
 
         ' The scroll position is taken before any selection change. If selecting scrolls the grid,
@@ -47,8 +47,8 @@ Partial Public Class VSDataGridView
 
         ' The drag state is reset on every press. Only a single left click on a draggable target
         ' sets it again.
-        bhb = Rectangle.Empty
-        bhd = Nothing
+        _DragBox = Rectangle.Empty
+        _DragEventArgs = Nothing
 
         Dim contextMenuEventArgs As VSDataGridViewContextMenuEventArg = Nothing
 
@@ -174,7 +174,7 @@ Partial Public Class VSDataGridView
                                             Me.CellSelectionAdd(destHitTestInfo.RowIndex, destHitTestInfo.ColumnIndex)
                                     End Select
                                 End If
-                                bik = False
+                                _InMouseDown = False
                                 Return
                             Else
                                 bih = False
@@ -429,9 +429,9 @@ Partial Public Class VSDataGridView
                         End If
                     ElseIf (e.Button And MouseButtons.Left) <> 0 Then
                         If destHitTestInfo.Type = DataGridViewHitTestType.ColumnHeader Then
-                            bia = Columns(destHitTestInfo.ColumnIndex).GetHeaderCell.Groupe
+                            _MouseDownGroupe = Columns(destHitTestInfo.ColumnIndex).GetHeaderCell.Groupe
                             ' When the cursor shows the resize arrow on a header and the column is
-                            ' not Fill, bkm records which column is being resized. The base class
+                            ' not Fill, _ResizingColumnIndex records which column is being resized. The base class
                             ' then does the actual resize, and the rest of this handler is
                             ' skipped.
                             If Me.Cursor = Cursors.SizeWE AndAlso Columns(destHitTestInfo.ColumnIndex).AutoSizeMode <> DataGridViewAutoSizeColumnMode.Fill Then
@@ -439,22 +439,22 @@ Partial Public Class VSDataGridView
                                     ' A press within 5 px either side of this header's left edge
                                     ' is on the border of the column displayed before it. The
                                     ' first displayed scrolling column has no visible neighbour to
-                                    ' its left, so bkm becomes -1 there. For example, with the
+                                    ' its left, so _ResizingColumnIndex becomes -1 there. For example, with the
                                     ' header at X=200, a press at 195..205 sets -1 and a press at
                                     ' 230 keeps this column.
                                     If e.Location.X >= Columns(destHitTestInfo.ColumnIndex).GetHeaderCell.CurrentBounds.X - 5 Then
                                         If e.Location.X <= Columns(destHitTestInfo.ColumnIndex).GetHeaderCell.CurrentBounds.X + 5 Then
-                                            bkm = -1
+                                            _ResizingColumnIndex = -1
                                         Else
-                                            bkm = destHitTestInfo.ColumnIndex
+                                            _ResizingColumnIndex = destHitTestInfo.ColumnIndex
 
                                         End If
                                     Else
-                                        bkm = destHitTestInfo.ColumnIndex
+                                        _ResizingColumnIndex = destHitTestInfo.ColumnIndex
 
                                     End If
 
-                                    bik = False
+                                    _InMouseDown = False
                                     MyBase.OnMouseDown(e)
                                     Return
                                 Else
@@ -468,30 +468,30 @@ Partial Public Class VSDataGridView
                                                 ' not this one. For example, with the header at
                                                 ' X=300, a press at 298 resizes the column at
                                                 ' DisplayIndex - 1.
-                                                bkm = getColumnByDisplayOrder(CInt(Columns(destHitTestInfo.ColumnIndex).DisplayIndex - 1)).Index
+                                                _ResizingColumnIndex = getColumnByDisplayOrder(CInt(Columns(destHitTestInfo.ColumnIndex).DisplayIndex - 1)).Index
                                             Else
-                                                bkm = destHitTestInfo.ColumnIndex
+                                                _ResizingColumnIndex = destHitTestInfo.ColumnIndex
                                             End If
                                         Else
-                                            bkm = destHitTestInfo.ColumnIndex
+                                            _ResizingColumnIndex = destHitTestInfo.ColumnIndex
                                         End If
                                     Else
-                                        bkm = destHitTestInfo.ColumnIndex
+                                        _ResizingColumnIndex = destHitTestInfo.ColumnIndex
 
                                     End If
-                                    bik = False
+                                    _InMouseDown = False
                                     MyBase.OnMouseDown(e)
                                     Return
                                 End If
                             Else
                                 ' No resize arrow means no resize is tracked, so OnMouseUp will
                                 ' not touch any width.
-                                bkm = -1
+                                _ResizingColumnIndex = -1
                             End If
                         ElseIf destHitTestInfo.Type = DataGridViewHitTestType.TopLeftHeader Then
                             ' A left press on the top-left header ends here without calling the
                             ' base handler.
-                            bik = False
+                            _InMouseDown = False
                             Return
                         End If
                     End If
@@ -539,30 +539,30 @@ Partial Public Class VSDataGridView
                             Next
                         End If
 
-                        If destHitTestInfo.Type = DataGridViewHitTestType.RowHeader AndAlso biy Then
+                        If destHitTestInfo.Type = DataGridViewHitTestType.RowHeader AndAlso _AllowUserToDragRowHeaders Then
 
-                            ' bhb is a rectangle of size bhc centred on the press point. For
-                            ' example, bhc 10x10 at (100,50) starts at (95,45). Odd sizes are
+                            ' _DragBox is a rectangle of size _DragSize centred on the press point. For
+                            ' example, _DragSize 10x10 at (100,50) starts at (95,45). Odd sizes are
                             ' rounded by CInt.
-                            bhb = New Rectangle(New Point(CInt((e.X - bhc.Width / 2)), CInt((e.Y - bhc.Height / 2))), bhc)
-                            bhd = New VSDataGridViewDragEventArgs(Me, destHitTestInfo.RowIndex, destHitTestInfo.ColumnIndex, destHitTestInfo.Type, String.Empty, ligneCours, False)
+                            _DragBox = New Rectangle(New Point(CInt((e.X - _DragSize.Width / 2)), CInt((e.Y - _DragSize.Height / 2))), _DragSize)
+                            _DragEventArgs = New VSDataGridViewDragEventArgs(Me, destHitTestInfo.RowIndex, destHitTestInfo.ColumnIndex, destHitTestInfo.Type, String.Empty, ligneCours, False)
                         ElseIf destHitTestInfo.Type = DataGridViewHitTestType.ColumnHeader AndAlso AllowUserToOrderColumns Then
                             If Me.Columns(destHitTestInfo.ColumnIndex).Moveable Then
 
-                                bhb = New Rectangle(New Point(CInt((e.X - bhc.Width / 2)), CInt((e.Y - bhc.Height / 2))), bhc)
-                                bhd = New VSDataGridViewDragEventArgs(Me, destHitTestInfo.RowIndex, destHitTestInfo.ColumnIndex, destHitTestInfo.Type, String.Empty, ligneCours, False)
-                                ' bkr = 1 marks a column reorder. OnMouseUp reorders only in this
-                                ' state, then sets bkr back to -1.
-                                bkr = 1
-                                bko = destHitTestInfo.ColumnIndex
+                                _DragBox = New Rectangle(New Point(CInt((e.X - _DragSize.Width / 2)), CInt((e.Y - _DragSize.Height / 2))), _DragSize)
+                                _DragEventArgs = New VSDataGridViewDragEventArgs(Me, destHitTestInfo.RowIndex, destHitTestInfo.ColumnIndex, destHitTestInfo.Type, String.Empty, ligneCours, False)
+                                ' _MovingColumnState = 1 marks a column reorder. OnMouseUp reorders only in this
+                                ' state, then sets _MovingColumnState back to -1.
+                                _MovingColumnState = 1
+                                _DragColumnIndex = destHitTestInfo.ColumnIndex
                                 ' The screenshot starts 1 px left and is 1 px wider, so the
                                 ' header's left border appears in the drag cursor.
                                 Dim headerBitmap As Bitmap = CursorUtil.AsBitmap(CursorUtil.GetScreenshot(Handle, New Point(destHitTestInfo.ColumnX - 1, destHitTestInfo.RowY), New Size(Me.Columns(destHitTestInfo.ColumnIndex).Width + 1, ColumnHeadersHeight)))
                                 PointToScreen(New Point(destHitTestInfo.ColumnX, destHitTestInfo.RowY))
-                                bkn = CursorUtil.CreateCursor(headerBitmap, 0, 0)
+                                _DragColumnCursor = CursorUtil.CreateCursor(headerBitmap, 0, 0)
                             End If
-                        ElseIf destHitTestInfo.Type = DataGridViewHitTestType.Cell AndAlso bix Then
-                            bhb = New Rectangle(New Point(CInt((e.X - bhc.Width / 2)), CInt((e.Y - bhc.Height / 2))), bhc)
+                        ElseIf destHitTestInfo.Type = DataGridViewHitTestType.Cell AndAlso _AllowUserToDragCells Then
+                            _DragBox = New Rectangle(New Point(CInt((e.X - _DragSize.Width / 2)), CInt((e.Y - _DragSize.Height / 2))), _DragSize)
 
                             Dim dragText As String
                             ' A Nothing value drags as an empty string.
@@ -571,12 +571,12 @@ Partial Public Class VSDataGridView
                             Else
                                 dragText = MyBase.Item(destHitTestInfo.ColumnIndex, destHitTestInfo.RowIndex).Value.ToString()
                             End If
-                            bhd = New VSDataGridViewDragEventArgs(Me, destHitTestInfo.RowIndex, destHitTestInfo.ColumnIndex, destHitTestInfo.Type, dragText, ligneCours, False)
+                            _DragEventArgs = New VSDataGridViewDragEventArgs(Me, destHitTestInfo.RowIndex, destHitTestInfo.ColumnIndex, destHitTestInfo.Type, dragText, ligneCours, False)
 
                         End If
                     End If
 
-                    bik = False
+                    _InMouseDown = False
                 End If
 
             End If
@@ -591,37 +591,37 @@ Partial Public Class VSDataGridView
         Dim destHitTestInfo As HitTestInfo = Me.HitTest(e.Location.X, e.Location.Y)
 
         ' Undo du mauvais resize des colonnes.
-        If bkl = True Then
-            ' The width is rebuilt from the distance between bkk.X and the header's left edge. For
-            ' example, with the header at X=120 and bkk.X=200, the width becomes 80. Groupes is
+        If _Resizing = True Then
+            ' The width is rebuilt from the distance between _ResizePoint.X and the header's left edge. For
+            ' example, with the header at X=120 and _ResizePoint.X=200, the width becomes 80. Groupes is
             ' repainted too, so the header groups follow the new width.
-            If bkm <> -1 AndAlso bkk.X <> Columns(bkm).GetHeaderCell.CurrentBounds.X Then
-                If bkk.X < Columns(bkm).GetHeaderCell.CurrentBounds.X Then
-                    Columns(bkm).Width = Columns(bkm).GetHeaderCell.CurrentBounds.X - bkk.X
+            If _ResizingColumnIndex <> -1 AndAlso _ResizePoint.X <> Columns(_ResizingColumnIndex).GetHeaderCell.CurrentBounds.X Then
+                If _ResizePoint.X < Columns(_ResizingColumnIndex).GetHeaderCell.CurrentBounds.X Then
+                    Columns(_ResizingColumnIndex).Width = Columns(_ResizingColumnIndex).GetHeaderCell.CurrentBounds.X - _ResizePoint.X
                     Invalidate(True)
                     Groupes.Invalidate()
-                ElseIf bkk.X > Columns(bkm).HeaderCell.ContentBounds.X Then
-                    Columns(bkm).Width = bkk.X - Columns(bkm).GetHeaderCell.CurrentBounds.X
+                ElseIf _ResizePoint.X > Columns(_ResizingColumnIndex).HeaderCell.ContentBounds.X Then
+                    Columns(_ResizingColumnIndex).Width = _ResizePoint.X - Columns(_ResizingColumnIndex).GetHeaderCell.CurrentBounds.X
                     Invalidate(True)
                     Groupes.Invalidate()
                 End If
             End If
         End If
-        ' bkl and bkm are reset on every release, before the bir test, so a resize never carries
+        ' _Resizing and _ResizingColumnIndex are reset on every release, before the bir test, so a resize never carries
         ' over to the next click.
-        bkl = False
-        bkm = -1
+        _Resizing = False
+        _ResizingColumnIndex = -1
 
         If bir = False Then
             If destHitTestInfo.Type = DataGridViewHitTestType.ColumnHeader Then
-                If bkr = 1 Then
-                    If bhd IsNot Nothing Then
+                If _MovingColumnState = 1 Then
+                    If _DragEventArgs IsNot Nothing Then
                         ' A reorder happens only when the button is released over a different
                         ' column from the one pressed.
-                        If bko <> destHitTestInfo.ColumnIndex Then
+                        If _DragColumnIndex <> destHitTestInfo.ColumnIndex Then
 
                             If Columns(destHitTestInfo.ColumnIndex).DisplayIndex = GetVisibleColumnsCount() Then
-                                Columns(bhd.Column).DisplayIndex = Columns(destHitTestInfo.ColumnIndex).DisplayIndex
+                                Columns(_DragEventArgs.Column).DisplayIndex = Columns(destHitTestInfo.ColumnIndex).DisplayIndex
                             ElseIf Columns(destHitTestInfo.ColumnIndex).Frozen Then
                                 ' When dropped on a frozen column, the dragged column goes just
                                 ' after the last frozen one. For example, with frozen columns at
@@ -632,18 +632,18 @@ Partial Public Class VSDataGridView
                                         maxFrozenIndex = Math.Max(maxFrozenIndex, frozenColumn.DisplayIndex)
                                     End If
                                 Next
-                                Columns(bhd.Column).DisplayIndex = maxFrozenIndex + 1
+                                Columns(_DragEventArgs.Column).DisplayIndex = maxFrozenIndex + 1
                             ElseIf Columns(destHitTestInfo.ColumnIndex).DisplayIndex >= GetVisibleColumnsCount() Then
-                                Columns(bhd.Column).DisplayIndex = Columns(destHitTestInfo.ColumnIndex).DisplayIndex
+                                Columns(_DragEventArgs.Column).DisplayIndex = Columns(destHitTestInfo.ColumnIndex).DisplayIndex
                             Else
 
                                 ' Moving left lands just after the target. Moving right takes the
                                 ' target's index and shifts the target left. For example, source 5
                                 ' onto target 2 gives 3, and source 1 onto target 4 gives 4.
-                                If Columns(bhd.Column).DisplayIndex > Columns(destHitTestInfo.ColumnIndex).DisplayIndex Then
-                                    Columns(bhd.Column).DisplayIndex = Columns(destHitTestInfo.ColumnIndex).DisplayIndex + 1
+                                If Columns(_DragEventArgs.Column).DisplayIndex > Columns(destHitTestInfo.ColumnIndex).DisplayIndex Then
+                                    Columns(_DragEventArgs.Column).DisplayIndex = Columns(destHitTestInfo.ColumnIndex).DisplayIndex + 1
                                 Else
-                                    Columns(bhd.Column).DisplayIndex = Columns(destHitTestInfo.ColumnIndex).DisplayIndex
+                                    Columns(_DragEventArgs.Column).DisplayIndex = Columns(destHitTestInfo.ColumnIndex).DisplayIndex
                                 End If
                             End If
 
@@ -672,18 +672,18 @@ Partial Public Class VSDataGridView
                 Invalidate(True)
 
             ElseIf destHitTestInfo.Type = DataGridViewHitTestType.TopLeftHeader Then
-                If bhd IsNot Nothing AndAlso
-                bhd.Column > 0 AndAlso bhd.Column < Columns.Count Then
-                    Columns(bhd.Column).DisplayIndex = 1
+                If _DragEventArgs IsNot Nothing AndAlso
+                _DragEventArgs.Column > 0 AndAlso _DragEventArgs.Column < Columns.Count Then
+                    Columns(_DragEventArgs.Column).DisplayIndex = 1
                 End If
 
             End If
 
             ' The drag state is cleared on every release while bir is False. OnSelectionChanged is
             ' raised after the base handler, even when the selection did not change.
-            bhb = Rectangle.Empty
-            bhd = Nothing
-            bkr = -1
+            _DragBox = Rectangle.Empty
+            _DragEventArgs = Nothing
+            _MovingColumnState = -1
             Cursor = Cursors.Default
 
             MyBase.OnMouseUp(e)
@@ -724,9 +724,9 @@ Partial Public Class VSDataGridView
                                     dstColumn.Width = li
                                     InvalidateColumn(dstColumn.Index)
 
-                                    ' bkl is cleared so the following OnMouseUp does not overwrite
+                                    ' _Resizing is cleared so the following OnMouseUp does not overwrite
                                     ' the auto-fitted width.
-                                    bkl = False
+                                    _Resizing = False
                                     Exit For
                                 End If
                             End If

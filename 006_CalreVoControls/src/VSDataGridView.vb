@@ -62,12 +62,12 @@ Partial Public Class VSDataGridView
   Private bgy As Integer
   Private _CurrentClickPosition As Drawing.Point
   Private bha As VSDatagridViewHeaderGroupCollection
-  Private bhb As Rectangle = Rectangle.Empty
-  Private bhc As Size = SystemInformation.DragSize
-  Private bhd As VSDataGridViewDragEventArgs = Nothing
-  Private bhe As Integer = -1
+  Private _DragBox As Rectangle = Rectangle.Empty
+  Private _DragSize As Size = SystemInformation.DragSize
+  Private _DragEventArgs As VSDataGridViewDragEventArgs = Nothing
+  Private _HoveredRow As Integer = -1
   Private bhf As Integer = -1
-  Private bhg As Boolean
+  Private _ResizingColumn As Boolean
   Private bhh As VSDatagridViewHeaderGroupCollection
   Private _CopieEnCours As VsDataGridViewCopyCollection
   Private WithEvents _UndoRedo As vsDataGridViewUndoRedoCollection
@@ -84,7 +84,7 @@ Partial Public Class VSDataGridView
   Private bhw As Object
   Private bhx As String
   Private WithEvents bhz As New ContextMenuStrip
-  Private bia As VSDatagridViewHeaderGroup
+  Private _MouseDownGroupe As VSDatagridViewHeaderGroup
   Private bib As Integer
   ' Selected row indices (_SelectedRows), column indices (_SelectedColumns) and cell coordinates (_SelectedCells). Keys come from
   ' ever-increasing counters, so iteration follows the order of selection.
@@ -95,7 +95,7 @@ Partial Public Class VSDataGridView
   Private WithEvents big As VSDataGridViewColumn
   Private bih As Boolean
   Private bii As Integer
-  Private bik As Boolean = False
+  Private _InMouseDown As Boolean = False
   Private bim As Integer
   Private bin As Integer
   Private bio As Integer
@@ -103,23 +103,23 @@ Partial Public Class VSDataGridView
   Private _DisplayCopyOriginCell, bir As Boolean
   Dim bis As Boolean
   Private bit As MouseButtons
-  Private bix As Boolean
-  Private biy As Boolean
-  Private biz As Boolean
-  Private bja As Boolean
-  Private bjb As Short
+  Private _AllowUserToDragCells As Boolean
+  Private _AllowUserToDragRowHeaders As Boolean
+  Private _AllowDropBetweenRows As Boolean
+  Private _ActiveDropBefore As Boolean
+  Private _SeuilBasculeBeforeAfter As Short
   Private _LastRightClickCoordinates As sDataGridViewCellCoordinate
-  Private bjd As Boolean
+  Private _AllowUserToOrderColumns As Boolean
   Private bje As Boolean
   Private bjf As Color
   Private bjg As Short
-  Private bjh As Color
-  Private bji As Color
+  Private _DropBeforeLineColor As Color
+  Private _DropAfterLineColor As Color
   Private _AllowMultiSelectionByMouseMove As Boolean
   Private bjk As Boolean
-  Private bkl As Boolean
-  Private bkm As Integer = -1
-  Private bko As Integer
+  Private _Resizing As Boolean
+  Private _ResizingColumnIndex As Integer = -1
+  Private _DragColumnIndex As Integer
   Private bkq As Integer = -1
   Private biv As Boolean
   Private biw As VSDataGridViewSumBar
@@ -163,9 +163,9 @@ Partial Public Class VSDataGridView
       _DisplayCopyOriginCell = False
       _AllowGridManageCopyPasteCut = False
       _AllowGridManageHeaderRightClick = True
-      bix = False
-      biy = False
-      biz = False
+      _AllowUserToDragCells = False
+      _AllowUserToDragRowHeaders = False
+      _AllowDropBetweenRows = False
       _PrintRowHeaders = True
       bis = False
       _TitleLines = New Collections.Generic.List(Of String)
@@ -174,9 +174,9 @@ Partial Public Class VSDataGridView
       _ProgressBar_ProgressValue_FromRecordCount = _ProgressBar_ProgressValue & " " & gs_RecordNumberMin & " - " & gs_RecordNumberMax
       biv = False
       biw = Nothing
-      bhg = False
-      bja = False
-      bjb = 50
+      _ResizingColumn = False
+      _ActiveDropBefore = False
+      _SeuilBasculeBeforeAfter = 50
       ' This overrides the True written in InitializeProperties. The shadowing
       ' AllowUserToOrderColumns property only stores its own flag and never reaches the base
       ' value.
@@ -185,8 +185,8 @@ Partial Public Class VSDataGridView
       bjg = 2
       bjf = Color.Blue
       boh()
-      bjh = Color.FromArgb(255, 0, 255, 0)
-      bji = Color.FromArgb(255, 255, 0, 0)
+      _DropBeforeLineColor = Color.FromArgb(255, 0, 255, 0)
+      _DropAfterLineColor = Color.FromArgb(255, 255, 0, 0)
       _AllowMultiSelectionByMouseMove = True
       ' Setting False leaves _AllowMultiSelectionByMouseMove as set just above. Setting True here would clear it.
       AllowDrop = False
@@ -340,18 +340,18 @@ Partial Public Class VSDataGridView
 
   <Description("Largeur du trait de séparation à la droite des colonnes figées"), Category("Apparence")> Public Property DropBeforeLineColor() As Color
     Get
-      Return bjh
+      Return _DropBeforeLineColor
     End Get
     Set(ByVal Value As Color)
-      bjh = Value
+      _DropBeforeLineColor = Value
     End Set
   End Property
   <Description("Largeur du trait de séparation à la droite des colonnes figées"), Category("Apparence")> Public Property DropAfterLineColor() As Color
     Get
-      Return bji
+      Return _DropAfterLineColor
     End Get
     Set(ByVal Value As Color)
-      bji = Value
+      _DropAfterLineColor = Value
     End Set
   End Property
 #End Region
@@ -359,19 +359,19 @@ Partial Public Class VSDataGridView
 #Region " Drag and drop "
   <Description("Active / désactive la gestion du drag des cellules."), Category("Drag and drop"), DefaultValue(False)> Public Property AllowUserToDragCells() As Boolean
     Get
-      Return bix
+      Return _AllowUserToDragCells
     End Get
     Set(ByVal Value As Boolean)
-      bix = Value
+      _AllowUserToDragCells = Value
     End Set
   End Property
 
   <Description("Active / désactive la gestion du drag des entetes de ligne."), Category("Drag and drop"), DefaultValue(False)> Public Property AllowUserToDragRowHeaders() As Boolean
     Get
-      Return biy
+      Return _AllowUserToDragRowHeaders
     End Get
     Set(ByVal Value As Boolean)
-      biy = Value
+      _AllowUserToDragRowHeaders = Value
     End Set
   End Property
 
@@ -391,19 +391,19 @@ Partial Public Class VSDataGridView
   End Property
   <Description("Active / désactive la gestion du drag des entetes de ligne."), Category("Drag and drop"), DefaultValue(False)> Public Property AllowDropBetweenRows() As Boolean
     Get
-      Return biz
+      Return _AllowDropBetweenRows
     End Get
     Set(ByVal Value As Boolean)
-      biz = Value
+      _AllowDropBetweenRows = Value
     End Set
   End Property
 
   <Description("Active / desactive la gestion des changement d'ordre des colonnes par le drag and drop."), Category("Drag and drop"), DefaultValue(False)> Public Shadows Property AllowUserToOrderColumns() As Boolean
     Get
-      Return bjd
+      Return _AllowUserToOrderColumns
     End Get
     Set(ByVal Value As Boolean)
-      bjd = Value
+      _AllowUserToOrderColumns = Value
     End Set
   End Property
 
@@ -543,34 +543,34 @@ Partial Public Class VSDataGridView
   End Property
   Friend ReadOnly Property HoveredRow As Integer
     Get
-      Return bhe
+      Return _HoveredRow
     End Get
   End Property
   Friend ReadOnly Property ResizingColumn As Boolean
     Get
-      Return bhg
+      Return _ResizingColumn
     End Get
   End Property
 
 #Region "drop between"
   Public Property ActiveDropBefore As Boolean
     Get
-      Return bja
+      Return _ActiveDropBefore
     End Get
     Set(value As Boolean)
-      bja = value
+      _ActiveDropBefore = value
     End Set
   End Property
   Public Property SeuilBasculeBeforeAfter As Short
     Get
-      Return bjb
+      Return _SeuilBasculeBeforeAfter
     End Get
     Set(value As Short)
       ' Only values from 2 to 98 are kept. Anything else is ignored silently, and the previous
       ' value, 50 by default, stays in place.
       If value > 1 Then
         If value < 99 Then
-          bjb = value
+          _SeuilBasculeBeforeAfter = value
         End If
       End If
     End Set
@@ -922,7 +922,7 @@ Partial Public Class VSDataGridView
 #Region " Propriétés spéciales (resizing) "
   ReadOnly Property Resizing() As Boolean
     Get
-      Return bkl
+      Return _Resizing
     End Get
   End Property
 #End Region
