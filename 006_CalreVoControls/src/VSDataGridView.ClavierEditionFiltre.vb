@@ -651,45 +651,45 @@ Partial Public Class VSDataGridView
     ''' La chaine de caractère à ajouter comme filtre(par vue ou table ou bdd)
     ''' </param>
     Public Sub SetFilter(ByVal p_Filtre As String)
-        ' The permanent filter (bht) must not be Nothing. Example: "Actif = 1" and "Code = 'A'" give "Actif = 1", a
+        ' The permanent filter (_PermanentFilter) must not be Nothing. Example: "Actif = 1" and "Code = 'A'" give "Actif = 1", a
         ' line break, then " And Code = 'A'".
-        If bht.Trim.Length > 0 Then
+        If _PermanentFilter.Trim.Length > 0 Then
             If p_Filtre.Trim.Length > 0 Then
-                bhu = bht + vbCrLf + " And " + p_Filtre
+                _ActualFilter = _PermanentFilter + vbCrLf + " And " + p_Filtre
             Else
-                bhu = bht
+                _ActualFilter = _PermanentFilter
             End If
         Else
-            bhu = p_Filtre
+            _ActualFilter = p_Filtre
         End If
         ''Suppression de l association de la datasource si on re-Filtre dans le cas d une utilisation contenue pour un gridView d'un VSDtailLinesWindow(Mode insertion).
-        If Not bhw Is Nothing Then
+        If Not _Datasource Is Nothing Then
             ' The original source is bound again before the filter is set. Only the exact type or
             ' its direct subclass is matched.
-            If bhw.GetType Is GetType(System.Data.DataView) OrElse bhw.GetType.BaseType Is GetType(System.Data.DataView) Then
-                MyBase.DataSource = bhw
-                CType(MyBase.DataSource, DataView).RowFilter = bhu
+            If _Datasource.GetType Is GetType(System.Data.DataView) OrElse _Datasource.GetType.BaseType Is GetType(System.Data.DataView) Then
+                MyBase.DataSource = _Datasource
+                CType(MyBase.DataSource, DataView).RowFilter = _ActualFilter
                 ''Si uniquement la table est en vue.
-            ElseIf bhw.GetType Is GetType(System.Data.DataTable) OrElse bhw.GetType.BaseType Is GetType(System.Data.DataTable) Then
+            ElseIf _Datasource.GetType Is GetType(System.Data.DataTable) OrElse _Datasource.GetType.BaseType Is GetType(System.Data.DataTable) Then
                 ' A table is filtered through its DefaultView, so the filter is shared with every
                 ' other user of that view.
-                MyBase.DataSource = CType(bhw, DataTable).DefaultView
-                CType(MyBase.DataSource, DataView).RowFilter = bhu
+                MyBase.DataSource = CType(_Datasource, DataTable).DefaultView
+                CType(MyBase.DataSource, DataView).RowFilter = _ActualFilter
                 ''si une dataset multitable est en vue. 
-            ElseIf bhw.GetType Is GetType(System.Data.DataSet) OrElse bhw.GetType.BaseType Is GetType(System.Data.DataSet) Then
+            ElseIf _Datasource.GetType Is GetType(System.Data.DataSet) OrElse _Datasource.GetType.BaseType Is GetType(System.Data.DataSet) Then
                 ' A data set is filtered only when a member name is set; otherwise the grid is
                 ' left bound as before.
-                If bhx.Trim.Length > 0 Then
-                    MyBase.DataSource = CType(bhw, DataSet).Tables(bhx).DefaultView
-                    CType(MyBase.DataSource, DataView).RowFilter = bhu
+                If _DataMember.Trim.Length > 0 Then
+                    MyBase.DataSource = CType(_Datasource, DataSet).Tables(_DataMember).DefaultView
+                    CType(MyBase.DataSource, DataView).RowFilter = _ActualFilter
                 End If
             Else
                 ' Other source types are bound again unfiltered.
-                MyBase.DataSource = bhw
+                MyBase.DataSource = _Datasource
             End If
             RaiseEvent Calculate(Me, EventArgs.Empty)
         Else
-            MyBase.DataSource = bhw
+            MyBase.DataSource = _Datasource
         End If
 
     End Sub

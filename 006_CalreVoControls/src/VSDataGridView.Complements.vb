@@ -163,8 +163,8 @@ Partial Public Class VSDataGridView
 #Region "Context menu"
     ''' <summary>Starts a new group of items of the context menu (a separator after the items already there).</summary>
     Private Sub bmj()
-        If bhz.Items.Count > 0 AndAlso Not TypeOf bhz.Items(bhz.Items.Count - 1) Is ToolStripSeparator Then
-            bhz.Items.Add(New ToolStripSeparator)
+        If _ContextMenu.Items.Count > 0 AndAlso Not TypeOf _ContextMenu.Items(_ContextMenu.Items.Count - 1) Is ToolStripSeparator Then
+            _ContextMenu.Items.Add(New ToolStripSeparator)
         End If
     End Sub
 #End Region

@@ -72,8 +72,8 @@ Partial Public Class VSDataGridView
 
                     ' The menu is emptied on every press, so items from a previous right-click
                     ' never pile up.
-                    bhz.Items.Clear()
-                    bhz.Hide()
+                    _ContextMenu.Items.Clear()
+                    _ContextMenu.Hide()
 
                     ' On regarde si on est sur une cellule
                     destHitTestInfo = HitTest(e.X, e.Y)
@@ -291,27 +291,27 @@ Partial Public Class VSDataGridView
                                     muselectionMode = True
                                 End If
                             End If
-                            contextMenuEventArgs = New VSDataGridViewContextMenuEventArg(bhz, destHitTestInfo.Type, destHitTestInfo.ColumnIndex, destHitTestInfo.RowIndex, Me(destHitTestInfo.RowIndex)(destHitTestInfo.ColumnIndex).Value)
+                            contextMenuEventArgs = New VSDataGridViewContextMenuEventArg(_ContextMenu, destHitTestInfo.Type, destHitTestInfo.ColumnIndex, destHitTestInfo.RowIndex, Me(destHitTestInfo.RowIndex)(destHitTestInfo.ColumnIndex).Value)
                             If Me._AllowGridManageCopyPasteCut Then
                                 ' The first group appears only when _AllowGridManageCopyPasteCut is set. Tag 3 is added
                                 ' only when _CopieEnCours holds entries.
-                                bhz.Items.Add(ag.cge(28440), Nothing, AddressOf SelectionMenu).Tag = 1
+                                _ContextMenu.Items.Add(ag.cge(28440), Nothing, AddressOf SelectionMenu).Tag = 1
                                 If Me._ActivateEnhancedCopyMode = True Then
-                                    bhz.Items.Add(ag.cge(28527), Nothing, AddressOf SelectionMenu).Tag = 15
+                                    _ContextMenu.Items.Add(ag.cge(28527), Nothing, AddressOf SelectionMenu).Tag = 15
                                 End If
-                                bhz.Items.Add(ag.cge(28481), Nothing, AddressOf SelectionMenu).Tag = 2
+                                _ContextMenu.Items.Add(ag.cge(28481), Nothing, AddressOf SelectionMenu).Tag = 2
                                 If _CopieEnCours.Count > 0 Then
-                                    bhz.Items.Add(ag.cge(28486), Nothing, AddressOf SelectionMenu).Tag = 3
+                                    _ContextMenu.Items.Add(ag.cge(28486), Nothing, AddressOf SelectionMenu).Tag = 3
                                 End If
                             End If
 
                             If Me(destHitTestInfo.RowIndex)(destHitTestInfo.ColumnIndex).Selected Then
                                 bmj()
-                                bhz.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 4
+                                _ContextMenu.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 4
 
                             Else
                                 bmj()
-                                bhz.Items.Add(ag.cge(26785), Nothing, AddressOf SelectionMenu).Tag = 5
+                                _ContextMenu.Items.Add(ag.cge(26785), Nothing, AddressOf SelectionMenu).Tag = 5
 
                             End If
 
@@ -320,10 +320,10 @@ Partial Public Class VSDataGridView
                             If _UndoRedo.UndoPossible() OrElse _UndoRedo.RedoPossible() Then
                                 bmj()
                                 If _UndoRedo.UndoPossible() Then
-                                    bhz.Items.Add(ag.cge(26815), Nothing, AddressOf SelectionMenu).Tag = 13
+                                    _ContextMenu.Items.Add(ag.cge(26815), Nothing, AddressOf SelectionMenu).Tag = 13
                                 End If
                                 If _UndoRedo.RedoPossible() Then
-                                    bhz.Items.Add(ag.cge(26807), Nothing, AddressOf SelectionMenu).Tag = 14
+                                    _ContextMenu.Items.Add(ag.cge(26807), Nothing, AddressOf SelectionMenu).Tag = 14
                                 End If
                             End If
                             If Me._AllowUserToChangeEditionMode = True Then
@@ -331,9 +331,9 @@ Partial Public Class VSDataGridView
                                 ' Tag 16 or Tag 17 is chosen according to EditMode, so the handler
                                 ' can tell which one was offered.
                                 If Me.EditMode <> DataGridViewEditMode.EditOnEnter Then
-                                    bhz.Items.Add(ag.cge(26767), Nothing, AddressOf SelectionMenu).Tag = 16
+                                    _ContextMenu.Items.Add(ag.cge(26767), Nothing, AddressOf SelectionMenu).Tag = 16
                                 Else
-                                    bhz.Items.Add(ag.cge(26850), Nothing, AddressOf SelectionMenu).Tag = 17
+                                    _ContextMenu.Items.Add(ag.cge(26850), Nothing, AddressOf SelectionMenu).Tag = 17
                                 End If
                             End If
 
@@ -351,16 +351,16 @@ Partial Public Class VSDataGridView
                                 End If
                             End If
                             ' A row header menu has column -1 and no value.
-                            contextMenuEventArgs = New VSDataGridViewContextMenuEventArg(bhz, destHitTestInfo.Type, -1, destHitTestInfo.RowIndex, Nothing)
+                            contextMenuEventArgs = New VSDataGridViewContextMenuEventArg(_ContextMenu, destHitTestInfo.Type, -1, destHitTestInfo.RowIndex, Nothing)
 
                             If Me(destHitTestInfo.RowIndex).Selected = True Then
-                                bhz.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 6
+                                _ContextMenu.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 6
 
                             Else
                                 If CelluleSelectionneLigne(destHitTestInfo.RowIndex) Then
-                                    bhz.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 6
+                                    _ContextMenu.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 6
                                 End If
-                                bhz.Items.Add(ag.cge(26785), Nothing, AddressOf SelectionMenu).Tag = 7
+                                _ContextMenu.Items.Add(ag.cge(26785), Nothing, AddressOf SelectionMenu).Tag = 7
 
                             End If
                             _LastRightClickCoordinates = New sDataGridViewCellCoordinate()
@@ -377,19 +377,19 @@ Partial Public Class VSDataGridView
                             ' Without _AllowGridManageHeaderRightClick, no arguments are created for a column header, so
                             ' neither ContextMenuShow nor the menu appears.
                             If _AllowGridManageHeaderRightClick Then
-                                contextMenuEventArgs = New VSDataGridViewContextMenuEventArg(bhz, destHitTestInfo.Type, destHitTestInfo.ColumnIndex, -1, Nothing)
-                                bhz.Items.Add(ag.cge(26834), Nothing, AddressOf SelectionMenu).Tag = 8
-                                bhz.Items.Add(ag.cge(26656), Nothing, AddressOf SelectionMenu).Tag = 9
-                                bhz.Items.Add(ag.cge(26675), Nothing, AddressOf SelectionMenu).Tag = 10
+                                contextMenuEventArgs = New VSDataGridViewContextMenuEventArg(_ContextMenu, destHitTestInfo.Type, destHitTestInfo.ColumnIndex, -1, Nothing)
+                                _ContextMenu.Items.Add(ag.cge(26834), Nothing, AddressOf SelectionMenu).Tag = 8
+                                _ContextMenu.Items.Add(ag.cge(26656), Nothing, AddressOf SelectionMenu).Tag = 9
+                                _ContextMenu.Items.Add(ag.cge(26675), Nothing, AddressOf SelectionMenu).Tag = 10
                                 bmj()
                                 If Me.Columns(destHitTestInfo.ColumnIndex).Selected = True Then
-                                    bhz.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 11
+                                    _ContextMenu.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 11
                                 Else
 
                                     If CelluleSelectionneColonne(destHitTestInfo.ColumnIndex) Then
-                                        bhz.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 11
+                                        _ContextMenu.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 11
                                     End If
-                                    bhz.Items.Add(ag.cge(26785), Nothing, AddressOf SelectionMenu).Tag = 12
+                                    _ContextMenu.Items.Add(ag.cge(26785), Nothing, AddressOf SelectionMenu).Tag = 12
 
                                 End If
 
@@ -398,7 +398,7 @@ Partial Public Class VSDataGridView
                                 _LastRightClickCoordinates.Column = destHitTestInfo.ColumnIndex
                             Else
                                 If destHitTestInfo.Type = DataGridViewHitTestType.None Then ' On est sur le champ noir
-                                    contextMenuEventArgs = New VSDataGridViewContextMenuEventArg(bhz, destHitTestInfo.Type, -1, -1, Nothing)
+                                    contextMenuEventArgs = New VSDataGridViewContextMenuEventArg(_ContextMenu, destHitTestInfo.Type, -1, -1, Nothing)
                                     _LastRightClickCoordinates = New sDataGridViewCellCoordinate()
                                     _LastRightClickCoordinates.Row = destHitTestInfo.RowIndex
                                     _LastRightClickCoordinates.Column = destHitTestInfo.ColumnIndex
@@ -406,7 +406,7 @@ Partial Public Class VSDataGridView
                             End If
                         End If
                         ' ContextMenuShow is raised before Show, so subscribers can still change
-                        ' the items in bhz.
+                        ' the items in _ContextMenu.
                         If contextMenuEventArgs IsNot Nothing Then
                             RaiseEvent ContextMenuShow(Me, contextMenuEventArgs)
                             Try
@@ -419,7 +419,7 @@ Partial Public Class VSDataGridView
                                         ' The menu opens at the mouse X, just below the clicked
                                         ' cell's bottom edge. A failing display is swallowed so
                                         ' the press still completes.
-                                        bhz.Show(Me, e.X, cellRectangle.Y + cellRectangle.Height)
+                                        _ContextMenu.Show(Me, e.X, cellRectangle.Y + cellRectangle.Height)
 
                                     Catch ex As Exception
                                     End Try

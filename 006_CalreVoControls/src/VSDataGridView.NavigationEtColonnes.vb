@@ -356,9 +356,9 @@ Partial Public Class VSDataGridView
         ' Keys and NumGroup are 1-based and equal to the count after the add, so the first
         ' group gets key 1 and the call returns 1. AddColumn treats 0 as "no group", so it
         ' cannot clash with a key. More than 32767 groups overflows CShort.
-        group.NumGroup = CShort(Me.bhh.Count + 1)
-        Me.bhh.Add(Me.bhh.Count + 1, group)
-        Return Me.bhh.Count
+        group.NumGroup = CShort(Me._Groupes.Count + 1)
+        Me._Groupes.Add(Me._Groupes.Count + 1, group)
+        Return Me._Groupes.Count
     End Function
 
 
@@ -554,8 +554,8 @@ Partial Public Class VSDataGridView
 
             ' A group number of 0, or one not registered, leaves the column without a group.
             ' The column is still added, and its header's Groupe becomes Nothing.
-            If p_NumGroup > 0 AndAlso Me.bhh.ContainsKey(p_NumGroup) Then
-                curGroup = Me.bhh.Item(p_NumGroup)
+            If p_NumGroup > 0 AndAlso Me._Groupes.ContainsKey(p_NumGroup) Then
+                curGroup = Me._Groupes.Item(p_NumGroup)
             End If
             Column.Name = p_strLibelle
             Column.DataPropertyName = p_strChamp
@@ -647,8 +647,8 @@ Partial Public Class VSDataGridView
     ''' Returns False when the collection is Nothing or empty.
     ''' </summary>
     Public Function GroupExiste() As Boolean
-        If Not Me.bhh Is Nothing Then
-            If Me.bhh.Count > 0 Then
+        If Not Me._Groupes Is Nothing Then
+            If Me._Groupes.Count > 0 Then
                 Return True
             End If
         End If

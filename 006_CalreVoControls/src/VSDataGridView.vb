@@ -68,7 +68,7 @@ Partial Public Class VSDataGridView
   Private _HoveredRow As Integer = -1
   Private bhf As Integer = -1
   Private _ResizingColumn As Boolean
-  Private bhh As VSDatagridViewHeaderGroupCollection
+  Private _Groupes As VSDatagridViewHeaderGroupCollection
   Private _CopieEnCours As VsDataGridViewCopyCollection
   Private WithEvents _UndoRedo As vsDataGridViewUndoRedoCollection
   Private _GrillesAssociees As Collections.Generic.List(Of VSDataGridView)
@@ -78,12 +78,12 @@ Partial Public Class VSDataGridView
   Private _AllowGridManageHeaderRightClick As Boolean
   Private _ActivateColumnSelectionOnClick As Boolean
   Private _PasteInProgress As Boolean
-  Private bht As String
-  Private bhu As String
-  Private bhv As CalreVo.Controls.VSDataGridViewFilterBar
-  Private bhw As Object
-  Private bhx As String
-  Private WithEvents bhz As New ContextMenuStrip
+  Private _PermanentFilter As String
+  Private _ActualFilter As String
+  Private _FilterBar As CalreVo.Controls.VSDataGridViewFilterBar
+  Private _Datasource As Object
+  Private _DataMember As String
+  Private WithEvents _ContextMenu As New ContextMenuStrip
   Private _MouseDownGroupe As VSDatagridViewHeaderGroup
   Private bib As Integer
   ' Selected row indices (_SelectedRows), column indices (_SelectedColumns) and cell coordinates (_SelectedCells). Keys come from
@@ -91,7 +91,7 @@ Partial Public Class VSDataGridView
   Private _SelectedRows As SortedList(Of Int32, int32)
   Private _SelectedColumns As SortedList(Of Int32, int32)
   Private _SelectedCells As SortedList(Of Int32, sDataGridViewCellCoordinate)
-  Private WithEvents bil As VSDataGridViewColumnCollection
+  Private WithEvents _Columns As VSDataGridViewColumnCollection
   Private WithEvents big As VSDataGridViewColumn
   Private bih As Boolean
   Private bii As Integer
@@ -101,7 +101,7 @@ Partial Public Class VSDataGridView
   Private bio As Integer
   Private _AutomaticSelectionOnRightClick As Boolean
   Private _DisplayCopyOriginCell, bir As Boolean
-  Dim bis As Boolean
+  Dim _IsDisposing As Boolean
   Private bit As MouseButtons
   Private _AllowUserToDragCells As Boolean
   Private _AllowUserToDragRowHeaders As Boolean
@@ -110,20 +110,20 @@ Partial Public Class VSDataGridView
   Private _SeuilBasculeBeforeAfter As Short
   Private _LastRightClickCoordinates As sDataGridViewCellCoordinate
   Private _AllowUserToOrderColumns As Boolean
-  Private bje As Boolean
-  Private bjf As Color
-  Private bjg As Short
+  Private _ShowFrozenSeparationLine As Boolean
+  Private _FrozenSeparationLineColor As Color
+  Private _FrozenSeparationLineWidth As Short
   Private _DropBeforeLineColor As Color
   Private _DropAfterLineColor As Color
   Private _AllowMultiSelectionByMouseMove As Boolean
-  Private bjk As Boolean
+  Private _ExportZeroValueVisible As Boolean
   Private _Resizing As Boolean
   Private _ResizingColumnIndex As Integer = -1
   Private _DragColumnIndex As Integer
   Private bkq As Integer = -1
-  Private biv As Boolean
-  Private biw As VSDataGridViewSumBar
-  Private bkh As Boolean
+  Private _Export_Sum_Values As Boolean
+  Private _DataGridViewSumBar As VSDataGridViewSumBar
+  Private _FilterBarIndependante As Boolean
   Private bij As Boolean
   Private bks As Point
 #End Region
@@ -143,20 +143,20 @@ Partial Public Class VSDataGridView
       ' below is the one that applies.
       ColumnHeadersHeightSizeMode = DataGridViewColumnHeadersHeightSizeMode.EnableResizing
       ColumnHeadersHeight = 30
-      bhh = New VSDatagridViewHeaderGroupCollection(Me)
+      _Groupes = New VSDatagridViewHeaderGroupCollection(Me)
       _UndoRedo = New vsDataGridViewUndoRedoCollection(Me)
       _CopieEnCours = New VsDataGridViewCopyCollection(Me)
       _PasteInProgress = False
       AddHandler HorizontalScrollBar.Scroll, AddressOf VsDataGridView_Scroll
       _GrillesAssociees = New Collections.Generic.List(Of VSDataGridView)
-      bht = String.Empty
-      bhu = String.Empty
-      bhx = String.Empty
+      _PermanentFilter = String.Empty
+      _ActualFilter = String.Empty
+      _DataMember = String.Empty
       _SelectedRows = New SortedList(Of Int32, Int32)
       _SelectedColumns = New SortedList(Of Int32, Int32)
       _SelectedCells = New SortedList(Of Int32, sDataGridViewCellCoordinate)
-      bil = New VSDataGridViewColumnCollection(Me)
-      bil.Columns = MyBase.Columns
+      _Columns = New VSDataGridViewColumnCollection(Me)
+      _Columns.Columns = MyBase.Columns
       bim = 0
       bin = 0
       bio = 0
@@ -167,13 +167,13 @@ Partial Public Class VSDataGridView
       _AllowUserToDragRowHeaders = False
       _AllowDropBetweenRows = False
       _PrintRowHeaders = True
-      bis = False
+      _IsDisposing = False
       _TitleLines = New Collections.Generic.List(Of String)
       ' Read by the OpenOffice export (VSDataGridView.FeuilleOpenOffice.vb).
       _ReportParameterText = ""
       _ProgressBar_ProgressValue_FromRecordCount = _ProgressBar_ProgressValue & " " & gs_RecordNumberMin & " - " & gs_RecordNumberMax
-      biv = False
-      biw = Nothing
+      _Export_Sum_Values = False
+      _DataGridViewSumBar = Nothing
       _ResizingColumn = False
       _ActiveDropBefore = False
       _SeuilBasculeBeforeAfter = 50
@@ -181,9 +181,9 @@ Partial Public Class VSDataGridView
       ' AllowUserToOrderColumns property only stores its own flag and never reaches the base
       ' value.
       MyBase.AllowUserToOrderColumns = False
-      bje = True
-      bjg = 2
-      bjf = Color.Blue
+      _ShowFrozenSeparationLine = True
+      _FrozenSeparationLineWidth = 2
+      _FrozenSeparationLineColor = Color.Blue
       boh()
       _DropBeforeLineColor = Color.FromArgb(255, 0, 255, 0)
       _DropAfterLineColor = Color.FromArgb(255, 255, 0, 0)
@@ -192,8 +192,8 @@ Partial Public Class VSDataGridView
       AllowDrop = False
       bij = False
       Me.DoubleBuffered = True
-      bjk = True
-      AddHandler bhz.Opening, AddressOf bmr
+      _ExportZeroValueVisible = True
+      AddHandler _ContextMenu.Opening, AddressOf bmr
     Catch ex As Exception
     End Try
   End Sub
@@ -203,7 +203,7 @@ Partial Public Class VSDataGridView
   ''' disposal runs last.
   ''' </summary>
   Public Overloads Sub Dispose()
-    bis = True
+    _IsDisposing = True
     If Not CurrentCell Is Nothing Then
       If CurrentCell.IsInEditMode Then
         EndEdit()
@@ -211,10 +211,10 @@ Partial Public Class VSDataGridView
     End If
     ' Goes through the Datasource setter, so SetFilter and bmq run with no source.
     Datasource = Nothing
-    bhz.Dispose()
+    _ContextMenu.Dispose()
 
-    bhh.Clear()
-    bhh = Nothing
+    _Groupes.Clear()
+    _Groupes = Nothing
     _CopieEnCours = Nothing
     ' Every row, and the row template, must be a VSDataGridViewRow. DirectCast throws on any other
     ' row type.
@@ -236,7 +236,7 @@ Partial Public Class VSDataGridView
     RemoveHandler Me.CellValueChanged, AddressOf CommitCellValueToDataSource
     RemoveHandler HorizontalScrollBar.Scroll, AddressOf VsDataGridView_Scroll
 
-    bhw = Nothing
+    _Datasource = Nothing
     bgx = Nothing
 
     MyBase.Dispose()
@@ -275,10 +275,10 @@ Partial Public Class VSDataGridView
   <Browsable(False)>
   Public Property ExportZeroValueVisible As Boolean
     Get
-      Return bjk
+      Return _ExportZeroValueVisible
     End Get
     Set(ByVal Value As Boolean)
-      bjk = Value
+      _ExportZeroValueVisible = Value
     End Set
   End Property
   ''' <summary>
@@ -299,20 +299,20 @@ Partial Public Class VSDataGridView
   End Property
   <DefaultValue(False), Description("La bar de filtre n'est pas prise en compte par défaut dans le filtre permanent"), Category("Functionality")> Public Property FilterBarIndependante() As Boolean
     Get
-      Return bkh
+      Return _FilterBarIndependante
     End Get
     Set(ByVal Value As Boolean)
-      bkh = Value
+      _FilterBarIndependante = Value
     End Set
   End Property
 
 #Region " Proprietes de pinning column "
   <DefaultValue(False), Description("Affiche une ligne de séparation à la droite des colonnes figées"), Category("Apparence")> Public Property ShowFrozenSeparationLine() As Boolean
     Get
-      Return bje
+      Return _ShowFrozenSeparationLine
     End Get
     Set(ByVal Value As Boolean)
-      bje = Value
+      _ShowFrozenSeparationLine = Value
       ' Each appearance setter repaints the grid so the separator line updates at once.
       Me.Invalidate()
     End Set
@@ -320,20 +320,20 @@ Partial Public Class VSDataGridView
 
   <DefaultValue(False), Description("Couleur du trait de séparation à la droite des colonnes figées"), Category("Apparence")> Public Property FrozenSeparationLineColor() As Color
     Get
-      Return bjf
+      Return _FrozenSeparationLineColor
     End Get
     Set(ByVal Value As Color)
-      bjf = Value
+      _FrozenSeparationLineColor = Value
       Me.Invalidate()
     End Set
   End Property
 
   <DefaultValue(False), Description("Largeur du trait de séparation à la droite des colonnes figées"), Category("Apparence")> Public Property FrozenSeparationLineWidth() As Short
     Get
-      Return bjg
+      Return _FrozenSeparationLineWidth
     End Get
     Set(ByVal Value As Short)
-      bjg = Value
+      _FrozenSeparationLineWidth = Value
       Me.Invalidate()
     End Set
   End Property
@@ -449,20 +449,20 @@ Partial Public Class VSDataGridView
 
   Public Property Export_Sum_Values() As Boolean
     Get
-      Return biv
+      Return _Export_Sum_Values
     End Get
     Set(ByVal Value As Boolean)
-      biv = Value
+      _Export_Sum_Values = Value
     End Set
   End Property
 
 
   Public Property DataGridViewSumBar As VSDataGridViewSumBar
     Get
-      Return biw
+      Return _DataGridViewSumBar
     End Get
     Set(ByVal Value As VSDataGridViewSumBar)
-      biw = Value
+      _DataGridViewSumBar = Value
     End Set
   End Property
 
@@ -538,7 +538,7 @@ Partial Public Class VSDataGridView
   End Property
   Public ReadOnly Property Groupes As VSDatagridViewHeaderGroupCollection
     Get
-      Return bhh
+      Return _Groupes
     End Get
   End Property
   Friend ReadOnly Property HoveredRow As Integer
@@ -611,15 +611,15 @@ Partial Public Class VSDataGridView
 
   Public Property PermanentFilter() As String
     Get
-      Return bht
+      Return _PermanentFilter
     End Get
     Set(ByVal Value As String)
-      bht = Value
+      _PermanentFilter = Value
       ' With a dependent filter bar, the bar's filter is reapplied together with the new permanent
       ' filter. Otherwise the filter is reapplied as empty.
       If Not FilterBarIndependante Then
-        If Not bhv Is Nothing Then
-          Me.SetFilter(bhv.Filter)
+        If Not _FilterBar Is Nothing Then
+          Me.SetFilter(_FilterBar.Filter)
         Else
           Me.SetFilter("")
         End If
@@ -631,16 +631,16 @@ Partial Public Class VSDataGridView
   End Property
   Public ReadOnly Property ActualFilter() As String
     Get
-      Return bhu
+      Return _ActualFilter
     End Get
   End Property
 
   Public Property FilterBar() As VSDataGridViewFilterBar
     Get
-      Return bhv
+      Return _FilterBar
     End Get
     Set(ByVal Value As VSDataGridViewFilterBar)
-      bhv = Value
+      _FilterBar = Value
     End Set
   End Property
   ''' <summary>
@@ -649,12 +649,12 @@ Partial Public Class VSDataGridView
   ''' </summary>
   Public Property Datasource As Object
     Get
-      Return bhw
+      Return _Datasource
     End Get
     Set(ByVal Value As Object)
-      bhw = Value
-      If Not bhv Is Nothing Then
-        SetFilter(bhv.Filter)
+      _Datasource = Value
+      If Not _FilterBar Is Nothing Then
+        SetFilter(_FilterBar.Filter)
       Else
         Me.SetFilter("")
       End If
@@ -689,7 +689,7 @@ Partial Public Class VSDataGridView
 
 
   Private Sub mappingnameexist()
-    If Not bhw Is Nothing Then
+    If Not _Datasource Is Nothing Then
       Dim objcolumn As VSDataGridViewColumn
       For Each objcolumn In Me.Columns
         Verifier_MappingName(objcolumn)
@@ -704,19 +704,19 @@ Partial Public Class VSDataGridView
 
     Try
 
-      If Not bhw Is Nothing Then
+      If Not _Datasource Is Nothing Then
 
 
         If Not col.DataPropertyName.Trim.Length = 0 Then
-          Dim typed As Type = bhw.GetType()
+          Dim typed As Type = _Datasource.GetType()
 
 
           ' The type check is exact, so a subclass of DataSet, DataTable or DataView takes the
           ' Else branch and leaves the column unchanged. A DataSet also needs a non-blank
           ' DataMember naming the table.
           If typed Is GetType(DataSet) Then
-            If bhx.Trim.Length > 0 Then
-              TypeL = DirectCast(bhw, DataSet).Tables(bhx).Columns(col.DataPropertyName).DataType
+            If _DataMember.Trim.Length > 0 Then
+              TypeL = DirectCast(_Datasource, DataSet).Tables(_DataMember).Columns(col.DataPropertyName).DataType
 
             Else
               Return
@@ -724,10 +724,10 @@ Partial Public Class VSDataGridView
 
 
           ElseIf typed Is GetType(DataTable) Then
-            TypeL = DirectCast(bhw, DataTable).Columns(col.DataPropertyName).DataType
+            TypeL = DirectCast(_Datasource, DataTable).Columns(col.DataPropertyName).DataType
 
           ElseIf typed Is GetType(DataView) Then
-            TypeL = DirectCast(bhw, DataView).Table.Columns(col.DataPropertyName).DataType
+            TypeL = DirectCast(_Datasource, DataView).Table.Columns(col.DataPropertyName).DataType
           Else
 
             TypeL = Nothing
@@ -752,15 +752,15 @@ Partial Public Class VSDataGridView
   End Sub
   Public Property DataMember As String
     Get
-      Return bhx
+      Return _DataMember
     End Get
     Set(ByVal Value As String)
-      bhx = Value
-      If Not bhw Is Nothing Then
+      _DataMember = Value
+      If Not _Datasource Is Nothing Then
         ' The filter is reapplied only when a source exists and the member name is not blank.
-        If bhx.Trim.Length > 0 Then
-          If Not bhv Is Nothing Then
-            SetFilter(bhv.Filter)
+        If _DataMember.Trim.Length > 0 Then
+          If Not _FilterBar Is Nothing Then
+            SetFilter(_FilterBar.Filter)
           Else
             Me.SetFilter("")
           End If
@@ -844,7 +844,7 @@ Partial Public Class VSDataGridView
 
   Public Shadows ReadOnly Property Columns() As VSDataGridViewColumnCollection
     Get
-      Return bil
+      Return _Columns
     End Get
   End Property
 
