@@ -85,7 +85,7 @@ Partial Public Class VSDataGridView
         ' Only printable characters reach the column autocompletion, and only after the base grid
         ' has handled the key.
         If Char.IsLetterOrDigit(kpe.KeyChar) OrElse Char.IsPunctuation(kpe.KeyChar) OrElse Char.IsSymbol(kpe.KeyChar) Then
-            blj(kpe.KeyChar)
+            FindNextRowStartingWith(kpe.KeyChar)
         End If
 
     End Sub

@@ -63,7 +63,7 @@ Partial Public Class VSDataGridView
 
 #Region "Columns"
     ''' <summary>An integer column shows no decimals.</summary>
-    Private Sub blh(ByVal p_Column As VSDataGridViewColumn)
+    Private Sub InitIntegerColumn(ByVal p_Column As VSDataGridViewColumn)
         p_Column.DecimalDigits = 0
     End Sub
 
@@ -88,7 +88,7 @@ Partial Public Class VSDataGridView
     End Sub
 
     ''' <summary>The cursor shown while a column header is dragged to a place it may take.</summary>
-    Private Sub boh()
+    Private Sub InitCursorDragColOK()
         mobCursorDragColOK = Cursors.Hand
     End Sub
 #End Region
@@ -144,7 +144,7 @@ Partial Public Class VSDataGridView
     End Sub
 
     ''' <summary>Every cell changes state: selected cells are unselected and the others selected.</summary>
-    Private Sub bnm()
+    Private Sub InvertCellsSelection()
         For l_Row As Integer = 0 To Me.Rows.Count - 1
             For l_Col As Integer = 0 To Me.Columns.Count - 1
                 Me(l_Row)(l_Col).Selected = Not Me(l_Row)(l_Col).Selected
@@ -162,7 +162,7 @@ Partial Public Class VSDataGridView
 
 #Region "Context menu"
     ''' <summary>Starts a new group of items of the context menu (a separator after the items already there).</summary>
-    Private Sub bmj()
+    Private Sub AddContextMenuSeparator()
         If _ContextMenu.Items.Count > 0 AndAlso Not TypeOf _ContextMenu.Items(_ContextMenu.Items.Count - 1) Is ToolStripSeparator Then
             _ContextMenu.Items.Add(New ToolStripSeparator)
         End If
@@ -215,11 +215,11 @@ Partial Public Class VSDataGridView
 
 #Region "Export"
     ''' <summary>
-    ''' Reports an export step (ProcessingStep, through bml) with its message, Nothing being no
+    ''' Reports an export step (ProcessingStep, through RaiseProcessingStep) with its message, Nothing being no
     ''' message; False when a handler cancelled the export.
     ''' </summary>
     Private Function bShowProgressBar(ByVal p_Percent As Integer, ByVal p_Message As String) As Boolean
-        Return bml(p_Percent, If(p_Message, String.Empty))
+        Return RaiseProcessingStep(p_Percent, If(p_Message, String.Empty))
     End Function
 
     ''' <summary>Fills the OpenOffice sheet with the grid, the number formats taken from its document.</summary>

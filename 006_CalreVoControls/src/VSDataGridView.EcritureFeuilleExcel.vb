@@ -190,7 +190,7 @@ Partial Public Class VSDataGridView
             Next
             ' For 50 rows this reports 0, 2 … 98 and never 100. With no rows the loop is skipped,
             ' so RowCount is never zero here.
-            bml((i_row / RowCount) * 100, "")
+            RaiseProcessingStep((i_row / RowCount) * 100, "")
         Next
 
 

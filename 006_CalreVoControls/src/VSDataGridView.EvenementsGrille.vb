@@ -270,7 +270,7 @@ Partial Public Class VSDataGridView
                 moLastCTRLMouseDownRow = p_EventArgs.RowIndex
                 moLastCTRLMouseDownEndRow = p_EventArgs.RowIndex
             Else
-                blm(p_EventArgs.RowIndex, moLastCTRLMouseDownRow, moLastCTRLMouseDownEndRow)
+                ExtendRowRangeSelection(p_EventArgs.RowIndex, moLastCTRLMouseDownRow, moLastCTRLMouseDownEndRow)
             End If
             MyBase.OnCellMouseDown(p_EventArgs)
         ElseIf ModifierKeys = Keys.Control And (p_EventArgs.Button And MouseButtons.Left) <> 0 Then

@@ -306,11 +306,11 @@ Partial Public Class VSDataGridView
                             End If
 
                             If Me(destHitTestInfo.RowIndex)(destHitTestInfo.ColumnIndex).Selected Then
-                                bmj()
+                                AddContextMenuSeparator()
                                 _ContextMenu.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 4
 
                             Else
-                                bmj()
+                                AddContextMenuSeparator()
                                 _ContextMenu.Items.Add(ag.cge(26785), Nothing, AddressOf SelectionMenu).Tag = 5
 
                             End If
@@ -318,7 +318,7 @@ Partial Public Class VSDataGridView
                             ' The Undo and Redo group is left out entirely when neither action is
                             ' possible.
                             If _UndoRedo.UndoPossible() OrElse _UndoRedo.RedoPossible() Then
-                                bmj()
+                                AddContextMenuSeparator()
                                 If _UndoRedo.UndoPossible() Then
                                     _ContextMenu.Items.Add(ag.cge(26815), Nothing, AddressOf SelectionMenu).Tag = 13
                                 End If
@@ -327,7 +327,7 @@ Partial Public Class VSDataGridView
                                 End If
                             End If
                             If Me._AllowUserToChangeEditionMode = True Then
-                                bmj()
+                                AddContextMenuSeparator()
                                 ' Tag 16 or Tag 17 is chosen according to EditMode, so the handler
                                 ' can tell which one was offered.
                                 If Me.EditMode <> DataGridViewEditMode.EditOnEnter Then
@@ -381,7 +381,7 @@ Partial Public Class VSDataGridView
                                 _ContextMenu.Items.Add(ag.cge(26834), Nothing, AddressOf SelectionMenu).Tag = 8
                                 _ContextMenu.Items.Add(ag.cge(26656), Nothing, AddressOf SelectionMenu).Tag = 9
                                 _ContextMenu.Items.Add(ag.cge(26675), Nothing, AddressOf SelectionMenu).Tag = 10
-                                bmj()
+                                AddContextMenuSeparator()
                                 If Me.Columns(destHitTestInfo.ColumnIndex).Selected = True Then
                                     _ContextMenu.Items.Add(ag.cge(28511), Nothing, AddressOf SelectionMenu).Tag = 11
                                 Else

@@ -273,7 +273,7 @@ Partial Public Class VSDataGridView
                 _PercentStatus = _ProgressBar_ProgressValue_FromRecordCount.Replace(gs_RecordNumberMin, CStr(iRecord + 1))
                 _PercentStatus = _PercentStatus.Replace(gs_RecordNumberMax, CStr(Math.Min(iRecord + 100, iRowCount)))
                 ' A False return means the user cancelled, so the export stops here.
-                If Not bml(_PercentTotal, _PercentStatus) Then
+                If Not RaiseProcessingStep(_PercentTotal, _PercentStatus) Then
                     Return False ' Cancel Click
                 End If
             End If

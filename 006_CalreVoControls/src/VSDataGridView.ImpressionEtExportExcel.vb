@@ -7,7 +7,7 @@ Partial Public Class VSDataGridView
     Private _TitleLines As List(Of String)
 
     ' ------------------------------------------------ nouvelle methode d'impression--------------------- 
-    Private Sub blp(ByVal pNumPage As Boolean)
+    Private Sub PrintHeader(ByVal pNumPage As Boolean)
 
         ' Draws the title, an optional subtitle, an optional page number, the group band and
         ' the column headers, then the separator line. On return _PrintY sits below the headers.
@@ -125,20 +125,20 @@ Partial Public Class VSDataGridView
 
         Hrect.X += Hrect.Width
         If Hrect.X > _PrintArea.Right Then Hrect.X = _PrintArea.Right
-        ' Kept so that blq's separator spans exactly the printed header width.
+        ' Kept so that PrintSeparatorLine's separator spans exactly the printed header width.
         _PrintHeaderRight = Hrect.X
 
-        blq()
+        PrintSeparatorLine()
 
     End Sub
     ''' <summary>
     ''' Draws a rule from _PrintLeft to _PrintHeaderRight at the cursor, then leaves a 3-unit gap.
     ''' </summary>
-    Private Sub blq()
+    Private Sub PrintSeparatorLine()
         _PrintPageArgs.Graphics.DrawLine(Pens.Black, _PrintLeft, _PrintY, _PrintHeaderRight, _PrintY)
         _PrintY += 3
     End Sub
-    Private Sub blr(ByVal pRow As DataGridViewRow, ByVal pIndex As Integer)
+    Private Sub PrintRow(ByVal pRow As DataGridViewRow, ByVal pIndex As Integer)
 
         Dim cellStyle As DataGridViewCellStyle
         Dim CellVal As Object
@@ -256,12 +256,12 @@ Partial Public Class VSDataGridView
     ''' Prints the running total line: the label _BreakSumText with _PreviousBreakValue, then the _BreakSums sum under each
     ''' summed column.
     ''' </summary>
-    Private Sub bls()
+    Private Sub PrintBreakSum()
         Dim sf As New StringFormat
         Dim sBrush As New SolidBrush(Color.Black)
         Dim R As New Rectangle
         Dim iMax As Integer = 0
-        blq()
+        PrintSeparatorLine()
         ' _BreakSumText must not be Nothing. When it is non-empty, _PreviousBreakValue must not be Nothing either.
         If _BreakSumText.Length > 0 Then
             R.X = _PrintLeft
@@ -310,15 +310,15 @@ Partial Public Class VSDataGridView
     End Sub
 
     ''' <summary>
-    ''' Prints the grand total line from _ReportSums. Unlike bls, it clips against the page margins
+    ''' Prints the grand total line from _ReportSums. Unlike PrintBreakSum, it clips against the page margins
     ''' rather than _PrintArea.
     ''' </summary>
-    Private Sub blt()
+    Private Sub PrintReportSum()
         Dim sf As New StringFormat
         Dim sBrush As New SolidBrush(Color.Black)
         Dim R As New Rectangle
         Dim iMax As Integer = 0
-        blq()
+        PrintSeparatorLine()
         If _ReportSumText.Length > 0 Then
             R.X = _PrintLeft
             R.Y = _PrintY

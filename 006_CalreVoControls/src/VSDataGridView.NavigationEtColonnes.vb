@@ -24,7 +24,7 @@ Partial Public Class VSDataGridView
     ''' The Static label lives on between calls, so a call with an empty label reports the last
     ''' non-empty one again. Returns False as soon as any ProcessingStep handler sets Cancel.
     ''' </summary>
-    Private Function bml(p_intTotalStep As Integer, Optional p_strLibStep As String = "") As Boolean
+    Private Function RaiseProcessingStep(p_intTotalStep As Integer, Optional p_strLibStep As String = "") As Boolean
         Static strLibStep As String = ""
         If p_strLibStep.Length > 0 Then
             strLibStep = p_strLibStep
@@ -238,7 +238,7 @@ Partial Public Class VSDataGridView
     End Sub
 
     Public Sub InvertSelection()
-        Me.bnm()
+        Me.InvertCellsSelection()
         Update()
     End Sub
     Protected Overloads Sub ClearSelection(p_intRow As Integer, p_intColumns As Integer, p_blnException As Boolean)
@@ -323,19 +323,19 @@ Partial Public Class VSDataGridView
     Public Sub PrintPage(e As PrintPageEventArgs)
         ' Page printing starts at the top-left of the margin bounds at scale 1. The frame
         ' variants take the caller's position and line limit.
-        Me.blo(e, New Point(e.MarginBounds.X, e.MarginBounds.Y), 0, True, 1.0F)
+        Me.PrintGridPage(e, New Point(e.MarginBounds.X, e.MarginBounds.Y), 0, True, 1.0F)
     End Sub
 
     Public Sub PrintFrame(e As PrintPageEventArgs, p_Location As Point, p_MaxLines As Integer)
-        Me.blo(e, p_Location, p_MaxLines, False, 1.0F)
+        Me.PrintGridPage(e, p_Location, p_MaxLines, False, 1.0F)
     End Sub
 
     Public Sub PrintPage(e As PrintPageEventArgs, p_Echelle As Single)
-        Me.blo(e, New Point(e.MarginBounds.X, e.MarginBounds.Y), 0, True, p_Echelle)
+        Me.PrintGridPage(e, New Point(e.MarginBounds.X, e.MarginBounds.Y), 0, True, p_Echelle)
     End Sub
 
     Public Sub PrintFrame(e As PrintPageEventArgs, p_Location As Point, p_MaxLines As Integer, p_Echelle As Single)
-        Me.blo(e, p_Location, p_MaxLines, False, p_Echelle)
+        Me.PrintGridPage(e, p_Location, p_MaxLines, False, p_Echelle)
     End Sub
 
 
@@ -560,7 +560,7 @@ Partial Public Class VSDataGridView
             Column.Name = p_strLibelle
             Column.DataPropertyName = p_strChamp
             If p_eType = eTextBoxColumnType.Integer Then
-                blh(Column)
+                InitIntegerColumn(Column)
             End If
             If p_TypeSaisie = eDataGridViewTypeSaisie.Bascule Then
                 Column.Bascule = True
@@ -608,7 +608,7 @@ Partial Public Class VSDataGridView
         RaiseEvent Reseted(Me, EventArgs.Empty)
     End Function
 
-    Private Function bmp() As Integer
+    Private Function GetMaxColumnHeaderHeight() As Integer
         Dim maxHeight As Integer = 0
         For Each col As VSDataGridViewColumn In Me.Columns
             Dim colSize As Size = col.HeaderCell.PreferredSize
@@ -627,7 +627,7 @@ Partial Public Class VSDataGridView
     ''' margin: a preferred width of 85 becomes 95. The width is applied only when it exceeds
     ''' MinimumWidth, and then it can also shrink the column.
     ''' </summary>
-    Private Sub bmq()
+    Private Sub AutoSizeColumnWidths()
         For Each current As VSDataGridViewColumn In Me.Columns
             If Not current.Visible Then
                 Continue For
@@ -670,7 +670,7 @@ Partial Public Class VSDataGridView
     End Property
 
 
-    Private Sub bmr(c As Object, e As EventArgs)
+    Private Sub ContextMenu_Opening(c As Object, e As EventArgs)
         Dim cm = CType(c, ContextMenuStrip)
         ' An empty menu is left where it is.
         If cm.Items.Count <> 0 Then

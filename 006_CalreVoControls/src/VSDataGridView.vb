@@ -184,7 +184,7 @@ Partial Public Class VSDataGridView
       _ShowFrozenSeparationLine = True
       _FrozenSeparationLineWidth = 2
       _FrozenSeparationLineColor = Color.Blue
-      boh()
+      InitCursorDragColOK()
       _DropBeforeLineColor = Color.FromArgb(255, 0, 255, 0)
       _DropAfterLineColor = Color.FromArgb(255, 255, 0, 0)
       _AllowMultiSelectionByMouseMove = True
@@ -193,7 +193,7 @@ Partial Public Class VSDataGridView
       bij = False
       Me.DoubleBuffered = True
       _ExportZeroValueVisible = True
-      AddHandler _ContextMenu.Opening, AddressOf bmr
+      AddHandler _ContextMenu.Opening, AddressOf ContextMenu_Opening
     Catch ex As Exception
     End Try
   End Sub
@@ -209,7 +209,7 @@ Partial Public Class VSDataGridView
         EndEdit()
       End If
     End If
-    ' Goes through the Datasource setter, so SetFilter and bmq run with no source.
+    ' Goes through the Datasource setter, so SetFilter and AutoSizeColumnWidths run with no source.
     Datasource = Nothing
     _ContextMenu.Dispose()
 
@@ -262,7 +262,7 @@ Partial Public Class VSDataGridView
     _AllowUserToChangeEditionMode = False
     _ActivateEnhancedCopyMode = False
     _TitleFont = Me.Font
-    bli(-1)
+    SetFindStringColumn(-1)
 
     RowTemplate = New VSDataGridViewRow()
     TopLeftHeaderCell = New VSDataGridViewTopLeftHeaderCell()
@@ -644,7 +644,7 @@ Partial Public Class VSDataGridView
     End Set
   End Property
   ''' <summary>
-  ''' Assigning a source reapplies the filter and then calls bmq. Assigning Nothing runs the same
+  ''' Assigning a source reapplies the filter and then calls AutoSizeColumnWidths. Assigning Nothing runs the same
   ''' steps.
   ''' </summary>
   Public Property Datasource As Object
@@ -658,7 +658,7 @@ Partial Public Class VSDataGridView
       Else
         Me.SetFilter("")
       End If
-      bmq()
+      AutoSizeColumnWidths()
     End Set
   End Property
   Public Shadows Property SelectionMode As DataGridViewSelectionMode
@@ -933,7 +933,7 @@ Partial Public Class VSDataGridView
   ''' Sets the column used for type-to-find. Changing the column forgets the last match, and the
   ''' typed character is reset either way.
   ''' </summary>
-  Private Sub bli(ByVal Value As Int32)
+  Private Sub SetFindStringColumn(ByVal Value As Int32)
     If Value <> _FindStringColumn Then
       _FindStringRow = -1
       _FindStringColumn = Value
@@ -944,7 +944,7 @@ Partial Public Class VSDataGridView
   ''' Finds the next row whose value in column _FindStringColumn starts with the typed character. Letters are
   ''' lowered, so the match ignores case. A column of -1 turns the search off.
   ''' </summary>
-  Private Sub blj(ByVal Value As Char)
+  Private Sub FindNextRowStartingWith(ByVal Value As Char)
     If _FindStringColumn <> -1 Then
       If Char.IsLetter(Value) Then
         Value = Char.ToLower(Value)
@@ -994,7 +994,7 @@ Partial Public Class VSDataGridView
   ''' Deselects an inclusive row range given in either order. Indices outside the grid are skipped,
   ''' so callers may pass -1 or Rows.Count.
   ''' </summary>
-  Private Sub blk(ByVal pi_intDeb As Integer, ByVal pi_intFin As Integer)
+  Private Sub DeselectRowRange(ByVal pi_intDeb As Integer, ByVal pi_intFin As Integer)
     If pi_intDeb < pi_intFin Then
       For i As Int32 = pi_intDeb To pi_intFin
         If i >= 0 AndAlso i < Rows.Count Then
@@ -1017,7 +1017,7 @@ Partial Public Class VSDataGridView
   ''' Selects an inclusive row range given in either order, with the same bounds skipping as the
   ''' deselect routine.
   ''' </summary>
-  Private Sub bll(ByVal pi_intDeb As Integer, ByVal pi_intFin As Integer)
+  Private Sub SelectRowRange(ByVal pi_intDeb As Integer, ByVal pi_intFin As Integer)
     If pi_intDeb < pi_intFin Then
       For i As Int32 = pi_intDeb To pi_intFin
         If i >= 0 AndAlso i < Rows.Count Then
@@ -1042,54 +1042,54 @@ Partial Public Class VSDataGridView
   ''' keeping the anchor pi_intIndiceDebutZoneSelectionnee. Only rows whose state changes are
   ''' touched. A new index outside the grid is ignored.
   ''' </summary>
-  Private Sub blm(ByVal pi_intIndiceNouveau As Int32, ByVal pi_intIndiceDebutZoneSelectionnee As Int32, ByVal pi_intIndiceDernier As Int32)
+  Private Sub ExtendRowRangeSelection(ByVal pi_intIndiceNouveau As Int32, ByVal pi_intIndiceDebutZoneSelectionnee As Int32, ByVal pi_intIndiceDernier As Int32)
     If pi_intIndiceNouveau >= 0 AndAlso pi_intIndiceNouveau < Rows.Count Then
       If pi_intIndiceDebutZoneSelectionnee < pi_intIndiceDernier Then
         'Debut < Dernier 
         If pi_intIndiceNouveau < pi_intIndiceDebutZoneSelectionnee Then
           'Nouveau < Debut < Dernier
-          bll(pi_intIndiceNouveau, pi_intIndiceDebutZoneSelectionnee - 1)
+          SelectRowRange(pi_intIndiceNouveau, pi_intIndiceDebutZoneSelectionnee - 1)
           ' For example, anchor 5, last 8, new 3: rows 3 to 4 are selected and rows 6 to 8 are
           ' deselected.
-          blk(pi_intIndiceDebutZoneSelectionnee + 1, pi_intIndiceDernier)
+          DeselectRowRange(pi_intIndiceDebutZoneSelectionnee + 1, pi_intIndiceDernier)
         ElseIf pi_intIndiceNouveau = pi_intIndiceDebutZoneSelectionnee Then
           'Nouveau = Debut < Dernier
-          blk(pi_intIndiceDebutZoneSelectionnee + 1, pi_intIndiceDernier)
+          DeselectRowRange(pi_intIndiceDebutZoneSelectionnee + 1, pi_intIndiceDernier)
         ElseIf pi_intIndiceNouveau < pi_intIndiceDernier Then
           'Debut < Nouveau < Dernier
-          blk(pi_intIndiceNouveau + 1, pi_intIndiceDernier)
+          DeselectRowRange(pi_intIndiceNouveau + 1, pi_intIndiceDernier)
         ElseIf pi_intIndiceNouveau <> pi_intIndiceDernier Then
           'Debut < Dernier < Nouveau 
-          bll(pi_intIndiceDernier + 1, pi_intIndiceNouveau)
+          SelectRowRange(pi_intIndiceDernier + 1, pi_intIndiceNouveau)
           'Dernier = Nouveau --> pas d'opération
         End If
       ElseIf pi_intIndiceDebutZoneSelectionnee = pi_intIndiceDernier Then
         'Debut = Dernier 
         If pi_intIndiceNouveau < pi_intIndiceDebutZoneSelectionnee Then
           'Nouveau < Debut = Dernier
-          bll(pi_intIndiceNouveau, pi_intIndiceDebutZoneSelectionnee - 1)
+          SelectRowRange(pi_intIndiceNouveau, pi_intIndiceDebutZoneSelectionnee - 1)
         ElseIf pi_intIndiceNouveau <> pi_intIndiceDebutZoneSelectionnee Then
           'Debut = Dernier < Nouveau 
-          bll(pi_intIndiceDernier + 1, pi_intIndiceNouveau)
+          SelectRowRange(pi_intIndiceDernier + 1, pi_intIndiceNouveau)
           'Dernier = Nouveau --> pas d'opération
         End If
       Else
         ' Dernier < Debut 
         If pi_intIndiceNouveau > pi_intIndiceDebutZoneSelectionnee Then
           ' Dernier < Debut < Nouveau
-          bll(pi_intIndiceDebutZoneSelectionnee + 1, pi_intIndiceNouveau)
+          SelectRowRange(pi_intIndiceDebutZoneSelectionnee + 1, pi_intIndiceNouveau)
           ' For example, last 2, anchor 6, new 9: rows 7 to 9 are selected and rows 2 to 5 are
           ' deselected.
-          blk(pi_intIndiceDernier, pi_intIndiceDebutZoneSelectionnee - 1)
+          DeselectRowRange(pi_intIndiceDernier, pi_intIndiceDebutZoneSelectionnee - 1)
         ElseIf pi_intIndiceNouveau = pi_intIndiceDebutZoneSelectionnee Then
           ' Dernier < Debut = Nouveau
-          blk(pi_intIndiceDebutZoneSelectionnee - 1, pi_intIndiceDernier)
+          DeselectRowRange(pi_intIndiceDebutZoneSelectionnee - 1, pi_intIndiceDernier)
         ElseIf pi_intIndiceNouveau < pi_intIndiceDernier Then
           'Nouveau < Dernier < Debut 
-          bll(pi_intIndiceNouveau, pi_intIndiceDernier - 1)
+          SelectRowRange(pi_intIndiceNouveau, pi_intIndiceDernier - 1)
         ElseIf pi_intIndiceNouveau <> pi_intIndiceDernier Then
           'Dernier < Nouveau < Debut 
-          blk(pi_intIndiceDernier, pi_intIndiceNouveau - 1)
+          DeselectRowRange(pi_intIndiceDernier, pi_intIndiceNouveau - 1)
         End If
 
       End If
@@ -1100,7 +1100,7 @@ Partial Public Class VSDataGridView
   ''' Equality used for break detection. Two DBNull values count as equal, and DBNull never equals a
   ''' real value. Other values use Visual Basic's late-bound "=".
   ''' </summary>
-  Private Function bln(ByVal pi_objVal1 As Object, ByVal pi_objVal2 As Object) As Boolean
+  Private Function BreakValuesEqual(ByVal pi_objVal1 As Object, ByVal pi_objVal2 As Object) As Boolean
     If pi_objVal1 Is System.DBNull.Value And pi_objVal2 Is System.DBNull.Value Then
       Return True
     ElseIf pi_objVal1 Is System.DBNull.Value Or pi_objVal2 Is System.DBNull.Value Then
@@ -1117,7 +1117,7 @@ Partial Public Class VSDataGridView
   ''' coming page and is 0 only at the start of a report, so state carried in fields links one call
   ''' to the next.
   ''' </summary>
-  Private Sub blo(ByVal Value As System.Drawing.Printing.PrintPageEventArgs, ByVal m_mouse As Point, ByVal ri As Int32, ByVal first As Boolean, ByVal Zoom_seuil As Single)
+  Private Sub PrintGridPage(ByVal Value As System.Drawing.Printing.PrintPageEventArgs, ByVal m_mouse As Point, ByVal ri As Int32, ByVal first As Boolean, ByVal Zoom_seuil As Single)
 
     _PrintPageArgs = Value
 
@@ -1168,16 +1168,16 @@ Partial Public Class VSDataGridView
     End If
 
 
-    blp(first)
+    PrintHeader(first)
 
     Dim i2 As Int32
     Dim y As Object
 
     ' Each page resumes at _PrintNextRow, the row after the last one printed on the previous page.
     For i2 = _PrintNextRow To RowCount - 1
-      blr(Rows(i2), i2)
+      PrintRow(Rows(i2), i2)
       If CellBorderStyle <> DataGridViewCellBorderStyle.None Then
-        blq()
+        PrintSeparatorLine()
       End If
 
 
@@ -1193,7 +1193,7 @@ Partial Public Class VSDataGridView
           y = Rows(i2)(CInt(_BreakMappingName)).Value
           ' A change in the break value after this row ends the page. The old value moves to _PreviousBreakValue
           ' and the next page starts at the following row.
-          If Not bln(_BreakValue, y) Then
+          If Not BreakValuesEqual(_BreakValue, y) Then
             _PageEndedOnBreak = True
             _PreviousBreakValue = _BreakValue
             _BreakValue = y
@@ -1216,7 +1216,7 @@ Partial Public Class VSDataGridView
 
     ' Subtotals are printed when the page ended on a break, not when it ended on page height.
     If _PageEndedOnBreak AndAlso _BreakSumPrinted Then
-      bls()
+      PrintBreakSum()
 
     End If
 
@@ -1226,10 +1226,10 @@ Partial Public Class VSDataGridView
     If Not Value.HasMorePages Then
 
       If _BreakSumPrinted Then
-        bls()
+        PrintBreakSum()
       End If
       If _ReportSumPrinted Then
-        blt()
+        PrintReportSum()
       End If
       _PrintNextRow = 0
       _PrintPageNumber = 0
