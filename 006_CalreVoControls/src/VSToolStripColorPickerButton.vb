@@ -54,7 +54,7 @@ Public Delegate Sub VSToolStripColorClickEventHandler(ByVal p_object As Object, 
 Public Class VSToolStripColorPickerButton
     Inherits ToolStripDropDownButton
 
-    Friend WithEvents ckt As ToolStripDropDown
+    Friend WithEvents m_ColorDropDown As ToolStripDropDown
 
     <System.ComponentModel.Browsable(False),
     System.ComponentModel.DesignerSerializationVisibility(System.ComponentModel.DesignerSerializationVisibility.Hidden)> _
@@ -95,15 +95,15 @@ Public Class VSToolStripColorPickerButton
     ''' </summary>
     Public Sub InitializeColorPicker()
         ' Vérifie si les membres sont correct
-        Me.ckt = New ToolStripDropDown
+        Me.m_ColorDropDown = New ToolStripDropDown
         If IsHorizontal Then
             ' Any RowCount below 2, including 0 or negative values, gives a single horizontal
             ' stack with overflow.
             If RowCount < 2 Then
-                ckt.LayoutStyle = ToolStripLayoutStyle.HorizontalStackWithOverflow
+                m_ColorDropDown.LayoutStyle = ToolStripLayoutStyle.HorizontalStackWithOverflow
             Else
-                ckt.LayoutStyle = ToolStripLayoutStyle.Table
-                With CType(ckt.LayoutSettings, TableLayoutSettings)
+                m_ColorDropDown.LayoutStyle = ToolStripLayoutStyle.Table
+                With CType(m_ColorDropDown.LayoutSettings, TableLayoutSettings)
                     ' The row count is fixed and extra items add columns, e.g. 10 colours with
                     ' RowCount 3 need 4 columns.
                     .GrowStyle = TableLayoutPanelGrowStyle.AddColumns
@@ -112,10 +112,10 @@ Public Class VSToolStripColorPickerButton
             End If
         Else
             If ColumnCount < 2 Then
-                ckt.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow
+                m_ColorDropDown.LayoutStyle = ToolStripLayoutStyle.VerticalStackWithOverflow
             Else
-                ckt.LayoutStyle = ToolStripLayoutStyle.Table
-                With CType(ckt.LayoutSettings, TableLayoutSettings)
+                m_ColorDropDown.LayoutStyle = ToolStripLayoutStyle.Table
+                With CType(m_ColorDropDown.LayoutSettings, TableLayoutSettings)
                     .GrowStyle = TableLayoutPanelGrowStyle.AddRows
                     .ColumnCount = ColumnCount
                 End With
@@ -128,9 +128,9 @@ Public Class VSToolStripColorPickerButton
         For Each l_color As Color In Me.Colors
             ltsi = New VSToolStripColorPickerItem(l_color)
             AddHandler ltsi.Click, AddressOf Item_Click
-            ckt.Items.Add(ltsi)
+            m_ColorDropDown.Items.Add(ltsi)
         Next
-        Me.DropDown = ckt
+        Me.DropDown = m_ColorDropDown
     End Sub
 
     Private Sub Item_Click(ByVal p_object As Object, ByVal p_EArgs As EventArgs)
