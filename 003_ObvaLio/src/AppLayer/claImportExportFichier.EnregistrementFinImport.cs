@@ -12,7 +12,7 @@ namespace ObvaLio.AppLayer
         {
             // EstNouveau is read before saving because a successful Enregistrer can change it; the
             // captured value decides which counter and which change entry apply.
-            bool flag = p_lien.EstNouveau;
+            bool blnEstNouveau = p_lien.EstNouveau;
             // Only valid links are saved, counted or recorded; an invalid link is skipped silently
             // but is still unloaded below, and the method returns true either way.
             if (p_lien.EstValide)
@@ -23,7 +23,7 @@ namespace ObvaLio.AppLayer
                     // counter moves, so the summary totals leave it out.
                     if (!p_infoFichier.NoError)
                     {
-                        if (flag)
+                        if (blnEstNouveau)
                             ++this._NbLink.Create.ErrorCounter;
                         else if (p_lien.ASupprimer)
                             ++this._NbLink.Delete.ErrorCounter;
@@ -32,7 +32,7 @@ namespace ObvaLio.AppLayer
                     }
                     this.fm_Ecrire_Error_Journal(p_lien.Dernier_Message, p_infoFichier.LigneFichier, p_infoFichier.NomFichier, p_infoFichier.NoError);
                 }
-                else if (flag)
+                else if (blnEstNouveau)
                 {
                     ++this._NbLink.Create.OkCounter;
                     claModifLien instance = new claModifLien(p_lien.Enregistrement.ID_TACHE_SOURCE, p_lien.Enregistrement.ID_TACHE_DESTINATION, 1, eTypeActionModification.Ajout);
@@ -88,10 +88,10 @@ namespace ObvaLio.AppLayer
         }
         private bool f_enregistreCommentaires(claImportExportFichier.strGestFichier p_infoFichier, claAppGestionTacheCommentaire p_Commentaire)
         {
-            claModifTache claModifTache;
+            claModifTache oModifTache;
             int _id_utilisateur = p_Commentaire.ID_USER;
             long _id_tache = p_Commentaire.ID_TACHE;
-            bool flag2 = p_Commentaire.EstNouveau;
+            bool blnEstNouveau = p_Commentaire.EstNouveau;
             if (p_Commentaire.EstValide)
             {
                 bool _alerter = false;
@@ -102,7 +102,7 @@ namespace ObvaLio.AppLayer
                 {
                     if (!p_infoFichier.NoError)
                     {
-                        if (flag2)
+                        if (blnEstNouveau)
                         {
                             this._NbComms.Create.ErrorCounter++;
                         }
@@ -132,14 +132,14 @@ namespace ObvaLio.AppLayer
                         {
                             if (_alerter)
                             {
-                                bool flag = false;
+                                bool blnDejaPresent = false;
                                 // The alert is raised for the task's current start and end dates
                                 // and is left unacknowledged, so the user has to acknowledge it.
-                                if (oTache.Alertes.Ajouter_Alerte(eFamille_Alerte.Erreur_Lies_Process, eClasse_Alerte.Notification, eNumero_Alerte.MEMO_Notification_Alerte, _id_utilisateur, oTache.Date_Debut_Tache, oTache.Date_Fin_Tache, ref flag))
+                                if (oTache.Alertes.Ajouter_Alerte(eFamille_Alerte.Erreur_Lies_Process, eClasse_Alerte.Notification, eNumero_Alerte.MEMO_Notification_Alerte, _id_utilisateur, oTache.Date_Debut_Tache, oTache.Date_Fin_Tache, ref blnDejaPresent))
                                 {
                                     oTache.Alertes.Dernier_Ajouter.Alerte_Acquittee = false;
-                                    int num2 = -1;
-                                    oTache.Alertes.Dernier_Ajouter.Valider(ref num2);
+                                    int intCodeRetourAlerte = -1;
+                                    oTache.Alertes.Dernier_Ajouter.Valider(ref intCodeRetourAlerte);
                                     oTache.Alertes.Dernier_Ajouter.Enregistrer();
                                 }
                             }
@@ -163,15 +163,15 @@ namespace ObvaLio.AppLayer
 
                         // Records an alert change on the task so that ColModifTache consumers
                         // refresh it. The cast assumes the task identifier fits in an int.
-                        claModifTache = new claModifTache((int)oTache.Identifiant);
-                        claModifTache.Action = eTypeActionModification.Modification;
-                        claModifTache.ModifAlerte = true;
-                        this._oPlanning.ColModifTache.Add(claModifTache);
+                        oModifTache = new claModifTache((int)oTache.Identifiant);
+                        oModifTache.Action = eTypeActionModification.Modification;
+                        oModifTache.ModifAlerte = true;
+                        this._oPlanning.ColModifTache.Add(oModifTache);
 
-                        int num3 = -1;
+                        int intCodeRetour = -1;
                         // The task is saved only if it passes validation; a failed validation is
                         // not logged.
-                        if (oTache.Valider(ref num3))
+                        if (oTache.Valider(ref intCodeRetour))
                         {
                             oTache.Enregistrer();
                         }
@@ -188,10 +188,10 @@ namespace ObvaLio.AppLayer
         /// </summary>
         private bool f_enregistre1Commentaires(claImportExportFichier.strListElementImport p_Element, claAppGestionTacheCommentaire p_Commentaire)
         {
-            claModifTache claModifTache;
+            claModifTache oModifTache;
             int _id_utilisateur = p_Commentaire.ID_USER;
             long _id_tache = p_Commentaire.ID_TACHE;
-            bool flag2 = p_Commentaire.EstNouveau;
+            bool blnEstNouveau = p_Commentaire.EstNouveau;
             if (p_Commentaire.EstValide)
             {
                 bool _alerter = false;
@@ -200,7 +200,7 @@ namespace ObvaLio.AppLayer
                 {
                     if (!this._noError)
                     {
-                        if (flag2)
+                        if (blnEstNouveau)
                         {
                             this._NbComms.Create.ErrorCounter++;
                         }
@@ -213,8 +213,8 @@ namespace ObvaLio.AppLayer
                             this._NbComms.Modify.ErrorCounter++;
                         }
                     }
-                    string text = this._oBag.Local.GetText(Asy.Id_Res, "_#1694", "Tentative Création/Modification Commentaire utilisateur sur tâche [ID: %1] pour l'utilisateur %2", p_Commentaire.TacheMaitre.Identifiant_ERP, _id_utilisateur.ToString());
-                    this.fm_Ecrire_Error_Journal(text + " " + p_Commentaire.Dernier_Message, p_Element.numLigne, p_Element.NomFichier, this._noError);
+                    string strMessage = this._oBag.Local.GetText(Asy.Id_Res, "_#1694", "Tentative Création/Modification Commentaire utilisateur sur tâche [ID: %1] pour l'utilisateur %2", p_Commentaire.TacheMaitre.Identifiant_ERP, _id_utilisateur.ToString());
+                    this.fm_Ecrire_Error_Journal(strMessage + " " + p_Commentaire.Dernier_Message, p_Element.numLigne, p_Element.NomFichier, this._noError);
                 }
                 else
                 {
@@ -227,12 +227,12 @@ namespace ObvaLio.AppLayer
                         {
                             if (_alerter)
                             {
-                                bool flag = false;
-                                if (oTache.Alertes.Ajouter_Alerte(eFamille_Alerte.Erreur_Lies_Process, eClasse_Alerte.Notification, eNumero_Alerte.MEMO_Notification_Alerte, _id_utilisateur, oTache.Date_Debut_Tache, oTache.Date_Fin_Tache, ref flag))
+                                bool blnDejaPresent = false;
+                                if (oTache.Alertes.Ajouter_Alerte(eFamille_Alerte.Erreur_Lies_Process, eClasse_Alerte.Notification, eNumero_Alerte.MEMO_Notification_Alerte, _id_utilisateur, oTache.Date_Debut_Tache, oTache.Date_Fin_Tache, ref blnDejaPresent))
                                 {
                                     oTache.Alertes.Dernier_Ajouter.Alerte_Acquittee = false;
-                                    int num2 = -1;
-                                    oTache.Alertes.Dernier_Ajouter.Valider(ref num2);
+                                    int intCodeRetourAlerte = -1;
+                                    oTache.Alertes.Dernier_Ajouter.Valider(ref intCodeRetourAlerte);
                                     oTache.Alertes.Dernier_Ajouter.Enregistrer();
                                 }
                             }
@@ -248,13 +248,13 @@ namespace ObvaLio.AppLayer
                             this._NbComms.Delete.OkCounter++;
                         }
 
-                        claModifTache = new claModifTache((int)oTache.Identifiant);
-                        claModifTache.Action = eTypeActionModification.Modification;
-                        claModifTache.ModifAlerte = true;
-                        this._oPlanning.ColModifTache.Add(claModifTache);
+                        oModifTache = new claModifTache((int)oTache.Identifiant);
+                        oModifTache.Action = eTypeActionModification.Modification;
+                        oModifTache.ModifAlerte = true;
+                        this._oPlanning.ColModifTache.Add(oModifTache);
 
-                        int num3 = -1;
-                        if (oTache.Valider(ref num3))
+                        int intCodeRetour = -1;
+                        if (oTache.Valider(ref intCodeRetour))
                         {
                             oTache.Enregistrer();
                         }
@@ -275,33 +275,33 @@ namespace ObvaLio.AppLayer
         private bool f_sauvegardeFichier()
         {
             System.IO.FileInfo fileInfo = null;
-            string text = string.Empty;
+            string strFichierBackup = string.Empty;
 
 
             try
             {
                 string[] files = System.IO.Directory.GetFiles(_nomRepertoire + "\\", "import_*.csv");
 
-                foreach (string text2 in files)
+                foreach (string strFichierImport in files)
                 {
-                    fileInfo = new System.IO.FileInfo(text2);
+                    fileInfo = new System.IO.FileInfo(strFichierImport);
                     // A file is marked .err when a global file error occurred, or when it is
                     // listed by name or by full path in the error list.
-                    if (this._blnErreurFichier || this._listFichiersErreur.Contains(fileInfo.Name) || this._listFichiersErreur.Contains(text2))
+                    if (this._blnErreurFichier || this._listFichiersErreur.Contains(fileInfo.Name) || this._listFichiersErreur.Contains(strFichierImport))
                     {
                         // File.Copy without overwrite throws if the target already exists in the
                         // history folder; the catch then stops archiving the remaining files.
-                        System.IO.File.Copy(text2, this._repertoire_histo_date + fileInfo.Name + ".err");
+                        System.IO.File.Copy(strFichierImport, this._repertoire_histo_date + fileInfo.Name + ".err");
                     }
                     else
                     {
-                        System.IO.File.Copy(text2, this._repertoire_histo_date + fileInfo.Name + ".ok");
+                        System.IO.File.Copy(strFichierImport, this._repertoire_histo_date + fileInfo.Name + ".ok");
                     }
                     // After a global file error the source files are kept in place so they can be
                     // imported again; otherwise each file is deleted once it has been copied.
                     if (!this._blnErreurFichier)
                     {
-                        System.IO.File.Delete(text2);
+                        System.IO.File.Delete(strFichierImport);
                     }
                 }
             }
@@ -311,32 +311,32 @@ namespace ObvaLio.AppLayer
                 // failed. If GetFiles itself throws, fileInfo is null and nothing is logged.
                 if (fileInfo != null)
                 {
-                    string text3 = this._oLocal.GetText(Asy.Id_Res, "_#0172", "La sauvegarde du fichier CSV %1 a échoué.", fileInfo.Name) + Environment.NewLine + ex.Message;
-                    this.fm_Ecrire_Warning_Journal(text3, -1, "");
+                    string strMessage = this._oLocal.GetText(Asy.Id_Res, "_#0172", "La sauvegarde du fichier CSV %1 a échoué.", fileInfo.Name) + Environment.NewLine + ex.Message;
+                    this.fm_Ecrire_Warning_Journal(strMessage, -1, "");
                 }
             }
             try
             {
-                text = this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information_Base, eSousChapitreSysRegistre_Information.Information_Base, eCleSysRegistre_Information_Base.Nom_Courant_Base).ToString();
+                strFichierBackup = this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information_Base, eSousChapitreSysRegistre_Information.Information_Base, eCleSysRegistre_Information_Base.Nom_Courant_Base).ToString();
                 // The backup name is the current database name followed by the plan file path,
                 // with "directplanning" replaced by ".".
-                text += this._oPlanning.FileInfo.FilePath.Replace("directplanning", ".");
-                text = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\\Example Vendor\\DirectPlanning 4\\Backup\\" + text + ".backup.dpl2";
-                if (System.IO.File.Exists(text))
+                strFichierBackup += this._oPlanning.FileInfo.FilePath.Replace("directplanning", ".");
+                strFichierBackup = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\\Example Vendor\\DirectPlanning 4\\Backup\\" + strFichierBackup + ".backup.dpl2";
+                if (System.IO.File.Exists(strFichierBackup))
                 {
-                    System.IO.File.Delete(text);
+                    System.IO.File.Delete(strFichierBackup);
                 }
                 // If no save file exists, the old backup has still been deleted and no new one is
                 // written, yet the method returns true.
                 if (System.IO.File.Exists(this._fichierSauvegarde))
                 {
-                    System.IO.File.Copy(this._fichierSauvegarde, text);
+                    System.IO.File.Copy(this._fichierSauvegarde, strFichierBackup);
                 }
                 return true;
             }
             catch (Exception ex2)
             {
-                this.fm_Ecrire_Warning_Journal(this._oLocal.GetText(Asy.Id_Res, "_#0173", "L'enregistrement du fichier de sauvegarde %1 a échoué.", text) + Environment.NewLine + ex2.Message, -1, "");
+                this.fm_Ecrire_Warning_Journal(this._oLocal.GetText(Asy.Id_Res, "_#0173", "L'enregistrement du fichier de sauvegarde %1 a échoué.", strFichierBackup) + Environment.NewLine + ex2.Message, -1, "");
                 return false;
             }
         }
@@ -366,32 +366,32 @@ namespace ObvaLio.AppLayer
         private void f_termineImport()
         {
             this._journal.AjouterInfo("== " + this._oLocal.GetText(Asy.Id_Res, "_#0174", "Bilan de l'import") + " =========================================================");
-            string text;
+            string strLibelle;
             if (this._NbDonneeRef.Create.OkCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1499", "données de références créées avec succès");
-                fm_Ecrire_Info_Bilan_Journal(this._NbDonneeRef.Create.OkCounter, text, false);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1499", "données de références créées avec succès");
+                fm_Ecrire_Info_Bilan_Journal(this._NbDonneeRef.Create.OkCounter, strLibelle, false);
             }
             if (this._NbDonneeRef.Create.ErrorCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1500", "erreurs rencontrées lors d'une tentative de création de donnée de référence");
-                fm_Ecrire_Info_Bilan_Journal(this._NbDonneeRef.Create.ErrorCounter, text, true);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1500", "erreurs rencontrées lors d'une tentative de création de donnée de référence");
+                fm_Ecrire_Info_Bilan_Journal(this._NbDonneeRef.Create.ErrorCounter, strLibelle, true);
             }
             if (this._NbDonneeRef.Modify.OkCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1501", "données de références modifiées avec succès", this._NbDonneeRef.Modify.OkCounter.ToString());
-                fm_Ecrire_Info_Bilan_Journal(this._NbDonneeRef.Modify.OkCounter, text, false);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1501", "données de références modifiées avec succès", this._NbDonneeRef.Modify.OkCounter.ToString());
+                fm_Ecrire_Info_Bilan_Journal(this._NbDonneeRef.Modify.OkCounter, strLibelle, false);
             }
             if (this._NbDonneeRef.Modify.ErrorCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1502", "erreurs rencontrées lors d'une tentative de modification de donnée de référence.", this._NbDonneeRef.Modify.ErrorCounter.ToString());
-                fm_Ecrire_Info_Bilan_Journal(this._NbDonneeRef.Modify.ErrorCounter, text, true);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1502", "erreurs rencontrées lors d'une tentative de modification de donnée de référence.", this._NbDonneeRef.Modify.ErrorCounter.ToString());
+                fm_Ecrire_Info_Bilan_Journal(this._NbDonneeRef.Modify.ErrorCounter, strLibelle, true);
             }
-            int num = this._NbEntite.Length - 1;
+            int intDernierIndex = this._NbEntite.Length - 1;
             // _NbEntite is indexed from 0 while entity numbers start at 1, so entry i describes
             // entity i + 1. Entities whose configuration cannot be loaded are left out of the
             // summary.
-            for (int i = 0; i <= num; i++)
+            for (int i = 0; i <= intDernierIndex; i++)
             {
                 if (this._NbEntite[i].OkCounter > 0 | this._NbEntite[i].ErrorCounter > 0)
                 {
@@ -399,12 +399,12 @@ namespace ObvaLio.AppLayer
                     oEntite.Lecture_Seule = true;
                     if (oEntite.Charger(i + 1))
                     {
-                        text = this._oLocal.GetText(Asy.Id_Res, "_#0175", "entités %1 ( %2 ) importées", oEntite.Numero.ToString(), oEntite.Enregistrement.LABEL_ENTITE);
-                        fm_Ecrire_Info_Bilan_Journal(this._NbEntite[i].OkCounter, text, false);
+                        strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#0175", "entités %1 ( %2 ) importées", oEntite.Numero.ToString(), oEntite.Enregistrement.LABEL_ENTITE);
+                        fm_Ecrire_Info_Bilan_Journal(this._NbEntite[i].OkCounter, strLibelle, false);
                         if (this._NbEntite[i].ErrorCounter != 0)
                         {
-                            text = this._oLocal.GetText(Asy.Id_Res, "_#0176", "erreurs rencontrées lors d'une tentative de modification   d'entité %1 ( %2 )", oEntite.Numero.ToString(), oEntite.Enregistrement.LABEL_ENTITE);
-                            fm_Ecrire_Info_Bilan_Journal(this._NbEntite[i].ErrorCounter, text, true);
+                            strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#0176", "erreurs rencontrées lors d'une tentative de modification   d'entité %1 ( %2 )", oEntite.Numero.ToString(), oEntite.Enregistrement.LABEL_ENTITE);
+                            fm_Ecrire_Info_Bilan_Journal(this._NbEntite[i].ErrorCounter, strLibelle, true);
                         }
                     }
                     oEntite.Decharger();
@@ -413,104 +413,104 @@ namespace ObvaLio.AppLayer
 
             if (this._NbTask.Create.OkCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1059", "tâches créées");
-                fm_Ecrire_Info_Bilan_Journal(this._NbTask.Create.OkCounter, text, false);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1059", "tâches créées");
+                fm_Ecrire_Info_Bilan_Journal(this._NbTask.Create.OkCounter, strLibelle, false);
             }
             if (this._NbTask.Create.ErrorCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1060", "erreurs rencontrées lors d'une tentative de création de tâche", this._NbTask.Create.ErrorCounter.ToString());
-                fm_Ecrire_Info_Bilan_Journal(this._NbTask.Create.ErrorCounter, text, true);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1060", "erreurs rencontrées lors d'une tentative de création de tâche", this._NbTask.Create.ErrorCounter.ToString());
+                fm_Ecrire_Info_Bilan_Journal(this._NbTask.Create.ErrorCounter, strLibelle, true);
             }
             if (this._NbTask.Modify.OkCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1061", "tâches modifiées");
-                fm_Ecrire_Info_Bilan_Journal(this._NbTask.Modify.OkCounter, text, false);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1061", "tâches modifiées");
+                fm_Ecrire_Info_Bilan_Journal(this._NbTask.Modify.OkCounter, strLibelle, false);
             }
             if (this._NbTask.Modify.ErrorCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1062", "erreurs rencontrées lors d'une tentative de modification de tâche");
-                fm_Ecrire_Info_Bilan_Journal(this._NbTask.Modify.ErrorCounter, text, true);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1062", "erreurs rencontrées lors d'une tentative de modification de tâche");
+                fm_Ecrire_Info_Bilan_Journal(this._NbTask.Modify.ErrorCounter, strLibelle, true);
             }
             if (this._NbTask.Delete.OkCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1063", "tâches supprimées");
-                fm_Ecrire_Info_Bilan_Journal(this._NbTask.Delete.OkCounter, text, false);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1063", "tâches supprimées");
+                fm_Ecrire_Info_Bilan_Journal(this._NbTask.Delete.OkCounter, strLibelle, false);
             }
             if (this._NbTask.Delete.ErrorCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1064", "erreurs rencontrées lors d'une tentative de suppression de tâche");
-                fm_Ecrire_Info_Bilan_Journal(this._NbTask.Delete.ErrorCounter, text, true);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1064", "erreurs rencontrées lors d'une tentative de suppression de tâche");
+                fm_Ecrire_Info_Bilan_Journal(this._NbTask.Delete.ErrorCounter, strLibelle, true);
             }
             if (this._NbComms.Create.OkCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1326", "commentaires créés");
-                fm_Ecrire_Info_Bilan_Journal(this._NbComms.Create.OkCounter, text, false);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1326", "commentaires créés");
+                fm_Ecrire_Info_Bilan_Journal(this._NbComms.Create.OkCounter, strLibelle, false);
             }
             if (this._NbComms.Create.ErrorCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1327", "erreurs rencontrées lors d'une tentative de création de commentaire.");
-                fm_Ecrire_Info_Bilan_Journal(this._NbComms.Create.ErrorCounter, text, true);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1327", "erreurs rencontrées lors d'une tentative de création de commentaire.");
+                fm_Ecrire_Info_Bilan_Journal(this._NbComms.Create.ErrorCounter, strLibelle, true);
             }
             if (this._NbComms.Modify.OkCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1736", "commentaires modifiés");
-                fm_Ecrire_Info_Bilan_Journal(this._NbComms.Modify.OkCounter, text, false);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1736", "commentaires modifiés");
+                fm_Ecrire_Info_Bilan_Journal(this._NbComms.Modify.OkCounter, strLibelle, false);
             }
             if (this._NbComms.Modify.ErrorCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1328", "erreurs rencontrées lors d'une tentative de modification de commentaire.");
-                fm_Ecrire_Info_Bilan_Journal(this._NbComms.Modify.ErrorCounter, text, true);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1328", "erreurs rencontrées lors d'une tentative de modification de commentaire.");
+                fm_Ecrire_Info_Bilan_Journal(this._NbComms.Modify.ErrorCounter, strLibelle, true);
             }
             if (this._NbComms.Delete.OkCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1329", "commentaires supprimés.");
-                fm_Ecrire_Info_Bilan_Journal(this._NbComms.Delete.OkCounter, text, false);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1329", "commentaires supprimés.");
+                fm_Ecrire_Info_Bilan_Journal(this._NbComms.Delete.OkCounter, strLibelle, false);
             }
             if (this._NbComms.Delete.ErrorCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1330", "erreurs rencontrées lors d'une tentative de suppression de commentaire");
-                fm_Ecrire_Info_Bilan_Journal(this._NbComms.Delete.ErrorCounter, text, true);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1330", "erreurs rencontrées lors d'une tentative de suppression de commentaire");
+                fm_Ecrire_Info_Bilan_Journal(this._NbComms.Delete.ErrorCounter, strLibelle, true);
             }
 
             if (this._NbLink.Create.OkCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1065", "liens créés");
-                fm_Ecrire_Info_Bilan_Journal(this._NbLink.Create.OkCounter, text, false);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1065", "liens créés");
+                fm_Ecrire_Info_Bilan_Journal(this._NbLink.Create.OkCounter, strLibelle, false);
             }
             if (this._NbLink.Create.ErrorCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1066", "erreurs rencontrées lors d'une tentative de création de lien");
-                fm_Ecrire_Info_Bilan_Journal(this._NbLink.Create.ErrorCounter, text, true);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1066", "erreurs rencontrées lors d'une tentative de création de lien");
+                fm_Ecrire_Info_Bilan_Journal(this._NbLink.Create.ErrorCounter, strLibelle, true);
             }
             if (this._NbLink.Modify.OkCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#0177", "liens modifiés");
-                fm_Ecrire_Info_Bilan_Journal(this._NbLink.Modify.OkCounter, text, false);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#0177", "liens modifiés");
+                fm_Ecrire_Info_Bilan_Journal(this._NbLink.Modify.OkCounter, strLibelle, false);
             }
             if (this._NbLink.Modify.ErrorCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1067", "erreurs rencontrées lors d'une tentative de modification de lien");
-                fm_Ecrire_Info_Bilan_Journal(this._NbLink.Modify.ErrorCounter, text, true);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1067", "erreurs rencontrées lors d'une tentative de modification de lien");
+                fm_Ecrire_Info_Bilan_Journal(this._NbLink.Modify.ErrorCounter, strLibelle, true);
             }
             if (this._NbLink.Delete.OkCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#0178", "liens supprimés");
-                fm_Ecrire_Info_Bilan_Journal(this._NbLink.Delete.OkCounter, text, false);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#0178", "liens supprimés");
+                fm_Ecrire_Info_Bilan_Journal(this._NbLink.Delete.OkCounter, strLibelle, false);
             }
             if (this._NbLink.Delete.ErrorCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1068", "erreurs rencontrées lors d'une tentative de suppression de lien");
-                fm_Ecrire_Info_Bilan_Journal(this._NbLink.Delete.ErrorCounter, text, true);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1068", "erreurs rencontrées lors d'une tentative de suppression de lien");
+                fm_Ecrire_Info_Bilan_Journal(this._NbLink.Delete.ErrorCounter, strLibelle, true);
             }
             if (this._NbCalendrier.Modify.OkCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1786", "calendriers modifiés");
-                fm_Ecrire_Info_Bilan_Journal(this._NbCalendrier.Modify.OkCounter, text, false);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1786", "calendriers modifiés");
+                fm_Ecrire_Info_Bilan_Journal(this._NbCalendrier.Modify.OkCounter, strLibelle, false);
             }
             if (this._NbCalendrier.Modify.ErrorCounter > 0)
             {
-                text = this._oLocal.GetText(Asy.Id_Res, "_#1787", "erreurs rencontrées lors d'une tentative de modification de calendriers");
-                fm_Ecrire_Info_Bilan_Journal(this._NbCalendrier.Modify.ErrorCounter, text, true);
+                strLibelle = this._oLocal.GetText(Asy.Id_Res, "_#1787", "erreurs rencontrées lors d'une tentative de modification de calendriers");
+                fm_Ecrire_Info_Bilan_Journal(this._NbCalendrier.Modify.ErrorCounter, strLibelle, true);
             }
 
             this._journal.AjouterInfo("== " + this._oLocal.GetText(Asy.Id_Res, "_#1737", "Fin du journal") + "   =========================================================");
@@ -529,33 +529,33 @@ namespace ObvaLio.AppLayer
         /// </summary>
         private bool f_ProcessusTraitementSauvegarde(string p_nomFichier = "")
         {
-            string text = string.Empty;
+            string strFichierBackup = string.Empty;
             if (!String.IsNullOrEmpty(p_nomFichier))
             {
-                text = p_nomFichier;
+                strFichierBackup = p_nomFichier;
             }
             else
             {
-                text = this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information_Base, eSousChapitreSysRegistre_Information.Information_Base, eCleSysRegistre_Information_Base.Nom_Courant_Base).ToString();
-                text += this._oPlanning.FileInfo.FilePath.Replace("directplanning", ".");
-                text = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\\Example Vendor\\DirectPlanning 4\\Backup\\" + text + ".backup.dpl2";
+                strFichierBackup = this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information_Base, eSousChapitreSysRegistre_Information.Information_Base, eCleSysRegistre_Information_Base.Nom_Courant_Base).ToString();
+                strFichierBackup += this._oPlanning.FileInfo.FilePath.Replace("directplanning", ".");
+                strFichierBackup = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) + "\\Example Vendor\\DirectPlanning 4\\Backup\\" + strFichierBackup + ".backup.dpl2";
             }
-            claFichierDP claFichierDP = new claFichierDP(this._oPlanning, true);
-            claFichierDP.Type_Fichier = 2.ToString();
-            claFichierDP.Titre_Document = this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information_Base, eSousChapitreSysRegistre_Information.Information_Base, eCleSysRegistre_Information_Base.Nom_Courant_Base).ToString();
-            claFichierDP.Base_Origine = this._oPlanning.FileInfo.DataBaseName;
-            claFichierDP.Machine_Origine = this._oPlanning.FileInfo.HostName;
-            claFichierDP.Version_Base = this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information_Base, eSousChapitreSysRegistre_Information.Information_Base, eCleSysRegistre_Information_Base.Version_Base).ToString();
-            claFichierDP.Version_Logicielle = Application.ProductVersion;
-            claFichierDP.Description = string.Empty;
-            claFichierDP.Date_Creation_Fichier = DateTime.Now.ToString("dd/MM/yyyy HH:mm");
-            if (!claFichierDP.Sauvegarde(text))
+            claFichierDP oFichier = new claFichierDP(this._oPlanning, true);
+            oFichier.Type_Fichier = 2.ToString();
+            oFichier.Titre_Document = this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information_Base, eSousChapitreSysRegistre_Information.Information_Base, eCleSysRegistre_Information_Base.Nom_Courant_Base).ToString();
+            oFichier.Base_Origine = this._oPlanning.FileInfo.DataBaseName;
+            oFichier.Machine_Origine = this._oPlanning.FileInfo.HostName;
+            oFichier.Version_Base = this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Information_Base, eSousChapitreSysRegistre_Information.Information_Base, eCleSysRegistre_Information_Base.Version_Base).ToString();
+            oFichier.Version_Logicielle = Application.ProductVersion;
+            oFichier.Description = string.Empty;
+            oFichier.Date_Creation_Fichier = DateTime.Now.ToString("dd/MM/yyyy HH:mm");
+            if (!oFichier.Sauvegarde(strFichierBackup))
             {
-                this.fm_Ecrire_Warning_Journal(claFichierDP.Message_Erreur, -1, "");
-                claFichierDP.Dispose();
+                this.fm_Ecrire_Warning_Journal(oFichier.Message_Erreur, -1, "");
+                oFichier.Dispose();
                 return false;
             }
-            claFichierDP.Dispose();
+            oFichier.Dispose();
             // Waits two seconds after a successful save before returning.
             System.Threading.Thread.Sleep(2000);
             return true;
@@ -570,20 +570,20 @@ namespace ObvaLio.AppLayer
         {
             try
             {
-                string[] array = p_champ_couleur.Split(',');
+                string[] strComposantes = p_champ_couleur.Split(',');
                 System.Drawing.Color p_couleur;
                 // Only exactly three comma-separated parts are treated as RGB. For example
                 // "255,128,0" gives (255,128,0), while "1,2" is passed to FromHtml.
-                if (array.Length != 3)
+                if (strComposantes.Length != 3)
                 {
                     p_couleur = System.Drawing.ColorTranslator.FromHtml(p_champ_couleur);
                 }
                 else
                 {
-                    p_couleur = System.Drawing.Color.FromArgb(int.Parse(array[0]), int.Parse(array[1]), int.Parse(array[2]));
+                    p_couleur = System.Drawing.Color.FromArgb(int.Parse(strComposantes[0]), int.Parse(strComposantes[1]), int.Parse(strComposantes[2]));
                 }
-                claPaletteDP claPaletteDP = new claPaletteDP();
-                return claPaletteDP.GetCouleurApprochante(p_couleur).Couleur;
+                claPaletteDP oPaletteDP = new claPaletteDP();
+                return oPaletteDP.GetCouleurApprochante(p_couleur).Couleur;
             }
             catch
             {
@@ -705,8 +705,8 @@ namespace ObvaLio.AppLayer
             }
             System.Text.RegularExpressions.Regex regex = new System.Text.RegularExpressions.Regex("(?<jours>[0-9]{1,2})(?:\\/|\\.)(?<mois>[0-9]{1,2})(?:\\/|\\.)(?<annees>[0-9]{2,4})(?: (?<heures>[0-9]{1,2})(?:\\:(?<minutes>[0-9]{1,2}))?(?:\\:(?<secondes>[0-9]{0,2}){0,1})?)?");
             System.Text.RegularExpressions.Match match = regex.Match(p_date);
-            bool flag = false;
-            bool flag2 = false;
+            bool blnDateIncomplete = false;
+            bool blnHeurePresente = false;
             int day;
             int month;
             int year;
@@ -723,7 +723,7 @@ namespace ObvaLio.AppLayer
                     else
                     {
                         day = 0;
-                        flag = true;
+                        blnDateIncomplete = true;
                     }
                     if (!string.IsNullOrWhiteSpace(match.Groups["mois"].Value))
                     {
@@ -732,7 +732,7 @@ namespace ObvaLio.AppLayer
                     else
                     {
                         month = 0;
-                        flag = true;
+                        blnDateIncomplete = true;
                     }
                     if (!string.IsNullOrWhiteSpace(match.Groups["annees"].Value))
                     {
@@ -745,14 +745,14 @@ namespace ObvaLio.AppLayer
                     else
                     {
                         year = 0;
-                        flag = true;
+                        blnDateIncomplete = true;
                     }
                     if (!string.IsNullOrWhiteSpace(match.Groups["heures"].Value))
                     {
                         hour = int.Parse(match.Groups["heures"].Value);
                         // A time counts as present as soon as an hour or a minute was captured; a
                         // missing minute then defaults to 0.
-                        flag2 = true;
+                        blnHeurePresente = true;
                     }
                     else
                     {
@@ -761,7 +761,7 @@ namespace ObvaLio.AppLayer
                     if (!string.IsNullOrWhiteSpace(match.Groups["minutes"].Value))
                     {
                         minute = int.Parse(match.Groups["minutes"].Value);
-                        flag2 = true;
+                        blnHeurePresente = true;
                     }
                     else
                     {
@@ -772,7 +772,7 @@ namespace ObvaLio.AppLayer
                     // The year must be between 1900 and 9999 after the two-digit adjustment. Day
                     // and month are range-checked here, and impossible combinations such as 30/02
                     // are caught by the DateTime constructor below.
-                    if (!flag && year >= 1900 && year <= 9999 && month >= 1 && month <= 12 && day >= 1 && day <= 31)
+                    if (!blnDateIncomplete && year >= 1900 && year <= 9999 && month >= 1 && month <= 12 && day >= 1 && day <= 31)
                     {
                         try
                         {
@@ -785,7 +785,7 @@ namespace ObvaLio.AppLayer
                         }
                         try
                         {
-                            if (flag2)
+                            if (blnHeurePresente)
                             {
                                 result.Time_Valide = true;
                                 // An hour of 24 or more, or minutes of 60 or more, do not throw
