@@ -289,8 +289,8 @@ namespace ObvaLio
                         // assume the copy came from this table with the same column order.
                         if (_ItemArray != null & _blnItemArrayValide)
                         {
-                            int num = _ItemArray.Length - 1;
-                            for (int i = 0; i <= num; i++)
+                            int intDernierIndex = _ItemArray.Length - 1;
+                            for (int i = 0; i <= intDernierIndex; i++)
                             {
                                 if (!_lstIDChampsCles.Contains(i) && !Enregistrement.Table.Columns[i].ReadOnly &&
                                     !_lstIDChampsNonAnnulable.Contains(i))
@@ -322,8 +322,8 @@ namespace ObvaLio
         {
             if (_ItemArray != null & _blnItemArrayValide)
             {
-                int num = _ItemArray.Length - 1;
-                for (int i = 0; i <= num; i++)
+                int intDernierIndex = _ItemArray.Length - 1;
+                for (int i = 0; i <= intDernierIndex; i++)
                 {
                     if (!Enregistrement.Table.Columns[i].ReadOnly)
                     {
@@ -813,8 +813,8 @@ namespace ObvaLio
 
             try
             {
-                int num = _ItemArray.Length - 1;
-                for (int i = 0; i <= num; i++)
+                int intDernierIndex = _ItemArray.Length - 1;
+                for (int i = 0; i <= intDernierIndex; i++)
                 {
                     if (!Enregistrement.Table.Columns[i].ReadOnly && !_lstIDChampsExclus.Contains(i) &&
                         (!(_ItemArray[i] is DBNull & _rowDetail.ItemArray[i] is DBNull)))
@@ -896,17 +896,17 @@ namespace ObvaLio
         {
             try
             {
-                string text = string.Empty;
+                string strFiltre = string.Empty;
                 if (_strFiltreDefaut.Trim().Length > 0)
                 {
-                    text = _strFiltreDefaut;
+                    strFiltre = _strFiltreDefaut;
                 }
 
-                DataRow[] array =
-                    _dtSource.Select(text, _strTriDefaut, DataViewRowState.CurrentRows);
-                foreach (DataRow dataRow in array)
+                DataRow[] rows =
+                    _dtSource.Select(strFiltre, _strTriDefaut, DataViewRowState.CurrentRows);
+                foreach (DataRow row in rows)
                 {
-                    dataRow[_strNomChampCouleur] = Color.White.ToArgb();
+                    row[_strNomChampCouleur] = Color.White.ToArgb();
                 }
             }
             catch
@@ -939,48 +939,48 @@ namespace ObvaLio
         /// </summary>
         public virtual bool Action_Initialiser_Couleur_Blanc()
         {
-            claPaletteDP claPaletteDP = new claPaletteDP();
-            claCouleur p_Couleur;
-            string text = string.Empty;
+            claPaletteDP oPaletteDP = new claPaletteDP();
+            claCouleur couleurEloignee;
+            string strFiltre = string.Empty;
             if (_blnTransformePalette)
             {
-                claPaletteDP.Transforme();
+                oPaletteDP.Transforme();
             }
 
             if (_strFiltreDefaut.Trim().Length > 0)
             {
-                text = _strFiltreDefaut;
+                strFiltre = _strFiltreDefaut;
             }
 
             try
             {
-                claPaletteDP.ResetSelection();
-                DataRow[] array = _dtSource.Select(text, _strTriDefaut, DataViewRowState.CurrentRows);
-                foreach (DataRow dataRow in array)
+                oPaletteDP.ResetSelection();
+                DataRow[] rowsMarquage = _dtSource.Select(strFiltre, _strTriDefaut, DataViewRowState.CurrentRows);
+                foreach (DataRow row in rowsMarquage)
                 {
-                    if ((int)dataRow[_strNomChampCouleur] != Color.White.ToArgb())
+                    if ((int)row[_strNomChampCouleur] != Color.White.ToArgb())
                     {
-                        claPaletteDP.SelectColor(Convert.ToInt32(dataRow[_strNomChampCouleur]));
+                        oPaletteDP.SelectColor(Convert.ToInt32(row[_strNomChampCouleur]));
                     }
                 }
 
-                DataRow[] array2 = _dtSource.Select(text, _strTriDefaut, DataViewRowState.CurrentRows);
-                foreach (DataRow dataRow2 in array2)
+                DataRow[] rowsColoriage = _dtSource.Select(strFiltre, _strTriDefaut, DataViewRowState.CurrentRows);
+                foreach (DataRow row in rowsColoriage)
                 {
-                    if ((int)dataRow2[_strNomChampCouleur] != Color.White.ToArgb())
+                    if ((int)row[_strNomChampCouleur] != Color.White.ToArgb())
                     {
                         continue;
                     }
 
                     // The result depends on the colours marked so far, so the row order from
                     // _strTriDefaut decides which row gets which colour.
-                    p_Couleur = claPaletteDP.GetCouleurEloignee();
+                    couleurEloignee = oPaletteDP.GetCouleurEloignee();
                     // A colour rejected by Controle_Couleur leaves the row white, and that colour
                     // is not marked.
-                    if (Controle_Couleur(dataRow2, p_Couleur))
+                    if (Controle_Couleur(row, couleurEloignee))
                     {
-                        claPaletteDP.SelectColor(p_Couleur.ARGB);
-                        dataRow2[_strNomChampCouleur] = p_Couleur.ARGB;
+                        oPaletteDP.SelectColor(couleurEloignee.ARGB);
+                        row[_strNomChampCouleur] = couleurEloignee.ARGB;
                     }
                 }
             }
@@ -1007,33 +1007,33 @@ namespace ObvaLio
         /// </summary>
         protected int Get_Prochaine_Couleur()
         {
-            claPaletteDP claPaletteDP = new claPaletteDP();
+            claPaletteDP oPaletteDP = new claPaletteDP();
             claCouleur couleurEloignee;
-            string text = string.Empty;
+            string strFiltre = string.Empty;
             if (_blnTransformePalette)
             {
-                claPaletteDP.Transforme();
+                oPaletteDP.Transforme();
             }
 
             if (_strFiltreDefaut.Trim().Length > 0)
             {
-                text = _strFiltreDefaut;
+                strFiltre = _strFiltreDefaut;
             }
 
             try
             {
-                DataRow[] array = _dtSource.Select(text, _strTriDefaut, DataViewRowState.CurrentRows);
-                foreach (DataRow dataRow in array)
+                DataRow[] rows = _dtSource.Select(strFiltre, _strTriDefaut, DataViewRowState.CurrentRows);
+                foreach (DataRow row in rows)
                 {
-                    claPaletteDP.SelectColor(Convert.ToInt32(dataRow[_strNomChampCouleur]));
+                    oPaletteDP.SelectColor(Convert.ToInt32(row[_strNomChampCouleur]));
                 }
 
                 if (!(Enregistrement[_strNomChampCouleur] is DBNull))
                 {
-                    claPaletteDP.SelectColor(Convert.ToInt32(Enregistrement[_strNomChampCouleur]));
+                    oPaletteDP.SelectColor(Convert.ToInt32(Enregistrement[_strNomChampCouleur]));
                 }
 
-                couleurEloignee = claPaletteDP.GetCouleurEloignee();
+                couleurEloignee = oPaletteDP.GetCouleurEloignee();
             }
             catch
             {
