@@ -24,11 +24,11 @@ namespace ObvaLio
           int p_SensReport = -1,
           DateTime p_DateLimite = default(DateTime))
         {
-            List<claAppGestionTache> claAppGestionTacheList1 = new List<claAppGestionTache>();
-            List<claAppGestionTache> claAppGestionTacheList2 = new List<claAppGestionTache>();
-            int index = -1;
-            claAppGestionTache oclaGestionTache1 = (claAppGestionTache)null;
-            claAppGestionTache oclaGestionTache2 = (claAppGestionTache)null;
+            List<claAppGestionTache> w_lstTachesModifiees = new List<claAppGestionTache>();
+            List<claAppGestionTache> w_lstTachesReportees = new List<claAppGestionTache>();
+            int indexDansGamme = -1;
+            claAppGestionTache oTacheSuivanteAvant = (claAppGestionTache)null;
+            claAppGestionTache oTacheSuivanteApres = (claAppGestionTache)null;
             // Omitted arguments default to direction 2 and this task's end date.
             if (p_SensReport == -1)
                 p_SensReport = 2;
@@ -36,34 +36,34 @@ namespace ObvaLio
                 p_DateLimite = this.Date_Fin_Tache;
             if (this.GammeReel == null)
                 this.Recherche_Gamme_Reelle();
-            for (int index1 = 0; index1 <= this.GammeReel.Count - 1; ++index1)
+            for (int i = 0; i <= this.GammeReel.Count - 1; ++i)
             {
-                if (this.GammeReel[index1].lngIdentifiant == this.Identifiant)
+                if (this.GammeReel[i].lngIdentifiant == this.Identifiant)
                 {
-                    index = index1;
+                    indexDansGamme = i;
                     break;
                 }
             }
             // Outside planning-aid mode nothing is pushed unless forced. A task missing from its
             // own routing also yields an empty list.
             if (!this._oPlanning.SysRegistre.Mode_Aide_Planification & !p_blnForcer)
-                return claAppGestionTacheList1;
-            if (index == -1)
-                return claAppGestionTacheList1;
+                return w_lstTachesModifiees;
+            if (indexDansGamme == -1)
+                return w_lstTachesModifiees;
             // Successors are visited in the order set by DescendingComparerSortant over link
             // duration, task duration and identifier. SortedDictionary.Add throws if the comparer
             // judges two keys equal, so the key must stay unique per successor.
             SortedDictionary<sNoeudTri, sNoeudReel> sortedDictionary = new SortedDictionary<sNoeudTri, sNoeudReel>((IComparer<sNoeudTri>)new DescendingComparerSortant(this._oPlanning));
-            foreach (sNoeudReel oNoeud1 in this.GammeReel[index].Sortant)
+            foreach (sNoeudReel oNoeud in this.GammeReel[indexDansGamme].Sortant)
             {
                 sNoeudTri key = new sNoeudTri();
-                if (this.GammeReel[index].Durees.ContainsKey(oNoeud1.lngIdentifiant))
-                    key.Dureelien = this.GammeReel[index].Durees[oNoeud1.lngIdentifiant];
+                if (this.GammeReel[indexDansGamme].Durees.ContainsKey(oNoeud.lngIdentifiant))
+                    key.Dureelien = this.GammeReel[indexDansGamme].Durees[oNoeud.lngIdentifiant];
                 else
                     key.Dureelien = 0;
-                key.DureeTache = oNoeud1.Tache.Duree_Tache;
-                key.identifiant = oNoeud1.lngIdentifiant;
-                sortedDictionary.Add(key, oNoeud1);
+                key.DureeTache = oNoeud.Tache.Duree_Tache;
+                key.identifiant = oNoeud.lngIdentifiant;
+                sortedDictionary.Add(key, oNoeud);
             }
             foreach (sNoeudReel w_noeudCur in sortedDictionary.Values)
             {
@@ -95,28 +95,28 @@ namespace ObvaLio
                         // The calibration is the earliest start the successor may keep. With no
                         // duration for the link it is this task's end minus one second; the same
                         // resource case is shifted a further minute below.
-                        DateTime uneCalibration1 = this.Date_Fin_Tache;
+                        DateTime uneCalibration = this.Date_Fin_Tache;
                         // The limit is reset to this task's end for each successor and shifted by
                         // the same link duration. A value passed by the caller therefore only
                         // matters when there are no successors.
                         p_DateLimite = this.Date_Fin_Tache;
-                        if (!this.GammeReel[index].Durees.ContainsKey(w_noeudCur.lngIdentifiant))
-                            uneCalibration1 = this.Date_Fin_Tache.AddSeconds(-1.0);
-                        else if (this.GammeReel[index].Durees[w_noeudCur.lngIdentifiant] < 0)
+                        if (!this.GammeReel[indexDansGamme].Durees.ContainsKey(w_noeudCur.lngIdentifiant))
+                            uneCalibration = this.Date_Fin_Tache.AddSeconds(-1.0);
+                        else if (this.GammeReel[indexDansGamme].Durees[w_noeudCur.lngIdentifiant] < 0)
                         {
                             if ((w_Tache.Code_Ressource ?? "") == (this.Code_Ressource ?? ""))
                             {
-                                uneCalibration1 = this.Date_Fin_Tache.AddSeconds(-1.0);
+                                uneCalibration = this.Date_Fin_Tache.AddSeconds(-1.0);
                             }
                             else
                             {
                                 // A cross-resource overlap is counted on this task's calendar. The
                                 // result is then moved to the next interval border if it falls
                                 // outside the successor's working time.
-                                uneCalibration1 = this._oPlanning.Chrono.Calendrier_AddDuration(uneCalibration1, this.GammeReel[index].Durees[w_noeudCur.lngIdentifiant], this.GetCodeCalendrier());
-                                if (!this._oPlanning.Chrono.Calendrier_IsWorktime(uneCalibration1, w_Tache.GetCodeCalendrier()))
-                                    uneCalibration1 = this._oPlanning.Chrono.Calendrier_GetNextIntervalBorder(uneCalibration1, w_Tache.GetCodeCalendrier());
-                                p_DateLimite = this._oPlanning.Chrono.Calendrier_AddDuration(p_DateLimite, this.GammeReel[index].Durees[w_noeudCur.lngIdentifiant], this.GetCodeCalendrier());
+                                uneCalibration = this._oPlanning.Chrono.Calendrier_AddDuration(uneCalibration, this.GammeReel[indexDansGamme].Durees[w_noeudCur.lngIdentifiant], this.GetCodeCalendrier());
+                                if (!this._oPlanning.Chrono.Calendrier_IsWorktime(uneCalibration, w_Tache.GetCodeCalendrier()))
+                                    uneCalibration = this._oPlanning.Chrono.Calendrier_GetNextIntervalBorder(uneCalibration, w_Tache.GetCodeCalendrier());
+                                p_DateLimite = this._oPlanning.Chrono.Calendrier_AddDuration(p_DateLimite, this.GammeReel[indexDansGamme].Durees[w_noeudCur.lngIdentifiant], this.GetCodeCalendrier());
                                 if (!this._oPlanning.Chrono.Calendrier_IsWorktime(p_DateLimite, w_Tache.GetCodeCalendrier()))
                                     p_DateLimite = this._oPlanning.Chrono.Calendrier_GetNextIntervalBorder(p_DateLimite, w_Tache.GetCodeCalendrier());
                             }
@@ -127,20 +127,20 @@ namespace ObvaLio
                             // and only the result is snapped to the successor's calendar. For
                             // example, end 16:50 plus 30 gives 17:20; if 17:20 is outside the
                             // successor's working time, the next interval border is used.
-                            uneCalibration1 = uneCalibration1.AddMinutes((double)this.GammeReel[index].Durees[w_noeudCur.lngIdentifiant]);
-                            if (!this._oPlanning.Chrono.Calendrier_IsWorktime(uneCalibration1, w_Tache.GetCodeCalendrier()))
-                                uneCalibration1 = this._oPlanning.Chrono.Calendrier_GetNextIntervalBorder(uneCalibration1, w_Tache.GetCodeCalendrier());
-                            p_DateLimite = p_DateLimite.AddMinutes((double)this.GammeReel[index].Durees[w_noeudCur.lngIdentifiant]);
+                            uneCalibration = uneCalibration.AddMinutes((double)this.GammeReel[indexDansGamme].Durees[w_noeudCur.lngIdentifiant]);
+                            if (!this._oPlanning.Chrono.Calendrier_IsWorktime(uneCalibration, w_Tache.GetCodeCalendrier()))
+                                uneCalibration = this._oPlanning.Chrono.Calendrier_GetNextIntervalBorder(uneCalibration, w_Tache.GetCodeCalendrier());
+                            p_DateLimite = p_DateLimite.AddMinutes((double)this.GammeReel[indexDansGamme].Durees[w_noeudCur.lngIdentifiant]);
                             if (!this._oPlanning.Chrono.Calendrier_IsWorktime(p_DateLimite, w_Tache.GetCodeCalendrier()))
                                 p_DateLimite = this._oPlanning.Chrono.Calendrier_GetNextIntervalBorder(p_DateLimite, w_Tache.GetCodeCalendrier());
                         }
                         // The task following the successor is captured before the move and again
                         // after it at 164. Both get their setup and run times recomputed because
                         // the task preceding them on the resource may have changed.
-                        oclaGestionTache1 = w_Tache.GetTacheSuivante();
+                        oTacheSuivanteAvant = w_Tache.GetTacheSuivante();
                         // A successor is only pushed later, never pulled earlier, unless
                         // p_blnForcer is set.
-                        if (p_blnForcer || w_Tache.Date_Debut_Tache < uneCalibration1)
+                        if (p_blnForcer || w_Tache.Date_Debut_Tache < uneCalibration)
                         {
                             // The history entry is taken before the successor is modified. An
                             // entry the history refuses is disposed and not kept.
@@ -151,12 +151,12 @@ namespace ObvaLio
                                 historique = (claAppHistorique)null;
                             }
                             if ((w_Tache.Code_Ressource ?? "") == (this.Code_Ressource ?? ""))
-                                uneCalibration1 = uneCalibration1.AddMinutes(-1.0);
+                                uneCalibration = uneCalibration.AddMinutes(-1.0);
                             if (w_Tache.Verrouiller || w_Tache.Commencer)
                             {
-                                if (w_Tache.Date_Debut_Tache < uneCalibration1)
+                                if (w_Tache.Date_Debut_Tache < uneCalibration)
                                     return null;
-                                return claAppGestionTacheList1;
+                                return w_lstTachesModifiees;
                             }
                             // Direction 1 keeps the earlier of calibration and limit, and
                             // direction 2 keeps the later. Direction 0 uses the calibration as
@@ -164,70 +164,70 @@ namespace ObvaLio
                             if (p_SensReport != 0)
                             {
                                 if (p_SensReport == 1)
-                                    uneCalibration1 = DateTimeTools.GetMinDate(uneCalibration1, p_DateLimite);
+                                    uneCalibration = DateTimeTools.GetMinDate(uneCalibration, p_DateLimite);
                                 else if (p_SensReport == 2)
-                                    uneCalibration1 = DateTimeTools.GetMaxDate(uneCalibration1, p_DateLimite);
+                                    uneCalibration = DateTimeTools.GetMaxDate(uneCalibration, p_DateLimite);
                             }
                             if (p_SensReport == 0)
-                                claAppGestionTacheList2 = w_Tache.Reporter(true, p_SensReport, eTypeReport.Date, (object)uneCalibration1, true, p_blnForcer, true, true, p_lstDejaTraiter, new DateTime(), new DateTime(), true);
+                                w_lstTachesReportees = w_Tache.Reporter(true, p_SensReport, eTypeReport.Date, (object)uneCalibration, true, p_blnForcer, true, true, p_lstDejaTraiter, new DateTime(), new DateTime(), true);
                             else if (p_SensReport == 1)
-                                claAppGestionTacheList2 = w_Tache.Reporter(true, p_SensReport, eTypeReport.Date, (object)uneCalibration1, true, p_blnForcer, false, true, p_lstDejaTraiter, new DateTime(), new DateTime(), true);
+                                w_lstTachesReportees = w_Tache.Reporter(true, p_SensReport, eTypeReport.Date, (object)uneCalibration, true, p_blnForcer, false, true, p_lstDejaTraiter, new DateTime(), new DateTime(), true);
                             else if (p_SensReport == 2)
-                                claAppGestionTacheList2 = w_Tache.Reporter(true, p_SensReport, eTypeReport.Date, (object)uneCalibration1, true, p_blnForcer, true, false, p_lstDejaTraiter, new DateTime(), new DateTime(), true);
-                            if (claAppGestionTacheList2 != null)
+                                w_lstTachesReportees = w_Tache.Reporter(true, p_SensReport, eTypeReport.Date, (object)uneCalibration, true, p_blnForcer, true, false, p_lstDejaTraiter, new DateTime(), new DateTime(), true);
+                            if (w_lstTachesReportees != null)
                             {
-                                foreach (claAppGestionTache claAppGestionTache in claAppGestionTacheList2)
+                                foreach (claAppGestionTache oTacheReportee in w_lstTachesReportees)
                                 {
-                                    if (!claAppGestionTacheList1.Contains(claAppGestionTache))
-                                        claAppGestionTacheList1.Add(claAppGestionTache);
+                                    if (!w_lstTachesModifiees.Contains(oTacheReportee))
+                                        w_lstTachesModifiees.Add(oTacheReportee);
                                 }
                             }
                             else
                                 return null;
                             w_Tache.Calcul_Alertes(false);
-                            int num = -1;
-                            if (w_Tache.Valider(ref num) && !w_Tache.Verrouiller)
-                                claAppGestionTacheList1.Add(w_Tache);
-                            oclaGestionTache2 = w_Tache.GetTacheSuivante();
-                            claAppHistorique oHisto1 = new claAppHistorique();
-                            claAppHistorique oHisto2 = new claAppHistorique();
-                            if (oclaGestionTache1 != null && oclaGestionTache1.EstCharger)
+                            int intCodeRetour = -1;
+                            if (w_Tache.Valider(ref intCodeRetour) && !w_Tache.Verrouiller)
+                                w_lstTachesModifiees.Add(w_Tache);
+                            oTacheSuivanteApres = w_Tache.GetTacheSuivante();
+                            claAppHistorique oHistoSuivanteAvant = new claAppHistorique();
+                            claAppHistorique oHistoSuivanteApres = new claAppHistorique();
+                            if (oTacheSuivanteAvant != null && oTacheSuivanteAvant.EstCharger)
                             {
-                                oHisto1.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, oclaGestionTache1.Enregistrement);
-                                if (!this._oPlanning.Historique.Ajouter_Element(oHisto1))
+                                oHistoSuivanteAvant.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, oTacheSuivanteAvant.Enregistrement);
+                                if (!this._oPlanning.Historique.Ajouter_Element(oHistoSuivanteAvant))
                                 {
-                                    oHisto1.Dispose();
-                                    oHisto1 = (claAppHistorique)null;
+                                    oHistoSuivanteAvant.Dispose();
+                                    oHistoSuivanteAvant = (claAppHistorique)null;
                                 }
-                                oclaGestionTache1.Calcul_Temps_Reglage_Prevu(false);
-                                oclaGestionTache1.Calcul_Temps_Passage_Prevue(false);
-                                if (oclaGestionTache1.EstModifie)
+                                oTacheSuivanteAvant.Calcul_Temps_Reglage_Prevu(false);
+                                oTacheSuivanteAvant.Calcul_Temps_Passage_Prevue(false);
+                                if (oTacheSuivanteAvant.EstModifie)
                                 {
                                     int p_iReponse = -1;
-                                    if (oclaGestionTache1.Valider(ref p_iReponse))
+                                    if (oTacheSuivanteAvant.Valider(ref p_iReponse))
                                     {
-                                        oclaGestionTache1.EnregistrerFull(true, true);
-                                        claAppGestionTacheList1.Add(oclaGestionTache1);
+                                        oTacheSuivanteAvant.EnregistrerFull(true, true);
+                                        w_lstTachesModifiees.Add(oTacheSuivanteAvant);
                                     }
                                 }
                             }
-                            if (oclaGestionTache2 != null && oclaGestionTache2.EstCharger)
+                            if (oTacheSuivanteApres != null && oTacheSuivanteApres.EstCharger)
                             {
-                                oHisto2.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, oclaGestionTache2.Enregistrement);
-                                if (!this._oPlanning.Historique.Ajouter_Element(oHisto2))
+                                oHistoSuivanteApres.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, oTacheSuivanteApres.Enregistrement);
+                                if (!this._oPlanning.Historique.Ajouter_Element(oHistoSuivanteApres))
                                 {
-                                    oHisto2.Dispose();
-                                    oHisto2 = (claAppHistorique)null;
+                                    oHistoSuivanteApres.Dispose();
+                                    oHistoSuivanteApres = (claAppHistorique)null;
                                 }
-                                oclaGestionTache2.Calcul_Temps_Reglage_Prevu(false);
-                                oclaGestionTache2.Calcul_Temps_Passage_Prevue(false);
-                                if (oclaGestionTache2.EstModifie)
+                                oTacheSuivanteApres.Calcul_Temps_Reglage_Prevu(false);
+                                oTacheSuivanteApres.Calcul_Temps_Passage_Prevue(false);
+                                if (oTacheSuivanteApres.EstModifie)
                                 {
                                     int p_iReponse = -1;
-                                    if (oclaGestionTache2.Valider(ref p_iReponse))
+                                    if (oTacheSuivanteApres.Valider(ref p_iReponse))
                                     {
-                                        oclaGestionTache2.EnregistrerFull(true, true);
-                                        claAppGestionTacheList1.Add(oclaGestionTache2);
+                                        oTacheSuivanteApres.EnregistrerFull(true, true);
+                                        w_lstTachesModifiees.Add(oTacheSuivanteApres);
                                     }
                                 }
                             }
@@ -235,7 +235,7 @@ namespace ObvaLio
                     }
                 }
             }
-            return claAppGestionTacheList1;
+            return w_lstTachesModifiees;
         }
 
         public bool Repositionne_Date_Debut_Declaree()
@@ -303,46 +303,46 @@ namespace ObvaLio
         /// </summary>
         public int Calcul_Temps_Passage_Automatique()
         {
-            decimal b = 0;
-            int val = 0;
-            bool flag = false;
+            decimal decCadence = 0;
+            int intTempsPassage = 0;
+            bool blnCadenceMoyenne = false;
             if (_blnBloqueCalculAutomatiques)
                 return 0;
             // The rate is per hour, so the result is in minutes, rounded up. For example, quantity
             // 100 at 70 per hour gives 100 / 70 * 60 = 85.7, returned as 86.
             if (this.Operation_Compatible && this.Quantite_Operatoire_GVC > 0)
             {
-                b = this.Calcul_Cadence_Prevue(true);
-                if (b > 0)
+                decCadence = this.Calcul_Cadence_Prevue(true);
+                if (decCadence > 0)
                 {
                     // When the resource's rate unit differs from its operation unit, the quantity
                     // is first converted with Nombre_UO_Cadence_UO_Operatoire.
                     if (this.Ressource != null && this.Ressource.EstCharger && (this.Ressource.Code_Unite_Oeuvre_Cadence ?? "") != (this.Ressource.Code_Unite_Oeuvre_Operatoire ?? ""))
-                        val = (int)Math.Round(Math.Ceiling((Decimal)this.Quantite_Operatoire_GVC * this.Nombre_UO_Cadence_UO_Operatoire / b * 60M));
+                        intTempsPassage = (int)Math.Round(Math.Ceiling((Decimal)this.Quantite_Operatoire_GVC * this.Nombre_UO_Cadence_UO_Operatoire / decCadence * 60M));
                     else
-                        val = (int)Math.Round(Math.Ceiling((Decimal)this.Quantite_Operatoire_GVC / b * 60M));
+                        intTempsPassage = (int)Math.Round(Math.Ceiling((Decimal)this.Quantite_Operatoire_GVC / decCadence * 60M));
                 }
                 else if ((int)this.Mode == 2 || (int)this.Mode == 4)
-                    val = 0;
+                    intTempsPassage = 0;
             }
             else if (this._oclaGestionRessource.EstCharger)
             {
-                b = (Decimal)this._oclaGestionRessource.Enregistrement.CADENCE_MOYENNE;
-                if (b > 0)
+                decCadence = (Decimal)this._oclaGestionRessource.Enregistrement.CADENCE_MOYENNE;
+                if (decCadence > 0)
                 {
-                    val = (int)Math.Round(Math.Ceiling((Decimal)this.Quantite_Operatoire_GVC / b * 60M));
-                    flag = true;
+                    intTempsPassage = (int)Math.Round(Math.Ceiling((Decimal)this.Quantite_Operatoire_GVC / decCadence * 60M));
+                    blnCadenceMoyenne = true;
                 }
                 else
-                    flag = false;
+                    blnCadenceMoyenne = false;
             }
             // Whenever the rate ends up zero, the stored planned run time is returned in place of
             // the computed value. This also covers an unloaded resource.
-            if (b == 0 && flag)
-                b = (Decimal)((double)this.Quantite_Operatoire_GVC / ((double)val / 60.0));
-            else if (b == 0 && !flag)
-                val = (int)this.Enregistrement.DUREE_PASSAGE_PREVUE;
-            return val;
+            if (decCadence == 0 && blnCadenceMoyenne)
+                decCadence = (Decimal)((double)this.Quantite_Operatoire_GVC / ((double)intTempsPassage / 60.0));
+            else if (decCadence == 0 && !blnCadenceMoyenne)
+                intTempsPassage = (int)this.Enregistrement.DUREE_PASSAGE_PREVUE;
+            return intTempsPassage;
         }
 
         /// <summary>
@@ -351,23 +351,23 @@ namespace ObvaLio
         /// </summary>
         public int Calcul_Temps_Reglage_Automatique(long p_idTachePrecedente = 0)
         {
-            int val1_1 = 0;
+            int intTempsReglage = 0;
             if (_blnBloqueCalculAutomatiques)
                 return 0;
             claAppGestionActiviteRessource.Factory(this._oPlanning, this.Enregistrement.COD_ACTIVITE, this.Enregistrement.COD_RESSOURCE, out this._oclaActiviteRessource, true);
             // A resource with automatic calculation off keeps the stored planned setup.
             if (this._oclaGestionRessource.EstCharger && !this._oclaGestionRessource.Calcul_Automatique)
             {
-                val1_1 = (int)this.Enregistrement.DUREE_REGLAGE_PREVUE;
+                intTempsReglage = (int)this.Enregistrement.DUREE_REGLAGE_PREVUE;
             }
             else
             {
                 if (this.Operation_Compatible)
                 {
-                    val1_1 = 0;
+                    intTempsReglage = 0;
                     if (this._oclaActiviteRessource != null && this._oclaActiviteRessource.EstCharger)
                     {
-                        val1_1 = (int)this._oclaActiviteRessource.Enregistrement.DUREE_REGLAGE;
+                        intTempsReglage = (int)this._oclaActiviteRessource.Enregistrement.DUREE_REGLAGE;
                         this._oclaActiviteRessource.Charger_RessourceReglage();
                         // A null imposition type is treated as 0, the resource default. Types 2
                         // and 3 compute a value seeded with the pair's own setup.
@@ -376,44 +376,44 @@ namespace ObvaLio
                         switch (this._oclaActiviteRessource.Enregistrement.TYPE_IMPOSITION_DUREE_REGLAGE)
                         {
                             case 0:
-                                val1_1 = this._oclaGestionRessource.Reglage_Defaut;
+                                intTempsReglage = this._oclaGestionRessource.Reglage_Defaut;
                                 break;
                             case 1:
-                                val1_1 = (int)this._oclaActiviteRessource.Enregistrement.DUREE_REGLAGE;
+                                intTempsReglage = (int)this._oclaActiviteRessource.Enregistrement.DUREE_REGLAGE;
                                 break;
                             case 2:
-                                val1_1 = f_getValeurReglageAutomatique(this._oclaActiviteRessource, val1_1);
+                                intTempsReglage = f_getValeurReglageAutomatique(this._oclaActiviteRessource, intTempsReglage);
                                 break;
                             case 3:
-                                val1_1 = f_getValeurReglageAutomatique(this._oclaActiviteRessource, val1_1);
+                                intTempsReglage = f_getValeurReglageAutomatique(this._oclaActiviteRessource, intTempsReglage);
                                 break;
                         }
                         // The preceding task id is stored before the expert method runs so that
                         // method can read it. A non-null result replaces the value and is clamped
                         // to zero or more.
                         this._lngIdTachePrededenteCalcul = p_idTachePrecedente;
-                        int? nullable = (int?)this.Lance_Recalcul_MethodesByType(AppLayer.eTypeMethodeCalcul.CalculReglageExpert, (object)val1_1);
-                        if (nullable.HasValue)
-                            val1_1 = Math.Max(nullable.Value, 0);
+                        int? intReglageExpert = (int?)this.Lance_Recalcul_MethodesByType(AppLayer.eTypeMethodeCalcul.CalculReglageExpert, (object)intTempsReglage);
+                        if (intReglageExpert.HasValue)
+                            intTempsReglage = Math.Max(intReglageExpert.Value, 0);
                     }
                     else
                     {
                         // Without an activity-resource pair, the resource setup applies only in
                         // mode 2 with no activity code; otherwise the result is 0.
                         if ((int)this.Mode != 2 || this.Enregistrement.COD_ACTIVITE.Trim().Length != 0 || !this._oclaGestionRessource.EstCharger)
-                            return val1_1;
-                        val1_1 = this._oclaGestionRessource.Enregistrement.DUREE_REGLAGE;
-                        return val1_1;
+                            return intTempsReglage;
+                        intTempsReglage = this._oclaGestionRessource.Enregistrement.DUREE_REGLAGE;
+                        return intTempsReglage;
                     }
-                    return val1_1;
+                    return intTempsReglage;
                 }
                 // For an incompatible operation, the resource setup is used only with no activity
                 // code and when in mode 2 or when the stored setup is 0. Otherwise the result is
                 // 0.
                 if (this.Enregistrement.COD_ACTIVITE.Trim().Length == 0 && this._oclaGestionRessource.EstCharger && ((int)this.Mode == 2 || (int)this.Enregistrement.DUREE_REGLAGE_PREVUE == 0))
-                    val1_1 = this._oclaGestionRessource.Enregistrement.DUREE_REGLAGE;
+                    intTempsReglage = this._oclaGestionRessource.Enregistrement.DUREE_REGLAGE;
             }
-            return val1_1;
+            return intTempsReglage;
         }
 
         public List<claAppGestionLien> LiensSortants(bool p_Force = false)
@@ -456,7 +456,7 @@ namespace ObvaLio
 
         public bool set_Parametre(int p_intNumParam, object p_oData)
         {
-            bool flag = true;
+            bool blnSansAvertissement = true;
             eNumTypeZone typeParametre = eNumTypeZone.Texte;
 
             // The message is cleared first so callers only see text set by this call.
@@ -491,7 +491,7 @@ namespace ObvaLio
                     short longueurMax = 200;
                     strArray[1] = longueurMax.ToString();
                     this.f_Message_Court(local.GetText(id_Res, id, defaultValue, strArray), this._oBag.Local.GetText(Asy.Id_Res, "_#1345", "Attention"), MessageBoxButtons.OK, MessageBoxIcon.Exclamation);
-                    flag = false;
+                    blnSansAvertissement = false;
                 }
                 this.Enregistrement.set_DONNEE_PARAM(p_intNumParam, p_strValeurEnregistree);
             }
@@ -499,7 +499,7 @@ namespace ObvaLio
             {
                 return false;
             }
-            return flag;
+            return blnSansAvertissement;
         }
 
         public eNumTypeZone get_Type_Parametre(object p_intNumParam)
@@ -596,44 +596,44 @@ namespace ObvaLio
         /// </summary>
         public bool Parametre_Actif(int p_intNumParam)
         {
-            string str1;
+            string strLabel;
             switch (p_intNumParam)
             {
                 case 1:
-                    str1 = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_1);
+                    strLabel = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_1);
                     break;
                 case 2:
-                    str1 = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_2);
+                    strLabel = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_2);
                     break;
                 case 3:
-                    str1 = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_3);
+                    strLabel = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_3);
                     break;
                 case 4:
-                    str1 = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_4);
+                    strLabel = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_4);
                     break;
                 case 5:
-                    str1 = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_5);
+                    strLabel = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_5);
                     break;
                 case 6:
-                    str1 = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_6);
+                    strLabel = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_6);
                     break;
                 case 7:
-                    str1 = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_7);
+                    strLabel = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_7);
                     break;
                 case 8:
-                    str1 = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_8);
+                    strLabel = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_8);
                     break;
                 case 9:
-                    str1 = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_9);
+                    strLabel = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_9);
                     break;
                 case 10:
-                    str1 = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_10);
+                    strLabel = (string)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Label_Parametrable_10);
                     break;
                 default:
-                    str1 = "";
+                    strLabel = "";
                     break;
             }
-            return !string.IsNullOrEmpty(str1);
+            return !string.IsNullOrEmpty(strLabel);
         }
     }
 }
