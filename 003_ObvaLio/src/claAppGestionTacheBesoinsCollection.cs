@@ -113,10 +113,10 @@ namespace ObvaLio
         /// </summary>
         public bool Charger(long p_IDTache)
         {
-            dsTache1.TACHE_BESOINRow[] array = (dsTache1.TACHE_BESOINRow[])this._oPlanning.dsTache.TACHE_BESOIN.Select("ID_TACHE = " + p_IDTache.ToString(), "ID_BESOIN");
-            for (int i = 0; i < array.Length; i++)
+            dsTache1.TACHE_BESOINRow[] rowsBesoins = (dsTache1.TACHE_BESOINRow[])this._oPlanning.dsTache.TACHE_BESOIN.Select("ID_TACHE = " + p_IDTache.ToString(), "ID_BESOIN");
+            for (int i = 0; i < rowsBesoins.Length; i++)
             {
-                dsTache1.TACHE_BESOINRow rowBesoin = array[i];
+                dsTache1.TACHE_BESOINRow rowBesoin = rowsBesoins[i];
                 claAppGestionTacheBesoins p_oBesoin = new claAppGestionTacheBesoins(this._oBag, this._oPlanning);
                 if (claAppGestionTacheBesoins.Factory(this._oPlanning, p_IDTache, rowBesoin.ID_BESOIN, out p_oBesoin))
                 {
@@ -144,9 +144,9 @@ namespace ObvaLio
         public override bool Decharger()
         {
             // The children's Decharger always returns true, so this loop never stops early.
-            foreach (claAppGestionTacheBesoins current in this.Values)
+            foreach (claAppGestionTacheBesoins oBesoin in this.Values)
             {
-                if (!current.Decharger())
+                if (!oBesoin.Decharger())
                 {
                     return false;
                 }
@@ -156,19 +156,19 @@ namespace ObvaLio
                 // Each loaded child leaves the planning cache, then is cancelled and unloaded. A
                 // failure on one child is ignored so the others are still processed.
                 // _dicBesoinsValeur is kept.
-                foreach (claAppGestionTacheBesoins current2 in this.Values)
+                foreach (claAppGestionTacheBesoins oBesoin in this.Values)
                 {
-                    if (current2.EstCharger)
+                    if (oBesoin.EstCharger)
                     {
                         try
                         {
-                            System.Collections.Hashtable hashtable = (System.Collections.Hashtable)this._oPlanning.Collection_Taches_Besoins[current2.Identifiant_Tache];
+                            System.Collections.Hashtable hashtable = (System.Collections.Hashtable)this._oPlanning.Collection_Taches_Besoins[oBesoin.Identifiant_Tache];
                             if (hashtable != null)
                             {
-                                hashtable.Remove(current2.Identifiant_Besoin);
+                                hashtable.Remove(oBesoin.Identifiant_Besoin);
                             }
-                            current2.Annuler();
-                            current2.DechargerInt();
+                            oBesoin.Annuler();
+                            oBesoin.DechargerInt();
                         }
                         catch
                         {
@@ -232,22 +232,22 @@ namespace ObvaLio
 
         public override bool Annuler()
         {
-            foreach (claAppGestionTacheBesoins current in this.Values)
+            foreach (claAppGestionTacheBesoins oBesoin in this.Values)
             {
-                if (current.EstCharger && !current.Annuler())
+                if (oBesoin.EstCharger && !oBesoin.Annuler())
                 {
                     return false;
                 }
             }
             // Keys are copied first, because removing from a Dictionary while enumerating it
             // throws InvalidOperationException.
-            int[] array = (int[])System.Array.CreateInstance(typeof(int), this.Values.Count);
-            this.Keys.CopyTo(array, 0);
+            int[] intIdBesoins = (int[])System.Array.CreateInstance(typeof(int), this.Values.Count);
+            this.Keys.CopyTo(intIdBesoins, 0);
             int i = 0;
-            int num = array.Length - 1;
-            while (i <= num)
+            int intDernierIndex = intIdBesoins.Length - 1;
+            while (i <= intDernierIndex)
             {
-                int key = array[i];
+                int key = intIdBesoins[i];
                 if (!this[key].EstCharger)
                 {
                     this.Remove(key);
@@ -292,9 +292,9 @@ namespace ObvaLio
 
         public override bool Supprimer()
         {
-            foreach (claAppGestionTacheBesoins current in this.Values)
+            foreach (claAppGestionTacheBesoins oBesoin in this.Values)
             {
-                if (current.EstCharger && !current.Supprimer())
+                if (oBesoin.EstCharger && !oBesoin.Supprimer())
                 {
                     return false;
                 }
@@ -306,22 +306,22 @@ namespace ObvaLio
         {
             // Stops at the first loaded child whose save returns false, temporary children
             // included, so the purge below is skipped.
-            foreach (claAppGestionTacheBesoins current in this.Values)
+            foreach (claAppGestionTacheBesoins oBesoin in this.Values)
             {
-                if (current.EstCharger && !current.Enregistrer())
+                if (oBesoin.EstCharger && !oBesoin.Enregistrer())
                 {
                     return false;
                 }
             }
             // Children that ended unloaded, such as deleted ones, are dropped after saving. Keys
             // are copied so removal does not break enumeration.
-            int[] array = (int[])System.Array.CreateInstance(typeof(int), this.Values.Count);
-            this.Keys.CopyTo(array, 0);
+            int[] intIdBesoins = (int[])System.Array.CreateInstance(typeof(int), this.Values.Count);
+            this.Keys.CopyTo(intIdBesoins, 0);
             int i = 0;
-            int num = array.Length - 1;
-            while (i <= num)
+            int intDernierIndex = intIdBesoins.Length - 1;
+            while (i <= intDernierIndex)
             {
-                int key = array[i];
+                int key = intIdBesoins[i];
                 if (!this[key].EstCharger)
                 {
                     this.Remove(key);
@@ -525,16 +525,16 @@ namespace ObvaLio
                 return false;
             }
             // The map must already exist, because both branches write to it.
-            object obj = this.Tache_Maitre.Lance_Calcul_Besoin(p_idFormule, p_idBesoin, p_Defaut);
-            if (obj != null)
+            object oValeurCalculee = this.Tache_Maitre.Lance_Calcul_Besoin(p_idFormule, p_idBesoin, p_Defaut);
+            if (oValeurCalculee != null)
             {
                 if (this._dicBesoinsValeur.ContainsKey(p_idBesoin))
                 {
-                    this._dicBesoinsValeur[p_idBesoin] = System.Convert.ToDouble(obj);
+                    this._dicBesoinsValeur[p_idBesoin] = System.Convert.ToDouble(oValeurCalculee);
                 }
                 else
                 {
-                    this._dicBesoinsValeur.Add(p_idBesoin, System.Convert.ToDouble(obj));
+                    this._dicBesoinsValeur.Add(p_idBesoin, System.Convert.ToDouble(oValeurCalculee));
                 }
             }
             else
@@ -563,8 +563,8 @@ namespace ObvaLio
             {
                 while (enumerator.MoveNext())
                 {
-                    claAppGestionTacheBesoins current = enumerator.Current;
-                    current.Identifiant_Tache = p_idTache;
+                    claAppGestionTacheBesoins oBesoin = enumerator.Current;
+                    oBesoin.Identifiant_Tache = p_idTache;
                 }
             }
         }
