@@ -860,12 +860,12 @@ public class claAppGestionTacheMarqueur : claAppGestionRoot, IDisposable
         // number. A blank value is accepted.
         if (claDataZoneParametrable.GetTypeZone(type) == eNumTypeZone.Donnees_Reference)
         {
-            var num = claDataZoneParametrable.GetNumDonnee(type);
-            var row = _oPlanning.dsDonneesReference.DONNEE_REF.FindByNUM_DONNEE_REFCOD_DONNEE_REF((short)num, p_oData.ToString());
+            var numDonnee = claDataZoneParametrable.GetNumDonnee(type);
+            var row = _oPlanning.dsDonneesReference.DONNEE_REF.FindByNUM_DONNEE_REFCOD_DONNEE_REF((short)numDonnee, p_oData.ToString());
 
             if (row is null && !string.IsNullOrWhiteSpace(p_oData.ToString()))
             {
-                var label = _oPlanning.dsDonneesReference.CONFIG_DONNEE_REF.FindByNUM_DONNEE_REF((short)num);
+                var label = _oPlanning.dsDonneesReference.CONFIG_DONNEE_REF.FindByNUM_DONNEE_REF((short)numDonnee);
                 string strLabel;
 
                 if (label is not null)
@@ -875,7 +875,7 @@ public class claAppGestionTacheMarqueur : claAppGestionRoot, IDisposable
                 else
                 {
                     // Falls back to the reference number when no label is configured.
-                    strLabel = num.ToString();
+                    strLabel = numDonnee.ToString();
                 }
 
                 _strMessage = _oBag.Local.GetText(Asy.Id_Res, "_#1450", "La donnée de référence %1 %2 n'existe pas", strLabel, p_oData.ToString());
