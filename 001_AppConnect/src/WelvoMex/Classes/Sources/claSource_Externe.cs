@@ -66,14 +66,14 @@ namespace WelvoMex.Classes.Sources
 		// Token: 0x0600013C RID: 316 RVA: 0x00006564 File Offset: 0x00004764
 		void IXmlSerializable.ReadXml(XmlReader reader)
 		{
-			string text = string.Empty;
+			string strXml = string.Empty;
 			List<Type> sources_Externe = this.getListeSourcesExterne();
 			try
 			{
-				text = reader.ReadInnerXml();
-				if (!string.IsNullOrEmpty(text))
+				strXml = reader.ReadInnerXml();
+				if (!string.IsNullOrEmpty(strXml))
 				{
-					StringReader textReader = new StringReader(text);
+					StringReader textReader = new StringReader(strXml);
 					XmlSerializer xmlSerializer = new XmlSerializer(typeof(List<claSource>), sources_Externe.ToArray());
 					this._LstSources = (List<claSource>)xmlSerializer.Deserialize(textReader);
 				}
@@ -110,7 +110,7 @@ namespace WelvoMex.Classes.Sources
 		// Token: 0x0600013F RID: 319 RVA: 0x00006634 File Offset: 0x00004834
 		private List<Type> f_getSources(string p_strFilePath)
 		{
-			List<Type> list = new List<Type>();
+			List<Type> lstTypesSources = new List<Type>();
 			Assembly assembly;
 			try
 			{
@@ -118,7 +118,7 @@ namespace WelvoMex.Classes.Sources
 			}
 			catch (Exception)
 			{
-				return list;
+				return lstTypesSources;
 			}
 			Type[] exportedTypes;
 			try
@@ -127,19 +127,19 @@ namespace WelvoMex.Classes.Sources
 			}
 			catch (Exception)
 			{
-				return list;
+				return lstTypesSources;
 			}
 			foreach (Type type in exportedTypes)
 			{
-				foreach (Type type2 in type.GetInterfaces())
+				foreach (Type typeInterface in type.GetInterfaces())
 				{
-					if (type2.Name == "ISource")
+					if (typeInterface.Name == "ISource")
 					{
-						list.Add(type);
+						lstTypesSources.Add(type);
 					}
 				}
 			}
-			return list;
+			return lstTypesSources;
 		}
 
 		// Token: 0x06000151 RID: 337 RVA: 0x00006715 File Offset: 0x00004915
@@ -205,21 +205,21 @@ namespace WelvoMex.Classes.Sources
 		// Token: 0x06000160 RID: 352 RVA: 0x0000687C File Offset: 0x00004A7C
 		private List<Type> getListeSourcesExterne()
 		{
-			List<Type> list = new List<Type>();
-			foreach (string text in Directory.GetFiles(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "WelvoMex*.dll"))
+			List<Type> lstTypesSources = new List<Type>();
+			foreach (string strFichierDll in Directory.GetFiles(Path.GetDirectoryName(Assembly.GetExecutingAssembly().Location), "WelvoMex*.dll"))
 			{
-				foreach (Type type in this.f_getSources(text))
+				foreach (Type type in this.f_getSources(strFichierDll))
 				{
 					if ((!type.IsAbstract && type.BaseType == typeof(claSource)) || (type.BaseType != null && type.BaseType.BaseType == typeof(claSource)))
 					{
 						if (((claSource)Activator.CreateInstance(type)).EstActive)
 						{
-							list.Add(type);
+							lstTypesSources.Add(type);
 						}
 					}
 				}
 			}
-			return list;
+			return lstTypesSources;
 		}
 	}
 }
