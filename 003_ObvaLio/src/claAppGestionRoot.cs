@@ -663,19 +663,19 @@ namespace ObvaLio
         /// </summary>
         public static List<object> SelectDistinct(DataTable p_dtSource, string p_strNomChamp)
         {
-            List<object> list = new List<object>();
-            object obj = null;
-            DataRow[] array = p_dtSource.Select("", p_strNomChamp, DataViewRowState.CurrentRows);
-            foreach (DataRow dataRow in array)
+            List<object> lstValeurs = new List<object>();
+            object oValeurPrecedente = null;
+            DataRow[] rows = p_dtSource.Select("", p_strNomChamp, DataViewRowState.CurrentRows);
+            foreach (DataRow row in rows)
             {
-                if (obj == null || !ColumnEqual(obj, dataRow[p_strNomChamp]))
+                if (oValeurPrecedente == null || !ColumnEqual(oValeurPrecedente, row[p_strNomChamp]))
                 {
-                    obj = dataRow[p_strNomChamp];
-                    list.Add(obj);
+                    oValeurPrecedente = row[p_strNomChamp];
+                    lstValeurs.Add(oValeurPrecedente);
                 }
             }
 
-            return list;
+            return lstValeurs;
         }
 
         /// <summary>
@@ -691,14 +691,14 @@ namespace ObvaLio
                 AddFiltreSuperieur(p_Col, ref p_strFiltre, p_IntOrdre);
                 // Joined with AND, so rows with order 0 or below are never shifted.
                 AddFiltreSuperieur(p_Col, ref p_strFiltre, 0);
-                DataRow[] array = _dtSource.Select(p_strFiltre, p_Col.ColumnName, DataViewRowState.CurrentRows);
-                foreach (DataRow dataRow in array)
+                DataRow[] rows = _dtSource.Select(p_strFiltre, p_Col.ColumnName, DataViewRowState.CurrentRows);
+                foreach (DataRow row in rows)
                 {
-                    dataRow.BeginEdit();
+                    row.BeginEdit();
                     // Visual Basic late-bound subtraction works with whatever numeric type the
                     // column holds.
-                    dataRow[p_Col.ColumnName] = Operators.SubtractObject(dataRow[p_Col.ColumnName], 1);
-                    dataRow.EndEdit();
+                    row[p_Col.ColumnName] = Operators.SubtractObject(row[p_Col.ColumnName], 1);
+                    row.EndEdit();
                 }
 
                 Gestion_Controle_Ordre(p_Col);
@@ -723,12 +723,12 @@ namespace ObvaLio
                 // Both conditions are OR-joined, giving "= n OR > n".
                 AddFiltreEgale(p_Col, ref p_strFiltre, p_IntOrdre, p_blnOR: true);
                 AddFiltreSuperieur(p_Col, ref p_strFiltre, p_IntOrdre, p_blnOR: true);
-                DataRow[] array = _dtSource.Select(p_strFiltre, p_Col.ColumnName, DataViewRowState.CurrentRows);
-                foreach (DataRow dataRow in array)
+                DataRow[] rows = _dtSource.Select(p_strFiltre, p_Col.ColumnName, DataViewRowState.CurrentRows);
+                foreach (DataRow row in rows)
                 {
-                    dataRow.BeginEdit();
-                    dataRow[p_Col.ColumnName] = Operators.AddObject(dataRow[p_Col.ColumnName], 1);
-                    dataRow.EndEdit();
+                    row.BeginEdit();
+                    row[p_Col.ColumnName] = Operators.AddObject(row[p_Col.ColumnName], 1);
+                    row.EndEdit();
                 }
 
                 Gestion_Controle_Ordre(p_Col);
@@ -749,24 +749,24 @@ namespace ObvaLio
         /// </summary>
         protected object Gestion_Controle_Ordre(DataColumn p_Col)
         {
-            DataRow dataRow = null;
+            DataRow rowPrecedente = null;
             try
             {
-                DataRow[] array = _dtSource.Select("", p_Col.ColumnName, DataViewRowState.CurrentRows);
-                foreach (DataRow dataRow2 in array)
+                DataRow[] rows = _dtSource.Select("", p_Col.ColumnName, DataViewRowState.CurrentRows);
+                foreach (DataRow row in rows)
                 {
-                    if (dataRow != null)
+                    if (rowPrecedente != null)
                     {
-                        dataRow2.BeginEdit();
-                        if (dataRow[p_Col.ColumnName].Equals(dataRow2[p_Col.ColumnName]))
+                        row.BeginEdit();
+                        if (rowPrecedente[p_Col.ColumnName].Equals(row[p_Col.ColumnName]))
                         {
-                            dataRow2[p_Col.ColumnName] = (int)dataRow2[p_Col.ColumnName] + 1;
+                            row[p_Col.ColumnName] = (int)row[p_Col.ColumnName] + 1;
                         }
 
-                        dataRow2.EndEdit();
+                        row.EndEdit();
                     }
 
-                    dataRow = dataRow2;
+                    rowPrecedente = row;
                 }
             }
             catch
