@@ -154,18 +154,18 @@ internal static class Program {
 				// The path stands between two double quotes after the option. Without them the
 				// malformed path is logged and the program quits.
 				int index = sparams.IndexOf("--ENVIRON=");
-				int index2 = 0;
+				int indexGuillemetFermant = 0;
 				string sEnvFile = string.Empty;
 				if (sparams.Contains("--ENVIRON=")) {
-					index2 = sparams.IndexOf("\"", (index + 11));
-					if (index2 == -1) {
+					indexGuillemetFermant = sparams.IndexOf("\"", (index + 11));
+					if (indexGuillemetFermant == -1) {
 						appConnect.AjouterJournalApplication(appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Le chemin du fichier d\'environnement à importer est mal structuré. Veuillez ajouter des guillemets {0}aux extrémités du chemin d\'accès.", "Le chemin du fichier d\'environnement à importer est mal structuré. Veuillez ajouter des guillemets aux extrémités du chemin d\'accès.", sparams), false);
 						glbJournalDemarrage.AjouterChrono(appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Le chemin du fichier d\'environnement à importer est mal structuré. Veuillez ajouter des guillemets {0}aux extrémités du chemin d\'accès.", "Le chemin du fichier d\'environnement à importer est mal structuré. Veuillez ajouter des guillemets aux extrémités du chemin d\'accès.", sparams));
 						appConnect.Quitter();
 						Application.Exit();
 						return;
 					}
-					sEnvFile = sparams.Substring((index + 10), (index2 - (index + 10)));
+					sEnvFile = sparams.Substring((index + 10), (indexGuillemetFermant - (index + 10)));
 					string sEnvPath = string.Empty;
 					sEnvPath = sEnvFile.Replace("\"", "");
 					appConnect.AjouterJournalApplication(appConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Mode d\'opération définit sur le répertoire de travail : {0}", "Mode d\'opération définit sur le répertoire de travail : {0}", sEnvPath), false);
