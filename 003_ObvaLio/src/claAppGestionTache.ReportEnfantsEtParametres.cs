@@ -504,7 +504,7 @@ namespace ObvaLio
 
         public eNumTypeZone get_Type_Parametre(object p_intNumParam)
         {
-            eNumTypeZone eNumTypeZone = eNumTypeZone.Texte;
+            eNumTypeZone typeParametre = eNumTypeZone.Texte;
             // Only a boxed int from 1 to 10 is looked up; anything else is treated as text.
             if (p_intNumParam is int)
             {
@@ -534,7 +534,7 @@ namespace ObvaLio
                         return (eNumTypeZone)(long)this._oPlanning.SysRegistre.Get_Valeur_Registre(eChapitreSysRegistre.Configuration_General, (Enum)eSousChapitreSysRegistre_General.Taches, (Enum)eCleSysRegistre_Taches.Type_Parametrable_10);
                 }
             }
-            return eNumTypeZone;
+            return typeParametre;
         }
 
         public object get_Objet_Parametre(int p_intNumParam)
@@ -557,11 +557,11 @@ namespace ObvaLio
             eNumTypeZone typeParametre = this.get_Type_Parametre((object)p_intNumParam);
             try
             {
-                claTypeParamComplexe claTypeParamComplexe = new claTypeParamComplexe((long)typeParametre);
+                claTypeParamComplexe oTypeComplexe = new claTypeParamComplexe((long)typeParametre);
                 // A programmable zone runs its compiled function with this task, the preceding
                 // task and the zone's default data. Other zones convert the stored value.
-                if (claTypeParamComplexe.NumFonction > 0 && claTypeParamComplexe.TypeZone == eNumTypeZone.Donnee_Programmable)
-                    return this._oPlanning.Compilateur.ExecuteMethode(claTypeParamComplexe.NumFonction, new object[] { this, this.GetTachePrecedente(), claDataZoneParametrable.GetData(this.get_Type_Parametre((object)p_intNumParam), "", false) });
+                if (oTypeComplexe.NumFonction > 0 && oTypeComplexe.TypeZone == eNumTypeZone.Donnee_Programmable)
+                    return this._oPlanning.Compilateur.ExecuteMethode(oTypeComplexe.NumFonction, new object[] { this, this.GetTachePrecedente(), claDataZoneParametrable.GetData(this.get_Type_Parametre((object)p_intNumParam), "", false) });
                 else
                     return claDataZoneParametrable.GetData(typeParametre, this.get_Valeur_Parametrable(p_intNumParam), p_NoNothing);
             }
