@@ -15,67 +15,67 @@ public partial class ClaAppPlanning : claAppRoot
     /// </summary>
     public bool RecalculAlerte_Tache(long p_idTache)
     {
-        bool result = false;
-        claAppGestionTache claAppGestionTache = new claAppGestionTache(_oBag, this);
-        DateTime p_DateRef = default(DateTime);
-        if (ObvaLio.claAppGestionTache.Factory(this, p_idTache, out claAppGestionTache, true))
+        bool blnRet = false;
+        claAppGestionTache oTache = new claAppGestionTache(_oBag, this);
+        DateTime dtDebutPrecedente = default(DateTime);
+        if (ObvaLio.claAppGestionTache.Factory(this, p_idTache, out oTache, true))
         {
             bool blnModif = false;
-            claModifTache claModifTache;
+            claModifTache oModifTache;
             // An error is raised when the preceding task starts after this one. A notification is
             // raised when it only ends after this one starts. At most one of the two is added.
-            if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && claAppGestionTache.getDateDebutTachePrecedente(p_DateRef) > claAppGestionTache.Date_Debut_Tache)
+            if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && oTache.getDateDebutTachePrecedente(dtDebutPrecedente) > oTache.Date_Debut_Tache)
             {
-                bool blEnv = false;
-                if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true, ref blEnv))
+                bool blnDejaPresent = false;
+                if (Ajoute_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true, ref blnDejaPresent))
                 {
-                    claAppHistorique claAppHistorique = new claAppHistorique();
-                    claAppHistorique.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, _oAlertes.Dernier_Ajouter.Enregistrement);
-                    if (!Historique.Ajouter_Element(claAppHistorique))
+                    claAppHistorique oHistorique = new claAppHistorique();
+                    oHistorique.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, _oAlertes.Dernier_Ajouter.Enregistrement);
+                    if (!Historique.Ajouter_Element(oHistorique))
                     {
-                        claAppHistorique.Dispose();
-                        claAppHistorique = null;
+                        oHistorique.Dispose();
+                        oHistorique = null;
                     }
-                    result = true;
+                    blnRet = true;
                 }
             }
-            else if (SysRegistre.Active_Alerte_Notification_Tache_Amont && claAppGestionTache.getDateFinTachePrecedente(p_DateRef) > claAppGestionTache.Date_Debut_Tache)
+            else if (SysRegistre.Active_Alerte_Notification_Tache_Amont && oTache.getDateFinTachePrecedente(dtDebutPrecedente) > oTache.Date_Debut_Tache)
             {
-                bool blEnv2 = false;
-                if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true, ref blEnv2))
+                bool blnDejaPresent = false;
+                if (Ajoute_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true, ref blnDejaPresent))
                 {
-                    claAppHistorique claAppHistorique2 = new claAppHistorique();
-                    claAppHistorique2.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, _oAlertes.Dernier_Ajouter.Enregistrement);
-                    if (!Historique.Ajouter_Element(claAppHistorique2))
+                    claAppHistorique oHistorique = new claAppHistorique();
+                    oHistorique.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, _oAlertes.Dernier_Ajouter.Enregistrement);
+                    if (!Historique.Ajouter_Element(oHistorique))
                     {
-                        claAppHistorique2.Dispose();
-                        claAppHistorique2 = null;
+                        oHistorique.Dispose();
+                        oHistorique = null;
                     }
-                    result = true;
+                    blnRet = true;
                 }
             }
             // Passed to GetTacheSuivanteGamme and GetTachePrecedenteGamme, and also used as the
             // duration added to a task end before comparing it with the next start. It is never
             // changed in this method.
-            int num = 0;
+            int dureeLien = 0;
             bool blEnvoye = false;
-            claAppGestionTache tacheSuivanteGamme = claAppGestionTache.GetTacheSuivanteGamme(num);
+            claAppGestionTache tacheSuivanteGamme = oTache.GetTacheSuivanteGamme(dureeLien);
             if (tacheSuivanteGamme != null && tacheSuivanteGamme.EstCharger)
             {
                 // The next routing task starting before this one is an error, and the notification
                 // on it is dropped. Starting before this one ends is only a notification, and the
                 // error on it is dropped.
-                if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && tacheSuivanteGamme.Date_Debut_Tache < claAppGestionTache.Date_Debut_Tache)
+                if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && tacheSuivanteGamme.Date_Debut_Tache < oTache.Date_Debut_Tache)
                 {
-                    bool blEnv3 = false;
-                    if (Ajoute_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true, ref blEnv3))
+                    bool blnDejaPresent = false;
+                    if (Ajoute_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true, ref blnDejaPresent))
                     {
-                        claAppHistorique claAppHistorique3 = new claAppHistorique();
-                        claAppHistorique3.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, tacheSuivanteGamme.Alertes.Dernier_Ajouter.Enregistrement);
-                        if (!Historique.Ajouter_Element(claAppHistorique3))
+                        claAppHistorique oHistorique = new claAppHistorique();
+                        oHistorique.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, tacheSuivanteGamme.Alertes.Dernier_Ajouter.Enregistrement);
+                        if (!Historique.Ajouter_Element(oHistorique))
                         {
-                            claAppHistorique3.Dispose();
-                            claAppHistorique3 = null;
+                            oHistorique.Dispose();
+                            oHistorique = null;
                         }
                         blnModif = true;
                     }
@@ -83,16 +83,16 @@ public partial class ClaAppPlanning : claAppRoot
                     // error and a notification for the same upstream check.
                     Supprime_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
                 }
-                else if (SysRegistre.Active_Alerte_Notification_Tache_Amont && tacheSuivanteGamme.Date_Debut_Tache < _oChronoDP.Calendrier_AddDuration(claAppGestionTache.Date_Fin_Tache, num, tacheSuivanteGamme.GetCodeCalendrier()))
+                else if (SysRegistre.Active_Alerte_Notification_Tache_Amont && tacheSuivanteGamme.Date_Debut_Tache < _oChronoDP.Calendrier_AddDuration(oTache.Date_Fin_Tache, dureeLien, tacheSuivanteGamme.GetCodeCalendrier()))
                 {
                     if (Ajoute_AlerteTache(tacheSuivanteGamme.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true, ref blEnvoye))
                     {
-                        claAppHistorique claAppHistorique4 = new claAppHistorique();
-                        claAppHistorique4.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, tacheSuivanteGamme.Alertes.Dernier_Ajouter.Enregistrement);
-                        if (!Historique.Ajouter_Element(claAppHistorique4))
+                        claAppHistorique oHistorique = new claAppHistorique();
+                        oHistorique.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, tacheSuivanteGamme.Alertes.Dernier_Ajouter.Enregistrement);
+                        if (!Historique.Ajouter_Element(oHistorique))
                         {
-                            claAppHistorique4.Dispose();
-                            claAppHistorique4 = null;
+                            oHistorique.Dispose();
+                            oHistorique = null;
                         }
                         blnModif = true;
                     }
@@ -114,9 +114,9 @@ public partial class ClaAppPlanning : claAppRoot
                 // sent, or both were removed.
                 if (blnModif)
                 {
-                    claModifTache = new claModifTache(tacheSuivanteGamme.Identifiant);
-                    claModifTache.ModifAlerte = true;
-                    ColModifTache.Add(claModifTache);
+                    oModifTache = new claModifTache(tacheSuivanteGamme.Identifiant);
+                    oModifTache.ModifAlerte = true;
+                    ColModifTache.Add(oModifTache);
                 }
                 tacheSuivanteGamme.Calcul_Alertes(true);
                 tacheSuivanteGamme.Decharger();
@@ -124,39 +124,39 @@ public partial class ClaAppPlanning : claAppRoot
             else
             {
                 // With no loaded next task, both upstream alerts are removed from this task.
-                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
-                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
+                Supprime_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
+                Supprime_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
             }
             blEnvoye = false;
-            claAppGestionTache tachePrecedenteGamme = claAppGestionTache.GetTachePrecedenteGamme(num);
+            claAppGestionTache tachePrecedenteGamme = oTache.GetTachePrecedenteGamme(dureeLien);
             if (tachePrecedenteGamme != null && tachePrecedenteGamme.EstCharger)
             {
-                if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && tachePrecedenteGamme.Date_Debut_Tache > claAppGestionTache.Date_Debut_Tache)
+                if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && tachePrecedenteGamme.Date_Debut_Tache > oTache.Date_Debut_Tache)
                 {
-                    bool blEnv4 = false;
-                    if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true, ref blEnv4))
+                    bool blnDejaPresent = false;
+                    if (Ajoute_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true, ref blnDejaPresent))
                     {
-                        claAppHistorique claAppHistorique5 = new claAppHistorique();
-                        claAppHistorique5.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, claAppGestionTache.Alertes.Dernier_Ajouter.Enregistrement);
-                        if (!Historique.Ajouter_Element(claAppHistorique5))
+                        claAppHistorique oHistorique = new claAppHistorique();
+                        oHistorique.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, oTache.Alertes.Dernier_Ajouter.Enregistrement);
+                        if (!Historique.Ajouter_Element(oHistorique))
                         {
-                            claAppHistorique5.Dispose();
-                            claAppHistorique5 = null;
+                            oHistorique.Dispose();
+                            oHistorique = null;
                         }
                         blnModif = true;
                     }
-                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
+                    Supprime_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
                 }
-                else if (SysRegistre.Active_Alerte_Notification_Tache_Amont && _oChronoDP.Calendrier_AddDuration(tachePrecedenteGamme.Date_Fin_Tache, num, tachePrecedenteGamme.GetCodeCalendrier()) > claAppGestionTache.Date_Debut_Tache)
+                else if (SysRegistre.Active_Alerte_Notification_Tache_Amont && _oChronoDP.Calendrier_AddDuration(tachePrecedenteGamme.Date_Fin_Tache, dureeLien, tachePrecedenteGamme.GetCodeCalendrier()) > oTache.Date_Debut_Tache)
                 {
-                    if (Ajoute_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true, ref blEnvoye))
+                    if (Ajoute_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true, ref blEnvoye))
                     {
-                        claAppHistorique claAppHistorique6 = new claAppHistorique();
-                        claAppHistorique6.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, claAppGestionTache.Alertes.Dernier_Ajouter.Enregistrement);
-                        if (!Historique.Ajouter_Element(claAppHistorique6))
+                        claAppHistorique oHistorique = new claAppHistorique();
+                        oHistorique.Initialiser(eTypeActionModification.Ajout, eTypeElementModification.Alertes, oTache.Alertes.Dernier_Ajouter.Enregistrement);
+                        if (!Historique.Ajouter_Element(oHistorique))
                         {
-                            claAppHistorique6.Dispose();
-                            claAppHistorique6 = null;
+                            oHistorique.Dispose();
+                            oHistorique = null;
                         }
                         blnModif = true;
                     }
@@ -164,35 +164,35 @@ public partial class ClaAppPlanning : claAppRoot
                     {
                         blnModif = true;
                     }
-                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
+                    Supprime_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
                 }
                 else
                 {
-                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
-                    Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
+                    Supprime_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
+                    Supprime_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
                 }
                 if (blnModif)
                 {
-                    claModifTache = new claModifTache(tachePrecedenteGamme.Identifiant);
-                    claModifTache.ModifAlerte = true;
-                    ColModifTache.Add(claModifTache);
+                    oModifTache = new claModifTache(tachePrecedenteGamme.Identifiant);
+                    oModifTache.ModifAlerte = true;
+                    ColModifTache.Add(oModifTache);
                 }
                 tachePrecedenteGamme.Decharger();
             }
             else
             {
-                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
-                Supprime_AlerteTache(claAppGestionTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
+                Supprime_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Notifications_Incoherence, eClasse_Alerte.Notification, eNumero_Alerte.AP_Notification_Inco_Tache_Amont, 0, true);
+                Supprime_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
             }
             // Alerts are recomputed when this task got a new alert or any neighbour was changed.
             // The task is released in every case.
-            if (result | blnModif)
+            if (blnRet | blnModif)
             {
-                claAppGestionTache.Calcul_Alertes(true);
+                oTache.Calcul_Alertes(true);
             }
-            claAppGestionTache.Decharger();
+            oTache.Decharger();
         }
-        return result;
+        return blnRet;
     }
 
     /// <summary>
