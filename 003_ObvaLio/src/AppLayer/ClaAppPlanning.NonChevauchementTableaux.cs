@@ -203,45 +203,45 @@ public partial class ClaAppPlanning : claAppRoot
     /// </summary>
     private bool f_Calcul_Temps_Reglage_Methode_Calcul(ref TYPE_SURTACHE[] p_tabTaches, int p_NTache)
     {
-        bool result = false;
+        bool blnRet = false;
         if (!p_tabTaches[p_NTache].RowTache.FLAG_DUREE_REGLAGE_PREVUE_IMPOSEE)
         {
-            claAppGestionMethodeCalcul gammeClassicMethodeReglageCalcul = GetMethodeCalculReglage(ref p_tabTaches[p_NTache]);
-            if (gammeClassicMethodeReglageCalcul != null && gammeClassicMethodeReglageCalcul.Utilise_Precedence && p_tabTaches[p_NTache].NumPred != -1)
+            claAppGestionMethodeCalcul oMethodeReglage = GetMethodeCalculReglage(ref p_tabTaches[p_NTache]);
+            if (oMethodeReglage != null && oMethodeReglage.Utilise_Precedence && p_tabTaches[p_NTache].NumPred != -1)
             {
-                claAppGestionTache claAppGestionTache = new claAppGestionTache(_oBag, this);
-                claAppGestionTache claAppGestionTache2 = new claAppGestionTache(_oBag, this);
+                claAppGestionTache oTache = new claAppGestionTache(_oBag, this);
+                claAppGestionTache oTachePred = new claAppGestionTache(_oBag, this);
                 // Both the task and its predecessor must be in the loaded collection; otherwise
                 // false is returned before either object is loaded.
                 if (!Collection_Taches.ContainsKey(p_tabTaches[p_NTache].RowTache.ID_TACHE) || !Collection_Taches.ContainsKey(p_tabTaches[p_tabTaches[p_NTache].NumPred].RowTache.ID_TACHE))
                 {
                     return false;
                 }
-                if (ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_NTache].RowTache.ID_TACHE, out claAppGestionTache, false) && ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_tabTaches[p_NTache].NumPred].RowTache.ID_TACHE, out claAppGestionTache2, false))
+                if (ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_NTache].RowTache.ID_TACHE, out oTache, false) && ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_tabTaches[p_NTache].NumPred].RowTache.ID_TACHE, out oTachePred, false))
                 {
-                    int duree_Reglage_Prevue = claAppGestionTache.Duree_Reglage_Prevue;
-                    claAppGestionTache.Calcul_Temps_Reglage_Prevu(false, -1, claAppGestionTache2.Identifiant);
+                    int dureeReglageAvantCalcul = oTache.Duree_Reglage_Prevue;
+                    oTache.Calcul_Temps_Reglage_Prevu(false, -1, oTachePred.Identifiant);
                     // Also saves when the database value is unchanged but the table still holds a
                     // different setup time, so the table and the record agree again.
-                    if (duree_Reglage_Prevue != claAppGestionTache.Duree_Reglage_Prevue || p_tabTaches[p_NTache].DureeReglage != claAppGestionTache.Duree_Reglage_Prevue)
+                    if (dureeReglageAvantCalcul != oTache.Duree_Reglage_Prevue || p_tabTaches[p_NTache].DureeReglage != oTache.Duree_Reglage_Prevue)
                     {
                         int p_iRet = -1;
-                        if (claAppGestionTache.Valider(ref p_iRet))
+                        if (oTache.Valider(ref p_iRet))
                         {
-                            claAppGestionTache.EnregistrerFull(true, true);
+                            oTache.EnregistrerFull(true, true);
                         }
                         // The table is updated even when validation fails, so the table can hold a
                         // value that was not saved.
-                        p_tabTaches[p_NTache].DureeReglage = claAppGestionTache.Duree_Reglage_Prevue;
-                        p_tabTaches[p_NTache].Duree = claAppGestionTache.Duree_Total_Planifie;
-                        result = true;
+                        p_tabTaches[p_NTache].DureeReglage = oTache.Duree_Reglage_Prevue;
+                        p_tabTaches[p_NTache].Duree = oTache.Duree_Total_Planifie;
+                        blnRet = true;
                     }
                 }
-                claAppGestionTache.Decharger();
-                claAppGestionTache2.Decharger();
+                oTache.Decharger();
+                oTachePred.Decharger();
             }
         }
-        return result;
+        return blnRet;
     }
 
     /// <summary>
@@ -251,29 +251,29 @@ public partial class ClaAppPlanning : claAppRoot
     /// </summary>
     private bool f_Controle_Tache_Verrouillee_Suivante(ref TYPE_SURRESSOURCE p_Ressource, ref TYPE_SURTACHE[] p_tabTaches, int p_NumTache)
     {
-        bool result = false;
-        int num = p_Ressource.NumDeadLine;
-        int num2 = 0;
-        if (num < p_Ressource.NbDeadLines - 1)
+        bool blnRet = false;
+        int numDeadLine = p_Ressource.NumDeadLine;
+        int numTacheVerrouillee = 0;
+        if (numDeadLine < p_Ressource.NbDeadLines - 1)
         {
-            if (p_Ressource.DeadLine[num] == p_NumTache)
+            if (p_Ressource.DeadLine[numDeadLine] == p_NumTache)
             {
-                num++;
+                numDeadLine++;
             }
         }
         else
         {
             return false;
         }
-        num2 = p_Ressource.DeadLine[num];
+        numTacheVerrouillee = p_Ressource.DeadLine[numDeadLine];
         // The overlap test covers three cases: the task starts before the locked one and ends
         // after its start, it starts inside it, or it lies entirely within it. Tasks that only
         // touch end to start do not count.
-        if (p_tabTaches[num2].Verrouillee && (p_tabTaches[p_NumTache].DateDebut <= p_tabTaches[num2].DateDebut && p_tabTaches[p_NumTache].DateFin > p_tabTaches[num2].DateDebut || (p_tabTaches[p_NumTache].DateDebut >= p_tabTaches[num2].DateDebut && p_tabTaches[p_NumTache].DateDebut < p_tabTaches[num2].DateFin || (p_tabTaches[p_NumTache].DateDebut >= p_tabTaches[num2].DateDebut && p_tabTaches[p_NumTache].DateFin <= p_tabTaches[num2].DateFin))))
+        if (p_tabTaches[numTacheVerrouillee].Verrouillee && (p_tabTaches[p_NumTache].DateDebut <= p_tabTaches[numTacheVerrouillee].DateDebut && p_tabTaches[p_NumTache].DateFin > p_tabTaches[numTacheVerrouillee].DateDebut || (p_tabTaches[p_NumTache].DateDebut >= p_tabTaches[numTacheVerrouillee].DateDebut && p_tabTaches[p_NumTache].DateDebut < p_tabTaches[numTacheVerrouillee].DateFin || (p_tabTaches[p_NumTache].DateDebut >= p_tabTaches[numTacheVerrouillee].DateDebut && p_tabTaches[p_NumTache].DateFin <= p_tabTaches[numTacheVerrouillee].DateFin))))
         {
-            result = true;
+            blnRet = true;
         }
-        return result;
+        return blnRet;
     }
 
     private DateTime f_IndusTaches_NonChevauchement_Remplit_Tableau_Taches(ref TYPE_SURRESSOURCE p_Ressource, ref dsTache1.TACHERow[] p_tabRowTaches, ref TYPE_SURTACHE[] p_tabTaches, bool p_Histo, DateTime p_TacheRefDateDebut)
