@@ -289,9 +289,9 @@ public partial class ClaAppPlanning : claAppRoot
         bool blnChercherTachePrecedente = true;
         dsTache1.TACHERow rowPrecedente = null;
         long idTachePrecedente = 0L;
-        claAppGestionTache claAppGestionTache = null;
-        dsTache1.TACHERow[] array = p_tabRowTaches;
-        foreach (dsTache1.TACHERow rowTache in array)
+        claAppGestionTache oTache = null;
+        dsTache1.TACHERow[] tabRowTaches = p_tabRowTaches;
+        foreach (dsTache1.TACHERow rowTache in tabRowTaches)
         {
             // Takes a row that starts or ends at or after the reference date, or that follows a
             // row ending after it. Rows before the window are skipped but still become the
@@ -300,9 +300,9 @@ public partial class ClaAppPlanning : claAppRoot
             {
                 if (blnChercherTachePrecedente)
                 {
-                    if (ObvaLio.claAppGestionTache.Factory(this, rowTache.ID_TACHE, out claAppGestionTache, false))
+                    if (ObvaLio.claAppGestionTache.Factory(this, rowTache.ID_TACHE, out oTache, false))
                     {
-                        claAppGestionTache tachePrecedente = claAppGestionTache.GetTachePrecedente();
+                        claAppGestionTache tachePrecedente = oTache.GetTachePrecedente();
                         if (tachePrecedente != null && tachePrecedente.EstCharger)
                         {
                             dsTache1.TACHERow enregistrement = tachePrecedente.Enregistrement;
