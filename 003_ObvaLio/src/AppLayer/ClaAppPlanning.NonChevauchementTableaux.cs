@@ -393,64 +393,64 @@ public partial class ClaAppPlanning : claAppRoot
     /// </summary>
     private bool f_IndusTaches_NonChevauchement_Controle_Taches_Verrouillees(ref TYPE_SURRESSOURCE p_Ressource, ref TYPE_SURTACHE[] p_tabTaches, bool p_verifLock)
     {
-        int num;
-        string text = string.Empty;
-        bool flag = false;
-        int num4 = 0;
+        int numTache;
+        string strMsg = string.Empty;
+        bool blnErreur = false;
+        int intNbModification = 0;
         try
         {
             if (p_verifLock)
             {
                 // Keys and values are both table indexes, added in ascending order. The pair tests
                 // below rely on that order to compare neighbouring locked tasks.
-                Dictionary<int, int> dictionary = new Dictionary<int, int>();
-                num = 0;
-                while (num <= p_Ressource.NbTaches - 1)
+                Dictionary<int, int> dicTachesVerrouillees = new Dictionary<int, int>();
+                numTache = 0;
+                while (numTache <= p_Ressource.NbTaches - 1)
                 {
-                    if (p_tabTaches[num].Verrouillee)
+                    if (p_tabTaches[numTache].Verrouillee)
                     {
                         // Example: a 4-hour task locked from 14:00 to 18:00 whose calendar now has
                         // 16:00–17:00 idle would end at 19:00, so it no longer matches and is
                         // unlocked.
-                        if (Chrono.Calendrier_CalculerDateFin(p_tabTaches[num].DateDebutInit, p_tabTaches[num].Duree, p_Ressource.Calendar) != p_tabTaches[num].DateFinInit)
+                        if (Chrono.Calendrier_CalculerDateFin(p_tabTaches[numTache].DateDebutInit, p_tabTaches[numTache].Duree, p_Ressource.Calendar) != p_tabTaches[numTache].DateFinInit)
                         {
-                            p_tabTaches[num].Verrouillee = false;
-                            text = text + _oLocal.GetText(Asy.Id_Res, "_#0581", "La tâche n° %1 a été déverrouillée car elle chevauchait une période d'inactivité", p_tabTaches[num].RowTache.ID_TACHE.ToString()) + Environment.NewLine;
-                            flag = true;
-                            num4++;
+                            p_tabTaches[numTache].Verrouillee = false;
+                            strMsg = strMsg + _oLocal.GetText(Asy.Id_Res, "_#0581", "La tâche n° %1 a été déverrouillée car elle chevauchait une période d'inactivité", p_tabTaches[numTache].RowTache.ID_TACHE.ToString()) + Environment.NewLine;
+                            blnErreur = true;
+                            intNbModification++;
                         }
                         else
                         {
-                            dictionary.Add(num, num);
+                            dicTachesVerrouillees.Add(numTache, numTache);
                         }
                     }
-                    num++;
+                    numTache++;
                 }
-                for (int i = 0; i < dictionary.Count - 1; i++)
+                for (int i = 0; i < dicTachesVerrouillees.Count - 1; i++)
                 {
-                    num = dictionary[dictionary.Keys.ToList()[i]];
-                    int num2 = dictionary[dictionary.Keys.ToList()[i + 1]];
+                    numTache = dicTachesVerrouillees[dicTachesVerrouillees.Keys.ToList()[i]];
+                    int numTacheSuivante = dicTachesVerrouillees[dicTachesVerrouillees.Keys.ToList()[i + 1]];
                     // Tasks that only touch, or that have exactly the same start and end, are not
                     // treated as overlapping here.
-                    if ((p_tabTaches[num].DateDebutInit > p_tabTaches[num2].DateDebutInit && p_tabTaches[num].DateDebutInit < p_tabTaches[num2].DateFinInit) || (p_tabTaches[num].DateFinInit > p_tabTaches[num2].DateDebutInit && p_tabTaches[num].DateFinInit < p_tabTaches[num2].DateFinInit) || (p_tabTaches[num].DateDebutInit > p_tabTaches[num2].DateDebutInit && p_tabTaches[num].DateFinInit < p_tabTaches[num2].DateFinInit) || (p_tabTaches[num].DateDebutInit < p_tabTaches[num2].DateDebutInit && p_tabTaches[num].DateFinInit > p_tabTaches[num2].DateFinInit))
+                    if ((p_tabTaches[numTache].DateDebutInit > p_tabTaches[numTacheSuivante].DateDebutInit && p_tabTaches[numTache].DateDebutInit < p_tabTaches[numTacheSuivante].DateFinInit) || (p_tabTaches[numTache].DateFinInit > p_tabTaches[numTacheSuivante].DateDebutInit && p_tabTaches[numTache].DateFinInit < p_tabTaches[numTacheSuivante].DateFinInit) || (p_tabTaches[numTache].DateDebutInit > p_tabTaches[numTacheSuivante].DateDebutInit && p_tabTaches[numTache].DateFinInit < p_tabTaches[numTacheSuivante].DateFinInit) || (p_tabTaches[numTache].DateDebutInit < p_tabTaches[numTacheSuivante].DateDebutInit && p_tabTaches[numTache].DateFinInit > p_tabTaches[numTacheSuivante].DateFinInit))
                     {
                         // The later task of the pair is the one unlocked. Stepping i back compares
                         // the same earlier task with the next remaining locked task.
-                        p_tabTaches[num2].Verrouillee = false;
-                        dictionary.Remove(num2);
-                        text = text + _oLocal.GetText(Asy.Id_Res, "_#0582", "La tâche n° %1 a été déverrouillée car elle chevauchait une autre tâche verrouillée", p_tabTaches[num2].RowTache.ID_TACHE.ToString()) + Environment.NewLine;
-                        flag = true;
-                        num4++;
+                        p_tabTaches[numTacheSuivante].Verrouillee = false;
+                        dicTachesVerrouillees.Remove(numTacheSuivante);
+                        strMsg = strMsg + _oLocal.GetText(Asy.Id_Res, "_#0582", "La tâche n° %1 a été déverrouillée car elle chevauchait une autre tâche verrouillée", p_tabTaches[numTacheSuivante].RowTache.ID_TACHE.ToString()) + Environment.NewLine;
+                        blnErreur = true;
+                        intNbModification++;
                         i--;
                     }
                 }
             }
-            if (flag)
+            if (blnErreur)
             {
                 // The singular or plural text is picked from the count. The count is also passed
                 // to the singular text, which does not use it.
-                text = ((num4 == 1) ? _oLocal.GetText(Asy.Id_Res, "_#0583", "Sur la ressource « %1 - %2 », suite à une modification du calendrier, une tâche a été déverrouillée car elle chevauchait une zone d'inactivité.%/%/Utilisez la fonction de mise en évidence pour visualiser et contrôler cette tâche. ", p_Ressource.strCode, p_Ressource.strLibelle, num4.ToString()) : _oLocal.GetText(Asy.Id_Res, "_#0584", "Sur la ressource « %1 - %2 », suite à une modification du calendrier, un ensemble de %3 tâches ont été déverrouillées car elles chevauchaient une zone d'inactivité.%/%/Utilisez la fonction de mise en évidence pour visualiser et contrôler ces tâches. ", p_Ressource.strCode, p_Ressource.strLibelle, num4.ToString()));
-                MessageBox.Show(text, "DirectPlanning : " + _oLocal.GetText(Asy.Id_Res, "_#0030", "Contrôle de cohérence"), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
+                strMsg = ((intNbModification == 1) ? _oLocal.GetText(Asy.Id_Res, "_#0583", "Sur la ressource « %1 - %2 », suite à une modification du calendrier, une tâche a été déverrouillée car elle chevauchait une zone d'inactivité.%/%/Utilisez la fonction de mise en évidence pour visualiser et contrôler cette tâche. ", p_Ressource.strCode, p_Ressource.strLibelle, intNbModification.ToString()) : _oLocal.GetText(Asy.Id_Res, "_#0584", "Sur la ressource « %1 - %2 », suite à une modification du calendrier, un ensemble de %3 tâches ont été déverrouillées car elles chevauchaient une zone d'inactivité.%/%/Utilisez la fonction de mise en évidence pour visualiser et contrôler ces tâches. ", p_Ressource.strCode, p_Ressource.strLibelle, intNbModification.ToString()));
+                MessageBox.Show(strMsg, "DirectPlanning : " + _oLocal.GetText(Asy.Id_Res, "_#0030", "Contrôle de cohérence"), MessageBoxButtons.OK, MessageBoxIcon.Asterisk);
             }
         }
         catch (Exception)
@@ -470,22 +470,22 @@ public partial class ClaAppPlanning : claAppRoot
         p_Ressource.NbDeadLines = 0;
         for (int i = 0; i <= p_Ressource.NbTaches - 1; i++)
         {
-            int num = i;
-            int num2 = p_Ressource.Ordo[num];
+            int numDateMin = i;
+            int ordoDateMin = p_Ressource.Ordo[numDateMin];
             for (int j = i + 1; j <= p_Ressource.NbTaches - 1; j++)
             {
-                int num3 = p_Ressource.Ordo[j];
-                if (p_tabTaches[num3].DateDebutInit < p_tabTaches[num2].DateDebutInit)
+                int ordo = p_Ressource.Ordo[j];
+                if (p_tabTaches[ordo].DateDebutInit < p_tabTaches[ordoDateMin].DateDebutInit)
                 {
-                    num = j;
-                    num2 = num3;
+                    numDateMin = j;
+                    ordoDateMin = ordo;
                 }
             }
-            if (num != i)
+            if (numDateMin != i)
             {
-                int num3 = p_Ressource.Ordo[num];
-                p_Ressource.Ordo[num] = p_Ressource.Ordo[i];
-                p_Ressource.Ordo[i] = num3;
+                int ordo = p_Ressource.Ordo[numDateMin];
+                p_Ressource.Ordo[numDateMin] = p_Ressource.Ordo[i];
+                p_Ressource.Ordo[i] = ordo;
             }
             // The status lists take the position i, not the sorted index Ordo[i]. Each task goes
             // in at most one list, with locked tested first.
