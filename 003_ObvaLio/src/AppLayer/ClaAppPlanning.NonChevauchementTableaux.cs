@@ -516,89 +516,89 @@ public partial class ClaAppPlanning : claAppRoot
     /// </summary>
     private bool f_IndusTaches_NonChevauchement_Mise_A_Jour_Enregistrement(ref TYPE_SURRESSOURCE p_ressource, ref TYPE_SURTACHE[] p_tabTaches, int p_numTache, bool p_verifLock, bool p_Alertes)
     {
-        claModifTache claModifTache;
-        bool result = false;
-        claAppGestionTache claAppGestionTache = null;
-        claAppGestionTache claAppGestionTache2 = null;
-        claAppGestionTache claAppGestionTache3 = null;
+        claModifTache oModifTache;
+        bool blnModif = false;
+        claAppGestionTache oTache = null;
+        claAppGestionTache oAncienneTacheSuivante = null;
+        claAppGestionTache oNouvelleTacheSuivante = null;
         // Entries without a row, or whose task is not in the loaded collection, are left alone and
         // give false.
         if (p_tabTaches[p_numTache].RowTache == null)
         {
-            return result;
+            return blnModif;
         }
         if (Collection_Taches.ContainsKey(p_tabTaches[p_numTache].RowTache.ID_TACHE))
         {
-            if (!ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_numTache].RowTache.ID_TACHE, out claAppGestionTache, true))
+            if (!ObvaLio.claAppGestionTache.Factory(this, p_tabTaches[p_numTache].RowTache.ID_TACHE, out oTache, true))
             {
-                return result;
+                return blnModif;
             }
         }
         else
         {
-            return result;
+            return blnModif;
         }
-        claAppHistorique claAppHistorique = new claAppHistorique();
-        claAppHistorique.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, claAppGestionTache.Enregistrement);
-        if (!Historique.Ajouter_Element(claAppHistorique))
+        claAppHistorique oHistorique = new claAppHistorique();
+        oHistorique.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, oTache.Enregistrement);
+        if (!Historique.Ajouter_Element(oHistorique))
         {
-            claAppHistorique.Dispose();
-            claAppHistorique = null;
+            oHistorique.Dispose();
+            oHistorique = null;
         }
         // Only a move, an unlock or an unschedule leads to a write. Entries that did not change
         // keep their history element but are not saved.
         if (p_tabTaches[p_numTache].DateDebut != p_tabTaches[p_numTache].DateDebutInit || p_tabTaches[p_numTache].DateFin != p_tabTaches[p_numTache].DateFinInit || p_tabTaches[p_numTache].blnDeverrouiller || p_tabTaches[p_numTache].blnDeplanifier)
         {
-            claModifTache = new claModifTache(claAppGestionTache.Identifiant);
-            claModifTache.ModifDates = true;
+            oModifTache = new claModifTache(oTache.Identifiant);
+            oModifTache.ModifDates = true;
             // The following task is taken before the task is unscheduled or moved, so it is still
             // the old successor on the resource.
-            claAppGestionTache2 = claAppGestionTache.GetTacheSuivante();
+            oAncienneTacheSuivante = oTache.GetTacheSuivante();
             if (p_tabTaches[p_numTache].blnDeplanifier)
             {
                 _blnTacheDeplanifier = true;
-                claAppGestionTache.Non_Planifier();
+                oTache.Non_Planifier();
                 // An unscheduled task gets its initial dates back in the table, so later steps
                 // treat it as not having moved.
                 p_tabTaches[p_numTache].DateDebut = p_tabTaches[p_numTache].DateDebutInit;
                 p_tabTaches[p_numTache].DateFin = p_tabTaches[p_numTache].DateFinInit;
                 p_tabTaches[p_numTache].blnAlerte = true;
-                if (!_lstTachesDeplanifiees.Contains(claAppGestionTache.Identifiant))
+                if (!_lstTachesDeplanifiees.Contains(oTache.Identifiant))
                 {
-                    _lstTachesDeplanifiees.Add(claAppGestionTache.Identifiant);
-                    _lstTachesDeplanifieesFull.Add(claAppGestionTache.Identifiant);
+                    _lstTachesDeplanifiees.Add(oTache.Identifiant);
+                    _lstTachesDeplanifieesFull.Add(oTache.Identifiant);
                 }
-                claAppGestionTache.Sup_A_Controler = 1f;
-                claModifTache.ModifEtat = true;
-                claModifTache.ModifAlerte = true;
+                oTache.Sup_A_Controler = 1f;
+                oModifTache.ModifEtat = true;
+                oModifTache.ModifAlerte = true;
             }
-            f_InitTacheModifiee(p_tabTaches[p_numTache].IdXgantt, claAppGestionTache.Enregistrement);
+            f_InitTacheModifiee(p_tabTaches[p_numTache].IdXgantt, oTache.Enregistrement);
             if (!p_ressource.TransActif)
             {
-                claAppGestionTache.Date_Debut_Tache = p_tabTaches[p_numTache].DateDebut;
+                oTache.Date_Debut_Tache = p_tabTaches[p_numTache].DateDebut;
             }
             else
             {
-                claAppGestionTache.Date_Debut_Tache = p_tabTaches[p_numTache].DateDebut;
+                oTache.Date_Debut_Tache = p_tabTaches[p_numTache].DateDebut;
                 // With transitions active, the start is moved earlier by the transition time on
                 // the task's calendar. Example: a table start of 10:00 with a 30-minute transition
                 // gives 09:30.
-                claAppGestionTache.Date_Debut_Tache = Chrono.Calendrier_AddDuration(p_tabTaches[p_numTache].DateDebut, -p_tabTaches[p_numTache].DureeMontage, claAppGestionTache.GetCodeCalendrier());
+                oTache.Date_Debut_Tache = Chrono.Calendrier_AddDuration(p_tabTaches[p_numTache].DateDebut, -p_tabTaches[p_numTache].DureeMontage, oTache.GetCodeCalendrier());
             }
             if (p_tabTaches[p_numTache].blnDeverrouiller)
             {
-                claAppGestionTache.Verrouiller = false;
+                oTache.Verrouiller = false;
                 p_tabTaches[p_numTache].blChangementVerrou = true;
                 p_tabTaches[p_numTache].blnAlerte = true;
-                if (!_lstTachesDeverrouillees.Contains(claAppGestionTache.Identifiant))
+                if (!_lstTachesDeverrouillees.Contains(oTache.Identifiant))
                 {
-                    _lstTachesDeverrouillees.Add(claAppGestionTache.Identifiant);
+                    _lstTachesDeverrouillees.Add(oTache.Identifiant);
                 }
-                claAppGestionTache.Sup_A_Controler = 1f;
-                claModifTache.ModifEtat = true;
-                claModifTache.ModifAlerte = true;
+                oTache.Sup_A_Controler = 1f;
+                oModifTache.ModifEtat = true;
+                oModifTache.ModifAlerte = true;
             }
-            ColModifTache.Add(claModifTache);
+            ColModifTache.Add(oModifTache);
             if (_IndusDateMaxNodeImpacte < p_tabTaches[p_numTache].DateDebut)
             {
                 _IndusDateMaxNodeImpacte = p_tabTaches[p_numTache].DateDebut;
@@ -614,19 +614,19 @@ public partial class ClaAppPlanning : claAppRoot
             {
                 _Decalage = true;
             }
-            result = true;
+            blnModif = true;
             if (p_Alertes)
             {
-                claAppGestionTache.Calcul_Alertes(false);
-                claAppGestionTache.Calcul_Alertes_Position(SysRegistre.Mode_Aide_Planification);
+                oTache.Calcul_Alertes(false);
+                oTache.Calcul_Alertes_Position(SysRegistre.Mode_Aide_Planification);
             }
             int p_iRet = -1;
-            if (claAppGestionTache.Valider(ref p_iRet))
+            if (oTache.Valider(ref p_iRet))
             {
-                claAppGestionTache.EnregistrerFull(true, true);
+                oTache.EnregistrerFull(true, true);
             }
-            claAppHistorique claAppHistorique2 = new claAppHistorique();
-            claAppHistorique claAppHistorique3 = new claAppHistorique();
+            claAppHistorique oHistoriqueAncienneSuivante = new claAppHistorique();
+            claAppHistorique oHistoriqueNouvelleSuivante = new claAppHistorique();
             // For a task still scheduled, the new successor is the next task in the table. For an
             // unscheduled task, it is the successor on the resource after the task was removed.
             if (!p_tabTaches[p_numTache].blnDeplanifier)
@@ -634,48 +634,48 @@ public partial class ClaAppPlanning : claAppRoot
                 if (p_tabTaches[p_numTache].TacheSuivante > -1)
                 {
                     long idTacheSuivante = p_tabTaches[p_tabTaches[p_numTache].TacheSuivante].IdXgantt;
-                    if (!ObvaLio.claAppGestionTache.Factory(this, idTacheSuivante, out claAppGestionTache3, true))
+                    if (!ObvaLio.claAppGestionTache.Factory(this, idTacheSuivante, out oNouvelleTacheSuivante, true))
                     {
                     }
                 }
                 else
                 {
-                    claAppGestionTache3 = null;
+                    oNouvelleTacheSuivante = null;
                 }
             }
             else
             {
-                claAppGestionTache3 = claAppGestionTache.GetTacheSuivante();
+                oNouvelleTacheSuivante = oTache.GetTacheSuivante();
             }
             // The old and new successors are compared as references, so two objects loaded for the
             // same task still count as different.
-            if (claAppGestionTache3 != claAppGestionTache2)
+            if (oNouvelleTacheSuivante != oAncienneTacheSuivante)
             {
-                if (claAppGestionTache2 != null && claAppGestionTache2.EstCharger)
+                if (oAncienneTacheSuivante != null && oAncienneTacheSuivante.EstCharger)
                 {
-                    claAppHistorique2.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, claAppGestionTache2.Enregistrement);
+                    oHistoriqueAncienneSuivante.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, oAncienneTacheSuivante.Enregistrement);
                     // The old successor lost this task as its predecessor, so its setup and
                     // passage times are recalculated without a given predecessor.
-                    claAppGestionTache2.Calcul_Temps_Reglage_Prevu(false, -1, 0L);
-                    claAppGestionTache2.Calcul_Temps_Passage_Prevue(false);
-                    if (claAppGestionTache2.EstModifie)
+                    oAncienneTacheSuivante.Calcul_Temps_Reglage_Prevu(false, -1, 0L);
+                    oAncienneTacheSuivante.Calcul_Temps_Passage_Prevue(false);
+                    if (oAncienneTacheSuivante.EstModifie)
                     {
-                        if (claAppGestionTache2.Verrouiller)
+                        if (oAncienneTacheSuivante.Verrouiller)
                         {
                             p_tabTaches[p_numTache].blnAlerte = true;
                         }
                         int p_iRet2 = -1;
-                        if (claAppGestionTache2.Valider(ref p_iRet2))
+                        if (oAncienneTacheSuivante.Valider(ref p_iRet2))
                         {
-                            claAppGestionTache2.EnregistrerFull(true, true);
-                            if (!Historique.Ajouter_Element(claAppHistorique2))
+                            oAncienneTacheSuivante.EnregistrerFull(true, true);
+                            if (!Historique.Ajouter_Element(oHistoriqueAncienneSuivante))
                             {
-                                claAppHistorique2.Dispose();
-                                claAppHistorique2 = null;
+                                oHistoriqueAncienneSuivante.Dispose();
+                                oHistoriqueAncienneSuivante = null;
                             }
-                            claModifTache = new claModifTache(claAppGestionTache2.Identifiant);
-                            claModifTache.ModifierTout();
-                            ColModifTache.Add(claModifTache);
+                            oModifTache = new claModifTache(oAncienneTacheSuivante.Identifiant);
+                            oModifTache.ModifierTout();
+                            ColModifTache.Add(oModifTache);
                         }
                     }
                     if (p_tabTaches[p_numTache].blnDeplanifier && p_numTache < p_ressource.NbTaches - 1)
@@ -689,34 +689,34 @@ public partial class ClaAppPlanning : claAppRoot
                         {
                             p_tabTaches[p_numTache].NumPred = 0;
                         }
-                        p_tabTaches[p_numTache + 1].DateFin = claAppGestionTache2.Date_Fin_Tache;
-                        p_tabTaches[p_numTache + 1].Duree = claAppGestionTache2.Duree_Tache;
+                        p_tabTaches[p_numTache + 1].DateFin = oAncienneTacheSuivante.Date_Fin_Tache;
+                        p_tabTaches[p_numTache + 1].Duree = oAncienneTacheSuivante.Duree_Tache;
                         p_tabTaches[p_numTache + 1].blnAlerte = true;
                     }
                 }
-                if (claAppGestionTache3 != null && claAppGestionTache3.EstCharger)
+                if (oNouvelleTacheSuivante != null && oNouvelleTacheSuivante.EstCharger)
                 {
-                    claAppHistorique3.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, claAppGestionTache3.Enregistrement);
+                    oHistoriqueNouvelleSuivante.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, oNouvelleTacheSuivante.Enregistrement);
                     // The new successor is recalculated only when this task is started or finished
                     // and the successor is not.
-                    if ((p_tabTaches[p_numTache].Commencer && !claAppGestionTache3.Commencer) || (p_tabTaches[p_numTache].Terminer && !claAppGestionTache3.Terminer))
+                    if ((p_tabTaches[p_numTache].Commencer && !oNouvelleTacheSuivante.Commencer) || (p_tabTaches[p_numTache].Terminer && !oNouvelleTacheSuivante.Terminer))
                     {
-                        claAppGestionTache3.Calcul_Temps_Reglage_Prevu(false, -1, p_tabTaches[p_numTache].IdXgantt);
-                        claAppGestionTache3.Calcul_Temps_Passage_Prevue(false);
-                        if (claAppGestionTache3.EstModifie)
+                        oNouvelleTacheSuivante.Calcul_Temps_Reglage_Prevu(false, -1, p_tabTaches[p_numTache].IdXgantt);
+                        oNouvelleTacheSuivante.Calcul_Temps_Passage_Prevue(false);
+                        if (oNouvelleTacheSuivante.EstModifie)
                         {
                             int p_iRet3 = -1;
-                            if (claAppGestionTache3.Valider(ref p_iRet3))
+                            if (oNouvelleTacheSuivante.Valider(ref p_iRet3))
                             {
-                                claAppGestionTache3.EnregistrerFull(true, true);
-                                if (!Historique.Ajouter_Element(claAppHistorique3))
+                                oNouvelleTacheSuivante.EnregistrerFull(true, true);
+                                if (!Historique.Ajouter_Element(oHistoriqueNouvelleSuivante))
                                 {
-                                    claAppHistorique3.Dispose();
-                                    claAppHistorique3 = null;
+                                    oHistoriqueNouvelleSuivante.Dispose();
+                                    oHistoriqueNouvelleSuivante = null;
                                 }
-                                claModifTache = new claModifTache(claAppGestionTache3.Identifiant);
-                                claModifTache.ModifierTout();
-                                ColModifTache.Add(claModifTache);
+                                oModifTache = new claModifTache(oNouvelleTacheSuivante.Identifiant);
+                                oModifTache.ModifierTout();
+                                ColModifTache.Add(oModifTache);
                             }
                         }
                     }
@@ -727,41 +727,41 @@ public partial class ClaAppPlanning : claAppRoot
                 // This branch is reached only when old and new successors are the same object,
                 // which includes both being null. The task itself is then recalculated and saved
                 // again.
-                claAppGestionTache.Calcul_Temps_Reglage_Prevu(false, -1, 0L);
-                claAppGestionTache.Calcul_Temps_Passage_Prevue(false);
+                oTache.Calcul_Temps_Reglage_Prevu(false, -1, 0L);
+                oTache.Calcul_Temps_Passage_Prevue(false);
                 if (p_Alertes)
                 {
-                    claAppGestionTache.Calcul_Alertes(false);
+                    oTache.Calcul_Alertes(false);
                 }
                 int p_iRet4 = -1;
-                if (claAppGestionTache.Valider(ref p_iRet4))
+                if (oTache.Valider(ref p_iRet4))
                 {
-                    claAppGestionTache.EnregistrerFull(true, true);
+                    oTache.EnregistrerFull(true, true);
                 }
-                if (claAppGestionTache3 != null && claAppGestionTache3.EstCharger && claAppGestionTache3 != claAppGestionTache2)
+                if (oNouvelleTacheSuivante != null && oNouvelleTacheSuivante.EstCharger && oNouvelleTacheSuivante != oAncienneTacheSuivante)
                 {
-                    claAppHistorique3.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, claAppGestionTache3.Enregistrement);
-                    claAppGestionTache3.Calcul_Temps_Reglage_Prevu(false, -1, p_tabTaches[p_numTache].IdXgantt);
-                    claAppGestionTache3.Calcul_Temps_Passage_Prevue(false);
-                    if (claAppGestionTache3.EstModifie)
+                    oHistoriqueNouvelleSuivante.Initialiser(eTypeActionModification.Modification, eTypeElementModification.Tache, oNouvelleTacheSuivante.Enregistrement);
+                    oNouvelleTacheSuivante.Calcul_Temps_Reglage_Prevu(false, -1, p_tabTaches[p_numTache].IdXgantt);
+                    oNouvelleTacheSuivante.Calcul_Temps_Passage_Prevue(false);
+                    if (oNouvelleTacheSuivante.EstModifie)
                     {
                         int p_iRet5 = -1;
-                        if (claAppGestionTache3.Valider(ref p_iRet5))
+                        if (oNouvelleTacheSuivante.Valider(ref p_iRet5))
                         {
-                            claAppGestionTache3.EnregistrerFull(true, true);
-                            if (!Historique.Ajouter_Element(claAppHistorique3))
+                            oNouvelleTacheSuivante.EnregistrerFull(true, true);
+                            if (!Historique.Ajouter_Element(oHistoriqueNouvelleSuivante))
                             {
-                                claAppHistorique3.Dispose();
-                                claAppHistorique3 = null;
+                                oHistoriqueNouvelleSuivante.Dispose();
+                                oHistoriqueNouvelleSuivante = null;
                             }
-                            claModifTache = new claModifTache(claAppGestionTache3.Identifiant);
-                            claModifTache.ModifierTout();
-                            ColModifTache.Add(claModifTache);
+                            oModifTache = new claModifTache(oNouvelleTacheSuivante.Identifiant);
+                            oModifTache.ModifierTout();
+                            ColModifTache.Add(oModifTache);
                         }
                     }
                 }
             }
         }
-        return result;
+        return blnModif;
     }
 }
