@@ -233,25 +233,25 @@ Public Class VSCheckBox
     Private Sub __SelectCheckImage()
         Select Case Me.Check_Position
             Case ContentAlignment.TopLeft, ContentAlignment.TopCenter, ContentAlignment.TopRight
-                With Me.cly
+                With Me.chk_Box
                     .Top = 1
                     .Left = 2
                     .Width = 20
                 End With
             Case ContentAlignment.BottomLeft, ContentAlignment.BottomCenter, ContentAlignment.BottomRight
-                With Me.cly
+                With Me.chk_Box
                     .Top = Me.Height - .Height - 3
                     .Left = 2
                     .Width = 20
                 End With
             Case ContentAlignment.MiddleLeft, ContentAlignment.MiddleCenter, ContentAlignment.MiddleRight
-                With Me.cly
+                With Me.chk_Box
                     .Top = CInt((Me.Height - .Height) / 2)
                     .Left = 2
                     .Width = 20
                 End With
         End Select
-        Me.cly.Font = Me.Font
+        Me.chk_Box.Font = Me.Font
     End Sub
 
 
@@ -386,20 +386,20 @@ Public Class VSCheckBox
 
 	Public Property Check_FlatStyle() As FlatStyle
 		Get
-			Return Me.cly.FlatStyle
+			Return Me.chk_Box.FlatStyle
 		End Get
 		Set(ByVal Value As FlatStyle)
-			Me.cly.FlatStyle = Value
+			Me.chk_Box.FlatStyle = Value
 			Me.Invalidate()
 		End Set
 	End Property
 
 	Public Property Check_Position() As ContentAlignment
 		Get
-			Return (Me.cly.CheckAlign)
+			Return (Me.chk_Box.CheckAlign)
 		End Get
 		Set(ByVal Value As ContentAlignment)
-			Me.cly.CheckAlign = Value
+			Me.chk_Box.CheckAlign = Value
 			Me.Invalidate()
 		End Set
 	End Property
@@ -433,10 +433,10 @@ Public Class VSCheckBox
     <Category("Box"), Description("Indique si la case est cochée ou n'est pas cochée."), Bindable(True), DefaultValue(False)> _
     Public Property Checked() As Boolean
         Get
-            Return Me.cly.Checked
+            Return Me.chk_Box.Checked
         End Get
         Set(ByVal Value As Boolean)
-            Me.cly.Checked = Value
+            Me.chk_Box.Checked = Value
         End Set
     End Property
 
@@ -452,7 +452,7 @@ Public Class VSCheckBox
         Set(ByVal value As Boolean)
             Me.__ReadOnly = value
             Me.SetStyle(ControlStyles.Selectable, Not value)
-            Me.cly.Enabled = (Not __ReadOnly)
+            Me.chk_Box.Enabled = (Not __ReadOnly)
             Me.Invalidate()
         End Set
     End Property
@@ -677,7 +677,7 @@ Public Property LabelText() As String
             If Not Me.__ReadOnly AndAlso (Not Me.ActiveControl Is Nothing) Then
                 If __ButtonLeftClic Then
                     __ButtonLeftClic = False
-                    Me.cly.Checked = Not Me.cly.Checked
+                    Me.chk_Box.Checked = Not Me.chk_Box.Checked
                 ElseIf __RightButtonPushed Then
                     Me.__RightButtonPushed = False
                     Me.Invalidate(Me.__PushButtonRight)
@@ -693,9 +693,9 @@ Public Property LabelText() As String
     ''' While read-only, changes to Checked, including from code or binding, do not raise
     ''' CheckedChanged.
     ''' </summary>
-    Private Sub cly_CheckedChanged(sender As Object, ByVal e As System.EventArgs) Handles cly.CheckedChanged
+    Private Sub chk_Box_CheckedChanged(sender As Object, ByVal e As System.EventArgs) Handles chk_Box.CheckedChanged
         If Me.__ReadOnly = False Then
-            Me.cly.Invalidate()
+            Me.chk_Box.Invalidate()
             RaiseEvent CheckedChanged(Me, e)
         End If
     End Sub
@@ -740,12 +740,12 @@ Public Property LabelText() As String
     ''' <summary>
     ''' Enter and Leave drive the dotted focus frame around the label.
     ''' </summary>
-    Private Sub cly_GotFocus(sender As Object, e As EventArgs) Handles cly.Enter
+    Private Sub chk_Box_GotFocus(sender As Object, e As EventArgs) Handles chk_Box.Enter
         Me.__GotControl = True
         Me.Invalidate()
     End Sub
 
-    Private Sub cly_LostFocus(sender As Object, e As EventArgs) Handles cly.Leave
+    Private Sub chk_Box_LostFocus(sender As Object, e As EventArgs) Handles chk_Box.Leave
         Me.__GotControl = False
         Me.Invalidate()
     End Sub
@@ -754,9 +754,9 @@ Public Property LabelText() As String
     ''' The inner check box has AutoCheck set to False, so it never toggles itself; this handler
     ''' flips Checked, and only while a child control is active.
     ''' </summary>
-    Private Sub cly_Click(sender As Object, e As EventArgs) Handles cly.Click
+    Private Sub chk_Box_Click(sender As Object, e As EventArgs) Handles chk_Box.Click
         If Me.ActiveControl IsNot Nothing Then
-            Me.cly.Checked = Not Me.cly.Checked
+            Me.chk_Box.Checked = Not Me.chk_Box.Checked
         End If
     End Sub
 End Class
