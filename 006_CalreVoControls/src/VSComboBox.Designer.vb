@@ -23,26 +23,26 @@ Partial Class VSComboBox
     '''</summary>
     Private components As System.ComponentModel.IContainer
 
-    Friend WithEvents cmc As VSImageComboBox
+    Friend WithEvents cmb_Box As VSImageComboBox
     'NOTE : la procédure suivante est requise par le Concepteur Windows Form
     'It can be modified using the Windows Form Designer.  
     'Ne la modifiez pas à l'aide de l'éditeur de code.
     <System.Diagnostics.DebuggerStepThrough()> Private Sub InitializeComponent()
-        cmc = New VSImageComboBox()
+        cmb_Box = New VSImageComboBox()
         SuspendLayout()
         '
-        'cmc
+        'cmb_Box
         '
-        cmc.DrawMode = DrawMode.OwnerDrawFixed
-        cmc.FormattingEnabled = True
-        cmc.ImageList = Nothing
-        cmc.Item0ForeColor = Color.Blue
-        cmc.Item0Text = ""
-        cmc.Location = New System.Drawing.Point(145, 3)
-        cmc.Name = "cmc"
-        cmc.Size = New System.Drawing.Size(121, 21)
-        cmc.TabIndex = 1
-        Me.Controls.Add(cmc)
+        cmb_Box.DrawMode = DrawMode.OwnerDrawFixed
+        cmb_Box.FormattingEnabled = True
+        cmb_Box.ImageList = Nothing
+        cmb_Box.Item0ForeColor = Color.Blue
+        cmb_Box.Item0Text = ""
+        cmb_Box.Location = New System.Drawing.Point(145, 3)
+        cmb_Box.Name = "cmb_Box"
+        cmb_Box.Size = New System.Drawing.Size(121, 21)
+        cmb_Box.TabIndex = 1
+        Me.Controls.Add(cmb_Box)
         Me.Name = "VSComboBox"
         Me.Size = New System.Drawing.Size(300, 32)
         ResumeLayout(False)

@@ -8,7 +8,7 @@ Imports ClosedXML.Excel
 
 ''' <summary>
 ''' UserControl that draws a caption and optional left/right image buttons itself and hosts one
-''' VSImageComboBox (cmc) for the list. Most list properties pass straight through to cmc. Layout is
+''' VSImageComboBox (cmb_Box) for the list. Most list properties pass straight through to cmb_Box. Layout is
 ''' recomputed on every paint.
 ''' </summary>
 Public Class VSComboBox
@@ -54,7 +54,7 @@ Public Class VSComboBox
     Private _LbtnPushed As Boolean = False
     Private _RbtnPushed As Boolean = False
     ''' <summary>
-    ''' Index cmc had when it last received focus, so callers can compare it with the current
+    ''' Index cmb_Box had when it last received focus, so callers can compare it with the current
     ''' selection.
     ''' </summary>
     Private _OriginalSelectedIndex As Integer = 0
@@ -87,45 +87,45 @@ Public Class VSComboBox
     <Category("Comportement"), DefaultValue(False), Description("Hauteur de la liste déroulante.")> _
     Public Property DropDownHeight() As Integer
         Get
-            Return cmc.DropDownHeight
+            Return cmb_Box.DropDownHeight
         End Get
         Set(ByVal Value As Integer)
-            cmc.DropDownHeight = Value
+            cmb_Box.DropDownHeight = Value
         End Set
     End Property
 
     <Category("Comportement"), DefaultValue(False), Description("Largeur de la liste déroulante.")> _
     Public Property DropDownWidth() As Integer
         Get
-            Return cmc.DropDownWidth
+            Return cmb_Box.DropDownWidth
         End Get
         Set(ByVal Value As Integer)
-            cmc.DropDownWidth = Value
+            cmb_Box.DropDownWidth = Value
         End Set
     End Property
 
     <Category("Comportement"), DefaultValue(False), Description("Style de la liste déroulante.")> _
     Public Property DropDownStyle() As ComboBoxStyle
         Get
-            Return cmc.DropDownStyle()
+            Return cmb_Box.DropDownStyle()
         End Get
         Set(ByVal Value As ComboBoxStyle)
-            cmc.DropDownStyle = Value
-            cmc.Select()
+            cmb_Box.DropDownStyle = Value
+            cmb_Box.Select()
         End Set
     End Property
 
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Public ReadOnly Property SelectedDisplayMember() As Object
         Get
-            ' Rows are read by cmc.SelectedIndex, so DataSource must be a DataTable whose row
+            ' Rows are read by cmb_Box.SelectedIndex, so DataSource must be a DataTable whose row
             ' order matches the list order.
             If DataSource Is Nothing Then
                 Return Nothing
             ElseIf DisplayMember.Length = 0 Then
                 Return Nothing
             Else
-                Return CType(DataSource, DataTable).Rows(cmc.SelectedIndex).Item(DisplayMember)
+                Return CType(DataSource, DataTable).Rows(cmb_Box.SelectedIndex).Item(DisplayMember)
             End If
         End Get
     End Property
@@ -138,7 +138,7 @@ Public Class VSComboBox
             ElseIf ValueMember.Length = 0 Then
                 Return Nothing
             Else
-                Return CType(DataSource, DataTable).Rows(cmc.SelectedIndex).Item(ValueMember)
+                Return CType(DataSource, DataTable).Rows(cmb_Box.SelectedIndex).Item(ValueMember)
             End If
         End Get
     End Property
@@ -146,34 +146,34 @@ Public Class VSComboBox
     <Bindable(True), DefaultValue(GetType(Object), Nothing), Browsable(False)> _
     Public Property SelectedValue() As Object
         Get
-            Return cmc.SelectedValue
+            Return cmb_Box.SelectedValue
         End Get
         Set(ByVal Value As Object)
-            cmc.SelectedValue = Value
+            cmb_Box.SelectedValue = Value
         End Set
     End Property
 
     <DefaultValue(-1), Browsable(False)> _
     Public Property SelectedIndex() As Integer
         Get
-            Return cmc.SelectedIndex
+            Return cmb_Box.SelectedIndex
         End Get
         Set(ByVal Value As Integer)
-            cmc.SelectedIndex = Value
+            cmb_Box.SelectedIndex = Value
         End Set
     End Property
 
     <Browsable(False)> _
     Public ReadOnly Property SelectedItem() As Object
         Get
-            Return (cmc.SelectedItem())
+            Return (cmb_Box.SelectedItem())
         End Get
     End Property
 
     <Browsable(False)> _
     Public ReadOnly Property Items() As ComboBox.ObjectCollection
         Get
-            Return cmc.Items
+            Return cmb_Box.Items
         End Get
     End Property
 
@@ -187,30 +187,30 @@ Public Class VSComboBox
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Public Property SelectionStart() As Integer
         Get
-            Return cmc.SelectionStart
+            Return cmb_Box.SelectionStart
         End Get
         Set(ByVal Value As Integer)
-            cmc.SelectionStart = Value
+            cmb_Box.SelectionStart = Value
         End Set
     End Property
 
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Public Property SelectionLength() As Integer
         Get
-            Return cmc.SelectionLength
+            Return cmb_Box.SelectionLength
         End Get
         Set(ByVal Value As Integer)
-            cmc.SelectionLength = Value
+            cmb_Box.SelectionLength = Value
         End Set
     End Property
 
     <Browsable(False), DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Public Property SelectedText() As String
         Get
-            Return cmc.SelectedText()
+            Return cmb_Box.SelectedText()
         End Get
         Set(ByVal Value As String)
-            cmc.SelectedText = Value
+            cmb_Box.SelectedText = Value
         End Set
     End Property
 
@@ -259,10 +259,10 @@ Public Class VSComboBox
     <Bindable(True), Category("Box"), DefaultValue(""), Description("Obtient ou définit la propriété 'Text' du combo.")> _
       Public Property BoxText() As String
         Get
-            Return cmc.Text()
+            Return cmb_Box.Text()
         End Get
         Set(ByVal Value As String)
-            cmc.Text = Value
+            cmb_Box.Text = Value
         End Set
     End Property
 
@@ -276,7 +276,7 @@ Public Class VSComboBox
             ' The colour is always stored, but it is applied only in normal mode. The ReadOnly
             ' setter reapplies the stored pair when the mode changes.
             If _ReadOnly = False Then
-                cmc.BackColor = Value
+                cmb_Box.BackColor = Value
             End If
         End Set
     End Property
@@ -289,7 +289,7 @@ Public Class VSComboBox
         Set(ByVal Value As Color)
             _BoxForeColor = Value
             If _ReadOnly = False Then
-                cmc.ForeColor = Value
+                cmb_Box.ForeColor = Value
             End If
         End Set
     End Property
@@ -302,7 +302,7 @@ Public Class VSComboBox
         Set(ByVal Value As Color)
             _BoxRoBackColor = Value
             If _ReadOnly = True Then
-                cmc.BackColor = Value
+                cmb_Box.BackColor = Value
             End If
         End Set
     End Property
@@ -315,7 +315,7 @@ Public Class VSComboBox
         Set(ByVal Value As Color)
             _BoxRoForeColor = Value
             If _ReadOnly = True Then
-                cmc.ForeColor = Value
+                cmb_Box.ForeColor = Value
             End If
         End Set
     End Property
@@ -358,17 +358,17 @@ Public Class VSComboBox
             Return _ReadOnly
         End Get
         Set(ByVal Value As Boolean)
-            ' Read-only disables the whole control, cmc included, and removes it from tab
+            ' Read-only disables the whole control, cmb_Box included, and removes it from tab
             ' selection. It then swaps in the read-only colour pair.
             _ReadOnly = Value
             Enabled = Not (Value)
             SetStyle(ControlStyles.Selectable, Not (Value))
             If Value = True Then
-                cmc.BackColor = _BoxRoBackColor
-                cmc.ForeColor = _BoxRoForeColor
+                cmb_Box.BackColor = _BoxRoBackColor
+                cmb_Box.ForeColor = _BoxRoForeColor
             Else
-                cmc.BackColor = _BoxBackColor
-                cmc.ForeColor = _BoxForeColor
+                cmb_Box.BackColor = _BoxBackColor
+                cmb_Box.ForeColor = _BoxForeColor
             End If
         End Set
     End Property
@@ -397,20 +397,20 @@ Public Class VSComboBox
     <Category("Box"), DefaultValue(8), Description("Le nombre maximal d'entrées à afficher dans la liste déroulante.")> _
     Public Property MaxDropDownItems() As Integer
         Get
-            Return cmc.MaxDropDownItems
+            Return cmb_Box.MaxDropDownItems
         End Get
         Set(ByVal Value As Integer)
-            cmc.MaxDropDownItems = Value
+            cmb_Box.MaxDropDownItems = Value
         End Set
     End Property
 
     <Category("Box"), DefaultValue(False), Description("Indique si une image doit être dessinée devant chaque élément.")> _
     Public Property ImageItemVisible() As Boolean
         Get
-            Return cmc.ImageItemVisible
+            Return cmb_Box.ImageItemVisible
         End Get
         Set(ByVal Value As Boolean)
-            cmc.ImageItemVisible = Value
+            cmb_Box.ImageItemVisible = Value
             Invalidate()
         End Set
     End Property
@@ -418,20 +418,20 @@ Public Class VSComboBox
     <Category("Box"), Localizable(True), DefaultValue(""), Description("Indique le texte forcé de l'élément dont ValueMember='0'.")> _
     Public Property Item0Text() As String
         Get
-            Return cmc.Item0Text()
+            Return cmb_Box.Item0Text()
         End Get
         Set(ByVal Value As String)
-            cmc.Item0Text() = Value
+            cmb_Box.Item0Text() = Value
         End Set
     End Property
 
     <Category("Box"), DefaultValue(""), Description("Indique la couleur du texte de l'élément dont ValueMember='0'.")> _
     Public Property Item0ForeColor() As Color
         Get
-            Return cmc.Item0ForeColor()
+            Return cmb_Box.Item0ForeColor()
         End Get
         Set(ByVal Value As Color)
-            cmc.Item0ForeColor = Value
+            cmb_Box.Item0ForeColor = Value
         End Set
     End Property
 
@@ -449,7 +449,7 @@ Public Class VSComboBox
             End If
 
             _ImageList = Value
-            cmc.ImageList = Value
+            cmb_Box.ImageList = Value
 
             If Not _ImageList Is Nothing Then
                 AddHandler _ImageList.RecreateHandle, AddressOf Me.ImageList_RecreateHandle
@@ -537,30 +537,30 @@ Public Class VSComboBox
     <Category("Données"), DefaultValue(GetType(Object), Nothing), Description("La source de données que le controle utilisera pour charger la liste déroulante."), TypeConverter("System.Windows.Forms.Design.DataSourceConverter, System.Design")> _
     Public Property DataSource() As Object
         Get
-            Return (cmc.DataSource())
+            Return (cmb_Box.DataSource())
         End Get
         Set(ByVal value As Object)
-            cmc.DataSource = value
+            cmb_Box.DataSource = value
         End Set
     End Property
 
     <Category("Données"), DefaultValue(""), Description("La colonne que le controle affichera dans la liste déroulante."), Editor("System.Windows.Forms.Design.DataMemberListEditor, System.Design", GetType(UITypeEditor))> _
     Public Property DisplayMember() As String
         Get
-            Return cmc.DisplayMember
+            Return cmb_Box.DisplayMember
         End Get
         Set(ByVal value As String)
-            cmc.DisplayMember = value
+            cmb_Box.DisplayMember = value
         End Set
     End Property
 
     <Category("Données"), DefaultValue(""), Description("La colonne que le controle utilisera pour lier la liste déroulante avec le contexte de données du formulaire."), Editor("System.Windows.Forms.Design.DataMemberListEditor, System.Design", GetType(UITypeEditor))> _
     Public Property ValueMember() As String
         Get
-            Return cmc.ValueMember
+            Return cmb_Box.ValueMember
         End Get
         Set(ByVal value As String)
-            cmc.ValueMember = value
+            cmb_Box.ValueMember = value
         End Set
     End Property
 
@@ -570,10 +570,10 @@ Public Class VSComboBox
             ' SelectedKey is Nothing when there is no map, no selection, no key for the item, or
             ' when the lookup throws.
             If Not _ColKey Is Nothing Then
-                If Not cmc.SelectedItem Is Nothing Then
+                If Not cmb_Box.SelectedItem Is Nothing Then
                     Try
-                        If _ColKey.ContainsKey(cmc.SelectedItem) = True Then
-                            Return (_ColKey(cmc.SelectedItem()))
+                        If _ColKey.ContainsKey(cmb_Box.SelectedItem) = True Then
+                            Return (_ColKey(cmb_Box.SelectedItem()))
                         Else
                             Return Nothing
                         End If
@@ -594,7 +594,7 @@ Public Class VSComboBox
 
     ''' <summary>
     ''' Default property. The getter returns -1 for an item with no image recorded. The setter
-    ''' records the image and then pushes it to cmc.
+    ''' records the image and then pushes it to cmb_Box.
     ''' </summary>
     Default Public Property ItemImageIndex(ByVal p_ItemIndex) As Object
         Get
@@ -608,7 +608,7 @@ Public Class VSComboBox
             Else
                 _ItemImageIndexes.Add(p_ItemIndex, value)
             End If
-            cmc(p_ItemIndex) = _ItemImageIndexes.Item(p_ItemIndex)
+            cmb_Box(p_ItemIndex) = _ItemImageIndexes.Item(p_ItemIndex)
         End Set
     End Property
 
@@ -645,8 +645,8 @@ Public Class VSComboBox
         _BoxRoBackColor = Color.LemonChiffon
         _BoxRoForeColor = Color.Black
 
-        cmc.BackColor = _BoxBackColor
-        cmc.ForeColor = _BoxForeColor
+        cmb_Box.BackColor = _BoxBackColor
+        cmb_Box.ForeColor = _BoxForeColor
 
 
         _DropDownAutoSize = False
@@ -761,7 +761,7 @@ Public Class VSComboBox
             rightButtonWidth = 0
         End If
 
-        Dim combo As VSImageComboBox = Me.cmc
+        Dim combo As VSImageComboBox = Me.cmb_Box
 
         combo.Font = Me.Font
         combo.Top = 0
@@ -793,9 +793,9 @@ Public Class VSComboBox
         If Me._LbtnVisible Then
             ' The caption ends where the left button and its 3-pixel gap begin. When neither
             ' button is shown, the caption ends where the box begins.
-            labelRect.Width = Me.cmc.Left - Me._LbtnBounds.Width - 3
+            labelRect.Width = Me.cmb_Box.Left - Me._LbtnBounds.Width - 3
         Else
-            labelRect.Width = Me.cmc.Left
+            labelRect.Width = Me.cmb_Box.Left
         End If
         labelRect.Height = Me.Height
         Me._LabelFormat.Alignment = Me._LabelAlignment
@@ -824,8 +824,8 @@ Public Class VSComboBox
             sz.Width = CInt(sz.Width * _ScaleX)
             sz.Height = CInt(sz.Height * _ScaleY)
             ' The left button sits 3 pixels left of the box, so this must run after
-            ' PositionControl has set cmc.Left.
-            Me._LbtnBounds.X = Me.cmc.Left - sz.Width - 3
+            ' PositionControl has set cmb_Box.Left.
+            Me._LbtnBounds.X = Me.cmb_Box.Left - sz.Width - 3
             ' Centres the button vertically, then shifts it up one pixel. For example, Height 32
             ' and a 16-pixel button give Y = 8 - 1 = 7.
             Me._LbtnBounds.Y = ((Me.Height - sz.Height) \ 2) - 1
@@ -926,7 +926,7 @@ Public Class VSComboBox
 
     ' fonction
     Public Sub BindData(ByVal DataSource As Object, ByVal DataMember As String)
-        ' Binds cmc's SelectedValue. Handle_BtxFormat turns a DBNull into -1 when an Integer is
+        ' Binds cmb_Box's SelectedValue. Handle_BtxFormat turns a DBNull into -1 when an Integer is
         ' expected. _Binding keeps only the latest binding made.
         _Binding = New Binding("SelectedValue", DataSource, DataMember)
         Me.DataBindings.Add(_Binding)
@@ -956,8 +956,8 @@ Public Class VSComboBox
         Dim i As Integer
 
         GetIndexOf = -1
-        For i = 0 To cmc.Items.Count - 1
-            If CType(cmc.Items.Item(i), String) = Item Then
+        For i = 0 To cmb_Box.Items.Count - 1
+            If CType(cmb_Box.Items.Item(i), String) = Item Then
                 GetIndexOf = i
                 Exit For
             End If
@@ -966,7 +966,7 @@ Public Class VSComboBox
 
     Public Sub ClearKeys()
 
-        cmc.Items.Clear()
+        cmb_Box.Items.Clear()
         If _ColKey IsNot Nothing Then
             _ColKey.Clear()
         End If
@@ -979,7 +979,7 @@ Public Class VSComboBox
     ''' </summary>
     Public Function AddKey(ByVal Item As Object, ByVal Key As Object) As Object
         If _ColKey Is Nothing Then _ColKey = New Hashtable()
-        Dim i_Retour As Integer = cmc.Items.Add(Item)
+        Dim i_Retour As Integer = cmb_Box.Items.Add(Item)
         ' Ajoute la clef à la collection seulement si l'élément
         ' et la valeur n'y sont pas déjà présents
         If Not _ColKey.ContainsKey(Item) And Not _ColKey.ContainsValue(Key) Then
@@ -994,7 +994,7 @@ Public Class VSComboBox
     ''' </summary>
     Public Function SelectKey(ByRef Key As Object) As Boolean
 
-        If cmc.Items.Count > 0 Then
+        If cmb_Box.Items.Count > 0 Then
             If Not _ColKey Is Nothing Then
                 If _ColKey.ContainsValue(Key) = True Then
                     Dim ide As IDictionaryEnumerator = _ColKey.GetEnumerator()
@@ -1002,7 +1002,7 @@ Public Class VSComboBox
                     While (ide.MoveNext())
                         ' AddKey never stores a key twice, so at most one entry matches.
                         If ide.Value.Equals(Key) Then
-                            cmc.SelectedItem = ide.Key
+                            cmb_Box.SelectedItem = ide.Key
                             Exit While
                         End If
                     End While
@@ -1035,11 +1035,11 @@ Public Class VSComboBox
 
     Public Function SelectIndex(ByVal Index As Integer) As Boolean
         ' An index outside the list falls back to the first item instead of throwing.
-        If Index < 0 OrElse Index >= cmc.Items.Count Then
+        If Index < 0 OrElse Index >= cmb_Box.Items.Count Then
             SelectFirstItem()
         Else
             Try
-                cmc.SelectedIndex = Index
+                cmb_Box.SelectedIndex = Index
             Catch
                 SelectFirstItem()
             End Try
@@ -1051,9 +1051,9 @@ Public Class VSComboBox
     ''' </summary>
     Public Sub SelectFirstItem()
         Try
-            cmc.SelectedIndex = 0
+            cmb_Box.SelectedIndex = 0
         Catch
-            cmc.SelectedIndex = -1
+            cmb_Box.SelectedIndex = -1
         End Try
     End Sub
 
@@ -1073,7 +1073,7 @@ Public Class VSComboBox
     Public Event RightButtonClick As EventHandler
     Public Event SelectedIndexChanged As EventHandler
     ''' <summary>
-    ''' These Shadows events are raised from cmc's events with this control as sender.
+    ''' These Shadows events are raised from cmb_Box's events with this control as sender.
     ''' </summary>
     Public Shadows Event Validating As CancelEventHandler
     Public Shadows Event Validated As EventHandler
@@ -1089,27 +1089,27 @@ Public Class VSComboBox
     ''' <summary>
     ''' Captures the index before any change the user makes while the combo has focus.
     ''' </summary>
-    Private Sub cmc_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles cmc.GotFocus
-        _OriginalSelectedIndex = cmc.SelectedIndex
+    Private Sub cmb_Box_GotFocus(ByVal sender As Object, ByVal e As EventArgs) Handles cmb_Box.GotFocus
+        _OriginalSelectedIndex = cmb_Box.SelectedIndex
         RaiseEvent GotFocus(Me, e)
     End Sub
 
 
     ''' <summary>
-    ''' The same CancelEventArgs is passed on, so a handler that cancels also cancels cmc's
+    ''' The same CancelEventArgs is passed on, so a handler that cancels also cancels cmb_Box's
     ''' validation.
     ''' </summary>
-    Private Sub cmc_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cmc.Validating
+    Private Sub cmb_Box_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cmb_Box.Validating
         RaiseEvent Validating(Me, e)
     End Sub
 
 
-    Private Sub cmc_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles cmc.Validated
+    Private Sub cmb_Box_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles cmb_Box.Validated
         RaiseEvent Validated(Me, e)
     End Sub
 
 
-    Private Sub cmc_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmc.SelectedIndexChanged
+    Private Sub cmb_Box_SelectedIndexChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmb_Box.SelectedIndexChanged
         Try
             If Me.ParentForm IsNot Nothing Then
                 ' After a selection change, focus moves to the next control. Any focus error is
@@ -1126,10 +1126,10 @@ Public Class VSComboBox
         RaiseEvent SelectedIndexChanged(Me, e)
     End Sub
 
-    Private Sub cmc_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmc.DropDown
+    Private Sub cmb_Box_DropDown(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmb_Box.DropDown
         If Not _DropDownAutoSize Then
             ' Without auto-size, the list is never narrower than the box.
-            cmc.DropDownWidth = Math.Max(cmc.DropDownWidth, cmc.Width)
+            cmb_Box.DropDownWidth = Math.Max(cmb_Box.DropDownWidth, cmb_Box.Width)
         Else
             Dim newDropDownWidth As Single
             Dim maxDropDownWidth As Single
@@ -1139,28 +1139,28 @@ Public Class VSComboBox
             RaiseEvent DropDown(Me, e)
 
             Dim theGraphics As Graphics
-            theGraphics = cmc.CreateGraphics
+            theGraphics = cmb_Box.CreateGraphics
             Dim colum As IEnumerator
-            colum = cmc.Items.GetEnumerator
+            colum = cmb_Box.Items.GetEnumerator
             Try
                 While colum.MoveNext
 
 
-                    newDropDownWidth = theGraphics.MeasureString(colum.Current.ToString, cmc.Font).Width
+                    newDropDownWidth = theGraphics.MeasureString(colum.Current.ToString, cmb_Box.Font).Width
                     If maxDropDownWidth < newDropDownWidth Then
                         maxDropDownWidth = newDropDownWidth
                     End If
                 End While
                 ' Adds 5 pixels of padding to the widest entry. For example, a longest item of
                 ' 143.6 gives 149.
-                cmc.DropDownWidth = CType(maxDropDownWidth, Integer) + 5
+                cmb_Box.DropDownWidth = CType(maxDropDownWidth, Integer) + 5
 
 
-                If cmc.Items.Count > cmc.MaxDropDownItems Then
+                If cmb_Box.Items.Count > cmb_Box.MaxDropDownItems Then
                     ' When there are more items than MaxDropDownItems, 22 pixels more leaves room
                     ' for the scroll bar. For example, 10 items with a maximum of 8 turn 149 into
                     ' 171.
-                    cmc.DropDownWidth += 22
+                    cmb_Box.DropDownWidth += 22
                 End If
             Catch
             Finally
@@ -1178,12 +1178,12 @@ Public Class VSComboBox
 
     Protected Overrides Sub OnPaint(ByVal pe As PaintEventArgs)
         ' Order matters here. Scale comes first, and images are loaded before button sizes are
-        ' computed. PositionControl sets cmc.Left, which DrawLabel and SetButtons both read.
+        ' computed. PositionControl sets cmb_Box.Left, which DrawLabel and SetButtons both read.
         SetVariable()
         If _ImagesLoaded = False Then
             LoadDefaultImages()
         End If
-        cmc.Height = Me.Height
+        cmb_Box.Height = Me.Height
 
 
         PositionControl()
@@ -1300,9 +1300,9 @@ Public Class VSComboBox
     End Sub
 
     ''' <summary>
-    ''' Stops the Enter keystroke from reaching cmc.
+    ''' Stops the Enter keystroke from reaching cmb_Box.
     ''' </summary>
-    Private Sub cmc_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cmc.KeyDown
+    Private Sub cmb_Box_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cmb_Box.KeyDown
 
         If e.KeyCode = Keys.Enter Then
             e.SuppressKeyPress = True
@@ -1320,7 +1320,7 @@ Public Class VSComboBox
         End Get
         Set(ByVal Value As eItemImageMethodSelection)
             _ItemImageMethodSelection = Value
-            cmc.ItemImageMethodSelection = Value
+            cmb_Box.ItemImageMethodSelection = Value
         End Set
     End Property
     ' -----*-----
