@@ -37,14 +37,14 @@ Public Class VSEmailTextBox
         If p_Text.Trim.Length > 0 AndAlso _
            Not leRegex.IsMatch(p_Text) Then
             ' Select the whole entry so the user can retype it after the warning.
-            Me.cmn.Select(0, cmn.Text.Length)
+            Me.txt_Box.Select(0, txt_Box.Text.Length)
             MsgBox(_Msg_IncorrectEmail, MsgBoxStyle.Exclamation, Me.LabelText)
             Return False
         ElseIf BoxText = p_Text Then
             Return True
         Else
             BoxText = p_Text
-            MyBase.cmn.Text = BoxText
+            MyBase.txt_Box.Text = BoxText
             p_Value = p_Text
             Return True
         End If

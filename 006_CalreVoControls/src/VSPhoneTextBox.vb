@@ -133,9 +133,9 @@ Public Class VSPhoneTextBox
                     If Me._BoxText.Length > 0 Then Me.Validate()
 
 
-                    Me.cmn.Focus()
-                    Me.cmn.SelectionStart = cmn.Text.Length
-                    Me.cmn.SelectionLength = 0
+                    Me.txt_Box.Focus()
+                    Me.txt_Box.SelectionStart = txt_Box.Text.Length
+                    Me.txt_Box.SelectionLength = 0
                 End If
                 ' A form shown with ShowDialog is not disposed on close, so both are disposed
                 ' here.
@@ -365,7 +365,7 @@ Public Class VSPhoneTextBox
                 ' always kept whole.
                 If formatted.Length > MaxLength Then formatted = formatted.Remove(MaxLength)
                 If Extension.Length > 0 Then formatted &= SharedWord(20108) & Extension
-                Me.cmn.Text = formatted
+                Me.txt_Box.Text = formatted
             End If
         End If
     End Sub
@@ -374,7 +374,7 @@ Public Class VSPhoneTextBox
     ''' </summary>
     ''' <remarks></remarks>
     Protected Overrides Sub f_Afficher_Valeur()
-        ' Re-entrancy guard, kept per instance because the method is not Shared. Setting cmn.Text
+        ' Re-entrancy guard, kept per instance because the method is not Shared. Setting txt_Box.Text
         ' and BoxText below can call back into this method. Every exit path sets it back to False;
         ' an exit that skips the reset would stop all later formatting.
         Static C_en_cours As Boolean = False
@@ -388,7 +388,7 @@ Public Class VSPhoneTextBox
             C_en_cours = True
 
             If String.IsNullOrEmpty(Me._BoxText) OrElse IsDBNull(Me._BoxText) Then
-                cmn.Text = ""
+                txt_Box.Text = ""
                 BoxForeColor = Drawing.Color.Black
                 C_en_cours = False
                 Exit Sub
@@ -396,7 +396,7 @@ Public Class VSPhoneTextBox
 
             If Not IsCountryTable Then
                 'option standard
-                cmn.Text = Me._BoxText
+                txt_Box.Text = Me._BoxText
                 Me.BoxForeColor = Drawing.Color.Black
                 C_en_cours = False
                 Exit Sub
@@ -415,7 +415,7 @@ Public Class VSPhoneTextBox
             ' This is also reached when the parse left the number empty, for example fewer than 5
             ' characters after the prefix. Display and BoxText are both cleared.
             If String.IsNullOrEmpty(PhoneNumber) Then
-                cmn.Text = ""
+                txt_Box.Text = ""
                 Me.BoxText = ""
                 Me.BoxForeColor = Drawing.Color.Black
                 C_en_cours = False
@@ -451,7 +451,7 @@ Public Class VSPhoneTextBox
                 If Extension.Length > 0 Then
                     formatted = formatted & SharedWord(20396) & Extension
                 End If
-                cmn.Text = formatted
+                txt_Box.Text = formatted
                 Me.BoxForeColor = Drawing.Color.Black
                 C_en_cours = False
                 Exit Sub
@@ -538,7 +538,7 @@ Public Class VSPhoneTextBox
             ' The cut happens after the extension is appended, so a long extension is cut first.
             If formatted.Length > MaxLength Then formatted = formatted.Remove(MaxLength)
 
-            cmn.Text = formatted
+            txt_Box.Text = formatted
             ' BoxText receives the formatted output, so the next call parses this method's own
             ' output. Any change to the formatting must give the same result when applied again.
             Me.BoxText = formatted
@@ -576,7 +576,7 @@ Public Class VSPhoneTextBox
         Me.f_Afficher_Valeur()
     End Sub
 
-    Protected Overrides Sub TextBox1_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles cmn.Enter
+    Protected Overrides Sub TextBox1_Enter(ByVal sender As Object, ByVal e As EventArgs) Handles txt_Box.Enter
         If Me.IsCountryTable Then
             If Not Me._BoxText Is Nothing Then
                 If IsDBNull(Me._BoxText) Then Me._BoxText = ""
@@ -585,15 +585,15 @@ Public Class VSPhoneTextBox
                 If Me._BoxText.Trim.Length = 0 Then
                     'Proposer d'afficher une valeur à l'utilisateur
                     Me.Reformat_PhoneBox()
-                    Me.cmn.SelectionStart = cmn.Text.Length
-                    Me.cmn.SelectionLength = 0
+                    Me.txt_Box.SelectionStart = txt_Box.Text.Length
+                    Me.txt_Box.SelectionLength = 0
                 End If
             End If
         End If
         MyBase.TextBox1_Enter(sender, e)
 
     End Sub
-    Protected Overrides Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles cmn.KeyPress
+    Protected Overrides Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles txt_Box.KeyPress
         ' Control characters pass so Backspace and clipboard shortcuts still work.
         If Not (Char.IsDigit(e.KeyChar) OrElse _
                  e.KeyChar = " "c OrElse _
@@ -613,7 +613,7 @@ Public Class VSPhoneTextBox
 
     End Sub
 
-    Protected Overrides Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles cmn.TextChanged
+    Protected Overrides Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As EventArgs) Handles txt_Box.TextChanged
     End Sub
 
     Private Sub Button_Text_Right_Click(ByVal sender As Object, ByVal e As EventArgs) Handles Me.RightButtonClick

@@ -140,8 +140,8 @@ Partial Public Class VSTextBox
         _mBoxRoBackColor = System.Drawing.Color.LemonChiffon
         _mBoxRoForeColor = Color.Black
         _mLineColor = SystemColors.Window
-        cmn.BackColor = _mBoxBackColor
-        cmn.ForeColor = _mBoxForeColor
+        txt_Box.BackColor = _mBoxBackColor
+        txt_Box.ForeColor = _mBoxForeColor
         mDataType = eTextBoxDataType.String
         mZeroValue = eTextBoxZero.ZeroYesHide
         mDecimalDigits = 2
@@ -479,7 +479,7 @@ Partial Public Class VSTextBox
     End Sub
 
     Private Sub UpdateStringBoxText(ByVal Text As String)
-        ' While in overflow, cmn shows the message rather than the value, so its text must
+        ' While in overflow, txt_Box shows the message rather than the value, so its text must
         ' never replace _BoxText.
         If Not mOverflow Then
             If _BoxText <> Text Then
@@ -505,7 +505,7 @@ Partial Public Class VSTextBox
 
     Protected Overridable Sub f_Afficher_Valeur()
         If _BoxText Is Nothing OrElse IsDBNull(_BoxText) Then
-            cmn.Text = ""
+            txt_Box.Text = ""
             Exit Sub
         End If
         Select Case mDataType
@@ -524,7 +524,7 @@ Partial Public Class VSTextBox
         ' Empty text shows as empty only under ZeroEmptyYes. In other modes empty parses as
         ' zero and is then hidden under ZeroYesHide, or formatted as a number otherwise.
         If mZeroValue = eTextBoxZero.ZeroEmptyYes AndAlso _BoxText.Length = 0 Then
-            cmn.Text = ""
+            txt_Box.Text = ""
             Exit Sub
         End If
         Dim Value As Long = ParseInteger(_BoxText)
@@ -534,15 +534,15 @@ Partial Public Class VSTextBox
             InitializeDataType()
         End If
         If Value = 0L AndAlso mZeroValue = eTextBoxZero.ZeroYesHide Then
-            cmn.Text = ""
+            txt_Box.Text = ""
             Exit Sub
         End If
-        cmn.Text = Value.ToString(mFormatNumber)
+        txt_Box.Text = Value.ToString(mFormatNumber)
     End Sub
 
     Private Sub DisplayDecimalValue()
         If mZeroValue = eTextBoxZero.ZeroEmptyYes AndAlso _BoxText.Length = 0 Then
-            cmn.Text = ""
+            txt_Box.Text = ""
             Exit Sub
         End If
         Dim Value As Double = ParseDecimal(_BoxText)
@@ -550,10 +550,10 @@ Partial Public Class VSTextBox
             InitializeDataType()
         End If
         If Value = 0.0# AndAlso mZeroValue = eTextBoxZero.ZeroYesHide Then
-            cmn.Text = ""
+            txt_Box.Text = ""
             Exit Sub
         End If
-        cmn.Text = Value.ToString(mFormatNumber)
+        txt_Box.Text = Value.ToString(mFormatNumber)
     End Sub
 
     Private Sub DisplayTimeSpanValue()
@@ -573,15 +573,15 @@ Partial Public Class VSTextBox
         ' 5 minutes give 1440 + 120 + 5 = 1565.
         TotalMinutes = Days * 1440 + Hours * 60 + Minutes
         If TotalMinutes = 0.0# AndAlso mZeroValue = eTextBoxZero.ZeroYesHide Then
-            cmn.Text = ""
+            txt_Box.Text = ""
             Exit Sub
         End If
         Duration = TimeSpan.FromMinutes(TotalMinutes)
         ' Hours are shown as a total that can exceed 24, and minutes are padded to two digits.
         ' Example: 1565 minutes shows 26 hours and "05".
-        cmn.Text = Math.Floor(Duration.TotalHours).ToString() & ag.cge(18873) & Duration.Minutes.ToString().PadLeft(2, "0"c)
+        txt_Box.Text = Math.Floor(Duration.TotalHours).ToString() & ag.cge(18873) & Duration.Minutes.ToString().PadLeft(2, "0"c)
         If mTextUnitD.Length > 0 Then
-            cmn.Text &= mTextUnitD
+            txt_Box.Text &= mTextUnitD
         End If
     End Sub
 
@@ -590,7 +590,7 @@ Partial Public Class VSTextBox
         ' a message instead and switches to the read-only style. Editing, Paste and most keys
         ' are then blocked until a shorter value is set.
         If _BoxText.Length > MAX_TEXT_LENGTH Then
-            ' mOverflow must become True before cmn.Text is replaced by the overflow message.
+            ' mOverflow must become True before txt_Box.Text is replaced by the overflow message.
             ' The TextChanged that follows then reaches UpdateStringBoxText, which ignores
             ' text while mOverflow is set. Otherwise the message would overwrite the full
             ' stored text in _BoxText.
@@ -599,18 +599,18 @@ Partial Public Class VSTextBox
                 ApplyReadOnlyStyle()
             End If
             If mMsg_Overflow.Length > 0 Then
-                cmn.Text = ag.cge(18881) & mMsg_Overflow & ag.cge(18884)
+                txt_Box.Text = ag.cge(18881) & mMsg_Overflow & ag.cge(18884)
             Else
-                cmn.Text = ag.cge(18906)
+                txt_Box.Text = ag.cge(18906)
             End If
         Else
-            ' Overflow is cleared before cmn.Text is set back to the stored text, so the
+            ' Overflow is cleared before txt_Box.Text is set back to the stored text, so the
             ' TextChanged that follows is compared normally and finds the value unchanged.
             If mOverflow Then
                 mOverflow = False
                 ApplyReadOnlyStyle()
             End If
-            cmn.Text = _BoxText
+            txt_Box.Text = _BoxText
         End If
     End Sub
 
@@ -619,8 +619,8 @@ Partial Public Class VSTextBox
             ' The read-only colours win whenever either read-only or overflow is set. Clearing
             ' read-only while overflowing keeps the read-only style.
             Me.SetStyle(ControlStyles.Selectable, False)
-            cmn.BackColor = _mBoxRoBackColor
-            cmn.ForeColor = _mBoxRoForeColor
+            txt_Box.BackColor = _mBoxRoBackColor
+            txt_Box.ForeColor = _mBoxRoForeColor
             ' The copy menu replaces the TextBox's default menu, so read-only or overflowing
             ' text can still be copied. A new menu is built on each call.
             mContextMenuCopy = New ContextMenuStrip
@@ -629,12 +629,12 @@ Partial Public Class VSTextBox
             Else
                 mContextMenuCopy.Items.Add(ag.cge(18690), Nothing, AddressOf MenuItemCopy_Click)
             End If
-            cmn.ContextMenuStrip = mContextMenuCopy
+            txt_Box.ContextMenuStrip = mContextMenuCopy
         Else
             Me.SetStyle(ControlStyles.Selectable, True)
-            cmn.BackColor = _mBoxBackColor
-            cmn.ForeColor = _mBoxForeColor
-            cmn.ContextMenuStrip = Nothing
+            txt_Box.BackColor = _mBoxBackColor
+            txt_Box.ForeColor = _mBoxForeColor
+            txt_Box.ContextMenuStrip = Nothing
         End If
     End Sub
 
@@ -665,7 +665,7 @@ Partial Public Class VSTextBox
             Try
                 Value = Long.Parse(Text, NumberStyles.AllowLeadingSign Or NumberStyles.AllowThousands)
             Catch ex As Exception
-                cmn.Select(0, cmn.Text.Length)
+                txt_Box.Select(0, txt_Box.Text.Length)
                 ShowErrorMessage(1)
                 Return False
             End Try
@@ -675,12 +675,12 @@ Partial Public Class VSTextBox
         ' MinValue 5, entering 0 passes but entering 3 shows the range message.
         If Value = 0L Then
             If mZeroValue = eTextBoxZero.ZeroNo Then
-                cmn.Select(0, cmn.Text.Length)
+                txt_Box.Select(0, txt_Box.Text.Length)
                 ShowErrorMessage(1)
                 Return False
             End If
         ElseIf Value < mMinValue Or Value > mMaxValue Then
-            cmn.Select(0, cmn.Text.Length)
+            txt_Box.Select(0, txt_Box.Text.Length)
             ShowErrorMessage(1)
             Return False
         End If
@@ -696,7 +696,7 @@ Partial Public Class VSTextBox
             Try
                 Value = Double.Parse(Text, NumberStyles.AllowLeadingSign Or NumberStyles.AllowDecimalPoint Or NumberStyles.AllowThousands)
             Catch ex As Exception
-                cmn.Select(0, cmn.Text.Length)
+                txt_Box.Select(0, txt_Box.Text.Length)
                 ShowErrorMessage(1)
                 Return False
             End Try
@@ -705,12 +705,12 @@ Partial Public Class VSTextBox
         ' bounds, so with MaxValue 10, the value 10.01 is rejected.
         If Value = 0.0# Then
             If mZeroValue = eTextBoxZero.ZeroNo Then
-                cmn.Select(0, cmn.Text.Length)
+                txt_Box.Select(0, txt_Box.Text.Length)
                 ShowErrorMessage(1)
                 Return False
             End If
         ElseIf Value < mMinValue Or Value > mMaxValue Then
-            cmn.Select(0, cmn.Text.Length)
+            txt_Box.Select(0, txt_Box.Text.Length)
             ShowErrorMessage(1)
             Return False
         End If
@@ -894,10 +894,10 @@ Partial Public Class VSTextBox
     <Category("Box"), Description("Affiche ou non le contrôle de saisie."), DefaultValue(True), Bindable(True)> _
     Public Property BoxVisible() As Boolean
         Get
-            Return cmn.Visible
+            Return txt_Box.Visible
         End Get
         Set(ByVal Value As Boolean)
-            cmn.Visible = Value
+            txt_Box.Visible = Value
         End Set
     End Property
 
@@ -905,7 +905,7 @@ Partial Public Class VSTextBox
         If mToolTip Is Nothing Then
             mToolTip = New System.Windows.Forms.ToolTip
         End If
-        mToolTip.SetToolTip(cmn, p_strTooltip)
+        mToolTip.SetToolTip(txt_Box, p_strTooltip)
         mToolTip.SetToolTip(Me, p_strTooltip)
     End Sub
 
@@ -955,7 +955,7 @@ Partial Public Class VSTextBox
     DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Public Shadows Property Text() As String
         Get
-            Return cmn.Text
+            Return txt_Box.Text
         End Get
         Set(ByVal Value As String)
             ' The result of f_Valider_Saisie is not used here. It may show the range message,
@@ -974,7 +974,7 @@ Partial Public Class VSTextBox
             Return _BoxText
         End Get
         Set(ByVal Value As String)
-            ' The stored value is assigned before f_Afficher_Valeur runs. Setting cmn.Text
+            ' The stored value is assigned before f_Afficher_Valeur runs. Setting txt_Box.Text
             ' there raises TextChanged, which for String data calls UpdateStringBoxText with
             ' the same text. That finds the values equal and does not set BoxText again, so
             ' there is no loop. Moving this assignment after the display call would break that
@@ -1034,10 +1034,10 @@ Partial Public Class VSTextBox
     Description("Style de la bordure du controle.")> _
     Public Shadows Property BorderStyle() As System.Windows.Forms.BorderStyle
         Get
-            Return cmn.BorderStyle
+            Return txt_Box.BorderStyle
         End Get
         Set(ByVal Value As System.Windows.Forms.BorderStyle)
-            cmn.BorderStyle = Value
+            txt_Box.BorderStyle = Value
             Me.Invalidate()
         End Set
     End Property
@@ -1046,10 +1046,10 @@ Partial Public Class VSTextBox
     DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Public Property SelectionStart() As Integer
         Get
-            Return cmn.SelectionStart
+            Return txt_Box.SelectionStart
         End Get
         Set(ByVal Value As Integer)
-            cmn.SelectionStart = Value
+            txt_Box.SelectionStart = Value
         End Set
     End Property
 
@@ -1057,10 +1057,10 @@ Partial Public Class VSTextBox
     DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Public Property SelectionLength() As Integer
         Get
-            Return cmn.SelectionLength
+            Return txt_Box.SelectionLength
         End Get
         Set(ByVal Value As Integer)
-            cmn.SelectionLength = Value
+            txt_Box.SelectionLength = Value
         End Set
     End Property
 
@@ -1068,11 +1068,11 @@ Partial Public Class VSTextBox
     DesignerSerializationVisibility(DesignerSerializationVisibility.Hidden)> _
     Public Property SelectedText() As String
         Get
-            Return cmn.SelectedText
+            Return txt_Box.SelectedText
         End Get
         Set(ByVal Value As String)
-            cmn.SelectedText = Value
-            ' The selection is replaced in cmn first. Only the inserted fragment is passed to
+            txt_Box.SelectedText = Value
+            ' The selection is replaced in txt_Box first. Only the inserted fragment is passed to
             ' validation, and nothing is committed to BoxText here.
             f_Valider_Saisie(Value)
         End Set
@@ -1083,10 +1083,10 @@ Partial Public Class VSTextBox
     Description("Alignement horizontal du texte.")> _
     Public Property TextAlign() As System.Windows.Forms.HorizontalAlignment
         Get
-            Return cmn.TextAlign
+            Return txt_Box.TextAlign
         End Get
         Set(ByVal Value As System.Windows.Forms.HorizontalAlignment)
-            cmn.TextAlign = Value
+            txt_Box.TextAlign = Value
             Me.Invalidate()
         End Set
     End Property
@@ -1096,10 +1096,10 @@ Partial Public Class VSTextBox
     Description("Autorise ou non la saisie d'un texte sur plusieurs lignes.")> _
     Public Property Multiline() As Boolean
         Get
-            Return cmn.Multiline
+            Return txt_Box.Multiline
         End Get
         Set(ByVal Value As Boolean)
-            cmn.Multiline = Value
+            txt_Box.Multiline = Value
             Me.Invalidate()
         End Set
     End Property
@@ -1109,10 +1109,10 @@ Partial Public Class VSTextBox
     Description("Barres de défilement en multiligne.")> _
     Public Property Scrollbars() As System.Windows.Forms.ScrollBars
         Get
-            Return cmn.ScrollBars
+            Return txt_Box.ScrollBars
         End Get
         Set(ByVal Value As System.Windows.Forms.ScrollBars)
-            cmn.ScrollBars = Value
+            txt_Box.ScrollBars = Value
         End Set
     End Property
 
@@ -1121,10 +1121,10 @@ Partial Public Class VSTextBox
     Description("Caractère à afficher pour la saisie d'un mot de passe.")> _
     Public Property PasswordChar() As Char
         Get
-            Return cmn.PasswordChar
+            Return txt_Box.PasswordChar
         End Get
         Set(ByVal Value As Char)
-            cmn.PasswordChar = Value
+            txt_Box.PasswordChar = Value
             Me.Invalidate()
         End Set
     End Property
@@ -1134,10 +1134,10 @@ Partial Public Class VSTextBox
     Description("Transformation automatique des caractères en majuscules ou en minuscules.")> _
     Public Property CharacterCasing() As System.Windows.Forms.CharacterCasing
         Get
-            Return cmn.CharacterCasing
+            Return txt_Box.CharacterCasing
         End Get
         Set(ByVal Value As System.Windows.Forms.CharacterCasing)
-            cmn.CharacterCasing = Value
+            txt_Box.CharacterCasing = Value
         End Set
     End Property
 
@@ -1146,10 +1146,10 @@ Partial Public Class VSTextBox
     Description("Longueur maximale du texte saisi (tous types de données).")> _
     Public Property MaxLength() As Integer
         Get
-            Return cmn.MaxLength
+            Return txt_Box.MaxLength
         End Get
         Set(ByVal Value As Integer)
-            cmn.MaxLength = Value
+            txt_Box.MaxLength = Value
         End Set
     End Property
 
@@ -1383,15 +1383,15 @@ Partial Public Class VSTextBox
             ' In multiline mode the inner TextBox stretches to the control's height. On a
             ' single line the control instead takes the TextBox's height, which follows the
             ' font.
-            If cmn.Multiline Then
-                cmn.Height = Me.Height
+            If txt_Box.Multiline Then
+                txt_Box.Height = Me.Height
             Else
-                Me.Height = cmn.Height
+                Me.Height = txt_Box.Height
             End If
 
             ' Order matters here. The right buttons are sized first because InitializeSizes
-            ' reads their widths to place cmn, and the left button is placed last because it
-            ' is positioned from cmn.Left. Scaling, images and the number format must be ready
+            ' reads their widths to place txt_Box, and the left button is placed last because it
+            ' is positioned from txt_Box.Left. Scaling, images and the number format must be ready
             ' before any of them.
             InitializeButtonsSizesRight()
             InitializeSizes()
@@ -1416,23 +1416,23 @@ Partial Public Class VSTextBox
 
         ' Set up rectangle to draw text.
         textRect.X = 0
-        If cmn.Multiline Then
+        If txt_Box.Multiline Then
             textRect.Y = 2
         Else
             textRect.Y = 0
         End If
         If _LbtnVisible Then
-            ' The label ends at the left edge of cmn, or before the left button and its
+            ' The label ends at the left edge of txt_Box, or before the left button and its
             ' 3-pixel gap, and the underline spans the same width.
-            textRect.Width = cmn.Left - Me.mrectangleLbtn.Width - 3
+            textRect.Width = txt_Box.Left - Me.mrectangleLbtn.Width - 3
         Else
-            textRect.Width = cmn.Left
+            textRect.Width = txt_Box.Left
         End If
         textRect.Height = Me.Height
 
         ' Determine the appropriate alignment.
         mLabelStringFormat.Alignment = mLabelAlignement
-        If cmn.Multiline Then
+        If txt_Box.Multiline Then
             mLabelStringFormat.LineAlignment = StringAlignment.Near
         Else
             mLabelStringFormat.LineAlignment = StringAlignment.Center
@@ -1553,7 +1553,7 @@ Partial Public Class VSTextBox
             TextBox1Left = 0
         End If
 
-        With cmn
+        With txt_Box
             .Font = Me.Font
             .Top = 0
             ' A BoxLeft of -1 means the box is right-aligned, leaving room for the right
@@ -1582,8 +1582,8 @@ Partial Public Class VSTextBox
 
             sizeIcon.Width = CInt(sizeIcon.Width * FlagWidthRatio)
             sizeIcon.Height = CInt(sizeIcon.Height * FlagHeightRatio)
-            mrectangleLbtn.X = cmn.Left - sizeIcon.Width - 3
-            If cmn.Multiline Then
+            mrectangleLbtn.X = txt_Box.Left - sizeIcon.Width - 3
+            If txt_Box.Multiline Then
                 mrectangleLbtn.Y = 2
             Else
                 mrectangleLbtn.Y = (Me.Height - sizeIcon.Height) \ 2 - 1
@@ -1628,8 +1628,8 @@ Partial Public Class VSTextBox
                 sizeIcon2.Height = CInt(sizeIcon2.Height * FlagHeightRatio)
                 btnRightWidth = CInt(_SizeBetweenRightButtons * FlagWidthRatio)
 
-                ' The button X is computed from BoxLeft and BoxWidth rather than from cmn,
-                ' because this runs before InitializeSizes moves cmn.
+                ' The button X is computed from BoxLeft and BoxWidth rather than from txt_Box,
+                ' because this runs before InitializeSizes moves txt_Box.
                 If mBoxLeft > -1 Then
                     _TextBoxLeft = CInt(mBoxLeft * FlagWidthRatio)
                     fullwidthAR = sizeIcon.Width + 3 + sizeIcon2.Width + btnRightWidth
@@ -1643,7 +1643,7 @@ Partial Public Class VSTextBox
                     mrectangleRbtn.X = Me.Width - sizeIcon.Width - sizeIcon2.Width - 1 - btnRightWidth
                     mrectangleRbtn2.X = Me.Width - sizeIcon2.Width - 1
                 End If
-                If cmn.Multiline Then
+                If txt_Box.Multiline Then
                     Me.mrectangleRbtn.Y = 2
                     Me.mrectangleRbtn2.Y = 2
                 Else
@@ -1680,7 +1680,7 @@ Partial Public Class VSTextBox
                 Else
                     Me.mrectangleRbtn2.X = Me.Width - sizeIcon.Width - 1
                 End If
-                If cmn.Multiline Then
+                If txt_Box.Multiline Then
                     Me.mrectangleRbtn2.Y = 2
                 Else
                     Me.mrectangleRbtn2.Y = (Me.Height - sizeIcon.Height) \ 2 - 1
@@ -1712,7 +1712,7 @@ Partial Public Class VSTextBox
                 Else
                     Me.mrectangleRbtn.X = Me.Width - sizeIcon.Width - 1
                 End If
-                If cmn.Multiline Then
+                If txt_Box.Multiline Then
                     Me.mrectangleRbtn.Y = 2
                 Else
                     Me.mrectangleRbtn.Y = (Me.Height - sizeIcon.Height) \ 2 - 1
@@ -1817,7 +1817,7 @@ Partial Public Class VSTextBox
         Else
             Me.Cursor = Cursors.Default
             ' RemoveAll clears every tooltip on this ToolTip component, including those set by
-            ' SetToolTip and on cmn, not only the button tooltip.
+            ' SetToolTip and on txt_Box, not only the button tooltip.
             mToolTip.RemoveAll()
             _TooltipCurrentBtn = 0
         End If
@@ -1832,7 +1832,7 @@ Partial Public Class VSTextBox
     ''' Handlers of the public KeyDown event run first. If they mark the key handled, only
     ''' Return is still suppressed here, so it does not beep or insert a line.
     ''' </summary>
-    Private Sub TextBox1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cmn.KeyDown
+    Private Sub TextBox1_KeyDown(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txt_Box.KeyDown
         RaiseEvent KeyDown(Me, e)
         If e.Handled Then
             Select Case e.KeyCode
@@ -1858,12 +1858,12 @@ Partial Public Class VSTextBox
                         e.SuppressKeyPress = True
                     Case Keys.A
                         If e.Control = True Then
-                            cmn.SelectAll()
+                            txt_Box.SelectAll()
                         End If
                         e.Handled = True
                     Case Keys.C
                         If e.Control Then
-                            cmn.Copy()
+                            txt_Box.Copy()
                         End If
                         e.Handled = True
                     Case Keys.F7
@@ -1880,17 +1880,17 @@ Partial Public Class VSTextBox
                     Case Keys.Escape
                         'Reset the value and position the selection length of text to zero.
                         Me.f_Afficher_Valeur()
-                        cmn.SelectionLength = 0
+                        txt_Box.SelectionLength = 0
 
                         e.Handled = True
                     Case Keys.Enter ' Validate the entered value.
                         ' In multiline mode Enter is left to the TextBox so it inserts a line
                         ' instead of validating.
-                        If cmn.Multiline Then Exit Select
-                        If Me.f_Valider_Saisie(cmn.Text) Then
+                        If txt_Box.Multiline Then Exit Select
+                        If Me.f_Valider_Saisie(txt_Box.Text) Then
                             Me.MoveToNextControl()
                         Else
-                            cmn.Focus()
+                            txt_Box.Focus()
                         End If
                         e.Handled = True
                         e.SuppressKeyPress = True
@@ -1901,7 +1901,7 @@ Partial Public Class VSTextBox
                         DecimalPointPressed = True
                     Case Keys.A
                         If e.Control = True Then
-                            cmn.SelectAll()
+                            txt_Box.SelectAll()
                             e.Handled = True
                         End If
                     ' F7 acts as a right-button click and F8 as a left-button click, with the
@@ -1940,7 +1940,7 @@ Partial Public Class VSTextBox
         End Select
     End Sub
 
-    Protected Overridable Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles cmn.KeyPress
+    Protected Overridable Sub TextBox1_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles txt_Box.KeyPress
         If mReadOnly OrElse mOverflow Then
             e.Handled = True
         Else
@@ -1977,7 +1977,7 @@ Partial Public Class VSTextBox
         End If
     End Sub
 
-    Private Sub TextBox1_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles cmn.KeyUp
+    Private Sub TextBox1_KeyUp(ByVal sender As System.Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles txt_Box.KeyUp
         ' Up and Down are filtered here so they never reach handlers of the public KeyUp
         ' event.
         Select Case e.KeyValue
@@ -1995,7 +1995,7 @@ Partial Public Class VSTextBox
 
 #Region " Validation Handlers Functions and subroutines "
 
-    Private Sub TextBox1_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles cmn.Validating
+    Private Sub TextBox1_Validating(ByVal sender As Object, ByVal e As System.ComponentModel.CancelEventArgs) Handles txt_Box.Validating
         Dim newValue As Object = Nothing
         ' DataEntryValidated stays False from the start of validation until Validated runs, so
         ' it is False while validation is cancelled.
@@ -2006,7 +2006,7 @@ Partial Public Class VSTextBox
             ' The built-in type and range check runs first. Only then do the public Validating
             ' event and ValidatingValue, which receives the parsed value, get to run.
             ' Cancelling at any stage keeps the focus in the box.
-            If f_Valider_Saisie(cmn.Text, newValue) Then
+            If f_Valider_Saisie(txt_Box.Text, newValue) Then
                 RaiseEvent Validating(sender, e)
                 If Not e.Cancel Then
                     Dim eb As New VSCancelEventArgs(e.Cancel, newValue)
@@ -2019,11 +2019,11 @@ Partial Public Class VSTextBox
         End If
     End Sub
 
-    Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn.Validated
+    Private Sub TextBox1_Validated(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Box.Validated
         mDataEntryValidated = True
         ' The typed text is committed to BoxText on every Validated, even when read-only. For
         ' String data in overflow the update is ignored.
-        UpdateBoxText(cmn.Text)
+        UpdateBoxText(txt_Box.Text)
         If Not mReadOnly Then
             RaiseEvent Validated(Me, e)
         End If
@@ -2082,7 +2082,7 @@ Partial Public Class VSTextBox
         FlagNumberFormatInitialized = True
     End Sub
 
-    Private Sub TextBox1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn.MouseHover
+    Private Sub TextBox1_MouseHover(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Box.MouseHover
         If mToolTip IsNot Nothing Then
             If mShowTooltipOnText Then
                 ' The hover tooltip is skipped when PasswordChar does not trim to empty.
@@ -2091,32 +2091,32 @@ Partial Public Class VSTextBox
                     ' string, and otherwise the current text is shown, which helps when it is
                     ' cut off.
                     If _ToolTipTexte.Trim().Length > 0 Then
-                        mToolTip.SetToolTip(cmn, _ToolTipTexte)
-                    ElseIf cmn.Text.Length = 0 Then
-                        mToolTip.SetToolTip(cmn, mTextUnitG & ag.cge(19332) & mTextUnitD)
+                        mToolTip.SetToolTip(txt_Box, _ToolTipTexte)
+                    ElseIf txt_Box.Text.Length = 0 Then
+                        mToolTip.SetToolTip(txt_Box, mTextUnitG & ag.cge(19332) & mTextUnitD)
                     Else
-                        mToolTip.SetToolTip(cmn, cmn.Text)
+                        mToolTip.SetToolTip(txt_Box, txt_Box.Text)
                     End If
                 End If
             End If
         End If
     End Sub
 
-    Private Sub TextBox1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn.GotFocus
+    Private Sub TextBox1_GotFocus(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Box.GotFocus
         ' For String data the caret goes to the end on focus instead of selecting everything.
         If mDataType = eTextBoxDataType.String Then
-            cmn.SelectionStart = cmn.Text.Length
-            cmn.SelectionLength = 0
+            txt_Box.SelectionStart = txt_Box.Text.Length
+            txt_Box.SelectionLength = 0
         End If
     End Sub
 
-    Protected Overridable Sub TextBox1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn.Enter
+    Protected Overridable Sub TextBox1_Enter(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Box.Enter
         If _SelectOnFocus Then
             SelectAll()
         End If
     End Sub
 
-    Protected Overridable Sub TextBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn.Click
+    Protected Overridable Sub TextBox1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Box.Click
         ' With SelectOnFocus each click reselects all text and the control's Click event is
         ' not raised.
         If _SelectOnFocus Then
@@ -2126,12 +2126,12 @@ Partial Public Class VSTextBox
         End If
     End Sub
 
-    Protected Overridable Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles cmn.TextChanged
+    Protected Overridable Sub TextBox1_TextChanged(ByVal sender As Object, ByVal e As System.EventArgs) Handles txt_Box.TextChanged
         ' Only String data tracks every keystroke. Numeric and duration types commit only on
         ' validation, a button action or the Text setter, and TextChanged is not raised for
         ' them.
         If mDataType = eTextBoxDataType.String Then
-            UpdateStringBoxText(cmn.Text)
+            UpdateStringBoxText(txt_Box.Text)
             RaiseEvent TextChanged(Me, e)
         End If
     End Sub
@@ -2151,11 +2151,11 @@ Partial Public Class VSTextBox
                 ' The typed value must validate and is committed before the click event is
                 ' raised, so handlers read the new value. On failure the event is not raised
                 ' and the focus returns to the box.
-                If f_Valider_Saisie(cmn.Text) Then
-                    UpdateBoxText(cmn.Text)
+                If f_Valider_Saisie(txt_Box.Text) Then
+                    UpdateBoxText(txt_Box.Text)
                     RaiseEvent LeftButtonClick(Me, New EventArgs)
                 Else
-                    cmn.Focus()
+                    txt_Box.Focus()
                 End If
             End If
 
@@ -2168,11 +2168,11 @@ Partial Public Class VSTextBox
             If mReadOnly OrElse mOverflow Then
                 RaiseEvent RightButtonClick(Me, New EventArgs)
             Else
-                If f_Valider_Saisie(cmn.Text) Then
-                    UpdateBoxText(cmn.Text)
+                If f_Valider_Saisie(txt_Box.Text) Then
+                    UpdateBoxText(txt_Box.Text)
                     RaiseEvent RightButtonClick(Me, New EventArgs)
                 Else
-                    cmn.Focus()
+                    txt_Box.Focus()
                 End If
             End If
 
@@ -2185,11 +2185,11 @@ Partial Public Class VSTextBox
             If mReadOnly OrElse mOverflow Then
                 RaiseEvent RightButton2Click(Me, New EventArgs)
             Else
-                If f_Valider_Saisie(cmn.Text) Then
-                    UpdateBoxText(cmn.Text)
+                If f_Valider_Saisie(txt_Box.Text) Then
+                    UpdateBoxText(txt_Box.Text)
                     RaiseEvent RightButton2Click(Me, New EventArgs)
                 Else
-                    cmn.Focus()
+                    txt_Box.Focus()
                 End If
             End If
 
@@ -2209,11 +2209,11 @@ Partial Public Class VSTextBox
         End Get
         Set(ByVal Value As Color)
             _mBoxBackColor = Value
-            ' The new colour is stored in any case, but is only applied to cmn when the normal
+            ' The new colour is stored in any case, but is only applied to txt_Box when the normal
             ' style is showing. ApplyReadOnlyStyle applies it later.
             If Not mReadOnly Then
                 If Not mOverflow Then
-                    cmn.BackColor = Value
+                    txt_Box.BackColor = Value
                 End If
             End If
         End Set
@@ -2230,7 +2230,7 @@ Partial Public Class VSTextBox
             _mBoxForeColor = Value
             If Not mReadOnly Then
                 If Not mOverflow Then
-                    cmn.ForeColor = Value
+                    txt_Box.ForeColor = Value
                 End If
             End If
         End Set
@@ -2248,7 +2248,7 @@ Partial Public Class VSTextBox
             ' Applied at once only while the read-only style is showing. Otherwise it takes
             ' effect when ApplyReadOnlyStyle next switches styles.
             If mReadOnly OrElse mOverflow Then
-                cmn.BackColor = Value
+                txt_Box.BackColor = Value
             End If
         End Set
     End Property
@@ -2263,7 +2263,7 @@ Partial Public Class VSTextBox
         Set(ByVal Value As Color)
             _mBoxRoForeColor = Value
             If mReadOnly OrElse mOverflow Then
-                cmn.ForeColor = Value
+                txt_Box.ForeColor = Value
             End If
         End Set
     End Property
@@ -2576,20 +2576,20 @@ Partial Public Class VSTextBox
 
     Public Sub SelectAll()
         ' Empty text is skipped, leaving the caret where it is.
-        If cmn.Text.Length > 0 Then
-            cmn.SelectAll()
+        If txt_Box.Text.Length > 0 Then
+            txt_Box.SelectAll()
         End If
     End Sub
 
     Public Sub [Copy]()
-        If cmn.SelectionLength > 0 Then
-            cmn.Copy()
+        If txt_Box.SelectionLength > 0 Then
+            txt_Box.Copy()
         End If
     End Sub
 
     Public Sub Cut()
-        If cmn.SelectionLength > 0 Then
-            cmn.Cut()
+        If txt_Box.SelectionLength > 0 Then
+            txt_Box.Cut()
         End If
     End Sub
 
@@ -2598,7 +2598,7 @@ Partial Public Class VSTextBox
         If Not mReadOnly Then
             If Not mOverflow Then
                 If Clipboard.GetDataObject().GetDataPresent(DataFormats.Text) Then
-                    cmn.Paste()
+                    txt_Box.Paste()
                 End If
             End If
         End If
@@ -2607,10 +2607,10 @@ Partial Public Class VSTextBox
     Private Sub MenuItemCopy_Click(ByVal sender As System.Object, ByVal e As System.EventArgs)
         ' Copies the selection if there is one, else the whole text. Empty text leaves the
         ' clipboard unchanged.
-        If cmn.SelectionLength > 0 Then
-            Clipboard.SetText(cmn.SelectedText)
-        ElseIf cmn.TextLength > 0 Then
-            Clipboard.SetText(cmn.Text)
+        If txt_Box.SelectionLength > 0 Then
+            Clipboard.SetText(txt_Box.SelectedText)
+        ElseIf txt_Box.TextLength > 0 Then
+            Clipboard.SetText(txt_Box.Text)
         End If
     End Sub
 
