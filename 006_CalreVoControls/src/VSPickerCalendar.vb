@@ -391,14 +391,14 @@ Public Class VSPickerCalendar
     ''' 38, 57, then 79, 98, 117 and 136. dlg must already exist.
     ''' </summary>
     Private Sub addPreferredDates(ByVal left As Integer)
-        Dim php(7) As Button
+        Dim preferredDateButtons(7) As Button
         Dim t As Integer = 0
         Dim tomorrow As Date
         Dim hID As Integer
 
         For hID = 0 To 7
-            php(hID) = New Button
-            With php(hID)
+            preferredDateButtons(hID) = New Button
+            With preferredDateButtons(hID)
                 ' The Tag is the index into prefDates that preferredDateButtonClicked reads
                 ' back.
                 .Tag = hID
@@ -416,7 +416,7 @@ Public Class VSPickerCalendar
                 End If
             End With
 
-            AddHandler php(hID).Click, AddressOf preferredDateButtonClicked
+            AddHandler preferredDateButtons(hID).Click, AddressOf preferredDateButtonClicked
         Next
 
         ' Entries 0 to 3 are chained, each starting from the previous adjusted date. If
@@ -437,21 +437,21 @@ Public Class VSPickerCalendar
         ' The fixed label is used only when tomorrow needed no shift. Otherwise the shifted
         ' day is shown by name and date.
         If prefDates(0) = tomorrow Then
-            php(0).Text = "demà"
+            preferredDateButtons(0).Text = "demà"
         Else
-            php(0).Text = prefDates(0).ToString("dddd dd/MM/yy")
+            preferredDateButtons(0).Text = prefDates(0).ToString("dddd dd/MM/yy")
         End If
 
         For hID = 1 To 3
-            php(hID).Text = prefDates(hID).ToString("dddd dd/MM/yy")
+            preferredDateButtons(hID).Text = prefDates(hID).ToString("dddd dd/MM/yy")
         Next
 
-        php(4).Text = "+ 1 Setmana"
-        php(5).Text = "+ 2 Setmanes"
-        php(6).Text = "+ 3 Setmanes"
-        php(7).Text = "+ 1 Mes"
+        preferredDateButtons(4).Text = "+ 1 Setmana"
+        preferredDateButtons(5).Text = "+ 2 Setmanes"
+        preferredDateButtons(6).Text = "+ 3 Setmanes"
+        preferredDateButtons(7).Text = "+ 1 Mes"
 
-        dlg.Controls.AddRange(php)
+        dlg.Controls.AddRange(preferredDateButtons)
     End Sub
 
     ''' <summary>
