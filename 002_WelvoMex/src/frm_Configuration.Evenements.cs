@@ -126,7 +126,7 @@ namespace WelvoMex
             this.Cursor = Cursors.WaitCursor;
             if (_Configuration != null && p_checked && !f_Controle_Mappage_Activation_Gamme(out strRetour))
             {
-                MessageBox.Show(this, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0414", "Certains mappages sont déjà affectés, ceci n'est pas conforme dans le cadre de la génération de gamme\r\nVeuillez-supprimer les mappages suivants :%/%1", strRetour), ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0084", "Attention"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
+                MessageBox.Show(this, AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0414", "Certains mappages sont déjà affectés, ceci n'est pas conforme dans le cadre de la génération de gamme\r\nVeuillez-supprimer les mappages suivants :%/%1", strRetour), AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0084", "Attention"), MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 // Unchecking here raises CheckedChanged again. The handler returns straight away
                 // because the caller has already set _blnActionEnCours.
                 chk_Active_Creation_Gamme.Checked = false;
@@ -165,12 +165,12 @@ namespace WelvoMex
                     cbo_Gamme_Source.SelectedIndex = -1;
                     cbo_Gamme_Source.ReadOnly = true;
                 }
-                f_Ajoute_Modification(((ObvaLio.claBag)_oApplication.Bag).Local.GetText(Asy.IdRes, "_#0335", "Activation de la gestion des gammes"));
+                f_Ajoute_Modification(_oApplication.Bag.Local.GetText(Asy.IdRes, "_#0335", "Activation de la gestion des gammes"));
             }
             else
             {
                 btn_Formule_Gamme.Enabled = false;
-                f_Ajoute_Modification(((ObvaLio.claBag)_oApplication.Bag).Local.GetText(Asy.IdRes, "_#0336", "Désactivation de la gestion des gammes"));
+                f_Ajoute_Modification(_oApplication.Bag.Local.GetText(Asy.IdRes, "_#0336", "Désactivation de la gestion des gammes"));
             }
             this.Cursor = Cursors.Default;
         }
@@ -232,7 +232,7 @@ namespace WelvoMex
             if (p_checked)
             {
                 // Valide la possibilité de sélectionner le mode génération des liens
-                f_Ajoute_Modification(((ObvaLio.claBag)_oApplication.Bag).Local.GetText(Asy.IdRes, "_#0337", "Activation de la gestion des liens"));
+                f_Ajoute_Modification(_oApplication.Bag.Local.GetText(Asy.IdRes, "_#0337", "Activation de la gestion des liens"));
                 if (rdo_Lien_Lineaire.Checked)
                 {
                     // En mode création de liens, les colonnes sur les SRC des liens sont forcés en automatique
@@ -301,7 +301,7 @@ namespace WelvoMex
                 cbo_Lien_Colonne_Duree_Lien.ReadOnly = !p_checked;
                 cbo_Lien_Colonne_Enum_Duree_Lien.ReadOnly = !p_checked;
                 btn_Formule_Lien.Enabled = false;
-                f_Ajoute_Modification(((ObvaLio.claBag)_oApplication.Bag).Local.GetText(Asy.IdRes, "_#0338", "Désactivation de la gestion des liens"));
+                f_Ajoute_Modification(_oApplication.Bag.Local.GetText(Asy.IdRes, "_#0338", "Désactivation de la gestion des liens"));
             }
         }
 
@@ -350,7 +350,7 @@ namespace WelvoMex
                 _Configuration.MethodeLiens = frmForm.Methode;
                 _Configuration.getEnvironnement().Recharger_Fonctions_Compilateur();
                 _Configuration.Liens.ID_Methode = frmForm.Methode.ID;
-                lbl_Lien_Libelle_Fonction.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0411", "Formule associée : %1", frmForm.Methode.Libelle);
+                lbl_Lien_Libelle_Fonction.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0411", "Formule associée : %1", frmForm.Methode.Libelle);
                 this.Cursor = Cursors.Default;
             }
         }

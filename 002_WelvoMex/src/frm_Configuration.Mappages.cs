@@ -98,7 +98,7 @@ namespace WelvoMex
             _nodeDst.ImageIndex = 1;
             _nodeDst.SelectedImageIndex = 1;
 
-            f_Ajoute_Modification(((ObvaLio.claBag)_oApplication.Bag).Local.GetText(Asy.IdRes, "_#0331", "Ajout d'un mappage  -> %1 : %2", new string[] { _dicDonnee.Libelle, _Map.Titre() }));
+            f_Ajoute_Modification(_oApplication.Bag.Local.GetText(Asy.IdRes, "_#0331", "Ajout d'un mappage  -> %1 : %2", new string[] { _dicDonnee.Libelle, _Map.Titre() }));
         }
 
         /// <summary>
@@ -168,15 +168,15 @@ namespace WelvoMex
                     _node.ImageIndex = 0;
                     _node.SelectedImageIndex = 0;
                 }
-                f_Ajoute_Modification(((ObvaLio.claBag)_oApplication.Bag).Local.GetText(Asy.IdRes, "_#0332", "Retrait d'un mappage  -> %1: %2", new string[] { _donnee.Libelle, _node.Text }));
+                f_Ajoute_Modification(_oApplication.Bag.Local.GetText(Asy.IdRes, "_#0332", "Retrait d'un mappage  -> %1: %2", new string[] { _donnee.Libelle, _node.Text }));
             }
             // By this point the selected node's text has been reset to the bare label, so the
             // journal entry names the field without the mapping title. The message chosen depends
             // on whether history was cleared.
             if (p_blnSuppr_Histo)
-                _Configuration.getEnvironnement().Application.AjouterJournalApplication(((ObvaLio.claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0412", "Suppression du mappage < %2 - %1 > avec suppresion de l'historique.", new string[] { trv_Dictionnaire.SelectedNode.Text, _donnee.Destination.ToString() }), false);
+                _Configuration.getEnvironnement().Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0412", "Suppression du mappage < %2 - %1 > avec suppresion de l'historique.", new string[] { trv_Dictionnaire.SelectedNode.Text, _donnee.Destination.ToString() }), false);
             else
-                _Configuration.getEnvironnement().Application.AjouterJournalApplication(((ObvaLio.claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0413", "Suppression du mappage < %2 - %1 > sans suppresion de l'historique.", new string[] { trv_Dictionnaire.SelectedNode.Text, _donnee.Destination.ToString() }), false);
+                _Configuration.getEnvironnement().Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0413", "Suppression du mappage < %2 - %1 > sans suppresion de l'historique.", new string[] { trv_Dictionnaire.SelectedNode.Text, _donnee.Destination.ToString() }), false);
 
         }
 
@@ -831,7 +831,7 @@ namespace WelvoMex
                 _Configuration.getEnvironnement().Sources(_Num));
             frmSrc.ShowDialog(this);
             f_Charger_Colonnes_Sources();
-            f_Ajoute_Modification(((ObvaLio.claBag)_oApplication.Bag).Local.GetText(Asy.IdRes, "_#0333", "Modification de la source : %1", new string[] { _Num.ToString() }));
+            f_Ajoute_Modification(_oApplication.Bag.Local.GetText(Asy.IdRes, "_#0333", "Modification de la source : %1", new string[] { _Num.ToString() }));
             // Editing the principal source also reloads the routing, link and cancel/close column
             // choices that are built from it.
             if (_Configuration.getSourceLieePrincipale() != null
@@ -841,7 +841,7 @@ namespace WelvoMex
                 f_Charger_Configuration_Lien(_Configuration.getEnvironnement().Sources(_Num));
                 f_Charger_Colonne_Source_Principale(cbo_Annule, "A");
                 f_Charger_Colonne_Source_Principale(cbo_Cloture, "C");
-                f_Ajoute_Modification(((ObvaLio.claBag)_oApplication.Bag).Local.GetText(Asy.IdRes, "_#0334", "Modification de la source principale : %1", new string[] { _Num.ToString() }));
+                f_Ajoute_Modification(_oApplication.Bag.Local.GetText(Asy.IdRes, "_#0334", "Modification de la source principale : %1", new string[] { _Num.ToString() }));
             }
             // Modifications is read after the dialog closes and before it is disposed.
             _act.Modifications = frmSrc.Modifications;

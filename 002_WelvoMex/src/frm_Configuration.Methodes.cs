@@ -126,7 +126,7 @@ namespace WelvoMex
 
                         _Configuration.MethodeAvantLectureDonnees.ID = _Configuration.getEnvironnement().Compilateur.get_MethodeID_ByLibelle(strNomMethodeAvantLecture);
                         txt_Methode_Avant_Donnees.Rbtn2Visible = true;
-                        f_Ajoute_Modification(((ObvaLio.claBag)_oApplication.Bag).Local.GetText(Asy.IdRes, "_#0339", "Modification de la méthode avant lecture"));
+                        f_Ajoute_Modification(_oApplication.Bag.Local.GetText(Asy.IdRes, "_#0339", "Modification de la méthode avant lecture"));
                         break;
                     case 2:
                         if (_Configuration.MethodeApresLectureDonnees == null)
@@ -142,7 +142,7 @@ namespace WelvoMex
 
                         _Configuration.MethodeApresLectureDonnees.ID = _Configuration.getEnvironnement().Compilateur.get_MethodeID_ByLibelle(strNomMethodeApresLecture);
                         txt_Methode_Apres_Donnees.Rbtn2Visible = true;
-                        f_Ajoute_Modification(((ObvaLio.claBag)_oApplication.Bag).Local.GetText(Asy.IdRes, "_#0340", "Modification de la méthode après lecture"));
+                        f_Ajoute_Modification(_oApplication.Bag.Local.GetText(Asy.IdRes, "_#0340", "Modification de la méthode après lecture"));
                         break;
                 }
 
@@ -185,14 +185,14 @@ namespace WelvoMex
 
                     txt_Methode_Avant_Donnees.Text = string.Empty;
                     txt_Methode_Avant_Donnees.Rbtn2Visible = false;
-                    f_Ajoute_Modification(((ObvaLio.claBag)_oApplication.Bag).Local.GetText(Asy.IdRes, "_#0341", "Suppression de la méthode avant lecture"));
+                    f_Ajoute_Modification(_oApplication.Bag.Local.GetText(Asy.IdRes, "_#0341", "Suppression de la méthode avant lecture"));
                 }
                 else
                 {
                     _Configuration.MethodeApresLectureDonnees = null;
                     txt_Methode_Apres_Donnees.Text = string.Empty;
                     txt_Methode_Apres_Donnees.Rbtn2Visible = false;
-                    f_Ajoute_Modification(((ObvaLio.claBag)_oApplication.Bag).Local.GetText(Asy.IdRes, "_#0342", "Suppression de la méthode après lecture"));
+                    f_Ajoute_Modification(_oApplication.Bag.Local.GetText(Asy.IdRes, "_#0342", "Suppression de la méthode après lecture"));
                 }
             }
 

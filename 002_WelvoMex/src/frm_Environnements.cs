@@ -161,16 +161,16 @@ namespace WelvoMex
                 // In batch mode no progress window is shown, but the purge itself still runs.
                 if (!ObvaLio.claGlobalInfo.ModeBatch)
                 {
-                    ((ObvaLio.claBag)_AppConnect.Bag).Progression.ModifierProgression1(0, ((ObvaLio.claBag)_AppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, "&Epuration de l'historique environnements", "erase history environmental"));
+                    _AppConnect.Bag.Progression.ModifierProgression1(0, _AppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "&Epuration de l'historique environnements", "erase history environmental"));
                     //
-                    ((ObvaLio.claBag)_AppConnect.Bag).Progression.Start();
+                    _AppConnect.Bag.Progression.Start();
                 }
                 //
                 _AppConnect.Session_Management.Epuration_Historique_Environnement();
                 //
                 if (!ObvaLio.claGlobalInfo.ModeBatch)
                 {
-                    ((ObvaLio.claBag)_AppConnect.Bag).Progression.Stop();
+                    _AppConnect.Bag.Progression.Stop();
                 }
             }
         }
@@ -260,39 +260,39 @@ namespace WelvoMex
             // Localisation goes through claAppConnect.Instance() rather than _AppConnect because
             // it runs from the constructor, before the overloaded constructor or
             // Formulaire_Configurer assigns the field.
-            this.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Connexion Environnement", "Environmental Connection");
+            this.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Connexion Environnement", "Environmental Connection");
             //
             lblVersion.Text = "";
-            cboEnvironnements.LabelText = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "&Liste", "&List");
-            tboRepertoireStockage.LabelText = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "&Dossier Stockage", "&Repository Storage");
-            btnVisualiserTraitements.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Exécutions", "Executions");
-            btnConfigurerSessions.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "&Historiques", "&Histories");
-            btnModifier.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "&Renomm.", "Re&name");
-            btnCreer.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Dé&placer", "Move");
-            btnSupprimer.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "&Suppr", "&Erase");
-            btnImporter.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "I&mporter", "I&mport");
-            btnCalcul.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "&Calcul", "&Calculate");
-            btnAnalyserPlanning.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Analyser les &solutions", "Analyze &Bundles");
-            btnFermer.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "&Fermer", "&Close");
-            btnExporter.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Ex&porter", "&Export");
-            btnConfigurerExecuter.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Confi&g.", "Confi&g.");
-            btnFichierAide.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "&Aide", "&Help");
-            btnAPropos.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "A &propos", "&About");
-            btnNote.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "&Notes", "&Notes");
-            btnReinialiserLock.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Réinitialiser le verrou", "Reset lock");
-            btnRepertoireLogs.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Fich&iers positions", "Position file");
+            cboEnvironnements.LabelText = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "&Liste", "&List");
+            tboRepertoireStockage.LabelText = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "&Dossier Stockage", "&Repository Storage");
+            btnVisualiserTraitements.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Exécutions", "Executions");
+            btnConfigurerSessions.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "&Historiques", "&Histories");
+            btnModifier.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "&Renomm.", "Re&name");
+            btnCreer.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Dé&placer", "Move");
+            btnSupprimer.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "&Suppr", "&Erase");
+            btnImporter.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "I&mporter", "I&mport");
+            btnCalcul.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "&Calcul", "&Calculate");
+            btnAnalyserPlanning.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Analyser les &solutions", "Analyze &Bundles");
+            btnFermer.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "&Fermer", "&Close");
+            btnExporter.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Ex&porter", "&Export");
+            btnConfigurerExecuter.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Confi&g.", "Confi&g.");
+            btnFichierAide.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "&Aide", "&Help");
+            btnAPropos.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "A &propos", "&About");
+            btnNote.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "&Notes", "&Notes");
+            btnReinialiserLock.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Réinitialiser le verrou", "Reset lock");
+            btnRepertoireLogs.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Fich&iers positions", "Position file");
             //
-            sourcesDisplay1.Titre = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Connexions bases :", "Bases Connections :");
+            sourcesDisplay1.Titre = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Connexions bases :", "Bases Connections :");
             //
-            lblSessionEnvironmentsManagementActif.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Session management inactif", "Session management inactive");
-            btnFermer.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "&Fermer", "&Close");
-            lblHistorique.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Historique :", "History :");
+            lblSessionEnvironmentsManagementActif.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Session management inactif", "Session management inactive");
+            btnFermer.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "&Fermer", "&Close");
+            lblHistorique.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Historique :", "History :");
             //
-            tboRepertoireStockage.ToolTipLButton = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Efface commentaire", "Erase comment");
-            tboRepertoireStockage.ToolTipRButton = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Planning de travail", "Business plan");
-            tboRepertoireStockage.ToolTipRButton2 = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Action atelier", "Shop floor procedure");
+            tboRepertoireStockage.ToolTipLButton = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Efface commentaire", "Erase comment");
+            tboRepertoireStockage.ToolTipRButton = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Planning de travail", "Business plan");
+            tboRepertoireStockage.ToolTipRButton2 = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Action atelier", "Shop floor procedure");
             //
-            btnSupphistoEnv.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Config. &historique", "History &settings");
+            btnSupphistoEnv.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Config. &historique", "History &settings");
         }
 
         /// <summary>
@@ -302,11 +302,11 @@ namespace WelvoMex
         {
             // Like Formulaire_Localiser, this runs from the constructor, so _AppConnect is not
             // available yet.
-            toolTip1.SetToolTip(btnCreer, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Créer un environnement", "Create an environment"));
-            toolTip1.SetToolTip(btnModifier, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Modifier l'environnement", "Edit the environment"));
-            toolTip1.SetToolTip(btnSupprimer, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Supprimer l'environnement", "Delete the environment"));
-            toolTip1.SetToolTip(btnAnalyserPlanning, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Lancer le traitement des sources sélectionnées", "Run the processing of the selected sources"));
-            toolTip1.SetToolTip(btnImporter, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Importer un environnement", "Import an environment"));
+            toolTip1.SetToolTip(btnCreer, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Créer un environnement", "Create an environment"));
+            toolTip1.SetToolTip(btnModifier, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Modifier l'environnement", "Edit the environment"));
+            toolTip1.SetToolTip(btnSupprimer, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Supprimer l'environnement", "Delete the environment"));
+            toolTip1.SetToolTip(btnAnalyserPlanning, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Lancer le traitement des sources sélectionnées", "Run the processing of the selected sources"));
+            toolTip1.SetToolTip(btnImporter, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Importer un environnement", "Import an environment"));
         }
 
         #endregion
@@ -328,8 +328,8 @@ namespace WelvoMex
                     AppConnect.claAppConnect.setLanguage(m_FormConf.Langue);
                     _AppConnect.Language = m_FormConf.Langue;
                     //
-                    String m_Titre = ((ObvaLio.claBag)_AppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, "Changement de langue", "Language change");
-                    String m_Message = ((ObvaLio.claBag)_AppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, "La langue a été modifiée.\rVoulez-vous redémarrer l'application ?", "The language has been changed.\rDo you want to restart the application ?");
+                    String m_Titre = _AppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Changement de langue", "Language change");
+                    String m_Message = _AppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "La langue a été modifiée.\rVoulez-vous redémarrer l'application ?", "The language has been changed.\rDo you want to restart the application ?");
                     if (MessageBox.Show(this, m_Message, m_Titre, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
                     {
                         // The environments and the session are saved before Application.Restart,
@@ -345,7 +345,7 @@ namespace WelvoMex
                 _AppConnect.Mode_Verbeux = m_FormConf.Mode_Verbeux;
                 if (m_FormConf.Mode_Verbeux)
                 {
-                    lblVersion.Text += ((ObvaLio.claBag)_AppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, " (mode verbeux)", " (verbose mode)");
+                    lblVersion.Text += _AppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, " (mode verbeux)", " (verbose mode)");
                 }
             }
         }
@@ -406,7 +406,7 @@ namespace WelvoMex
         {
             String m_Retour = String.Empty;
             //
-            m_Retour = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Version : {0}.{1} Niveau : {2} Build : {3}", "Version : {0}.{1} Level : {2} Build : {3}",
+            m_Retour = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Version : {0}.{1} Niveau : {2} Build : {3}", "Version : {0}.{1} Level : {2} Build : {3}",
                                                                             Assembly.GetExecutingAssembly().GetName().Version.Major.ToString(),
                                                                             Assembly.GetExecutingAssembly().GetName().Version.Minor.ToString(),
                                                                             TextKeys.ResourceGroup.ToString(),
@@ -420,7 +420,7 @@ namespace WelvoMex
         /// </summary>
         private void MenuAbout()
         {
-            CalreVo.Kernel.claLicenceManager m_ApplicationLicence = ((ObvaLio.claBag)_AppConnect.Bag).Licence.LicenceManager;
+            CalreVo.Kernel.claLicenceManager m_ApplicationLicence = _AppConnect.Bag.Licence.LicenceManager;
 
             CalreVo.Kernel.frmAProposDe frmAbout = new CalreVo.Kernel.frmAProposDe(ref m_ApplicationLicence, false);
             //
@@ -472,8 +472,8 @@ namespace WelvoMex
                 }
                 else
                 {
-                    System.Windows.Forms.MessageBox.Show(this, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Réseau non supporté.", "Network not supported."),
-                                                        ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Attention", "Caution"),
+                    System.Windows.Forms.MessageBox.Show(this, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Réseau non supporté.", "Network not supported."),
+                                                        AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Attention", "Caution"),
                                                         System.Windows.Forms.MessageBoxButtons.OK,
                                                         System.Windows.Forms.MessageBoxIcon.Stop);
                     
@@ -495,8 +495,8 @@ namespace WelvoMex
             // LightSalmon marks a rejected path until a later success resets the colour.
             if (!Directory.Exists(caller.BoxText))
             {
-                System.Windows.Forms.MessageBox.Show(this, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Le dossier n'existe pas.", "The folder does not exist."),
-                                                    ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Répertoire de travail", "Working directory"),
+                System.Windows.Forms.MessageBox.Show(this, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Le dossier n'existe pas.", "The folder does not exist."),
+                                                    AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Répertoire de travail", "Working directory"),
                                                     System.Windows.Forms.MessageBoxButtons.OK,
                                                     System.Windows.Forms.MessageBoxIcon.Stop);
                 //
@@ -581,8 +581,8 @@ namespace WelvoMex
                 if (m_CursorWait)
                     Cursor = Cursors.Default;
 
-                System.Windows.Forms.MessageBox.Show(this, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Le dossier n'existe pas.", "The directory doesn't exist."),
-                                                    ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Répertoire de travail", "Working directory"),
+                System.Windows.Forms.MessageBox.Show(this, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Le dossier n'existe pas.", "The directory doesn't exist."),
+                                                    AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Répertoire de travail", "Working directory"),
                                                     System.Windows.Forms.MessageBoxButtons.OK,
                                                     System.Windows.Forms.MessageBoxIcon.Stop);
                 //
@@ -608,8 +608,8 @@ namespace WelvoMex
                     if (m_CursorWait)
                         Cursor = Cursors.Default;
 
-                    System.Windows.Forms.MessageBox.Show(this, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Réseau local non supporté.", "Local network is not supported."),
-                                                        ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Attention", "Warning"),
+                    System.Windows.Forms.MessageBox.Show(this, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Réseau local non supporté.", "Local network is not supported."),
+                                                        AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Attention", "Warning"),
                                                         System.Windows.Forms.MessageBoxButtons.OK,
                                                         System.Windows.Forms.MessageBoxIcon.Stop);
 
@@ -648,14 +648,14 @@ namespace WelvoMex
             {
                 // The cast truncates: 2 of 3 steps gives 66.67, shown as 66.
                 if (!ObvaLio.claGlobalInfo.ModeBatch)
-                    ((ObvaLio.claBag)_AppConnect.Bag).Progression.ModifierProgression1((Int16)((Double)m_TraitementEncours / (Double)m_TotalInit * 100), m_LibelleTraitement);
+                    _AppConnect.Bag.Progression.ModifierProgression1((Int16)((Double)m_TraitementEncours / (Double)m_TotalInit * 100), m_LibelleTraitement);
             }
         }
 
         private void m_ImportPlanning_ReinitialiserProgression()
         {
             if (!ObvaLio.claGlobalInfo.ModeBatch)
-                ((ObvaLio.claBag)_AppConnect.Bag).Progression.ModifierProgression1(0, String.Empty);
+                _AppConnect.Bag.Progression.ModifierProgression1(0, String.Empty);
             // The step counter is reset too, so the next increment counts from 1 again.
             m_TraitementEncours = 0;
         }
@@ -669,7 +669,7 @@ namespace WelvoMex
                 m_TraitementEncours++;
             }
 
-            ((ObvaLio.claBag)_AppConnect.Bag).Progression.ModifierProgression1((Int16)(((Double)m_TraitementEncours / (Double)m_TotalInit) * 100), m_LibelleTraitement);
+            _AppConnect.Bag.Progression.ModifierProgression1((Int16)(((Double)m_TraitementEncours / (Double)m_TotalInit) * 100), m_LibelleTraitement);
         }
 
         private void m_Traitement_Fin_Traitement()
@@ -692,7 +692,7 @@ namespace WelvoMex
             sourcesDisplay1.Enabled = true;
 
             if (!ObvaLio.claGlobalInfo.ModeBatch)
-                ((ObvaLio.claBag)_AppConnect.Bag).Progression.Stop();
+                _AppConnect.Bag.Progression.Stop();
         }
 
         private void m_Traitement_Debut_Traitement()
@@ -714,13 +714,13 @@ namespace WelvoMex
             btnSupprimer.Enabled = false;
             sourcesDisplay1.Enabled = false;
             //
-            ((ObvaLio.claBag)_AppConnect.Bag).Progression.Formulaire_Principal = this;
+            _AppConnect.Bag.Progression.Formulaire_Principal = this;
             //
             if (!ObvaLio.claGlobalInfo.ModeBatch)
-                ((ObvaLio.claBag)_AppConnect.Bag).Progression.Start();
+                _AppConnect.Bag.Progression.Start();
             //
             if (!ObvaLio.claGlobalInfo.ModeBatch)
-                ((ObvaLio.claBag)_AppConnect.Bag).Progression.ModifierProgression2(-1, String.Empty);
+                _AppConnect.Bag.Progression.ModifierProgression2(-1, String.Empty);
         }
 
         #endregion
@@ -737,21 +737,21 @@ namespace WelvoMex
 
             // This is the suffix counter for the generated name; 0 means no suffix.
             Int32 m_NumeroEnv = 0;
-            m_Env = _AppConnect.Ajouter_Environnement(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Environnement", "Environmental"));
+            m_Env = _AppConnect.Ajouter_Environnement(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Environnement", "Environmental"));
             // The first try uses the plain label. While Ajouter_Environnement returns null, a
             // counter suffix is added: "Environnement 1", "Environnement 2" and so on. There is no
             // limit on the number of tries.
             while (m_Env == null)
             {
                 m_NumeroEnv++;
-                m_Env = _AppConnect.Ajouter_Environnement(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Environnement {0}", "Environmental {0}",
+                m_Env = _AppConnect.Ajouter_Environnement(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Environnement {0}", "Environmental {0}",
                                                                                         m_NumeroEnv.ToString()));
 
             }
 
             // The item shows the plain label even when a numbered name was accepted.
             // Environnement_Editer replaces it with m_Env.ToString() when its dialog ends with OK.
-            WelvoMex.cboItem m_Item = new WelvoMex.cboItem(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Environnement", "Environmental"), m_Env.Numero);
+            WelvoMex.cboItem m_Item = new WelvoMex.cboItem(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Environnement", "Environmental"), m_Env.Numero);
             Int32 m_Index = cboEnvironnements.Items.Add(m_Item);
             //
             if (m_Env.EnErreur)
@@ -766,7 +766,7 @@ namespace WelvoMex
             m_Action = _AppConnect.Session_Management.Ajouter_Action(m_Env.Numero, eTypeElement.Environnement, eTypeAction.Creation);
             // {0} receives the suffix counter, not m_Env.Numero. It is 0 when the first name was
             // accepted.
-            m_Action.Modifications += ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Environnement : {0} Création", "Environmental: {0} Creation", m_NumeroEnv.ToString());
+            m_Action.Modifications += AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Environnement : {0} Création", "Environmental: {0} Creation", m_NumeroEnv.ToString());
             //
             Environnement_Editer();
         }
@@ -786,15 +786,15 @@ namespace WelvoMex
             // numbers used throughout this form.
             m_Numero = (Int16)((WelvoMex.cboItem)cboEnvironnements.SelectedItem).Valeur;
 
-            if (System.Windows.Forms.MessageBox.Show(this, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Voulez-vous supprimer ce traitement ?", "Do you want to delete this processing ?"),
-                                                    ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Supprimer l'environnement", "Delete the environment"),
+            if (System.Windows.Forms.MessageBox.Show(this, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Voulez-vous supprimer ce traitement ?", "Do you want to delete this processing ?"),
+                                                    AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Supprimer l'environnement", "Delete the environment"),
                                                     System.Windows.Forms.MessageBoxButtons.YesNo) == System.Windows.Forms.DialogResult.Yes)
             {
                 // The environment must be lockable by this user before it is removed. If the lock
                 // is refused, nothing is deleted.
                 if (!_AppConnect.getLockEnvironnement(m_Numero))
                 {
-                    System.Windows.Forms.MessageBox.Show(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Impossible de supprimer l'environnement.\rIl est peut-être ouvert par un autre utilisateur.", "Can not delete the environment.\rIt may be open by another user."), ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Supprimer l'environnement", "Delete the environment"),
+                    System.Windows.Forms.MessageBox.Show(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Impossible de supprimer l'environnement.\rIl est peut-être ouvert par un autre utilisateur.", "Can not delete the environment.\rIt may be open by another user."), AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Supprimer l'environnement", "Delete the environment"),
                         MessageBoxButtons.OK, MessageBoxIcon.Warning);
                     return;
                 }
@@ -809,7 +809,7 @@ namespace WelvoMex
                 // when Supprimer_Environnement reports success.
                 if (_AppConnect.Supprimer_Environnement(m_Numero))
                 {
-                    ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).AjouterJournal(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Environnement : {0} {1} ==> supprimé", "Environmental : {0} {1}==> removed", m_Numero.ToString(), m_Libelle), 0);
+                    AppConnect.claAppConnect.Instance().Bag.AjouterJournal(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Environnement : {0} {1} ==> supprimé", "Environmental : {0} {1}==> removed", m_Numero.ToString(), m_Libelle), 0);
                     cboEnvironnements.Items.Remove(cboEnvironnements.SelectedItem);
                     // After removal the first remaining environment is selected, or none when the
                     // list is empty.
@@ -858,7 +858,7 @@ namespace WelvoMex
             //
             if (!_AppConnect.getLockEnvironnement(m_Numero))
             {
-                System.Windows.Forms.MessageBox.Show(this, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Impossible d'ouvrir l'environnement.\rIl est peut-être ouvert par un autre utilisateur.", "Unable to open the environment.\nIt is perhaps open by another user."), ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Supprimer l'environnement", "Delete the environment"),
+                System.Windows.Forms.MessageBox.Show(this, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Impossible d'ouvrir l'environnement.\rIl est peut-être ouvert par un autre utilisateur.", "Unable to open the environment.\nIt is perhaps open by another user."), AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Supprimer l'environnement", "Delete the environment"),
                     MessageBoxButtons.OK, MessageBoxIcon.Warning);
                 return;
             }
@@ -874,26 +874,26 @@ namespace WelvoMex
                 //
                 m_SesEnv = _AppConnect.Session_Management.Ajouter_SessionEnvironnement(m_Env.Numero);
                 //
-                ((ObvaLio.claBag)_AppConnect.Bag).Progression.Formulaire_Principal = this;
+                _AppConnect.Bag.Progression.Formulaire_Principal = this;
                 //
                 if (!ObvaLio.claGlobalInfo.ModeBatch)
-                    ((ObvaLio.claBag)_AppConnect.Bag).Progression.Start();
+                    _AppConnect.Bag.Progression.Start();
                 //
                 if (!ObvaLio.claGlobalInfo.ModeBatch)
-                    ((ObvaLio.claBag)_AppConnect.Bag).Progression.ModifierProgression1(0, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "&Lecture des données", "&Reading data"));
+                    _AppConnect.Bag.Progression.ModifierProgression1(0, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "&Lecture des données", "&Reading data"));
 
                 Cursor = Cursors.WaitCursor;
 
                 m_Env.Configurations.Lire_Donnees();
                 //
                 if (!ObvaLio.claGlobalInfo.ModeBatch)
-                    ((ObvaLio.claBag)_AppConnect.Bag).Progression.ModifierProgression1(0, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "A&ctivation des liens", "&Link activation"));
+                    _AppConnect.Bag.Progression.ModifierProgression1(0, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "A&ctivation des liens", "&Link activation"));
                 
                 // Relations are activated only after the data has been read.
                 m_Env.Active_Relations();
 
                 if (!ObvaLio.claGlobalInfo.ModeBatch)
-                    ((ObvaLio.claBag)_AppConnect.Bag).Progression.Stop();
+                    _AppConnect.Bag.Progression.Stop();
 
                 Cursor = Cursors.Default;
                 //
@@ -920,7 +920,7 @@ namespace WelvoMex
 
                 // The action is logged and the environments saved whatever the dialog result, so
                 // Cancel still writes both.
-                m_Action.Modifications += ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Environnement : {0} Modification ; ", "Environmental: {0} Modification ; ", m_Env.Numero.ToString());
+                m_Action.Modifications += AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Environnement : {0} Modification ; ", "Environmental: {0} Modification ; ", m_Env.Numero.ToString());
                 m_ActionApres = m_Env.getConfiguration();
                 //
                 Environnemnet_Sources_Afficher();
@@ -956,7 +956,7 @@ namespace WelvoMex
             OpenFileDialog m_DialogOpen = new OpenFileDialog();
             m_DialogOpen.Multiselect = false;
             // The filter text has the form "description|pattern". Only one file can be chosen.
-            m_DialogOpen.Filter = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Fichier planning (*.CSV)|*.CSV", "Schedule File.CSV|* .CSV");
+            m_DialogOpen.Filter = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Fichier planning (*.CSV)|*.CSV", "Schedule File.CSV|* .CSV");
 
             // Cancel skips everything. The dialog is disposed in both cases.
             if (m_DialogOpen.ShowDialog(this) == DialogResult.OK)
@@ -981,12 +981,12 @@ namespace WelvoMex
                 WelvoMex.Entity.Session_Environnement m_SesEnv = _AppConnect.Session_Management.Ajouter_SessionEnvironnement(m_Env.Numero);
                 //
                 WelvoMex.Entity.Action m_Action = _AppConnect.Session_Management.Ajouter_Action(m_Env.Numero, eTypeElement.Environnement, eTypeAction.Creation);
-                m_Action.Modifications += ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Importation environnement n° : {0} depuis un planning", "Import n ° environment : {0} from a schedule", m_Env.Numero.ToString());
+                m_Action.Modifications += AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Importation environnement n° : {0} depuis un planning", "Import n ° environment : {0} from a schedule", m_Env.Numero.ToString());
 
                 //
                 String m_PlanEtat = m_Env.getConfiguration();
                 //
-                m_Env.Libelle += ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, " (Al&b)", " (Welvavio)");
+                m_Env.Libelle += AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, " (Al&b)", " (Welvavio)");
                 //
                 m_Env.Recalcul_Code();
                 //
@@ -1008,7 +1008,7 @@ namespace WelvoMex
                             _AppConnect.AjouterJournalApplication(m_Error, false);
                             //
                             m_Env.EnErreur = true;
-                            m_Env.Erreur = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Erreur de compilation (voir journal)", "Compilation error (see log)");
+                            m_Env.Erreur = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Erreur de compilation (voir journal)", "Compilation error (see log)");
                         }
                     }
                 }
@@ -1228,8 +1228,8 @@ namespace WelvoMex
             }
             else
             {
-                System.Windows.Forms.MessageBox.Show(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Fichier d'aide introuvable :\r{0}", "Help file not found:\r{0}", m_Fichier),
-                                                    ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Aide", "Help"),
+                System.Windows.Forms.MessageBox.Show(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Fichier d'aide introuvable :\r{0}", "Help file not found:\r{0}", m_Fichier),
+                                                    AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Aide", "Help"),
                                                     MessageBoxButtons.OK, MessageBoxIcon.Warning);
             }
         }
@@ -1410,8 +1410,8 @@ namespace WelvoMex
             // user agrees.
             if (m_FormConf.Changement_Epuration)
             {
-                String m_Titre = ((ObvaLio.claBag)_AppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, "Attention", "Warning");
-                String m_Message = ((ObvaLio.claBag)_AppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, "Des paramètres d'épurations ont été modifiés\rVoulez-vous exécuter sur votre historique les nouveaux paramètres ?", "The parameters of purification have been modified\rDo you want to execute new settings on your history ?");
+                String m_Titre = _AppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Attention", "Warning");
+                String m_Message = _AppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Des paramètres d'épurations ont été modifiés\rVoulez-vous exécuter sur votre historique les nouveaux paramètres ?", "The parameters of purification have been modified\rDo you want to execute new settings on your history ?");
                 if (MessageBox.Show(this, m_Message, m_Titre, MessageBoxButtons.YesNo, MessageBoxIcon.Question) == DialogResult.Yes)
                 {
                     m_Supp = true;
@@ -1503,8 +1503,8 @@ namespace WelvoMex
         {
             // The lock is touched only after the user confirms. The selected number, or -1, is
             // passed.
-            Boolean m_Reinit = System.Windows.Forms.MessageBox.Show(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Cette action est à n'utiliser que dans les cas où plusieurs utilisateurs ont accès au même répertoire de stockage.\rSi un environnement comporte encore un lock vous ne pourrez pas le modifier.\rSi plus personne n'utilise cet environnement vous pouvez utiliser cette fonction pour le reinitialiser.", "This action is only to be used in cases where multiple users have access to the same storage directory.\rIf an environment always includes a lock you can not change it .\rIf no one uses this environment you can use this function to reset it."),
-                                                                ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Attention", "Warning!"),
+            Boolean m_Reinit = System.Windows.Forms.MessageBox.Show(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Cette action est à n'utiliser que dans les cas où plusieurs utilisateurs ont accès au même répertoire de stockage.\rSi un environnement comporte encore un lock vous ne pourrez pas le modifier.\rSi plus personne n'utilise cet environnement vous pouvez utiliser cette fonction pour le reinitialiser.", "This action is only to be used in cases where multiple users have access to the same storage directory.\rIf an environment always includes a lock you can not change it .\rIf no one uses this environment you can use this function to reset it."),
+                                                                AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Attention", "Warning!"),
                                                                 System.Windows.Forms.MessageBoxButtons.YesNo,
                                                                 System.Windows.Forms.MessageBoxIcon.Exclamation) == System.Windows.Forms.DialogResult.Yes;
             //
@@ -1592,20 +1592,20 @@ namespace WelvoMex
             {
                 btnAnalyserPlanning.Enabled = false;
 
-                btnAnalyserPlanning.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Verrouillé", "Locked");
+                btnAnalyserPlanning.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Verrouillé", "Locked");
 
                 // The reset button is visible only while the selected environment is reported as
                 // locked.
                 btnReinialiserLock.Visible = true;
 
-                toolTip1.SetToolTip(btnAnalyserPlanning, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Environnement verrouillé par un autre utilisateur", "Environment locked by another user"));
+                toolTip1.SetToolTip(btnAnalyserPlanning, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Environnement verrouillé par un autre utilisateur", "Environment locked by another user"));
             }
             else
             {
                 btnReinialiserLock.Visible = false;
                 // This restores the normal label and tooltip that the locked branch replaces.
-                btnAnalyserPlanning.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Analyser les &solutions", "Analyze &Bundles");
-                toolTip1.SetToolTip(btnAnalyserPlanning, ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, "Lancer le traitement des sources sélectionnées", "Run the processing of the selected sources"));
+                btnAnalyserPlanning.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Analyser les &solutions", "Analyze &Bundles");
+                toolTip1.SetToolTip(btnAnalyserPlanning, AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, "Lancer le traitement des sources sélectionnées", "Run the processing of the selected sources"));
             }
         }
 
@@ -1703,9 +1703,9 @@ namespace WelvoMex
                 _AppConnect.RechargerJournal();
 
                 if (!ObvaLio.claGlobalInfo.ModeBatch)
-                    ((ObvaLio.claBag)_AppConnect.Bag).Progression.ModifierProgression1(0, ((ObvaLio.claBag)_AppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, "Recharger historique", "Reload history"));
+                    _AppConnect.Bag.Progression.ModifierProgression1(0, _AppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Recharger historique", "Reload history"));
                 if (!ObvaLio.claGlobalInfo.ModeBatch)
-                    ((ObvaLio.claBag)_AppConnect.Bag).Progression.Start();
+                    _AppConnect.Bag.Progression.Start();
 
                 ComboRepertoiresLoad();
 
@@ -1722,15 +1722,15 @@ namespace WelvoMex
                 EnvironnementCharger();
                 //
                 if (!ObvaLio.claGlobalInfo.ModeBatch)
-                    ((ObvaLio.claBag)_AppConnect.Bag).Progression.Start();
+                    _AppConnect.Bag.Progression.Start();
                 if (!ObvaLio.claGlobalInfo.ModeBatch)
-                    ((ObvaLio.claBag)_AppConnect.Bag).Progression.ModifierProgression1(0, ((ObvaLio.claBag)_AppConnect.Bag).Local.GetText(TextKeys.ResourceCategory, "Recharge management session", "Reload management session"));
+                    _AppConnect.Bag.Progression.ModifierProgression1(0, _AppConnect.Bag.Local.GetText(TextKeys.ResourceCategory, "Recharge management session", "Reload management session"));
 
                 _AppConnect.Recharge_Session_Management();
                 //
                 if (!ObvaLio.claGlobalInfo.ModeBatch)
                 {
-                    ((ObvaLio.claBag)_AppConnect.Bag).Progression.Stop();
+                    _AppConnect.Bag.Progression.Stop();
                 }
 
                 cboEnvironnements.Focus();

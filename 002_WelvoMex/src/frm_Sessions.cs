@@ -68,9 +68,9 @@ namespace WelvoMex
 
         public void Formulaire_Localiser()
         {
-            this.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4331), ResourceStringDecoder.LookupString(4386));
-            this.Label_Filtre.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4352), ResourceStringDecoder.LookupString(4377));
-            this.buQuit.Text = ((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4458), ResourceStringDecoder.LookupString(4451));
+            this.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4331), ResourceStringDecoder.LookupString(4386));
+            this.Label_Filtre.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4352), ResourceStringDecoder.LookupString(4377));
+            this.buQuit.Text = AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4458), ResourceStringDecoder.LookupString(4451));
         }
 
         public void Formulaire_Valider()
@@ -82,27 +82,27 @@ namespace WelvoMex
         /// </summary>
         private void Configurer_Datagridview()
         {
-            this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4452), ResourceStringDecoder.LookupString(4477)), ResourceStringDecoder.LookupString(4470), eTextBoxColumnType.Integer, 100, true, null);
-            this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4419), ResourceStringDecoder.LookupString(4440)), ResourceStringDecoder.LookupString(4433), eTextBoxColumnType.Date, 100, true, null);
-            this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4736), ResourceStringDecoder.LookupString(4761)), ResourceStringDecoder.LookupString(4761), eTextBoxColumnType.Date, 100, true, null);
-            VSDataGridViewColumn column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4765), ResourceStringDecoder.LookupString(4754)), ResourceStringDecoder.LookupString(4754), eTextBoxColumnType.String, 100, true, null);
+            this.datagridview.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4452), ResourceStringDecoder.LookupString(4477)), ResourceStringDecoder.LookupString(4470), eTextBoxColumnType.Integer, 100, true, null);
+            this.datagridview.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4419), ResourceStringDecoder.LookupString(4440)), ResourceStringDecoder.LookupString(4433), eTextBoxColumnType.Date, 100, true, null);
+            this.datagridview.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4736), ResourceStringDecoder.LookupString(4761)), ResourceStringDecoder.LookupString(4761), eTextBoxColumnType.Date, 100, true, null);
+            VSDataGridViewColumn column = this.datagridview.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4765), ResourceStringDecoder.LookupString(4754)), ResourceStringDecoder.LookupString(4754), eTextBoxColumnType.String, 100, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 
-            column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4858), ResourceStringDecoder.LookupString(4851)), ResourceStringDecoder.LookupString(4851), eTextBoxColumnType.String, 100, true, null);
+            column = this.datagridview.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4858), ResourceStringDecoder.LookupString(4851)), ResourceStringDecoder.LookupString(4851), eTextBoxColumnType.String, 100, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 
-            column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4803), ResourceStringDecoder.LookupString(4968)), ResourceStringDecoder.LookupString(4975), eTextBoxColumnType.String, 100, true, null);
+            column = this.datagridview.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4803), ResourceStringDecoder.LookupString(4968)), ResourceStringDecoder.LookupString(4975), eTextBoxColumnType.String, 100, true, null);
             column.Autosize = true;
             column.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
 
             // The two count columns are not sortable, so clicking their headers does not sort by
             // them.
-            column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4986), ResourceStringDecoder.LookupString(4936)), ResourceStringDecoder.LookupString(5173), eTextBoxColumnType.Integer, 80, true, null);
+            column = this.datagridview.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(4986), ResourceStringDecoder.LookupString(4936)), ResourceStringDecoder.LookupString(5173), eTextBoxColumnType.Integer, 80, true, null);
             column.SortMode = DataGridViewColumnSortMode.NotSortable;
 
-            column = this.datagridview.AddColumn(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(5142), ResourceStringDecoder.LookupString(5567)), ResourceStringDecoder.LookupString(5529), eTextBoxColumnType.Integer, 80, true, null);
+            column = this.datagridview.AddColumn(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(5142), ResourceStringDecoder.LookupString(5567)), ResourceStringDecoder.LookupString(5529), eTextBoxColumnType.Integer, 80, true, null);
             column.SortMode = DataGridViewColumnSortMode.NotSortable;
 
             // The list must be bound before the filter bar is attached and before the sort, which
@@ -162,8 +162,8 @@ namespace WelvoMex
             Session session = this._Application.Session_Management.getSession(this.getIdSession());
             if (session != null)
             {
-                ToolStripItem item_actions = e.ContextMenu.Items.Add(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(5737), ResourceStringDecoder.LookupString(5755)), null, new EventHandler(this.Menu_Consulter_Actions_Click));
-                ToolStripItem item_traitements = e.ContextMenu.Items.Add(((ObvaLio.claBag)AppConnect.claAppConnect.Instance().Bag).Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(5702), ResourceStringDecoder.LookupString(5727)), null, new EventHandler(this.Menu_Consulter_Traitements_Click));
+                ToolStripItem item_actions = e.ContextMenu.Items.Add(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(5737), ResourceStringDecoder.LookupString(5755)), null, new EventHandler(this.Menu_Consulter_Actions_Click));
+                ToolStripItem item_traitements = e.ContextMenu.Items.Add(AppConnect.claAppConnect.Instance().Bag.Local.GetText(TextKeys.ResourceCategory, ResourceStringDecoder.LookupString(5702), ResourceStringDecoder.LookupString(5727)), null, new EventHandler(this.Menu_Consulter_Traitements_Click));
 
                 // The entries are still shown but greyed out when the session has nothing of that
                 // kind to open.
