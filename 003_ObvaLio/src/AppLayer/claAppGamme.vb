@@ -94,7 +94,11 @@ Namespace ObvaLio.AppLayer
                 For Each oRow As dsLien0.LIENRow In _AppPlanning.dsLien.LIEN.FindByID_TACHE_SOURCE(p_iIdTache)
                     If claAppGestionTache.Factory(_AppPlanning, oRow.ID_TACHE_DESTINATION, oGammeTache, True) Then
                         dDateDebutTemp = oGammeTache.GetDateDebutPlusTot
-                        If dDateDebutTemp < p_dDateDebut Then p_dDateDebut = dDateDebutTemp
+                        If p_dDateDebut = New Date(1900, 1, 1) Then
+                            If dDateDebutTemp > New Date(1900, 1, 1) Then p_dDateDebut = dDateDebutTemp
+                        ElseIf dDateDebutTemp > New Date(1900, 1, 1) AndAlso dDateDebutTemp < p_dDateDebut Then
+                            p_dDateDebut = dDateDebutTemp
+                        End If
 
                         dDateFinTemp = oGammeTache.GetDateFinPlusTard
                         If dDateFinTemp > p_dDateFin Then p_dDateFin = dDateFinTemp
