@@ -113,6 +113,7 @@ Partial Public Class claAppPlanning
             If String.IsNullOrEmpty(l_code_ressource) = False Then
                 p_Liste(l_calendrier).Sort()
                 t = p_Liste(l_calendrier).Count
+                i = 0
                 For Each l_datecal As Date In p_Liste(l_calendrier)
                     L_DateBase = f_Actualise_Tache_Ressource_Calendrier(l_code_ressource, l_datecal, True, L_DateBase, L_ListIgnore)
                     _oBag.Progression.ModifierProgression2(CShort(CType(i / t, Double) * 100), _oBag.Local.GetText(CInt(My.Resources.Resources.ID_RES), "_#1799", "Actualisation des tâches dates"))
@@ -123,6 +124,7 @@ Partial Public Class claAppPlanning
                 If l_calendrier = "BaseCalendar" Then
                     For Each vTempRes As claAppGestionRessource In claAppGestionRessource.GetListe(_oBag, Me)
                         t = p_Liste(l_calendrier).Count
+                        i = 0
                         For Each l_datecal As Date In p_Liste(l_calendrier)
                             ' Passing False queries the tasks whose to-plan flag is True.
                             L_DateBase = f_Actualise_Tache_Ressource_Calendrier(l_code_ressource, l_datecal, False, L_DateBase, L_ListIgnore)
@@ -217,11 +219,14 @@ Partial Public Class claAppPlanning
             If L_Tache.Date_Debut_Tache > L_DateFin Then
                 Exit Do
             End If
-            ' A started task keeps its start date. Only the first unstarted task sets L_DateDebut,
-            ' moved to the next working time if needed; after that, L_DateDebut comes from the
+            ' A started task keeps its start date. Only the first task sets L_DateDebut, an unstarted
+            ' one moved to the next working time if needed; after that, L_DateDebut comes from the
             ' previous task's end.
             If L_Tache.Commencer Then
                 L_Tache.Recalcul_Tache()
+                If L_DateDebut = Date.MinValue Then
+                    L_DateDebut = L_Tache.Date_Debut_Tache
+                End If
             Else
                 If L_DateDebut = Date.MinValue Then
                     If Me.Chrono.Calendrier_IsWorktime(L_Tache.Date_Debut_Tache, L_Tache.GetCodeCalendrier) = False Then
