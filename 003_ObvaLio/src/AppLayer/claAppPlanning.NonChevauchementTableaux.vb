@@ -539,14 +539,14 @@ Namespace ObvaLio.AppLayer
                 End If
 
                 'Contruction des tableaux speciaux
-                If p_tabTaches(I).Verrouillee Then
-                    p_Ressource.DeadLine(p_Ressource.NbDeadLines) = I
+                If p_tabTaches(p_Ressource.Ordo(I)).Verrouillee Then
+                    p_Ressource.DeadLine(p_Ressource.NbDeadLines) = p_Ressource.Ordo(I)
                     p_Ressource.NbDeadLines += 1
-                ElseIf p_tabTaches(I).Terminer Then
-                    p_Ressource.Ended(p_Ressource.NbEnded) = I
+                ElseIf p_tabTaches(p_Ressource.Ordo(I)).Terminer Then
+                    p_Ressource.Ended(p_Ressource.NbEnded) = p_Ressource.Ordo(I)
                     p_Ressource.NbEnded += 1
-                ElseIf p_tabTaches(I).Commencer Then
-                    p_Ressource.Started(p_Ressource.NbStarted) = I
+                ElseIf p_tabTaches(p_Ressource.Ordo(I)).Commencer Then
+                    p_Ressource.Started(p_Ressource.NbStarted) = p_Ressource.Ordo(I)
                     p_Ressource.NbStarted += 1
                 End If
             Next
