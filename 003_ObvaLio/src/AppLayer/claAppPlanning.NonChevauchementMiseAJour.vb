@@ -485,7 +485,7 @@ Partial Public Class claAppPlanning : Inherits claAppRoot
                                         oTache.Alertes.Supprimer_Alerte(eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0)
                                     End If
                                     If blnModifTacheAmont Then
-                                        Dim oColModifTacheAmont As New claModifTache(CInt(oTacheSuivante.Identifiant))
+                                        Dim oColModifTacheAmont As New claModifTache(CInt(oTache.Identifiant))
                                         oColModifTacheAmont.ModifAlerte = True
                                         Me.ColModifTache.Add(oColModifTacheAmont)
                                     End If
