@@ -682,7 +682,7 @@ Namespace ObvaLio.AppLayer
             p_tabTaches(p_numTacheLck).NumPred = NumOrdoCurBefore
             p_tabTaches(p_numTacheLck).TacheSuivante = p_numTacheCur
             p_tabTaches(p_numTacheCur).NumPred = p_numTacheLck
-            p_tabTaches(p_numTacheCur).TacheSuivante = NumOrdoCurNext
+            p_tabTaches(p_numTacheCur).TacheSuivante = If(NumOrdoCurNext = p_numTacheLck, NumOrdoLckNext, NumOrdoCurNext)
             '***************************************************************************************************************
             '* Date: 03/06/2020       																					  	*
             '* Objet: Planifier tâches à Plus tard                                                                         *
