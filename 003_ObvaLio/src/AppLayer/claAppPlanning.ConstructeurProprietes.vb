@@ -142,6 +142,7 @@ Partial Public Class claAppPlanning
    End Sub
 
    Public Sub Dispose()
+      Dim oBagJournal As claBag = _oBag
       Try
          ' The licence object is reached through the bag, which this class only drops and never
          ' disposes. Left attached, the licence event would keep this planning reachable and could
@@ -296,7 +297,7 @@ Partial Public Class claAppPlanning
          _oSauvExport = Nothing
 
       Catch ex As Exception
-         _oBag.AjouterJournal(ex.StackTrace, 0)
+         If Not oBagJournal Is Nothing Then oBagJournal.AjouterJournal(ex.StackTrace, 0)
       End Try
    End Sub
 
