@@ -170,6 +170,7 @@ Partial Public Class claAppPlanning
                                            MessageBoxButtons.OK,
                                            MessageBoxIcon.Error)
 
+                        _oDataBasePlanning.Close()
                         _intCodeRetourOuverture = 4
                         Return False
                     End If
@@ -370,6 +371,7 @@ Partial Public Class claAppPlanning
                         '-- Arret du chargement 
                         _oBag.Licence.Decharger()
 
+                        _oDataBasePlanning.Close()
                         _oBag.Progression.Stop()
                         _intCodeRetourOuverture = 8
                         Return False
@@ -381,6 +383,7 @@ Partial Public Class claAppPlanning
                             _oBag.Progression.Stop()
 
                             f_Afficher_Message_Erreur("Internal Error : Unable to start the session")
+                            _oDataBasePlanning.Close()
                             _intCodeRetourOuverture = 9
                             Return False
                         End If
@@ -394,6 +397,7 @@ Partial Public Class claAppPlanning
 
                     _oBag.Progression.Stop()
                     f_Afficher_Message_Erreur("Internal Error : Unable to start the session")
+                    _oDataBasePlanning.Close()
                     _intCodeRetourOuverture = 9
                     Return False
                 End If
@@ -410,6 +414,7 @@ Partial Public Class claAppPlanning
                 f_Afficher_Message(Me._oBag.Local.GetText(msg_Loc.ID_RES, "_#0058", "La connexion en tant qu'utilisateur en mode « modification restreinte » n'est possible que pour un planning pour lequel l'option d'import automatique a été activée. Merci de contacter votre administrateur."),
                                    Me._oBag.Local.GetText(msg_Loc.ID_RES, "_#0587", "Import non actif"),
                                    MessageBoxButtons.OK, MessageBoxIcon.Error)
+                _oDataBasePlanning.Close()
                 _intCodeRetourOuverture = 10
                 Return False
             End If
@@ -427,6 +432,7 @@ Partial Public Class claAppPlanning
 
             _oBag.Progression.Stop()
 
+            _oDataBasePlanning.Close()
             _intCodeRetourOuverture = 11
             Return False
 
@@ -625,6 +631,7 @@ Partial Public Class claAppPlanning
 
             '-- Positionne les rows du config
             If Me.f_Datasets_Positionner_Rows_Config() = False Then
+                Me._oDataBasePlanning.Close()
                 Return False
 
             End If
