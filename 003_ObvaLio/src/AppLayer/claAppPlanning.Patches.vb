@@ -181,7 +181,7 @@ Partial Public Class claAppPlanning
             End If
 
             If eCode_Patch = 0 Then
-                If dtDate_Modification > Today Then
+                If dtDate_Modification.Date > Today Then
                     eCode_Patch = -1
                 End If
             End If
