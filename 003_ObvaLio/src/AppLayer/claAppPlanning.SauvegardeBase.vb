@@ -105,6 +105,7 @@ Partial Public Class claAppPlanning
     Private Function f_Planning_Enregistrer(ByVal p_Avec_Transaction As Boolean, Optional ByVal p_blnFermeture As Boolean = False) As Boolean
 
         Dim lint_ISO_Path As Integer
+        Dim lblnBaseOuverte As Boolean = False
 
         ' Cleared at the start so the Finally block writes a warning log only for messages from
         ' this run.
@@ -152,6 +153,7 @@ Partial Public Class claAppPlanning
                 _oClaLock.Set_Session_Date_Sauvegarde(_oClaLock.Date_Serveur, False, Nothing)
                 Return False
             End If
+            lblnBaseOuverte = True
 
             ''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''''
             '            POSE DU LOCK
@@ -362,6 +364,7 @@ Partial Public Class claAppPlanning
             _oClaLock.Set_Session_Date_Sauvegarde(_oClaLock.Date_Serveur, True, oDiag.Elapsed)
 
             _oDataBasePlanning.Close()
+            lblnBaseOuverte = False
 
             ' The background save starts only after commit and close. The next save cancels it if
             ' it is still running.
@@ -434,6 +437,10 @@ Partial Public Class claAppPlanning
 
         Catch ex As Exception
 
+            If lblnBaseOuverte Then
+                If p_Avec_Transaction Then _oDataBasePlanning.Rollback()
+                _oDataBasePlanning.Close()
+            End If
 
             ' An exception writes a log file with the stack trace. The Finally block then writes a
             ' second Warning-log from _WarningMsg.
@@ -458,6 +465,7 @@ Partial Public Class claAppPlanning
         Finally
 
             ' Runs on every exit from the Try, including the Return False paths.
+            Statut = eStatutPlanning.Normal
             If Not String.IsNullOrEmpty(_WarningMsg) Then
                 ' Création fichier Log
                 If (claGlobalInfo.ModeTrace) Then
