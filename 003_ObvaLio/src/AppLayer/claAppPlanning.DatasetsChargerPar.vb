@@ -189,12 +189,12 @@ Namespace ObvaLio.AppLayer
                     Exit Function
                 End If
                 If Not t16.Result Then
-                    f_Afficher_Message_Erreur(sMsg, New claException(_oDataSysRegistre.ErrorMsg))
+                    f_Afficher_Message_Erreur(sMsg, New claException(_oDataCalendrier.ErrorMsg))
                     f_Datasets_Charger_Par = False
                     Exit Function
                 End If
                 If Not t17.Result Then
-                    f_Afficher_Message_Erreur(sMsg, New claException(_oDataUSer.ErrorMsg))
+                    f_Afficher_Message_Erreur(sMsg, New claException(_oDataConfig.ErrorMsg))
                     f_Datasets_Charger_Par = False
                     Exit Function
                 End If
@@ -210,6 +210,11 @@ Namespace ObvaLio.AppLayer
                 End If
                 If Not t20.Result Then
                     f_Afficher_Message_Erreur(sMsg, New claException(_oDataConfig.ErrorMsg))
+                    f_Datasets_Charger_Par = False
+                    Exit Function
+                End If
+                If Not t21.Result Then
+                    f_Afficher_Message_Erreur(sMsg, New claException(_oDataUSer.ErrorMsg))
                     f_Datasets_Charger_Par = False
                     Exit Function
                 End If
