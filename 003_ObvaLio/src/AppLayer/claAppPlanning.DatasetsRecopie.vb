@@ -65,10 +65,9 @@ Partial Public Class claAppPlanning
                 Next
             Next
 
-            ' Entities are visited in ascending NUM_ENTITE order. An entity's code-to-label
-            ' dictionary is built only while its own rows are visited, so a link resolves only
-            ' when the linked entity number sorts before the linking one. A link to a higher
-            ' number finds an empty dictionary.
+            ' Entities are visited in ascending NUM_ENTITE order. Every code-to-label
+            ' dictionary is built in a first pass, and links are resolved in a second pass,
+            ' so a link resolves whatever the order of the entity numbers.
             oDataView = New DataView(_dsEntite.ENTITE)
             oDataView.Sort = _dsEntite.ENTITE.NUM_ENTITEColumn.ColumnName
 
@@ -82,6 +81,10 @@ Partial Public Class claAppPlanning
                     ' user labels.
                     oDicString(oRowL.NUM_ENTITE).Add(oRowL.COD_ENTITE, oRowL.LIB_ENTITE)
                 End If
+            Next
+
+            For Each oRowV As DataRowView In oDataView
+                oRowL = DirectCast(oRowV.Row, dsEntite.ENTITERow)
 
                 For Each lngIndex In oLienListe(oRowL.NUM_ENTITE)
                     If Not IsDBNull(oRowL.Item("SUP_LIB_ENTITE_" & CStr(lngIndex))) Then
@@ -189,7 +192,7 @@ Partial Public Class claAppPlanning
                         oRow.SUP_TYPE_EXPORT = _oBag.Local.GetText(CInt(oSourceLocalisation), oCodeLocalisation, oExtension)
                 End Select
             Else
-                _oLocal.GetText(My.Resources.ID_RES, "_#0086", "Inactif")
+                oRow.SUP_MODE_EXPORT = _oLocal.GetText(My.Resources.ID_RES, "_#0086", "Inactif")
             End If
 
         Next
