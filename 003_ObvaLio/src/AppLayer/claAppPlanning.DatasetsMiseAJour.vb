@@ -308,7 +308,7 @@ Namespace ObvaLio.AppLayer
                                 ' clears boolError and the task warnings are then collected as
                                 ' usual.
                                 If boolError Then
-                                    f_Afficher_Message_Erreur(l_strMsg, New Exception(_oDataTache.ErrorMsg))
+                                    f_Afficher_Message_Erreur(l_strMsg, New Exception(strWarningMessage))
                                     Return False
                                 End If
                             End If
@@ -538,8 +538,8 @@ Namespace ObvaLio.AppLayer
 
         Public Function Charger_Datasets(ByVal p_Info As claFileInfo)
 
-            _oFileInfo.Est_Fichier = True
             _oFileInfo = p_Info
+            _oFileInfo.Est_Fichier = True
             ' The datasets are recreated before the file is read into them.
             f_Datasets_Creer()
             Return f_Datasets_Charger_Fichier()
@@ -556,6 +556,7 @@ Namespace ObvaLio.AppLayer
         Private Function f_Datasets_Charger_Fichier() As Boolean
 
             Dim l_objFichierDadris As New IO.StreamReader(_oFileInfo.FilePath)
+            l_objFichierDadris.Close()
             Dim l_objXmlDoc As New Xml.XmlDocument
 
             _FichierExport = New claFichierDP(Me, False)
