@@ -179,7 +179,11 @@ Partial Public Class claAppPlanning
 
         Dim m_Liste_Param As claAppListeParamTache = Nothing
 
-        If Me.FileInfo.Est_Fichier Then Exit Sub
+        If Me.FileInfo.Est_Fichier Then
+            Dim w_dFin As New Delegate_End_Process_Export_Automatique(AddressOf f_InvokeEnd)
+            w_dFin.BeginInvoke(Nothing, Me)
+            Exit Sub
+        End If
 
         For Each l_Row As dsListeParametrable0.LISTE_PARAMETRABLERow In Utilisateur_Courant.GetListeListeParamAutorisees
 
@@ -334,7 +338,7 @@ Partial Public Class claAppPlanning
                 End If
             End If
             ' Each process information is unloaded after its scan, whether it matched or not.
-            w_InfoProc_Actives.Decharger()
+            If w_InfoProc_Actives IsNot Nothing Then w_InfoProc_Actives.Decharger()
             If w_Ok Then Exit For
         Next
 
