@@ -115,7 +115,7 @@ Namespace ObvaLio.AppLayer
                     Directory.CreateDirectory(Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Fabrikam Tools\DirectPlanning 4\Errors\")
                 End If
                 Do While File.Exists(l_ErrorFilename)
-                    l_ErrorFilename = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Fabrikam Tools\DirectPlanning 4\Errors\" & l_Base & "_" & l_count & "." & p_Nom & "." & Now.ToString("yyyy.MM.dd-HH.mm.ss") & ".dmp"
+                    l_ErrorFilename = Environment.GetFolderPath(Environment.SpecialFolder.ApplicationData) & "\Fabrikam Tools\DirectPlanning 4\Errors\" & l_Base & "_" & l_count & "." & p_Nom & "." & Now.ToString("yyyy.MM.dd-HH.mm.ss") & ".txt"
                     l_count = l_count + 1
                 Loop
                 File.WriteAllText(l_ErrorFilename, p_Msg)
