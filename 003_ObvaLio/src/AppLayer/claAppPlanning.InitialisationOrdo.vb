@@ -197,10 +197,10 @@ Namespace ObvaLio.AppLayer
                 SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Configuration_Ordonnancement, eSousChapitreSysRegistre_Ordonnancement.Ordonnancement_V3_Niveau_Recherche_5, eCleSysRegistre_Ordonnancement_V3_Niveau_Recherche.AG_Activer_Choix_Critere, False)
                 SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Configuration_Ordonnancement, eSousChapitreSysRegistre_Ordonnancement.Ordonnancement_V3_Niveau_Recherche_5, eCleSysRegistre_Ordonnancement_V3_Niveau_Recherche.AG_Activer_Saisie_Coefficients, False)
 
-                ' This reads the combinations already stored for level 1. The three defaults below
-                ' are added to that list, so anything level 1 already held stays ahead of them.
-                ' The merged list is what all five levels receive.
+                ' This reads the collection stored for level 1 and empties it, so only the three
+                ' defaults below remain. That list is what all five levels receive.
                 Dim l_COL_COEFF_ORDO_V3 = SysRegistre.Get_Tous_Coefficient_Ordo_V3(1)
+                l_COL_COEFF_ORDO_V3.Clear()
                 Dim l_COEFF_ORDO_V3 As COEFF_ORDO_V3
 
                 ' Each combination weights CMAX, ETI, EUI and LMAX, and the weights sum to 1. The
@@ -212,8 +212,7 @@ Namespace ObvaLio.AppLayer
                 l_COEFF_ORDO_V3.COEFF_ETI = 0
                 l_COEFF_ORDO_V3.COEFF_EUI = 0
                 l_COEFF_ORDO_V3.COEFF_LMAX = 0
-                ' The Add order is the list order: CMAX only, then LMAX only, then the even split,
-                ' all after any entries read for level 1.
+                ' The Add order is the list order: CMAX only, then LMAX only, then the even split.
                 l_COL_COEFF_ORDO_V3.Add(l_COEFF_ORDO_V3)
                 l_COEFF_ORDO_V3 = New COEFF_ORDO_V3
                 l_COEFF_ORDO_V3.COEFF_CMAX = 0
