@@ -265,7 +265,7 @@ Partial Public Class claAppPlanning
             vDateCritique = p_rowTache.DATE_DEBUT_PLUS_TOT_CALCULEE
         End If
         If p_rowTache.IsDATE_DEBUT_PLUS_TOT_SAISIENull = False Then
-            If vDateCritique > p_rowTache.DATE_DEBUT_PLUS_TOT_SAISIE Then
+            If vDateCritique = Date.MaxValue OrElse vDateCritique < p_rowTache.DATE_DEBUT_PLUS_TOT_SAISIE Then
                 vDateCritique = p_rowTache.DATE_DEBUT_PLUS_TOT_SAISIE
             End If
         End If
