@@ -141,6 +141,7 @@ Partial Public Class claAppPlanning
                                 ' (2, 5, 7).
                                 For i As Integer = nNumTacheCourante To nNumTacheSuivante - 1
                                     .Ordo(i) = .Ordo(i + 1)
+                                    p_tabTache(.Ordo(i)).Position = i
                                 Next i
 
                                 'c'est la tache à intervertir avec la tache juste avant
@@ -149,6 +150,7 @@ Partial Public Class claAppPlanning
 
                                 'on met à jour le chaînage des taches par cette nouvelle permutation
                                 .Ordo(nNumTacheSuivante) = Num_tache
+                                p_tabTache(Num_tache).Position = nNumTacheSuivante
 
                                 ' NumPred and NumSucc form a doubly linked chain in which -1 means
                                 ' no neighbour. The task is unlinked here, then inserted after
@@ -257,8 +259,8 @@ Partial Public Class claAppPlanning
 
         ''' <summary>
         ''' Moves the task later in its resource's Ordo one swap at a time. Position is updated for
-        ''' both swapped tasks so it keeps matching the index in Ordo. The task never goes past
-        ''' index nombreTaches - 2.
+        ''' both swapped tasks so it keeps matching the index in Ordo. The task passes each next
+        ''' task that ends before p_DateRelease, never going past the resource's last task.
         ''' </summary>
         Private Function f_Decale_Tache_Resource(ByRef p_SRessource() As TYPE_SURRESSOURCE _
                                                  , ByRef p_tabTache() As TYPE_SURTACHE _
@@ -280,14 +282,13 @@ Partial Public Class claAppPlanning
                 End If
             Next
 
-            nombreTaches = p_SRessource(numressource).Ordo.Length
+            nombreTaches = p_SRessource(numressource).NbTaches
 
             positiontache_finboucle = positiontache
             numtache_finboucle = CInt(p_SRessource(numressource).Ordo(positiontache))
 
-            While p_SRessource(numressource).Ordo(positiontache) > 0 _
-                AndAlso p_tabTache(numtache_finboucle).DateFinInit < p_DateRelease _
-                AndAlso positiontache < nombreTaches - 2
+            While positiontache < nombreTaches - 1 _
+                AndAlso p_tabTache(p_SRessource(numressource).Ordo(positiontache + 1)).DateFinInit < p_DateRelease
 
                 ' positiontache_finboucle holds the number of the following task, not a position.
                 positiontache_finboucle = CInt(p_SRessource(numressource).Ordo(positiontache + 1))
