@@ -53,7 +53,6 @@ Public Class claAppTache
         p_RowTache.DUREE_TACHE_REALISEE = 0
         p_RowTache.DUREE_TACHE_PLANIFIEE = 0
         p_RowTache.DUREE_ARRETS_REALISEE = 0
-        Throw New Exception("initialisation d'une nouvelle tâche")
     End Sub
 
     Public Function Valider_Tache(ByRef p_Tache As dsTache1.TACHERow) As Boolean
