@@ -329,9 +329,12 @@ Namespace ObvaLio.AppLayer
                 ' between.
                 Return True
             Catch ex As claException
-                FileClose(_FileNumber)
+                f_Fermer_FileTemp()
                 f_Erreur_Load(ex)
                 _oLog.AjouterWarning("*** ERREUR FATALE ***" + Environment.NewLine + ex.Message + Environment.NewLine + "Pile d'appel :" + ex.StackTrace)
+                Throw
+            Catch ex As Exception
+                f_Fermer_FileTemp()
                 Throw
             End Try
 
@@ -356,9 +359,12 @@ Namespace ObvaLio.AppLayer
                 Return True
 
             Catch ex As claException
-                FileClose(_FileNumber)
+                f_Fermer_FileTemp()
                 f_Erreur_Load(ex)
                 _oLog.AjouterWarning("*** ERREUR GRAVE ***" + Environment.NewLine + ex.Message + Environment.NewLine + "Pile d'appel :" + ex.StackTrace)
+                Throw
+            Catch ex As Exception
+                f_Fermer_FileTemp()
                 Throw
             End Try
 
@@ -372,6 +378,13 @@ Namespace ObvaLio.AppLayer
 
             Return True
         End Function
+
+        Private Sub f_Fermer_FileTemp()
+            FileClose(_FileNumber)
+            If Not String.IsNullOrEmpty(_FileTemp) AndAlso System.IO.File.Exists(_FileTemp) Then
+                Kill(_FileTemp)
+            End If
+        End Sub
 
         ''' <summary>
         ''' The record number is added only after at least one record has been counted, so an error
