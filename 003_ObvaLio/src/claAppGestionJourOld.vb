@@ -75,7 +75,7 @@ Public Class claAppGestionJourOld
         ' Uniquement pour la catégorie standard
         If _intCategorie = 1 Then
             strCode = "JT"
-            oRegex = New Text.RegularExpressions.Regex("^JT([0-9]*)$")
+            oRegex = New Text.RegularExpressions.Regex("^JT([0-9]+)$")
             For Each oRow As dsCalendrier.JOUR_TYPE_OLDRow In rowPlage
                 oMatch = oRegex.Match(oRow.COD_JOUR_TYPE)
 
@@ -300,6 +300,7 @@ Public Class claAppGestionJourOld
 
         Catch ex As Exception
             f_Message_Objet_Non_Creer()
+            Return False
         End Try
 
         _blnNouveau = True
@@ -381,6 +382,7 @@ Public Class claAppGestionJourOld
         ' Indique la reussite du chargement
         _blnCharger = False
         _blnValide = False
+        _blnNouveau = False
 
         Return True
     End Function
