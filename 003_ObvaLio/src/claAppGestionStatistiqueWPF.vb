@@ -121,6 +121,7 @@ Public Class claAppGestionStatistiqueWPF
 
         'Calcul des soldes minimum par jour
         For Each oBesoin As claBesoins In ListeBesoinsCalcules
+            dteDateEnCours = Date.MinValue
             If Not colSoldeBesoin.ContainsKey(oBesoin) Then
                 colSoldeBesoin.Add(oBesoin, 0)
             End If
@@ -138,11 +139,10 @@ Public Class claAppGestionStatistiqueWPF
 
                 If Not _colMinJour.ContainsKey(CDate(oRow("Date"))) Then
                     'Si la date n'existe pas on la rajoute
-                    _colMinJour.Add(CDate(oRow("Date")), colSoldeBesoin)
-                Else
-                    'Si la date existe déjà on la maj
-                    _colMinJour(CDate(oRow("Date"))) = colSoldeBesoin
+                    _colMinJour.Add(CDate(oRow("Date")), New Dictionary(Of claBesoins, Integer))
                 End If
+                'Si la date existe déjà on la maj
+                _colMinJour(CDate(oRow("Date")))(oBesoin) = intMini
             Next
         Next
 
