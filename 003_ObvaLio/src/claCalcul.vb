@@ -6,6 +6,7 @@ Namespace ObvaLio
 
 		Public Sub New(ByRef p_oplanning As AppLayer.claAppPlanning, ByRef p_Ressource As claAppGestionRessource)
 			Me.pc_Ressource = p_Ressource
+			Me.pc_oPlanning = p_oplanning
 		End Sub
 
 		Public Function Calcul_Charge(ByVal p_dteDebut As Date, ByVal p_dteFin As Date) As Boolean
@@ -91,11 +92,11 @@ Namespace ObvaLio
 					Else
 						' A chain whose dates cannot be found is not cached, and the output dates
 						' stay unchanged.
+						Gamme_Cour.Dispose()
 						Return False
 					End If
 
 					p_DateFinPlusTard = Gamme_Cour.GetDatePlusTard
-					Gamme_Cour.Dispose()
 				End If
 
 			Catch ex As Exception
