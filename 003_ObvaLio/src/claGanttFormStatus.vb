@@ -512,7 +512,7 @@ Public Class claGanttFormStatus
             ''Afficher la date de début courante
             Me.DateDebutPlanning = Me.AffichageActif.DateDebutHorizon
         Else
-            Dim strFiltre As String = "DATE_DEBUT_TRANSITION = MIN(" & moPlanning.dsTache.TACHE.DATE_DEBUT_TRANSITIONColumn.ColumnName & ")"
+            Dim strFiltre As String = "MIN(" & moPlanning.dsTache.TACHE.DATE_DEBUT_TRANSITIONColumn.ColumnName & ")"
             Dim dteDebutMin As Date = CDate(moPlanning.dsTache.TACHE.Compute(strFiltre, ""))
             'Calcule la date par défaut
             If dteDebutMin = DateTime.MinValue Then
@@ -532,7 +532,7 @@ Public Class claGanttFormStatus
             ''Afficher la date de fin courante
             Me.DateFinPlanning = Me.AffichageActif.DateFinHorizon
         Else
-            Dim strFiltre As String = "DATE_FIN_TACHE= MAX(" & moPlanning.dsTache.TACHE.DATE_FIN_TACHEColumn.ColumnName & ")"
+            Dim strFiltre As String = "MAX(" & moPlanning.dsTache.TACHE.DATE_FIN_TACHEColumn.ColumnName & ")"
             ' The end is six months after the latest task end, cut to midnight, so a last task
             ' ending at 18:00 gives midnight of that day six months later.
             Dim dteFinMax As Date = CDate(moPlanning.dsTache.TACHE.Compute(strFiltre, ""))
