@@ -24,13 +24,13 @@ Public Class VsDataGridViewTextBoxCell
 
         ' --------------------------------------------------------------------------------------------------------------------------------------
         Select Case ValueType
-            ' Single shares the integer editor and the "0" format here, while GetFormattedValue
-            ' displays it through the decimal branch.
-            Case GetType(Int32), GetType(Single), GetType(Byte)
+            ' Single uses the decimal editor, as GetFormattedValue displays it through the
+            ' decimal branch.
+            Case GetType(Int32), GetType(Byte), GetType(Int16)
                 ctl.BoxDataType = eTextBoxDataType.Integer
                 Me.Style.Format = "0"
 
-            Case GetType(Decimal), GetType(Double)
+            Case GetType(Decimal), GetType(Single), GetType(Double)
                 ctl.BoxDataType = eTextBoxDataType.Decimal
                 Me.Style.Format = "0.00"
 
@@ -110,7 +110,7 @@ Public Class VsDataGridViewTextBoxCell
                 Dim t_Col As VSDataGridViewColumn = OwningColumn
                 If t_Col.LeftUnit.Length > 0 Then
                     t_Str_FormatCol = """" & t_Col.LeftUnit &
-                        """ """ & t_Str_FormatCol
+                        " """ & t_Str_FormatCol
                 End If
 
                 If t_Col.RightUnit.Length > 0 Then
@@ -121,7 +121,7 @@ Public Class VsDataGridViewTextBoxCell
                     OwningColumn.ZeroValue = 0 Then
                     ' ----------------------------------------------
 
-                    If IsDBNull(value) Then
+                    If IsDBNull(value) OrElse String.Empty.Equals(value) Then
                         Return String.Empty
                     Else
                         Return CInt(value).ToString(t_Str_FormatCol)
@@ -138,15 +138,15 @@ Public Class VsDataGridViewTextBoxCell
                 Dim t_Str_FormatCol As String = String.Empty
                 Dim t_Col As VSDataGridViewColumn = OwningColumn
                 If t_Col.ThousandsVisible Then
-                    t_Str_FormatCol = New String("#,##0").PadRight(t_Col.DecimalDigits + 4, "0"c)
+                    t_Str_FormatCol = New String("#,##0.").PadRight(t_Col.DecimalDigits + 6, "0"c)
                 Else
-                    t_Str_FormatCol = New String("0").PadRight(t_Col.DecimalDigits + 2, "0"c)
+                    t_Str_FormatCol = New String("0.").PadRight(t_Col.DecimalDigits + 2, "0"c)
                 End If
 
                 ' CELLULES AVEC UNITÉS A GAUCHE OU A DROITE (les unités sont définies dans la colonne)
                 If t_Col.LeftUnit.Length > 0 Then
                     t_Str_FormatCol = """" & t_Col.LeftUnit &
-                        """ """ & t_Str_FormatCol
+                        " """ & t_Str_FormatCol
                 End If
 
                 If t_Col.RightUnit.Length > 0 Then
@@ -173,10 +173,10 @@ Public Class VsDataGridViewTextBoxCell
 
             Case GetType(TimeSpan)
                 Style.Format = "mm\:ss"
-                If IsDBNull(value) Then
+                If IsDBNull(value) OrElse String.Empty.Equals(value) Then
                     Return String.Format("", Style.Format)
                 Else
-                    Return String.Format(value, Style.Format)
+                    Return DirectCast(value, TimeSpan).ToString(Style.Format)
                 End If
 
             ' Other value types are passed back unformatted.
@@ -201,11 +201,11 @@ Public Class VsDataGridViewTextBoxColumn
         End Get
         Set(ByVal value As DataGridViewCell)
             ' This accepts Nothing, or a cell whose type is VsDataGridViewTextBoxCell or one of
-            ' its base types. A type derived from VsDataGridViewTextBoxCell fails this test and
+            ' its derived types. Any other cell type fails this test and
             ' throws.
             If value IsNot Nothing AndAlso
-                Not value.GetType().IsAssignableFrom(
-                GetType(VsDataGridViewTextBoxCell)) Then
+                Not GetType(VsDataGridViewTextBoxCell).IsAssignableFrom(
+                value.GetType()) Then
                 Throw New InvalidCastException("Must be a VsDataGridViewTextBoxCell")
             End If
             MyBase.CellTemplate = value
