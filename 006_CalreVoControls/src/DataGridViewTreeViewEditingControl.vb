@@ -83,10 +83,9 @@ Public Class VsComboBoxTreeView
                 Me.dropDown.Show(Me, 0, Me.Height)
                 Dim str As String
 
-                ' In this class, Me.SelectedText is ComboBox.SelectedText, the highlighted part of
-                ' the edit text. The SelectedText declared in the derived editing control shadows
-                ' it and does not apply here.
-                str = Me.SelectedText
+                ' The whole edit text holds the current value. Me.SelectedText here would be
+                ' ComboBox.SelectedText, only the highlighted part of the edit text.
+                str = Me.Text
                 Dim startNode As TreeNode = Nothing
                 Dim inNode As TreeNode
 
