@@ -153,7 +153,7 @@ Public Class VSSplitButton
     Protected _BindData As Binding
 
     Public Overridable Sub BindData(ByVal DataSource As Object, ByVal DataMember As String)
-        _BindData = New Binding("PropertyName", DataSource, DataMember)
+        _BindData = New Binding("Pressed", DataSource, DataMember)
         Me.DataBindings.Add(_BindData)
         AddHandler _BindData.Format, AddressOf ConvertEventCheck
         AddHandler _BindData.Parse, AddressOf ConvertEventString
@@ -206,6 +206,8 @@ Public Class VSSplitButton
             If _SplitButtonType = eSplitButtonType.SplitButton Then
                 If ddArrowRect.Contains(e.Location) Then
                     CallScrollingMenu()
+                Else
+                    MouseState = Windows.Forms.VisualStyles.PushButtonState.Pressed
                 End If
             ElseIf _SplitButtonType = eSplitButtonType.ScrollButton Then
                 CallScrollingMenu()
@@ -242,7 +244,6 @@ Public Class VSSplitButton
                     Else
                         'Si on n'avait pas à controller, alors on toggle
                         _Pressed = Not _Pressed
-                        inRadioClick = True
                     End If
                 End If
                 Me.OnClick(New EventArgs)
