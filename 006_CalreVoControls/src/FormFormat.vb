@@ -61,8 +61,8 @@ Public Class FormFormat
         ' Nothing or empty selects "(none)". A one-character format, or one whose second
         ' character is not a digit, is taken as a date: "d" and "MM/dd/yyyy" go there, and
         ' "N2" falls to the numeric branch.
+        txtNullValue.Text = mNullValue
         If mFormat Is Nothing OrElse mFormat = String.Empty Then
-            txtNullValue.Text = mNullValue
             lbxFOrmat.SelectedIndex = 0
         ElseIf mFormat.Trim().Length = 1 OrElse Not Char.IsDigit(mFormat, 1) Then
             'date formats are assigned to the date format
@@ -184,13 +184,13 @@ Public Class FormFormat
 
     Private WriteOnly Property NoneSelected() As Boolean
         Set(ByVal Value As Boolean)
-            Label1.Text = "Label3"
-            Label4.Text = "Text Example"
             ' CustomSelected(False) shows the precision controls, so the two lines after it
             ' must follow to hide them again.
             CustomSelected = Not Value
             Label6.Visible = Not Value
             numPrecision.Visible = Not Value
+            Label1.Text = "Label3"
+            Label4.Text = "Text Example"
         End Set
     End Property
     '
@@ -203,7 +203,7 @@ Public Class FormFormat
             ' must stay after it.
             CustomSelected = Not Value
             Label1.Text = "Precision Value ##"
-            Label4.Text = Decimal.Parse("1234567.12").ToString("#,##0##" & numPrecision.Value.ToString())
+            Label4.Text = Decimal.Parse("1234567.12").ToString("N" & numPrecision.Value.ToString())
         End Set
     End Property
     '
@@ -214,7 +214,7 @@ Public Class FormFormat
             numPrecision.Visible = Value
             CustomSelected = Not Value
             Label1.Text = "Precision Value ##"
-            Label4.Text = Decimal.Parse("1234567.12").ToString("0.00E+" & numPrecision.Value.ToString())
+            Label4.Text = Decimal.Parse("1234567.12").ToString("E" & numPrecision.Value.ToString())
         End Set
     End Property
     '
@@ -225,7 +225,7 @@ Public Class FormFormat
             numPrecision.Visible = Value
             CustomSelected = Not Value
             Label1.Text = "Precision Value ##"
-            Label4.Text = Decimal.Parse("26.12").ToString("0.00%" & numPrecision.Value.ToString())
+            Label4.Text = Decimal.Parse("26.12").ToString("P" & numPrecision.Value.ToString())
         End Set
     End Property
     '
@@ -296,13 +296,13 @@ Public Class FormFormat
                     NoneSelected = True
                     Exit Select
                 Case "Integral: #,##0" ' N#
-                    Label4.Text = Decimal.Parse("12442467.42").ToString("#,##0" & numPrecision.Value.ToString())
+                    Label4.Text = Decimal.Parse("12442467.42").ToString("N" & numPrecision.Value.ToString())
                     Exit Select
                 Case "Scientific: 1.00E+000" ' E#
-                    Label4.Text = Decimal.Parse("1234567.12").ToString("0.00E+" & numPrecision.Value.ToString())
+                    Label4.Text = Decimal.Parse("1234567.12").ToString("E" & numPrecision.Value.ToString())
                     Exit Select
                 Case "Percent: 0.00%" ' P#
-                    Label4.Text = Decimal.Parse("1234567.12").ToString("0.00%" & numPrecision.Value.ToString())
+                    Label4.Text = Decimal.Parse("1234567.12").ToString("P" & numPrecision.Value.ToString())
                     Exit Select
             End Select
         End If
@@ -326,10 +326,14 @@ Public Class FormFormat
 
     ''' <summary>
     ''' Runs on OK before the dialog closes and stores the chosen format. Cancel has no handler,
-    ''' so the values passed in remain. Needs a selection in lbxFOrmat.
+    ''' so the values passed in remain. With no selection in lbxFOrmat the format passed in remains.
     ''' </summary>
     Private Sub ButtonClicked(ByVal sender As Object, ByVal e As EventArgs)
         Dim obj As Object = lbxFOrmat.SelectedItem
-        InitCurrentFormat(obj.ToString())
+        If obj IsNot Nothing Then
+            InitCurrentFormat(obj.ToString())
+        Else
+            mNullValue = txtNullValue.Text
+        End If
     End Sub
 End Class
