@@ -9,7 +9,6 @@ Partial Class VSCheckBox
             End If
         End If
 
-        Me.Dispose()
         MyBase.Dispose(disposing)
     End Sub
 
