@@ -109,6 +109,10 @@ Public Class VSCheckBox
     ''' the binding handlers.
     ''' </summary>
     Public Overloads Sub Dispose()
+        MyBase.Dispose()
+    End Sub
+
+    Private Sub VSCheckBox_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
         If __ColorMgr IsNot Nothing Then
             __ColorMgr.Dispose()
         End If
@@ -211,6 +215,10 @@ Public Class VSCheckBox
         Dim p_RM As System.Resources.ResourceManager
         Dim p_Icon As Icon
 
+        If Not Me.__GoImage Is Nothing Then
+            Me.__GoImage.Dispose()
+        End If
+
         If Me.__ButtonRightVisible Then
             If (Me.__RightButtonImageList Is Nothing) OrElse (Me.__GoImageIndex = -1) Then
                 p_RM = New System.Resources.ResourceManager("CalreVo.Controls.VSCheckBox", Me.[GetType]().Assembly)
@@ -286,6 +294,8 @@ Public Class VSCheckBox
             __StrFormat.FormatFlags = StringFormatFlags.NoClip
             __LabelZone.Y = 3
             __LabelZone.Height = Me.Height - 4
+        Else
+            __StrFormat.FormatFlags = StringFormatFlags.NoWrap
         End If
 
         Using v_Font As New Font(Me.Font, Me.Font.Style)
@@ -358,7 +368,7 @@ Public Class VSCheckBox
 	''' <summary>
 	''' This keeps the popup inside the working area. For example, with the button at screen X 1800,
 	''' a form 300 wide and a working area 1920 wide, X becomes 1920 - 300 = 1620. Y is handled the
-	''' same way against the height.
+	''' same way against the bottom.
 	''' </summary>
 	Public Function f_Calculer_PopUp_Location(ByVal FormSize As Size, ByVal BtnBounds As Rectangle) As Point
 		Dim p_Rect As Rectangle
@@ -369,14 +379,14 @@ Public Class VSCheckBox
 		p_ScreenSize = System.Windows.Forms.SystemInformation.WorkingArea
 		p_Location = New Point()
 
-		If p_Rect.Left + FormSize.Width > p_ScreenSize.Width Then
-			p_Location.X = p_ScreenSize.Width - FormSize.Width
+		If p_Rect.Left + FormSize.Width > p_ScreenSize.Right Then
+			p_Location.X = p_ScreenSize.Right - FormSize.Width
 		Else
 			p_Location.X = p_Rect.Left
 		End If
 
-		If p_Rect.Top + FormSize.Height > p_ScreenSize.Height Then
-			p_Location.Y = p_ScreenSize.Height - FormSize.Height
+		If p_Rect.Top + FormSize.Height > p_ScreenSize.Bottom Then
+			p_Location.Y = p_ScreenSize.Bottom - FormSize.Height
 		Else
 			p_Location.Y = p_Rect.Top
 		End If
@@ -501,6 +511,7 @@ Public Property LabelText() As String
 
 		Set(ByVal Value As Color)
 			__LineColor = Value
+			Me.Invalidate()
 		End Set
 	End Property
 
@@ -538,6 +549,7 @@ Public Property LabelText() As String
 			Else
 				__GoImageIndex = -1
 			End If
+			Me.__GoImagesInitialized = False
 			Me.Invalidate()
 		End Set
 	End Property
@@ -646,6 +658,7 @@ Public Property LabelText() As String
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
+        MyBase.OnResize(e)
         Me.Invalidate()
     End Sub
 
@@ -667,8 +680,8 @@ Public Property LabelText() As String
     End Sub
 
     ''' <summary>
-    ''' Nothing happens while read-only or while no child control is active. The recorded flag is
-    ''' cleared only when its action runs.
+    ''' Nothing happens while read-only or while no child control is active. The label flag is
+    ''' cleared only when its action runs; a pushed right button is always released.
     ''' </summary>
     Protected Overrides Sub OnMouseUp(ByVal e As System.Windows.Forms.MouseEventArgs)
         MyBase.OnMouseUp(e)
@@ -683,6 +696,9 @@ Public Property LabelText() As String
                     Me.Invalidate(Me.__PushButtonRight)
                     RaiseEvent RightButtonClick()
                 End If
+            ElseIf __RightButtonPushed Then
+                Me.__RightButtonPushed = False
+                Me.Invalidate(Me.__PushButtonRight)
             End If
         End If
     End Sub
@@ -705,8 +721,9 @@ Public Property LabelText() As String
 
 #Region " DataBinding "
     ''' <summary>
-    ''' Source to control. A DBNull value shows as unchecked. Other strings go through Val, so "0",
-    ''' "" or non-numeric text give False, and "1" or "2" give True. Values that are not strings are
+    ''' Source to control. A DBNull value shows as unchecked. "On" and "Off", as Binding_Parse writes
+    ''' them, are read in any case. Other strings go through Val, so "0", "" or other non-numeric
+    ''' text give False, and "1" or "2" give True. Values that are not strings are
     ''' left to the binding's own conversion.
     ''' </summary>
     Private Sub Binding_Convert(ByVal sender As Object, ByVal e As System.Windows.Forms.ConvertEventArgs)
@@ -718,9 +735,9 @@ Public Property LabelText() As String
         Dim p_Str As String
         If TypeOf e.Value Is String Then
             p_Str = CStr(e.Value)
-            If (p_Str.ToLower() = "CheckState_Off") Then
+            If (p_Str.ToLower() = "checkstate_off") OrElse (p_Str.ToLower() = "off") Then
                 e.Value = False
-            ElseIf (p_Str.ToLower() = "CheckState_On") Then
+            ElseIf (p_Str.ToLower() = "checkstate_on") OrElse (p_Str.ToLower() = "on") Then
                 e.Value = True
             Else
                 e.Value = Not (Val(e.Value) = 0)
