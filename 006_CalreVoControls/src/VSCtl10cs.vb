@@ -217,10 +217,13 @@ Public Class VS5LabelsBaseBox
             m_text(i) = p_Source.Text(i)
         Next
         ' Builds a separate Font, so disposing this copy leaves the source's font usable.
+        Dim v_oldFont As Font = m_font
         m_font = New Font(p_Source.Font, p_Source.Font.Style)
+        If Not (v_oldFont Is Nothing) AndAlso Not (v_oldFont Is p_Source.Font) Then v_oldFont.Dispose()
         m_foreColor = p_Source.ForeColor
         m_textAlign = p_Source.TextAlignment
         m_textBrush = p_Source.TextBrush
+        m_leftMargin = p_Source.LeftMargin
     End Sub
 
     Public Overrides Function Clone() As Object
@@ -354,6 +357,7 @@ Public Class VS5LabelsBaseBox
     Protected Overridable Function FormatText(ByVal p_Text As String, ByVal p_Line As Integer) As String
         ' Runs once per line just before DrawString, so the brush set here is the one that line is
         ' drawn with. An override can pick a brush per line.
+        m_textBrushBase.Color = m_foreColor
         m_textBrush = m_textBrushBase
         Return p_Text
     End Function
