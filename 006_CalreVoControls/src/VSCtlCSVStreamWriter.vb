@@ -174,13 +174,13 @@ Public Class VSCtlCSVStreamWriter
     End Sub
 
     ''' <summary>
-    ''' A value that contains the separator, or starts with ag.cge(24189), is wrapped in
+    ''' A value that contains the separator, ag.cge(24189) or a line break is wrapped in
     ''' ag.cge(24189). Each occurrence inside it is replaced by ag.cge(24562). Value must not be
     ''' Nothing.
     ''' </summary>
     Public Sub AddValue(ByVal Value As String)
 
-        If Value.Contains(_sSeparator) OrElse Value.StartsWith(ag.cge(24189)) AndAlso Value.StartsWith(ag.cge(24189)) Then
+        If Value.Contains(_sSeparator) OrElse Value.Contains(ag.cge(24189)) OrElse Value.Contains(vbCr) OrElse Value.Contains(vbLf) Then
 
             m_lstValues.Add(ag.cge(24189) & Value.Replace(ag.cge(24189), ag.cge(24562)) & ag.cge(24189))
 
