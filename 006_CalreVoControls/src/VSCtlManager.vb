@@ -186,8 +186,9 @@ Public Class VSCtlManager
                     iValue &= p_DateTimeBox.BoxDate.ToShortDateString & " " & p_DateTimeBox.BoxDate.ToShortTimeString
             End Select
             m_e.Graphics.DrawString(iValue, p_DateTimeBox.Font, iBrush, iPrintRect, iFormat)
-            iBrush.Dispose()
         End If
+        iBrush.Dispose()
+        iFormat.Dispose()
     End Sub
 
     Public Sub Imprimer_Controle_VSDataComboBox(ByVal p_ComboBox As VSComboBox, ByVal p_Origine As Point)
