@@ -84,7 +84,7 @@ Partial Public Class VSCustomTabPage
         End Set
     End Property
 
-    <DesignerSerializationVisibility(DesignerSerializationVisibility.Content)> Public Property CouleurSpecifique() As Color
+    <DesignerSerializationVisibility(DesignerSerializationVisibility.Visible)> Public Property CouleurSpecifique() As Color
         Get
             ' The sentinel -1 is stored as an ARGB integer, so an unset colour reads back as
             ' Color.FromArgb(-1).
