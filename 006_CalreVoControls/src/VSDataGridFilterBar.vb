@@ -64,6 +64,9 @@ Public Class VSDataGridFilterBar
 
             ' Stored before building the boxes, because ClearBoxes and SetupBoxes read the grid
             ' back through this property.
+            If m_DataGrid IsNot Value Then
+                DetachGrid()
+            End If
             m_DataGrid = Value
             If Value Is Nothing Then
                 ClearBoxes()
@@ -108,6 +111,25 @@ Public Class VSDataGridFilterBar
         m_SyntaxError = False
 
         m_FilterTextChanged = False
+
+    End Sub
+
+    Private Sub DetachGrid()
+
+        If m_DataGrid Is Nothing Then Return
+
+        RemoveHandler m_DataGrid.Resize, AddressOf f_OnResize
+        RemoveHandler m_DataGrid.ColumnMoved, AddressOf f_OnDataGridColumnMoved
+
+        If m_DataGrid.TableStyles.Count > 0 Then
+            For Each DGStyle As DataGridColumnStyle In m_DataGrid.TableStyles(0).GridColumnStyles
+                If TypeOf DGStyle Is VSDataGridTextBoxColumn Then
+                    Dim Col As VSDataGridTextBoxColumn = DirectCast(DGStyle, VSDataGridTextBoxColumn)
+                    RemoveHandler Col.LocationChanged, AddressOf f_OnColumnLocationChanged
+                    RemoveHandler Col.WidthChanged, AddressOf f_OnColumnWidthChanged
+                End If
+            Next
+        End If
 
     End Sub
 
@@ -488,7 +510,7 @@ Public Class VSDataGridFilterBar
                     Box.Left = thisLeft + 2
                     Box.Width = DGStyle.Width - 1
                     Box.BoxWidth = Box.Width
-                    m_FilterBoxes(n).Height = m_FilterBoxes(n).Height + 1
+                    m_FilterBoxes(n).Height = Height
                 End If
                 thisLeft += DGStyle.Width
             Next
@@ -501,7 +523,7 @@ Public Class VSDataGridFilterBar
     ''' </summary>
     Default Public ReadOnly Property FilterText(ByVal Index As Integer) As String
         Get
-            If Index >= 0 And Index <= m_FilterBoxes.GetUpperBound(0) Then
+            If Index >= 0 And Index <= m_FilterBoxes.GetUpperBound(0) AndAlso m_FilterBoxes(Index) IsNot Nothing Then
                 Return m_FilterBoxes(Index).BoxText
             Else
                 Return ""
@@ -515,7 +537,7 @@ Public Class VSDataGridFilterBar
     ''' </summary>
     Public Sub SetFilterText(ByVal index As Integer, ByVal Text As String)
 
-        If index >= 0 And index <= m_FilterBoxes.GetUpperBound(0) Then
+        If index >= 0 And index <= m_FilterBoxes.GetUpperBound(0) AndAlso m_FilterBoxes(index) IsNot Nothing Then
             m_FilterUpdateFlag = True
             m_FilterBoxes(index).BoxText = Text
             m_FilterUpdateFlag = False
@@ -530,7 +552,7 @@ Public Class VSDataGridFilterBar
     ''' </summary>
     Public Sub SetDataValue(ByVal index As Integer, ByVal Text As String, Optional ByVal p_EraseIfEquals As Boolean = True)
 
-        If index >= 0 And index <= m_FilterBoxes.GetUpperBound(0) Then
+        If index >= 0 And index <= m_FilterBoxes.GetUpperBound(0) AndAlso m_FilterBoxes(index) IsNot Nothing Then
             m_FilterUpdateFlag = True
             m_FilterBoxes(index).SetDataValue(Text, p_EraseIfEquals)
             m_FilterUpdateFlag = False
