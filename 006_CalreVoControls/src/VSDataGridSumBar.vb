@@ -71,6 +71,19 @@ Public Class VSDataGridSumBar
   <ComponentModel.DefaultValue(GetType(VSDataGrid), Nothing)>
   Public Property DataGrid() As VSDataGrid
     Set(ByVal value As VSDataGrid)
+      If value Is Nothing AndAlso Me.f_DataGrid IsNot Nothing Then
+        RemoveHandler Me.f_DataGrid.Resize, AddressOf f_OnDataGridResize
+        RemoveHandler Me.f_DataGrid.ColumnMoved, AddressOf Me.f_OnDataGridColumnMoved
+        If Me.f_DataGrid.TableStyles.Count > 0 Then
+          For Each cs As DataGridColumnStyle In Me.f_DataGrid.TableStyles(0).GridColumnStyles
+            Dim tbc As VSDataGridTextBoxColumn = TryCast(cs, VSDataGridTextBoxColumn)
+            If tbc IsNot Nothing Then
+              RemoveHandler tbc.LocationChanged, AddressOf Me.f_OnColumnLocationChanged
+              RemoveHandler tbc.WidthChanged, AddressOf Me.f_OnColumnWidthChanged
+            End If
+          Next
+        End If
+      End If
       Me.f_DataGrid = value
       If value Is Nothing Then
         Call f_DeleteBoxes()
@@ -88,7 +101,7 @@ Public Class VSDataGridSumBar
   Default Public ReadOnly Property SumText(ByVal Index As Integer) As String
     Get
       ' An empty box array has upper bound -1, so every index returns an empty string.
-      If Index >= 0 And Index <= Me.m_SumBox.GetUpperBound(0) Then
+      If Index >= 0 And Index <= Me.m_SumBox.GetUpperBound(0) AndAlso Me.m_SumBox(Index) IsNot Nothing Then
         SumText = Me.m_SumBox(Index).BoxText
       Else
         SumText = ""
@@ -513,14 +526,14 @@ Public Class VSDataGridSumBar
     actleft = CType(tablestyle.GridColumnStyles(0), VSDataGridTextBoxColumn).Left
 
     ' Positions start from the Left of column 0, so column 0 must be a VSDataGridTextBoxColumn
-    ' or the cast above throws. Every text column needs a slot at its index in the box array.
+    ' or the cast above throws. Text columns without a box at their index are skipped.
     For i = 0 To tablestyle.GridColumnStyles.Count - 1
       datagridcolumnstyle = tablestyle.GridColumnStyles(i)
-      If (TypeOf datagridcolumnstyle Is VSDataGridTextBoxColumn) Then
+      If (TypeOf datagridcolumnstyle Is VSDataGridTextBoxColumn) AndAlso i <= Me.m_SumBox.GetUpperBound(0) AndAlso Me.m_SumBox(i) IsNot Nothing Then
         Me.m_SumBox(i).Width = datagridcolumnstyle.Width - 1
         Me.m_SumBox(i).BoxWidth = Me.m_SumBox(i).Width
         Me.m_SumBox(i).Left = actleft + 2    ' size substracted on left objects
-        Me.m_SumBox(i).Height += 1
+        Me.m_SumBox(i).Height = Me.Height
       End If
       actleft += datagridcolumnstyle.Width
     Next i
