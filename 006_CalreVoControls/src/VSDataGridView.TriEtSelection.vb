@@ -103,7 +103,7 @@ Partial Public Class VSDataGridView
             ' An existing entry for this column is cut out, and l_intBeginOfColumn keeps its
             ' position so the new entry goes back to the same place.
             If l_strSortString.Contains(ag.cge(26733) & l_strColumnName) Then
-                l_intBeginOfColumn = l_strSortString.IndexOf(l_strColumnName)
+                l_intBeginOfColumn = l_strSortString.IndexOf(ag.cge(26733) & l_strColumnName) + ag.cge(26733).Length
                 l_intEndOfColumn = l_strSortString.IndexOf(ag.cge(26735), l_intBeginOfColumn)
 
                 If l_intEndOfColumn > 0 Then
@@ -210,9 +210,9 @@ Partial Public Class VSDataGridView
         ClearSort()
 
         For l_lngIndex = 0 To l_aSortStringElements.Length - 1
-            ' Elements are split on single spaces, so " B DESC" gives three parts and is skipped;
-            ' only one- or two-part elements are applied.
-            Dim l_astrSortElement As String() = l_aSortStringElements(l_lngIndex).Split(" "c)
+            ' Elements are trimmed, then split on single spaces; only one- or two-part elements
+            ' are applied.
+            Dim l_astrSortElement As String() = l_aSortStringElements(l_lngIndex).Trim.Split(" "c)
             If l_astrSortElement.Length = 1 Then
                 ' Columns not found by data property name are skipped.
                 l_clsColumn = GetColumnFromDataMember(l_astrSortElement(0))
@@ -826,6 +826,9 @@ Partial Public Class VSDataGridView
         ' If the pending edit cannot be committed, the selection is left as is.
         If IsCurrentCellInEditMode Then
             If Me.EndEdit() = False Then
+                If l_blnNotificationEvent Then
+                    Me.mblnLockSelection = False
+                End If
                 Exit Sub
             End If
         End If
@@ -894,6 +897,7 @@ Partial Public Class VSDataGridView
         Else
             For Each l_objCellule As sDataGridViewCellCoordinate In _SelectedCells.Values
                 If l_objCellule.Column = p_ColumnIndex AndAlso l_objCellule.Row = p_RowIndex Then
+                    mblnLockSelection = False
                     Exit Sub
                 End If
             Next
