@@ -94,7 +94,7 @@ Partial Public Class VSDataGridView
         ' A new range replaces every row, column and cell selection unless it is added to an
         ' existing cell selection.
         If Not (p_blnAjoute) OrElse (m_TypeSelection <> eDataGridViewTypeSelection.Cellule) Then
-            DesactiverSelection(eDataGridViewTypeSelection.Tout)
+            DesactiverSelection(eDataGridViewTypeSelection.Tout, False)
         End If
 
         ' The anchor is read before DesactiverSelection below, which may reset
@@ -622,12 +622,12 @@ Partial Public Class VSDataGridView
 
             ' A single copied value is written into every selected cell. The column must not be
             ' read-only, and its ValueType must be exactly the runtime type of the value, with no
-            ' conversion.
+            ' conversion. An empty value is written into any writable cell.
             If _CopieEnCours.Count = 1 Then
                 p_objValue = _CopieEnCours(0).Value
                 For Each pc_cell In SelectedCells
 
-                    If Not (DirectCast(pc_cell.OwningColumn, DataGridViewColumn).ReadOnly) AndAlso pc_cell.OwningColumn.ValueType Is p_objValue.GetType Then
+                    If Not (DirectCast(pc_cell.OwningColumn, DataGridViewColumn).ReadOnly) AndAlso (p_objValue Is Nothing OrElse pc_cell.OwningColumn.ValueType Is p_objValue.GetType) Then
                         ' The cell is recorded in the undo step before its value is replaced, so
                         ' the old value can be restored.
                         _UndoRedo.CurrentModification.AddModification(pc_cell)
@@ -663,8 +663,9 @@ Partial Public Class VSDataGridView
 
 
                     ' Here the type test compares the runtime type of the target's current value
-                    ' with the copied value, not the column's ValueType.
-                    If Not (Me.Columns(pc_cell.ColumnIndex).ReadOnly) AndAlso (pc_cell.Value.GetType Is pCellCopy.Value.GetType) Then
+                    ' with the copied value, not the column's ValueType. An empty target takes any
+                    ' copied value.
+                    If Not (Me.Columns(pc_cell.ColumnIndex).ReadOnly) AndAlso (pc_cell.Value Is Nothing OrElse pc_cell.Value.GetType Is pCellCopy.Value.GetType) Then
                         _UndoRedo.CurrentModification.AddModification(pc_cell)
                         pc_cell.Value = pCellCopy.Value
                         l_StructPaste = New sDataGridViewPaste
@@ -799,7 +800,7 @@ Partial Public Class VSDataGridView
         If m_CopySetReference Then
             c.CopyReference = True
         End If
-
+        Return True
     End Function
 
     Private Function AddToCopy(ByRef c As VsDataGridViewCell, p_TypeSelect As eDataGridViewTypeSelection) As Boolean
