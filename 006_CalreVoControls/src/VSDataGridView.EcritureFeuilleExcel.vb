@@ -158,6 +158,7 @@ Partial Public Class VSDataGridView
 
             'Export du header en cloumn
             For Each rowHeaderCol As VSDataGridViewColumn In Me.RowTemplate.HeaderCell.Columns.Values
+                If Not rowHeaderCol.ExportVisible Then Continue For
                 LastColumn += 1
                 Dim value = Me.Item(i_row)(rowHeaderCol.Index).Value
                 Ws_Target.Cells(row + i_row + 1, LastColumn).HorizontalAlignment = "-4108"
@@ -250,7 +251,7 @@ Partial Public Class VSDataGridView
             wksheet.Borders(c).Weight = -4138
         Next
 
-        If Me.BorderStyle <> DataGridViewCellBorderStyle.None Then
+        If Me.CellBorderStyle <> DataGridViewCellBorderStyle.None Then
             wksheet.Borders(11).LineStyle = 1
             wksheet.Borders(11).Weight = 2
             wksheet.Borders(12).LineStyle = 1
