@@ -32,25 +32,25 @@ Partial Public Class VSDataGridView
 				Case "System.DateTime"
 					Dim p_pattern = "M/d/yyyy"
 					p_DataValue = CDate(p_DataValue).ToString(p_pattern)
-				Case "System.[DateTimeOffest]"
+				Case "System.DateTimeOffset"
 					Dim p_pattern = "M/d/yyyy"
-					p_DataValue = CDate(p_DataValue).ToString(p_pattern)
+					p_DataValue = CType(p_DataValue, DateTimeOffset).ToString(p_pattern)
 				Case "System.TimeSpan"
 					Dim p_pattern = "h:mm tt"
-					p_DataValue = CType(p_DataValue, TimeSpan).ToString(p_pattern)
+					p_DataValue = Date.MinValue.Add(CType(p_DataValue, TimeSpan)).ToString(p_pattern)
 				' A numeric value in a date/time column is taken as a count of minutes.
 				Case "System.Decimal", "System.Int32", "System.Int64"
 					Dim p_pattern = "h:mm tt"
 					Dim p_TimeSpanVal As TimeSpan
 					p_TimeSpanVal = TimeSpan.FromMinutes(CInt(p_DataValue))
-					p_DataValue = p_TimeSpanVal.ToString(p_pattern)
+					p_DataValue = Date.MinValue.Add(p_TimeSpanVal).ToString(p_pattern)
 			End Select
 			Return p_DataValue
 
 		Else
 			Select Case p_DataValue.GetType()
 				Case GetType(System.DateTime)
-					Return String.Format(p_DataValue, _
+					Return CDate(p_DataValue).ToString( _
 																Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortDatePattern & " " & _
 																Globalization.CultureInfo.CurrentCulture.DateTimeFormat.ShortTimePattern)
 				Case GetType(System.Decimal)
@@ -93,7 +93,7 @@ Partial Public Class VSDataGridView
 
 			p_ExcelWS.Range(f_Excel_GetRangeText(1, 2, 1, p_Column_Size)).unhide()
 			p_Column_Header_Ref = p_ExcelWS.Cells(1, 1)
-			p_Column_Header_Ref.Name = p_FileName_PIC_ComboBox_Values
+			p_Column_Header_Ref.Value = p_FileName_PIC_ComboBox_Values
 			p_Column_Header_Ref.Font.Bold = True
 			p_Column_Header_Ref.HorizontalAlignment = -4108 'xlCenter
 			p_Range = p_ExcelWS.Range(f_Excel_GetRangeText(1, 2, 1, p_Column_Size))
@@ -108,8 +108,9 @@ Partial Public Class VSDataGridView
 
 
 		If Not String.IsNullOrWhiteSpace(p_FileName_PIC_Excel_Export1) Then
+			p_Column_Count = p_Column_Count + 1
 			p_Column_Header_Ref = p_ExcelWS.Cells(2, 1)
-			p_Column_Header_Ref.Name = p_FileName_PIC_Excel_Export1
+			p_Column_Header_Ref.Value = p_FileName_PIC_Excel_Export1
 			p_Column_Header_Ref.Font.Bold = True
 			p_Column_Header_Ref.HorizontalAlignment = -4108 'xlCenter
 
@@ -118,7 +119,7 @@ Partial Public Class VSDataGridView
 		If Not p_FileName_PIC_Excel_Export2.Equals("") Then
 			p_ExcelWS.Range(f_Excel_GetRangeText(3, 2, 3, p_Column_Size)).unhide()
 			p_Column_Header_Ref = p_ExcelWS.Cells(3, 2)
-			p_Column_Header_Ref.Name = p_FileName_PIC_Excel_Export2
+			p_Column_Header_Ref.Value = p_FileName_PIC_Excel_Export2
 			p_Column_Header_Ref.Font.Bold = True
 			p_Column_Header_Ref.HorizontalAlignment = -4108 'xlCenter
 
@@ -129,10 +130,10 @@ Partial Public Class VSDataGridView
 		'Create the export list rows of the Excel sheet.
 		For Each p_DataGridViewColumn_Export As String In p_Excel_Export_List
 
-			' Each list entry is written one row above the current counter, in column 2, and the
+			' Each list entry is written at the current counter row, in column 2, and the
 			' counter then advances.
-			p_Column_Header_Ref = p_ExcelWS.Cells(p_Column_Count - 1, 2)
-			p_Column_Header_Ref.Name = p_DataGridViewColumn_Export
+			p_Column_Header_Ref = p_ExcelWS.Cells(p_Column_Count, 2)
+			p_Column_Header_Ref.Value = p_DataGridViewColumn_Export
 			p_Column_Header_Ref.Font.Bold = False
 			p_Column_Count = p_Column_Count + 1
 
@@ -392,7 +393,7 @@ Partial Public Class VSDataGridView
 					p_ExcelWorkbook.getCurrentController.getFrame.getContainerWindow.setVisible(True)
 					p_ExcelWorkbook.unlockControllers()
 				Else
-					p_ExcelWorkbook.dispose()
+					If p_ExcelWorkbook IsNot Nothing Then p_ExcelWorkbook.dispose()
 					If p_CreateThisApp Then
 						p_ExcelDesktop.terminate()
 					End If
