@@ -49,6 +49,7 @@ Partial Public Class VSDataGridView
 
         Dim CellValue As Object
         Dim iDuration As Integer
+        Dim dPercent As Double
         Dim lCellFormat As String
         Dim NumberDecimalFormat As String
         Dim sDateMin As Date
@@ -328,11 +329,11 @@ Partial Public Class VSDataGridView
                 ElseIf Col.ColumnType = eTextBoxColumnType.Boolean Then
                     Cell.Value = CBool(CellValue)
                 ElseIf Col.ColumnType = eTextBoxColumnType.Pourcent Then
-                    ' Whole-number percentages are scaled for the % format. Example: 25 → 0.25
-                    ' shows as 25%. Values that do not parse as Integer leave the cell
+                    ' Percentages are scaled for the % format. Example: 25 → 0.25
+                    ' shows as 25%. Values that do not parse as a number leave the cell
                     ' unwritten.
-                    If Integer.TryParse(CellValue, iDuration) Then
-                        Cell.Value = iDuration / 100
+                    If Double.TryParse(CellValue, dPercent) Then
+                        Cell.Value = dPercent / 100
                     End If
                 ElseIf Col.ColumnType = eTextBoxColumnType.String Then
                     Cell.Value = CStr(CellValue)
