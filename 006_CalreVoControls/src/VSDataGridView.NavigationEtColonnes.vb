@@ -148,8 +148,8 @@ Partial Public Class VSDataGridView
         ' NullReferenceException. Only CellSelect and FullColumnSelect move.
         Dim i_colDispInd = CInt(Columns(CurrentCell.ColumnIndex).DisplayIndex)
         Dim i_VSCol = Me.getColumnByDisplayOrder(i_colDispInd - 1)
-        Dim i_colInd As Integer = 0
-        ' With no column to the left, i_colInd stays 0 and the move goes to column index 0.
+        Dim i_colInd As Integer = -1
+        ' With no column to the left, i_colInd stays -1 and no move is made.
         If Not i_VSCol Is Nothing Then
             i_colInd = i_VSCol.Index
         End If
@@ -166,8 +166,8 @@ Partial Public Class VSDataGridView
     Public Sub MoveColumnRight()
         Dim i_colDispInd = CInt(Columns(CurrentCell.ColumnIndex).DisplayIndex)
         Dim i_VSCol = Me.getColumnByDisplayOrder(i_colDispInd + 1)
-        Dim i_colInd As Integer = 0
-        ' With no column to the right, i_colInd stays 0 and the move goes to column index 0.
+        Dim i_colInd As Integer = ColumnCount
+        ' With no column to the right, i_colInd stays ColumnCount and no move is made.
         If Not i_VSCol Is Nothing Then
             i_colInd = i_VSCol.Index
         End If
@@ -245,7 +245,7 @@ Partial Public Class VSDataGridView
         ' The caller's flag is ignored: the base call always receives False.
         p_blnException = False
         Me.DesactiverSelection(eDataGridViewTypeSelection.Tout, True)
-        MyBase.ClearSelection(p_intRow, p_intColumns, p_blnException)
+        MyBase.ClearSelection(p_intColumns, p_intRow, p_blnException)
         Update()
     End Sub
 
@@ -606,6 +606,7 @@ Partial Public Class VSDataGridView
         ' Raised only after rows, groups and columns are all emptied, so handlers see an empty
         ' grid.
         RaiseEvent Reseted(Me, EventArgs.Empty)
+        Return True
     End Function
 
     Private Function GetMaxColumnHeaderHeight() As Integer
