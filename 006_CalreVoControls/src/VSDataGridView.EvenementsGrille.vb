@@ -179,7 +179,7 @@ Partial Public Class VSDataGridView
         If MultiSelect Then mbSelectionDown = True
 
         If IsCurrentCellInEditMode Then
-            If p_EventArgs.RowIndex >= 0 OrElse p_EventArgs.RowIndex < MyBase.Rows.Count Then
+            If p_EventArgs.RowIndex >= 0 AndAlso p_EventArgs.RowIndex < MyBase.Rows.Count Then
                 ' The edit is committed only when the click lands on another cell.
                 If CurrentCell.RowIndex <> p_EventArgs.RowIndex OrElse CurrentCell.ColumnIndex <> p_EventArgs.ColumnIndex Then
                     EndEdit(True)
@@ -789,8 +789,9 @@ Partial Public Class VSDataGridView
     Protected Overrides Function ProcessKeyPreview(ByRef m As System.Windows.Forms.Message) As Boolean
         ' The low 16 bits of WParam hold the virtual-key code. A WParam of &H26 gives Keys.Up.
         Dim eKeyCode As Keys = CType(CInt(m.WParam) And 65535, Keys)
+        Const WM_KEYDOWN As Integer = &H100
         ' GESTION ACTION FLECHE HAUT/BAS = Validtion de la modification via touche direction
-        If eKeyCode = Keys.Up OrElse eKeyCode = Keys.Down Then
+        If m.Msg = WM_KEYDOWN AndAlso (eKeyCode = Keys.Up OrElse eKeyCode = Keys.Down) Then
             Dim oColumnIndex, oRowIndex As Integer
             Dim oCurControl As Object = Nothing
             oColumnIndex = -1
@@ -898,15 +899,15 @@ Partial Public Class VSDataGridView
         Select Case SelectionMode
             Case DataGridViewSelectionMode.CellSelect
                 Dim iRow, iColumn As Integer
-                ' p_row = Rows.Count wraps to row 0 in the next column. p_Column =
-                ' Columns.Count wraps to column 0.
+                ' p_row = Rows.Count wraps to row 0 in the next column. The last column
+                ' wraps to column 0.
                 If p_row = Rows.Count Then
                     iRow = 0
-                    If p_Column = Columns.Count Then
+                    If p_Column = Columns.Count - 1 Then
                         iColumn = 0
                     Else
                         iColumn = p_Column + 1
-                        While Not Columns(p_Column).Visible
+                        While Not Columns(iColumn).Visible
                             iColumn = iColumn + 1
                             If iColumn = Columns.Count Then iColumn = 0
                         End While
