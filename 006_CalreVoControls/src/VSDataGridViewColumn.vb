@@ -797,13 +797,13 @@ Public Class VSDataGridViewColumn
                     If _thousands = False Then
                         _format = New String("0"c, 1)
                     Else
-                        _format = New String("#"c, 3)
+                        _format = "#,##0"
                     End If
                 Case eTextBoxColumnType.Decimal
                     If _thousands Then
-                        _format = New String("#"c, 3).PadRight(_DecimalDigits + 4, "0"c)
+                        _format = "#,##0" + If(_DecimalDigits > 0, "." + New String("0"c, _DecimalDigits), "")
                     Else
-                        _format = New String("#"c, 1).PadRight(_DecimalDigits + 2, "0"c)
+                        _format = "0" + If(_DecimalDigits > 0, "." + New String("0"c, _DecimalDigits), "")
                     End If
                     ' Units are wrapped in single quotes so that their characters print
                     ' literally and are not read as format placeholders. For example,
