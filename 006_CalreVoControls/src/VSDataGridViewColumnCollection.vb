@@ -95,6 +95,7 @@ Public Class VSDataGridViewColumnCollection
         m_Parent.ColumnSelectionRemove(item.Index)
         m_Parent.GetCopieEnCours.Clear()
         Me.Columns.Remove(item)
+        Return True
 
     End Function
 
@@ -169,8 +170,8 @@ Public Class VsDataGridViewColumnEnumerator
     Public Function MoveNext() As Boolean Implements System.Collections.IEnumerator.MoveNext
         m_Position += 1
 
-        ' Count is read again on every call, and the walk ends once the position equals it.
-        If m_Position = m_StudentCollection.Count Then
+        ' Count is read again on every call, and the walk ends once the position reaches it.
+        If m_Position >= m_StudentCollection.Count Then
             Return False
         Else
             m_Current = m_StudentCollection.Columns(m_Position)
