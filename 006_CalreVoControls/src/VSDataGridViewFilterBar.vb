@@ -113,6 +113,13 @@ Partial Public Class VSDataGridViewFilterBar
             Return mDataGridView
         End Get
         Set(ByVal value As CalreVo.Controls.VSDataGridView)
+            If mDataGridView IsNot Nothing Then
+                RemoveHandler mDataGridView.Resize, AddressOf Form_Resize
+                RemoveHandler mDataGridView.ColumnDisplayIndexChanged, AddressOf f_OnDataGridColumnMoved
+                RemoveHandler mDataGridView.ColumnDisplayIndexChanged, AddressOf f_OnColumnWidthChanged
+                RemoveHandler mDataGridView.Scroll, AddressOf f_OnScroll
+                RemoveHandler mDataGridView.ColumnWidthChanged, AddressOf f_OnColumnWidthChanged
+            End If
             mDataGridView = value
             If value Is Nothing Then
                 ClearControlObjects()
@@ -133,7 +140,7 @@ Partial Public Class VSDataGridViewFilterBar
 
     Public Overloads ReadOnly Property FilterText(ByVal Index As Integer) As String
         Get
-            If Index >= 0 And Index <= FilterTextBox.GetUpperBound(0) Then
+            If (Index >= 0 And Index <= FilterTextBox.GetUpperBound(0)) AndAlso FilterTextBox(Index) IsNot Nothing Then
                 Return FilterTextBox(Index).BoxText
             Else
                 Return ""
@@ -143,7 +150,7 @@ Partial Public Class VSDataGridViewFilterBar
 
     Public Sub SetFilterText(ByVal index As Integer, ByVal Text As String)
         If index >= 0 And index <= FilterTextBox.GetUpperBound(0) Then
-            If FilterTextBox(index).Visible Then
+            If FilterTextBox(index) IsNot Nothing AndAlso FilterTextBox(index).Visible Then
                 ' mInsertionPending makes FilterValidated ignore this programmatic change.
                 ' m_nb_filtre is kept in step so a later validation does not report it as new. No
                 ' filter is rebuilt here; call BuildFilter afterwards. Hidden boxes are left
@@ -231,11 +238,13 @@ Partial Public Class VSDataGridViewFilterBar
         For Index = 0 To FilterTextBox.GetUpperBound(0)
             ' Handlers are detached before the box is disposed, so a disposed box never calls back
             ' into the bar.
-            RemoveHandler FilterTextBox(Index).KeyUp, AddressOf FilterKeyUp
-            RemoveHandler FilterTextBox(Index).Validated, AddressOf FilterValidated
-            Me.Controls.Remove(FilterTextBox(Index))
-            FilterTextBox(Index).Dispose()
-            FilterTextBox(Index) = Nothing
+            If FilterTextBox(Index) IsNot Nothing Then
+                RemoveHandler FilterTextBox(Index).KeyUp, AddressOf FilterKeyUp
+                RemoveHandler FilterTextBox(Index).Validated, AddressOf FilterValidated
+                Me.Controls.Remove(FilterTextBox(Index))
+                FilterTextBox(Index).Dispose()
+                FilterTextBox(Index) = Nothing
+            End If
         Next
         ' Both arrays are emptied together; they must always have the same length.
         ReDim FilterTextBox(-1)
@@ -248,7 +257,7 @@ Partial Public Class VSDataGridViewFilterBar
     End Sub
 
     Private Function DataGridViewHasAtLeastOneColumn() As Boolean
-        Return mDataGridView.Columns.Count > 0
+        Return mDataGridView IsNot Nothing AndAlso mDataGridView.Columns.Count > 0
     End Function
 
     Private Sub BuildControlObjects()
@@ -648,7 +657,9 @@ Partial Public Class VSDataGridViewFilterBar
         For Index = 0 To FilterTextBox.GetUpperBound(0)
             ' Every box is cleared, hidden ones included, but m_nb_filtre is not updated. The
             ' events below fire even if no filter was set.
-            FilterTextBox(Index).BoxText = ""
+            If FilterTextBox(Index) IsNot Nothing Then
+                FilterTextBox(Index).BoxText = ""
+            End If
         Next
 
         'Initialize filter
