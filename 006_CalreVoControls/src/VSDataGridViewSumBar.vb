@@ -37,6 +37,7 @@ Public Class VSDataGridViewSumBar
 		_isUpdating = False
 		_sumBackColor = Color.LemonChiffon
 		_sumForeColor = Color.Black
+		_sumErrorBackColor = Color.LightSalmon
 	End Sub
 #End Region
 	<System.ComponentModel.DefaultValue(GetType(String), "")>
@@ -58,6 +59,12 @@ Public Class VSDataGridViewSumBar
 			If _dataGridView IsNot Nothing Then
 				RemoveHandler _dataGridView.Calculate, New VSDataGridView.CalculateEventHandler(AddressOf OnGridCalculate)
 				RemoveHandler _dataGridView.Reseted, New VSDataGridView.ResetedEventHandler(AddressOf OnGridReseted)
+				RemoveHandler _dataGridView.Resize, New System.EventHandler(AddressOf OnGridResize)
+				RemoveHandler _dataGridView.ColumnDisplayIndexChanged, New System.Windows.Forms.DataGridViewColumnEventHandler(AddressOf f_OnDataGridColumnMoved)
+				RemoveHandler _dataGridView.Scroll, New System.Windows.Forms.ScrollEventHandler(AddressOf f_OnScroll)
+				RemoveHandler _dataGridView.ColumnWidthChanged, New System.Windows.Forms.DataGridViewColumnEventHandler(AddressOf f_OnColumnWidthChanged)
+				RemoveHandler _dataGridView.ColumnDisplayIndexChanged, New System.Windows.Forms.DataGridViewColumnEventHandler(AddressOf f_OnColumnWidthChanged)
+				RemoveHandler _dataGridView.DataModified, New VSDataGridView.DataModifiedEventHandler(AddressOf OnDataModified)
 			End If
 			_dataGridView = Value
 			If _dataGridView IsNot Nothing Then
@@ -208,7 +215,7 @@ Public Class VSDataGridViewSumBar
 					Case eTextBoxColumnType.Integer
 						.RightUnit = " / " + Column.MaxValue.ToString()
 					Case eTextBoxColumnType.IntTimeSpan, eTextBoxColumnType.MinTimeSpan
-						.RightUnit = " / " + TimeSpan.FromMinutes(Column.MaxValue).ToString("h:mm")
+						.RightUnit = " / " + TimeSpan.FromMinutes(Column.MaxValue).ToString("h\:mm")
 					Case Else
 						.RightUnit = " / " + Column.MaxValue.ToString()
 				End Select
