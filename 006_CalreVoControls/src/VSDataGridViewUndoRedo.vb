@@ -228,11 +228,16 @@ Public Class vsDataGridViewUndoRedoCollection
     ''' <returns>la nouvelle modification</returns>
     Public Function Add() As VSDataGridViewUndoRedo
 
-        ' Each new step is linked after the current one and becomes current. Any earlier Follower
+        ' Each new step is linked after the current step, or after its Precedent when the current
+        ' step is at its start position, and becomes current. Any earlier Follower
         ' of the current step is replaced, so the steps that could be redone from there drop out
         ' of the chain. Before the first Add there is no current step, and Undo, Redo and both
         ' checks return False.
         Dim l_Modification As New VSDataGridViewUndoRedo(m_Grid)
+
+        If Not m_ModificationCourante Is Nothing AndAlso m_ModificationCourante.StartPosition Then
+            m_ModificationCourante = m_ModificationCourante.Precedent
+        End If
 
         If m_ModificationCourante Is Nothing Then
             'Première modification
