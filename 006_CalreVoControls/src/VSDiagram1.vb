@@ -1029,8 +1029,7 @@ Public Class VSDiagram1
         If _MaxBottomStackBoxIdArray(Id_Relation) = Id_Box Then
             Return f_AddLink(Id_Link, _NbLevels - 2, _Max_Id_Central_Box, _NbLevels - 1, Id_Box, Id_Relation, False)
         End If
-        f_AddStackLink(Id_Link, NbLevels - 2, _Max_Id_Central_Box, _NbLevels - 1, Id_Box, Id_Relation, False)
-        Return Nothing
+        Return f_AddStackLink(Id_Link, NbLevels - 2, _Max_Id_Central_Box, _NbLevels - 1, Id_Box, Id_Relation, False)
     End Function
 
     Public Sub Clear()
@@ -1043,6 +1042,7 @@ Public Class VSDiagram1
         'Réinitialise les paramètres du controles
         Me._Max_Id_Central_Box = -1
         Me._Built = False
+        Me._StackExists = False
         Me._Max_Relation = -1
         ' The header arrays go back to empty, so SetMaxRelation must be called again before
         ' stacking.
