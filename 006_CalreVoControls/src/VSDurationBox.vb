@@ -163,6 +163,12 @@ Public Class VSDurationBox
             e.Cancel = True
         End If
     End Sub
+    Private Sub OnBoxKeyPress(ByVal sender As Object, ByVal e As KeyPressEventArgs) Handles UpDownBox1.KeyPress, UpDownBox2.KeyPress
+        RaiseEvent KeyPress(Me, e)
+    End Sub
+    Private Sub OnBoxKeyUp(ByVal sender As Object, ByVal e As KeyEventArgs) Handles UpDownBox1.KeyUp, UpDownBox2.KeyUp
+        RaiseEvent KeyUp(Me, e)
+    End Sub
     Private Sub OnValidated(ByVal sender As Object, ByVal e As EventArgs) Handles UpDownBox1.Validated, UpDownBox2.Validated
         ' Traite le changement de champ
         RaiseEvent Validated(Me, e)
