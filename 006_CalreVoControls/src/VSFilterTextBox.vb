@@ -41,6 +41,7 @@ Public Class VSFilterTextBox
 
 #Region "Methods publiques"
     Public Overloads Sub Dispose()
+        MyBase.Dispose()
     End Sub
 #End Region
 
@@ -248,7 +249,7 @@ Public Class VSFilterTextBox
     ''' </summary>
     Public Function GetOneValue() As String
         If ContainsOneValue() Then
-            Return Me.BoxText.Replace(" (?)", "").Trim
+            Return Me.BoxText.Replace(m_strFilterErrorFlag, "").Trim
         Else
             Return ""
         End If
@@ -394,13 +395,13 @@ Public Class VSFilterTextBox
                     If Not String.IsNullOrEmpty(m_strSQLDateFormat) Then
                         Return "'" & dtmDate.ToString(m_strSQLDateFormat) & "'"
                     Else
-                        Return String.Empty
+                        Return "'" & dtmDate.ToString("yyyy-MM-dd") & "'"
                     End If
                 Else
                     Return "CONVERT(DATETIME, '" & dtmDate.ToString("yyyy-MM-dd 00:00:00") & "', 102)"
                 End If
             Case Else
-                Return "#" & dtmDate.ToString("dd/MM/yyyy") & "#"
+                Return "#" & dtmDate.ToString("MM/dd/yyyy") & "#"
         End Select
     End Function
 
@@ -520,11 +521,11 @@ Public Class VSFilterTextBox
                     Case "="
                         p_strValue = CStr(iEndMonth)
                     Case ">"
-                        p_strValue = CStr(iStartMonth)
+                        p_strValue = CStr(iEndMonth)
                     Case ">="
                         p_strValue = CStr(iStartMonth)
                     Case "<"
-                        p_strValue = CStr(iEndMonth)
+                        p_strValue = CStr(iStartMonth)
                     Case "><"
                         p_strOperator = "between"
                         p_strValue = "" & CStr(iStartMonth) & " and " & CStr(iStartMonth + 1) & " and " & CStr(iEndMonth) & ")"
