@@ -103,7 +103,7 @@ Public Class VSImageComboBox
     Default Public Property ItemImageIndex(ByVal p_ItemIndex As Object) As Object
         Get
             Dim v_ImageIndex As Integer = -1
-            m_ItemImageIndex.TryGetValue(p_ItemIndex, v_ImageIndex)
+            If Not m_ItemImageIndex.TryGetValue(p_ItemIndex, v_ImageIndex) Then v_ImageIndex = -1
             Return v_ImageIndex
         End Get
         Set(ByVal Value As Object)
@@ -206,8 +206,8 @@ Public Class VSImageComboBox
         Dim itemRect As Rectangle = New Rectangle
         Dim drawBrush As SolidBrush
 
-        ' The offset is taken as an absolute X and not added to Bounds.X.
-        itemRect.X = Offset
+        ' The offset is added to Bounds.X.
+        itemRect.X = e.Bounds.X + Offset
         itemRect.Y = e.Bounds.Y
         ' The text gets what the image leaves; a 200-pixel item with offset 18 leaves 182
         ' pixels.
@@ -285,6 +285,7 @@ Public Class VSImageComboBox
 
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
         'Redessine pour gérer le redimensionnement dynamique des éléments
+        MyBase.OnResize(e)
         Me.Invalidate()
     End Sub
 
@@ -321,7 +322,7 @@ Public Class VSImageComboBox
 
                 Else
                     Dim index As Integer = -1
-                    m_ItemImageIndex.TryGetValue(e.Index, index)
+                    If Not m_ItemImageIndex.TryGetValue(e.Index, index) Then index = -1
 
                     offsetX = DrawImageItemList(e.Graphics, e.Bounds, index)
                 End If
