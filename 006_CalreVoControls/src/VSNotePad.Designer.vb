@@ -205,9 +205,9 @@ Partial Class VSNotePad
         Me.ts_Paste.Alignment = System.Windows.Forms.ToolStripItemAlignment.Right
         Me.ts_Paste.AutoToolTip = False
         Me.ts_Paste.DisplayStyle = System.Windows.Forms.ToolStripItemDisplayStyle.Image
-        Me.ts_Paste.Image = CType(resources.GetObject("ts_Cut.Image"), System.Drawing.Image)
+        Me.ts_Paste.Image = CType(resources.GetObject("ts_Delete.Image"), System.Drawing.Image)
         Me.ts_Paste.ImageTransparentColor = System.Drawing.Color.Magenta
-        Me.ts_Paste.Name = "ts_Cut"
+        Me.ts_Paste.Name = "ts_Delete"
         Me.ts_Paste.Size = New System.Drawing.Size(23, 22)
         '
         'ts_Copy
