@@ -157,16 +157,35 @@ Public Class VSNotePad
         End If
         If m_stringFormat IsNot Nothing Then
             m_stringFormat.Dispose()
+            m_stringFormat = Nothing
         End If
         If ToolTip IsNot Nothing Then
             ToolTip.RemoveAll()
             ToolTip.Dispose()
+            ToolTip = Nothing
         End If
         If m_LabelFont IsNot Nothing Then
             m_LabelFont.Dispose()
             m_LabelFont = Nothing
         End If
+        MyBase.Dispose()
 
+    End Sub
+
+    Private Sub VSNotePad_Disposed(ByVal sender As Object, ByVal e As System.EventArgs) Handles Me.Disposed
+        If m_stringFormat IsNot Nothing Then
+            m_stringFormat.Dispose()
+            m_stringFormat = Nothing
+        End If
+        If ToolTip IsNot Nothing Then
+            ToolTip.RemoveAll()
+            ToolTip.Dispose()
+            ToolTip = Nothing
+        End If
+        If m_LabelFont IsNot Nothing Then
+            m_LabelFont.Dispose()
+            m_LabelFont = Nothing
+        End If
     End Sub
 
 #End Region
@@ -202,7 +221,7 @@ Public Class VSNotePad
     End Property
 
     <Category("Box"), _
-    DefaultValue(False), _
+    DefaultValue(True), _
     Description("Active ou non la mise à l'échelle automatique par rapport aux propriétés d'affichage de l'ordinateur.")> _
      Public Property Autoscaling() As Boolean
         Get
@@ -242,7 +261,9 @@ Public Class VSNotePad
         Set(ByVal Value As Font)
             ' The setter stores its own copy, so the caller keeps ownership of the font it
             ' passed in.
+            Dim vl_OldFont As Font = m_LabelFont
             m_LabelFont = New Font(Value, Value.Style)
+            If vl_OldFont IsNot Nothing Then vl_OldFont.Dispose()
             Invalidate()
         End Set
     End Property
@@ -359,7 +380,7 @@ Public Class VSNotePad
         End Get
         Set(ByVal Value As String)
             ' Se positionner en TEXT en cas de contenu non RTF
-            If Value.StartsWith("{\rtf") Then
+            If Value IsNot Nothing AndAlso Value.StartsWith("{\rtf") Then
                 VsRichTextBox1.Rtf = Value
             Else
                 VsRichTextBox1.Text = Value
@@ -673,6 +694,7 @@ Public Class VSNotePad
             End If
 
         End With
+        openFileDlg.Dispose()
 
     End Sub
     ''' <summary>
@@ -789,6 +811,7 @@ Public Class VSNotePad
         Call ComputeScale()
         Call ComputeSize()
         Call DrawControl(pe.Graphics)
+        MyBase.OnPaint(pe)
     End Sub
 
     ''' <summary>
@@ -798,6 +821,7 @@ Public Class VSNotePad
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
         ' redessiner
         Invalidate()
+        MyBase.OnResize(e)
     End Sub
 
     ''' <summary>
@@ -817,6 +841,10 @@ Public Class VSNotePad
             ts_NotePad.Visible = False
             lbl_ToolBar.Visible = True
         End If
+    End Sub
+
+    Private Sub VsRichTextBox1_KeyDown(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyEventArgs) Handles VsRichTextBox1.KeyDown
+        RaiseEvent KeyDown(Me, e)
     End Sub
 
     Protected Overridable Sub VsRichTextBox_KeyPress(ByVal sender As Object, ByVal e As System.Windows.Forms.KeyPressEventArgs) Handles VsRichTextBox1.KeyPress
