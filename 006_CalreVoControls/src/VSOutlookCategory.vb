@@ -37,7 +37,7 @@ Public Class VSOutlookCategory
         _Buttons = New VSOutlookButtonCollection(Me)
     End Sub
 
-    <DefaultValue(10)> _
+    <DefaultValue(1)> _
     Public Property ButtonSpacing() As Integer
         Get
             Return _ButtonSpacing
