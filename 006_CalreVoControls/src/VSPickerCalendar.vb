@@ -74,6 +74,12 @@ Public Class VSPickerCalendar
 
             dlg.Dispose()
         End If
+
+        If calendarDropDown IsNot Nothing Then
+            RemoveHandler calendarDropDown.Closing, AddressOf host_Closing
+
+            calendarDropDown.Dispose()
+        End If
     End Sub
 
     ''' <summary>
@@ -255,7 +261,6 @@ Public Class VSPickerCalendar
 
                 .BackColor = calendarBackColor
                 .ForeColor = calendarForeColor
-                .BackColor = SystemColors.Info
                 ' Clone gives a writable copy, so settings made through the calendar's culture
                 ' leave the thread's current culture untouched.
                 .Culture = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
@@ -269,6 +274,7 @@ Public Class VSPickerCalendar
 
             AddHandler dropdown.GotFocus, AddressOf host_GotFocus
             AddHandler dropdown.LostFocus, AddressOf host_GotFocus
+            AddHandler dropdown.DblClicked, AddressOf host_DblClicked
 
             calendarHostControl = dropdown.getCalendarHost()
 
@@ -289,7 +295,11 @@ Public Class VSPickerCalendar
 
         ' A new drop-down is made on every showing. The handler is detached from the old one
         ' first so it no longer calls host_Closing.
-        If calendarDropDown IsNot Nothing Then RemoveHandler calendarDropDown.Closing, AddressOf host_Closing
+        If calendarDropDown IsNot Nothing Then
+            RemoveHandler calendarDropDown.Closing, AddressOf host_Closing
+            calendarDropDown.Items.Remove(calendarHostControl)
+            calendarDropDown.Dispose()
+        End If
 
         calendarDropDown = New ToolStripDropDown
 
@@ -347,7 +357,6 @@ Public Class VSPickerCalendar
 
                 .BackColor = calendarBackColor
                 .ForeColor = calendarForeColor
-                .BackColor = SystemColors.Info
                 .Culture = CType(CultureInfo.CurrentCulture.Clone(), CultureInfo)
                 .CultureCalendar = .Culture.DateTimeFormat.Calendar()
                 .SelectionMode = MonthCalendarSelectionMode.standard
@@ -578,12 +587,13 @@ Public Class VSPickerCalendar
     End Sub
 
     ''' <summary>
-    ''' Closes without raising DateSelected; the stored pick stays in CurrentDate.
+    ''' The stored pick stays in CurrentDate; the drop-down also reports it through DateSelected.
     ''' </summary>
     Private Sub host_DblClicked(ByVal sender As Object, ByVal e As EventArgs)
         If isModal Then
             dlg.Close()
         Else
+            RaiseEvent DateSelected(Me, New DateRangeEventArgs(previousSelection, previousSelection))
             calendarDropDown.Close(ToolStripDropDownCloseReason.ItemClicked)
         End If
 
