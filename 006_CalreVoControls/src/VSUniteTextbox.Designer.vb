@@ -6,7 +6,6 @@ Partial Class VSUniteTextBox
         If disposing AndAlso components IsNot Nothing Then
             components.Dispose()
         End If
-        Me.Dispose()
         MyBase.Dispose(disposing)
     End Sub
 
