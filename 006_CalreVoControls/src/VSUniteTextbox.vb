@@ -37,8 +37,7 @@ Public Class VSUniteTextBox
     Private m_sFormatDecimal As String = ""     'Format d'affichage des valeurs numériques
     ''' <summary>
     ''' Only Init_DureeRegex fills this, and only for the Duree type. Duration validation reads
-    ''' elements 0 to 3, so Init_DureeRegex must already have run with BoxDataType set to Duree,
-    ''' through the BoxDataType setter or the first paint.
+    ''' elements 0 to 3 and runs Init_DureeRegex first when the formats are not yet current.
     ''' </summary>
     Private m_DureeRegex() As Regex = New Regex(3) {}   'Objets Regex pour la saisie des durées
     Private m_DataEntryValidated As Boolean = True     'Variables de validation de saisie par le controle
@@ -214,6 +213,8 @@ Public Class VSUniteTextBox
             m_ToolTipText.RemoveAll()
             m_ToolTipText.Dispose()
         End If
+
+        If m_ContextMenuStrip IsNot Nothing Then m_ContextMenuStrip.Dispose()
 
         If m_objColorManager IsNot Nothing Then m_objColorManager.Dispose()
 
@@ -663,8 +664,9 @@ Public Class VSUniteTextBox
 
             'Si le texte affiché diffère de la valeur, réaffichage au format décimal
             If Me.TextBox1.Text <> BoxText Then
-                ' In this branch the display and m_Valeur take the new value, while _BoxText and
-                ' the data source keep the old one.
+                ' In this branch _BoxText and the data source are updated first, then the display
+                ' and m_Valeur take the new value.
+                If _BoxText <> l_Text Then BoxText = l_Text
                 FormatDisp_Dec(CDec(l_dblValue))
                 Exit Sub
             End If
@@ -812,7 +814,7 @@ Public Class VSUniteTextBox
         If strEntier.Trim.Length > 0 Then
 
             'Et elle est a 0
-            If Integer.Parse(strEntier) = 0 Then
+            If Integer.Parse(strEntier, NumberStyles.Integer Or NumberStyles.AllowThousands, m_nfiNumberFormat) = 0 Then
 
                 'Il n'y a pas de partie decimal
                 If strDecimale.Trim.Length = 0 OrElse Integer.Parse(strDecimale) = 0 Then
@@ -990,6 +992,7 @@ Suffixe:
         End If
 
         'Format heures et minutes
+        If Not m_ThousandsSeparatorReinit Then Init_DureeRegex()
         Dim l_RegMatch As Match = m_DureeRegex(0).Match(pText)
 
         ' The four patterns are tried in a fixed order: hours and minutes, then minutes only, then
@@ -1641,6 +1644,7 @@ Suffixe:
             TextBox1.BackColor = m_BoxRoBackColor
             TextBox1.ForeColor = m_BoxRoForeColor
 
+            If m_ContextMenuStrip IsNot Nothing Then m_ContextMenuStrip.Dispose()
             m_ContextMenuStrip = New ContextMenuStrip
 
             If Msg_Copy.Length > 0 Then
