@@ -15,7 +15,6 @@ Partial Class VsCodeLibellePicker
                     m_containerComposants.Dispose()
                 End If
             End If
-            Me.Dispose()
         Finally
             MyBase.Dispose(disposing)
         End Try
