@@ -267,6 +267,10 @@ Public Class VsCodeLibellePicker
     ''' </summary>
     ''' <remarks></remarks>
     Public Overloads Sub Dispose()
+        MyBase.Dispose()
+    End Sub
+
+    Private Sub VsCodeLibellePicker_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
 
         ' Images assigned through LbtnImage and RbtnImage are disposed here too, so the caller
         ' must not reuse them.
@@ -654,7 +658,7 @@ Public Class VsCodeLibellePicker
                 tailleR2.Width = CInt(tailleR2.Width * m_ParentAutoScaleRateX)
                 tailleR2.Height = CInt(tailleR2.Height * m_ParentAutoScaleRateY)
 
-                intLargeurBox = CInt(cmb_Code.Width * m_ParentAutoScaleRateX)
+                intLargeurBox = CInt(m_BoxWidth * m_ParentAutoScaleRateX)
                 intEcartBoutons = CInt(m_intSizeBetRBtns * m_ParentAutoScaleRateX)
 
                 If m_BoxLeft > -1 Then
@@ -850,16 +854,16 @@ Public Class VsCodeLibellePicker
             Case eTextBoxDataType.Decimal
                 m_RegexNumeric = Nothing
 
-                ' With DecimalDigits = 2 the pattern is "#00000" when ThousandsVisible is set,
-                ' and "0000" otherwise.
+                ' With DecimalDigits = 2 the pattern is "#,##0.00" when ThousandsVisible is set,
+                ' and "0.00" otherwise.
                 If m_ThousandsVisible Then
-                    m_CultureInfoName = New String(Chr(35), 1).PadRight(m_DecimalDigits + 4, "0"c)
+                    m_CultureInfoName = "#,##0" & If(m_DecimalDigits > 0, "." & New String("0"c, m_DecimalDigits), "")
                 Else
-                    m_CultureInfoName = New String(Chr(48), 1).PadRight(m_DecimalDigits + 2, "0"c)
+                    m_CultureInfoName = "0" & If(m_DecimalDigits > 0, "." & New String("0"c, m_DecimalDigits), "")
                 End If
 
                 ' Units are quoted so their characters are taken literally and not as format
-                ' specifiers. RightUnit kg gives 0000 "kg".
+                ' specifiers. RightUnit kg gives 0.00 "kg".
                 If m_LeftUnit.Length > 0 Then
                     m_CultureInfoName = ControlChars.Quote & m_LeftUnit & ControlChars.Quote & " " & m_CultureInfoName
                 End If
@@ -870,7 +874,7 @@ Public Class VsCodeLibellePicker
 
                 ' The three sections are positive;negative;zero. An explicit negative section
                 ' drops the automatic minus sign, so "-" is written in. Zero prints as 0
-                ' without units. Example: 0000 "kg";-0000 "kg";0.
+                ' without units. Example: 0.00 "kg";-0.00 "kg";0.
                 m_CultureInfoName = m_CultureInfoName & ";-" & m_CultureInfoName & ";0"
 
             Case eTextBoxDataType.MinTimeSpan
@@ -961,6 +965,8 @@ Public Class VsCodeLibellePicker
             ' A double quote is read as the decimal separator. 12"5 becomes 12.5 under a
             ' culture using ".".
             TextValue = TextValue.Replace(ControlChars.Quote, m_NumberFormat.NumberDecimalSeparator)
+            ' Plain spaces written by DoubleToString are read as the group separator.
+            TextValue = TextValue.Replace(" ", m_NumberFormat.NumberGroupSeparator)
 
             Try
                 Return Double.Parse(TextValue, Globalization.NumberStyles.AllowLeadingSign Or Globalization.NumberStyles.AllowDecimalPoint Or Globalization.NumberStyles.AllowThousands)
@@ -1194,11 +1200,11 @@ Public Class VsCodeLibellePicker
         ' On efface les extentions
         ' et convertit le tout en minutes
         ' ----------------------------
-        Dim TimeVal As String = Me._BoxText.ToLower.Replace("jour", "j").Replace("jours", "j").Replace("heure", "h").Replace("minute", "")
+        Dim TimeVal As String = Me._BoxText.ToLower.Replace("jours", "j").Replace("jour", "j").Replace("heures", "h").Replace("heure", "h").Replace("minutes", "").Replace("minute", "")
 
         Dim Matchcollection As System.Text.RegularExpressions.Match = m_RegexNumeric.Match(TimeVal)
 
-        jourMatch = CType(Val(Matchcollection.Groups("j").Value), Integer)
+        jourMatch = CType(Val(Matchcollection.Groups("d").Value), Integer)
 
         heureMatch = CType(Val(Matchcollection.Groups("h").Value), Integer)
 
@@ -1513,7 +1519,7 @@ Public Class VsCodeLibellePicker
     ''' <value></value>
     ''' <returns></returns>
     ''' <remarks></remarks>
-    <Category("Box"), DefaultValue(False), Description("Active ou non la mise à l'échelle automatique par rapport aux propriétés d'affichage de l'ordinateur.")> _
+    <Category("Box"), DefaultValue(True), Description("Active ou non la mise à l'échelle automatique par rapport aux propriétés d'affichage de l'ordinateur.")> _
     Public Property Autoscaling() As Boolean
         Get
             Return m_Themed
@@ -1739,6 +1745,9 @@ Public Class VsCodeLibellePicker
                 ' Control maintenant en lecture seule
                 cmb_Code.BackColor = m_RoBackColor
                 cmb_Code.ForeColor = m_RoForeColor
+                If m_PickerMenu IsNot Nothing Then
+                    m_PickerMenu.Dispose()
+                End If
                 m_PickerMenu = New ContextMenuStrip
                 If m_strMsg_Copy.Length > 0 Then
                     m_PickerMenu.Items.Add(m_strMsg_Copy, Nothing, AddressOf intCopyText)
@@ -1928,7 +1937,7 @@ Public Class VsCodeLibellePicker
     ''' </summary>
     ''' <value>Détermine si l'on conserve l'espace du bouton ou non</value>
     ''' <remarks></remarks>
-    <Category("Boutons"), DefaultValue(True), Description("Indique si l'espace du premier bouton droit est conservé.")> _
+    <Category("Boutons"), DefaultValue(False), Description("Indique si l'espace du premier bouton droit est conservé.")> _
     Public Property KeepRbtnSpace() As Boolean
         Get
             Return m_blnKeepRbutton2
@@ -3005,7 +3014,7 @@ Public Class VsCodeLibellePicker
 
                 'tente de récuperer le libellé
                 If m_Colonne_Libelle.Trim.Length > 0 Then
-                    Me.m_Libelle_Texte = CStr(ligne(0).Item(m_Colonne_Libelle))
+                    Me.m_Libelle_Texte = Convert.ToString(ligne(0).Item(m_Colonne_Libelle))
                     Me.txt_Libelle.Text = Me.m_Libelle_Texte
                 End If
 
@@ -3223,7 +3232,7 @@ Public Class VsCodeLibellePicker
     ''' <returns>Retourne la chaîne encadrée de ses quotes</returns>
     ''' <remarks></remarks>
     Public Shared Function PrepareString(ByVal p_String As String) As String
-        Return ControlChars.Quote + p_String.Replace(Chr(34), ControlChars.Quote) + ControlChars.Quote
+        Return "'" + p_String.Replace("'", "''") + "'"
     End Function
 
 #End Region
@@ -3294,6 +3303,7 @@ Public Class VsCodeLibellePicker
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
+        MyBase.OnResize(e)
         Me.Invalidate()
     End Sub
 
@@ -3545,9 +3555,9 @@ Public Class VsCodeLibellePicker
 
     Private Sub txt_Code_Validated(ByVal sender As Object, ByVal e As EventArgs) Handles cmb_Code.Validated
         m_DataEntryValidated = True
-        ' The value is redisplayed first, then stored from the refreshed text.
-        f_Afficher_Valeur()
+        ' The typed value is stored first, then redisplayed in its formatted form.
         CtrlToData(cmb_Code.Text)
+        f_Afficher_Valeur()
         RaiseEvent Validated(Me, e)
     End Sub
 
