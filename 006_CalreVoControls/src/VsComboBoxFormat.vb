@@ -31,14 +31,15 @@ Public Class VsComboBoxFormat
     Private Sub ShowFormattingForm()
         ' The dialog starts from the last accepted null text and format. Cancel leaves both,
         ' and Text, untouched.
-        Dim frm As New FormFormat(mNullValue, mFormat)
-        If frm.ShowDialog(Me) = DialogResult.OK Then
-            mNullValue = frm.NullValue
-            mFormat = frm.Format
-            ' For "(none)" the dialog returns Nothing, which leaves Text empty. In the grid
-            ' editor this assignment raises TextChanged and flags the cell dirty.
-            Me.Text = mFormat
-        End If
+        Using frm As New FormFormat(mNullValue, mFormat)
+            If frm.ShowDialog(Me) = DialogResult.OK Then
+                mNullValue = frm.NullValue
+                mFormat = frm.Format
+                ' For "(none)" the dialog returns Nothing, which leaves Text empty. In the grid
+                ' editor this assignment raises TextChanged and flags the cell dirty.
+                Me.Text = mFormat
+            End If
+        End Using
     End Sub
     '
 
