@@ -55,7 +55,7 @@ Public Class VsDataGridViewCheckBoxCell
             s = False
         End Try
 
-        ctl.Checked = s
+        ctl.Checked = Not IsDBNull(s) AndAlso CBool(s)
 
     End Sub
 
