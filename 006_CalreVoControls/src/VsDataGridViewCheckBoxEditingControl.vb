@@ -95,7 +95,7 @@ Public Class VsDataGridViewCheckBoxEditingControl
     End Sub
 
     Public Overridable Function GetEditingControlFormattedValue(ByVal context As DataGridViewDataErrorContexts) As Object Implements IDataGridViewEditingControl.GetEditingControlFormattedValue
-        Return Text
+        Return Checked
     End Function
 
     ''' <summary>
