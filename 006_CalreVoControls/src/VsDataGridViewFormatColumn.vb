@@ -38,7 +38,7 @@ Public Class VsDataGridViewFormatColumn
             ' or InvalidCastException is thrown before the base template changes.
             If value IsNot Nothing Then
                 Dim T As Type = value.[GetType]()
-                If Not T.IsAssignableFrom(GetType(VsDataGridViewFormatCell)) Then
+                If Not GetType(VsDataGridViewFormatCell).IsAssignableFrom(T) Then
                     Throw New System.InvalidCastException("Must be a VsDataGridViewFormatCell")
                 End If
             End If
