@@ -57,7 +57,7 @@ Public Class VsDataGridViewTextImageCell
 			End If
 
 			' Dans ce cas c'est à nous de gérer le type de données
-			.SelectedValue = Me.DataGridView.Rows(rowIndex).Cells(OwningColumn.Index).Value.ToString
+			.SelectedValue = Convert.ToString(Me.DataGridView.Rows(rowIndex).Cells(OwningColumn.Index).Value)
 
 			If lb_DropDown = True Then
 				.DroppedDown = True
@@ -196,8 +196,12 @@ Public Class VsDataGridViewTextImageCell
 
 		Dim lc_CbxEdit As VsDataGridViewComboBoxEditingControl
 		lc_CbxEdit = TryCast(Me.DataGridView.EditingControl, VsDataGridViewComboBoxEditingControl)
-		' When nothing is selected the Integer 0 is returned, whatever the column's value type.
+		' When nothing is selected an empty string is returned for a String value type, and the
+		' Integer 0 otherwise.
 		If lc_CbxEdit.SelectedValue Is Nothing Then
+			If ValueType Is GetType(String) Then
+				Return String.Empty
+			End If
 			Return 0
 		Else
 			Return lc_CbxEdit.SelectedValue
