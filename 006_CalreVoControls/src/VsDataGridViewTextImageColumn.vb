@@ -40,9 +40,9 @@ Public Class VsDataGridViewTextImageColumn
 		End Get
 		Set(ByVal value As DataGridViewCell)
 			If Not value Is Nothing Then
-				' Accepts cells whose type is VsDataGridViewTextImageCell or one of its base
-				' types. A subclass of it fails this test, and Nothing is passed through.
-				If Not value.GetType.IsAssignableFrom(GetType(VsDataGridViewTextImageCell)) Then
+				' Accepts cells whose type is VsDataGridViewTextImageCell or derives from
+				' it. Nothing is passed through.
+				If Not GetType(VsDataGridViewTextImageCell).IsAssignableFrom(value.GetType) Then
 					Throw New System.InvalidCastException("Seul les cellules du type VsDataGridViewCell sont autorisées")
 				End If
 			End If
