@@ -83,6 +83,9 @@ Public Class VSDataGridColorTextBoxColumn
   ''' rows above and below.
   ''' </summary>
   Protected Overrides Sub Paint(ByVal g As System.Drawing.Graphics, ByVal bounds As System.Drawing.Rectangle, ByVal source As System.Windows.Forms.CurrencyManager, ByVal rowNum As Integer, ByVal backbrush As System.Drawing.Brush, ByVal forebrush As System.Drawing.Brush, ByVal alignToRight As Boolean)
+    If Not md_OriginalFore Is Nothing Then
+      md_OriginalFore.Dispose()
+    End If
     md_OriginalFore = CType(forebrush.Clone, Brush)
     ' The first and last rows have no neighbour on one side, so that side compares against an
     ' empty string.
@@ -113,6 +116,8 @@ Public Class VSDataGridColorTextBoxColumn
           ' plainly and no highlighting is done.
           If Not p1.Color = p2.Color Then
             g.DrawString(s, e.TextFont, e.ForeBrush, r, _StringFormat)
+            p1.Dispose()
+            p2.Dispose()
             Return
           Else
             p1.Dispose()
@@ -129,10 +134,9 @@ Public Class VSDataGridColorTextBoxColumn
             Dim tb As Boolean = False
             Dim wd As Single
             For Each w In s.Replace(ChrW(13), " ").Split(New Char() {" "c})
-              ' Words of one character or less are ignored, so they are never shown in green.
-              If w.Trim.Length > 1 Then
-                s_Words.Add(w)
-              End If
+              ' Every word of the cell is kept so that all of it is drawn; neighbour words of one
+              ' character or less are ignored below, so short words are never shown in green.
+              s_Words.Add(w)
             Next
             For Each w In ms_BelowText.Replace(ChrW(13), " ").Split(New Char() {" "c})
               If w.Trim.Length > 1 Then
@@ -164,6 +168,10 @@ Public Class VSDataGridColorTextBoxColumn
                   ' Each word is drawn separately, so r.X is moved right by the measured width
                   ' of the piece drawn before it.
                   r.X += CType(Math.Floor(wd), Int32)
+                  r.Width -= CType(Math.Floor(wd), Int32)
+                  If r.Width <= 0 Then
+                    Exit For
+                  End If
                   If s_Words.Item(i).StartsWith(ChrW(13)) Then
                     w = s_Words.Item(i)
                   Else
