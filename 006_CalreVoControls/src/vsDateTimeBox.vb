@@ -474,7 +474,7 @@ Public Class VSDateTimeBox
   End Property
 
   <System.ComponentModel.Category( "Box" ), _
-   System.ComponentModel.DefaultValue( False ), _
+   System.ComponentModel.DefaultValue( True ), _
    System.ComponentModel.Description( "Indique si le bouton de picker des heures est visible." )>
   Public Property TimeBtnVisible() As Boolean
     Get
@@ -763,10 +763,14 @@ Public Class VSDateTimeBox
   End Sub
 
   ''' <summary>
-  ''' Releases the images, the color manager, the calendar and the label font, and detaches the
-  ''' binding handlers added in BindData.
+  ''' Disposes the control. Once it is disposed, the images, the color manager, the calendar and
+  ''' the label font are released, and the binding handlers added in BindData are detached.
   ''' </summary>
   Public Overloads Sub Dispose()
+    MyBase.Dispose()
+  End Sub
+
+  Private Sub VSDateTimeBox_Disposed( ByVal sender As Object, ByVal e As EventArgs ) Handles Me.Disposed
 
     If m_BtnCalImage IsNot Nothing Then
       m_BtnCalImage.Dispose()
@@ -1086,8 +1090,9 @@ Public Class VSDateTimeBox
         ' Erreur de dessin, on ignore
       End Try
 
-      drawBrush.Dispose()
     End If
+
+    drawBrush.Dispose()
   End Sub
 
 
@@ -1350,7 +1355,9 @@ Public Class VSDateTimeBox
       m_CalendarDropped = True
 
       ' show modal dialog
-      If .ShowDialog = DialogResult.OK Then
+      Dim dlgResult As DialogResult = .ShowDialog
+      m_CalendarDropped = False
+      If dlgResult = DialogResult.OK Then
 
         ' the new current date
         newDate = m_CalendarCtl.CurrentDate
@@ -1619,7 +1626,7 @@ Public Class VSDateTimeBox
 
 
         ' Check MAX
-        If validateBounds OrElse Not ( newDate < m_MinDate Or newDate > m_MaxDate ) Then
+        If Not validateBounds OrElse Not ( newDate < m_MinDate Or newDate > m_MaxDate ) Then
           GoTo suite
         Else
           m_TextBox_Date.Select( 1, m_TextBox_Date.Text.Length )
@@ -2192,7 +2199,7 @@ suite:
   Private Sub TextBox_Time_Leave( ByVal sender As Object, ByVal e As System.EventArgs ) Handles m_TextBox_Time.Leave
     m_TextBox_Time.SelectionStart = 0
     m_TextBox_Time.SelectionLength = 0
-    TextBox_Time_Validating( Me.m_TextBox_Date, New System.ComponentModel.CancelEventArgs )
+    TextBox_Time_Validating( Me.m_TextBox_Time, New System.ComponentModel.CancelEventArgs )
   End Sub
 
   Private Sub TextBox_Date_GotFocus( ByVal sender As Object, ByVal e As System.EventArgs ) Handles m_TextBox_Date.GotFocus
@@ -2245,10 +2252,10 @@ suite:
 
     ' Moving focus from the date box to the time box counts as staying inside the control. The
     ' value is still parsed and stored, but Validating and ValidatingValue are raised only when
-    ' focus leaves both boxes. haveFocus is also passed as ValiderSaisie's first argument.
+    ' focus leaves both boxes, and only then are MinDate and MaxDate checked.
     haveFocus = ( Me.ActiveControl Is Me.m_TextBox_Time )
 
-    If ValiderSaisie( haveFocus, newValue ) Then
+    If ValiderSaisie( Not haveFocus, newValue ) Then
       If Not haveFocus Then
         ' Normal validation event
         RaiseEvent Validating( sender, e )
@@ -2272,7 +2279,7 @@ suite:
     ' events wait until focus leaves the pair.
     haveFocus = ( Me.ActiveControl Is Me.m_TextBox_Date )
 
-    If ValiderSaisie( haveFocus, newValue ) Then
+    If ValiderSaisie( Not haveFocus, newValue ) Then
       If Not haveFocus Then
         ' Normal validations events
         RaiseEvent Validating( sender, e )
@@ -2337,7 +2344,7 @@ suite:
         Dim scrollUp As Boolean = e.Delta > 0
         ' Visible edges are found by hit-testing the top and bottom of the display area.
         Dim mnuFirstVisible As ToolStripItem = ctxMenu.GetItemAt( ctxMenu.DisplayRectangle.Left, ctxMenu.DisplayRectangle.Top + ctxMenu.Padding.Top )
-        Dim mnuLastVisible As ToolStripItem = ctxMenu.GetItemAt( ctxMenu.DisplayRectangle.Left, ctxMenu.DisplayRectangle.Bottom + ctxMenu.Padding.Bottom )
+        Dim mnuLastVisible As ToolStripItem = ctxMenu.GetItemAt( ctxMenu.DisplayRectangle.Left, ctxMenu.DisplayRectangle.Bottom - 1 )
 
         ' On passe devant le menu
         ctxMenu.Select()
@@ -2348,7 +2355,7 @@ suite:
             SendKeys.Flush()
           End If
         Else
-          If Me.m_MnuTimePoolEndItem IsNot mnuLastVisible Then
+          If mnuLastVisible IsNot Nothing AndAlso Me.m_MnuTimePoolEndItem IsNot mnuLastVisible Then
             mnuLastVisible.Select()
             SendKeys.SendWait( "{DOWN}" )
             SendKeys.Flush()
