@@ -266,7 +266,7 @@ Public Class VsDataGridViewCell
         Dim valeur As Object
         ' Selection colours are set before getCellFormat, so the grid's format hook can still
         ' override them.
-        If Me.Selected Then
+        If (cellState And DataGridViewElementStates.Selected) = DataGridViewElementStates.Selected Then
             Formater.BackColor = VsDataGridView.DefaultCellStyle.SelectionBackColor
             Formater.ForeColor = VsDataGridView.DefaultCellStyle.SelectionForeColor
         End If
@@ -290,7 +290,9 @@ Public Class VsDataGridViewCell
                     Else
                         ' The view is indexed by the grid row index, so grid rows and view rows
                         ' must be in the same order.
-                        valeur = vdv(rowIndex)(OwningColumn.BackgroundColorFieldReference)
+                        If rowIndex < vdv.Count Then
+                            valeur = vdv(rowIndex)(OwningColumn.BackgroundColorFieldReference)
+                        End If
                     End If
                 Else
                     valeur = Color.White
@@ -298,7 +300,7 @@ Public Class VsDataGridViewCell
             ElseIf VsDataGridView.Datasource.GetType() Is GetType(DataTable) OrElse VsDataGridView.Datasource.GetType().BaseType Is GetType(DataTable) Then
                 Dim dt As DataTable = DirectCast(VsDataGridView.Datasource, DataTable)
                 If dt.Columns.Contains(OwningColumn.BackgroundColorFieldReference) Then
-                    valeur = dt.Rows(rowIndex)(OwningColumn.BackgroundColorFieldReference)
+                    valeur = dt.DefaultView(rowIndex)(OwningColumn.BackgroundColorFieldReference)
                 Else
                     valeur = Color.White
                 End If
@@ -330,7 +332,7 @@ Public Class VsDataGridViewCell
                 Dim typ As Type = valeur.GetType
                 Dim c As Color
                 If typ Is GetType(Int32) OrElse typ Is GetType(Decimal) OrElse typ Is GetType(Int32) OrElse typ Is GetType(Int64) Then
-                    c = Color.FromArgb(CInt(valeur))
+                    c = Color.FromArgb(CInt(If(CLng(valeur) > Int32.MaxValue, CLng(valeur) - 4294967296L, CLng(valeur))))
                 ElseIf typ Is GetType(String) Then
                     c = Color.FromName(CStr(valeur))
                 End If
@@ -344,7 +346,7 @@ Public Class VsDataGridViewCell
             valeur = Nothing
         End If
 
-        If Not Selected Then
+        If (cellState And DataGridViewElementStates.Selected) <> DataGridViewElementStates.Selected Then
             ' The gradient runs from the current back colour, which may be the dynamic one, to
             ' GradiantColor. It applies only when the cell is unselected and both values are set.
             ' Background is then removed from paintParts so the base paint does not cover the
@@ -503,6 +505,7 @@ Public Class VsDataGridViewCell
             Using sb As New SolidBrush(Formater.ForeColor)
                 graphics.DrawString(_TexteComplement, Formater.Font, sb, CSng(cellBounds.Right - largeurtexte.Width), CSng(cellBounds.Bottom - hauteurtexte.Height), zsf)
             End Using
+            zsf.Dispose()
         End If
         If Formater IsNot Nothing Then
             Formater = Nothing
@@ -538,7 +541,7 @@ Public Class VsDataGridViewCell
                         If RowIndex = -1 Then
                             VsDataGridView.CurrentRow.Cells(OwningColumn.Index).Value = Not VsDataGridView.CurrentRow.Cells(OwningColumn.Index).Value
                         Else
-                            VsDataGridView.CurrentRow.Cells(OwningColumn.Index).Value = Not Value
+                            Value = Not Value
                         End If
 
                     End If
