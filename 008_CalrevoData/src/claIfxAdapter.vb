@@ -84,6 +84,7 @@ Public Class claIfxAdapter
         If DirectCast(Me._Connection, claIfxConnection).DataContext = eDataContext.Web Then
             'CECI EST UNE COOCHIE
             For Each oRow As DataRow In oTable.Rows
+                Dim oState As DataRowState = oRow.RowState
                 For Each oCol As DataColumn In oTable.Columns
                     If oCol.DataType Is GetType(String) AndAlso Not IsDBNull(oRow(oCol.ColumnName)) Then
                         If oRow(oCol.ColumnName).ToString.IndexOf(Chr(199)) > -1 Then
@@ -91,6 +92,7 @@ Public Class claIfxAdapter
                         End If
                     End If
                 Next
+                If oState = DataRowState.Unchanged Then oRow.AcceptChanges()
             Next
         End If
 
@@ -135,6 +137,20 @@ Public Class claIfxAdapter
         End If
         If DirectCast(Me._Connection, claIfxConnection).DataContext = eDataContext.Web Then
             For Each oRow As DataRow In oTable.Rows
+                ' Fill accepts the euro sign as the original value, which the WHERE parameters
+                ' send: changed and deleted rows get Chr(199) back in their original values.
+                If oRow.RowState = DataRowState.Modified Or oRow.RowState = DataRowState.Deleted Then
+                    Dim aValues() As Object = Nothing
+                    If oRow.RowState = DataRowState.Modified Then aValues = oRow.ItemArray
+                    oRow.RejectChanges()
+                    For Each oCol As DataColumn In oTable.Columns
+                        If oCol.DataType Is GetType(String) AndAlso Not IsDBNull(oRow(oCol.ColumnName)) Then
+                            oRow(oCol.ColumnName) = oRow(oCol.ColumnName).ToString.Replace("€", Chr(199))
+                        End If
+                    Next
+                    oRow.AcceptChanges()
+                    If aValues Is Nothing Then oRow.Delete() Else oRow.ItemArray = aValues
+                End If
                 ' Only added and modified rows send current values to the database.
                 If oRow.RowState = DataRowState.Added Or oRow.RowState = DataRowState.Modified Then
                     For Each oCol As DataColumn In oTable.Columns
