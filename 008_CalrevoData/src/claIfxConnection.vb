@@ -147,12 +147,18 @@ Public Class claIfxConnection
             Return True
         Catch ifxErr As IfxException
             Me._ErrorMsg = Me.SetErrorMsg(ifxErr)
-            Me._oIfxTransaction.Rollback()
+            Try
+                Me._oIfxTransaction.Rollback()
+            Catch rollbackErr As Exception
+            End Try
             Me._TransactionStarted = False
             Return False
         Catch err As Exception
             Me._ErrorMsg = err.Message
-            Me._oIfxTransaction.Rollback()
+            Try
+                Me._oIfxTransaction.Rollback()
+            Catch rollbackErr As Exception
+            End Try
             Me._TransactionStarted = False
             Return False
         End Try
