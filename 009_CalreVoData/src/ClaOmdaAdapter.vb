@@ -92,10 +92,10 @@ Public Class ClaOmdaAdapter
 		If _ValSelectParameters.Count > 0 Then
 			Dim _idict As IDictionaryEnumerator = _ValSelectParameters.GetEnumerator()
 			Do While _idict.MoveNext
-				' The key has "_schema" removed before the lookup, so it must then equal a
+				' The key has its "@" removed before the lookup, so it then equals the
 				' parameter name given in AddSelectParameter. This loop runs outside the Try,
 				' so an error here reaches the caller instead of _ErrorMsg.
-				ocSelect.Parameters(_idict.Key.Replace("_schema", "")).Value = _idict.Value
+				ocSelect.Parameters(_idict.Key.Replace(_PRELEXICAL_TAG, "")).Value = _idict.Value
 			Loop
 		End If
 		Try
@@ -191,9 +191,9 @@ Public Class ClaOmdaAdapter
 
 	Public Overrides Sub AddSelectParameter(Name As String, Column As String, Type As eDataType, Optional Original As Boolean = False)
 		Dim par As OracleParameter = New OracleParameter
-		' The name is trimmed, lowercased and stripped of "pre". The _ValSelectParameters key
-		' keeps "pre", and Fill only strips "_schema" from it.
-		par.ParameterName = Name.Trim.ToLower.Replace("pre", "")
+		' The name is trimmed, lowercased and stripped of "@", as the bind in the SQL text names
+		' it. The _ValSelectParameters key keeps "@", and Fill strips it before the lookup.
+		par.ParameterName = Name.Trim.ToLower.Replace(_PRELEXICAL_TAG, "")
 		par.OracleDbType = ClaOmdaConnection.OracleDataType(Type)
 		par.SourceColumn = Column.Trim
 		par.SourceVersion = IIf(Original, DataRowVersion.Original, DataRowVersion.Current)
@@ -270,10 +270,10 @@ Public Class ClaOmdaAdapter
 					_sql.Append(.Parameters(_idx).SourceColumn)
 				Next
 				_sql.Append(" ) VALUES ( ")
-				_sql.Append(.Parameters(0).ParameterName)
+				_sql.Append(":" & .Parameters(0).ParameterName)
 				For _idx = 1 To .Parameters.Count - 1
 					_sql.Append(", ")
-					_sql.Append(.Parameters(_idx).ParameterName)
+					_sql.Append(":" & .Parameters(_idx).ParameterName)
 				Next
 				_sql.Append(" )")
 			End With

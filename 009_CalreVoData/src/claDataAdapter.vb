@@ -8,11 +8,9 @@ Public MustInherit Class claDataAdapter
     Protected Const _SPACE As String = " "
     ' Upper-case C cedilla as UTF-16 text (Catalan data context).
     Protected Const _CA_CEDILLA_UC_UTF As String = ChrW(199)
-    ' Prefixes taken off parameter names where the provider binds without them. The Oracle
-    ' adapter puts ":" before its update and WHERE names, but writes its insert names into VALUES
-    ' as they are: these keep their "@" (no "@name" begins with "@@").
+    ' Prefixes taken off parameter names where the provider binds without them.
     Protected Const _APP_TAG As String = "@"
-    Protected Const _PRI_APP_TAG As String = "@@"
+    Protected Const _PRI_APP_TAG As String = "@"
     Protected Const _DELWHERE_TAG As String = "@"
     Protected Const _UPDWHERE_TAG As String = "@"
     Protected Const _PRELEXICAL_TAG As String = "@"
