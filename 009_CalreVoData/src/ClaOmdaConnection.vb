@@ -117,12 +117,18 @@ Public Class ClaOmdaConnection
 				Me._ErrorMsg = SetErrorMsg(ex)
 				' A failed commit is rolled back, so no transaction stays open and
 				' BeginTransaction is needed again.
-				trOmda.Rollback()
+				Try
+					trOmda.Rollback()
+				Catch
+				End Try
 				Me._TransactionStarted = False
 				Return (False)
 			Catch ex As Exception
 				Me._ErrorMsg = ex.Message
-				trOmda.Rollback()
+				Try
+					trOmda.Rollback()
+				Catch
+				End Try
 				Me._TransactionStarted = False
 				Return (False)
 			End Try
@@ -139,8 +145,8 @@ Public Class ClaOmdaConnection
 
 	Public Function SetErrorMsg(ByVal e As OracleException) As String
 		' The code is also stored in _ErrorCode for callers that branch on it.
-		SetErrorMsg = e.Message & "  [Codice errore = " & CStr(e.ErrorCode)
-		Me._ErrorCode = e.ErrorCode
+		SetErrorMsg = e.Message & "  [Codice errore = " & CStr(e.Number)
+		Me._ErrorCode = e.Number
 	End Function
 
 	''' <summary>
@@ -446,6 +452,7 @@ Public Class ClaOmdaCommand
 		Else
 			cmOmda.Transaction = Nothing
 		End If
+		cmOmda.CommandTimeout = Me._TimeOut
 		If Me._ValParameters.Count > 0 Then
 			Dim p As IDictionaryEnumerator
 			p = Me._ValParameters.GetEnumerator

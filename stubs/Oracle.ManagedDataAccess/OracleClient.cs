@@ -33,6 +33,17 @@ namespace Oracle.ManagedDataAccess.Client
 
         public override int ErrorCode { get { return ((NpgsqlException)InnerException).ErrorCode; } }
 
+        /// <summary>The server's error number: the SQLSTATE where it is all digits, else the provider's code.</summary>
+        public int Number
+        {
+            get
+            {
+                int number;
+                PostgresException server = InnerException as PostgresException;
+                return server != null && int.TryParse(server.SqlState, out number) ? number : ErrorCode;
+            }
+        }
+
         internal static T Run<T>(Func<T> call)
         {
             try
