@@ -134,6 +134,7 @@ namespace ObvaLio.AppLayer
                             _FirstMsg = _oBag.Local.GetText(Asy.Id_Res, "_#0048", "L'accès au planning pour effectuer la mise à jour n'est pas possible, car il est réservé par un autre utilisateur.");
 
                             f_Afficher_Message(_FirstMsg, _Profil, MessageBoxButtons.OK, MessageBoxIcon.Stop);
+                            _oDataBasePlanning.Close();
                             _intCodeRetourOuverture = 4;
                             return false;
                         }
@@ -271,6 +272,7 @@ namespace ObvaLio.AppLayer
                         if (!f_Planning_Gerer_Verrou())
                         {
                             _oBag.Licence.Decharger();
+                            _oDataBasePlanning.Close();
                             _oBag.Progression.Stop();
                             _intCodeRetourOuverture = 8;
                             return false;
@@ -281,6 +283,7 @@ namespace ObvaLio.AppLayer
                             _oBag.Licence.Decharger();
                             _oBag.Progression.Stop();
                             f_Afficher_Message_Erreur("Internal Error : Unable to start the session");
+                            _oDataBasePlanning.Close();
                             _intCodeRetourOuverture = 9;
                             return false;
                         }
@@ -294,6 +297,7 @@ namespace ObvaLio.AppLayer
                         _oBag.Licence.Decharger();
                         _oBag.Progression.Stop();
                         f_Afficher_Message_Erreur("Internal Error : Unable to start the session");
+                        _oDataBasePlanning.Close();
                         _intCodeRetourOuverture = 9;
                         return false;
                     }
@@ -307,6 +311,7 @@ namespace ObvaLio.AppLayer
                 _oBag.Progression.Stop();
 
                 f_Afficher_Message(_oBag.Local.GetText(Asy.Id_Res, "_#0058", "La connexion en tant qu'utilisateur en mode « modification restreinte » n'est possible que pour un planning pour lequel l'option d'import automatique a été activée. Merci de contacter votre administrateur."), _oBag.Local.GetText(Asy.Id_Res, "_#0587", "Import non actif"), MessageBoxButtons.OK, MessageBoxIcon.Stop);
+                _oDataBasePlanning.Close();
                 _intCodeRetourOuverture = 10;
                 return false;
 
@@ -320,6 +325,7 @@ namespace ObvaLio.AppLayer
             {
                 _oBag.Licence.Decharger();
                 _oBag.Progression.Stop();
+                _oDataBasePlanning.Close();
                 _intCodeRetourOuverture = 11;
                 return false;
             }
@@ -440,6 +446,7 @@ namespace ObvaLio.AppLayer
                 f_Completer_ListeParametrables();
                 if (!f_Datasets_Positionner_Rows_Config())
                 {
+                    _oDataBasePlanning.Close();
                     return false;
                 }
                 f_Datasets_Initialiser_Affichage_Defaut();
