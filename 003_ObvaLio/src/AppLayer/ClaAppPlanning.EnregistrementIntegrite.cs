@@ -560,6 +560,7 @@ namespace ObvaLio.AppLayer
                 // Runs on every exit, return paths included, so warnings gathered by
                 // f_Catch_Warning always reach a log file; on the integrity-error path this means
                 // a second log file.
+                Statut = eStatutPlanning.Normal;
                 if (!string.IsNullOrEmpty(_WarningMsg))
                 {
                     if (claGlobalInfo.ModeTrace)
