@@ -76,9 +76,9 @@ namespace ObvaLio.AppLayer
 
                 // Trie de lecture du données
                 DataView dviEntite = new DataView(_dsEntite.ENTITE);
-                // Entities are read by ascending NUM_ENTITE. A dictionary for entity k is
-                // therefore complete only when read from rows of a higher entity number. A link to
-                // a higher or equal number sees it empty or partial.
+                // Entities are read by ascending NUM_ENTITE. Every dictionary is filled in a first
+                // pass and the links are resolved in a second one, so a link finds its dictionary
+                // complete whatever the entity numbers.
                 dviEntite.Sort = _dsEntite.ENTITE.NUM_ENTITEColumn.ColumnName;
                 foreach (DataRowView drwEntite in dviEntite)
                 {
@@ -90,6 +90,11 @@ namespace ObvaLio.AppLayer
                         // aborts the rest of this try block, including the user labels.
                         dicCalculBoucleNum[rowEntite.NUM_ENTITE].Add(rowEntite.COD_ENTITE, rowEntite.LIB_ENTITE);
                     }
+                }
+
+                foreach (DataRowView drwEntite in dviEntite)
+                {
+                    dsEntite0.ENTITERow rowEntite = (dsEntite0.ENTITERow)drwEntite.Row;
 
                     foreach (short intEntiteASuivre in intEntiteLiee[rowEntite.NUM_ENTITE])
                     {
