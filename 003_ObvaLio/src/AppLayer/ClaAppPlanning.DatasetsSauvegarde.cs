@@ -364,7 +364,7 @@ namespace ObvaLio.AppLayer
                                     // 10.
                                     if (i >= 10)
                                     {
-                                        f_Afficher_Message_Erreur(w_Error_System, new System.Exception(_oDataTache.ErrorMsg));
+                                        f_Afficher_Message_Erreur(w_Error_System, new System.Exception(w_ErreurInsertTache));
                                         return false;
                                     }
                                 }
@@ -637,8 +637,8 @@ namespace ObvaLio.AppLayer
         /// </summary>
         public object Charger_Datasets(claFileInfo p_Info)
         {
-            _oFileInfo.Est_Fichier = true;
             _oFileInfo = p_Info;
+            _oFileInfo.Est_Fichier = true;
             f_Datasets_Creer();
             return f_Datasets_Charger_Fichier();
         }
@@ -839,15 +839,19 @@ namespace ObvaLio.AppLayer
         }
 
         /// <summary>
-        /// Does nothing for a planning opened from a file. Otherwise it visits every list the
-        /// current user is allowed to use. A failed export is logged, and the loop moves on to the
-        /// next list.
+        /// Exports nothing for a planning opened from a file, and only raises the end event.
+        /// Otherwise it visits every list the current user is allowed to use. A failed export is
+        /// logged, and the loop moves on to the next list.
         /// </summary>
         public void Export_Liste_Parametrables(eModeExportAutomatique p_Mode)
         {
             claAppListeParamTache w_alpExport = null;
             if (FileInfo.Est_Fichier)
+            {
+                Delegate_End_Process_Export_Automatique w_InvokeFin = f_InvokeEnd;
+                w_InvokeFin.BeginInvoke(null, this);
                 return;
+            }
 
             foreach (dsListeParametrable.LISTE_PARAMETRABLERow w_rowListe in Utilisateur_Courant.GetListeListeParamAutorisees())
             {
