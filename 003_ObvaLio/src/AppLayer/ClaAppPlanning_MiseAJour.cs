@@ -746,7 +746,7 @@ namespace ObvaLio.AppLayer
             }
 
             // la date de modification ne peut pas être dans le futur
-            if (iErreurChargement == 0 && oDateMiseAjour > System.DateTime.Today)
+            if (iErreurChargement == 0 && oDateMiseAjour.Date > System.DateTime.Today)
             {
                 iErreurChargement = -1;
             }
