@@ -449,5 +449,31 @@ namespace Tests
                 Directory.Delete(strDossier, true);
             }
         }
+
+        [Fact]
+        public void Recopie_Datasets_Resout_La_Liaison_Vers_Un_Niveau_Superieur()
+        {
+            claBag oBag = new claBag();
+            try
+            {
+                ClaAppPlanning oPlanning = f_Planning_Entites(oBag);
+                // Level 1 linked to level 2: A1 points to B1, a higher entity number.
+                foreach (DataRow oConfig in oPlanning.dsConfigEntite.Tables["CONFIG_ENTITE"].Rows)
+                    for (int i = 1; i <= 9; i++)
+                        if (oConfig["FLAG_LIAISON_ENTITE_" + i] is DBNull) oConfig["FLAG_LIAISON_ENTITE_" + i] = false;
+                oPlanning.dsConfigEntite.Tables["CONFIG_ENTITE"].Rows.Find((short)1)["FLAG_LIAISON_ENTITE_2"] = true;
+                DataRow oA1 = oPlanning.dsEntite.ENTITE.FindByNUM_ENTITECOD_ENTITE(1, "A1");
+                oA1["COD_ENTITE_LIEE_2"] = "B1";
+                oA1["SUP_LIB_ENTITE_2"] = string.Empty;
+
+                oPlanning.Recopie_Datasets();
+
+                Assert.Equal("Entité B1", oA1["SUP_LIB_ENTITE_2"]);
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+            }
+        }
     }
 }
