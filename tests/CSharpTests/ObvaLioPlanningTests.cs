@@ -475,5 +475,34 @@ namespace Tests
                 oBag.Progression.Stop();
             }
         }
+
+        [Fact]
+        public void Export_Listes_D_Un_Planning_Fichier_Signale_Sa_Fin()
+        {
+            claBag oBag = new claBag();
+            try
+            {
+                ClaAppPlanning oPlanning = new ClaAppPlanning(oBag, false);
+                oPlanning.Nouveau(eTypePlanning.Industrie);
+                typeof(ClaAppPlanning).GetMethod("f_Creer_Utilisateur", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(oPlanning, null);
+                oBag.LoginUser = "Admin";
+                Assert.True(oPlanning.Initialisation_Memoire());
+                oPlanning.FileInfo.Est_Fichier = true;
+                using (var oFin = new System.Threading.ManualResetEventSlim())
+                {
+                    oPlanning.End_Process_Export_Automatique += s => oFin.Set();
+                    claCompilateur oCompilateur = null;
+
+                    oPlanning.Lancement_Process_Export_Liste_Parametrables(eModeExportAutomatique.Automatique, ref oCompilateur);
+
+                    // A file planning exports nothing, and its listeners still learn the end.
+                    Assert.True(oFin.Wait(10000));
+                }
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+            }
+        }
     }
 }
