@@ -117,7 +117,7 @@ Namespace ObvaLio.AppLayer
                         ' starts 3 Mar → start becomes 3 Mar.
                         If p_dDateDebut = New Date(1900, 1, 1) Then
                             If dDateDebutTemp > New Date(1900, 1, 1) Then p_dDateDebut = dDateDebutTemp
-                        ElseIf dDateDebutTemp < p_dDateDebut Then
+                        ElseIf dDateDebutTemp > New Date(1900, 1, 1) AndAlso dDateDebutTemp < p_dDateDebut Then
                             p_dDateDebut = dDateDebutTemp
                         End If
 
