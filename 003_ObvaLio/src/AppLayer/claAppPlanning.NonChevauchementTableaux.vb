@@ -152,11 +152,11 @@ Namespace ObvaLio.AppLayer
                         Supprime_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, True)
                     End If
 
-                    ' blnModifMade is not reset after the successor pass, so a change there also
-                    ' records the predecessor in ColModifTache.
+                    ' The alerts changed here are this task's, so this task, not the predecessor,
+                    ' is recorded in ColModifTache.
                     If blnModifMade Then
                         'on ajoute les tâches modifiés dans la tables
-                        Dim oModifTache As New claModifTache(CInt(oTacheCalc.Identifiant))
+                        Dim oModifTache As New claModifTache(CInt(oTache.Identifiant))
                         oModifTache.ModifAlerte = True
                         Me.ColModifTache.Add(oModifTache)
                     End If
