@@ -691,13 +691,12 @@ namespace ObvaLio.AppLayer
 					// dtDernier carries the result from one call to the next.
 					p_Liste[strCodeCalendrier].Sort();
 					nNbTache = p_Liste[strCodeCalendrier].Count;
+					nPosTrait = 0;
 					foreach (DateTime dteEvent in p_Liste[strCodeCalendrier])
 					{
 						dtDernier = f_Actualise_Tache_Ressource_Calendrier(strCodeRessource, dteEvent, true, dtDernier, arlAlreadyDone);
 						if (nNbTache > 0)
 						{
-							// The sub-progress ratio uses the per-calendar count while nPosTrait
-							// keeps growing across calendars, so it is clamped to 100.
 							_oBag.Progression.ModifierProgression2((short)Math.Min(Math.Round(((double)nPosTrait / (double)nNbTache) * 100), 100), _oBag.Local.GetText(Asy.Id_Res, "_#1799", "Actualisation des tâches dates"));
 						}
 						nPosTrait++;
@@ -709,6 +708,7 @@ namespace ObvaLio.AppLayer
 					foreach (claAppGestionRessource ressour in claAppGestionRessource.GetListe(_oBag, this))
 					{
 						nNbTache = p_Liste[strCodeCalendrier].Count;
+						nPosTrait = 0;
 						foreach (DateTime dteEvent in p_Liste[strCodeCalendrier])
 						{
 							dtDernier = f_Actualise_Tache_Ressource_Calendrier(strCodeRessource, dteEvent, false, dtDernier, arlAlreadyDone);
@@ -841,11 +841,15 @@ namespace ObvaLio.AppLayer
 				if (oTache.Commencer)
 				{
 					oTache.Recalcul_Tache();
+					if (dtDernierTravail == DateTime.MinValue)
+					{
+						dtDernierTravail = oTache.Date_Debut_Tache;
+					}
 				}
 				else if (dtDernierTravail == DateTime.MinValue)
 				{
-					// The first non-started task fixes the chain origin, moved to the next working
-					// period when it falls on a closed one.
+					// The first task fixes the chain origin: a started one at its own start, a
+					// non-started one moved to the next working period when it falls on a closed one.
 					if (!Chrono.Calendrier_IsWorktime(oTache.Date_Debut_Tache, oTache.GetCodeCalendrier()))
 					{
 						//Pour la premiere proposer du début de la prochaine plage active du calendrier.
