@@ -173,7 +173,7 @@ public partial class ClaAppPlanning : claAppRoot
                 }
                 if (blnModif)
                 {
-                    oModifTache = new claModifTache(tachePrecedenteGamme.Identifiant);
+                    oModifTache = new claModifTache(oTache.Identifiant);
                     oModifTache.ModifAlerte = true;
                     ColModifTache.Add(oModifTache);
                 }
@@ -487,21 +487,21 @@ public partial class ClaAppPlanning : claAppRoot
                 p_Ressource.Ordo[numDateMin] = p_Ressource.Ordo[i];
                 p_Ressource.Ordo[i] = ordo;
             }
-            // The status lists take the position i, not the sorted index Ordo[i]. Each task goes
-            // in at most one list, with locked tested first.
-            if (p_tabTaches[i].Verrouillee)
+            // The status lists take the sorted index Ordo[i], so they run in start order. Each
+            // task goes in at most one list, with locked tested first.
+            if (p_tabTaches[p_Ressource.Ordo[i]].Verrouillee)
             {
-                p_Ressource.DeadLine[p_Ressource.NbDeadLines] = i;
+                p_Ressource.DeadLine[p_Ressource.NbDeadLines] = p_Ressource.Ordo[i];
                 p_Ressource.NbDeadLines++;
             }
-            else if (p_tabTaches[i].Terminer)
+            else if (p_tabTaches[p_Ressource.Ordo[i]].Terminer)
             {
-                p_Ressource.Ended[p_Ressource.NbEnded] = i;
+                p_Ressource.Ended[p_Ressource.NbEnded] = p_Ressource.Ordo[i];
                 p_Ressource.NbEnded++;
             }
-            else if (p_tabTaches[i].Commencer)
+            else if (p_tabTaches[p_Ressource.Ordo[i]].Commencer)
             {
-                p_Ressource.Started[p_Ressource.NbStarted] = i;
+                p_Ressource.Started[p_Ressource.NbStarted] = p_Ressource.Ordo[i];
                 p_Ressource.NbStarted++;
             }
         }
