@@ -344,11 +344,11 @@ namespace ObvaLio.AppLayer
                                     oAppTache.Alertes.Supprimer_Alerte(eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0);
                                 }
                                 
-                                // bAddAlerte carries over from the next-task block, so a change
-                                // found there also queues the previous task for saving.
+                                // The alerts changed here are the current task's, so it is the
+                                // current task, not the previous one, that is queued for saving.
                                 if (bAddAlerte == true)
                                 {
-                                    claModifTache oModifTacheAnt = new claModifTache(oTacheAnt.Identifiant);
+                                    claModifTache oModifTacheAnt = new claModifTache(oAppTache.Identifiant);
                                     oModifTacheAnt.ModifAlerte = true;
                                     ColModifTache.Add(oModifTacheAnt);
                                 }
