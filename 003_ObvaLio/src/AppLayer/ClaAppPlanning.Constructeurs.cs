@@ -600,7 +600,7 @@ namespace ObvaLio.AppLayer
             p_tabTaches[p_numTacheLck].TacheSuivante = p_numTacheCur;
 
             p_tabTaches[p_numTacheCur].NumPred = p_numTacheLck;
-            p_tabTaches[p_numTacheCur].TacheSuivante = TracheSuiv_Cur;
+            p_tabTaches[p_numTacheCur].TacheSuivante = (TracheSuiv_Cur == p_numTacheLck) ? TracheSuiv_Lck : TracheSuiv_Cur;
 
             // The duration is always rebuilt as set-up plus planned time, so earlier edits to
             // Duree are overwritten. For example, 30 and 90 give 120 in the same unit, and the end
