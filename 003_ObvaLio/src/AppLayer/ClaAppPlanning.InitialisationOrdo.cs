@@ -234,10 +234,11 @@ namespace ObvaLio.AppLayer
             // Pondération de chaque Niveau de recherche
             // ------------------------------------------------------------
             COL_COEFF_ORDO_V3 colCoefficient = SysRegistre.Get_Tous_Coefficient_Ordo_V3(1);
+            colCoefficient.Clear();
 
-            // The three entries built below are added to the collection read from level 1.
-            // Anything that collection already holds stays ahead of them. Each entry's four
-            // weights add up to 1: 1+0+0+0, then 0+0+0+1, then 0.5+0+0+0.5.
+            // The collection read from level 1 is emptied, so it holds only the three entries
+            // built below. Each entry's four weights add up to 1: 1+0+0+0, then 0+0+0+1, then
+            // 0.5+0+0+0.5.
             COEFF_ORDO_V3 coeff = new COEFF_ORDO_V3();
             coeff.COEFF_CMAX = 1;
             coeff.COEFF_ETI = 0;
