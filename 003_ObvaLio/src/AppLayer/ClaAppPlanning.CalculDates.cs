@@ -260,7 +260,7 @@ namespace ObvaLio.AppLayer
                 vReponse =true;
             }
 
-            // MaxValue marks "no date". The real earliest start is the earlier of the stored
+            // MaxValue marks "no date". The real earliest start is the later of the stored
             // calculated date and the entered date. If neither is set, the real date is cleared.
             vDateDebPlusTotCal = System.DateTime.MaxValue;
             // This reads the row as it stands, before the service changes are saved below.
@@ -270,7 +270,7 @@ namespace ObvaLio.AppLayer
             }
             if (!p_rowTache.IsDATE_DEBUT_PLUS_TOT_SAISIENull())
             {
-                if ((vDateDebPlusTotCal > p_rowTache.DATE_DEBUT_PLUS_TOT_SAISIE))
+                if (vDateDebPlusTotCal == System.DateTime.MaxValue || vDateDebPlusTotCal < p_rowTache.DATE_DEBUT_PLUS_TOT_SAISIE)
                 {
                     vDateDebPlusTotCal = p_rowTache.DATE_DEBUT_PLUS_TOT_SAISIE;
                 }
