@@ -126,26 +126,21 @@ namespace ObvaLio.AppLayer
             }
 
             int NumTacheOrdo;
-            // Max is the slot count of Ordo, not the resource's task count. The check against Max
-            // - 2 below stops the walk before the last slot is ever swapped.
-            int Max = p_SRessource[intRessource].Ordo.Length;
+            // Max is the resource's task count: the slots of Ordo past it are unused.
+            int Max = p_SRessource[intRessource].NbTaches;
 
             do
             {
                 //'On récupère le N° de la TACHE courante
                 NumTacheOrdo = p_SRessource[intRessource].Ordo[intNumPosition];
 
-                //'On teste si la position est illogique, par la longueur DHA de la machine
-                if (NumTacheOrdo <= 0) break; //Fin de procédure
-
-                //'_##_ Le 19/07/2016 : Test DateFinInitiale (qui est donc à la position N°Ordo) __ Meilleur?
-                if (p_tabTache[NumTacheOrdo].DateFinInit >= p_DateRelease) break; //Fin de procédure
-
-                // The walk stops one slot before the final index. For example, with Ordo.Length
-                // 10, the last pair swapped is positions 7 and 8, so slot 9 is never read here.
-                if (intNumPosition >= Max - 2) break;//Fin de procédure
+                // The walk stops at the resource's last task.
+                if (intNumPosition >= Max - 1) break;//Fin de procédure
 
                 int NextNumTacheOrdo = p_SRessource[intRessource].Ordo[intNumPosition + 1];
+
+                //'_##_ Le 19/07/2016 : Test DateFinInitiale (qui est donc à la position N°Ordo) __ Meilleur?
+                if (p_tabTache[NextNumTacheOrdo].DateFinInit >= p_DateRelease) break; //Fin de procédure
 
                 //'On interverti les tâches
                 p_SRessource[intRessource].Ordo[intNumPosition] = NextNumTacheOrdo;
@@ -154,8 +149,8 @@ namespace ObvaLio.AppLayer
                 p_SRessource[intRessource].Ordo[intNumPosition + 1] = NumTacheOrdo;
                 p_tabTache[NumTacheOrdo].Position = intNumPosition + 1;
 
-                // The same task keeps sinking towards the end. Each pass compares its DateFinInit
-                // again against the next neighbour.
+                // The same task keeps sinking towards the end while the next neighbour ends
+                // before the release date.
                 intNumPosition = intNumPosition + 1;
             }
             while (true);
