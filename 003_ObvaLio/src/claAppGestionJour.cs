@@ -517,7 +517,7 @@ namespace ObvaLio
             if (_intCategorie == (int)eJourType.Standard)
             {
                 strCodeRetour = "JT";
-                oPattern = new Regex("^JT([0-9]*)$");
+                oPattern = new Regex("^JT([0-9]+)$");
                 // The codes are sorted as text in descending order, so JT9 comes before JT12; the
                 // loop keeps the numeric maximum instead of taking the first row. Codes not
                 // matching JT followed by digits are ignored. Example: JT3, JT9 and JT12 give 12,
