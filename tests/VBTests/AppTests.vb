@@ -31,4 +31,88 @@ Public Class AppTests
         Assert.Equal(2, oPlanning.dsLien.Tables("LIEN").Rows.Count)
     End Sub
 
+    ''' <summary>
+    ''' A new task row given to claAppTache.Initialise comes back with no ERP id, neither to plan nor
+    ''' locked, and every duration at zero.
+    ''' </summary>
+    <Fact>
+    Public Sub Tache_Initialise_RemetLaNouvelleTacheAZero()
+        Dim oPlanning As New ClaAppPlanning(CType(Nothing, claBag))
+        oPlanning.dsTache = New dsTache1()
+        Dim oTableTache As Object = oPlanning.dsTache.Tables("TACHE")
+        Dim oRow As dsTache1.TACHERow = CType(oTableTache.InitNewRow(1L), dsTache1.TACHERow)
+        oRow.DUREE_TACHE_PLANIFIEE = 90
+
+        Dim oTache As New claAppTache(Nothing, oPlanning)
+        oTache.Initialise(oRow)
+
+        Assert.Equal("", oRow.ID_TACHE_ERP)
+        Assert.False(oRow.FLAG_TACHE_A_PLANIFIER)
+        Assert.Equal(0, oRow.DUREE_TACHE_PLANIFIEE)
+    End Sub
+
+    ''' <summary>
+    ''' A standard day type may be coded bare "JT": a day type added after it with no code still
+    ''' gets the next free number, JT1.
+    ''' </summary>
+    <Fact>
+    Public Sub Jour_CodeJTSansNumero_LaisseGenererLeCodeSuivant()
+        Dim oBag As New claBag()
+        Try
+            Dim oPlanning As New ClaAppPlanning(oBag, False)
+            oPlanning.Nouveau(eTypePlanning.Industrie)
+            Dim oJour As New claAppGestionJour(oBag, oPlanning)
+            Dim intCode As Integer
+            Assert.True(oJour.Ajouter("JT"))
+            oJour.Enregistrement.LIB_JOUR_TYPE = "Jour"
+            Assert.True(oJour.Valider(intCode))
+            Assert.True(oJour.Enregistrer())
+            Assert.True(oJour.Decharger())
+
+            Assert.True(oJour.Ajouter(""))
+            Assert.Equal("JT1", oJour.Enregistrement.COD_JOUR_TYPE)
+        Finally
+            oBag.Progression.Stop()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' claAppGestionJourOld on the converted day types: after a template coded bare "JT" the next
+    ''' code is JT1; a new template dropped unsaved leaves an existing one to be saved again; a
+    ''' calendar template, whose code needs a date, is not duplicated and no row is added.
+    ''' </summary>
+    <Fact>
+    Public Sub JourOld_AjoutAbandonne_LaisseEnregistrerLeJourExistant()
+        Dim oBag As New claBag()
+        Try
+            Dim oPlanning As New ClaAppPlanning(oBag, False)
+            oPlanning.Nouveau(eTypePlanning.Industrie)
+            Dim oTable As DataTable = oPlanning.dsCalendrier.Tables("JOUR_TYPE_OLD")
+            Dim oJour As New claAppGestionJourOld(oBag, oPlanning)
+            Dim intCode As Integer
+            Assert.True(oJour.Ajouter("JT"))
+            oJour.Enregistrement.LIB_JOUR_TYPE = "Jour"
+            Assert.True(oJour.Valider(intCode))
+            Assert.True(oJour.Enregistrer())
+            Assert.True(oJour.Decharger())
+
+            Assert.True(oJour.Ajouter(""))
+            Assert.Equal("JT1", oJour.Enregistrement.COD_JOUR_TYPE)
+            Assert.True(oJour.Decharger())
+            Assert.True(oJour.Charger("JT"))
+            Assert.True(oJour.Valider(intCode))
+            Assert.True(oJour.Enregistrer())
+            Assert.True(oJour.Decharger())
+
+            Dim oCalendrier As dsCalendrier.JOUR_TYPE_OLDRow = oPlanning.dsCalendrier.JOUR_TYPE_OLD.InitNewRow("CA1-2024-03-04-JT")
+            oCalendrier.CATEGORIE_JOUR_TYPE = 3
+            oTable.Rows.Add(oCalendrier)
+            Dim intNbLignes As Integer = oTable.Rows.Count
+            Assert.False(oJour.Dupliquer("CA1-2024-03-04-JT"))
+            Assert.Equal(intNbLignes, oTable.Rows.Count)
+        Finally
+            oBag.Progression.Stop()
+        End Try
+    End Sub
+
 End Class
