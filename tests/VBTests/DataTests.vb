@@ -232,4 +232,93 @@ Public Class DataTests
             oConnection.Close()
         End Try
     End Sub
+
+    ''' <summary>The Oracle adapter reads with a select parameter whose name holds "pre".</summary>
+    <Fact>
+    Public Sub Oracle_Adaptateur_Remplit_Avec_Un_Parametre_Nomme_Pre()
+        Dim oProvider As New claDataObjectProvider
+        Dim oConnection As claDataConnection = Ouvrir(oProvider, eDataEngine.OracleManagedDataAccess)
+        Dim strTable As String = NomTable("ompre_")
+        Try
+            CreerEtLire(oProvider, strTable)
+            Dim oAdapter As claDataAdapter = oProvider.NewDataAdapter()
+            oAdapter.SelectText = "SELECT id, libelle FROM " & strTable & " WHERE id >= @premier ORDER BY id"
+            oAdapter.AddSelectParameter("@premier", "id", eDataType.Int)
+            oAdapter.SelectParameterValue("@premier") = 2
+            Dim ds As New DataSet
+            Dim dt As DataTable = ds.Tables.Add("Table")
+            Assert.True(oAdapter.Fill(ds), oAdapter.ErrorMsg)
+            Assert.Equal(1, dt.Rows.Count)
+            Assert.Equal("Fraiseuse", dt.Rows(0)("libelle"))
+        Finally
+            Executer(oProvider, "DROP TABLE IF EXISTS " & strTable)
+            oConnection.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' A commit on a connection that the server has dropped answers False and ends the transaction,
+    ''' on both providers.
+    ''' </summary>
+    <Theory>
+    <InlineData(eDataEngine.Informix)>
+    <InlineData(eDataEngine.OracleManagedDataAccess)>
+    Public Sub Commit_Sur_Connexion_Perdue_Rend_False(ByVal p_Engine As eDataEngine)
+        Dim oProvider As New claDataObjectProvider
+        Dim oConnection As claDataConnection = Ouvrir(oProvider, p_Engine)
+        Dim oAutre As New claDataObjectProvider
+        Dim oAutreConnection As claDataConnection = Ouvrir(oAutre, p_Engine)
+        Try
+            Assert.True(oConnection.BeginTransaction(), oConnection.ErrorMsg)
+            Dim oCommand As claDataCommand = oProvider.NewDataCommand()
+            oCommand.CommandText = "SELECT pg_backend_pid()"
+            Assert.True(oCommand.ExecuteScalar(), oCommand.ErrorMsg)
+            Executer(oAutre, "SELECT pg_terminate_backend(" & oCommand.Result.ToString & ")")
+            Assert.False(oConnection.Commit())
+            Assert.False(oConnection.TransactionStarted)
+        Finally
+            oAutreConnection.Close()
+            oConnection.Close()
+        End Try
+    End Sub
+
+    ''' <summary>
+    ''' In the web context the Informix adapter shows Chr(199) as the euro sign: the filled rows hold
+    ''' no change, and rows whose key holds that character are saved and deleted by that key.
+    ''' </summary>
+    <Fact>
+    Public Sub Informix_Contexte_Web_Remplit_Sans_Changement_Et_Enregistre()
+        Dim oProvider As New claDataObjectProvider
+        Dim oConnection As claDataConnection = Ouvrir(oProvider, eDataEngine.Informix)
+        oConnection.DataContext = eDataContext.Web
+        Dim strTable As String = NomTable("ifxweb_")
+        Try
+            Executer(oProvider, "CREATE TABLE " & strTable & " (code varchar(20) PRIMARY KEY, libelle varchar(40))")
+            Executer(oProvider, "INSERT INTO " & strTable & " VALUES ('P" & Chr(199) & "1', 'Tour " & Chr(199) & "'), ('P" & Chr(199) & "2', 'Presse')")
+            Dim dt As New DataTable(strTable)
+            dt.Columns.Add("code", GetType(String))
+            dt.Columns.Add("libelle", GetType(String))
+            dt.PrimaryKey = {dt.Columns("code")}
+            Dim ds As New DataSet
+            ds.Tables.Add(dt)
+
+            Dim oAdapter As claDataAdapter = oProvider.NewGenericDataAdapter(dt)
+            oAdapter.DeleteText = "DELETE FROM " & strTable & " WHERE code = @code"
+            oAdapter.AddDeleteParameter("@code", "code", eDataType.VarChar, True)
+            Assert.True(oAdapter.Fill(ds), oAdapter.ErrorMsg)
+            Assert.Equal("Tour €", dt.Rows.Find("P€1")("libelle"))
+            Assert.False(ds.HasChanges())
+            dt.Rows.Find("P€1")("libelle") = "Fraiseuse €"
+            dt.Rows.Find("P€2").Delete()
+            Assert.True(oAdapter.Update(ds), oAdapter.ErrorMsg)
+
+            Dim oCommand As claDataCommand = oProvider.NewDataCommand()
+            oCommand.CommandText = "SELECT string_agg(code || '=' || libelle, ';') FROM " & strTable
+            Assert.True(oCommand.ExecuteScalar(), oCommand.ErrorMsg)
+            Assert.Equal("P" & Chr(199) & "1=Fraiseuse " & Chr(199), oCommand.Result)
+        Finally
+            Executer(oProvider, "DROP TABLE IF EXISTS " & strTable)
+            oConnection.Close()
+        End Try
+    End Sub
 End Class
