@@ -237,7 +237,7 @@ Public Class VSDataGridViewRowHeaderCell
         End If
 
         ' Hover wins over selection; the gray fill is used only when the row is not hovered.
-        If OwningRow.Selected And Not mb_MouseMove Then
+        If (cellState And DataGridViewElementStates.Selected) = DataGridViewElementStates.Selected And Not mb_MouseMove Then
             cs.BackColor = Color.Gray
             graphics.FillRectangle(Brushes.Gray, cellBounds)
             paintParts = paintParts And Not DataGridViewPaintParts.Background
@@ -252,7 +252,7 @@ Public Class VSDataGridViewRowHeaderCell
 
         ' A handler-set back colour is filled only for rows that are neither selected nor
         ' hovered.
-        If Not OwningRow.Selected And Not mb_MouseMove Then
+        If (cellState And DataGridViewElementStates.Selected) <> DataGridViewElementStates.Selected And Not mb_MouseMove Then
             If cs.BackColor <> VsDataGridView.RowHeadersDefaultCellStyle.BackColor Then
                 Dim brush As New SolidBrush(cs.BackColor)
                 graphics.FillRectangle(brush, cellBounds)
