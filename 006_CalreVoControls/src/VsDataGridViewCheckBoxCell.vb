@@ -130,7 +130,7 @@ Public Class VsDataGridViewCheckBoxCell
 
             ' Selected cells use ListeImageSelection only if it holds an image at the same index.
             ' Otherwise the normal image is drawn.
-            If Selected AndAlso OwningColumn.ListeImageSelection IsNot Nothing AndAlso OwningColumn.ListeImageSelection.Images.Count > index Then
+            If (cellState And DataGridViewElementStates.Selected) = DataGridViewElementStates.Selected AndAlso OwningColumn.ListeImageSelection IsNot Nothing AndAlso OwningColumn.ListeImageSelection.Images.Count > index Then
                 img = OwningColumn.ListeImageSelection.Images(index)
             Else
                 img = OwningColumn.ListeImage.Images(index)
