@@ -20,4 +20,28 @@ Public Class GridCellsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Bascule_CelluleSelectionneeHorsLigneCourante_BasculeSaPropreValeur()
+        Dim dt As New DataTable("Taches")
+        dt.Columns.Add("Fait", GetType(Boolean))
+        dt.Rows.Add(False)
+        dt.Rows.Add(False)
+        Using oForm As New Form, oGrille As New VSDataGridView
+            oForm.Controls.Add(oGrille)
+            oGrille.AddColumn("Fait", "Fait", eTextBoxColumnType.Boolean, eDataGridViewTypeSaisie.Bascule, 100, False)
+            oGrille.AutoGenerateColumns = False
+            oGrille.DataSource = dt
+            oGrille.ReadOnly = False
+            oForm.Show()
+            ' The current cell stays on the first row while the second row's cell is selected too.
+            oGrille.CurrentCell = oGrille(0)(0)
+            oGrille(1)(0).Selected = True
+
+            oGrille(1)(0).Bascule()
+
+            Assert.False(CBool(oGrille(0)(0).Value))
+            Assert.True(CBool(oGrille(1)(0).Value))
+        End Using
+    End Sub
+
 End Class
