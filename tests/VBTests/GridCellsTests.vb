@@ -44,4 +44,37 @@ Public Class GridCellsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub Refaire_ApresUneNouvelleSaisie_NeRemetPasLaSaisieAnnulee()
+        Dim dt As New DataTable("Taches")
+        dt.Columns.Add("Quantite", GetType(Integer))
+        dt.Rows.Add(3)
+        Using oForm As New Form, oGrille As New VSDataGridView
+            oForm.Controls.Add(oGrille)
+            oGrille.AddColumn("Quantité", "Quantite", eTextBoxColumnType.Integer, eDataGridViewTypeSaisie.Standard, 100, False)
+            oGrille.AutoGenerateColumns = False
+            oGrille.DataSource = dt
+            oForm.Show()
+            ' Each edit is one step, recorded as the grid's Modification_Cellule and
+            ' Valide_Modification record it.
+            Dim oHistorique As New vsDataGridViewUndoRedoCollection(oGrille)
+            Dim Saisir As Action(Of Integer) = Sub(v)
+                                                   oHistorique.Add()
+                                                   oHistorique.CurrentModification.AddModification(oGrille(0)(0))
+                                                   oGrille(0)(0).Value = v
+                                                   oHistorique.CurrentModification.Valider()
+                                               End Sub
+
+            Saisir(7)
+            oHistorique.Undo()
+            Saisir(9)
+            oHistorique.Undo()
+
+            ' The 7 was undone before the 9 was typed: only the 9 is left to redo.
+            Assert.False(oHistorique.Undo())
+            Assert.True(oHistorique.Redo())
+            Assert.Equal(9, oGrille(0)(0).Value)
+        End Using
+    End Sub
+
 End Class
