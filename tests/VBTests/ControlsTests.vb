@@ -243,4 +243,50 @@ Public Class ControlsTests
         End Using
     End Sub
 
+    <Fact>
+    Public Sub CSVStreamWriter_ChampAvecSautDeLigne_EncadreCommeUnChampAvecSeparateur()
+        Dim sFichier As String = Path.Combine(Path.GetTempPath(), "ctl_" & Guid.NewGuid.ToString("N") & ".csv")
+        Dim oCSV As New VSCtlCSVStreamWriter(sFichier, ";", False)
+        oCSV.AddValue("x;y")
+        oCSV.NewLine()
+        oCSV.AddValue("Ligne 1" & vbLf & "ligne 2")
+        oCSV.Close()
+        Try
+            Dim sTexte As String = File.ReadAllText(sFichier)
+            ' What the writer puts around the field holding the separator must also keep the line
+            ' break inside its field.
+            Dim sEncadre As String = sTexte.Substring(0, sTexte.IndexOf("x;y"))
+            Assert.EndsWith(sEncadre & "Ligne 1" & vbLf & "ligne 2" & sEncadre & Environment.NewLine, sTexte)
+        Finally
+            File.Delete(sFichier)
+        End Try
+    End Sub
+
+    <Fact>
+    Public Sub VSSplitButton_BindData_LieEnfonceALaColonne()
+        Dim dt As New DataTable("Options")
+        dt.Columns.Add("Enfonce", GetType(Boolean))
+        dt.Rows.Add(True)
+        Using oForm As New Form, oBouton As New VSSplitButton
+            oForm.Controls.Add(oBouton)
+            oBouton.BindData(dt, "Enfonce")
+            oForm.CreateControl()
+
+            Assert.True(oBouton.Pressed)
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub FormFormat_OK_GardeLeFormatEtLaValeurNulleRecus()
+        For Each sFormat As String In {"N2", "C2"}
+            Using oDialogue As New FormFormat("(vide)", sFormat)
+                oDialogue.Show()
+                CType(oDialogue.Controls.Find("btnOK", True)(0), Button).PerformClick()
+
+                Assert.Equal(sFormat, oDialogue.Format)
+                Assert.Equal("(vide)", oDialogue.NullValue)
+            End Using
+        Next
+    End Sub
+
 End Class
