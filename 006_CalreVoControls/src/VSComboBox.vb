@@ -380,6 +380,7 @@ Public Class VSComboBox
         End Get
         Set(ByVal Value As Color)
             _LineColor = Value
+            Invalidate()
         End Set
     End Property
 
@@ -905,15 +906,15 @@ Public Class VSComboBox
 
         ' Keeps the popup inside the working area horizontally. For example, button left 900, form
         ' width 300 and area width 1024 give X = 724.
-        If (vp_ButtonScreenTopLeftLocation.Left + FormSize.Width) > workingArea.Width Then
-            vp_Retour.X = workingArea.Width - FormSize.Width
+        If (vp_ButtonScreenTopLeftLocation.Left + FormSize.Width) > workingArea.Right Then
+            vp_Retour.X = workingArea.Right - FormSize.Width
         Else
             vp_Retour.X = vp_ButtonScreenTopLeftLocation.Left
         End If
 
-        ' The same clamp is applied vertically, against the working area height.
-        If (vp_ButtonScreenTopLeftLocation.Top + FormSize.Height) > workingArea.Height Then
-            vp_Retour.Y = workingArea.Height - FormSize.Height
+        ' The same clamp is applied vertically, against the working area bottom.
+        If (vp_ButtonScreenTopLeftLocation.Top + FormSize.Height) > workingArea.Bottom Then
+            vp_Retour.Y = workingArea.Bottom - FormSize.Height
         Else
             vp_Retour.Y = vp_ButtonScreenTopLeftLocation.Top
         End If
@@ -1198,6 +1199,7 @@ Public Class VSComboBox
     ''' All layout happens in OnPaint, so a repaint is enough to follow a resize.
     ''' </summary>
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
+        MyBase.OnResize(e)
         Invalidate()
     End Sub
 
