@@ -211,14 +211,14 @@ Partial Public Class VSTextBox
         ' The popup is kept inside the working area by moving it left or up when it would
         ' overflow. Example: width 1920, button at x 1800 and popup width 300 give X = 1920 -
         ' 300 = 1620.
-        If ScreenpopUpRectangle.Left + FormSize.Width > ScreenWorkingArea.Width Then
-            PopupLocation.X = ScreenWorkingArea.Width - FormSize.Width
+        If ScreenpopUpRectangle.Left + FormSize.Width > ScreenWorkingArea.Right Then
+            PopupLocation.X = ScreenWorkingArea.Right - FormSize.Width
         Else
             PopupLocation.X = ScreenpopUpRectangle.Left
         End If
 
-        If ScreenpopUpRectangle.Top + FormSize.Height > ScreenWorkingArea.Height Then
-            PopupLocation.Y = ScreenWorkingArea.Height - FormSize.Height
+        If ScreenpopUpRectangle.Top + FormSize.Height > ScreenWorkingArea.Bottom Then
+            PopupLocation.Y = ScreenWorkingArea.Bottom - FormSize.Height
         Else
             PopupLocation.Y = ScreenpopUpRectangle.Top
         End If
@@ -1728,6 +1728,7 @@ Partial Public Class VSTextBox
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
+        MyBase.OnResize(e)
         Me.Invalidate()
     End Sub
 
@@ -2277,6 +2278,7 @@ Partial Public Class VSTextBox
         End Get
         Set(ByVal Value As Color)
             _mLineColor = Value
+            Me.Invalidate()
         End Set
     End Property
 
