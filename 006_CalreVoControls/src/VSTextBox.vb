@@ -156,6 +156,10 @@ Partial Public Class VSTextBox
     End Sub
 
     Public Overloads Sub Dispose()
+        MyBase.Dispose()
+    End Sub
+
+    Private Sub VSTextBox_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
         If Not _Rbtn2Image Is Nothing Then
             _Rbtn2Image.Dispose()
         End If
