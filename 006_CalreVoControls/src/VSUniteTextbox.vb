@@ -172,11 +172,14 @@ Public Class VSUniteTextBox
 
 
     ''' <summary>
-    ''' The designer's Dispose(Boolean) calls this overload on every dispose, before the base class
-    ''' disposes. It releases the label format, the local font, the tooltip and the binding
-    ''' handlers.
+    ''' Disposes the control. Once it is disposed, the label format, the local font, the tooltip
+    ''' and the binding handlers are released.
     ''' </summary>
     Public Overloads Sub Dispose()
+        MyBase.Dispose()
+    End Sub
+
+    Private Sub VSUniteTextBox_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
         'Libération des ressources
         If m_sfTextLabelFormat IsNot Nothing Then m_sfTextLabelFormat.Dispose()
 
@@ -2291,11 +2294,13 @@ Suffixe:
         GraphicDrawingManage(pe.Graphics)
         ' The unit label is drawn only while the text box is visible.
         If TextBox1.Visible Then LabelDrawingManage(pe.Graphics)
+        MyBase.OnPaint(pe)
 
     End Sub
 
     'Evènement de modification des dimensions du control'
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
+        MyBase.OnResize(e)
         Me.Invalidate()
     End Sub
 
