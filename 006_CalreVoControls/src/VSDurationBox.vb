@@ -99,6 +99,7 @@ Public Class VSDurationBox
         PositionnerBoxs()
         ' Dessined le titre
         DrawTitle(pe.Graphics)
+        MyBase.OnPaint(pe)
 
     End Sub
     ''' <summary>
@@ -108,6 +109,7 @@ Public Class VSDurationBox
     ''' <remarks></remarks>
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
         ' trace a nouveau mon control
+        MyBase.OnResize(e)
         Invalidate()
     End Sub
 
@@ -400,6 +402,10 @@ Public Class VSDurationBox
     ''' Libere les ressources propres au controle
     ''' </summary>
     Public Overloads Sub Dispose()
+        MyBase.Dispose()
+    End Sub
+
+    Private Sub VSDurationBox_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
         If mbdgBindingSource IsNot Nothing Then
             ' RemoveHandler with a new delegate still detaches the one added in BindData, because
             ' delegates on the same method and instance compare equal.
