@@ -702,7 +702,7 @@ Public Class VsCodeLibellePicker
             tailleR1.Width = CInt(tailleR1.Width * m_ParentAutoScaleRateX)
             tailleR1.Height = CInt(tailleR1.Height * m_ParentAutoScaleRateY)
 
-            intLargeurBox = CInt(cmb_Code.Width * m_ParentAutoScaleRateX)
+            intLargeurBox = CInt(m_BoxWidth * m_ParentAutoScaleRateX)
 
             If m_BoxLeft > -1 Then
                 intPosBox = CInt(m_BoxLeft * m_ParentAutoScaleRateX)
@@ -3300,6 +3300,7 @@ Public Class VsCodeLibellePicker
         CalculerZoneLbouton()
         DessinerLibelle(pe.Graphics)
         DessinerBoutons(pe.Graphics)
+        MyBase.OnPaint(pe)
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
