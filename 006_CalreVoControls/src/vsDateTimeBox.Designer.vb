@@ -8,7 +8,6 @@ Partial Class VSDateTimeBox
         components.Dispose
       End If
     End If
-    Me.Dispose()
     MyBase.Dispose( disposing )
   End Sub
 
