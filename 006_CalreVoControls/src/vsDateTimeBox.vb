@@ -1968,9 +1968,11 @@ suite:
     DrawLeftText(  pe.Graphics )
     ' draw buttons
     DrawButtons(  pe.Graphics )
+    MyBase.OnPaint( pe )
   End Sub
 
   Protected Overrides Sub OnResize( ByVal e As System.EventArgs )
+    MyBase.OnResize( e )
     Me.Invalidate
   End Sub
 
