@@ -655,6 +655,7 @@ Public Property LabelText() As String
         Me.__SelectCheckImage()
         Me.__Draw_Libelle(pe.Graphics)
         Me.__Draw_BtnRight(pe.Graphics)
+        MyBase.OnPaint(pe)
     End Sub
 
     Protected Overrides Sub OnResize(ByVal e As EventArgs)
