@@ -1193,6 +1193,7 @@ Public Class VSComboBox
         ' previous paint. The first paint after a size change can be one step behind.
         SetButtons()
         DrawButtons(pe.Graphics)
+        MyBase.OnPaint(pe)
     End Sub
 
     ''' <summary>
