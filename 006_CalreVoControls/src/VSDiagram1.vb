@@ -1200,6 +1200,7 @@ Public Class VSDiagram1
         Do While link_enum.MoveNext()
             CType(link_enum.Value, VSDiagramLink).Draw(pe.Graphics)
         Loop
+        MyBase.OnPaint(pe)
     End Sub
 
     Protected Overrides Sub OnMouseDown(ByVal e As System.Windows.Forms.MouseEventArgs)
