@@ -1405,6 +1405,7 @@ Partial Public Class VSTextBox
             PaintLines(pe.Graphics)
         Catch ex As Exception
         End Try
+        MyBase.OnPaint(pe)
 
     End Sub
 
