@@ -14,10 +14,10 @@ Public Class VsDataGridViewCheckBoxColumn
         End Get
         Set(ByVal value As DataGridViewCell)
             ' Nothing is passed through unchecked. Any other template is accepted only if its type
-            ' is VsDataGridViewCheckBoxCell or one of its base types, else InvalidCastException.
+            ' is VsDataGridViewCheckBoxCell or derives from it, else InvalidCastException.
             If value IsNot Nothing Then
                 ' Ensure that the cell used for the template is a VsDataGridViewCheckBoxCell.
-                If Not value.[GetType]().IsAssignableFrom(GetType(VsDataGridViewCheckBoxCell)) Then
+                If Not GetType(VsDataGridViewCheckBoxCell).IsAssignableFrom(value.[GetType]()) Then
                     Throw New InvalidCastException(ag.cge(23950))
                 End If
             End If
