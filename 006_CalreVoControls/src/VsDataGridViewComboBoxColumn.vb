@@ -11,10 +11,10 @@ Public Class VsDataGridViewComboBoxColumn
         End Get
         Set(ByVal value As DataGridViewCell)
             ' Nothing is passed through unchecked. Any other template is accepted only if its type
-            ' is VsDataGridViewComboBoxCell or one of its base types.
+            ' is VsDataGridViewComboBoxCell or derives from it.
             If value IsNot Nothing Then
                 ' Ensure that the cell used for the template is a VsDataGridViewComboBoxCell.
-                If Not value.[GetType]().IsAssignableFrom(GetType(VsDataGridViewComboBoxCell)) Then
+                If Not GetType(VsDataGridViewComboBoxCell).IsAssignableFrom(value.[GetType]()) Then
                     Throw New InvalidCastException(ag.cge(24032))
                 End If
             End If
