@@ -37,9 +37,9 @@ Public Class VsDataGridViewMaskedTextBoxColumn
 		End Get
 		Set(ByVal value As DataGridViewCell)
 			If Not value Is Nothing AndAlso _
-			  Not value.[GetType]().IsAssignableFrom(GetType(VsDataGridViewMaskedTextBoxCell)) Then
-				' Same rule as the other column: the value's type must be the cell type or one of
-				' its base types.
+			  Not GetType(VsDataGridViewMaskedTextBoxCell).IsAssignableFrom(value.[GetType]()) Then
+				' Same rule as the other column: the value's type must be the cell type or derive
+				' from it.
 				Throw New InvalidCastException("Seul les cellules du type VsDataGridViewMaskedTextBoxColumn sont autorisées")
 			End If
 			MyBase.CellTemplate = value
