@@ -158,7 +158,7 @@ Public Class VsDataGridViewTextBoxCell
                     OwningColumn.ZeroValue = 0 Then
                     ' ----------------------------------------------
 
-                    If IsDBNull(value) Then
+                    If IsDBNull(value) OrElse String.Empty.Equals(value) Then
                         Return String.Empty
                     Else
                         Return CDec(value).ToString(t_Str_FormatCol)
