@@ -215,8 +215,8 @@ Public Class VsDataGridViewTreeViewColumn
         End Get
         Set(ByVal value As DataGridViewCell)
             ' As for the text box column, only Nothing, VsDataGridViewTreeViewCell or one of its
-            ' base types is accepted.
-            If Not value Is Nothing AndAlso Not value.GetType().IsAssignableFrom(GetType(VsDataGridViewTreeViewCell)) Then
+            ' derived types is accepted.
+            If Not value Is Nothing AndAlso Not GetType(VsDataGridViewTreeViewCell).IsAssignableFrom(value.GetType()) Then
                 Throw New InvalidCastException("Must be a VsDataGridViewTreeViewCell")
             End If
             MyBase.CellTemplate = value
