@@ -71,7 +71,7 @@ Public Class VSDataGridSumBar
   <ComponentModel.DefaultValue(GetType(VSDataGrid), Nothing)>
   Public Property DataGrid() As VSDataGrid
     Set(ByVal value As VSDataGrid)
-      If value Is Nothing AndAlso Me.f_DataGrid IsNot Nothing Then
+      If Me.f_DataGrid IsNot Nothing AndAlso Me.f_DataGrid IsNot value Then
         RemoveHandler Me.f_DataGrid.Resize, AddressOf f_OnDataGridResize
         RemoveHandler Me.f_DataGrid.ColumnMoved, AddressOf Me.f_OnDataGridColumnMoved
         If Me.f_DataGrid.TableStyles.Count > 0 Then
@@ -112,7 +112,7 @@ Public Class VSDataGridSumBar
   '#######################################################################################
 
   Public Sub SetSumText(ByVal index As Integer, ByVal Text As String)
-    If index >= 0 And index <= Me.m_SumBox.GetUpperBound(0) Then
+    If index >= 0 And index <= Me.m_SumBox.GetUpperBound(0) AndAlso Me.m_SumBox(index) IsNot Nothing Then
       Me.iscalculated = True
       Me.m_SumBox(index).BoxText = Text
       Me.iscalculated = False
