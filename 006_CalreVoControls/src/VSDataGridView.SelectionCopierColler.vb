@@ -664,8 +664,8 @@ Partial Public Class VSDataGridView
 
                     ' Here the type test compares the runtime type of the target's current value
                     ' with the copied value, not the column's ValueType. An empty target takes any
-                    ' copied value.
-                    If Not (Me.Columns(pc_cell.ColumnIndex).ReadOnly) AndAlso (pc_cell.Value Is Nothing OrElse pc_cell.Value.GetType Is pCellCopy.Value.GetType) Then
+                    ' copied value, and an empty copied value goes into any target.
+                    If Not (Me.Columns(pc_cell.ColumnIndex).ReadOnly) AndAlso (pc_cell.Value Is Nothing OrElse pCellCopy.Value Is Nothing OrElse pc_cell.Value.GetType Is pCellCopy.Value.GetType) Then
                         _UndoRedo.CurrentModification.AddModification(pc_cell)
                         pc_cell.Value = pCellCopy.Value
                         l_StructPaste = New sDataGridViewPaste
