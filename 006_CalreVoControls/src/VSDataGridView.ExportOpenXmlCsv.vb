@@ -655,11 +655,11 @@ Partial Public Class VSDataGridView
                             End Select
 
                         ElseIf oColumn.ColumnType = eTextBoxColumnType.Pourcent Then
-                            Dim NewVal As Integer
+                            Dim NewVal As Double
 
-                            ' Whole numbers are divided by 100, so 25 becomes 0.25. Anything that
-                            ' does not parse as an Integer, such as "12.5", is written unchanged.
-                            If Integer.TryParse(val, NewVal) Then
+                            ' Numbers are divided by 100, so 25 becomes 0.25 and 12.5 becomes
+                            ' 0.125. Anything that does not parse as a number is written unchanged.
+                            If Double.TryParse(val, NewVal) Then
                                 val = (NewVal) / 100
                             End If
                         ElseIf oColumn.ColumnType = eTextBoxColumnType.Boolean Then
