@@ -928,6 +928,7 @@ Inherits DataGrid
   Private Function GetRangeData(ByVal p_RowIndex As Integer, ByVal p_ColumnIndex As Integer, ByVal p_ColumnStyle As VSDataGridTextBoxColumn, ByRef p_IsDate As Boolean) As Object
     Dim myRangeData As Object
     Dim tempValue As Integer
+    Dim tempDouble As Double
     Dim myPeriod As Date
 
     m_ExportCurrentAction = "Lecture Donnée=" & CStr(p_RowIndex) & " " & CStr(p_ColumnIndex) & " " & m_PrintingDataTableStyle.GridColumnStyles(p_ColumnIndex).MappingName
@@ -980,11 +981,11 @@ Inherits DataGrid
           ' Percent columns hold whole percents: 25 becomes 0.25, which a % format shows as 25%.
           myRangeData = myRangeData / 100
         Case TypeCode.String
-          If Integer.TryParse(CStr(myRangeData), tempValue) Then
+          If Double.TryParse(CStr(myRangeData), tempDouble) Then
             myRangeData = myRangeData / 100
           End If
         Case Else
-          If Integer.TryParse(CStr(myRangeData), tempValue) Then
+          If Double.TryParse(CStr(myRangeData), tempDouble) Then
             myRangeData = myRangeData / 100
           End If
       End Select
@@ -2305,6 +2306,7 @@ Inherits DataGrid
     Dim myHeaderBorder As Object = Nothing
     Dim myCellValue As Object
     Dim myIntValue As Integer
+    Dim myDoubleValue As Double
     Dim myFormatString, myDecimalDigits As String
     Dim myPeriod As Date
     Dim myTextFormatKey As Integer = -1
@@ -2494,8 +2496,8 @@ Inherits DataGrid
           ElseIf myColumnStyle.ColumnType = eTextBoxColumnType.Boolean Then
             myCell.Value = CBool(myCellValue)
           ElseIf myColumnStyle.ColumnType = eTextBoxColumnType.Pourcent Then
-            If Integer.TryParse(CStr(myCellValue), myIntValue) Then
-              myCell.Value = myIntValue / 100
+            If Double.TryParse(CStr(myCellValue), myDoubleValue) Then
+              myCell.Value = myDoubleValue / 100
             End If
           ElseIf myColumnStyle.ColumnType = 0 Then
             myCell.[String] = CStr(myCellValue)
@@ -2845,6 +2847,7 @@ Inherits DataGrid
     Dim myRowIndex, myNumberOfRows As Integer
     Dim myCellValue As Object
     Dim intval As Integer
+    Dim dblval As Double
     Dim myPeriod As Date
     Dim myPercent As Integer
     Dim myStepMessage As String
@@ -2911,11 +2914,11 @@ Inherits DataGrid
               Case TypeCode.Int16 To TypeCode.Decimal
                 myCellValue = myCellValue / 100
               Case TypeCode.String
-                If Integer.TryParse(CStr(myCellValue), intval) Then
+                If Double.TryParse(CStr(myCellValue), dblval) Then
                   myCellValue = myCellValue / 100
                 End If
               Case Else
-                If Integer.TryParse(CStr(myCellValue), intval) Then
+                If Double.TryParse(CStr(myCellValue), dblval) Then
                   myCellValue = myCellValue / 100
                 End If
             End Select
