@@ -252,12 +252,12 @@ namespace ObvaLio
 				}
 
 				// Task.Dispose throws unless the task has completed, so this waits until the
-				// watchdog is no longer Running.
+				// watchdog has completed (it may not have started running yet).
 				System.Threading.Tasks.TaskStatus tskfini;
 				do
 				{
 					tskfini = _tskNettoyage.Status;
-				} while (_tskNettoyage.Status == System.Threading.Tasks.TaskStatus.Running);
+				} while (!_tskNettoyage.IsCompleted);
 
 				_tskNettoyage.Dispose();
 				_tskNettoyage = null;
