@@ -2,6 +2,9 @@ Imports Xunit
 Imports System.IO
 Imports CalreVo.Controls
 
+' WinForms and GDI+ under Mono are not thread-safe: the test classes run one after another.
+<Assembly: CollectionBehavior(DisableTestParallelization:=True)>
+
 ''' <summary>
 ''' The controls of 006: the grid's header menu, its exports to CSV (through VSCtlCSVStreamWriter),
 ''' to Excel (ClosedXML) and to Excel and OpenOffice (through their stand-ins of stubs/) on a small
