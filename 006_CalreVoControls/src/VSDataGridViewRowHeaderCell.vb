@@ -467,9 +467,9 @@ Public Class VSDataGridViewRowHeaderCell
                         Dim m_Format As String = String.Empty
 
                         If p_Col.ThousandsVisible Then
-                            m_Format = New String(CType("###,##0.", Char())).PadRight(p_Col.DecimalDigits + 8, CChar("0"))
+                            m_Format = "###,##0.".PadRight(p_Col.DecimalDigits + 8, "0"c)
                         Else
-                            m_Format = New String(CType("#####0.", Char())).PadRight(p_Col.DecimalDigits + 7, CChar("0"))
+                            m_Format = "#####0.".PadRight(p_Col.DecimalDigits + 7, "0"c)
                         End If
 
                         If p_Col.LeftUnit.Length > 0 Then

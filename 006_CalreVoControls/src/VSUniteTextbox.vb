@@ -449,9 +449,9 @@ Public Class VSUniteTextBox
             Case eUniteBoxDataType.Integer
                 m_DureeRegex = Nothing
                 If m_bThousandsVisible Then
-                    m_sFormatDecimal = New String(CType(LMsg(22162), Char()))
+                    m_sFormatDecimal = LMsg(22162)
                 Else
-                    m_sFormatDecimal = New String(CType(LMsg(22361), Char()))
+                    m_sFormatDecimal = LMsg(22361)
                 End If
                 m_sFormatDecimal &= LMsg(20714)
 
@@ -461,9 +461,9 @@ Public Class VSUniteTextBox
                     ' PadRight pads only up to a total length, so the number of decimal zeros
                     ' depends on the length of the LMsg base string. With 2 decimal digits the
                     ' thousands pattern is padded to 6 characters and the plain one to 4.
-                    m_sFormatDecimal = New String(CType(LMsg(20732), Char())).PadRight(m_iDecimalDigits + 4, "0"c)
+                    m_sFormatDecimal = LMsg(20732).PadRight(m_iDecimalDigits + 4, "0"c)
                 Else
-                    m_sFormatDecimal = New String(CType(LMsg(20723), Char())).PadRight(m_iDecimalDigits + 2, "0"c)
+                    m_sFormatDecimal = LMsg(20723).PadRight(m_iDecimalDigits + 2, "0"c)
                 End If
                 m_sFormatDecimal &= LMsg(20714)
 
