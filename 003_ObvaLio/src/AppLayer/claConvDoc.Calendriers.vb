@@ -35,7 +35,7 @@ Partial Public Class claConvDoc
 					End If
 				Case 2
 					' Day number from the file is zero-based and stored one-based: "J3" with key
-					' "ABC" becomes "ABC4-JT".
+					' "ABC-" (the caller adds the dash) becomes "ABC-4-JT".
 					str_jours = p_key & (Integer.Parse(str_jours.Substring(2)) + 1).ToString
 					str_jours &= SUFFIXE_JOUR_TYPE
 				Case 3
