@@ -155,19 +155,7 @@ Public Class VSNotePad
                 VsRichTextBox1.SelectionFont.Dispose()
             End If
         End If
-        If m_stringFormat IsNot Nothing Then
-            m_stringFormat.Dispose()
-            m_stringFormat = Nothing
-        End If
-        If ToolTip IsNot Nothing Then
-            ToolTip.RemoveAll()
-            ToolTip.Dispose()
-            ToolTip = Nothing
-        End If
-        If m_LabelFont IsNot Nothing Then
-            m_LabelFont.Dispose()
-            m_LabelFont = Nothing
-        End If
+        ' The string format, tooltip and label font are released by VSNotePad_Disposed.
         MyBase.Dispose()
 
     End Sub
