@@ -3232,7 +3232,7 @@ Public Class VsCodeLibellePicker
     ''' <returns>Retourne la chaîne encadrée de ses quotes</returns>
     ''' <remarks></remarks>
     Public Shared Function PrepareString(ByVal p_String As String) As String
-        Return "'" + p_String.Replace("'", "''") + "'"
+        Return CalreVo.Kernel.SqlTools.PrepareString(p_String)
     End Function
 
 #End Region
