@@ -138,9 +138,9 @@ Public Class VsDataGridViewTextBoxCell
                 Dim t_Str_FormatCol As String = String.Empty
                 Dim t_Col As VSDataGridViewColumn = OwningColumn
                 If t_Col.ThousandsVisible Then
-                    t_Str_FormatCol = New String("#,##0.").PadRight(t_Col.DecimalDigits + 6, "0"c)
+                    t_Str_FormatCol = "#,##0.".PadRight(t_Col.DecimalDigits + 6, "0"c)
                 Else
-                    t_Str_FormatCol = New String("0.").PadRight(t_Col.DecimalDigits + 2, "0"c)
+                    t_Str_FormatCol = "0.".PadRight(t_Col.DecimalDigits + 2, "0"c)
                 End If
 
                 ' CELLULES AVEC UNITÉS A GAUCHE OU A DROITE (les unités sont définies dans la colonne)

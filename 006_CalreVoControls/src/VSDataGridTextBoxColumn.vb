@@ -388,9 +388,9 @@ Public Class VSDataGridTextBoxColumn
             Select Case cmu_ColumnType
                 Case eTextBoxColumnType.Integer
                     If ThousandsVisible Then
-                        FormatString = New String("#,##0".ToCharArray())
+                        FormatString = "#,##0"
                     Else
-                        FormatString = New String("###0".ToCharArray())
+                        FormatString = "###0"
                     End If
                     ' Units go in as quoted literals with a space on the inner side: LeftUnit
                     ' "kg" gives "'kg' #,##0" and RightUnit "kg" gives "###0' kg'".
@@ -408,12 +408,12 @@ Public Class VSDataGridTextBoxColumn
                         ' PadRight only lengthens the pattern, so it never has fewer than two
                         ' decimals. With thousands shown and DecimalDigits = 8 the width is 8
                         ' + 4 = 12, giving "#,##0.000000" with six decimals.
-                        FormatString = New String("#,##0.00".ToCharArray()).PadRight(IntDecimals + 4, "0"c)
+                        FormatString = "#,##0.00".PadRight(IntDecimals + 4, "0"c)
                     Else
                         ' Without thousands the base is seven characters. DecimalDigits = 6
                         ' pads it to 8 and gives "###0.000" with three decimals, while values
                         ' up to 5 leave "###0.00".
-                        FormatString = New String("###0.00".ToCharArray()).PadRight(IntDecimals + 2, "0"c)
+                        FormatString = "###0.00".PadRight(IntDecimals + 2, "0"c)
                     End If
                     If LeftUnit.Length > 0 Then
                         FormatString = "'" + LeftUnit + "' " + FormatString
