@@ -22,5 +22,14 @@ namespace WelvoMex.Properties {
                 return ((string)(this["WelvoMexConnectionString"]));
             }
         }
+        
+        [global::System.Configuration.ApplicationScopedSettingAttribute()]
+        [global::System.Diagnostics.DebuggerNonUserCodeAttribute()]
+        [global::System.Configuration.DefaultSettingValueAttribute("DPV2s0uptCl1et.")]
+        public string SessionOldPassword {
+            get {
+                return ((string)(this["SessionOldPassword"]));
+            }
+        }
     }
 }

@@ -223,7 +223,7 @@ namespace WelvoMex.Entity
 			if (!p_blnOld)
 			{ csb.Password = claConstantes.OBVALIO_SQL_PASSWORD; }
 			else
-			{ csb.Password = "DPV2s0uptCl1et."; }
+			{ csb.Password = Properties.Settings.Default.SessionOldPassword; }
 			csb.InitialCatalog = p_strNomBaseSession;
 			csb.MultipleActiveResultSets = true;
 
