@@ -179,5 +179,16 @@ namespace Tests
             Assert.False(dataBase.Test_Serveur());
             Assert.Contains("Le service SQL Server n'est pas démarré.", dataBase.ErrorMsg);
         }
+
+        // Colonnes et schéma des sources.
+
+        [Fact]
+        public void Colonnes_Egales_Sont_Une_Seule_Cle_D_Un_HashSet()
+        {
+            Colonne a = new Colonne { Order = 1, Libelle = "QTE", Data_Type_Code = TypeCode.Int32 };
+            Colonne b = new Colonne { Order = 1, Libelle = "QTE", Data_Type_Code = TypeCode.Int32 };
+
+            Assert.Single(new System.Collections.Generic.HashSet<Colonne> { a, b });
+        }
     }
 }

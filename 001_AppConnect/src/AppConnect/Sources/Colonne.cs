@@ -87,7 +87,7 @@ namespace AppConnect.Sources
         }
         public override int GetHashCode()
         {
-            return base.GetHashCode();
+            return Tuple.Create(Order, Libelle, Data_Type_Code).GetHashCode();
         }
         public static bool operator ==(Colonne obj1, Colonne obj2)
         {
