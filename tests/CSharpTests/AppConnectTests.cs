@@ -190,5 +190,18 @@ namespace Tests
 
             Assert.Single(new System.Collections.Generic.HashSet<Colonne> { a, b });
         }
+
+        [Fact]
+        public void Copie_D_Un_Schema_Apres_Retrait_D_Une_Colonne_Garde_Les_Autres()
+        {
+            Schema schema = new Schema();
+            foreach (int i in new[] { 0, 1, 2 })
+                schema.Add(i, new Colonne { Order = i, Libelle = "COL" + i });
+            schema.Remove(1);
+
+            Schema copie = new Schema(schema);
+            Assert.Equal(2, copie.Count);
+            Assert.Equal("COL2", copie[2].Libelle);
+        }
     }
 }

@@ -59,9 +59,9 @@ namespace AppConnect.Sources
         /// <remarks></remarks>
         public Schema(Schema p_schema) : this()
         {
-            for (int i = 0; i <= p_schema.Count - 1; i++)
+            foreach (Colonne w_colSource in p_schema.Values)
             {
-                Colonne w_col = new Colonne(p_schema[i]);
+                Colonne w_col = new Colonne(w_colSource);
                 this.Add(w_col.Order, w_col);
             }
         }
