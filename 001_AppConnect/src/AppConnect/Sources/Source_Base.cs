@@ -415,8 +415,7 @@ namespace AppConnect.Sources
 				return false;
 			}
 
-			System.Text.RegularExpressions.Regex l_regExp = new System.Text.RegularExpressions.Regex(@"SELECT\s");
-			l_strRequeteSql = l_regExp.Replace(ConfigurationBase.Requete,"");
+			l_strRequeteSql = ConfigurationBase.Requete;
 
             //suppression d'espace 
             l_strRequeteSql = l_strRequeteSql.Trim();
