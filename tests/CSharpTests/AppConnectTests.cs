@@ -55,14 +55,14 @@ namespace Tests
             Assert.Equal("Source", app.Environnements[(short)(env.Numero + 1)].Libelle);
         }
 
-        private static Source_CSV Source_Csv(claEnvironnement env, string contenu)
+        private static Source_CSV Source_Csv(claEnvironnement env, string contenu, char separateur = ';')
         {
             string rep = Path.Combine(Path.GetTempPath(), "apc_csv_" + Guid.NewGuid().ToString("N"));
             Directory.CreateDirectory(rep);
             File.WriteAllText(Path.Combine(rep, "taches.csv"), contenu);
             Source_CSV source = (Source_CSV)env.Liste_Sources.Nouvelle_Source(typeof(Source_CSV));
             source.Libelle = "Taches";
-            Configuration_XLS config = new Configuration_XLS { Repertoire = rep, Fichier = "taches.csv", Separateur = ';' };
+            Configuration_XLS config = new Configuration_XLS { Repertoire = rep, Fichier = "taches.csv", Separateur = separateur };
             StringWriter xml = new StringWriter();
             new System.Xml.Serialization.XmlSerializer(typeof(Configuration_XLS)).Serialize(xml, config);
             source.Configuration = xml.ToString();
@@ -202,6 +202,18 @@ namespace Tests
             Schema copie = new Schema(schema);
             Assert.Equal(2, copie.Count);
             Assert.Equal("COL2", copie[2].Libelle);
+        }
+
+        [Fact]
+        public void Source_Csv_A_Virgule_Decoupe_Une_Ligne_Mal_Formee_Sur_La_Virgule()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("CsvVirgule");
+            Source_CSV source = Source_Csv(env, "CODE,LIBELLE,QTE\nT1,Un,10\nT2,\"Deux\" bis,20\n", ',');
+
+            Assert.True(source.Lire_Donnees());
+            DataTable table = env.Dataset.Tables[source.NomTableEnvironnement];
+            Assert.Equal("20", table.Rows[1]["QTE"].ToString());
         }
     }
 }

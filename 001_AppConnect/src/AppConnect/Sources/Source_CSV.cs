@@ -173,7 +173,7 @@ namespace AppConnect.Sources
                         }
                         catch (Exception)
                         {
-                            w_tabLigne = w_ParserCSV.ErrorLine.Replace("Malformed line: ", "").Split(';');
+                            w_tabLigne = w_ParserCSV.ErrorLine.Replace("Malformed line: ", "").Split(((Configuration_XLS)this._claConfig).Separateur);
                         }
 
                         if (w_blnPremierEnr == true)
