@@ -215,5 +215,34 @@ namespace Tests
             DataTable table = env.Dataset.Tables[source.NomTableEnvironnement];
             Assert.Equal("20", table.Rows[1]["QTE"].ToString());
         }
+
+        // claTraitement : une ligne source lue par le traitement, sans planning lié.
+        private static object Traitement_Appel(claTraitement traitement, string methode, params object[] arguments)
+        {
+            try
+            {
+                return typeof(claTraitement).GetMethod(methode, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(traitement, arguments);
+            }
+            catch (System.Reflection.TargetInvocationException ex)
+            {
+                throw ex.InnerException;
+            }
+        }
+
+        [Fact]
+        public void Variable_De_Gamme_Lit_La_Colonne_Source_Nommee()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Gamme");
+            claConfiguration config = new claConfiguration(env, "Conf");
+            config.Liste_Sources_Liees.Add(new claSourceLiee(1, true));
+            DataTable table = new DataTable();
+            table.Columns.Add("CODE", typeof(string));
+            DataRow ligne = table.Rows.Add("T1");
+            claTraitement traitement = new claTraitement(env);
+
+            Assert.Equal("T1", Traitement_Appel(traitement, "f_Recherche_Valeur_Colonne_source", config, ligne, ":CODE"));
+            Assert.Equal("T1", Traitement_Appel(traitement, "f_Recherche_Valeur_Colonne_source", config, ligne, ":1|CODE"));
+        }
     }
 }

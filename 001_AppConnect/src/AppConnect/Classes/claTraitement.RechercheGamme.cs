@@ -395,9 +395,9 @@ namespace AppConnect.Classes
             {
                 if (regexResult.Success)
                 {
-                    if (regexResult.Groups.Count == 2 || regexResult.Groups.Count == 3)
+                    if (regexResult.Groups.Count == 4)
                     {
-                        w_strSource = regexResult.Groups[2].Value;
+                        w_strSource = regexResult.Groups[2].Value.TrimEnd('|');
 
                         if (!string.IsNullOrWhiteSpace(w_strSource))
                         {
