@@ -244,5 +244,25 @@ namespace Tests
             Assert.Equal("T1", Traitement_Appel(traitement, "f_Recherche_Valeur_Colonne_source", config, ligne, ":CODE"));
             Assert.Equal("T1", Traitement_Appel(traitement, "f_Recherche_Valeur_Colonne_source", config, ligne, ":1|CODE"));
         }
+
+        [Fact]
+        public void Colonne_Source_Absente_Du_Mappage_Est_Signalee_Sans_Arreter_Le_Traitement()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Mappage");
+            Source_CSV source = Source_Csv(env, "CODE;LIBELLE\nT1;Tache un\n");
+            Assert.True(source.Lire_Donnees());
+            DataRow ligne = env.Dataset.Tables[source.NomTableEnvironnement].Rows[0];
+            // Le champ LIBELLE de la tâche est lu dans une colonne que la source n'a pas.
+            claMappageLien lien = new claMappageLien(source.Numero, new Colonne { Libelle = "DESIGNATION" }, new Donnees_Dictionnaire { Libelle_Champs = "LIBELLE" });
+            AppConnect.Historiques.claHisto_Tache histo = new AppConnect.Historiques.claHisto_Tache();
+            histo.Generer_Table();
+            histo.Generer_Colonnes();
+            AppConnect.Historiques.claHistoriqueElement_Tache tache = (AppConnect.Historiques.claHistoriqueElement_Tache)histo.getNewElement();
+            tache.ItemRow["IDERP"] = "T1";
+
+            Assert.False((bool)Traitement_Appel(new claTraitement(env), "f_Traiter_Ligne_Taches", new claConfiguration(env, "Conf"), source,
+                new System.Collections.Generic.List<claMappageLien> { lien }, "", ligne, tache, histo));
+        }
     }
 }

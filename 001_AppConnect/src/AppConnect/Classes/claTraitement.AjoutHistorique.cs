@@ -221,7 +221,7 @@ namespace AppConnect.Classes
                     }
                     catch (Exception ex)
                     {
-                        _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("57B80E9E6CC5C928", 62805), cc.oj("254A1DD362EBEE71", 61164), new string[] { _destcompo.Destination.Libelle_Champs, p_item[_destcompo.Source.Libelle].ToString() }), false);
+                        _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("57B80E9E6CC5C928", 62805), cc.oj("254A1DD362EBEE71", 61164), new string[] { _destcompo.Destination.Libelle_Champs, (p_item.Table.Columns.Contains(_destcompo.Source.Libelle) ? p_item[_destcompo.Source.Libelle].ToString() : string.Empty) }), false);
                         _oEnvironnement.Application.AjouterJournalApplication(ex.Message, false);
                     }
                 }
@@ -248,7 +248,7 @@ namespace AppConnect.Classes
                         }
                         catch (Exception ex)
                         {
-                            _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("57B80E9E6CC5C928", 62805), cc.oj("254A1DD362EBEE71", 61164), new string[] { _destcompo.Destination.Libelle_Champs, dr[0][_destcompo.Source.Libelle].ToString() }), false);
+                            _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, cc.oj("57B80E9E6CC5C928", 62805), cc.oj("254A1DD362EBEE71", 61164), new string[] { _destcompo.Destination.Libelle_Champs, (dr[0].Table.Columns.Contains(_destcompo.Source.Libelle) ? dr[0][_destcompo.Source.Libelle].ToString() : string.Empty) }), false);
                             _oEnvironnement.Application.AjouterJournalApplication(ex.Message, false);
                         }
                     }

@@ -51,7 +51,7 @@ namespace AppConnect.Classes
                     }
                     catch (Exception ex)
                     {
-                        _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "Programme/Erreur", "EL1", new string[] { itemMapage.Destination.Libelle_Champs, p_item[itemMapage.Source.Libelle].ToString() }), false);
+                        _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "Programme/Erreur", "EL1", new string[] { itemMapage.Destination.Libelle_Champs, (p_item.Table.Columns.Contains(itemMapage.Source.Libelle) ? p_item[itemMapage.Source.Libelle].ToString() : string.Empty) }), false);
                         _oEnvironnement.Application.AjouterJournalApplication(ex.Message, false);
                         continue;
                     }
@@ -82,7 +82,7 @@ namespace AppConnect.Classes
                             }
                             catch (Exception ex)
                             {
-                                _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "Programme/Erreur", "EL1", new string[] { itemMapage.Destination.Libelle_Champs, dataRow_relation[0][itemMapage.Source.Libelle].ToString() }), false);
+                                _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "Programme/Erreur", "EL1", new string[] { itemMapage.Destination.Libelle_Champs, (dataRow_relation[0].Table.Columns.Contains(itemMapage.Source.Libelle) ? dataRow_relation[0][itemMapage.Source.Libelle].ToString() : string.Empty) }), false);
                                 _oEnvironnement.Application.AjouterJournalApplication(ex.Message, false);
                                 continue;
                             }
@@ -255,7 +255,7 @@ namespace AppConnect.Classes
                     }
                     catch (Exception ex)
                     {
-                        _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "Programme/Erreur", "EL3", new string[] { itemLien.Destination.Libelle_Champs, p_item[itemLien.Source.Libelle].ToString() }), false);
+                        _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "Programme/Erreur", "EL3", new string[] { itemLien.Destination.Libelle_Champs, (p_item.Table.Columns.Contains(itemLien.Source.Libelle) ? p_item[itemLien.Source.Libelle].ToString() : string.Empty) }), false);
                         _oEnvironnement.Application.AjouterJournalApplication(ex.Message, false);
                     }
                 }
@@ -272,7 +272,7 @@ namespace AppConnect.Classes
                         }
                         catch (Exception ex)
                         {
-                            _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "Programme/Erreur", "EL3", new string[] { itemLien.Destination.Libelle_Champs, dataRow_relation[0][itemLien.Source.Libelle].ToString() }), false);
+                            _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "Programme/Erreur", "EL3", new string[] { itemLien.Destination.Libelle_Champs, (dataRow_relation[0].Table.Columns.Contains(itemLien.Source.Libelle) ? dataRow_relation[0][itemLien.Source.Libelle].ToString() : string.Empty) }), false);
                             _oEnvironnement.Application.AjouterJournalApplication(ex.Message, false);
                         }
                     }

@@ -116,7 +116,7 @@ namespace AppConnect.Classes
                     }
                     catch (Exception ex)
                     {
-                        _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, LOC_COL_WRITE_DATA, itemLien.Destination.Libelle_Champs, p_rowCur[itemLien.Source.Libelle].ToString()), false);
+                        _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, LOC_COL_WRITE_DATA, itemLien.Destination.Libelle_Champs, (p_rowCur.Table.Columns.Contains(itemLien.Source.Libelle) ? p_rowCur[itemLien.Source.Libelle].ToString() : string.Empty)), false);
                         _oEnvironnement.Application.AjouterJournalApplication(ex.Message, false);
                         resultatTraitement = false;
                     }
@@ -154,7 +154,7 @@ namespace AppConnect.Classes
                             }
                             catch (Exception ex)
                             {
-                                _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, LOC_COL_WRITE_DATA, itemLien.Destination.Libelle_Champs, rowsFinalesFilles[0][itemLien.Source.Libelle].ToString()), false);
+                                _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, LOC_COL_WRITE_DATA, itemLien.Destination.Libelle_Champs, (rowsFinalesFilles[0].Table.Columns.Contains(itemLien.Source.Libelle) ? rowsFinalesFilles[0][itemLien.Source.Libelle].ToString() : string.Empty)), false);
                                 _oEnvironnement.Application.AjouterJournalApplication(ex.Message, false);
                                 resultatTraitement = false;
                             }
