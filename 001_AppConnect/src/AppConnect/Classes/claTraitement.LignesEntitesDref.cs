@@ -316,7 +316,7 @@ namespace AppConnect.Classes
                     odref.Etat_Apres = item_Hist.ToCSV(false, false, false, false);
                     odref.Modifications = dataRow_Comp.ToCSV(false, false, false, false);
 
-                    dataRow_Comp.Options = Hist_DREF.Options;
+                    dataRow_Comp.Options = item_Hist.Options;
                     _colHistoTraitement[eTypeHistorique.Donnee_Reference].Ajouter(dataRow_Comp);
                 }
             }
