@@ -264,5 +264,19 @@ namespace Tests
             Assert.False((bool)Traitement_Appel(new claTraitement(env), "f_Traiter_Ligne_Taches", new claConfiguration(env, "Conf"), source,
                 new System.Collections.Generic.List<claMappageLien> { lien }, "", ligne, tache, histo));
         }
+        [Fact]
+        public void Configurations_Videes_Ne_Gardent_Que_Celle_Ajoutee_Ensuite()
+        {
+            claConfigurations configurations = new claConfigurations();
+            configurations.Add(new claConfiguration("Une"));
+            configurations.Add(new claConfiguration("Deux"));
+
+            configurations.Clear();
+            configurations.Add(new claConfiguration("Trois"));
+
+            Assert.Single(configurations.Liste_Configuration);
+            configurations.Activer(null);
+            Assert.Equal("Trois", configurations[1].Libelle);
+        }
     }
 }

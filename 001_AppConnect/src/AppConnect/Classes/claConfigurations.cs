@@ -123,6 +123,7 @@ namespace AppConnect.Classes
         public void Clear()
         {
             _colConfigurations.Clear();
+            _lstConfigurations.Clear();
         }
 
         public bool Contains(KeyValuePair<short, claConfiguration> item)
