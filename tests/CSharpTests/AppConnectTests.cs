@@ -278,5 +278,18 @@ namespace Tests
             configurations.Activer(null);
             Assert.Equal("Trois", configurations[1].Libelle);
         }
+
+        [Fact]
+        public void Schema_Vide_Ne_Garde_Que_La_Colonne_Ajoutee_Ensuite()
+        {
+            Schema schema = new Schema();
+            schema.Add(1, new Colonne());
+            schema.Add(2, new Colonne());
+
+            schema.Clear();
+            schema.Add(1, new Colonne());
+
+            Assert.Single(schema._lstColonnes);
+        }
     }
 }

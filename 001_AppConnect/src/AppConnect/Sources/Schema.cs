@@ -156,6 +156,7 @@ namespace AppConnect.Sources
         public void Clear()
         {
             _colColonnes.Clear();
+            _lstColonnes.Clear();
         }
 
         /// <summary>
