@@ -179,7 +179,7 @@ namespace AppConnect.Classes
                                         oeteoile.ItemRow.Delete();
                                     }
                                 }
-                                foreach (DataRow oRow in oHisto_IP.DataSource.Tables["Histo_IProcess"].Select(oHisto_IP.ChampsCle[1] + " = " + orow.COD_TACHE + " "))
+                                foreach (DataRow oRow in oHisto_IP.DataSource.Tables["Histo_IProcess"].Select(oHisto_IP.ChampsCle[1] + " = " + SqlTools.PrepareString(orow.COD_TACHE, true) + " "))
                                 {
                                     oRow.Delete();
                                 }
@@ -212,7 +212,7 @@ namespace AppConnect.Classes
                                     oeteoile.ItemRow.Delete();
                                 }
                             }
-                            foreach (DataRow oRow in oHisto_IP.DataSource.Tables["Histo_IProcess"].Select(oHisto_IP.ChampsCle[1] + " = " + oHistoEtoile.ItemRow["CODE"] + " "))
+                            foreach (DataRow oRow in oHisto_IP.DataSource.Tables["Histo_IProcess"].Select(oHisto_IP.ChampsCle[1] + " = " + SqlTools.PrepareString(oHistoEtoile.ItemRow["CODE"].ToString(), true) + " "))
                             {
                                 oRow.Delete();
                             }
