@@ -1,9 +1,12 @@
 using System;
 using System.Data;
+using System.Collections.Generic;
 using System.IO;
+using System.Reflection;
 using Xunit;
 using AppConnect;
 using AppConnect.Classes;
+using AppConnect.Historiques;
 using AppConnect.Sources;
 
 namespace Tests
@@ -290,6 +293,34 @@ namespace Tests
             schema.Add(1, new Colonne());
 
             Assert.Single(schema._lstColonnes);
+        }
+        // Traitement (claTraitement) : l'historique du traitement et la session de traitement sont
+        // privés ; la session est celle que Lancer_Traitement ouvrirait.
+        private static claTraitement Traitement(claAppConnect app, claEnvironnement env)
+        {
+            claTraitement traitement = new claTraitement(env);
+            app.Recharge_Session_Management();
+            typeof(claTraitement).GetField("_oSessionTraitement", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(traitement, new WelvoMex.Entity.Traitement());
+            return traitement;
+        }
+
+        private static claHistoriques Historiques_Du_Traitement(claTraitement traitement)
+        {
+            return (claHistoriques)typeof(claTraitement).GetField("_colHistoTraitement", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(traitement);
+        }
+
+        [Fact]
+        public void Lien_Nouveau_Entre_Dans_L_Historique_Du_Traitement()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Liens");
+            claTraitement traitement = Traitement(app, env);
+
+            traitement.f_Traiter_Ligne_Lien(new List<claHistoriqueElement_Lien>(), (claHisto_Liens)env.Historiques[eTypeHistorique.Lien], new WelvoMex.Classes.claLienElement("T1", "T2", 3));
+
+            claHistorique liens = Historiques_Du_Traitement(traitement)[eTypeHistorique.Lien];
+            Assert.Equal(1, liens.Count);
+            Assert.Equal(3, liens.Rechercher("T1", "T2").ItemRow["Type"]);
         }
     }
 }

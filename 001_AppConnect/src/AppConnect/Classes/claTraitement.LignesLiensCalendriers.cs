@@ -22,12 +22,12 @@ namespace AppConnect.Classes
             {
                 return;
             }
-            w_Hist_Lien.ItemRow["ID_SOURCE"] = p_item.ID_Source;
-            w_Hist_Lien.ItemRow["ID_DESTINATION"] = p_item.ID_Destination;
-            w_Hist_Lien.ItemRow["DUREE"] = p_item.Duree;
-            w_Hist_Lien.Options.Add("ID_SOURCE", 1);
-            w_Hist_Lien.Options.Add("ID_DESTINATION", 1);
-            w_Hist_Lien.Options.Add("DUREE", 0);
+            w_Hist_Lien.ItemRow["Source"] = p_item.ID_Source;
+            w_Hist_Lien.ItemRow["Destination"] = p_item.ID_Destination;
+            w_Hist_Lien.ItemRow["Type"] = p_item.Duree;
+            w_Hist_Lien.Options.Add("Source", 1);
+            w_Hist_Lien.Options.Add("Destination", 1);
+            w_Hist_Lien.Options.Add("Type", 0);
             if (p_ColHist_Lien.Find((claHistoriqueElement_Lien x) => x.ItemRow[2].ToString() == w_Hist_Lien.ItemRow[2].ToString() && x.ItemRow[3].ToString() == w_Hist_Lien.ItemRow[3].ToString()) == null)
             {
                 w_Hist_Lien_Env = (claHistoriqueElement_Lien)p_Histo_Env_Lien.Rechercher(w_Hist_Lien);

@@ -219,7 +219,7 @@ namespace AppConnect.Historiques
 
             // suppression
 
-            if (ItemRow["TypeDerniereAction"] == DBNull.Value)
+            if (ItemRow[claHistorique.ctColonneLastAction] == DBNull.Value)
             {
                 if (p_blnCreationSansErreur)
                 {
@@ -234,7 +234,7 @@ namespace AppConnect.Historiques
                     cs += " TypeErreur=\"4\" />";
                 }
             }
-            else if (((eTypeDerniereAction)Enum.ToObject(typeof(eTypeDerniereAction), ItemRow["TypeDerniereAction"]) & eTypeDerniereAction.Suppression) != eTypeDerniereAction.Suppression)
+            else if (((eTypeDerniereAction)Enum.ToObject(typeof(eTypeDerniereAction), ItemRow[claHistorique.ctColonneLastAction]) & eTypeDerniereAction.Suppression) != eTypeDerniereAction.Suppression)
             {
                 if (p_blnCreationSansErreur)
                 {
