@@ -322,5 +322,30 @@ namespace Tests
             Assert.Equal(1, liens.Count);
             Assert.Equal(3, liens.Rechercher("T1", "T2").ItemRow["Type"]);
         }
+
+        [Fact]
+        public void Liens_Par_Ligne_D_Un_OF_Qui_Revient_Restent_Dans_Sa_Gamme()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Gammes");
+            Source_CSV source = Source_Csv(env, "OF;CODE\nOF1;A1\nOF2;B1\nOF1;A2\nOF1;A3\n");
+            source.Lire_Donnees();
+            claConfiguration config = new claConfiguration(env, "Liens");
+            config.Liens.Nom_Colonne_OF = "OF";
+            claTraitement traitement = Traitement(app, env);
+            // B1 est clôturée : la gamme de OF2 est ignorée, celle de OF1 donne le lien A2 -> A3.
+            claHistorique taches = Historiques_Du_Traitement(traitement)[eTypeHistorique.Tache];
+            IHistorique_Element b1 = taches.getNewElement();
+            b1.ItemRow["IDERP"] = "B1";
+            b1.Derniere_Action = eTypeDerniereAction.Cloture;
+            taches.Ajouter(b1);
+
+            // La suite du traitement s'arrête dans f_Traiter_Ajout_Historique (table nommée par une chaîne cachée).
+            Record.Exception(() => typeof(claTraitement).GetMethod("f_Traiter_Liens", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(traitement, new object[] {
+                config, env.Dataset.Tables[source.NomTableEnvironnement], source, "CODE", "", "", new List<claHistoriqueElement_Lien>(),
+                env.Historiques[eTypeHistorique.Lien], env.Historiques[eTypeHistorique.Tache] }));
+
+            Assert.NotNull(Historiques_Du_Traitement(traitement)[eTypeHistorique.Lien].Rechercher("A2", "A3"));
+        }
     }
 }

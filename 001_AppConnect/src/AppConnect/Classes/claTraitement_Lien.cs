@@ -65,6 +65,10 @@ namespace AppConnect.Classes
                                 gamme_prec.CodeGamme = row[strColonneGamme].ToString();
                             }
                         }
+                        else
+                        {
+                            gamme_prec = gammes[strCodeGammePrecedent];
+                        }
 
                         strCodeSource = null;
                         iDuree = 0;
