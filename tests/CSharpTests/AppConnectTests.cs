@@ -347,5 +347,51 @@ namespace Tests
 
             Assert.NotNull(Historiques_Du_Traitement(traitement)[eTypeHistorique.Lien].Rechercher("A2", "A3"));
         }
+
+        // Historique de données de référence dont la clé (numéro de la donnée, identifiant) est dans
+        // ses colonnes : celles de claHisto_DREF portent des noms neutres sans colonne.
+        private class Histo_DREF_Essai : claHisto_DREF
+        {
+            public Histo_DREF_Essai()
+            {
+                DefinitCles("csST0070_Paragaphe", "csST0150_Identifiant_DREF");
+                Generer_Table();
+                Generer_Colonnes();
+                _DataTable.Columns.Add("csST0070_Paragaphe", typeof(int));
+                _DataTable.Columns.Add("csST0150_Identifiant_DREF", typeof(string));
+            }
+        }
+
+        // Une information de process n° 1 dont la zone 1 est la donnée de référence n° 7, et la
+        // valeur V1 de cette donnée, supprimée à un traitement précédent, dans l'historique.
+        private static Histo_DREF_Essai Dref_De_L_IP(claEnvironnement env, claTraitement traitement)
+        {
+            sctInformationProcess ip = new sctInformationProcess { Numero = 1 };
+            ip.Items[0] = new sctZoneParametrable { Numero = 1, TypeZone = 107 };
+            env.PlanningLier.IP.Add(ip);
+            Histo_DREF_Essai dref = new Histo_DREF_Essai();
+            IHistorique_Element v1 = dref.getNewElement();
+            v1.ItemRow["csST0070_Paragaphe"] = 7;
+            v1.ItemRow["csST0150_Identifiant_DREF"] = "V1";
+            v1.Derniere_Action = eTypeDerniereAction.Suppression;
+            dref.Ajouter(v1);
+            env.Historiques[eTypeHistorique.Donnee_Reference] = dref;
+            Histo_DREF_Essai dref_Traitement = new Histo_DREF_Essai();
+            Historiques_Du_Traitement(traitement)[eTypeHistorique.Donnee_Reference] = dref_Traitement;
+
+            DataTable lignes = new DataTable();
+            lignes.Columns.Add("Z1");
+            typeof(claTraitement).GetMethod("f_Ajoute_Dref_IP", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(traitement, new object[] { 1L, lignes.Rows.Add("V1") });
+            return dref_Traitement;
+        }
+
+        [Fact]
+        public void Zone_Donnee_De_Reference_D_Une_IP_Ajoute_Sa_Donnee_Au_Traitement()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("DrefIP");
+
+            Assert.Equal(1, Dref_De_L_IP(env, Traitement(app, env)).Count);
+        }
     }
 }

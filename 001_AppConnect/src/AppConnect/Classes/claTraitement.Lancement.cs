@@ -44,7 +44,7 @@ public partial class claTraitement
 				continue;
 			}
 			claTypeParamComplexe oTypeParam = new claTypeParamComplexe(itemZone.TypeZone);
-			if (oTypeParam.TypeZone != eNumTypeZone.Donnee_Programmable)
+			if (oTypeParam.TypeZone != eNumTypeZone.Donnees_Reference)
 			{
 				continue;
 			}
