@@ -360,6 +360,8 @@ namespace Tests
                 _DataTable.Columns.Add("csST0070_Paragaphe", typeof(int));
                 _DataTable.Columns.Add("csST0150_Identifiant_DREF", typeof(string));
             }
+
+            public IHistorique_Element Premier => _colElements[0];
         }
 
         // Une information de process n° 1 dont la zone 1 est la donnée de référence n° 7, et la
@@ -392,6 +394,17 @@ namespace Tests
             claEnvironnement env = app.Ajouter_Environnement("DrefIP");
 
             Assert.Equal(1, Dref_De_L_IP(env, Traitement(app, env)).Count);
+        }
+
+        [Fact]
+        public void Donnee_De_Reference_D_Une_IP_Est_Ajoutee_Avec_Sa_Ligne_De_Reference()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("DrefIP");
+
+            IHistorique_Element ajoutee = Dref_De_L_IP(env, Traitement(app, env)).Premier;
+            Assert.Equal(eTypeDerniereAction.Ajout, ajoutee.Derniere_Action);
+            Assert.Equal("V1", ajoutee.ItemRowReference["csST0150_Identifiant_DREF"]);
         }
     }
 }

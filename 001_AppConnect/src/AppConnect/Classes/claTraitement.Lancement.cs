@@ -54,12 +54,12 @@ public partial class claTraitement
 				claHistoriqueElement_DREF oNouvelElement = (claHistoriqueElement_DREF)_colHistoTraitement[eTypeHistorique.Donnee_Reference].getNewElement();
 				oNouvelElement.ItemRow[oHistoDref.ChampsCle[0]] = oElementTrouve.ItemRow[oHistoDref.ChampsCle[0]].ToString();
 				oNouvelElement.ItemRow[oHistoDref.ChampsCle[1]] = oElementTrouve.ItemRow[oHistoDref.ChampsCle[1]].ToString();
-				oNouvelElement.Derniere_Action = eTypeDerniereAction.Ajout;
 				oNouvelElement.ItemRow = oElementTrouve.ItemRow.Table.NewRow();
 				oNouvelElement.ItemRow.ItemArray = oElementTrouve.ItemRow.ItemArray;
+				oNouvelElement.Derniere_Action = eTypeDerniereAction.Ajout;
 				oNouvelElement.ItemRowReference = oElementTrouve.ItemRow.Table.NewRow();
 				oNouvelElement.ItemRowReference.ItemArray = oElementTrouve.ItemRow.ItemArray;
-				_colHistoTraitement[eTypeHistorique.Donnee_Reference].Ajouter(oElementTrouve);
+				_colHistoTraitement[eTypeHistorique.Donnee_Reference].Ajouter(oNouvelElement);
 			}
 		}
 	}

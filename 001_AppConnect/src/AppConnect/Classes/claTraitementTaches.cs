@@ -394,9 +394,9 @@ namespace AppConnect.Classes
                             wHist_Dref_Candidat.ItemRow[wHistoEnv_Dref.ChampsCle[0]] = wHist_Dref.ItemRow[wHistoEnv_Dref.ChampsCle[0]].ToString();
                             wHist_Dref_Candidat.ItemRow[wHistoEnv_Dref.ChampsCle[1]] = wHist_Dref.ItemRow[wHistoEnv_Dref.ChampsCle[1]].ToString();
 
-                            wHist_Dref_Candidat.Derniere_Action = eTypeDerniereAction.Ajout;
                             wHist_Dref_Candidat.ItemRow = wHist_Dref.ItemRow.Table.NewRow();
                             wHist_Dref_Candidat.ItemRow.ItemArray = wHist_Dref.ItemRow.ItemArray;
+                            wHist_Dref_Candidat.Derniere_Action = eTypeDerniereAction.Ajout;
                             wHist_Dref_Candidat.ItemRowReference = wHist_Dref.ItemRow.Table.NewRow();
                             wHist_Dref_Candidat.ItemRowReference.ItemArray = wHist_Dref.ItemRow.ItemArray;
 
@@ -439,9 +439,9 @@ namespace AppConnect.Classes
                             wHist_Dref_Candidat.ItemRow[wHistoEnv_Dref.ChampsCle[0]] = wHist_Dref.ItemRow[wHistoEnv_Dref.ChampsCle[0]].ToString();
                             wHist_Dref_Candidat.ItemRow[wHistoEnv_Dref.ChampsCle[1]] = wHist_Dref.ItemRow[wHistoEnv_Dref.ChampsCle[1]].ToString();
 
-                            wHist_Dref_Candidat.Derniere_Action = eTypeDerniereAction.Ajout;
                             wHist_Dref_Candidat.ItemRow = wHist_Dref.ItemRow.Table.NewRow();
                             wHist_Dref_Candidat.ItemRow.ItemArray = wHist_Dref.ItemRow.ItemArray;
+                            wHist_Dref_Candidat.Derniere_Action = eTypeDerniereAction.Ajout;
                             wHist_Dref_Candidat.ItemRowReference = wHist_Dref.ItemRow.Table.NewRow();
                             wHist_Dref_Candidat.ItemRowReference.ItemArray = wHist_Dref.ItemRow.ItemArray;
 
