@@ -104,7 +104,7 @@ namespace AppConnect.Classes
                         _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "FORM_TRAITEMENT", "MAPPAGE_INVALIDE", new string[2]
                         {
                             w_Mappage.Destination.Libelle_Champs,
-                            p_item[w_Mappage.Source.Libelle].ToString()
+                            (p_item.Table.Columns.Contains(w_Mappage.Source.Libelle) ? p_item[w_Mappage.Source.Libelle].ToString() : string.Empty)
                         }), false);
                         _oEnvironnement.Application.AjouterJournalApplication(ex2.Message, false);
                         continue;
@@ -137,7 +137,7 @@ namespace AppConnect.Classes
                         _oEnvironnement.Application.AjouterJournalApplication(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "FORM_TRAITEMENT", "MAPPAGE_INVALIDE", new string[2]
                         {
                             w_Mappage.Destination.Libelle_Champs,
-                            dataRelation_Enfant[0][w_Mappage.Source.Libelle].ToString()
+                            (dataRelation_Enfant[0].Table.Columns.Contains(w_Mappage.Source.Libelle) ? dataRelation_Enfant[0][w_Mappage.Source.Libelle].ToString() : string.Empty)
                         }), false);
                         _oEnvironnement.Application.AjouterJournalApplication(ex.Message, false);
                         continue;
