@@ -406,5 +406,19 @@ namespace Tests
             Assert.Equal(eTypeDerniereAction.Ajout, ajoutee.Derniere_Action);
             Assert.Equal("V1", ajoutee.ItemRowReference["csST0150_Identifiant_DREF"]);
         }
+        // Sources: reading with range generation, replacing a source by its number, xlsx sheets.
+
+        [Fact]
+        public void Source_Avec_Generation_De_Gamme_Convertit_Ses_Lignes()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Gamme");
+            Source_CSV source = Source_Csv(env, "CODE;LIBELLE\nT1;Un\nT2;Deux\n");
+            source.Genere_Gamme = true;
+
+            Assert.True(source.Lire_Donnees());
+            Assert.Equal("", source.LastError);
+            Assert.Equal("Deux", source.SourceBrut.Tables["TablePrincipale"].Rows[1]["LIBELLE"].ToString());
+        }
     }
 }

@@ -1075,7 +1075,7 @@ namespace AppConnect.Sources
 				// on evalue les datas sur brut
 				else
 				{
-					w_DestinationDatatable = _dsSourceBrut.Tables["TableCalculMetier"];
+					w_DestinationDatatable = _dsSourceBrut.Tables["TablePrincipale"];
 				}
 
 				for (int w_RowActuelle = 0; w_RowActuelle <= w_SourceDataTable.Rows.Count - 1; w_RowActuelle++)
