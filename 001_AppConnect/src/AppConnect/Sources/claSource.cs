@@ -784,7 +784,7 @@ namespace AppConnect.Sources
 
 		public virtual bool Fermer()
 		{
-			throw new NotImplementedException();
+			return true;
 		}
 
 		public virtual bool Existe()
