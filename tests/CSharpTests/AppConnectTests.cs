@@ -420,5 +420,18 @@ namespace Tests
             Assert.Equal("", source.LastError);
             Assert.Equal("Deux", source.SourceBrut.Tables["TablePrincipale"].Rows[1]["LIBELLE"].ToString());
         }
+
+        [Fact]
+        public void Source_Remplacee_Par_Son_Numero_Prend_Sa_Place_Dans_La_Liste()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Remplace");
+            Source_CSV ancienne = Source_Csv(env, "CODE\nT1\n");
+            Source_CSV nouvelle = new Source_CSV { Numero = ancienne.Numero, Libelle = "Nouvelle" };
+
+            Assert.True(env.Liste_Sources.Remplace_Source(ancienne.Numero, nouvelle));
+            Assert.Same(nouvelle, env.Liste_Sources.Sources(ancienne.Numero));
+            Assert.Same(nouvelle, Assert.Single(env.Liste_Sources.getListe_Sources()));
+        }
     }
 }

@@ -162,6 +162,14 @@ namespace AppConnect.Sources
 			}
 			_colSources[p_numSource].Decharger_Donnees(false);
 			_colSources[p_numSource].Fermer();
+			if (!f_ISSourceExterne(_colSources[p_numSource].GetType()))
+			{
+				Liste_Sources[Liste_Sources.IndexOf(_colSources[p_numSource])] = p_Source;
+			}
+			else
+			{
+				Sources_Externes[Sources_Externes.IndexOf(_colSources[p_numSource])] = p_Source;
+			}
 			_colSources[p_numSource] = p_Source;
 			return true;
 		}
