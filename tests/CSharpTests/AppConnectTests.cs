@@ -4,6 +4,7 @@ using System.Collections.Generic;
 using System.IO;
 using System.Reflection;
 using Xunit;
+using ClosedXML.Excel;
 using AppConnect;
 using AppConnect.Classes;
 using AppConnect.Historiques;
@@ -432,6 +433,36 @@ namespace Tests
             Assert.True(env.Liste_Sources.Remplace_Source(ancienne.Numero, nouvelle));
             Assert.Same(nouvelle, env.Liste_Sources.Sources(ancienne.Numero));
             Assert.Same(nouvelle, Assert.Single(env.Liste_Sources.getListe_Sources()));
+        }
+
+        private static string Classeur_Xlsx(params object[][] lignes)
+        {
+            // Numbers are written with a number format, as in a formatted column of a user's sheet.
+            string fichier = Path.Combine(Path.GetTempPath(), "apc_" + Guid.NewGuid().ToString("N") + ".xlsx");
+            using (XLWorkbook classeur = new XLWorkbook())
+            {
+                IXLWorksheet feuille = classeur.Worksheets.Add("Feuil1");
+                for (int l = 0; l < lignes.Length; l++)
+                    for (int c = 0; c < lignes[l].Length; c++)
+                    {
+                        feuille.Cell(l + 1, c + 1).Value = XLCellValue.FromObject(lignes[l][c]);
+                        if (lignes[l][c] is double)
+                            feuille.Cell(l + 1, c + 1).Style.NumberFormat.NumberFormatId = 2;
+                    }
+                classeur.SaveAs(fichier);
+            }
+            return fichier;
+        }
+
+        [Fact]
+        public void Source_Xls_Type_Chaque_Colonne_D_Un_Titre_En_Double()
+        {
+            string fichier = Classeur_Xlsx(new object[] { "QTE", "QTE" }, new object[] { "a", 1.5 }, new object[] { "b", 2.5 });
+
+            DataTable table = new Source_XLS().Parse(fichier, "Feuil1", 1, 2).Tables[0];
+            Assert.Equal(typeof(string), table.Columns[0].DataType);
+            Assert.Equal(typeof(double), table.Columns[1].DataType);
+            Assert.Equal("b", table.Rows[1][0]);
         }
     }
 }

@@ -416,7 +416,7 @@ namespace AppConnect.Sources
 
                                     if (Typ_Col != null)
                                         if (Typ_Col != Type.GetType("System.Object"))
-                                            tblRes.Columns[strNomColonne].DataType = Typ_Col;
+                                            tblRes.Columns[j - 1].DataType = Typ_Col;
                                 }
                             }
                         }
