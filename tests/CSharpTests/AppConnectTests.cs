@@ -464,5 +464,14 @@ namespace Tests
             Assert.Equal(typeof(double), table.Columns[1].DataType);
             Assert.Equal("b", table.Rows[1][0]);
         }
+
+        [Fact]
+        public void Feuilles_D_Un_Classeur_Xlsx_Sont_Listees()
+        {
+            string fichier = Classeur_Xlsx(new object[] { "CODE" });
+
+            Assert.Equal(new[] { "FEUIL1" }, Source_XLS.Liste_Feuille(fichier));
+            Assert.Equal(new[] { "FEUIL1" }, Source_Cumul_XLS.Liste_Feuille(fichier));
+        }
     }
 }

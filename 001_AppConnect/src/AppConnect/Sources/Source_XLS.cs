@@ -592,6 +592,15 @@ namespace AppConnect.Sources
             List<string> lstFeuille = new List<string>();
             try
             {
+                if (!p_strFichier.EndsWith("xls"))
+                {
+                    using (var fileStream = new FileStream(p_strFichier, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
+                    {
+                        foreach (IXLWorksheet sheet in new XLWorkbook(fileStream).Worksheets)
+                            lstFeuille.Add(sheet.Name.ToUpperInvariant());
+                    }
+                    return lstFeuille;
+                }
                 string connectionString = string.Format(@"Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};Extended Properties=""Excel 8.0;HDR=YES;IMEX=1""", p_strFichier);
                 foreach (string sheet in GetExcelSheetNames(connectionString))
                 {
