@@ -473,5 +473,15 @@ namespace Tests
             Assert.Equal(new[] { "FEUIL1" }, Source_XLS.Liste_Feuille(fichier));
             Assert.Equal(new[] { "FEUIL1" }, Source_Cumul_XLS.Liste_Feuille(fichier));
         }
+
+        [Fact]
+        public void Source_Cumul_Xls_Type_Et_Lit_Une_Colonne_Numerique()
+        {
+            string fichier = Classeur_Xlsx(new object[] { "CODE", "QTE" }, new object[] { "T1", 1.5 }, new object[] { "T2", 2.5 });
+
+            DataTable table = new Source_Cumul_XLS().Parse(fichier, "Feuil1", 1, 2).Tables["ListeFeuillesROC"];
+            Assert.Equal(typeof(double), table.Columns["QTE"].DataType);
+            Assert.Equal(2.5, table.Rows[1]["QTE"]);
+        }
     }
 }

@@ -389,10 +389,10 @@ namespace AppConnect.Sources
                                     {
                                         try
                                         {
-                                            oType = feuille.Cell(2, iCol).Value.GetType();
+                                            oType = f_GetValeur(feuille.Cell(p_int1Ligne, iCol).Value).GetType();
                                             for (int iLigne = p_int1Ligne; iLigne < 150; iLigne++)
                                             {
-                                                object objValeur = feuille.Cell(iLigne, iCol).Value;
+                                                object objValeur = f_GetValeur(feuille.Cell(iLigne, iCol).Value);
                                                 if (!string.IsNullOrWhiteSpace(objValeur.ToString()))
                                                 {
                                                     if (objValeur.GetType() != oType)
@@ -508,7 +508,7 @@ namespace AppConnect.Sources
                                             {
                                                 if (!oObjet_Temp.CachedValue.IsBlank)
                                                 {
-                                                    object o2 = Convert.ChangeType(oObjet_Temp.CachedValue, Dt_Sortie.Columns[iCol - 1].DataType, CultureInfo.InvariantCulture);
+                                                    object o2 = Convert.ChangeType(f_GetValeur(oObjet_Temp.CachedValue), Dt_Sortie.Columns[iCol - 1].DataType, CultureInfo.InvariantCulture);
                                                     dr[iCol - 1] = o2;
                                                 }
                                                 else
@@ -518,8 +518,9 @@ namespace AppConnect.Sources
                                             }
                                             else
                                             {
-                                                if (oObjet_Temp.TryGetValue(out oValeur_Temp))
+                                                if (!oObjet_Temp.Value.IsBlank)
                                                 {
+                                                    oValeur_Temp = f_GetValeur(oObjet_Temp.Value);
                                                     if (!string.IsNullOrWhiteSpace(oValeur_Temp.ToString()))
                                                     {
                                                         dr[iCol - 1] = oValeur_Temp;
@@ -541,7 +542,7 @@ namespace AppConnect.Sources
                                             {
                                                 if (!string.IsNullOrWhiteSpace(oObjet_Temp.CachedValue.ToString()))
                                                 {
-                                                    object o2 = Convert.ChangeType(oObjet_Temp.CachedValue, Dt_Sortie.Columns[iCol - 1].DataType, CultureInfo.InvariantCulture);
+                                                    object o2 = Convert.ChangeType(f_GetValeur(oObjet_Temp.CachedValue), Dt_Sortie.Columns[iCol - 1].DataType, CultureInfo.InvariantCulture);
                                                     dr[iCol - 1] = o2;
                                                 }
                                                 else
@@ -648,6 +649,23 @@ namespace AppConnect.Sources
 
             if (oRetour == null) { return string.Empty; }
             return oRetour;
+        }
+
+        private object f_GetValeur(XLCellValue p_Valeur)
+        {
+            switch (p_Valeur.Type)
+            {
+                case XLDataType.Boolean:
+                    return p_Valeur.GetBoolean();
+                case XLDataType.Number:
+                    return p_Valeur.GetNumber();
+                case XLDataType.DateTime:
+                    return p_Valeur.GetDateTime();
+                case XLDataType.TimeSpan:
+                    return p_Valeur.GetTimeSpan();
+                default:
+                    return p_Valeur.ToString();
+            }
         }
 
         public static List<string> Liste_Feuille(string p_strFichier)
