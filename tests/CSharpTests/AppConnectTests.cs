@@ -483,5 +483,16 @@ namespace Tests
             Assert.Equal(typeof(double), table.Columns["QTE"].DataType);
             Assert.Equal(2.5, table.Rows[1]["QTE"]);
         }
+
+        [Fact]
+        public void Source_Cumul_Xls_Type_Chaque_Colonne_D_Un_Titre_En_Double()
+        {
+            string fichier = Classeur_Xlsx(new object[] { "QTE", "QTE" }, new object[] { "a", 1.5 }, new object[] { "b", 2.5 });
+
+            DataTable table = new Source_Cumul_XLS().Parse(fichier, "Feuil1", 1, 2).Tables["ListeFeuillesROC"];
+            Assert.Equal(typeof(string), table.Columns["QTE"].DataType);
+            Assert.Equal(typeof(double), table.Columns["QTE_1"].DataType);
+            Assert.Equal("b", table.Rows[1]["QTE"]);
+        }
     }
 }

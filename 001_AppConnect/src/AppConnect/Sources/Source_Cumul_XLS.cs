@@ -409,7 +409,7 @@ namespace AppConnect.Sources
                                             _ = e.Message;
                                             oType = Type.GetType("System.String");
                                         }
-                                        Dt_Sortie.Columns[strEntete].DataType = oType;
+                                        Dt_Sortie.Columns[iCol - 1].DataType = oType;
                                     }
                                 }
                             }
