@@ -1,6 +1,6 @@
 using System;
-using System.Data;
 using System.Collections.Generic;
+using System.Data;
 using System.IO;
 using System.Reflection;
 using Xunit;
@@ -8,6 +8,7 @@ using ClosedXML.Excel;
 using AppConnect;
 using AppConnect.Classes;
 using AppConnect.Historiques;
+using AppConnect.Generique;
 using AppConnect.Sources;
 
 namespace Tests
@@ -268,6 +269,7 @@ namespace Tests
             Assert.False((bool)Traitement_Appel(new claTraitement(env), "f_Traiter_Ligne_Taches", new claConfiguration(env, "Conf"), source,
                 new System.Collections.Generic.List<claMappageLien> { lien }, "", ligne, tache, histo));
         }
+
         [Fact]
         public void Configurations_Videes_Ne_Gardent_Que_Celle_Ajoutee_Ensuite()
         {
@@ -295,6 +297,7 @@ namespace Tests
 
             Assert.Single(schema._lstColonnes);
         }
+
         // Traitement (claTraitement) : l'historique du traitement et la session de traitement sont
         // privés ; la session est celle que Lancer_Traitement ouvrirait.
         private static claTraitement Traitement(claAppConnect app, claEnvironnement env)
@@ -407,6 +410,7 @@ namespace Tests
             Assert.Equal(eTypeDerniereAction.Ajout, ajoutee.Derniere_Action);
             Assert.Equal("V1", ajoutee.ItemRowReference["csST0150_Identifiant_DREF"]);
         }
+
         // Sources: reading with range generation, replacing a source by its number, xlsx sheets.
 
         [Fact]
@@ -493,6 +497,29 @@ namespace Tests
             Assert.Equal(typeof(string), table.Columns["QTE"].DataType);
             Assert.Equal(typeof(double), table.Columns["QTE_1"].DataType);
             Assert.Equal("b", table.Rows[1]["QTE"]);
+        }
+
+        // Grid filters: what the user types in a column of the filter bar goes through
+        // Filter.getFilters, then ExpressionBuilder makes the predicate the rows are read with
+        // (claSessionsManagment).
+        public class Ligne
+        {
+            public long Qte { get; set; }
+            public string Code { get; set; }
+        }
+
+        private static Func<Ligne, bool> Predicat(List<Filter> filtres)
+        {
+            return ExpressionBuilder.GetExpression<Ligne>(filtres).Compile();
+        }
+
+        [Fact]
+        public void Filtre_De_Grille_Sur_Une_Valeur_Garde_Les_Lignes_Egales()
+        {
+            Func<Ligne, bool> egal = Predicat(Filter.getFilters("Code", "T1", CalreVo.Controls.eTextBoxColumnType.String));
+
+            Assert.True(egal(new Ligne { Code = "T1" }));
+            Assert.False(egal(new Ligne { Code = "T2" }));
         }
     }
 }

@@ -498,7 +498,7 @@ namespace AppConnect.Generique
             return Expression.AndAlso(bin1, bin2);
         }
 
-        static MethodInfo containsMethod = typeof(string).GetMethod("Contains");
+        static MethodInfo containsMethod = typeof(string).GetMethod("Contains", new Type[] { typeof(string) });
         static MethodInfo startsWithMethod = typeof(string).GetMethod("StartsWith", new Type[] { typeof(string) });
         static MethodInfo endsWithMethod = typeof(string).GetMethod("EndsWith", new Type[] { typeof(string) });
         private static readonly MethodInfo getValueOrDefault = typeof(DateTime?).GetMethod("GetValueOrDefault", new Type[0]);
