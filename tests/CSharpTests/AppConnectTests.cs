@@ -521,5 +521,15 @@ namespace Tests
             Assert.True(egal(new Ligne { Code = "T1" }));
             Assert.False(egal(new Ligne { Code = "T2" }));
         }
+
+        [Fact]
+        public void Filtre_De_Grille_Entre_Deux_Bornes_Garde_Les_Valeurs_Comprises()
+        {
+            Func<Ligne, bool> bornes = Predicat(Filter.getFilters("Qte", "10--20", CalreVo.Controls.eTextBoxColumnType.Integer));
+
+            Assert.True(bornes(new Ligne { Qte = 20 }));
+            Assert.False(bornes(new Ligne { Qte = 25 }));
+            Assert.True(Predicat(Filter.getFilters("Qte", "10..20", CalreVo.Controls.eTextBoxColumnType.Integer))(new Ligne { Qte = 15 }));
+        }
     }
 }

@@ -101,7 +101,7 @@ namespace AppConnect.Generique
             Filter _objFilterToExec = null;
             object _objValMin;
             object _objValMax;
-            bool _bToAdd = true;
+            bool _bToAdd = !p_strFiltre.Contains("..") && !p_strFiltre.Contains("--"); // min..max ou min--max : filtres de bornes plus bas
             _strTemplist = p_strFiltre.Split(';');
             if (_strTemplist.Length > 1) // cas du filtre déroulant geré de base dans la grille avec les valeurs séparée par ;
             {
@@ -150,7 +150,7 @@ namespace AppConnect.Generique
                 
                 
 
-                if (_match.Success && _match.Groups.Count == 3)
+                if (_bToAdd && _match.Success && _match.Groups.Count == 3)
                 {
                     switch (_match.Groups[1].Value)
                     {
