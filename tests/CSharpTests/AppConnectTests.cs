@@ -502,10 +502,12 @@ namespace Tests
         // Grid filters: what the user types in a column of the filter bar goes through
         // Filter.getFilters, then ExpressionBuilder makes the predicate the rows are read with
         // (claSessionsManagment).
+        public class Commande { public bool Valide { get; set; } }
         public class Ligne
         {
             public long Qte { get; set; }
             public string Code { get; set; }
+            public List<Commande> Commandes_UT { get; set; }
         }
 
         private static Func<Ligne, bool> Predicat(List<Filter> filtres)
@@ -530,6 +532,16 @@ namespace Tests
             Assert.True(bornes(new Ligne { Qte = 20 }));
             Assert.False(bornes(new Ligne { Qte = 25 }));
             Assert.True(Predicat(Filter.getFilters("Qte", "10..20", CalreVo.Controls.eTextBoxColumnType.Integer))(new Ligne { Qte = 15 }));
+        }
+
+        [Fact]
+        public void Filtre_Sur_Une_Liste_Cherche_Un_Element_Qui_Y_Repond()
+        {
+            Filter filtre = new Filter { PropertyName = "Commandes_UT.Valide", Operation = Op.Equals, Value = false };
+            Func<Ligne, bool> nonValidees = Predicat(new List<Filter> { filtre });
+
+            Assert.True(nonValidees(new Ligne { Commandes_UT = new List<Commande> { new Commande { Valide = true }, new Commande() } }));
+            Assert.False(nonValidees(new Ligne { Commandes_UT = new List<Commande> { new Commande { Valide = true } } }));
         }
     }
 }

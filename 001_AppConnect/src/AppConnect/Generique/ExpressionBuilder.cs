@@ -83,7 +83,7 @@ namespace AppConnect.Generique
             {
                 // Filter preparation
                 // t => t.Orders.Any(o => o.Amount > 100)
-                System.Reflection.MethodInfo processListStatementMethod = typeof(ExpressionBuilder).GetMethod("ProcessListStatement", System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.NonPublic, null, new Type[] { typeof(ParameterExpression), typeof(Filter) }, null);
+                System.Reflection.MethodInfo processListStatementMethod = typeof(ExpressionBuilder).GetMethod("GetExpression", System.Reflection.BindingFlags.Static | System.Reflection.BindingFlags.NonPublic, null, new Type[] { typeof(ParameterExpression), typeof(Filter) }, null);
                 var innerType = param.Type.GetProperty(n1).PropertyType.GetGenericArguments()[0];
                 var p = Expression.Parameter(innerType, "e");
                 var ugly = processListStatementMethod.MakeGenericMethod(innerType);
