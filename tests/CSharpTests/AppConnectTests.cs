@@ -543,5 +543,16 @@ namespace Tests
             Assert.True(nonValidees(new Ligne { Commandes_UT = new List<Commande> { new Commande { Valide = true }, new Commande() } }));
             Assert.False(nonValidees(new Ligne { Commandes_UT = new List<Commande> { new Commande { Valide = true } } }));
         }
+
+        private static bool Like(string filtre, string code)
+        {
+            return Predicat(Filter.getFilters("Code", filtre, CalreVo.Controls.eTextBoxColumnType.String))(new Ligne { Code = code });
+        }
+
+        [Fact]
+        public void Filtre_Generique_Reprend_Apres_Le_Joker_Le_Caractere_Qui_A_Rompu_La_Suite()
+        {
+            Assert.True(Like("*ab", "aab"));
+        }
     }
 }

@@ -126,8 +126,9 @@ namespace AppConnect.Generique
                         {
                             if (positionPourcent >= 0)
                             {
-                                //on recule à la position du last pourcent et on continue la recherche
+                                //on recule à la position du last pourcent et on continue la recherche à partir de ce caractère
                                countPattern = positionPourcent;
+                               positionMot--;
                             }
                             else 
                             {
@@ -145,8 +146,9 @@ namespace AppConnect.Generique
                     }
                     else if (positionPourcent >= 0)
                     {
-                       //on recule à la position du last pourcent et on continue la recherche
+                       //on recule à la position du last pourcent et on continue la recherche à partir de ce caractère
                                 countPattern = positionPourcent;
+                                positionMot--;
                     }
                     else
                     {
