@@ -554,5 +554,12 @@ namespace Tests
         {
             Assert.True(Like("*ab", "aab"));
         }
+
+        [Fact]
+        public void Filtre_Generique_Refuse_Un_Caractere_En_Trop_Apres_Le_Motif()
+        {
+            Assert.False(Like("*ab", "xabb"));
+            Assert.True(Like("a*b", "abb"));
+        }
     }
 }

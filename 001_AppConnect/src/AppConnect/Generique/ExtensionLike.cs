@@ -140,7 +140,7 @@ namespace AppConnect.Generique
 
                         hitsCaseYes = hitsCaseNo = false;
                     }
-                    else if (Char.ToUpper(ch) == Char.ToUpper(patternNext))
+                    else if (!patternEnded && Char.ToUpper(ch) == Char.ToUpper(patternNext))
                     {
                         countPattern++;
                     }
