@@ -561,5 +561,11 @@ namespace Tests
             Assert.False(Like("*ab", "xabb"));
             Assert.True(Like("a*b", "abb"));
         }
+
+        [Fact]
+        public void Filtre_Generique_Trouve_Une_Minuscule_Parmi_Les_Caracteres_Entre_Crochets()
+        {
+            Assert.True(Like("[ab]*", "abc"));
+        }
     }
 }

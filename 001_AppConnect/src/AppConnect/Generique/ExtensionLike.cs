@@ -94,7 +94,7 @@ namespace AppConnect.Generique
                                 while (countPattern < pattern.Length && pattern[countPattern] != ']')
                                     {
                                     // caractère multiple l'utilisateur nous a donné plusieurs caractères possibles
-                                    hits.Add(pattern[countPattern]);
+                                    hits.Add(Char.ToUpper(pattern[countPattern]));
                                     countPattern = countPattern + 1;
                                     }
 
