@@ -535,6 +535,16 @@ namespace Tests
         }
 
         [Fact]
+        public void Filtres_De_Grille_Servent_Au_Compte_Puis_A_La_Lecture_Des_Lignes()
+        {
+            List<Filter> filtres = Filter.getFilters("Qte", "10--20", CalreVo.Controls.eTextBoxColumnType.Integer);
+            filtres.AddRange(Filter.getFilters("Code", "T1", CalreVo.Controls.eTextBoxColumnType.String));
+            Predicat(filtres);
+
+            Assert.False(Predicat(filtres)(new Ligne { Qte = 15, Code = "T2" }));
+        }
+
+        [Fact]
         public void Filtre_Sur_Une_Liste_Cherche_Un_Element_Qui_Y_Repond()
         {
             Filter filtre = new Filter { PropertyName = "Commandes_UT.Valide", Operation = Op.Equals, Value = false };

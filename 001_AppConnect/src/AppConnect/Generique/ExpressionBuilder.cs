@@ -25,6 +25,7 @@ namespace AppConnect.Generique
                 exp = GetExpression<T>(param, p_Filtres[0], p_Filtres[1]);
             else
             {
+                p_Filtres = new List<Filter>(p_Filtres); // la liste de l'appelant sert encore après (compte puis lecture des lignes)
                 while (p_Filtres.Count > 0)
                 {
                     Filter f1 = p_Filtres[0];
