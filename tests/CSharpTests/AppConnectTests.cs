@@ -185,6 +185,21 @@ namespace Tests
             Assert.Contains("Le service SQL Server n'est pas démarré.", dataBase.ErrorMsg);
         }
 
+        [Fact]
+        public void Configurations_Videes_Ne_Gardent_Que_Celle_Ajoutee_Ensuite()
+        {
+            claConfigurations configurations = new claConfigurations();
+            configurations.Add(new claConfiguration("Une"));
+            configurations.Add(new claConfiguration("Deux"));
+
+            configurations.Clear();
+            configurations.Add(new claConfiguration("Trois"));
+
+            Assert.Single(configurations.Liste_Configuration);
+            configurations.Activer(null);
+            Assert.Equal("Trois", configurations[1].Libelle);
+        }
+
         // Colonnes et schéma des sources.
 
         [Fact]
@@ -207,6 +222,19 @@ namespace Tests
             Schema copie = new Schema(schema);
             Assert.Equal(2, copie.Count);
             Assert.Equal("COL2", copie[2].Libelle);
+        }
+
+        [Fact]
+        public void Schema_Vide_Ne_Garde_Que_La_Colonne_Ajoutee_Ensuite()
+        {
+            Schema schema = new Schema();
+            schema.Add(1, new Colonne());
+            schema.Add(2, new Colonne());
+
+            schema.Clear();
+            schema.Add(1, new Colonne());
+
+            Assert.Single(schema._lstColonnes);
         }
 
         [Fact]
@@ -268,34 +296,6 @@ namespace Tests
 
             Assert.False((bool)Traitement_Appel(new claTraitement(env), "f_Traiter_Ligne_Taches", new claConfiguration(env, "Conf"), source,
                 new System.Collections.Generic.List<claMappageLien> { lien }, "", ligne, tache, histo));
-        }
-
-        [Fact]
-        public void Configurations_Videes_Ne_Gardent_Que_Celle_Ajoutee_Ensuite()
-        {
-            claConfigurations configurations = new claConfigurations();
-            configurations.Add(new claConfiguration("Une"));
-            configurations.Add(new claConfiguration("Deux"));
-
-            configurations.Clear();
-            configurations.Add(new claConfiguration("Trois"));
-
-            Assert.Single(configurations.Liste_Configuration);
-            configurations.Activer(null);
-            Assert.Equal("Trois", configurations[1].Libelle);
-        }
-
-        [Fact]
-        public void Schema_Vide_Ne_Garde_Que_La_Colonne_Ajoutee_Ensuite()
-        {
-            Schema schema = new Schema();
-            schema.Add(1, new Colonne());
-            schema.Add(2, new Colonne());
-
-            schema.Clear();
-            schema.Add(1, new Colonne());
-
-            Assert.Single(schema._lstColonnes);
         }
 
         // Traitement (claTraitement) : l'historique du traitement et la session de traitement sont
