@@ -208,7 +208,7 @@ namespace Tests
             Colonne a = new Colonne { Order = 1, Libelle = "QTE", Data_Type_Code = TypeCode.Int32 };
             Colonne b = new Colonne { Order = 1, Libelle = "QTE", Data_Type_Code = TypeCode.Int32 };
 
-            Assert.Single(new System.Collections.Generic.HashSet<Colonne> { a, b });
+            Assert.Single(new HashSet<Colonne> { a, b });
         }
 
         [Fact]
@@ -254,9 +254,9 @@ namespace Tests
         {
             try
             {
-                return typeof(claTraitement).GetMethod(methode, System.Reflection.BindingFlags.NonPublic | System.Reflection.BindingFlags.Instance).Invoke(traitement, arguments);
+                return typeof(claTraitement).GetMethod(methode, BindingFlags.NonPublic | BindingFlags.Instance).Invoke(traitement, arguments);
             }
-            catch (System.Reflection.TargetInvocationException ex)
+            catch (TargetInvocationException ex)
             {
                 throw ex.InnerException;
             }
@@ -295,7 +295,7 @@ namespace Tests
             tache.ItemRow["IDERP"] = "T1";
 
             Assert.False((bool)Traitement_Appel(new claTraitement(env), "f_Traiter_Ligne_Taches", new claConfiguration(env, "Conf"), source,
-                new System.Collections.Generic.List<claMappageLien> { lien }, "", ligne, tache, histo));
+                new List<claMappageLien> { lien }, "", ligne, tache, histo));
         }
 
         // Traitement (claTraitement) : l'historique du traitement et la session de traitement sont
@@ -345,9 +345,9 @@ namespace Tests
             taches.Ajouter(b1);
 
             // La suite du traitement s'arrête dans f_Traiter_Ajout_Historique (table nommée par une chaîne cachée).
-            Record.Exception(() => typeof(claTraitement).GetMethod("f_Traiter_Liens", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(traitement, new object[] {
+            Record.Exception(() => Traitement_Appel(traitement, "f_Traiter_Liens",
                 config, env.Dataset.Tables[source.NomTableEnvironnement], source, "CODE", "", "", new List<claHistoriqueElement_Lien>(),
-                env.Historiques[eTypeHistorique.Lien], env.Historiques[eTypeHistorique.Tache] }));
+                env.Historiques[eTypeHistorique.Lien], env.Historiques[eTypeHistorique.Tache]));
 
             Assert.NotNull(Historiques_Du_Traitement(traitement)[eTypeHistorique.Lien].Rechercher("A2", "A3"));
         }
@@ -387,7 +387,7 @@ namespace Tests
 
             DataTable lignes = new DataTable();
             lignes.Columns.Add("Z1");
-            typeof(claTraitement).GetMethod("f_Ajoute_Dref_IP", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(traitement, new object[] { 1L, lignes.Rows.Add("V1") });
+            Traitement_Appel(traitement, "f_Ajoute_Dref_IP", 1L, lignes.Rows.Add("V1"));
             return dref_Traitement;
         }
 

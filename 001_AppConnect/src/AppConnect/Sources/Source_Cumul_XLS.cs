@@ -676,12 +676,7 @@ namespace AppConnect.Sources
             {
                 if (!p_strFichier.EndsWith(".xls"))
                 {
-                    using (FileStream stream = new FileStream(p_strFichier, FileMode.Open, FileAccess.Read, FileShare.ReadWrite))
-                    {
-                        foreach (IXLWorksheet feuille in new XLWorkbook(stream).Worksheets)
-                            oRetour.Add(feuille.Name.ToUpperInvariant());
-                    }
-                    return oRetour;
+                    return Source_XLS.Liste_Feuille(p_strFichier);
                 }
                 foreach (var tabName in GetExcelSheetNames(string.Format(@"Provider=Microsoft.Jet.OLEDB.4.0;Data Source={0};Extended Properties='Excel 8.0;HDR=YES'", p_strFichier)))
                 {
