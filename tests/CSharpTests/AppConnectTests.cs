@@ -3,6 +3,7 @@ using System.Collections.Generic;
 using System.Data;
 using System.IO;
 using System.Reflection;
+using System.Windows.Forms;
 using Xunit;
 using ClosedXML.Excel;
 using AppConnect;
@@ -497,6 +498,33 @@ namespace Tests
             Assert.Equal(typeof(string), table.Columns["QTE"].DataType);
             Assert.Equal(typeof(double), table.Columns["QTE_1"].DataType);
             Assert.Equal("b", table.Rows[1]["QTE"]);
+        }
+
+        // Configuration screens of the sources, opened as frm_Source opens them: Configurer, then
+        // Charger with the source's configuration, empty for a source not yet configured.
+
+        private static T Controle<T>(Control ecran, string nom) where T : Control
+        {
+            return (T)ecran.Controls.Find(nom, true)[0];
+        }
+
+        [Fact]
+        public void Ecran_Csv_Sans_Configuration_S_Ouvre_Et_Valide_Le_Fichier_Choisi()
+        {
+            Application();
+            string rep = Path.Combine(Path.GetTempPath(), "apc_csv_" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(rep);
+            File.WriteAllText(Path.Combine(rep, "taches.csv"), "CODE\nT1\n");
+            using (frm_Configuration_CSV ecran = new frm_Configuration_CSV())
+            {
+                ecran.Configurer();
+                ecran.Charger(string.Empty);
+                ecran.Show();
+                Controle<CalreVo.Controls.VSTextBox>(ecran, "txt_Repertoire").Text = rep;
+                Controle<CalreVo.Controls.VSTextBox>(ecran, "txt_Fichier").Text = "taches.csv";
+                Controle<Button>(ecran, "btn_Valider").PerformClick();
+                Assert.Contains("<Fichier>taches.csv</Fichier>", ecran.Configuration);
+            }
         }
 
         // Grid filters: what the user types in a column of the filter bar goes through

@@ -116,12 +116,15 @@ namespace AppConnect.Sources
                 txt_Repertoire.Text = string.Empty;
                 txt_Fichier.Text = string.Empty;
                 txt_Separateur.Text = ";";
-                cbo_Encodage.SelectedKey = Source_Fichier.f_getEncodage(_claConfig.Encodage);
+                cbo_Encodage.SelectedKey = Source_Fichier.f_getEncodage(string.Empty);
             }
         }
 
         private void f_Positionne_Donnees_Config()
         {
+            if (_claConfig == null)
+                _claConfig = new Configuration_XLS();
+
             _claConfig.Repertoire = txt_Repertoire.Text;
             _claConfig.Fichier = txt_Fichier.Text;
 
