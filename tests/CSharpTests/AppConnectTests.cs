@@ -527,6 +527,22 @@ namespace Tests
             }
         }
 
+        [Fact]
+        public void Ecran_Sql_Sans_Configuration_S_Ouvre_Et_Valide_Le_Serveur_Saisi()
+        {
+            Application();
+            using (frm_Configuration_SQL ecran = new frm_Configuration_SQL())
+            {
+                ecran.Configurer();
+                ecran.Charger(string.Empty);
+                ecran.Show();
+                Controle<CalreVo.Controls.VSComboBox>(ecran, "cbo_Type").SelectedIndex = (int)eTypeServeurBase.SQLServer;
+                Controle<CalreVo.Controls.VSTextBox>(ecran, "txt_Serveur").Text = "srv";
+                Controle<Button>(ecran, "btn_Valider").PerformClick();
+                Assert.Contains("<Serveur>srv</Serveur>", ecran.Configuration);
+            }
+        }
+
         // Grid filters: what the user types in a column of the filter bar goes through
         // Filter.getFilters, then ExpressionBuilder makes the predicate the rows are read with
         // (claSessionsManagment).

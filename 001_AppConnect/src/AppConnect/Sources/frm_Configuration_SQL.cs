@@ -179,6 +179,9 @@ namespace AppConnect.Sources
         // Positionne les propriétés de la configuration courante en fonction des données du formulaire
         private void f_Positionne_Donnees_Config()
         {
+            if (_claConfig == null)
+                _claConfig = new Configuration_Base();
+
             _claConfig.Serveur = txt_Serveur.Text;
             _claConfig.Base = txt_Base.Text;
             _claConfig.ConnectionString = txt_ConnectionString.Text;
