@@ -543,6 +543,21 @@ namespace Tests
             }
         }
 
+        [Fact]
+        public void Ecran_Sql_Rouvert_Garde_La_Base_De_Sa_Configuration()
+        {
+            Application();
+            Configuration_Base config = new Configuration_Base { Type = eTypeServeurBase.SQLServer, Serveur = "srv", Base = "planning" };
+            StringWriter xml = new StringWriter();
+            new System.Xml.Serialization.XmlSerializer(typeof(Configuration_Base)).Serialize(xml, config);
+            using (frm_Configuration_SQL ecran = new frm_Configuration_SQL())
+            {
+                ecran.Configurer();
+                ecran.Charger(xml.ToString());
+                Assert.Equal("planning", Controle<CalreVo.Controls.VSTextBox>(ecran, "txt_Base").Text);
+            }
+        }
+
         // Grid filters: what the user types in a column of the filter bar goes through
         // Filter.getFilters, then ExpressionBuilder makes the predicate the rows are read with
         // (claSessionsManagment).

@@ -81,8 +81,8 @@ namespace AppConnect.Sources
                 txt_User.Text = _claConfig.User;
                 txt_Requete.Text = _claConfig.Requete;
                 txt_ConnectionString.Text = _claConfig.ConnectionString;
-                f_Selectionne_TypeBase(_claConfig.Type);
                 txt_Base.Text = _claConfig.Base;
+                f_Selectionne_TypeBase(_claConfig.Type);
             }
             else
             {
