@@ -95,7 +95,7 @@ namespace WelvoMex
                 {
                     // A type is kept when its parent or grandparent class is claSource. Deeper
                     // descendants are not listed.
-                    if ((!l_Type.IsAbstract && l_Type.BaseType == typeof(claSource)) || (l_Type.BaseType != null && l_Type.BaseType.BaseType == typeof(claSource)))
+                    if (!l_Type.IsAbstract && (l_Type.BaseType == typeof(claSource) || (l_Type.BaseType != null && l_Type.BaseType.BaseType == typeof(claSource))))
                     {
                         // Needs a public parameterless constructor. The instance serves only to
                         // read EstActive and the display text.

@@ -101,6 +101,27 @@ namespace Tests
         }
 
         [Fact]
+        public void Sources_Externes_S_Ecrivent_Malgre_Une_Source_Abstraite_D_Un_Module()
+        {
+            // The modules are the WelvoMex*.dll files beside AppConnect.dll: this one holds an
+            // abstract class two levels below claSource.
+            string dll = Path.Combine(Path.GetDirectoryName(typeof(claSource).Assembly.Location), "WelvoMex.Essai" + Guid.NewGuid().ToString("N") + ".dll");
+            System.CodeDom.Compiler.CompilerParameters parametres = new System.CodeDom.Compiler.CompilerParameters(new[] { "System.dll", "System.Data.dll", "System.Xml.dll", typeof(claSource).Assembly.Location }, dll);
+            Assert.False(new Microsoft.CSharp.CSharpCodeProvider().CompileAssemblyFromSource(parametres,
+                "public abstract class SourceAbstraite : AppConnect.Sources.Source_Fichier { }").Errors.HasErrors);
+            try
+            {
+                StringWriter xml = new StringWriter();
+                new System.Xml.Serialization.XmlSerializer(typeof(WelvoMex.Classes.Sources.claSource_Externe)).Serialize(xml, new WelvoMex.Classes.Sources.claSource_Externe());
+                Assert.Contains("Sources_Externes", xml.ToString());
+            }
+            finally
+            {
+                File.Delete(dll);
+            }
+        }
+
+        [Fact]
         public void Formule_Compilee_Est_Evaluee_Sur_Une_Ligne()
         {
             DataTable table = new DataTable();

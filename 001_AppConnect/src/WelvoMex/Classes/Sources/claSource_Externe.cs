@@ -187,7 +187,7 @@ namespace WelvoMex.Classes.Sources
 			{
 				foreach (Type type in this.f_getSources(strFichierDll))
 				{
-					if ((!type.IsAbstract && type.BaseType == typeof(claSource)) || (type.BaseType != null && type.BaseType.BaseType == typeof(claSource)))
+					if (!type.IsAbstract && (type.BaseType == typeof(claSource) || (type.BaseType != null && type.BaseType.BaseType == typeof(claSource))))
 					{
 						if (((claSource)Activator.CreateInstance(type)).EstActive)
 						{
