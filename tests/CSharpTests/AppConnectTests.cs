@@ -433,6 +433,18 @@ namespace Tests
             Assert.Equal("V1", ajoutee.ItemRowReference["csST0150_Identifiant_DREF"]);
         }
 
+        [Fact]
+        public void Libelle_Complet_D_Un_Element_De_Session_Sans_Numero_Reste_Vide()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("SansNumero");
+            WelvoMex.Entity.Traitement traitement = new WelvoMex.Entity.Traitement { Session_Environnement = new WelvoMex.Entity.Session_Environnement { ID_Environnement = env.Numero } };
+
+            Assert.Equal(string.Empty, new WelvoMex.Entity.IP { Modifications = string.Empty, Traitement = traitement }.Libelle_Complet);
+            Assert.Equal(string.Empty, new WelvoMex.Entity.DREF { Modifications = string.Empty, Traitement = traitement }.Libelle_Complet);
+            Assert.Null(new WelvoMex.Entity.Entite { Modifications = string.Empty, Traitement = traitement }.Libelle_Complet);
+        }
+
         // Sources: reading with range generation, replacing a source by its number, xlsx sheets.
 
         [Fact]

@@ -101,7 +101,7 @@ namespace WelvoMex.Entity
                 if (this.Traitement != null)
                 {
                     var env = AppConnect.claAppConnect.Instance().getEnvironnement(this.Traitement.ID_Environnement);
-                    if (env != null)
+                    if (env != null && num != null)
                     {
                         strComplet = env.PlanningLier.getLibelleDREF((short)num.Value);
                         strComplet = string.Format("({0}) {1}", num, strComplet);

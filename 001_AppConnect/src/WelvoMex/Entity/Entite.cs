@@ -101,7 +101,7 @@ namespace WelvoMex.Entity
                 if (string.IsNullOrEmpty(_strLibelleEntite))
                 {
                     var env = AppConnect.claAppConnect.Instance().getEnvironnement(this.Traitement.ID_Environnement);
-                    if (env != null)
+                    if (env != null && this.Numero != null)
                         _strLibelleEntite = string.Format("({0}) {1}", this.Numero, env.PlanningLier.getLibelleEntite((short)this.Numero.Value));
                 }
                 return _strLibelleEntite;
