@@ -168,6 +168,10 @@ namespace WelvoMex.Sessions
                                     "txtStrClaSession.385",
                                     "txtClaSession.006" /* Retour du contexte EF null, Création de la session impossible*/),
                                 false);
+                            _blnEntityActif = false;
+                        }
+                        else
+                        {
                             _blnEntityActif = true;
                         }
                     }
