@@ -287,18 +287,6 @@ namespace WelvoMex
 			if (ColaEnlever == null)
 				return;
 
-			// Removal also edits the relation's column lists directly, before any save, so Cancel
-			// does not restore them.
-			switch (p_NoListBox)
-			{
-				case 1:
-					this.cDataRelation.Colonnes_Source.Remove(ColaEnlever);
-					break;
-				case 2:
-					this.cDataRelation.Colonnes_Destination.Remove(ColaEnlever);
-					break;
-			}
-
 			ListBOX.Items.Remove(ListBOX.SelectedItem);
 			ListBOX.SelectedItem = null;
 		}
