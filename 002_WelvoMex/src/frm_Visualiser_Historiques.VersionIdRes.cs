@@ -831,7 +831,7 @@ namespace WelvoMex
             {
                 Tache oTache = (Tache)dtg_Historique.CurrentRow.DataBoundItem;
                 short intEnvNum = (short)oTache.Traitement.Session_Environnement.ID_Environnement;
-                Demande oDemande = claAppConnect.Instance().Regeneration.Ajoute_Generation_OF(intEnvNum, oTache.Code_OF);
+                Demande oDemande = claAppConnect.Instance().Regeneration.Ajoute_Suppression_OF(intEnvNum, oTache.Code_OF);
                 if (oDemande != null)
                 {
                     MessageBox.Show(this, ((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0406", "Demande Traitée")
