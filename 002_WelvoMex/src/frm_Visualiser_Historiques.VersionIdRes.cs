@@ -853,7 +853,7 @@ namespace WelvoMex
             {
                 Tache oTache = (Tache)dtg_Historique.CurrentRow.DataBoundItem;
                 short intEnvNum = (short)oTache.Traitement.Session_Environnement.ID_Environnement;
-                Demande oDemande = claAppConnect.Instance().Regeneration.Ajoute_Generation_Tache(intEnvNum, oTache.COD_Tache);
+                Demande oDemande = claAppConnect.Instance().Regeneration.Ajoute_Suppression_Tache(intEnvNum, oTache.COD_Tache);
                 if (oDemande != null)
                 {
                     MessageBox.Show(this, ((claBag)claAppConnect.Instance().Bag).Local.GetText(Asy.IdRes, "_#0406", "Demande Traitée")
