@@ -132,14 +132,14 @@ namespace WelvoMex
             if (FilterTraitementId > 0)
             {
                 filter2.Operation = Op.Equal;
-                filter2.PropertyName = "ID_Session";
+                filter2.PropertyName = "ID_Traitement";
                 filter2.Value = FilterTraitementId;
                 filters.Add(filter2);
             }
             if (FilterEnvironmentId > 0)
             {
                 filter3.Operation = Op.Equal;
-                filter3.PropertyName = "ID_Traitement";
+                filter3.PropertyName = "Session_Environnement.ID_Session";
                 filter3.Value = FilterEnvironmentId;
                 filters.Add(filter3);
             }
