@@ -51,7 +51,7 @@ namespace WelvoMex
             columnId.Visible = false;
             this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "ID Session"), "ID_Session", eTextBoxColumnType.String, 70);
 
-            columnLieu = this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0124", "Environnement"), "Libelle_Complet_Environnement", eTextBoxColumnType.String, 150);
+            columnLieu = this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0064", "Environnement"), "Libelle_Complet_Environnement", eTextBoxColumnType.String, 150);
             columnLieu.Autosize = true;
             columnLieu.AutoSizeMode = DataGridViewAutoSizeColumnMode.Fill;
             this.dgt_Demandes.AddColumn(claAppConnect.Instance().Bag.Local.GetText(Asy.IdRes, "_#0164", "Date Demande"), "Date_Demande", eTextBoxColumnType.DateTime, 100);

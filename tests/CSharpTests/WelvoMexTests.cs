@@ -1,6 +1,8 @@
 using System;
+using System.Collections.Generic;
 using System.Diagnostics;
 using System.IO;
+using System.Resources;
 using System.Runtime.InteropServices;
 using System.Threading;
 using System.Windows.Forms;
@@ -293,6 +295,33 @@ namespace Tests
                 CalreVo.Controls.VSComboBox sources = Find<CalreVo.Controls.VSComboBox>(screen, "cbo_Sources");
                 Assert.Equal(second.Numero, (short)((WelvoMex.cboItem)sources.SelectedItem).Valeur);
             });
+        }
+
+        /// <summary>A translation that gives each key its own text.</summary>
+        private class KeysAsTexts : ResourceManager
+        {
+            public override string GetString(string name, System.Globalization.CultureInfo culture) { return "[" + name + "]"; }
+        }
+
+        [Fact]
+        public void The_Requests_Grid_Gives_Its_Visible_Columns_Their_Own_Headers_Once_Translated()
+        {
+            claAppConnect app = Application();
+            // The program's texts (resource 0) in a language that has a text for every key.
+            Dictionary<int, ResourceManager> resources = (Dictionary<int, ResourceManager>)typeof(CalreVo.Kernel.ClaLocalisation)
+                .GetField("_dicRessources", System.Reflection.BindingFlags.Instance | System.Reflection.BindingFlags.NonPublic).GetValue(app.Bag.Local);
+            resources[0] = new KeysAsTexts();
+            try
+            {
+                using (WelvoMex.frm_Visualiser_Demandes screen = new WelvoMex.frm_Visualiser_Demandes())
+                {
+                    List<string> headers = new List<string>();
+                    foreach (DataGridViewColumn column in Find<DataGridView>(screen, "dgt_Demandes").Columns)
+                        if (column.Visible) headers.Add(column.HeaderText);
+                    Assert.Equal(headers.Count, new HashSet<string>(headers).Count);
+                }
+            }
+            finally { resources.Remove(0); }
         }
 
         /// <summary>Sends WM_DELETE_WINDOW to the top-level windows of the display (the child's splash, readme and message boxes).</summary>
