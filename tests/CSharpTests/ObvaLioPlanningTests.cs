@@ -451,6 +451,33 @@ namespace Tests
         }
 
         [Fact]
+        public void Changement_Du_Calendrier_De_Base_Actualise_Les_Taches_Des_Ressources()
+        {
+            claBag oBag = new claBag();
+            string strDossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ObvaLioImport_" + Guid.NewGuid().ToString("N"))).FullName;
+            try
+            {
+                ClaAppPlanning oPlanning = f_Planning_Import(oBag, strDossier,
+                    f_Ligne_Tache(202, (3, "OF1-10"), (4, "Découpe"), (5, "PRESSE1"), (9, "100"), (21, "2:30")));
+                new claImportExportFichier(oBag, oPlanning).lanceImport(false);
+                // The task still to plan on PRESSE1 now starts the evening before, its end unchanged.
+                DataRow oTache = oPlanning.dsTache.Tables["TACHE"].Select("ID_TACHE_ERP = 'OF1-10'").Single();
+                DateTime dteJour = ((DateTime)oTache["DATE_DEBUT_TACHE"]).Date;
+                oTache["DATE_DEBUT_TACHE"] = dteJour.AddHours(-2);
+
+                oPlanning.Actualise_Tache_Changement_Calendrier(new System.Collections.Generic.Dictionary<string, System.Collections.Generic.List<DateTime>> { { "BaseCalendar", new System.Collections.Generic.List<DateTime> { dteJour } } });
+
+                // The base calendar refreshes the tasks of every resource: the end follows the start.
+                Assert.Equal(dteJour.AddMinutes(30), oTache["DATE_FIN_TACHE"]);
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+                Directory.Delete(strDossier, true);
+            }
+        }
+
+        [Fact]
         public void Recopie_Datasets_Resout_La_Liaison_Vers_Un_Niveau_Superieur()
         {
             claBag oBag = new claBag();

@@ -711,7 +711,7 @@ namespace ObvaLio.AppLayer
 						nPosTrait = 0;
 						foreach (DateTime dteEvent in p_Liste[strCodeCalendrier])
 						{
-							dtDernier = f_Actualise_Tache_Ressource_Calendrier(strCodeRessource, dteEvent, false, dtDernier, arlAlreadyDone);
+							dtDernier = f_Actualise_Tache_Ressource_Calendrier(ressour.Code_Ressource, dteEvent, false, dtDernier, arlAlreadyDone);
 							if (nNbTache > 0)
 							{
 								_oBag.Progression.ModifierProgression2((short)Math.Min(Math.Round(((double)nPosTrait / (double)nNbTache) * 100), 100), _oBag.Local.GetText(Asy.Id_Res, "_#1799", "Actualisation des tâches dates"));

@@ -127,7 +127,7 @@ Partial Public Class claAppPlanning
                         i = 0
                         For Each l_datecal As Date In p_Liste(l_calendrier)
                             ' Passing False queries the tasks whose to-plan flag is True.
-                            L_DateBase = f_Actualise_Tache_Ressource_Calendrier(l_code_ressource, l_datecal, False, L_DateBase, L_ListIgnore)
+                            L_DateBase = f_Actualise_Tache_Ressource_Calendrier(vTempRes.Code_Ressource, l_datecal, False, L_DateBase, L_ListIgnore)
                             _oBag.Progression.ModifierProgression2(CShort(CType(i / t, Double) * 100), _oBag.Local.GetText(CInt(My.Resources.Resources.ID_RES), "_#1799", "Actualisation des tâches dates"))
                             i += 1
                         Next
