@@ -451,6 +451,54 @@ namespace Tests
         }
 
         [Fact]
+        public void Ordonnancement_Flexible_Propose_Les_Machines_De_La_Famille_D_Activite()
+        {
+            claBag oBag = new claBag();
+            string strDossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ObvaLioImport_" + Guid.NewGuid().ToString("N"))).FullName;
+            try
+            {
+                ClaAppPlanning oPlanning = f_Planning_Import(oBag, strDossier,
+                    f_Ligne_Tache(202, (3, "OF1-10"), (4, "Découpe"), (5, "PRESSE1"), (9, "100"), (21, "2:30")));
+                new claImportExportFichier(oBag, oPlanning).lanceImport(false);
+                DataRow oRessource = ObvaLioJobsTests.f_Ligne(oPlanning.dsRessource.Tables["RESSOURCE"]);
+                oRessource["COD_RESSOURCE"] = "PRESSE2";
+                oRessource["LIB_RESSOURCE"] = "Presse 2";
+                oRessource["COD_GROUPE_RESSOURCE"] = "SEC1";
+                oRessource["COD_CALENDRIER"] = "CA1";
+                oPlanning.dsRessource.Tables["RESSOURCE"].Rows.Add(oRessource);
+                // Both presses do the task's activity, in the same family.
+                foreach (string strRessource in new[] { "PRESSE1", "PRESSE2" })
+                {
+                    DataRow oActivite = ObvaLioJobsTests.f_Ligne(oPlanning.dsActiviteRessource.Tables["ACTIVITE_RESSOURCE"]);
+                    oActivite["COD_ACTIVITE"] = "DEC";
+                    oActivite["COD_RESSOURCE"] = strRessource;
+                    oActivite["ID_ACTIVITE_FAMILLE_RESSOURCE"] = 1;
+                    oPlanning.dsActiviteRessource.Tables["ACTIVITE_RESSOURCE"].Rows.Add(oActivite);
+                }
+                DataRow oTache = oPlanning.dsTache.Tables["TACHE"].Select("ID_TACHE_ERP = 'OF1-10'").Single();
+                // A placed task, no longer waiting to be planned.
+                oTache["COD_ACTIVITE"] = "DEC";
+                oTache["FLAG_TACHE_A_PLANIFIER"] = false;
+                claAppOrdonnancement oOrdo = new claAppOrdonnancement(oBag, ref oPlanning);
+                obvalio.vsordo3.cla_workshopFlexible oAtelier = new obvalio.vsordo3.cla_workshopFlexible();
+                oAtelier.interf = new obvalio.vsordo3.cla_interface { activerFlexible = true };
+                typeof(claAppOrdonnancement).GetField("_workShopFlexible", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(oOrdo, oAtelier);
+
+                Array tabMachines = (Array)typeof(claAppOrdonnancement).GetMethod("getMachinesCompatible", BindingFlags.NonPublic | BindingFlags.Instance, null, new[] { typeof(int) }, null)
+                    .Invoke(oOrdo, new object[] { (int)(long)oTache["ID_TACHE"] });
+
+                // Each press of the family is a candidate, with the task's time on it.
+                Assert.Equal(new[] { "PRESSE1", "PRESSE2" }, tabMachines.Cast<object>()
+                    .Select(o => (string)o.GetType().GetField("codRessource").GetValue(o)).OrderBy(s => s).ToArray());
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+                Directory.Delete(strDossier, true);
+            }
+        }
+
+        [Fact]
         public void Changement_Du_Calendrier_De_Base_Actualise_Les_Taches_Des_Ressources()
         {
             claBag oBag = new claBag();

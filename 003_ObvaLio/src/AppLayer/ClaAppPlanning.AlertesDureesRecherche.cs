@@ -365,7 +365,7 @@ namespace ObvaLio.AppLayer
 		/// <history>
 		/// 20090325 - AM - Expression de demande DD_DP_2009_008
 		/// </history>
-		public Int32 IndusTache_CalculerDuree(dsTache1.TACHERow p_rowTache, dsRessource0.RESSOURCERow p_rowResOrigine, dsRessource0.RESSOURCERow p_rowResDestination, Int32 p_DureePassage, Int32 p_DureeReglage)
+		public Int32 IndusTache_CalculerDuree(dsTache1.TACHERow p_rowTache, dsRessource0.RESSOURCERow p_rowResOrigine, dsRessource0.RESSOURCERow p_rowResDestination, ref Int32 p_DureePassage, ref Int32 p_DureeReglage)
 		{
 			p_DureePassage = IndusTache_getDureeVariable(p_rowTache, p_rowResOrigine, p_rowResDestination);
 			p_DureeReglage = IndusTache_getDureeReglage(p_rowTache, p_rowResOrigine, p_rowResDestination);

@@ -158,7 +158,7 @@ namespace ObvaLio.AppLayer
 					rowRess=_oPlanning.dsRessource.RESSOURCE.FindByCOD_RESSOURCE(rowAct.COD_RESSOURCE);
 					DureeReglage=0;
 					DureePassage=0;
-					duree=_oPlanning.IndusTache_CalculerDuree(p_rowTache, rowRess2, rowRess, DureePassage, DureeReglage);
+					duree=_oPlanning.IndusTache_CalculerDuree(p_rowTache, rowRess2, rowRess, ref DureePassage, ref DureeReglage);
 					if ((DureePassage>0) &&(p_rowTache.DUREE_TACHE_PLANIFIEE>0))
 					{
 						_tabCompat[bx]=new claMachineCompatible();
