@@ -499,6 +499,30 @@ namespace Tests
         }
 
         [Fact]
+        public void Liste_Filtre_Plage_De_Dates_Rend_Des_Litteraux_De_Dates()
+        {
+            claBag oBag = new claBag();
+            try
+            {
+                ClaAppPlanning oPlanning = new ClaAppPlanning(oBag, false);
+                oPlanning.Nouveau(eTypePlanning.Industrie);
+                claAppListeParamTache oListe = new claAppListeParamTache(oBag, oPlanning);
+                // An empty text gives no filter and leaves the column type set.
+                Assert.True(oListe.BuildFilter("", CalreVo.Controls.eFilterTextBoxColumnType.Date, "DATE_DEBUT_TACHE"));
+
+                string strFiltre = (string)typeof(claAppListeParamTache).GetMethod("f_Construire_filtrage_simple_numeric_date", BindingFlags.NonPublic | BindingFlags.Instance)
+                    .Invoke(oListe, new object[] { ">=2024-03-04<=2024-03-05", "[DATE_DEBUT_TACHE]" });
+
+                // The upper day is taken whole: before the start of the next day.
+                Assert.Equal("[DATE_DEBUT_TACHE]>=#03/04/2024# AND [DATE_DEBUT_TACHE]<#03/06/2024#", strFiltre);
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+            }
+        }
+
+        [Fact]
         public void Changement_Du_Calendrier_De_Base_Actualise_Les_Taches_Des_Ressources()
         {
             claBag oBag = new claBag();

@@ -3399,7 +3399,7 @@ namespace ObvaLio.AppLayer
 
 		#region Fonction de controle de niveau bas
 
-		private bool f_Analyser_Dates_SQL(string p_ColumnName, string p_Operateur, string p_Valeur)
+		private bool f_Analyser_Dates_SQL(ref string p_ColumnName, ref string p_Operateur, ref string p_Valeur)
 		{
 			char chrCharZero;
 
@@ -3417,13 +3417,13 @@ namespace ObvaLio.AppLayer
 				{
 					if (_DatePartCharacter == '\0')
 					{
-						return f_Preparer_Dates_SQL(p_Operateur, p_Valeur);
+						return f_Preparer_Dates_SQL(ref p_Operateur, ref p_Valeur);
 					}
 					else if (p_Valeur.Length < 5)
 					{
-						return f_Preparer_Element_Dates_SQL(p_ColumnName, p_Operateur, p_Valeur);
+						return f_Preparer_Element_Dates_SQL(ref p_ColumnName, ref p_Operateur, ref p_Valeur);
 					}
-					return f_Preparer_Dates_SQL(p_Operateur, p_Valeur);
+					return f_Preparer_Dates_SQL(ref p_Operateur, ref p_Valeur);
 				}
 				else
 				{
@@ -3436,16 +3436,16 @@ namespace ObvaLio.AppLayer
 						return false;
 					}
 					p_Valeur = p_Valeur.Substring(1);
-					return f_Preparer_Element_Dates_SQL(p_ColumnName, p_Operateur, p_Valeur);
+					return f_Preparer_Element_Dates_SQL(ref p_ColumnName, ref p_Operateur, ref p_Valeur);
 				}
 			}
 			else
 			{
-				return f_Preparer_Dates_SQL(p_Operateur, p_Valeur);
+				return f_Preparer_Dates_SQL(ref p_Operateur, ref p_Valeur);
 			}
 		}
 
-		private bool f_Preparer_Element_Dates_SQL(string p_ColumnName, string p_Operateur, object p_Valeur)
+		private bool f_Preparer_Element_Dates_SQL(ref string p_ColumnName, ref string p_Operateur, ref string p_Valeur)
 		{
 			switch (_DatePartCharacter)
 			{
@@ -3457,8 +3457,8 @@ namespace ObvaLio.AppLayer
 				case 'T':
 					p_ColumnName = "month(" + p_ColumnName + ")";
 
-					int intValeurMin = (int)Math.Round(((double)p_Valeur - 1) * 3 + 1);
-					int intValeurMax = (int)Math.Round((double)p_Valeur * 3);
+					int intValeurMin = (int)Math.Round((Convert.ToDouble(p_Valeur) - 1) * 3 + 1);
+					int intValeurMax = (int)Math.Round(Convert.ToDouble(p_Valeur) * 3);
 					switch (p_Operateur)
 					{
 						case ">":
@@ -3494,7 +3494,7 @@ namespace ObvaLio.AppLayer
 			return true;
 		}
 
-		private bool f_Preparer_Dates_SQL(string p_Operateur, string p_Valeur)
+		private bool f_Preparer_Dates_SQL(ref string p_Operateur, ref string p_Valeur)
 		{
 			DateTime dteTmp;
 			bool blnClotureHeure = false;
@@ -4166,7 +4166,7 @@ namespace ObvaLio.AppLayer
 						}
 						else
 						{
-							blnStillMatch = f_Analyser_Dates_SQL(strOneColumnName, strOneValueOperator, strThirdValue);
+							blnStillMatch = f_Analyser_Dates_SQL(ref strOneColumnName, ref strOneValueOperator, ref strThirdValue);
 						}
 					}
 
@@ -4176,13 +4176,13 @@ namespace ObvaLio.AppLayer
 						// An absent bound still passes, because f_Analyser_Dates_SQL accepts
 						// values shorter than two characters; one-sided date ranges therefore stay
 						// valid.
-						blnStillMatch = f_Analyser_Dates_SQL(strSecondColumnName, strCommandOperator, strSecondValue);
+						blnStillMatch = f_Analyser_Dates_SQL(ref strSecondColumnName, ref strCommandOperator, ref strSecondValue);
 					}
 
 					// <
 					if (blnStillMatch == true)
 					{
-						blnStillMatch = f_Analyser_Dates_SQL(strThirdColumn, strSecondValueOperator, strOneValeur);
+						blnStillMatch = f_Analyser_Dates_SQL(ref strThirdColumn, ref strSecondValueOperator, ref strOneValeur);
 					}
 					break;
 				case eFilterTextBoxColumnType.Time:
