@@ -447,13 +447,6 @@ namespace ObvaLio.AppLayer
         public bool EnregistrerSous(claFileInfo p_oFileInfo)
         {
 
-            // The lock is removed only for a store that is not a file and whose name starts with
-            // "directplanning", compared without regard to case.
-            if ((!_oFileInfo.Est_Fichier) && (_oFileInfo.FileName.ToLower().StartsWith("directplanning")) == true)
-            {
-                _oClaLock.Supprime_Lock(false);
-            }
-
             var oDataBasePlanningOrigine = _oDataBasePlanning;
             _oDataBasePlanning = new DataLayer.claDataBasePlanning(p_oFileInfo, this._oBag);
 
@@ -462,6 +455,13 @@ namespace ObvaLio.AppLayer
                 this._oBag.AjouterJournalEtTrace(_oDataBasePlanning.ErrorMsg + " (ClaAppPlanning.EnregistrerSous)", 0);
                 _oDataBasePlanning = oDataBasePlanningOrigine;
                 return false;
+            }
+
+            // The lock is removed only for a store that is not a file and whose name starts with
+            // "directplanning", compared without regard to case, and only once the target is open.
+            if ((!_oFileInfo.Est_Fichier) && (_oFileInfo.FileName.ToLower().StartsWith("directplanning")) == true)
+            {
+                _oClaLock.Supprime_Lock(false);
             }
 
             _blnEnregistrerSous = true;

@@ -214,18 +214,18 @@ Partial Public Class claAppPlanning
         Dim l_blnOk As Boolean
         Dim l_oDataBasePlanningOrigine As ObvaLio.DataLayer.claDataBasePlanning = _oDataBasePlanning
 
-        ' The lock is removed only when the current plan is not a real file and its name starts
-        ' with "directplanning", in any case.
-        If (Not _oFileInfo.Est_Fichier AndAlso _oFileInfo.FileName.ToLower.StartsWith("directplanning")) Then
-            'Cette condition permet de gérer le cas particulier d' "Enregistrer sous" le fichier par défaut
-            _oClaLock.Supprime_Lock(False)
-        End If
-
         _oDataBasePlanning = New ObvaLio.DataLayer.claDataBasePlanning(p_oFileInfo, _oBag)
         If Not _oDataBasePlanning.Open(False) Then
             _oBag.AjouterJournalEtTrace(_oDataBasePlanning.ErrorMsg & " (claAppPlanning.EnregistrerSous)", eTypeLog.ApplicationError)
             _oDataBasePlanning = l_oDataBasePlanningOrigine
             Return False
+        End If
+
+        ' The lock is removed only when the current plan is not a real file and its name starts
+        ' with "directplanning", in any case, and only once the target is open.
+        If (Not _oFileInfo.Est_Fichier AndAlso _oFileInfo.FileName.ToLower.StartsWith("directplanning")) Then
+            'Cette condition permet de gérer le cas particulier d' "Enregistrer sous" le fichier par défaut
+            _oClaLock.Supprime_Lock(False)
         End If
 
         _blnEnregistrerSous = True
