@@ -39,7 +39,7 @@ Partial Public Class claAppPlanning
 		'
 
 		Dim Erreur As Integer
-		Dim colRessource As Collection
+		Dim colRessource As New Collection
 		Dim pasopti As Boolean
 		Dim Obj As dsTache.TACHERow
 		Dim strKey As String
