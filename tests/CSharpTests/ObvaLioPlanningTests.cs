@@ -603,5 +603,52 @@ namespace Tests
                 oBag.Progression.Stop();
             }
         }
+
+        [Fact]
+        public void Correction_Cycle_Puis_Nouvelle_Recherche_Ne_Trouve_Plus_De_Cycle()
+        {
+            claBag oBag = new claBag();
+            try
+            {
+                ClaAppPlanning oPlanning = new ClaAppPlanning(oBag, false);
+                Type tTache = typeof(ClaAppPlanning).GetNestedType("TYPE_SURTACHE", BindingFlags.NonPublic);
+                Type tRessource = typeof(ClaAppPlanning).GetNestedType("TYPE_SURRESSOURCE", BindingFlags.NonPublic);
+                // One machine runs tasks 0, 1, 2 in that order, while a link asks task 2 before task 0.
+                Array tabTaches = Array.CreateInstance(tTache, 3);
+                for (int i = 0; i < 3; i++)
+                {
+                    object oTache = Activator.CreateInstance(tTache);
+                    tTache.GetField("Position").SetValue(oTache, i);
+                    tTache.GetField("NumPred").SetValue(oTache, i - 1);
+                    tTache.GetField("NumSucc").SetValue(oTache, i == 2 ? -1 : i + 1);
+                    tTache.GetField("NbSuccesseurs").SetValue(oTache, i == 2 ? 1 : 0);
+                    tTache.GetField("Successeur").SetValue(oTache, new[] { 0 });
+                    tabTaches.SetValue(oTache, i);
+                }
+                Array tabRessources = Array.CreateInstance(tRessource, 1);
+                object oRessource = Activator.CreateInstance(tRessource);
+                tRessource.GetField("NbTaches").SetValue(oRessource, 3);
+                tRessource.GetField("Ordo").SetValue(oRessource, new[] { 0, 1, 2 });
+                tabRessources.SetValue(oRessource, 0);
+                MethodInfo oCorriger = typeof(ClaAppPlanning).GetMethod("f_IndusTache_CAP_CorrigerCycles", BindingFlags.NonPublic | BindingFlags.Instance);
+                object[] tabArguments = { tabRessources, 1, tabTaches, 3 };
+
+                Assert.True((bool)oCorriger.Invoke(oPlanning, tabArguments));
+                for (int i = 0; i < 3; i++)
+                {
+                    object oTache = tabTaches.GetValue(i);
+                    tTache.GetField("Cycle").SetValue(oTache, false);
+                    tabTaches.SetValue(oTache, i);
+                }
+
+                // The order is now 1, 2, 0, which the link accepts: a new search finds no cycle.
+                Assert.Equal(new[] { 1, 2, 0 }, (int[])tRessource.GetField("Ordo").GetValue(tabRessources.GetValue(0)));
+                Assert.False((bool)oCorriger.Invoke(oPlanning, tabArguments));
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+            }
+        }
     }
 }

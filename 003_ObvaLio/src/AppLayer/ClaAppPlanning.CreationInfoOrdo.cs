@@ -954,11 +954,13 @@ namespace ObvaLio.AppLayer
                                 for (k = cpt; k <= j - 1; k++)
                                 {
                                     row_Ressource.Ordo[k] = row_Ressource.Ordo[k + 1];
+                                    p_tabTache[row_Ressource.Ordo[k]].Position = k;
                                 }
                                 // The moved task gets an initial start one minute after t1, so
                                 // sorting by initial start keeps the new order.
                                 p_tabTache[tache_a].DateDebutInit = p_tabTache[t1].DateDebutInit.AddMinutes(1);
                                 row_Ressource.Ordo[j] = tache_a;
+                                p_tabTache[tache_a].Position = j;
                                 // NumPred/NumSucc form a doubly linked list per resource, with -1
                                 // at both ends. The moved task is first unlinked and then placed
                                 // after t1.
