@@ -409,6 +409,7 @@ namespace ObvaLio.AppLayer
                 if (!f_DataModeAffichageMachine.Result) { f_Afficher_Message_Erreur(bFLag, new claException(_oDataConfig.ErrorMsg)); return false; }
 
                 if (!f_DataUniteOeuvre.Result) { f_Afficher_Message_Erreur(bFLag, new claException(_oDataConfig.ErrorMsg)); return false; }
+                if (!f_DataListeParametrable.Result) { f_Afficher_Message_Erreur(bFLag, new claException(_oDataConfig.ErrorMsg)); return false; }
                 if (!f_DataDonneesReference.Result) { f_Afficher_Message_Erreur(bFLag, new claException(_oDataConfig.ErrorMsg)); return false; }
                 if (!f_DataConfigInfoProcess.Result) { f_Afficher_Message_Erreur(bFLag, new claException(_oDataConfig.ErrorMsg)); return false; }
                 if (!f_DataMethodesCalcul.Result) { f_Afficher_Message_Erreur(bFLag, new claException(_oDataConfig.ErrorMsg)); return false; }
