@@ -536,11 +536,6 @@ namespace Tests
         // Configuration screens of the sources, opened as frm_Source opens them: Configurer, then
         // Charger with the source's configuration, empty for a source not yet configured.
 
-        private static T Controle<T>(Control ecran, string nom) where T : Control
-        {
-            return (T)ecran.Controls.Find(nom, true)[0];
-        }
-
         [Fact]
         public void Ecran_Csv_Sans_Configuration_S_Ouvre_Et_Valide_Le_Fichier_Choisi()
         {
@@ -553,9 +548,9 @@ namespace Tests
                 ecran.Configurer();
                 ecran.Charger(string.Empty);
                 ecran.Show();
-                Controle<CalreVo.Controls.VSTextBox>(ecran, "txt_Repertoire").Text = rep;
-                Controle<CalreVo.Controls.VSTextBox>(ecran, "txt_Fichier").Text = "taches.csv";
-                Controle<Button>(ecran, "btn_Valider").PerformClick();
+                WelvoMexTests.Find<CalreVo.Controls.VSTextBox>(ecran, "txt_Repertoire").Text = rep;
+                WelvoMexTests.Find<CalreVo.Controls.VSTextBox>(ecran, "txt_Fichier").Text = "taches.csv";
+                WelvoMexTests.Find<Button>(ecran, "btn_Valider").PerformClick();
                 Assert.Contains("<Fichier>taches.csv</Fichier>", ecran.Configuration);
             }
         }
@@ -569,9 +564,9 @@ namespace Tests
                 ecran.Configurer();
                 ecran.Charger(string.Empty);
                 ecran.Show();
-                Controle<CalreVo.Controls.VSComboBox>(ecran, "cbo_Type").SelectedIndex = (int)eTypeServeurBase.SQLServer;
-                Controle<CalreVo.Controls.VSTextBox>(ecran, "txt_Serveur").Text = "srv";
-                Controle<Button>(ecran, "btn_Valider").PerformClick();
+                WelvoMexTests.Find<CalreVo.Controls.VSComboBox>(ecran, "cbo_Type").SelectedIndex = (int)eTypeServeurBase.SQLServer;
+                WelvoMexTests.Find<CalreVo.Controls.VSTextBox>(ecran, "txt_Serveur").Text = "srv";
+                WelvoMexTests.Find<Button>(ecran, "btn_Valider").PerformClick();
                 Assert.Contains("<Serveur>srv</Serveur>", ecran.Configuration);
             }
         }
@@ -587,7 +582,7 @@ namespace Tests
             {
                 ecran.Configurer();
                 ecran.Charger(xml.ToString());
-                Assert.Equal("planning", Controle<CalreVo.Controls.VSTextBox>(ecran, "txt_Base").Text);
+                Assert.Equal("planning", WelvoMexTests.Find<CalreVo.Controls.VSTextBox>(ecran, "txt_Base").Text);
             }
         }
 
