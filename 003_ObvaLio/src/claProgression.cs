@@ -320,7 +320,7 @@ namespace ObvaLio
                 {
                     if (!frm.IsDisposed && frm.IsHandleCreated)
                     {
-                        frm.Invoke(new System.Action(() =>
+                        frm.BeginInvoke(new System.Action(() =>
                         {
                             try { if (!frm.IsDisposed) frm.ArretDemander(); }
                             catch { }
