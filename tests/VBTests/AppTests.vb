@@ -115,4 +115,28 @@ Public Class AppTests
         End Try
     End Sub
 
+    ''' <summary>
+    ''' claConvDoc reads the alert code of a task record: cycle alert codes 801, 802 and 803 give
+    ''' cycle alerts 1, 2 and 3, as task alert codes 401 to 403 give task alerts 1 to 3.
+    ''' </summary>
+    <Fact>
+    Public Sub ConvDoc_CodeAlerteCycle_DonneLAlerteDeCeNumero()
+        Dim oPlanning As New ClaAppPlanning(CType(Nothing, claBag))
+        oPlanning.dsTache = New dsTache1()
+        Dim oConv As New claConvDoc(Nothing, oPlanning, Nothing)
+        Dim oAjouter As Reflection.MethodInfo = GetType(claConvDoc).GetMethod("f_ajouterTache", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance)
+        For intAlerte As Integer = 1 To 3
+            Dim tabData(claConvDoc.NB_DATA_NODE) As String
+            For i As Integer = 0 To claConvDoc.NB_DATA_NODE
+                tabData(i) = ""
+            Next
+            tabData(0) = intAlerte.ToString()               ' task id
+            tabData(53) = "0"                               ' progress
+            tabData(54) = "60"                              ' duration
+            tabData(55) = (800 + intAlerte).ToString()      ' alert code
+            oAjouter.Invoke(oConv, New Object() {tabData, oPlanning.dsTache})
+            Assert.Equal(intAlerte, CInt(oPlanning.dsTache.Tables("TACHE").Rows.Find(intAlerte)("NUM_ALERTE_CYCLE")))
+        Next
+    End Sub
+
 End Class

@@ -309,14 +309,14 @@ Partial Public Class claConvDoc
             ligneTache.DEGRE_AVANCEMENT = CType(p_tabData(NODE_TACHE_DEGRE_AVANCEMENT), Int16)
             ligneTache.DUREE_TACHE_PLANIFIEE = CType(p_tabData(NODE_DUREE_TACHE), Integer)
             ligneTache.DUREE_PASSAGE_PLANIFIEE = ligneTache.DUREE_TACHE_PLANIFIEE
-            ' Codes 401 to 403 set task alerts 1 to 3. All of 801 to 803 set cycle alert 3. Any
+            ' Codes 401 to 403 set task alerts 1 to 3, and 801 to 803 cycle alerts 1 to 3. Any
             ' other code leaves both alerts unset, and a code above 32767 overflows Int16.
             Select Case CType(p_tabData(NODE_TACHE_CODE_ALERTE), Int16)
                 Case 401 : ligneTache.NUM_ALERTE_TACHE = 1
                 Case 402 : ligneTache.NUM_ALERTE_TACHE = 2
                 Case 403 : ligneTache.NUM_ALERTE_TACHE = 3
-                Case 801 : ligneTache.NUM_ALERTE_CYCLE = 3
-                Case 802 : ligneTache.NUM_ALERTE_CYCLE = 3
+                Case 801 : ligneTache.NUM_ALERTE_CYCLE = 1
+                Case 802 : ligneTache.NUM_ALERTE_CYCLE = 2
                 Case 803 : ligneTache.NUM_ALERTE_CYCLE = 3
             End Select
             'Rajout pour prise en compte de l'ID ERP
