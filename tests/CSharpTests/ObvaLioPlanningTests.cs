@@ -337,6 +337,34 @@ namespace Tests
         }
 
         [Fact]
+        public void Import_Element_Technique_Refuse_Est_Journalise_Selon_Le_Controle()
+        {
+            claBag oBag = new claBag();
+            string strDossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ObvaLioImport_" + Guid.NewGuid().ToString("N"))).FullName;
+            try
+            {
+                // A version 4 element without code passes the format check and fails the data check.
+                ClaAppPlanning oPlanning = f_Planning_Import(oBag, strDossier, "TEC1;4;C;;Acier;");
+                new claImportExportFichier(oBag, oPlanning).lanceImport(false);
+                string strJournal = File.ReadAllText(Path.Combine(strDossier, "journal.log"));
+                Assert.Contains("Code entité obligatoire", strJournal);
+                Assert.DoesNotContain("n'est pas correct", strJournal);
+
+                // Version 1 knows no technical element: its format check refuses the line.
+                File.WriteAllText(Path.Combine(strDossier, "import_conf1.csv"), "TEC1;1;C;ACIER;Acier" + Environment.NewLine);
+                claImportExportFichier oImport = new claImportExportFichier(oBag, oPlanning);
+                oImport.lanceImport(false);
+                Assert.True(oImport.ErreurRencontre);
+                Assert.Contains("Le format de la ligne 1 n'est pas correcte", File.ReadAllText(Path.Combine(strDossier, "journal.log")));
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+                Directory.Delete(strDossier, true);
+            }
+        }
+
+        [Fact]
         public void Import_Fichier_Supprime_Par_Prefixe_D_Identifiant_Interne()
         {
             claBag oBag = new claBag();

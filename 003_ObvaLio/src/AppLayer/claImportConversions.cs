@@ -277,12 +277,12 @@ namespace ObvaLio.AppLayer
                     _TypeDonnee_EnCours = _oLocal.GetText(Asy.Id_Res, "_#0996", "Elément technique", new string[] { });
                     if (!fm_Controler(validerFormattechnique))
                     {
+                        string str = _oLocal.GetText(Asy.Id_Res, "_#1321", "Le format de la ligne %1 n'est pas correcte", new string[] { w_ligne.Key.LigneFichier.ToString() });
+                        fm_Ecrire_Error_Journal(ref str, w_ligne.Key.LigneFichier, w_ligne.Key.NomFichier);
 						_dernierFichierErreur = w_ligne.Key.NomFichier;
 					}
 					else if (!fm_Controler(controleDonneesTechnique))
 					{
-                        string str = _oLocal.GetText(Asy.Id_Res, "_#1321", "Le format de la ligne %1 n'est pas correcte", new string[] { w_ligne.Key.LigneFichier.ToString() });
-                        fm_Ecrire_Error_Journal(ref str, w_ligne.Key.LigneFichier, w_ligne.Key.NomFichier);
                         _dernierFichierErreur = w_ligne.Key.NomFichier;
                     }
 					else
