@@ -145,7 +145,7 @@ public static class DateTimeExtensions
     /// <summary>
     /// Equilavant a Dateadd en vb6
     /// </summary>
-    public static DateTime DateAdd(string p_Code_Interval, short p_Nb_Interval, DateTime p_NewDate)
+    public static DateTime DateAdd(string p_Code_Interval, int p_Nb_Interval, DateTime p_NewDate)
     {
         // The Add methods return a new value and DateTime is a struct, so p_NewDate itself is
         // never modified.
@@ -187,10 +187,10 @@ public static class DateTimeExtensions
     /// <summary>
     /// Equilavant a Dateadd en vb6
     /// </summary>
-    public static DateTime DateAdd(string p_Code_Interval, int p_Nb_Interval, DateTime p_NewDate)
+    public static DateTime DateAdd(string p_Code_Interval, short p_Nb_Interval, DateTime p_NewDate)
     {
-        // This overload only narrows the count to a short and forwards it, so both overloads share
+        // This overload only widens the count to an int and forwards it, so both overloads share
         // one set of interval codes and rules.
-        return DateAdd(p_Code_Interval, (Int16)p_Nb_Interval, p_NewDate);
+        return DateAdd(p_Code_Interval, (Int32)p_Nb_Interval, p_NewDate);
     }
 }

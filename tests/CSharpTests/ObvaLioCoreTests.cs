@@ -23,6 +23,15 @@ namespace Tests
         }
 
         [Fact]
+        public void DateAdd_Compte_Entier_Au_Dela_De_Short_Garde_Sa_Valeur()
+        {
+            DateTime dteDebut = new DateTime(2024, 3, 4, 8, 0, 0);
+            Assert.Equal(dteDebut.AddDays(1), DateTimeExtensions.DateAdd("s", 86400, dteDebut));
+            Assert.Equal(dteDebut.AddMinutes(40000), DateTimeExtensions.DateAdd("n", 40000, dteDebut));
+            Assert.Equal(dteDebut.AddDays(2), DateTimeExtensions.DateAdd("d", (short)2, dteDebut));
+        }
+
+        [Fact]
         public void Bag_Create_Error_LogFile_Ecrit_Le_Message()
         {
             claBag oBag = new claBag();
