@@ -785,7 +785,7 @@ namespace ObvaLio
 
         // Recupere le libelle et l'alerte la plus prioritaire de la tache
         // Si p_alerte_systeme_seulement est a true, seulement les alertes systemes sont testees
-        public int GetAlertePrioritaire(bool p_alerte_systeme_seulement, string p_lib_alerte, int p_couleur_alerte, bool p_alerte_forcee)
+        public int GetAlertePrioritaire(bool p_alerte_systeme_seulement, ref string p_lib_alerte, ref int p_couleur_alerte, ref bool p_alerte_forcee)
         {
             // Priority order is cycle, task, marker, manual. The first one present supplies the
             // label and colour; the others only raise the count. A cycle alert marks the result as

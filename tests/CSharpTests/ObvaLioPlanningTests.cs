@@ -478,6 +478,77 @@ namespace Tests
             }
         }
 
+        /// <summary>
+        /// Imports the given tasks (ERP id, machine; PRESSE2 is a second machine of SEC1) and
+        /// links them, source to destination with the given duration, in the order given.
+        /// </summary>
+        private static ClaAppPlanning f_Planning_Gamme(claBag p_oBag, string p_strDossier, (string, string)[] p_Taches, params (string, string, int)[] p_Liens)
+        {
+            ClaAppPlanning oPlanning = f_Planning_Import(p_oBag, p_strDossier, string.Join(Environment.NewLine,
+                p_Taches.Select(t => f_Ligne_Tache(202, (3, t.Item1), (4, t.Item1), (5, t.Item2), (9, "100"), (21, "2:00")))));
+            DataRow oRessource = ObvaLioJobsTests.f_Ligne(oPlanning.dsRessource.Tables["RESSOURCE"]);
+            oRessource["COD_RESSOURCE"] = "PRESSE2";
+            oRessource["LIB_RESSOURCE"] = "Presse 2";
+            oRessource["COD_GROUPE_RESSOURCE"] = "SEC1";
+            oRessource["COD_CALENDRIER"] = "CA1";
+            oPlanning.dsRessource.Tables["RESSOURCE"].Rows.Add(oRessource);
+            new claImportExportFichier(p_oBag, oPlanning).lanceImport(false);
+            // Links saved in planning-aid mode join their tasks' routings.
+            oPlanning.SysRegistre.Mode_Aide_Planification = true;
+            foreach (var oLien in p_Liens)
+            {
+                claAppGestionLien oGestionLien = new claAppGestionLien(p_oBag, oPlanning);
+                Assert.True(oGestionLien.Ajouter(f_Tache(oPlanning, oLien.Item1).Identifiant, f_Tache(oPlanning, oLien.Item2).Identifiant, 1));
+                oGestionLien.Duree = oLien.Item3;
+                int intRetour = -1;
+                Assert.True(oGestionLien.Valider(ref intRetour));
+                Assert.True(oGestionLien.Enregistrer());
+            }
+            return oPlanning;
+        }
+
+        private static claAppGestionTache f_Tache(ClaAppPlanning p_oPlanning, string p_strIdERP)
+        {
+            claAppGestionTache oTache;
+            Assert.True(claAppGestionTache.FactoryIDERP(p_oPlanning, p_strIdERP, out oTache));
+            return oTache;
+        }
+
+        [Fact]
+        public void Alerte_Prioritaire_Rend_Son_Libelle_Sa_Couleur_Et_Son_Forcage()
+        {
+            claBag oBag = new claBag();
+            string strDossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ObvaLioImport_" + Guid.NewGuid().ToString("N"))).FullName;
+            try
+            {
+                ClaAppPlanning oPlanning = f_Planning_Gamme(oBag, strDossier, new[] { ("OF1-10", "PRESSE1") });
+                claAppGestionTache oTache = f_Tache(oPlanning, "OF1-10");
+                oTache.Enregistrement.NUM_ALERTE_MANUELLE = 1;
+                oTache.Enregistrement.LIB_ALERTE_MANUELLE = "Urgent";
+                string strLibelle = null;
+                int intCouleur = 0;
+                bool blnForcee = true;
+
+                Assert.Equal(1, oTache.GetAlertePrioritaire(false, ref strLibelle, ref intCouleur, ref blnForcee));
+                Assert.Equal("Urgent", strLibelle);
+                Assert.Equal(-5374035, intCouleur);
+                Assert.False(blnForcee);
+
+                // A cycle alert comes first and forces the task.
+                oPlanning.SysRegistre.Set_Valeur_Registre(eChapitreSysRegistre.Configuration_General, eSousChapitreSysRegistre_General.Alertes, eCleSysRegistre_Alertes.Couleur_Erreur_Cycle, 255);
+                oTache.Enregistrement.NUM_ALERTE_CYCLE = 2;
+                Assert.Equal(2, oTache.GetAlertePrioritaire(false, ref strLibelle, ref intCouleur, ref blnForcee));
+                Assert.Equal(oTache.GetLibAlerte_Cycle(2), strLibelle);
+                Assert.Equal(255, intCouleur);
+                Assert.True(blnForcee);
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+                Directory.Delete(strDossier, true);
+            }
+        }
+
         [Fact]
         public void Ordonnancement_Flexible_Propose_Les_Machines_De_La_Famille_D_Activite()
         {
