@@ -128,7 +128,7 @@ namespace ObvaLio
             bool estAJouter = false;
             if (!p_blnVerificationTacheCouranteUniquement)
             {
-                var oTacheSuivante = GetTacheSuivanteGamme(iMarge); //position mini
+                var oTacheSuivante = GetTacheSuivanteGamme(ref iMarge); //position mini
                 if (oTacheSuivante != null)
                 {
                     if (oTacheSuivante.EstCharger)
@@ -288,7 +288,7 @@ namespace ObvaLio
             estAJouter = false;
 
             //Verif Tache precedente
-            var oTachePrecedente = GetTachePrecedenteGamme(iMarge); //position maxi
+            var oTachePrecedente = GetTachePrecedenteGamme(ref iMarge); //position maxi
             if (oTachePrecedente != null)
             {
                 if (oTachePrecedente.EstCharger)

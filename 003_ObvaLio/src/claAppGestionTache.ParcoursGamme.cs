@@ -597,7 +597,7 @@ namespace ObvaLio
         /// Recherche la tache prédécesseur de la tâche la plus proche dans le temps sur la gamme.
         /// </summary>
         /// <returns>La tâche sur la gamme.</returns>
-        public claAppGestionTache GetTachePrecedenteGamme(int p_IntDureeLien)
+        public claAppGestionTache GetTachePrecedenteGamme(ref int p_IntDureeLien)
         {
             string l_strSelection;
             claAppGestionTache l_oTache = null;
@@ -638,7 +638,7 @@ namespace ObvaLio
         /// Recherche la tache successeur de la tâche la plus proche dans le temps sur la gamme.
         /// </summary>
         /// <returns>La tâche sur la gamme.</returns>
-        public claAppGestionTache GetTacheSuivanteGamme(int p_IntDureeLien)
+        public claAppGestionTache GetTacheSuivanteGamme(ref int p_IntDureeLien)
         {
             string l_strSelection;
             claAppGestionTache l_oTache = null;

@@ -550,6 +550,29 @@ namespace Tests
         }
 
         [Fact]
+        public void Tache_De_Gamme_Precedente_Et_Suivante_Rendent_La_Duree_Du_Lien()
+        {
+            claBag oBag = new claBag();
+            string strDossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ObvaLioImport_" + Guid.NewGuid().ToString("N"))).FullName;
+            try
+            {
+                ClaAppPlanning oPlanning = f_Planning_Gamme(oBag, strDossier, new[] { ("OF1-10", "PRESSE1"), ("OF1-20", "PRESSE1") }, ("OF1-10", "OF1-20", 30));
+                int intDuree = -1;
+
+                Assert.Equal(f_Tache(oPlanning, "OF1-10").Identifiant, f_Tache(oPlanning, "OF1-20").GetTachePrecedenteGamme(ref intDuree).Identifiant);
+                Assert.Equal(30, intDuree);
+                intDuree = -1;
+                Assert.Equal(f_Tache(oPlanning, "OF1-20").Identifiant, f_Tache(oPlanning, "OF1-10").GetTacheSuivanteGamme(ref intDuree).Identifiant);
+                Assert.Equal(30, intDuree);
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+                Directory.Delete(strDossier, true);
+            }
+        }
+
+        [Fact]
         public void Ordonnancement_Flexible_Propose_Les_Machines_De_La_Famille_D_Activite()
         {
             claBag oBag = new claBag();

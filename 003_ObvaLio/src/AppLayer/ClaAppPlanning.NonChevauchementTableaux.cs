@@ -54,12 +54,11 @@ public partial class ClaAppPlanning : claAppRoot
                     blnRet = true;
                 }
             }
-            // Passed to GetTacheSuivanteGamme and GetTachePrecedenteGamme, and also used as the
-            // duration added to a task end before comparing it with the next start. It is never
-            // changed in this method.
+            // Receives the link duration from GetTacheSuivanteGamme, then from GetTachePrecedenteGamme,
+            // and is added to a task end before comparing it with the next start.
             int dureeLien = 0;
             bool blEnvoye = false;
-            claAppGestionTache tacheSuivanteGamme = oTache.GetTacheSuivanteGamme(dureeLien);
+            claAppGestionTache tacheSuivanteGamme = oTache.GetTacheSuivanteGamme(ref dureeLien);
             if (tacheSuivanteGamme != null && tacheSuivanteGamme.EstCharger)
             {
                 // The next routing task starting before this one is an error, and the notification
@@ -128,7 +127,7 @@ public partial class ClaAppPlanning : claAppRoot
                 Supprime_AlerteTache(oTache.Enregistrement, eFamille_Alerte.Erreur_Incoherence, eClasse_Alerte.Erreur, eNumero_Alerte.AP_Erreur_Inco_Tache_Amont, 0, true);
             }
             blEnvoye = false;
-            claAppGestionTache tachePrecedenteGamme = oTache.GetTachePrecedenteGamme(dureeLien);
+            claAppGestionTache tachePrecedenteGamme = oTache.GetTachePrecedenteGamme(ref dureeLien);
             if (tachePrecedenteGamme != null && tachePrecedenteGamme.EstCharger)
             {
                 if (SysRegistre.Active_Alerte_Erreur_Tache_Amont && tachePrecedenteGamme.Date_Debut_Tache > oTache.Date_Debut_Tache)

@@ -151,8 +151,7 @@ namespace ObvaLio.AppLayer
                         if (!SysRegistre.Mode_Aide_Planification && p_Alertes && oAppTache != null)
                         {
                             bool bModifAlerte = false;
-                            // numTachePrec is passed by value to the routing lookups, so it stays
-                            // 0 for all the calls below.
+                            // numTachePrec receives the link duration from each routing lookup.
                             int numTachePrec = 0;
                             oDateDebutPrec = default(DateTime);
                             oDateDebutSuiv = default(DateTime);
@@ -193,7 +192,7 @@ namespace ObvaLio.AppLayer
                             // The next task in the routing is checked against the current task,
                             // because moving the current task can create or remove a conflict on
                             // that next task.
-                            claAppGestionTache oTacheSui = oAppTache.GetTacheSuivanteGamme(numTachePrec);
+                            claAppGestionTache oTacheSui = oAppTache.GetTacheSuivanteGamme(ref numTachePrec);
                             if (oTacheSui != null && oTacheSui.EstCharger)
                             {
                                 oDateDebutSuiv = oTacheSui.getDateDebutTachePrecedente(oDateDebutSuiv);
@@ -297,7 +296,7 @@ namespace ObvaLio.AppLayer
                             // The previous task is checked the other way round: the alerts are
                             // placed on the current task, and the previous task is only read and
                             // then unloaded.
-                            claAppGestionTache oTacheAnt = oAppTache.GetTachePrecedenteGamme(numTachePrec);
+                            claAppGestionTache oTacheAnt = oAppTache.GetTachePrecedenteGamme(ref numTachePrec);
                             if (oTacheAnt != null && oTacheAnt.EstCharger)
                             {
                                 // This is an error when the previous task starts after the current
