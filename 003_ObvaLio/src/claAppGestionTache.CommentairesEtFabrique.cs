@@ -134,7 +134,7 @@ namespace ObvaLio
                     if (oTacheSuivante.EstCharger)
                     {
                         DateTime dteTacheSuivante = default(DateTime);
-                        oTacheSuivante.getDateDebutTachePrecedente(dteTacheSuivante);
+                        dteTacheSuivante = oTacheSuivante.getDateDebutTachePrecedente(dteTacheSuivante);
                         DateTime dteTachecouranteFin = default(DateTime);
                         oTacheSuivante.getDateFinTachePrecedente(dteTachecouranteFin);
                         // Overlap branch. On the same resource, with the successor also ending

@@ -573,6 +573,45 @@ namespace Tests
         }
 
         [Fact]
+        public void Tache_Suivante_Chevauchant_La_Tache_Perd_Sa_Notification_De_Marge()
+        {
+            claBag oBag = new claBag();
+            string strDossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ObvaLioImport_" + Guid.NewGuid().ToString("N"))).FullName;
+            try
+            {
+                ClaAppPlanning oPlanning = f_Planning_Gamme(oBag, strDossier, new[] { ("OF1-10", "PRESSE1"), ("OF1-20", "PRESSE1") }, ("OF1-10", "OF1-20", 0));
+                claAppGestionTache oTache = f_Tache(oPlanning, "OF1-10");
+                claAppGestionTache oSuivante = f_Tache(oPlanning, "OF1-20");
+                // The next task of the routing runs on the same machine wholly before this one, and
+                // holds a margin notification.
+                DateTime dteJour = oTache.Date_Debut_Tache.Date.AddDays(1);
+                oTache.Enregistrement.DATE_DEBUT_TACHE = dteJour.AddHours(10);
+                oTache.Enregistrement.DATE_FIN_TACHE = dteJour.AddHours(12);
+                oSuivante.Enregistrement.DATE_DEBUT_TACHE = dteJour.AddHours(6);
+                oSuivante.Enregistrement.DATE_FIN_TACHE = dteJour.AddHours(8);
+                dsTache1.TACHE_ALERTESRow oRow = oPlanning.dsTache.TACHE_ALERTES.InitNewRow();
+                oRow.ID_TACHE = oSuivante.Identifiant;
+                oRow.ID_FAMILLE_ALERTE = (int)eFamille_Alerte.Notifications_Incoherence;
+                oRow.ID_CLASSE_ALERTE = (int)eClasse_Alerte.Notification;
+                oRow.NUM_ALERTE = (int)eNumero_Alerte.AP_Notification_Inco_Tache_Amont;
+                oRow.ID_REFERENCE = 0;
+                oPlanning.dsTache.TACHE_ALERTES.AddTACHE_ALERTESRow(oRow);
+                claAppGestionTacheAlertesCollection oAlertes = oSuivante.Alertes;
+                oAlertes.Recharger();
+
+                oTache.Calcul_Alertes_Position();
+
+                // An overlap, not a margin overrun: the notification is taken off.
+                Assert.True(oAlertes.getAlertesByFamille(eFamille_Alerte.Notifications_Incoherence).Single().EstSupprimer);
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+                Directory.Delete(strDossier, true);
+            }
+        }
+
+        [Fact]
         public void Ordonnancement_Flexible_Propose_Les_Machines_De_La_Famille_D_Activite()
         {
             claBag oBag = new claBag();
