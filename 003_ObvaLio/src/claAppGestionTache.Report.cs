@@ -39,7 +39,7 @@ namespace ObvaLio
             foreach (sNoeudReel objTachReel in GammeReel[(int)w_start].Entrant)
             {
                 w_TemporaryResult = 0L;
-                claAppGestionTache oWorkingResult = f_TachePrecedenteGamme_Ressource_Identique(objTachReel.Tache, Code_Ressource, (int)w_TemporaryResult);
+                claAppGestionTache oWorkingResult = f_TachePrecedenteGamme_Ressource_Identique(objTachReel.Tache, Code_Ressource, ref w_TemporaryResult);
                 if (oWorkingResult is not null)
                 {
                     if (w_TemporaryResult == 0L)
@@ -69,7 +69,7 @@ namespace ObvaLio
             return w_Result;
         }
 
-        private claAppGestionTache f_TachePrecedenteGamme_Ressource_Identique(claAppGestionTache p_oTacheRef, string p_strCodeRessourceRef, int p_intNiveauRef)
+        private claAppGestionTache f_TachePrecedenteGamme_Ressource_Identique(claAppGestionTache p_oTacheRef, string p_strCodeRessourceRef, ref long p_intNiveauRef)
         {
             claAppGestionTache oResult = null;
             int i = -1;
@@ -97,7 +97,7 @@ namespace ObvaLio
             foreach (sNoeudReel objTachReel in p_oTacheRef.GammeReel[i].Entrant)
             {
                 w_TemporaryResult = p_intNiveauRef + 1;
-                w_OwantResult = f_TachePrecedenteGamme_Ressource_Identique(objTachReel.Tache, p_strCodeRessourceRef, (int)w_TemporaryResult);
+                w_OwantResult = f_TachePrecedenteGamme_Ressource_Identique(objTachReel.Tache, p_strCodeRessourceRef, ref w_TemporaryResult);
                 if (w_OwantResult is not null)
                 {
                     oResult = w_OwantResult;
@@ -138,7 +138,7 @@ namespace ObvaLio
             foreach (sNoeudReel objTachReel in GammeReel[(int)w_start].Sortant)
             {
                 w_TemporaryResult = 0L;
-                claAppGestionTache oWorkingResult = f_TacheSuivanteGamme_Ressource_Identique(objTachReel.Tache, Code_Ressource, (int)w_TemporaryResult);
+                claAppGestionTache oWorkingResult = f_TacheSuivanteGamme_Ressource_Identique(objTachReel.Tache, Code_Ressource, ref w_TemporaryResult);
                 if (oWorkingResult is not null)
                 {
                     if (w_TemporaryResult == 0L)
@@ -168,7 +168,7 @@ namespace ObvaLio
             return w_Result;
         }
 
-        private claAppGestionTache f_TacheSuivanteGamme_Ressource_Identique(claAppGestionTache p_oTacheRef, string p_strCodeRessourceRef, int p_intNiveauRef)
+        private claAppGestionTache f_TacheSuivanteGamme_Ressource_Identique(claAppGestionTache p_oTacheRef, string p_strCodeRessourceRef, ref long p_intNiveauRef)
         {
             claAppGestionTache oResult = null;
             int i = -1;
@@ -193,7 +193,7 @@ namespace ObvaLio
             foreach (sNoeudReel objTachReel in p_oTacheRef.GammeReel[i].Sortant)
             {
                 w_TemporaryResult = p_intNiveauRef + 1;
-                w_OwantResult = f_TacheSuivanteGamme_Ressource_Identique(objTachReel.Tache, p_strCodeRessourceRef, (int)w_TemporaryResult);
+                w_OwantResult = f_TacheSuivanteGamme_Ressource_Identique(objTachReel.Tache, p_strCodeRessourceRef, ref w_TemporaryResult);
                 if (w_OwantResult is not null)
                 {
                     oResult = w_OwantResult;

@@ -612,6 +612,32 @@ namespace Tests
         }
 
         [Fact]
+        public void Tache_De_Gamme_Sur_La_Meme_Machine_Est_La_Plus_Proche()
+        {
+            claBag oBag = new claBag();
+            string strDossier = Directory.CreateDirectory(Path.Combine(Path.GetTempPath(), "ObvaLioImport_" + Guid.NewGuid().ToString("N"))).FullName;
+            try
+            {
+                // Of the two branches into OF6 (PRESSE1), the first reaches a PRESSE1 task through two
+                // PRESSE2 tasks and the second through one; the two branches out of it likewise.
+                ClaAppPlanning oPlanning = f_Planning_Gamme(oBag, strDossier,
+                    new[] { ("OF1", "PRESSE1"), ("OF2", "PRESSE2"), ("OF3", "PRESSE2"), ("OF4", "PRESSE1"), ("OF5", "PRESSE2"), ("OF6", "PRESSE1"),
+                        ("OF7", "PRESSE2"), ("OF8", "PRESSE2"), ("OF9", "PRESSE2"), ("OF10", "PRESSE1"), ("OF11", "PRESSE1") },
+                    ("OF1", "OF2", 0), ("OF2", "OF3", 0), ("OF3", "OF6", 0), ("OF4", "OF5", 0), ("OF5", "OF6", 0),
+                    ("OF6", "OF7", 0), ("OF7", "OF8", 0), ("OF8", "OF10", 0), ("OF6", "OF9", 0), ("OF9", "OF11", 0));
+                claAppGestionTache oTache = f_Tache(oPlanning, "OF6");
+
+                Assert.Equal(f_Tache(oPlanning, "OF4").Identifiant, oTache.TachePrecedenteGamme_Ressource_Identique().Identifiant);
+                Assert.Equal(f_Tache(oPlanning, "OF11").Identifiant, oTache.TacheSuivanteGamme_Ressource_Identique().Identifiant);
+            }
+            finally
+            {
+                oBag.Progression.Stop();
+                Directory.Delete(strDossier, true);
+            }
+        }
+
+        [Fact]
         public void Ordonnancement_Flexible_Propose_Les_Machines_De_La_Famille_D_Activite()
         {
             claBag oBag = new claBag();
