@@ -649,7 +649,7 @@ namespace obvalio.vsordo3
                /// <summary>
                /// Label-correcting (Bellman–Ford style) evaluation. It relaxes all operations
                /// repeatedly until one sweep makes no change. It does not need a topological order,
-               /// and it ends with -8 once the limit of operation-count sweeps is reached.
+               /// and it ends with -8 when the last of operation-count sweeps still changes a start.
                /// </summary>
                public int bellman()
                {
@@ -686,10 +686,10 @@ namespace obvalio.vsordo3
               cla_operation.fin = machine.finAuPlusTot(cla_operation.debutPlusTot, cla_operation.dureeAffectee);
               cla_operation.job.retard = 0;
                        }
-                       int nbPassages = 1;
+                       int nbPassages = 0;
                        bool stable = false;
-                       // nbPassages counts sweeps. With n operations, n-1 sweeps are enough for any
-                       // acyclic graph, so reaching n is treated as a cycle.
+                       // nbPassages counts sweeps. With n operations, an acyclic graph changes nothing
+                       // by the n-th sweep, so a change in that sweep is treated as a cycle.
                        while (!stable && nbPassages != nbOperations)
                        {
                               nbPassages++;
@@ -783,9 +783,8 @@ namespace obvalio.vsordo3
                                       }
                                }
                        }
-                       // If the graph has exactly one operation, nbPassages starts equal to nbOperations, so the
-                       // loop never runs and the method returns -8.
-                       bool cycle = nbPassages == nbOperations;
+                       // The sweeps ran out while the last one still changed a start.
+                       bool cycle = !stable;
                        if (cycle)
                        {
                               return -8;

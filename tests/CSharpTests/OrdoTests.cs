@@ -1,5 +1,6 @@
 using System;
 using System.Collections.Generic;
+using System.Reflection;
 using obvalio.vsordo3;
 using Xunit;
 
@@ -179,5 +180,30 @@ namespace Tests
                 }
             }
         }
+
+        [Fact]
+        public void Bellman_GrapheSansCycle_CalculeLesCriteres()
+        {
+            // One machine with one, then three operations in sequence: no cycle, so bellman ends with 0.
+            for (int n = 1; n <= 3; n += 2)
+            {
+                cla_interface param = Parametres();
+                cla_workshopFlexible atelier = new cla_workshopFlexible();
+                atelier.interf = param;
+                atelier.ajouterMachine("M1");
+                for (int id = 1; id <= n; id++)
+                {
+                    atelier.ajouterOperation(id, new[] { 2 }, new[] { "M1" }, "M1", 0, false, 0, false, 0, ElementsVides());
+                    atelier.ajouterSequence(id, "M1", id);
+                }
+
+                Lancer(atelier, param);
+
+                cla_pareto pareto = (cla_pareto)typeof(cla_workshopFlexible)
+                    .GetField("clpareto", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(atelier);
+                Assert.Equal(0, pareto.getFjssp(0, 0).bellman());
+            }
+        }
+
     }
 }
