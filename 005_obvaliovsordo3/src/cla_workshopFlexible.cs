@@ -1474,7 +1474,7 @@ namespace obvalio.vsordo3
                 {
                     if (clop.bloquee)
                     {
-                        if (clop.fin != clop.dateFixee)
+                        if (clop.fin > clop.dateFixee)
                         {
                             return false;
                         }

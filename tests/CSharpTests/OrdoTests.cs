@@ -205,5 +205,24 @@ namespace Tests
             }
         }
 
+        [Fact]
+        public void Ordonnancer_FinAvantEcheance_GardeLaSolution()
+        {
+            // Operation 1 (deadline 20, tested) ends at 3 in the loaded order, well before its deadline.
+            cla_interface param = Parametres();
+            cla_workshopFlexible atelier = new cla_workshopFlexible();
+            atelier.interf = param;
+            atelier.ajouterMachine("M1");
+            atelier.ajouterOperation(1, new[] { 3 }, new[] { "M1" }, "M1", 0, false, 0, true, 20, ElementsVides());
+            atelier.ajouterSequence(1, "M1", 1);
+            atelier.ajouterOperation(2, new[] { 2 }, new[] { "M1" }, "M1", 0, false, 0, false, 0, ElementsVides());
+            atelier.ajouterSequence(2, "M1", 2);
+
+            Lancer(atelier, param);
+
+            Assert.True(atelier.getNbPareto() > 0);
+            Assert.True(atelier.setParetoCourant(0));
+            Assert.True(atelier.getFinOperation(1) <= 20);
+        }
     }
 }
