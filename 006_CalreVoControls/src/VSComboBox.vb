@@ -845,7 +845,7 @@ Public Class VSComboBox
             sz.Height = CInt(sz.Height * _ScaleY)
             If Me._BoxLeft > -1 Then
                 Dim boxWidthScaled As Integer = CInt(Me._BoxWidth * _ScaleX)
-                Me._RbtnBounds.X = Me._BoxLeft + boxWidthScaled + 3
+                Me._RbtnBounds.X = CInt(Me._BoxLeft * _ScaleX) + boxWidthScaled + 3
             Else
                 Me._RbtnBounds.X = Me.Width - sz.Width
             End If

@@ -56,6 +56,44 @@ Public Class ControlsTests
         Return oGrille
     End Function
 
+    ''' <summary>Paints a VSComboBox and hands it a click, as Windows does.</summary>
+    Private Class ComboCliquee
+        Inherits VSComboBox
+        Public Sub Peindre()
+            Using oImage As New Bitmap(Width, Height), g As Graphics = Graphics.FromImage(oImage)
+                OnPaint(New PaintEventArgs(g, ClientRectangle))
+            End Using
+        End Sub
+        Public Sub Cliquer(ByVal p_Point As Point)
+            OnMouseDown(New MouseEventArgs(MouseButtons.Left, 1, p_Point.X, p_Point.Y, 0))
+            OnMouseUp(New MouseEventArgs(MouseButtons.Left, 1, p_Point.X, p_Point.Y, 0))
+        End Sub
+    End Class
+
+    <Fact>
+    Public Sub VSComboBox_FormeAgrandie_BoutonDroitSuitLaBoite()
+        Using oForm As New Form, oCombo As New ComboCliquee
+            oForm.AutoScaleMode = AutoScaleMode.Font
+            oForm.Font = New Font(FontFamily.GenericSansSerif, 16.0F)
+            oForm.Controls.Add(oCombo)
+            oCombo.Width = 600
+            oCombo.BoxLeft = 100
+            oCombo.BoxWidth = 100
+            oCombo.RbtnImage = New Bitmap(16, 16)
+            oCombo.RbtnButtonVisible = True
+            oCombo.Peindre()
+            oCombo.Peindre()
+            Dim bClic As Boolean = False
+            AddHandler oCombo.RightButtonClick, Sub(s, e) bClic = True
+
+            ' Just right of the scaled box, past the 3-pixel gap.
+            Dim oBoite As Control = oCombo.Controls(0)
+            Assert.True(oBoite.Left > 100)
+            oCombo.Cliquer(New Point(oBoite.Right + 4, oCombo.Height \ 2))
+            Assert.True(bClic)
+        End Using
+    End Sub
+
     <Fact>
     Public Sub ExportOpenXML_EcritLEnteteEtLesLignes()
         Dim sFichier As String = Path.Combine(Path.GetTempPath(), "ctl_" & Guid.NewGuid.ToString("N") & ".xlsx")
