@@ -14,7 +14,6 @@ Partial Class VSComboBox
                 components.Dispose()
             End If
         End If
-        Me.Dispose()
         MyBase.Dispose(disposing)
     End Sub
 

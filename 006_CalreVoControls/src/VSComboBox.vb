@@ -657,11 +657,15 @@ Public Class VSComboBox
 
     End Sub
 
+    Public Overloads Sub Dispose()
+        MyBase.Dispose()
+    End Sub
+
     ''' <summary>
-    ''' Called from the designer's Dispose(Boolean). Button images are disposed here even when a
+    ''' Runs however the control is disposed. Button images are disposed here even when a
     ''' caller supplied them, so the control owns any image assigned to LbtnImage or RbtnImage.
     ''' </summary>
-    Public Overloads Sub Dispose()
+    Private Sub VSComboBox_Disposed(ByVal sender As Object, ByVal e As EventArgs) Handles Me.Disposed
         If Not _ColorManager Is Nothing Then
             _ColorManager.Dispose()
         End If

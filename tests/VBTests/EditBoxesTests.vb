@@ -76,6 +76,10 @@ Public Class EditBoxesTests
         Dim oFiltre As New VSFilterTextBox
         oFiltre.Dispose()
         Assert.True(oFiltre.IsDisposed)
+
+        Dim oCombo As New VSComboBox
+        oCombo.Dispose()
+        Assert.True(oCombo.IsDisposed)
     End Sub
 
 End Class
