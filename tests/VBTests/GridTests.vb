@@ -4,7 +4,8 @@ Imports CalreVo.Controls
 
 ''' <summary>
 ''' The VSDataGridView and its bars: moving past the last row, the text cells' display, copy and
-''' paste of empty cells, the bars once taken off their grid, and percentages in the CSV export.
+''' paste of empty cells, the bars once taken off their grid, a cell added twice to the selection,
+''' and percentages in the CSV export.
 ''' </summary>
 Public Class GridTests
 
@@ -127,6 +128,21 @@ Public Class GridTests
             oTotal.DataGrid = Nothing
             oAncienne.Width += 50
             oStyle.GridColumnStyles(0).Width += 10
+        End Using
+    End Sub
+
+    <Fact>
+    Public Sub CellSelectionAdd_CelluleDejaChoisie_LaisseLesSelectionsSuivantesPrevenir()
+        Using oForm As New Form
+            Dim oGrille As VSDataGridView = GrilleVue(oForm)
+            oGrille.SelectionMode = DataGridViewSelectionMode.CellSelect
+            oGrille.CellSelectionAdd(0, 0)
+            ' The cell is already in the selection: nothing is added, and the next selection is told.
+            oGrille.CellSelectionAdd(0, 0)
+            Dim nChangements As Integer = 0
+            AddHandler oGrille.SelectionChanged, Sub(s, e) nChangements += 1
+            oGrille.CellSelectionChange(1, 1)
+            Assert.True(nChangements > 0)
         End Using
     End Sub
 
