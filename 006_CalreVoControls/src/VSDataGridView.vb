@@ -1140,9 +1140,9 @@ Partial Public Class VSDataGridView
     GetDisplayIndexTable()
 
 
-    ' Break handling is on only when a break mapping name has been set.
+    ' Break handling is on only when a break mapping name has been set and names a column.
     _BreakActive = _BreakMappingName.Length > 0
-    If _BreakActive AndAlso Columns(_BreakMappingName) IsNot GetType(DataGridViewTextBoxColumn) AndAlso Columns(_BreakMappingName) IsNot GetType(VSDataGridViewColumn) Then
+    If _BreakActive AndAlso Columns(_BreakMappingName) Is Nothing Then
       _BreakActive = False
     End If
 
@@ -1160,7 +1160,7 @@ Partial Public Class VSDataGridView
       ' Seeds the current break value from row 0. With no rows, or with breaks off, an empty
       ' string is used instead.
       If _BreakActive AndAlso RowCount > 0 Then
-        _BreakValue = Rows(0)(CInt(_BreakMappingName)).Value
+        _BreakValue = Rows(0)(Columns(_BreakMappingName).Index).Value
       Else
         _BreakValue = ""
       End If
@@ -1190,7 +1190,7 @@ Partial Public Class VSDataGridView
       ' it.
       If i2 < RowCount - 1 Then
         If _BreakActive Then
-          y = Rows(i2)(CInt(_BreakMappingName)).Value
+          y = Rows(i2 + 1)(Columns(_BreakMappingName).Index).Value
           ' A change in the break value after this row ends the page. The old value moves to _PreviousBreakValue
           ' and the next page starts at the following row.
           If Not BreakValuesEqual(_BreakValue, y) Then

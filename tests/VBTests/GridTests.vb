@@ -172,4 +172,33 @@ Public Class GridTests
         End Try
     End Sub
 
+    <Fact>
+    Public Sub PrintPage_ColonneDeRupture_FinitLaPageAChaqueRupture()
+        Dim dt As New DataTable("Taches")
+        dt.Columns.Add("Groupe", GetType(String))
+        For Each sGroupe As String In {"A", "A", "B", "B", "C"}
+            dt.Rows.Add(sGroupe)
+        Next
+        Using oForm As New Form, oGrille As New VSDataGridView, oImage As New Bitmap(850, 1100), oGraphics As Graphics = Graphics.FromImage(oImage)
+            oForm.Controls.Add(oGrille)
+            oGrille.AddColumn("Groupe", "Groupe", eTextBoxColumnType.String)
+            oGrille.AutoGenerateColumns = False
+            oGrille.AllowUserToAddRows = False
+            oGrille.DataSource = dt
+            oForm.CreateControl()
+            oGrille.BreakMappingName = "Groupe"
+            oGrille.BreakSumPrinted = True
+
+            ' Each group of the break column ends its page, well before the page is full: A, B, C.
+            Dim iPages As Integer = 0
+            Dim oPage As System.Drawing.Printing.PrintPageEventArgs
+            Do
+                oPage = New System.Drawing.Printing.PrintPageEventArgs(oGraphics, New Rectangle(50, 50, 750, 1000), New Rectangle(0, 0, 850, 1100), Nothing)
+                oGrille.PrintPage(oPage)
+                iPages += 1
+            Loop While oPage.HasMorePages AndAlso iPages < 10
+            Assert.Equal(3, iPages)
+        End Using
+    End Sub
+
 End Class
