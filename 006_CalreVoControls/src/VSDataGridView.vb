@@ -1226,6 +1226,8 @@ Partial Public Class VSDataGridView
     If Not Value.HasMorePages Then
 
       If _BreakSumPrinted Then
+        ' No later row changed the break, so the current value labels the last group.
+        _PreviousBreakValue = _BreakValue
         PrintBreakSum()
       End If
       If _ReportSumPrinted Then
