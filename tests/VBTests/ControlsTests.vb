@@ -251,6 +251,22 @@ Public Class ControlsTests
     End Sub
 
     <Fact>
+    Public Sub VSDataGridView_ExportOpenOffice_PourcentageDecimal_EstEcrit()
+        ' Prix read as a percentage with two decimal digits: 12.5 and 0.75 percent.
+        VerifierDocumentMontre(
+            Sub(oForm)
+                Dim oGrille As New VSDataGridView
+                oForm.Controls.Add(oGrille)
+                oGrille.AddColumn("Taux", "Prix", eTextBoxColumnType.Pourcent)
+                oGrille.AutoGenerateColumns = False
+                oGrille.DataSource = Table()
+                oForm.CreateControl()
+                oGrille.ExportOpenOffice()
+            End Sub, "Data",
+            Sub(oFeuille) Assert.Equal(New Double() {0.125, 0.0075}, {5, 6}.Select(Function(r) oFeuille.Cell(r, 1).Value.GetNumber()).ToArray()))
+    End Sub
+
+    <Fact>
     Public Sub CSVStreamWriter_ChampsVidesEtLigneVide()
         Dim sFichier As String = Path.Combine(Path.GetTempPath(), "ctl_" & Guid.NewGuid.ToString("N") & ".csv")
         Dim oCSV As New VSCtlCSVStreamWriter(sFichier, ",", False)
