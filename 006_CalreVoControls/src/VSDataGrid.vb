@@ -2487,9 +2487,9 @@ Inherits DataGrid
               myCell.[String] = ""
             End If
           ElseIf myColumnStyle.ColumnType = eTextBoxColumnType.MinTimeSpan Then
-            ' Minutes and percents are written only when the value parses as a whole number;
-            ' otherwise the cell stays empty. 90 minutes becomes 0.0625, and 25 percent becomes
-            ' 0.25.
+            ' Minutes are written only when the value parses as a whole number, percents when it
+            ' parses as a number; otherwise the cell stays empty. 90 minutes becomes 0.0625, and
+            ' 12.5 percent becomes 0.125.
             If Integer.TryParse(CStr(myCellValue), myIntValue) Then
               myCell.Value = myIntValue / 1440
             End If
