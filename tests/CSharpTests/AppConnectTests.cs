@@ -374,6 +374,27 @@ namespace Tests
             Assert.NotNull(Historiques_Du_Traitement(traitement)[eTypeHistorique.Lien].Rechercher("A2", "A3"));
         }
 
+        [Fact]
+        public void Suppression_De_Tache_Qui_Echoue_Est_Rendue_En_Erreur()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Suppressions");
+            claTraitement traitement = Traitement(app, env);
+            claHisto_Tache taches = (claHisto_Tache)env.Historiques[eTypeHistorique.Tache];
+            IHistorique_Element t1 = taches.getNewElement();
+            t1.ItemRow["FOOLINK"] = "T1";
+            t1.ItemRow["IDERP"] = "T1";
+            t1.Derniere_Action = eTypeDerniereAction.Ajout;
+            taches.Ajouter(t1);
+            // La colonne d'identifiant nommée n'est pas dans la source : T1 ne peut y être cherchée.
+            DataTable source = new DataTable();
+            source.Columns.Add("CODE", typeof(string));
+
+            Assert.False((bool)Traitement_Appel(traitement, "f_Traiter_Suppression_Taches", new claConfiguration(env, "Conf"), source, "OF",
+                new List<claHistoriqueElement_Lien>(), taches, (claHisto_Liens)env.Historiques[eTypeHistorique.Lien],
+                new Dictionary<short, claHistoriqueElement_IP>(), (claHisto_IP)env.Historiques[eTypeHistorique.Information_Process]));
+        }
+
         // Historique de données de référence dont la clé (numéro de la donnée, identifiant) est dans
         // ses colonnes : celles de claHisto_DREF portent des noms neutres sans colonne.
         private class Histo_DREF_Essai : claHisto_DREF

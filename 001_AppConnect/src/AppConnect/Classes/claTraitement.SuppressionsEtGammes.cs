@@ -64,8 +64,10 @@ namespace AppConnect.Classes
 					}
 				}
 			}
-			catch (Exception)
+			catch (Exception e)
 			{
+				_oEnvironnement.Application.AjouterJournalApplication(e.Message, false);
+				return false;
 			}
 			return true;
 
