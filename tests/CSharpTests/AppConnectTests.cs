@@ -395,6 +395,17 @@ namespace Tests
                 new Dictionary<short, claHistoriqueElement_IP>(), (claHisto_IP)env.Historiques[eTypeHistorique.Information_Process]));
         }
 
+        [Fact]
+        public void Methode_De_Colonne_Au_Type_Non_Lie_Est_Signalee_A_La_Compilation()
+        {
+            CompilateurDPC compilateur = new CompilateurDPC();
+            // Une colonne calculée de type Double : sa méthode rend un double, qu'aucun délégué ne reçoit.
+            Assert.True(compilateur.AjouteMethodeRow("Taux", "return 1.5;", TypeCode.Double));
+
+            Assert.NotNull(compilateur.Compile());
+            Assert.True(compilateur.ListeErreursByMethode.ContainsKey(compilateur.get_MethodeID_ByLibelle("Taux")));
+        }
+
         // Historique de données de référence dont la clé (numéro de la donnée, identifiant) est dans
         // ses colonnes : celles de claHisto_DREF portent des noms neutres sans colonne.
         private class Histo_DREF_Essai : claHisto_DREF

@@ -250,8 +250,10 @@ namespace AppConnect.Classes
                             }
                             catch(Exception ex)
                             {
-                                string Message = ex.Message;
+                                if (_oListeErreurs_ByMethodes.ContainsKey(ocur.ID) == false)
+                                    _oListeErreurs_ByMethodes.Add(ocur.ID, new List<string>());
 
+                                _oListeErreurs_ByMethodes[ocur.ID].Add(ex.Message);
                             }
                             _oTypesMethodes.Add(ocur.ID, ocur.Type);
                             break;
