@@ -64,6 +64,7 @@ namespace AppConnect.Classes
             }
 
             Int64 lngNbRows;
+            bool blnLockPose = false;
 
             try
             {
@@ -110,6 +111,8 @@ namespace AppConnect.Classes
 
                     return (false);
                 }
+
+                blnLockPose = true;
 
                 _oSessionTraitement.ID_Configuration = p_config.Numero;
                 _blnAvertissement = false;
@@ -962,6 +965,8 @@ namespace AppConnect.Classes
                 }
 
 
+                blnLockPose = false;
+
                 if (f_RetireLock_Synchro(p_config.Numero, p_config.getEnvironnement().Repertoire_Destination) == false)
                 {
                     // Message à écrire dans les journaux
@@ -1070,6 +1075,11 @@ namespace AppConnect.Classes
                 if (_oEnvironnement.Application.Mode_Verbeux == true)
                 {
                     _oEnvironnement.Application.Fermer_JournalVerbeux();
+                }
+
+                if (blnLockPose == true)
+                {
+                    f_RetireLock_Synchro(p_config.Numero, p_config.getEnvironnement().Repertoire_Destination);
                 }
 
                 GetAppConnect().letLockEnvironnement(_oEnvironnement.Numero, false);
