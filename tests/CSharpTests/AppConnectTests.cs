@@ -76,6 +76,28 @@ namespace Tests
         }
 
         [Fact]
+        public void Relation_Valide_Est_Activee_Apres_Une_Relation_A_Colonne_Absente()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Relations");
+            Source_CSV source = Source_Csv(env, "CODE;PARENT\nT1;\nT2;T1\n");
+            Assert.True(source.Lire_Donnees());
+            claDataRelation absente = new claDataRelation { Libelle = "Absente", Source_Origine = source.Numero, Source_Destination = source.Numero };
+            absente.Colonnes_Source.Add(new Colonne { Libelle = "CODE" });
+            absente.Colonnes_Destination.Add(new Colonne { Libelle = "INCONNUE" });
+            claDataRelation valide = new claDataRelation { Libelle = "Valide", Source_Origine = source.Numero, Source_Destination = source.Numero };
+            valide.Colonnes_Source.Add(new Colonne { Libelle = "CODE" });
+            valide.Colonnes_Destination.Add(new Colonne { Libelle = "PARENT" });
+            env.Liste_Relations.AddRange(new[] { absente, valide });
+
+            env.Active_Relations();
+
+            Assert.False(absente.Valide);
+            Assert.True(valide.Valide);
+            Assert.True(env.Dataset.Relations.Contains("Valide"));
+        }
+
+        [Fact]
         public void Source_Csv_Est_Lue_Dans_Sa_Table()
         {
             claAppConnect app = Application();

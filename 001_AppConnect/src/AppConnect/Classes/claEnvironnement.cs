@@ -702,6 +702,7 @@ namespace AppConnect.Classes
             {
                 foreach (claDataRelation oRel in _lstRelations)
                 {
+                    blnErreurUneColonneIntrouvable = false;
                     if (!_dsPrincipal.Relations.Contains(oRel.Libelle))
                     {
                         strRelationActive = oRel.Libelle;
