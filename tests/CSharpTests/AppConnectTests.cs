@@ -98,6 +98,21 @@ namespace Tests
         }
 
         [Fact]
+        public void Liste_Des_Bases_Est_Triee_Par_Numero()
+        {
+            // Le serveur (canal nommé, refusé tout de suite sous Mono) n'est pas là : la table du
+            // schéma est lue par la méthode privée.
+            var bases = new AppConnect.Bases.claCollectionBasesSQLSERVER(new AppConnect.Bases.claInstanceSQLSERVER { NomServeur = "np:absent" }, "Plan");
+            DataTable schema = new DataTable();
+            schema.Columns.Add("database_name");
+            schema.Rows.Add("Plan1");
+            schema.Rows.Add("Plan2");
+            typeof(AppConnect.Bases.claCollectionBasesSQLSERVER).GetMethod("f_GetListeBaseLogiciel", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(bases, new object[] { schema });
+
+            Assert.Equal(new[] { 1, 2 }, bases.ListeBases.ConvertAll(b => b.Numero_Base));
+        }
+
+        [Fact]
         public void Source_Csv_Est_Lue_Dans_Sa_Table()
         {
             claAppConnect app = Application();

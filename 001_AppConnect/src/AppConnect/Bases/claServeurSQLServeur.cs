@@ -186,7 +186,7 @@ namespace AppConnect.Bases
                 int intComparaisonNum = 0, intComparaisonNom = 0;
                 claKeyBaseSQLSERVER key = (claKeyBaseSQLSERVER)obj;
 
-                Regex r = new Regex("\\d");
+                Regex r = new Regex("(\\d)");
                 Match m, m1;
 
                 //Nous utilisons le nom sans l'extension
