@@ -98,6 +98,31 @@ namespace Tests
         }
 
         [Fact]
+        public void Relation_A_Colonne_Absente_En_Mode_Verbeux_Est_Marquee_Invalide()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("RelationsVerbeux");
+            Source_CSV source = Source_Csv(env, "CODE;PARENT\nT1;\nT2;T1\n");
+            Assert.True(source.Lire_Donnees());
+            claDataRelation absente = new claDataRelation { Libelle = "Absente", Source_Origine = source.Numero, Source_Destination = source.Numero };
+            absente.Colonnes_Source.Add(new Colonne { Libelle = "INCONNUE" });
+            absente.Colonnes_Destination.Add(new Colonne { Libelle = "PARENT" });
+            env.Liste_Relations.Add(absente);
+
+            app.Mode_Verbeux = true;
+            try
+            {
+                env.Active_Relations();
+            }
+            finally
+            {
+                app.Mode_Verbeux = false;
+            }
+
+            Assert.False(absente.Valide);
+        }
+
+        [Fact]
         public void Liste_Des_Bases_Est_Triee_Par_Numero()
         {
             // Le serveur (canal nommé, refusé tout de suite sous Mono) n'est pas là : la table du

@@ -727,7 +727,7 @@ namespace AppConnect.Classes
                                 {
                                     blnErreurUneColonneIntrouvable = true;
                                 }
-                                if (Application.Mode_Verbeux)
+                                else if (Application.Mode_Verbeux)
                                 {
                                     Application.AjouterJournalApplication("Colonne Source," + objOrigine[intNbKey].ColumnName +
                                         "," + objOrigine[intNbKey].DataType.ToString(), false);
@@ -742,7 +742,7 @@ namespace AppConnect.Classes
                                 {
                                     blnErreurUneColonneIntrouvable = true;
                                 }
-                                if (Application.Mode_Verbeux)
+                                else if (Application.Mode_Verbeux)
                                 {
                                     Application.AjouterJournalApplication("Colonne Destination," + objDestin[intNbKey].ColumnName +
                                         "," + objDestin[intNbKey].DataType.ToString(), false);
