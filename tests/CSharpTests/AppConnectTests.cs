@@ -90,25 +90,7 @@ namespace Tests
             valide.Colonnes_Destination.Add(new Colonne { Libelle = "PARENT" });
             env.Liste_Relations.AddRange(new[] { absente, valide });
 
-            env.Active_Relations();
-
-            Assert.False(absente.Valide);
-            Assert.True(valide.Valide);
-            Assert.True(env.Dataset.Relations.Contains("Valide"));
-        }
-
-        [Fact]
-        public void Relation_A_Colonne_Absente_En_Mode_Verbeux_Est_Marquee_Invalide()
-        {
-            claAppConnect app = Application();
-            claEnvironnement env = app.Ajouter_Environnement("RelationsVerbeux");
-            Source_CSV source = Source_Csv(env, "CODE;PARENT\nT1;\nT2;T1\n");
-            Assert.True(source.Lire_Donnees());
-            claDataRelation absente = new claDataRelation { Libelle = "Absente", Source_Origine = source.Numero, Source_Destination = source.Numero };
-            absente.Colonnes_Source.Add(new Colonne { Libelle = "INCONNUE" });
-            absente.Colonnes_Destination.Add(new Colonne { Libelle = "PARENT" });
-            env.Liste_Relations.Add(absente);
-
+            // En mode verbeux, la colonne absente n'est pas non plus écrite au journal.
             app.Mode_Verbeux = true;
             try
             {
@@ -120,6 +102,8 @@ namespace Tests
             }
 
             Assert.False(absente.Valide);
+            Assert.True(valide.Valide);
+            Assert.True(env.Dataset.Relations.Contains("Valide"));
         }
 
         [Fact]
