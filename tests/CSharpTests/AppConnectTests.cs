@@ -306,6 +306,16 @@ namespace Tests
         }
 
         [Fact]
+        public void Copie_D_Une_Colonne_Garde_Son_Type_Choisi()
+        {
+            Colonne source = new Colonne { Order = 2, Libelle = "QTE", Data_Type_Code = TypeCode.Int32 };
+
+            Colonne copie = new Colonne(source);
+            Assert.Equal(TypeCode.Int32, copie.Data_Type_Code);
+            Assert.Equal(source, copie);
+        }
+
+        [Fact]
         public void Source_Csv_A_Virgule_Decoupe_Une_Ligne_Mal_Formee_Sur_La_Virgule()
         {
             claAppConnect app = Application();

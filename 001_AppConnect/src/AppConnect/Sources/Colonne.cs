@@ -67,6 +67,7 @@ namespace AppConnect.Sources
             Libelle = p_Col.Libelle;
             Colonne_Type = p_Col.Colonne_Type;
             Data_Type = p_Col.Data_Type;
+            Data_Type_Code = p_Col.Data_Type_Code;
             Fonction_ID = p_Col.Fonction_ID;
             Formule_Code = p_Col.Formule_Code;
         }
