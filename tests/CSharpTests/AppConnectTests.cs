@@ -316,6 +316,18 @@ namespace Tests
         }
 
         [Fact]
+        public void Colonne_Placee_Par_L_Indexeur_Est_Dans_La_Liste_Serialisee()
+        {
+            Schema schema = new Schema();
+            schema.Add(0, new Colonne { Order = 0, Libelle = "ANCIENNE" });
+
+            schema[0] = new Colonne { Order = 0, Libelle = "NOUVELLE" };
+            schema[1] = new Colonne { Order = 1, Libelle = "AJOUTEE" };
+
+            Assert.Equal(new[] { "NOUVELLE", "AJOUTEE" }, schema._lstColonnes.ConvertAll(c => c.Libelle).ToArray());
+        }
+
+        [Fact]
         public void Source_Csv_A_Virgule_Decoupe_Une_Ligne_Mal_Formee_Sur_La_Virgule()
         {
             claAppConnect app = Application();

@@ -40,6 +40,7 @@ namespace AppConnect.Sources
                 {
                     _colColonnes.Add(key, value);
                 }
+                _lstColonnes = new List<Colonne>(_colColonnes.Values);
             }
         }
 
