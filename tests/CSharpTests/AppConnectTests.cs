@@ -328,6 +328,19 @@ namespace Tests
         }
 
         [Fact]
+        public void Source_Avec_Generation_De_Gamme_Et_Colonne_Calculee_Se_Lit()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("GammeCalculee");
+            Source_CSV source = Source_Csv(env, "CODE;QTE\nT1;10\n");
+            source.Genere_Gamme = true;
+            source.Ajoute_Colonne_Calculee("COPIE", "CODE", eTypeColonne.Colonne_Calculee, typeof(string));
+
+            Assert.True(source.Lire_Donnees(), source.LastError);
+            Assert.True(env.Dataset.Tables[source.NomTableEnvironnement].Columns.Contains("COPIE"));
+        }
+
+        [Fact]
         public void Source_Csv_A_Virgule_Decoupe_Une_Ligne_Mal_Formee_Sur_La_Virgule()
         {
             claAppConnect app = Application();

@@ -901,7 +901,8 @@ namespace AppConnect.Sources
 				}
 			}
 
-			f_Ajoute_Colonne_Calculees_Source();
+			if (p_blnFinal)
+				f_Ajoute_Colonne_Calculees_Source();
 		}
 
 		private Type f_ToType(TypeCode code)
