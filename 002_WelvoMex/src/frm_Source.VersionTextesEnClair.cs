@@ -377,11 +377,12 @@ namespace WelvoMex
                         // the source number; number 3 gives that text plus "3". The after-reading
                         // branch builds its name the same way.
                         string Libelle = BuildLibelleDotNetSource() + m_Source.Numero.ToString();
+                        // A method already registered under that name is removed first, so the
+                        // edited Code is the one added and compiled.
+                        this.m_Source.getEnvironnement().Compilateur.Methodes.Remove(this.m_Source.getEnvironnement().Compilateur.get_MethodeID_ByLibelle(Libelle));
                         // Ajout que si n'existe pas sinon erreur
                         if (!this.m_Source.getEnvironnement().Compilateur.Methode_Existe(Libelle))
                         {
-                            // When the name is already registered, the edited Code is not passed
-                            // to AjouteMethodeSource; only the ID is looked up again.
                             this.m_Source.getEnvironnement().Compilateur.AjouteMethodeSource(Libelle, this.m_Source.MethodeAvantLectureDonnees.Code);
                         }
                         // Détermination de l'ID de la méthode compilée
@@ -394,6 +395,7 @@ namespace WelvoMex
 
                         this.vstxt_MethodeApres.Text = this.m_Source.MethodeApresLectureDonnees.Libelle;
                         string Libelle2 = BuildLibelleDotNetSource() + m_Source.Numero.ToString();
+                        this.m_Source.getEnvironnement().Compilateur.Methodes.Remove(this.m_Source.getEnvironnement().Compilateur.get_MethodeID_ByLibelle(Libelle2));
                         // Ajout que si n'existe pas sinon erreur
                         if (!this.m_Source.getEnvironnement().Compilateur.Methode_Existe(Libelle2))
                         {
