@@ -196,12 +196,12 @@ namespace WelvoMex
 
             // On ajoute le filtre sur la tache que s'il a été composé
             Filter oFiltreTache = new Filter();
-            // This filter passes the code as typed, without turning "*" into "%".
             if (!string.IsNullOrWhiteSpace(txt_Code_ERP.Value.ToString()))
             {
                 oFiltreTache.Operation = Op.Like;
                 oFiltreTache.PropertyName = "COD_Tache";             // Propriété de l'objet Entité dans lequel chercher la valeur.
                 oFiltreTache.Value = txt_Code_ERP.Value;
+                oFiltreTache.Value = oFiltreTache.Value.ToString().Replace("*", "%");
                 lstFiltreTraitement.Add(oFiltreTache);
             }
             
