@@ -119,6 +119,7 @@ namespace WelvoMex
                         _Configuration.MethodeAvantLectureDonnees.Type = AppConnect.Classes.eTypeMethodeCalcul.Configuration_Traitement;
                         txt_Methode_Avant_Donnees.Text = _Configuration.MethodeAvantLectureDonnees.Libelle;
                         string strNomMethodeAvantLecture = "Methode_Avant_Lecture_Configuration_" + _Configuration.Numero.ToString();
+                        _Configuration.getEnvironnement().Compilateur.Methodes.Remove(_Configuration.getEnvironnement().Compilateur.get_MethodeID_ByLibelle(strNomMethodeAvantLecture));
                         if (!_Configuration.getEnvironnement().Compilateur.Methode_Existe(strNomMethodeAvantLecture))
                         {
                             _Configuration.getEnvironnement().Compilateur.AjouteMethodeConfiguration(strNomMethodeAvantLecture, _Configuration.MethodeAvantLectureDonnees.Code);
@@ -135,6 +136,7 @@ namespace WelvoMex
                         _Configuration.MethodeApresLectureDonnees.Type = AppConnect.Classes.eTypeMethodeCalcul.Configuration_Traitement;
                         txt_Methode_Apres_Donnees.Text = _Configuration.MethodeApresLectureDonnees.Libelle;
                         string strNomMethodeApresLecture = "Methode_Apres_Lecture_Configuration_" + _Configuration.Numero.ToString();
+                        _Configuration.getEnvironnement().Compilateur.Methodes.Remove(_Configuration.getEnvironnement().Compilateur.get_MethodeID_ByLibelle(strNomMethodeApresLecture));
                         if (!_Configuration.getEnvironnement().Compilateur.Methode_Existe(strNomMethodeApresLecture))
                         {
                             _Configuration.getEnvironnement().Compilateur.AjouteMethodeConfiguration(strNomMethodeApresLecture, _Configuration.MethodeApresLectureDonnees.Code);

@@ -460,8 +460,9 @@ namespace WelvoMex
                             // The compiled method name is a fixed prefix plus the configuration
                             // number, so each configuration gets its own before-read method.
                             string strNomMethode = ResourceStringDecoder.LookupString(57809) + this.configuration.Numero.ToString();
-                            // Registration happens only when no method of that name exists yet; in
-                            // both cases the ID is then looked up by name.
+                            // A method already registered under that name is removed first, so the
+                            // edited code is the one added; the ID is then looked up by name.
+                            this.configuration.getEnvironnement().Compilateur.Methodes.Remove(this.configuration.getEnvironnement().Compilateur.get_MethodeID_ByLibelle(strNomMethode));
                             if (this.configuration.getEnvironnement().Compilateur.Methode_Existe(strNomMethode) == false)
                             {
                                 this.configuration.getEnvironnement().Compilateur.AjouteMethodeConfiguration(strNomMethode, this.configuration.MethodeAvantLectureDonnees.Code);
@@ -484,6 +485,7 @@ namespace WelvoMex
                             // Same naming rule as the before-read case, with its own prefix, so
                             // the two methods of one configuration never share a name.
                             string strNomMethode = ResourceStringDecoder.LookupString(57724) + this.configuration.Numero.ToString();
+                            this.configuration.getEnvironnement().Compilateur.Methodes.Remove(this.configuration.getEnvironnement().Compilateur.get_MethodeID_ByLibelle(strNomMethode));
                             if (this.configuration.getEnvironnement().Compilateur.Methode_Existe(strNomMethode) == false)
                             {
                                 this.configuration.getEnvironnement().Compilateur.AjouteMethodeConfiguration(strNomMethode, this.configuration.MethodeApresLectureDonnees.Code);

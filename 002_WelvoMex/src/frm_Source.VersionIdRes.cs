@@ -506,9 +506,11 @@ namespace WelvoMex
                         txt_Methode_Avant_Donnees.Text = _srcCourante.MethodeAvantLectureDonnees.Libelle;
 
                         // One compiler method per source, named from the source Numero; source 3
-                        // gives "Methode_Avant_Lecture_Source_3". It is registered only if that
-                        // name is absent, and the ID is looked up by name in both cases.
+                        // gives "Methode_Avant_Lecture_Source_3". A method already registered under
+                        // that name is removed first, so the edited code is the one added; the ID
+                        // is then looked up by name.
                         string t_strCallMethAvant = "Methode_Avant_Lecture_Source_" + _srcCourante.Numero.ToString();
+                        _srcCourante.getEnvironnement().Compilateur.Methodes.Remove(_srcCourante.getEnvironnement().Compilateur.get_MethodeID_ByLibelle(t_strCallMethAvant));
                         if (!_srcCourante.getEnvironnement().Compilateur.Methode_Existe(t_strCallMethAvant))
                         {
                             _srcCourante.getEnvironnement().Compilateur.AjouteMethodeSource(t_strCallMethAvant, _srcCourante.MethodeAvantLectureDonnees.Code);
@@ -541,6 +543,7 @@ namespace WelvoMex
                         // Same naming rule as for the function before reading; source 3 gives
                         // "Methode_Apres_Lecture_Source_3".
                         string t_strCallMethApres = "Methode_Apres_Lecture_Source_" + _srcCourante.Numero.ToString();
+                        _srcCourante.getEnvironnement().Compilateur.Methodes.Remove(_srcCourante.getEnvironnement().Compilateur.get_MethodeID_ByLibelle(t_strCallMethApres));
                         if (!_srcCourante.getEnvironnement().Compilateur.Methode_Existe(t_strCallMethApres))
                         {
                             _srcCourante.getEnvironnement().Compilateur.AjouteMethodeSource(t_strCallMethApres, _srcCourante.MethodeApresLectureDonnees.Code);

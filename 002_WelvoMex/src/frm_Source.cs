@@ -498,10 +498,11 @@ namespace WelvoMex
                         m_Source.MethodeAvantLectureDonnees.Type = eTypeMethodeCalcul.Source_Traitement;
                         vtb_meth_Avant.Text = m_Source.MethodeAvantLectureDonnees.Libelle;
                         // The compiler method name is a fixed prefix followed by the source's
-                        // Numero, so each source has its own name. When a method of that name
-                        // already exists, its code is not replaced here. The ID is looked up in
-                        // both cases.
+                        // Numero, so each source has its own name. A method already registered
+                        // under that name is removed first, so the edited code is the one added;
+                        // its ID is then looked up by name.
                         string _nommethode = string.Concat(ResourceStringDecoder.LookupString(1540), m_Source.Numero.ToString());
+                        m_Source.getEnvironnement().Compilateur.Methodes.Remove(m_Source.getEnvironnement().Compilateur.get_MethodeID_ByLibelle(_nommethode));
                         if (!m_Source.getEnvironnement().Compilateur.Methode_Existe(_nommethode))
                         {
                             m_Source.getEnvironnement().Compilateur.AjouteMethodeSource(_nommethode, m_Source.MethodeAvantLectureDonnees.Code);
@@ -525,6 +526,7 @@ namespace WelvoMex
                        
                         string _nommethodeA = string.Concat(ResourceStringDecoder.LookupString(14514), m_Source.Numero.ToString());
 
+                        m_Source.getEnvironnement().Compilateur.Methodes.Remove(m_Source.getEnvironnement().Compilateur.get_MethodeID_ByLibelle(_nommethodeA));
                         if (!m_Source.getEnvironnement().Compilateur.Methode_Existe(_nommethodeA))
                         {
                             m_Source.getEnvironnement().Compilateur.AjouteMethodeSource(_nommethodeA, m_Source.MethodeApresLectureDonnees.Code);
