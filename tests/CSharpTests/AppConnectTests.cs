@@ -558,6 +558,25 @@ namespace Tests
             Assert.Null(new WelvoMex.Entity.Entite { Modifications = string.Empty, Traitement = traitement }.Libelle_Complet);
         }
 
+        [Fact]
+        public void Gamme_Convertie_Garde_Une_Tache_Par_Phase_Et_Ses_Liens()
+        {
+            WelvoMex.Classes.claGammeStructure gamme = new WelvoMex.Classes.claGammeStructure();
+            WelvoMex.Classes.claGammeElement p10 = new WelvoMex.Classes.claGammeElement("OF1", "10", 1, "R1", 5);
+            p10.Destinations.Add("OF1_20");
+            p10.Durees.Add(3);
+            gamme.Add(p10);
+            gamme.Add(new WelvoMex.Classes.claGammeElement("OF1", "20", 2, "R2", 5));
+
+            WelvoMex.Classes.claListeGamme liste = gamme.Convert_ToGamme("G1");
+
+            Assert.Equal(new[] { "OF1_10", "OF1_20" }, liste.Taches);
+            Assert.Single(liste.Liens.Items);
+            Assert.Equal("OF1_10", liste.Liens.Items[0].ID_Source);
+            Assert.Equal("OF1_20", liste.Liens.Items[0].ID_Destination);
+            Assert.Equal(3, liste.Liens.Items[0].Duree);
+        }
+
         // Sources: reading with range generation, replacing a source by its number, xlsx sheets.
 
         [Fact]

@@ -142,14 +142,14 @@ namespace WelvoMex.Classes
 
             foreach (claGammeElement Element in this._lstGamme)
             {
-                ret.Taches.Add(Element.ID_Gamme);
+                ret.Taches.Add(Element.ID_ERP);
             }
 
             foreach (claGammeElement Element in this._lstGamme)
             {
                 for (int i = 0; i < Element.Destinations.Count; i++)
                 {
-                    ret.Lier(Element.ID_Gamme, Element.Destinations[i], Element.Durees[i]);
+                    ret.Lier(Element.ID_ERP, Element.Destinations[i], Element.Durees[i]);
                 }
             }
 
