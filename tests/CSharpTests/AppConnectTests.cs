@@ -477,6 +477,24 @@ namespace Tests
         }
 
         [Fact]
+        public void Quantite_Nulle_De_La_Colonne_Nommee_Annule_La_Tache()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Quantite");
+            Source_CSV source = Source_Csv(env, "CODE;QTE\nT1;0\n");
+            Assert.True(source.Lire_Donnees());
+            claConfiguration config = new claConfiguration(env, "Conf") { Methode_Annulation = eMethode_Annulation.Quantite_0 };
+            claHisto_Tache taches = (claHisto_Tache)env.Historiques[eTypeHistorique.Tache];
+            // L'action est écrite dans la colonne nommée par une chaîne cachée, ajoutée ici à la table.
+            taches.DataSource.Tables[taches.NomTable].Columns.Add("_60245", typeof(object));
+            claHistoriqueElement_Tache tache = (claHistoriqueElement_Tache)taches.getNewElement();
+
+            Traitement_Appel(Traitement(app, env), "f_Traiter_Annulation_Cloture", config, source, env.Dataset.Tables[source.NomTableEnvironnement].Rows[0],
+                false, false, 1L, "CODE", "QTE", new List<claMappageLien>(), tache, taches);
+            Assert.Equal(eTypeDerniereAction.Suppression, tache.ItemRow["_60245"]);
+        }
+
+        [Fact]
         public void Methode_De_Colonne_Au_Type_Non_Lie_Est_Signalee_A_La_Compilation()
         {
             CompilateurDPC compilateur = new CompilateurDPC();

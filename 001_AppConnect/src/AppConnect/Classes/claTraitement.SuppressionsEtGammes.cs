@@ -77,7 +77,7 @@ namespace AppConnect.Classes
 		{
 
 			bool l_blnErreur = false;
-			bool l_blnTrouve_erp_qtt_0 = false;
+			bool l_blnTrouve_erp_qtt_0 = !string.IsNullOrEmpty(p_strColonneQuantite_0);
 
 			if (p_srcPrinc.Colonne_Cloturer != null)
 			{
