@@ -495,6 +495,24 @@ namespace Tests
         }
 
         [Fact]
+        public void Phase_A_Duree_De_Lien_Vide_Garde_Chaque_Duree_Avec_Sa_Destination()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Gamme");
+            // P3 suit P1 et P2 ; seule la durée du lien depuis P2 (7) est donnée.
+            Source_CSV gammes = Source_Csv(env, "code_gamme,num_phase,code_phase,ressource,gv,gf,nb_poses,pilotage,operation,phase_dest,duree_lien\n"
+                + "G1,10,P1,R1,1,1,1,,,,\nG1,20,P2,R1,1,1,1,,,,\nG1,30,P3,R1,1,1,1,,,P1;P2,;7\n", ',');
+            Assert.True(gammes.Lire_Donnees());
+            claConfiguration config = new claConfiguration(env, "Conf");
+            config.Gammes.Numero_Source_Gammme = gammes.Numero;
+
+            WelvoMex.Classes.claGammeStructure gamme = (WelvoMex.Classes.claGammeStructure)Traitement_Appel(new claTraitement(env), "f_GetGamme", config,
+                env.Dataset.Tables[gammes.NomTableEnvironnement].Rows[0], "G1", "OF1", 10, false, false, null);
+            Assert.Equal(new[] { "OF1_P1", "OF1_P2" }, gamme[2].Destinations);
+            Assert.Equal(new[] { 0, 7 }, gamme[2].Durees);
+        }
+
+        [Fact]
         public void Methode_De_Colonne_Au_Type_Non_Lie_Est_Signalee_A_La_Compilation()
         {
             CompilateurDPC compilateur = new CompilateurDPC();

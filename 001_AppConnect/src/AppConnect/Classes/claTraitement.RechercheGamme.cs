@@ -261,10 +261,8 @@ namespace AppConnect.Classes
                                             w_oGammeElement.Suivie.Add(true);
 
                                         w_oGammeElement.Destinations.Add(w_oGammeElement.ID_Gamme + claConstant.c_strANTI_REPORT + w_Destination);
-                                        if (int.TryParse(w_aTabTempo[i], out w_intTempo))
-                                        {
-                                            w_oGammeElement.Durees.Add(w_intTempo);
-                                        }
+                                        int.TryParse(w_aTabTempo[i], out w_intTempo);
+                                        w_oGammeElement.Durees.Add(w_intTempo);
                                     }
                                 }
                             }
