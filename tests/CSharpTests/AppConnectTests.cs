@@ -495,6 +495,30 @@ namespace Tests
         }
 
         [Fact]
+        public void Quantite_Redevenue_Non_Nulle_Retablit_La_Tache_Annulee()
+        {
+            claAppConnect app = Application();
+            claEnvironnement env = app.Ajouter_Environnement("Quantite");
+            Source_CSV source = Source_Csv(env, "CODE;QTE\nT1;5\n");
+            Assert.True(source.Lire_Donnees());
+            claConfiguration config = new claConfiguration(env, "Conf") { Methode_Annulation = eMethode_Annulation.Quantite_0 };
+            claHisto_Tache taches = (claHisto_Tache)env.Historiques[eTypeHistorique.Tache];
+            taches.DataSource.Tables[taches.NomTable].Columns.Add("_60245", typeof(object));
+            // T1 a été annulée au traitement précédent (quantité 0).
+            IHistorique_Element annulee = taches.getNewElement();
+            annulee.ItemRow["IDERP"] = "T1";
+            annulee.Derniere_Action = eTypeDerniereAction.Suppression;
+            taches.Ajouter(annulee);
+            claHistoriqueElement_Tache tache = (claHistoriqueElement_Tache)taches.getNewElement();
+            tache.Derniere_Action = eTypeDerniereAction.Modification;
+
+            // La suite (liens de la tâche) s'arrête sur un filtre écrit en chaînes cachées.
+            Record.Exception(() => Traitement_Appel(Traitement(app, env), "f_Traiter_Annulation_Cloture", config, source, env.Dataset.Tables[source.NomTableEnvironnement].Rows[0],
+                false, false, 1L, "CODE", "QTE", new List<claMappageLien>(), tache, taches));
+            Assert.Equal(eTypeDerniereAction.Ajout, tache.ItemRow["_60245"]);
+        }
+
+        [Fact]
         public void Phase_A_Duree_De_Lien_Vide_Garde_Chaque_Duree_Avec_Sa_Destination()
         {
             claAppConnect app = Application();

@@ -161,7 +161,7 @@ namespace AppConnect.Classes
 						}
 					}
 					// Traitement si le quantité passe de 0 à autre chose
-					else if ((p_Hist_Tache.Derniere_Action & eTypeDerniereAction.Suppression) == eTypeDerniereAction.Suppression)
+					else if ((p_Histo_Env_Tache.get_Historique(item[p_strColonneERPSRC].ToString())?.Derniere_Action & eTypeDerniereAction.Suppression) == eTypeDerniereAction.Suppression)
 					{
 						p_Hist_Tache.ItemRow[cc.oj("", 60245)] = eTypeDerniereAction.Ajout;
 
