@@ -183,8 +183,8 @@ namespace WelvoMex
             TypeCode TypeCombo;
             TypeCode TypeSource;
 
-            // Valider assumes an item is selected. The combo is a drop-down list, so the user
-            // cannot type a value.
+            // With no column, or no item selected, the column is left as it is.
+            if (oColonne == null || cmbTypes.SelectedItem == null) return;
             TypeCombo = (TypeCode)((cboItem)cmbTypes.SelectedItem).Valeur;
             TypeSource = Type.GetTypeCode(oColonne.Data_Type);
             // The choice is compared with the raw TypeCode of Data_Type. For example, with an

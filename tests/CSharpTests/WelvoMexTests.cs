@@ -297,6 +297,23 @@ namespace Tests
             });
         }
 
+        [Fact]
+        public void The_Column_Screen_Validates_With_No_Type_Selected()
+        {
+            Application();
+            // A stored type that the list does not offer, then no column at all: nothing is selected.
+            AppConnect.Sources.Colonne column = new AppConnect.Sources.Colonne { Libelle = "Code", Data_Type = typeof(int), Data_Type_Code = TypeCode.Int32 };
+            foreach (WelvoMex.frm_Colonne screen in new[] { new WelvoMex.frm_Colonne(column), new WelvoMex.frm_Colonne() })
+            {
+                Show(screen, () =>
+                {
+                    Find<Button>(screen, "btnValider").PerformClick();
+                    Assert.Equal(DialogResult.OK, screen.DialogResult);
+                });
+            }
+            Assert.Equal(TypeCode.Int32, column.Data_Type_Code);
+        }
+
         /// <summary>A translation that gives each key its own text.</summary>
         private class KeysAsTexts : ResourceManager
         {
