@@ -240,20 +240,22 @@ namespace WelvoMex.Entity
 
 		public void Valide_Transaction()
 		{
-			if (Database.CurrentTransaction != null)
+			DbContextTransaction oTransaction = Database.CurrentTransaction;
+			if (oTransaction != null)
 			{
-				Database.CurrentTransaction.Commit();
-				Database.CurrentTransaction.Dispose();
+				oTransaction.Commit();
+				oTransaction.Dispose();
 				Database.UseTransaction(null);
 			}
 		}
 
 		public void Annule_Transaction()
 		{
-			if (Database.CurrentTransaction != null)
+			DbContextTransaction oTransaction = Database.CurrentTransaction;
+			if (oTransaction != null)
 			{
-				Database.CurrentTransaction.Rollback();
-				Database.CurrentTransaction.Dispose();
+				oTransaction.Rollback();
+				oTransaction.Dispose();
 				Database.UseTransaction(null);
 			}
 		}
