@@ -306,6 +306,14 @@ namespace WelvoMex.Sessions
             {
                 try
                 {
+                    _DPCSession.SaveChanges();
+                }
+                catch (Exception)
+                {
+                    throw;
+                }
+                try
+                {
                     while (_oTransaction != null)
                     {
                         _oTransaction.Commit();
@@ -324,14 +332,6 @@ namespace WelvoMex.Sessions
                 catch (Exception e)
                 {
                     return false;
-                }
-                try
-                {
-                    _DPCSession.SaveChanges();
-                }
-                catch (Exception)
-                {
-                    throw;
                 }
 
                 return true;
