@@ -2,6 +2,7 @@ using System;
 using System.Collections.Generic;
 using System.Data;
 using System.IO;
+using System.Linq;
 using System.Reflection;
 using System.Windows.Forms;
 using Xunit;
@@ -855,6 +856,26 @@ namespace Tests
         public void Filtre_Generique_Trouve_Une_Minuscule_Parmi_Les_Caracteres_Entre_Crochets()
         {
             Assert.True(Like("[ab]*", "abc"));
+        }
+
+        // Session base: rolling the first migration back drops the keys and tables its Up
+        // created, and those alone.
+        private static List<System.Data.Entity.Migrations.Model.MigrationOperation> Operations(bool p_blnUp)
+        {
+            WelvoMex.Migrations.Initialcatalogue migration = new WelvoMex.Migrations.Initialcatalogue();
+            if (p_blnUp) migration.Up(); else migration.Down();
+            return new List<System.Data.Entity.Migrations.Model.MigrationOperation>((IEnumerable<System.Data.Entity.Migrations.Model.MigrationOperation>)typeof(System.Data.Entity.Migrations.DbMigration)
+                .GetProperty("Operations", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(migration));
+        }
+
+        [Fact]
+        public void Retour_De_La_Premiere_Migration_Supprime_Ce_Qu_Elle_A_Cree()
+        {
+            List<string> creees = Operations(true).OfType<System.Data.Entity.Migrations.Model.CreateTableOperation>().Select(o => o.Name).ToList();
+            List<string> cles = Operations(true).OfType<System.Data.Entity.Migrations.Model.AddForeignKeyOperation>().Select(o => o.Name).ToList();
+
+            Assert.Equal(creees.OrderBy(n => n), Operations(false).OfType<System.Data.Entity.Migrations.Model.DropTableOperation>().Select(o => o.Name).OrderBy(n => n));
+            Assert.Equal(cles.OrderBy(n => n), Operations(false).OfType<System.Data.Entity.Migrations.Model.DropForeignKeyOperation>().Select(o => o.Name).OrderBy(n => n));
         }
     }
 }
