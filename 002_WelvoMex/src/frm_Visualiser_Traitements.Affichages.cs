@@ -172,7 +172,7 @@ namespace WelvoMex
                 _intPageTotTaches = (int)(_oApplication.Session_Management.getNbTaches(lstFiltreTraitement) / 500) + 1;
             }
             // On récupère les données depuis la base de données
-            data = _oApplication.Session_Management.getListeTaches(lstFiltreTraitement, (_intPageTaches - 1) * 500, (_intPageTaches) * 500);
+            data = _oApplication.Session_Management.getListeTaches(lstFiltreTraitement, (_intPageTaches - 1) * 500, 500);
             // Both totals count only the rows of the current page, not the whole run. An Action
             // holding both "CM" and "S" is counted in both totals.
             iNbCreations = data.Count(x => x.Action.Contains("CM"));
@@ -213,7 +213,7 @@ namespace WelvoMex
                 _intPageTotIP = (int)(_oApplication.Session_Management.getNbIPs(lstFiltreTraitement) / 500) + 1;
             }
             // On récupère les données depuis la base de données
-            data = _oApplication.Session_Management.getListeIps(lstFiltreTraitement, (_intPageIP - 1) * 500, (_intPageIP) * 500);
+            data = _oApplication.Session_Management.getListeIps(lstFiltreTraitement, (_intPageIP - 1) * 500, 500);
             dtg_IP.ClearSort();
             dtg_IP.DataSource = data;
         }
@@ -240,7 +240,7 @@ namespace WelvoMex
                 _intPageTotDREF = (int)(_oApplication.Session_Management.getNbDREFs(new List<Filter>() { oFiltreTraitement }) / 500) + 1;
             }
             // On récupère les données depuis la base de données
-            data = _oApplication.Session_Management.getListeDREFs(lstFiltreTraitement, (_intPageDREF - 1) * 500, (_intPageDREF) * 500);
+            data = _oApplication.Session_Management.getListeDREFs(lstFiltreTraitement, (_intPageDREF - 1) * 500, 500);
             dtg_Dref.ClearSort();
             dtg_Dref.DataSource = data;
         }
@@ -267,7 +267,7 @@ namespace WelvoMex
                 _intPageTotEntites = (int)(_oApplication.Session_Management.getNbEntites(new List<Filter>() { oFiltreTraitement }) / 500) + 1;
             }
             // On récupère les données depuis la base de données
-            data = _oApplication.Session_Management.getListeEntites(lstFiltreTraitement, (_intPageEntites - 1) * 500, (_intPageEntites) * 500);
+            data = _oApplication.Session_Management.getListeEntites(lstFiltreTraitement, (_intPageEntites - 1) * 500, 500);
             dtg_Entites.ClearSort();
             dtg_Entites.DataSource = data;
         }
@@ -294,7 +294,7 @@ namespace WelvoMex
                 _intPageTotLiens = (int)(_oApplication.Session_Management.getNbLiens(new List<Filter>() { oFiltreTraitement }) / 500) + 1;
             }
             // On récupère les données depuis la base de données
-            data = _oApplication.Session_Management.getListeLiens(lstFiltreTraitement, (_intPageLiens - 1) * 500, (_intPageLiens) * 500);
+            data = _oApplication.Session_Management.getListeLiens(lstFiltreTraitement, (_intPageLiens - 1) * 500, 500);
             dtg_Liens.ClearSort();
             dtg_Liens.DataSource = data;
         }

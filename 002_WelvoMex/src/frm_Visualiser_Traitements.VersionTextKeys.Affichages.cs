@@ -214,7 +214,7 @@ namespace WelvoMex
                 TachePageCount = (int)(AppConnection.Session_Management.getNbTaches(list2) / 500) + 1;
             }
             // Each page holds 500 rows. For page 3 the bounds passed are 1000 and 1500.
-            list = AppConnection.Session_Management.getListeTaches(list2, (TachePageIndex - 1) * 500, TachePageIndex * 500);
+            list = AppConnection.Session_Management.getListeTaches(list2, (TachePageIndex - 1) * 500, 500);
             // These counts cover only the rows of the page shown, not the whole run.
             num = list.Count((x) => x.Validite == true);
             num2 = list.Count((x) => x.Validite == false);
@@ -255,7 +255,7 @@ namespace WelvoMex
                 // The total is counted with the filter-bar criteria included, as on the tasks tab.
                 IpPageCount = (int)(AppConnection.Session_Management.getNbIPs(list2) / 500) + 1;
             }
-            list = AppConnection.Session_Management.getListeIps(list2, (IpPageIndex - 1) * 500, IpPageIndex * 500);
+            list = AppConnection.Session_Management.getListeIps(list2, (IpPageIndex - 1) * 500, 500);
             IpsGrid.ClearSort();
             this.IpsGrid.DataSource = list;
         }
@@ -280,7 +280,7 @@ namespace WelvoMex
                 // not change the number of pages.
                 DrefPageCount = (int)(AppConnection.Session_Management.getNbDREFs(new List<Filter>() { filter }) / 500) + 1;
             }
-            list = AppConnection.Session_Management.getListeDREFs(list2, (DrefPageIndex - 1) * 500, DrefPageIndex * 500);
+            list = AppConnection.Session_Management.getListeDREFs(list2, (DrefPageIndex - 1) * 500, 500);
             DrefsGrid.ClearSort();
             this.DrefsGrid.DataSource = list;
         }
@@ -302,7 +302,7 @@ namespace WelvoMex
                 // As for DREFs, the page total ignores the filter bar.
                 EntitePageCount = (int)(AppConnection.Session_Management.getNbEntites(new List<Filter>() { filter }) / 500L) + 1;
             }
-            list = AppConnection.Session_Management.getListeEntites(list2, (EntitePageIndex - 1) * 500, EntitePageIndex * 500);
+            list = AppConnection.Session_Management.getListeEntites(list2, (EntitePageIndex - 1) * 500, 500);
             EntitesGrid.ClearSort();
             this.EntitesGrid.DataSource = list;
         }
@@ -324,7 +324,7 @@ namespace WelvoMex
                 // As for DREFs, the page total ignores the filter bar.
                 LienPageCount = (int)(AppConnection.Session_Management.getNbLiens(new List<Filter>() { filter }) / 500) + 1;
             }
-            list = AppConnection.Session_Management.getListeLiens(list2, (LienPageIndex - 1) * 500, LienPageIndex * 500);
+            list = AppConnection.Session_Management.getListeLiens(list2, (LienPageIndex - 1) * 500, 500);
             LiensGrid.ClearSort();
             this.LiensGrid.DataSource = list;
         }
@@ -347,7 +347,7 @@ namespace WelvoMex
                 // As for DREFs, the page total ignores the filter bar.
                 CalendrierPageCount = (Int32)(AppConnection.Session_Management.getNbCalendriers(new List<Filter>() { filter }) / 500)+1;
             }
-            list = AppConnection.Session_Management.getListeLCalendriers(list2, (CalendrierPageIndex -1) * 500, CalendrierPageIndex * 500);
+            list = AppConnection.Session_Management.getListeLCalendriers(list2, (CalendrierPageIndex -1) * 500, 500);
             CalendriersGrid.ClearSort();
             this.CalendriersGrid.DataSource = list;
         }
