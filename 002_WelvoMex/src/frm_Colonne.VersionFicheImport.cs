@@ -126,7 +126,8 @@ namespace WelvoMex
 
         private void Mise_A_Jour()
         {
-            // Needs _Colonne and a selected item; if either is missing, this line throws.
+            // With no column, or no item selected, the column is left as it is.
+            if (_Colonne == null || this.cbo_Val_Type.SelectedItem == null) return;
             TypeCode value = (TypeCode)((cboItem)this.cbo_Val_Type.SelectedItem).Valeur;
 
             TypeCode typeStd = Type.GetTypeCode(this._Colonne.Data_Type);

@@ -127,6 +127,8 @@ namespace WelvoMex
             TypeCode OType_Sortie ;
             TypeCode OType_Entree;
            
+            // With no column, or no item selected, the column is left as it is.
+            if (_oColonne == null || cbo_Type_Donnee_Sortie.SelectedItem == null) return;
             OType_Sortie = (TypeCode)((cboItem)cbo_Type_Donnee_Sortie.SelectedItem).Valeur;
 
             OType_Entree = System.Type.GetTypeCode(this._oColonne.Data_Type);
