@@ -779,6 +779,43 @@ namespace Tests
             }
         }
 
+        [Fact]
+        public void Ecran_Xls_Prend_Le_Repertoire_Du_Classeur_Choisi_Dans_Le_Dialogue()
+        {
+            Application();
+            string rep = Path.Combine(Path.GetTempPath(), "apc_xls_" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(rep);
+            string fichier = Path.Combine(rep, "taches.xlsx");
+            File.Move(Classeur_Xlsx(new object[] { "CODE" }, new object[] { "T1" }), fichier);
+            // The user browses, in the file dialog, to a workbook outside the configured folder.
+            Timer user = new Timer { Interval = 200 };
+            user.Tick += (s, e) =>
+            {
+                foreach (Form open in System.Windows.Forms.Application.OpenForms)
+                {
+                    if (!open.GetType().FullName.Contains("CommonDialog") || !open.Visible) continue;
+                    user.Stop();
+                    foreach (Control c in open.Controls)
+                        if (c is ComboBox && ((ComboBox)c).DropDownStyle == ComboBoxStyle.DropDown) c.Text = fichier;
+                    ((Button)open.AcceptButton).PerformClick();
+                    return;
+                }
+            };
+            using (frm_Configuration_XLS ecran = new frm_Configuration_XLS())
+            {
+                ecran.Configurer();
+                ecran.Charger(string.Empty);
+                ecran.Show();
+                WelvoMexTests.Find<CalreVo.Controls.VSTextBox>(ecran, "txt_Repertoire").Text = Path.GetTempPath();
+                user.Start();
+                typeof(frm_Configuration_XLS).GetMethod("txt_Fichier_RightButtonClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(ecran, new object[] { null, EventArgs.Empty });
+                user.Dispose();
+                Assert.Equal(1, WelvoMexTests.Find<CalreVo.Controls.VSComboBox>(ecran, "cbo_Feuilles").Items.Count);
+                WelvoMexTests.Find<Button>(ecran, "btn_Valider").PerformClick();
+                Assert.Contains("<Fichier>taches.xlsx</Fichier>", ecran.Configuration);
+            }
+        }
+
         // Grid filters: what the user types in a column of the filter bar goes through
         // Filter.getFilters, then ExpressionBuilder makes the predicate the rows are read with
         // (claSessionsManagment).

@@ -167,6 +167,7 @@ namespace AppConnect.Sources
 
             if (openFileDialog.ShowDialog(this) == DialogResult.OK)
             {
+                txt_Repertoire.Text = Path.GetDirectoryName(openFileDialog.FileName);
                 txt_Fichier.Text = Path.GetFileName(openFileDialog.FileName);
                 f_Charger_Liste_Feuille(string.Empty);
             }
