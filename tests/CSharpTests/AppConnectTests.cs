@@ -749,6 +749,42 @@ namespace Tests
         }
 
         [Fact]
+        public void Ecran_Csv_Prend_Le_Repertoire_Du_Fichier_Choisi_Dans_Le_Dialogue()
+        {
+            Application();
+            string rep = Path.Combine(Path.GetTempPath(), "apc_csv_" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(rep);
+            string fichier = Path.Combine(rep, "taches.csv");
+            File.WriteAllText(fichier, "CODE\nT1\n");
+            // The user browses, in the file dialog, to a file outside the configured folder.
+            Timer user = new Timer { Interval = 200 };
+            user.Tick += (s, e) =>
+            {
+                foreach (Form open in System.Windows.Forms.Application.OpenForms)
+                {
+                    if (!open.GetType().FullName.Contains("CommonDialog") || !open.Visible) continue;
+                    user.Stop();
+                    foreach (Control c in open.Controls)
+                        if (c is ComboBox && ((ComboBox)c).DropDownStyle == ComboBoxStyle.DropDown) c.Text = fichier;
+                    ((Button)open.AcceptButton).PerformClick();
+                    return;
+                }
+            };
+            using (frm_Configuration_CSV ecran = new frm_Configuration_CSV())
+            {
+                ecran.Configurer();
+                ecran.Charger(string.Empty);
+                ecran.Show();
+                WelvoMexTests.Find<CalreVo.Controls.VSTextBox>(ecran, "txt_Repertoire").Text = Path.GetTempPath();
+                user.Start();
+                typeof(frm_Configuration_CSV).GetMethod("txt_Fichier_RightButtonClick", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(ecran, new object[] { null, EventArgs.Empty });
+                user.Dispose();
+                WelvoMexTests.Find<Button>(ecran, "btn_Valider").PerformClick();
+                Assert.Contains("<Fichier>taches.csv</Fichier>", ecran.Configuration);
+            }
+        }
+
+        [Fact]
         public void Ecran_Sql_Sans_Configuration_S_Ouvre_Et_Valide_Le_Serveur_Saisi()
         {
             Application();

@@ -194,6 +194,7 @@ namespace AppConnect.Sources
 
             if (res == DialogResult.OK)
             {
+                txt_Repertoire.Text = Path.GetDirectoryName(dialog.FileName);
                 txt_Fichier.Text = Path.GetFileName(dialog.FileName);
                 this.f_Charger_Liste_Feuille(string.Empty);
             }
