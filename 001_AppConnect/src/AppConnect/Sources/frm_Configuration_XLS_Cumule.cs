@@ -146,6 +146,7 @@ namespace AppConnect.Sources
             fdlFichier.Filter = "Excel Files (*.xlsx;*.xlsm)|*.xlsx;*.xlsm";
             if (fdlFichier.ShowDialog(this) == DialogResult.OK)
             {
+                txt_Repertoire.Text = Path.GetDirectoryName(fdlFichier.FileName);
                 txt_Fichier.Text = Path.GetFileName(fdlFichier.FileName);
                 this.f_Charger_Liste_Feuille();
             }
