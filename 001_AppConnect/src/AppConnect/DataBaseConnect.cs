@@ -402,7 +402,7 @@ namespace AppConnect
 			f_Raz_Result();
 
 			// test user SA (ouverture base master)
-			if (_oFileInfo.HostName.Contains(Environment.MachineName) || _oFileInfo.HostName.ToLower().Contains("local"))
+			if (_oFileInfo.HostName.ToUpper().Contains(Environment.MachineName.ToUpper()) || _oFileInfo.HostName.ToLower().Contains("local"))
 			{
 				if (!Open(CalreVo.Data.SQLServerTool.st_SUPERUSER, CalreVo.Data.SQLServerTool.st_SUPERPASSWORD))
 				{
