@@ -748,15 +748,9 @@ namespace Tests
             }
         }
 
-        [Fact]
-        public void Ecran_Csv_Prend_Le_Repertoire_Du_Fichier_Choisi_Dans_Le_Dialogue()
+        // Once started, picks the file in the file dialog that opens and confirms it.
+        private static Timer Choix_Dans_Le_Dialogue(string fichier)
         {
-            Application();
-            string rep = Path.Combine(Path.GetTempPath(), "apc_csv_" + Guid.NewGuid().ToString("N"));
-            Directory.CreateDirectory(rep);
-            string fichier = Path.Combine(rep, "taches.csv");
-            File.WriteAllText(fichier, "CODE\nT1\n");
-            // The user browses, in the file dialog, to a file outside the configured folder.
             Timer user = new Timer { Interval = 200 };
             user.Tick += (s, e) =>
             {
@@ -770,6 +764,19 @@ namespace Tests
                     return;
                 }
             };
+            return user;
+        }
+
+        [Fact]
+        public void Ecran_Csv_Prend_Le_Repertoire_Du_Fichier_Choisi_Dans_Le_Dialogue()
+        {
+            Application();
+            string rep = Path.Combine(Path.GetTempPath(), "apc_csv_" + Guid.NewGuid().ToString("N"));
+            Directory.CreateDirectory(rep);
+            string fichier = Path.Combine(rep, "taches.csv");
+            File.WriteAllText(fichier, "CODE\nT1\n");
+            // The user browses, in the file dialog, to a file outside the configured folder.
+            Timer user = Choix_Dans_Le_Dialogue(fichier);
             using (frm_Configuration_CSV ecran = new frm_Configuration_CSV())
             {
                 ecran.Configurer();
@@ -824,19 +831,7 @@ namespace Tests
             string fichier = Path.Combine(rep, "taches.xlsx");
             File.Move(Classeur_Xlsx(new object[] { "CODE" }, new object[] { "T1" }), fichier);
             // The user browses, in the file dialog, to a workbook outside the configured folder.
-            Timer user = new Timer { Interval = 200 };
-            user.Tick += (s, e) =>
-            {
-                foreach (Form open in System.Windows.Forms.Application.OpenForms)
-                {
-                    if (!open.GetType().FullName.Contains("CommonDialog") || !open.Visible) continue;
-                    user.Stop();
-                    foreach (Control c in open.Controls)
-                        if (c is ComboBox && ((ComboBox)c).DropDownStyle == ComboBoxStyle.DropDown) c.Text = fichier;
-                    ((Button)open.AcceptButton).PerformClick();
-                    return;
-                }
-            };
+            Timer user = Choix_Dans_Le_Dialogue(fichier);
             using (frm_Configuration_XLS ecran = new frm_Configuration_XLS())
             {
                 ecran.Configurer();
