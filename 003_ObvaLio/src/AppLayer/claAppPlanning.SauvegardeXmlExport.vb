@@ -231,13 +231,15 @@ Partial Public Class claAppPlanning
 
         _planningExport = New claAppPlanning(Me)
         _planningExport.Compilateur = p_oCompilateur
-        ' Handlers are attached before Task.Run so no event from the export is missed. They are
+        ' Handlers are attached before the task starts so no event from the export is missed. They are
         ' raised on a background thread, so UI handlers must marshal to the UI thread themselves.
         AddHandler _planningExport.Export_Liste_Parametrable, AddressOf f_Export_Liste_Parametrable
         AddHandler _planningExport.Process_Export_Automatique, AddressOf f_Process_Export_Parametrable
         AddHandler _planningExport.End_Process_Export_Automatique, AddressOf f_End_Process_Export_Parametrable
 
-        w_taskExport = Task.Run(w_MethodInvoker1)
+        ' The task is stored before it starts, so an end raised as soon as it runs finds it.
+        w_taskExport = New Task(w_MethodInvoker1)
+        w_taskExport.Start()
 
     End Sub
 
