@@ -478,44 +478,35 @@ namespace Tests
         }
 
         [Fact]
-        public void Quantite_Nulle_De_La_Colonne_Nommee_Annule_La_Tache()
+        public void Quantite_Nulle_Annule_La_Tache_Et_Quantite_Revenue_La_Retablit()
         {
             claAppConnect app = Application();
             claEnvironnement env = app.Ajouter_Environnement("Quantite");
-            Source_CSV source = Source_Csv(env, "CODE;QTE\nT1;0\n");
+            Source_CSV source = Source_Csv(env, "CODE;QTE\nT1;0\nT2;5\n");
             Assert.True(source.Lire_Donnees());
             claConfiguration config = new claConfiguration(env, "Conf") { Methode_Annulation = eMethode_Annulation.Quantite_0 };
             claHisto_Tache taches = (claHisto_Tache)env.Historiques[eTypeHistorique.Tache];
             // L'action est écrite dans la colonne nommée par une chaîne cachée, ajoutée ici à la table.
             taches.DataSource.Tables[taches.NomTable].Columns.Add("_60245", typeof(object));
-            claHistoriqueElement_Tache tache = (claHistoriqueElement_Tache)taches.getNewElement();
-
-            Traitement_Appel(Traitement(app, env), "f_Traiter_Annulation_Cloture", config, source, env.Dataset.Tables[source.NomTableEnvironnement].Rows[0],
-                false, false, 1L, "CODE", "QTE", new List<claMappageLien>(), tache, taches);
-            Assert.Equal(eTypeDerniereAction.Suppression, tache.ItemRow["_60245"]);
-        }
-
-        [Fact]
-        public void Quantite_Redevenue_Non_Nulle_Retablit_La_Tache_Annulee()
-        {
-            claAppConnect app = Application();
-            claEnvironnement env = app.Ajouter_Environnement("Quantite");
-            Source_CSV source = Source_Csv(env, "CODE;QTE\nT1;5\n");
-            Assert.True(source.Lire_Donnees());
-            claConfiguration config = new claConfiguration(env, "Conf") { Methode_Annulation = eMethode_Annulation.Quantite_0 };
-            claHisto_Tache taches = (claHisto_Tache)env.Historiques[eTypeHistorique.Tache];
-            taches.DataSource.Tables[taches.NomTable].Columns.Add("_60245", typeof(object));
-            // T1 a été annulée au traitement précédent (quantité 0).
+            // T2 a été annulée au traitement précédent (quantité 0).
             IHistorique_Element annulee = taches.getNewElement();
-            annulee.ItemRow["IDERP"] = "T1";
+            annulee.ItemRow["IDERP"] = "T2";
             annulee.Derniere_Action = eTypeDerniereAction.Suppression;
             taches.Ajouter(annulee);
-            claHistoriqueElement_Tache tache = (claHistoriqueElement_Tache)taches.getNewElement();
-            tache.Derniere_Action = eTypeDerniereAction.Modification;
+            DataRowCollection lignes = env.Dataset.Tables[source.NomTableEnvironnement].Rows;
 
-            // La suite (liens de la tâche) s'arrête sur un filtre écrit en chaînes cachées.
-            Record.Exception(() => Traitement_Appel(Traitement(app, env), "f_Traiter_Annulation_Cloture", config, source, env.Dataset.Tables[source.NomTableEnvironnement].Rows[0],
-                false, false, 1L, "CODE", "QTE", new List<claMappageLien>(), tache, taches));
+            // La colonne de quantité est nommée par l'appelant : T1, à 0, est annulée.
+            claHistoriqueElement_Tache tache = (claHistoriqueElement_Tache)taches.getNewElement();
+            Traitement_Appel(Traitement(app, env), "f_Traiter_Annulation_Cloture", config, source, lignes[0],
+                false, false, 1L, "CODE", "QTE", new List<claMappageLien>(), tache, taches);
+            Assert.Equal(eTypeDerniereAction.Suppression, tache.ItemRow["_60245"]);
+
+            // T2 repasse à 5 : elle est rétablie. La suite (liens de la tâche) s'arrête sur un filtre
+            // écrit en chaînes cachées.
+            tache = (claHistoriqueElement_Tache)taches.getNewElement();
+            tache.Derniere_Action = eTypeDerniereAction.Modification;
+            Record.Exception(() => Traitement_Appel(Traitement(app, env), "f_Traiter_Annulation_Cloture", config, source, lignes[1],
+                false, false, 2L, "CODE", "QTE", new List<claMappageLien>(), tache, taches));
             Assert.Equal(eTypeDerniereAction.Ajout, tache.ItemRow["_60245"]);
         }
 
