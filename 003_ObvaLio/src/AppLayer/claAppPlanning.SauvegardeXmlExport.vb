@@ -231,8 +231,9 @@ Partial Public Class claAppPlanning
 
         _planningExport = New claAppPlanning(Me)
         _planningExport.Compilateur = p_oCompilateur
-        ' Handlers are attached before the task starts so no event from the export is missed. They are
-        ' raised on a background thread, so UI handlers must marshal to the UI thread themselves.
+        ' Handlers are attached before the task starts so no event from the export is missed.
+        ' They are raised on a background thread, so UI handlers must marshal to the UI thread
+        ' themselves.
         AddHandler _planningExport.Export_Liste_Parametrable, AddressOf f_Export_Liste_Parametrable
         AddHandler _planningExport.Process_Export_Automatique, AddressOf f_Process_Export_Parametrable
         AddHandler _planningExport.End_Process_Export_Automatique, AddressOf f_End_Process_Export_Parametrable
